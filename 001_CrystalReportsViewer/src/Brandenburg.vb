@@ -1,0 +1,187 @@
+''' <summary>
+''' Retirement rules for Brandenburg. The exact dates, the whole-year age and the firefighter age
+''' each use their own birth-year thresholds.
+''' </summary>
+Public Class Brandenburg
+    Implements Bundesland
+    Public Function getName() As String Implements Bundesland.getName
+        Return "Brandenburg"
+    End Function
+    ''' <summary>
+    ''' Any text starting with "Feuer" selects the firefighter tables. The test is case-sensitive,
+    ''' and a Nothing zulage throws.
+    ''' </summary>
+    Public Function getRentenEintrittsDatumEcht(gebDat As Date, zulage As String, rg45DJ As Boolean) As Date Implements Bundesland.getRentenEintrittsDatumEcht
+        Return getRentenEintrittsDatumEcht(gebDat, zulage.StartsWith("Feuer"), rg45DJ)
+    End Function
+
+    Private Function getJahreEA(ByVal gebjahr As Integer) As Integer
+        If gebjahr < 1958 Then
+            getJahreEA = 65
+        End If
+        If gebjahr > 1957 And gebjahr < 1964 Then
+            getJahreEA = 66
+        End If
+        If gebjahr > 1963 Then
+            getJahreEA = 67
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Extra months on top of getJahreEA. 1958 falls to 0, so 1957 gives 65 years 11 months and
+    ''' 1958 gives 66 years flat.
+    ''' </summary>
+    Private Function getMonateEA(ByVal gebjahr As Integer) As Integer
+        If gebjahr < 1947 Then getMonateEA = 0 : Exit Function
+
+        Select Case gebjahr
+            Case 1947 : getMonateEA = 1
+            Case 1948 : getMonateEA = 2
+            Case 1949 : getMonateEA = 3
+            Case 1950 : getMonateEA = 4
+            Case 1951 : getMonateEA = 5
+            Case 1952 : getMonateEA = 6
+            Case 1953 : getMonateEA = 7
+            Case 1954 : getMonateEA = 8
+            Case 1955 : getMonateEA = 9
+            Case 1956 : getMonateEA = 10
+            Case 1957 : getMonateEA = 11
+            Case 1959 : getMonateEA = 2
+            Case 1960 : getMonateEA = 4
+            Case 1961 : getMonateEA = 6
+            Case 1962 : getMonateEA = 8
+            Case 1963 : getMonateEA = 10
+            Case Else : getMonateEA = 0
+        End Select
+    End Function
+
+    Private Function getRentenEintrittsDatum(ByVal renteAb As Single, ByVal gebDat As Date) As Date
+        Dim ganzeJahre As Single = Fix(renteAb)
+        Dim tageNachJahresanfang As Single = (renteAb - ganzeJahre) * 365
+
+        getRentenEintrittsDatum = DateAdd(DateInterval.Year, ganzeJahre, gebDat)
+        If tageNachJahresanfang > 0 Then getRentenEintrittsDatum = DateAdd(DateInterval.Day, tageNachJahresanfang, getRentenEintrittsDatum)
+        If gebDat.Day <> 1 Then
+            getRentenEintrittsDatum = DateAdd(DateInterval.Month, 1, getRentenEintrittsDatum)
+            getRentenEintrittsDatum = DateSerial(getRentenEintrittsDatum.Year, getRentenEintrittsDatum.Month, 1)
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Example: born 15 March 1960 gives 66 years and 4 months, which is 15 July 2026, rolled to 1
+    ''' August 2026. Born 1 March 1960 starts on 1 July 2026.
+    ''' </summary>
+    Private Function getRentenEintrittsDatumEcht(ByVal gebDat As Date, ByVal isFWB As Boolean, ByVal n45Dj As Boolean) As Date
+        Dim e1, e2 As Single
+
+        If isFWB Then
+            e1 = getJahreEAFWB(gebDat.Year)
+            e2 = getMonateEAFWB(gebDat)
+        Else
+            e1 = getJahreEA(gebDat.Year)
+            e2 = getMonateEA(gebDat.Year)
+        End If
+
+        getRentenEintrittsDatumEcht = DateAdd(DateInterval.Year, e1, gebDat)
+        If e2 > 0 Then getRentenEintrittsDatumEcht = DateAdd(DateInterval.Month, (e2), getRentenEintrittsDatumEcht)
+        If gebDat.Day <> 1 Then
+            ' DateAdd clamps to the month's end, so a 31 January date lands in late February, not
+            ' March, before the day is set to 1.
+            getRentenEintrittsDatumEcht = DateAdd(DateInterval.Month, 1, getRentenEintrittsDatumEcht)
+            getRentenEintrittsDatumEcht = DateSerial(getRentenEintrittsDatumEcht.Year, getRentenEintrittsDatumEcht.Month, 1)
+        End If
+    End Function
+
+    Private Function getJahreEAFWB(ByVal gebjahr As Integer) As Integer
+        If gebjahr < 1958 Then
+            Return 60
+        Else
+            Return 61
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' Only 1952 splits by birth month. 1958 and years outside 1952–1963 add no months, so 1964
+    ''' gives 61 years flat.
+    ''' </summary>
+    Private Function getMonateEAFWB(ByVal gebdat As Date) As Integer
+        Dim jahr As Integer = gebdat.Year
+        If jahr < 1952 Then Return 0
+
+        Select Case (jahr)
+            Case 1952
+                Select Case gebdat.Month
+                    Case 1 : Return 1 ' Januar
+                    Case 2 : Return 2
+                    Case 3 : Return 3
+                    Case 4 : Return 4
+                    Case 5 : Return 5
+                    Case Else : Return 6 ' Juni - Dez
+                End Select
+            Case 1953 : Return 7
+            Case 1954 : Return 8
+            Case 1955 : Return 9
+            Case 1956 : Return 10
+            Case 1957 : Return 11
+            Case 1959 : Return 2
+            Case 1960 : Return 4
+            Case 1961 : Return 6
+            Case 1962 : Return 8
+            Case 1963 : Return 10
+            Case Else
+                Return 0
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Whole-year age that matches the exact tables rounded with 6 months rounding down: 1952 (65 y
+    ''' 6 m) gives 65, 1953 (65 y 7 m) gives 66, 1962 (66 y 8 m) gives 67.
+    ''' </summary>
+    Public Function getRentenEintrittsDatumGerundet(ByVal gebDat As Date) As Integer Implements Bundesland.getRentenEintrittsDatumGerundet
+        Dim jahr As Integer = gebDat.Year
+        If jahr < 1953 Then Return 65
+        If jahr < 1962 Then Return 66
+        Return 67
+    End Function
+
+    Public Function getRenteAbFeuerwehr(ByVal laufbahn As String, ByVal gebdat As String) As Integer Implements Bundesland.getRenteAbFeuerwehr
+        ' Labels must match as written. Any unknown label returns 0, the same as "nicht
+        ' einzuordnen".
+        Select Case laufbahn
+            Case "nicht einzuordnen"
+                Return 0
+            Case "einfacher Dienst"
+                Return 62
+            Case "mittlerer Dienst bis A09"
+                Return 62
+            Case "gehobener Dienst ab A09"
+                Return 64
+            Case "höherer Dienst"
+                Return 65
+            Case "mittl. Dienst mit Amtszul. A09"
+                Return 62
+            Case "geh. Dienst mit Amtszul. A13"
+                Return 64
+            Case Else
+                Return 0
+        End Select
+    End Function
+
+    Public Function mindestDienstjahre45() As Integer Implements Bundesland.mindestDienstjahre45
+        Return 45
+    End Function
+
+    Public Function mindestAlterFWB45() As Integer Implements Bundesland.mindestAlterFWB45
+        Return 65
+    End Function
+
+    Public Function mindestDienstjahreFWB45() As Integer Implements Bundesland.mindestDienstjahreFWB45
+        Return 45
+    End Function
+
+    Public Function mindestAlter45() As Integer Implements Bundesland.mindestAlter45
+        Return 45
+    End Function
+
+End Class

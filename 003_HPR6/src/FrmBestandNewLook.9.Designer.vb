@@ -1,0 +1,89 @@
+Partial Class FrmBestandNewLook
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents pnlKonvert As System.Windows.Forms.Panel
+    Friend WithEvents lstKonvert As System.Windows.Forms.ListBox
+    Friend WithEvents btnKonvertAbbrechen As System.Windows.Forms.Button
+
+    Private WithEvents TabPageSuchen As System.Windows.Forms.TabPage
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Private WithEvents pnlSuchenPerson As System.Windows.Forms.Panel
+    Friend WithEvents chkLBFilterVersorgungsart As System.Windows.Forms.CheckedListBox
+    Friend WithEvents chkSuchenGanzerBestand As System.Windows.Forms.CheckBox
+    Friend WithEvents chkLBFilterPersonengruppe As System.Windows.Forms.CheckedListBox
+    Private WithEvents cmbSuchenStatus As System.Windows.Forms.ComboBox
+    Private WithEvents txtSuchenPerson As System.Windows.Forms.TextBox
+    Private WithEvents cmdSuchenPerson As System.Windows.Forms.Button
+    Private WithEvents cmbSuchenPerson As System.Windows.Forms.ComboBox
+    Private WithEvents pnlSuchenMandant As System.Windows.Forms.Panel
+    Private WithEvents txtSuchenMandant As System.Windows.Forms.TextBox
+    Private WithEvents cmdSuchenMandant As System.Windows.Forms.Button
+    Private WithEvents cmbSuchenMandant As System.Windows.Forms.ComboBox
+    'TAB Reports
+    Private WithEvents TabPageReports As System.Windows.Forms.TabPage
+    Friend WithEvents pnlReports As System.Windows.Forms.Panel
+    Private WithEvents cmdReportsReset As System.Windows.Forms.Button
+    Private WithEvents Label84 As System.Windows.Forms.Label
+    Private WithEvents grdReports As System.Windows.Forms.DataGridView
+    Friend WithEvents Aktiv As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents Beschreibung As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Datei As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Headline As System.Windows.Forms.DataGridViewTextBoxColumn
+    Private WithEvents cmdReportsSpeichern As System.Windows.Forms.Button
+    'TAB Beihilfe
+    Private WithEvents tabBeihilfe As System.Windows.Forms.TabPage
+    Private WithEvents pnlRgBhT As System.Windows.Forms.Panel
+    Private WithEvents Panel13 As System.Windows.Forms.Panel
+    Friend WithEvents grdBeihAlternativ As System.Windows.Forms.DataGridView
+    Friend WithEvents Jahr As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Anzahl As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Zahlungen As System.Windows.Forms.DataGridViewTextBoxColumn
+    Private WithEvents chkBeihAlternativ As System.Windows.Forms.RadioButton
+    Private WithEvents pnlBeihilfeGetrennt As System.Windows.Forms.Panel
+    Private WithEvents txtRGTarifWABeihM As System.Windows.Forms.TextBox
+    Private WithEvents grdBht As System.Windows.Forms.DataGridView
+    Friend WithEvents Alter As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TarifMann As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TarifFrau As System.Windows.Forms.DataGridViewTextBoxColumn
+    Private WithEvents cmbBhtTabellen As System.Windows.Forms.ComboBox
+    Private WithEvents txtBeihlfeTarif As System.Windows.Forms.TextBox
+    Private WithEvents txtRGTarifWABeihW As System.Windows.Forms.TextBox
+    Private WithEvents txtRGTarifIrBeihW As System.Windows.Forms.TextBox
+    Private WithEvents txtRGTarifIrBeihM As System.Windows.Forms.TextBox
+    Private WithEvents chkBeihGetrennt As System.Windows.Forms.RadioButton
+    Private WithEvents chkBeihAllgemein As System.Windows.Forms.RadioButton
+    Private WithEvents txtRgBeihilfeausgaben As System.Windows.Forms.TextBox
+    Private WithEvents Button10 As System.Windows.Forms.Button
+    Private WithEvents Button11 As System.Windows.Forms.Button
+    'TAB Prognosen
+    Private WithEvents tabPrognose As System.Windows.Forms.TabPage
+    Private WithEvents pnlPrognose As System.Windows.Forms.Panel
+    Private WithEvents txtHinweisPrognose As System.Windows.Forms.TextBox
+    Private WithEvents Button8 As System.Windows.Forms.Button
+    Private WithEvents Button9 As System.Windows.Forms.Button
+    Private WithEvents dgrPrognose As System.Windows.Forms.DataGridView
+    Friend WithEvents cPrognoseId As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cProgGueltig As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cProgAbBerStichtag As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents cProgProzent As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cProgAktive As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents cProgLe As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents cProgBeihilfe As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Private WithEvents Label81 As System.Windows.Forms.Label
+    Private WithEvents tabRTMod As System.Windows.Forms.TabPage
+    Private WithEvents pnlRT As System.Windows.Forms.Panel
+    Private WithEvents Label159 As System.Windows.Forms.Label
+    Private WithEvents txtModRtProjektionEnde As System.Windows.Forms.TextBox
+    Private WithEvents Label77 As System.Windows.Forms.Label
+    Private WithEvents cmdSaveModRT As System.Windows.Forms.Button
+    Private WithEvents txtRTmodTrendJahre As System.Windows.Forms.TextBox
+    Private WithEvents Label123 As System.Windows.Forms.Label
+    Private WithEvents cmdRTmodAbbruch As System.Windows.Forms.Button
+    Private WithEvents txtRTAltersverschiebung As System.Windows.Forms.TextBox
+    Private WithEvents Label111 As System.Windows.Forms.Label
+    Private WithEvents Label115 As System.Windows.Forms.Label
+    Private WithEvents cmdRTModStandardWerte As System.Windows.Forms.Button
+    Private WithEvents txtRtModyx As System.Windows.Forms.TextBox
+    Private WithEvents Label109 As System.Windows.Forms.Label
+    Private WithEvents Label148 As System.Windows.Forms.Label
+End Class
