@@ -106,11 +106,11 @@ Public Partial Class FRViewer
         Preview.Clear()
     End Sub
 
-    Public Sub setFooter(rptNummer As String, version As NORRERIOVersion)
+    Public Sub setFooter(rptNummer As String, version As HPRVersion)
         ' Only the first space-separated token of each database version is kept, e.g. "12 x" gives
         ' "DB 6.0.12".
         Dim footerString As String = "Bericht " & rptNummer & " " & report.ReportInfo.Version &
-                ", erstellt mit NORRERIO " & version.getNORRERIO() & vbNewLine &
+                ", erstellt mit HPR " & version.getHPR() & vbNewLine &
                 "Kern " & version.getKern() & ", Beamtenrecht " & version.getBeamtenrecht() & ", DB 6.0." & modRelease.getBestandsVersion().Split(" "c)(0) & ", SysDB 6.0." & modRelease.getSystemVersion().Split(" "c)(0)
         report.SetParameterValue("footer", footerString)
     End Sub

@@ -53,6 +53,7 @@ Public Module General
     Friend glob_DAV2004R As Boolean = False
     Friend glob_ZeitRente As Boolean = False
     Friend TORLALINVersion As Boolean = False
+    Friend LANNERENVersion As Boolean = False
 
     Friend Enum serverTyp
         ACCESS = 0

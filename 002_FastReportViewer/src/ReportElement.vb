@@ -24,9 +24,9 @@ Public Class ReportElement
         _FileName = System.IO.Path.GetFileName(path)
         _LastChangeTimeUTC = File.GetLastWriteTimeUtc(path)
         If String.IsNullOrWhiteSpace(number) Then
-            ' Default number is the file name without extension and "NORRERIO": "NORRERIO 101.frx"
+            ' Default number is the file name without extension and "HPR": "HPR101.frx"
             ' gives "101".
-            _Number = System.IO.Path.GetFileNameWithoutExtension(path).Replace("NORRERIO", "").Trim
+            _Number = System.IO.Path.GetFileNameWithoutExtension(path).Replace("HPR", "").Trim
         Else
             _Number = number
         End If

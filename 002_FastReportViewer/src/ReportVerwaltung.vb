@@ -134,6 +134,52 @@ Public Module ReportVerwaltung
         Return Path.Combine(General.getProgramData(), "Reports")
     End Function
 
+    ''' <summary>
+    ''' Cache der Berichtsköpfe je Dateiname, in My.Settings.ReportsCache eine SerializeData-Zeile je Datei
+    ''' </summary>
+    Dim dictCache As Dictionary(Of String, ReportElement) = Nothing
+
+    ''' <summary>
+    ''' Liefert die Berichte filter*.frx eines Ordners ("" ist der Standardordner). Mit useCache wird eine
+    ''' Datei nur neu gelesen, wenn ihre Änderungszeit (LastChangeTimeUTC) nicht mehr stimmt; Sichtbarkeit
+    ''' und Überschrift kommen immer frisch aus den Settings. Neu gelesene Köpfe gehen in den Cache.
+    ''' </summary>
+    Public Function getReports(path As String, filter As String, useCache As Boolean) As List(Of ReportElement)
+        Dim lst As New List(Of ReportElement)
+        If String.IsNullOrWhiteSpace(path) Then path = GetDefaultReportsFolder()
+        If Not Directory.Exists(path) Then Return lst
+
+        If dictCache Is Nothing Then
+            dictCache = New Dictionary(Of String, ReportElement)
+            For Each line In ("" & My.Settings.ReportsCache).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim rp As New ReportElement()
+                rp.DeserializeData(line)
+                If rp.FileName IsNot Nothing Then dictCache(rp.FileName) = rp
+            Next
+        End If
+
+        Dim changed As Boolean = False
+        For Each datei In Directory.GetFiles(path, filter & "*.frx")
+            Dim rp As ReportElement = Nothing
+            If useCache AndAlso dictCache.TryGetValue(IO.Path.GetFileName(datei), rp) AndAlso rp.LastChangeTimeUTC.HasValue AndAlso
+                    DateTimeEquals(rp.LastChangeTimeUTC.Value, IO.File.GetLastWriteTimeUtc(datei)) Then
+                rp = RefreshSettings(rp)
+            Else
+                rp = GetReportElement(datei)
+                If rp Is Nothing Then Continue For
+                dictCache(rp.FileName) = rp
+                changed = True
+            End If
+            lst.Add(rp)
+        Next
+
+        If changed Then
+            My.Settings.ReportsCache = String.Join(vbLf, dictCache.Values.Select(Function(r) r.SerializeData()))
+            My.Settings.Save()
+        End If
+        Return lst
+    End Function
+
     Public Function loadReports(Optional path As String = "", Optional keywords As String = "") As Dictionary(Of String, List(Of ReportElement))
         Dim dictOut As New Dictionary(Of String, List(Of ReportElement))
         Try

@@ -117,7 +117,7 @@ Public Class frmFastReportsViewer
         hpr5conn.source = connsource
         hpr5conn.SetConn(connstr)
 
-        init()
+        General.init()
 
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
@@ -747,11 +747,11 @@ Public Class frmFastReportsViewer
         For Each o As FastReport.Base In openReport.AllObjects
             If TypeOf o Is TextObject Then
                 Dim tOb As TextObject = o
-                Dim fontSize As Font = tOb.Font
+                Dim fontSize As System.Drawing.Font = tOb.Font
                 If Not String.IsNullOrWhiteSpace(CStr(cmbFont.SelectedValue)) Then
                     ' Only the family is replaced. Size, style, unit and charset of each text
                     ' object are kept.
-                    tOb.Font = New Font(CStr(cmbFont.SelectedValue), fontSize.Size, fontSize.Style, fontSize.Unit, fontSize.GdiCharSet, fontSize.GdiVerticalFont)
+                    tOb.Font = New System.Drawing.Font(CStr(cmbFont.SelectedValue), fontSize.Size, fontSize.Style, fontSize.Unit, fontSize.GdiCharSet, fontSize.GdiVerticalFont)
                 End If
             End If
         Next
@@ -2024,6 +2024,20 @@ Public Class frmFastReportsViewer
     Private fromIndex As Integer
     Private dragIndex As Integer
     Private dragRect As Rectangle
+
+    ''' <summary>
+    ''' Wired in the constructor. A press on a row remembers it and the drag-size area around the
+    ''' point; elsewhere the area stays empty, so no drag starts.
+    ''' </summary>
+    Private Sub grdOptions_MouseDown(sender As Object, e As MouseEventArgs)
+        fromIndex = grdOptions.HitTest(e.X, e.Y).RowIndex
+        If fromIndex <> -1 Then
+            Dim dragSize As Size = SystemInformation.DragSize
+            dragRect = New Rectangle(New Point(e.X - dragSize.Width \ 2, e.Y - dragSize.Height \ 2), dragSize)
+        Else
+            dragRect = Rectangle.Empty
+        End If
+    End Sub
 
     Private Sub grdOptions_MouseMove(sender As Object, e As MouseEventArgs) Handles grdOptions.MouseMove
         If (e.Button And MouseButtons.Left) = MouseButtons.Left Then

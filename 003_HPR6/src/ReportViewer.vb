@@ -71,7 +71,7 @@ Public Class ReportViewer
             frmFastReport.setBestand(id)
             ' -1 means no record set, so no Bestand filter is added.
             If id <> -1 Then
-                frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Bestand, id)
+                frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Nichts, id)
             End If
         Else
             latebinding.LoadMethod("CrystalReportsViewer.frmCrystalReportsViewer", frmCrystalReport, "setBestand", id)
@@ -87,9 +87,9 @@ Public Class ReportViewer
                 ' "(a,b,...)" with a comma is a list of clients and goes in as a Mandant filter. A
                 ' single ID goes in as a Bestand filter. "0" means no client, so nothing is added.
                 If id.StartsWith("(") And id.EndsWith(")") And id.Contains(",") Then
-                    frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Mandant, id)
+                    frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Mandanten, id)
                 Else
-                    frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Bestand, id)
+                    frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Nichts, id)
                 End If
             End If
         Else
@@ -104,9 +104,9 @@ Public Class ReportViewer
                 ' Same rule as setMandant: a bracketed comma list becomes a Person filter, a
                 ' single value a Bestand filter, and "0" adds none.
                 If id.StartsWith("(") And id.EndsWith(")") And id.Contains(",") Then
-                    frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Person, id)
+                    frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Personen, id)
                 Else
-                    frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Bestand, id)
+                    frmFastReport.setCustom(FastReportViewer.frmFastReportsViewer.CustomType.Nichts, id)
                 End If
             End If
         Else
