@@ -1,6 +1,5 @@
 Partial Module BSS
 
-    Const bssMuenster = "Münster"
 
     ''' <summary>
     ''' Returns the text "True" for a valid row. Any other result names why it is not taken, and an

@@ -3,7 +3,6 @@ Imports HPR6.PrConst
 Partial Module BSS
 
     Private Const bssWelser As String = "Welser"
-    Private Const bssMuenster As String = "Münster"
 
 
     'Auszugsdaten Rentner aus Welser bzw. DynamikOld

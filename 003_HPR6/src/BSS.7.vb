@@ -5,8 +5,6 @@ Imports HPR6.RentenEintritt
 
 Partial Module BSS
 
-    Private Const bssMuenster = "Münster"
-    Private Const bssMuenster2 = "Münster2"
     ''' <summary>
     ''' Reads the optional ATZ retirement date from column 44. A missing column or a blank cell
     ''' gives "" and passes. Any other value must be a date after dataufbe. Runtime errors also end

@@ -3,7 +3,6 @@ Imports System.IO.Compression
 Imports System.Data.SqlClient
 Partial Module BSS
 
-    Private Const bssMuenster = "Münster"
 
     ''' <summary>
     ''' Sets laufbahn and besoldungsgruppe for row zeile. Returns False and writes an error when the

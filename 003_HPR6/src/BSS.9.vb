@@ -1,6 +1,5 @@
 Partial Module BSS
 
-    Private Const bssSolveza As String = "Valtelix"
 
     ''' <summary>
     ''' Reads the salary for the layout in umsetzungslogik into gehalt. Returns False after a row

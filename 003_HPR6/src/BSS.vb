@@ -206,8 +206,6 @@ Partial Module BSS
 	Private Const bssTALVONIA As String = "TalvoNia"
 	Private Const bssVelnoto As String = "Velnoto"
 	Private Const bssSolletra As String = "solletra"
-	Private Const bssMuenster As String = "Valtelix"
-	Private Const bssMuenster2 As String = "Valtelix2"
 	'--------------------------
 	Private Const bssTallaNia As String = "TallaNia"
 

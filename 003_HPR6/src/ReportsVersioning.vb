@@ -55,7 +55,7 @@ Module ReportsVersioning
 
         colReportsVersioning = New Collection
 
-        s = version.reportsVersionen.Split(";"c)
+        s = reportsVersion.reportsVersionen.Split(";"c)
         For it = 0 To s.Length - 1
 
             If (s(it).IndexOf(",") > 1) Then
@@ -121,7 +121,7 @@ Module ReportsVersioning
         ' The path is relative to the working directory; False overwrites the file.
         Using vstr As New System.IO.StreamWriter("../../version.vb", False, System.Text.Encoding.Default)
 
-            vstr.WriteLine("Module version")
+            vstr.WriteLine("Module reportsVersion")
             vstr.Write("    Friend reportsVersionen As String = " & Chr(34))
 
             For i = 0 To fn.Length - 1

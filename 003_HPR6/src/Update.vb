@@ -41,3 +41,26 @@ Public Class Update
         End Set
     End Property
 End Class
+
+''' <summary>
+''' One "version" entry of update.xml: which part (name), its version number (id) and what it brings.
+''' </summary>
+<Serializable()> _
+<XmlType(AnonymousType:=True, [Namespace]:="http://tempuri.org/update.xsd")> _
+Public Class Version
+    Public Property name As UpdateName
+    Public Property id As String
+    Public Property description As String
+End Class
+
+''' <summary>
+''' One "message" entry of update.xml, shown once per new title; link is opened on request.
+''' </summary>
+<Serializable()> _
+<XmlType(AnonymousType:=True, [Namespace]:="http://tempuri.org/update.xsd")> _
+Public Class Message
+    Public Property name As UpdateName
+    Public Property title As String
+    Public Property description As String
+    Public Property link As String
+End Class

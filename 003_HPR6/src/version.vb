@@ -1,4 +1,4 @@
-Module version
+Module reportsVersion
     ''' <summary>
     ''' Written by saveReportVersioning: "NAME.RPT,version" entries separated by semicolons.
     ''' </summary>

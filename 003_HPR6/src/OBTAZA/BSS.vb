@@ -2,17 +2,14 @@ Option Strict Off
 Option Explicit On
 
 Imports HPR6
-Imports OBTAZA.PrAllg
+Imports HPR6.PrAllg
 Imports System.Data.OleDb
 Imports System.Windows.Forms
-Imports OBTAZA.bssATZ
+Imports HPR6.bssATZ
 
-Namespace Global.OBTAZA
 
 Partial Module BSS
 
-    Private varr() As String
-    Friend captions As String
 
     <System.Runtime.InteropServices.ComVisible(False)>
     Friend Enum anspruch
@@ -86,4 +83,3 @@ Partial Module BSS
     End Function
 
 End Module
-End Namespace

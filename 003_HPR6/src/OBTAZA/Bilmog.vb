@@ -1,5 +1,4 @@
 Imports HPR6
-Namespace Global.OBTAZA
 ''' <summary>
 ''' Accrual and trend vectors here are indexed either by age or by years since the birth year.
 ''' Callers read slots 0 to 115; slot 116 is often left at its default.
@@ -843,4 +842,3 @@ Module Bilmog
         Return mntel
     End Function
 End Module
-End Namespace

@@ -5,7 +5,6 @@ Imports System.Text
 Imports System.Threading
 Imports System.IO
 
-Namespace Global.OBTAZA
 ''' <summary>
 ''' A background worker that converts a universal interface file or a built-in schema file into the
 ''' new column layout. It writes to getPath() and sets the AutoResetEvent when done.
@@ -1840,4 +1839,3 @@ Public Class ConvProcess
     End Sub
 
 End Class
-End Namespace

@@ -5,7 +5,6 @@ Imports System.IO
 
 Imports HPRDB
 
-Namespace Global.OBTAZA
 Partial Friend Class FrmBestand
     Inherits System.Windows.Forms.Form
 
@@ -567,4 +566,3 @@ Partial Friend Class FrmBestand
 
     End Sub
 End Class
-End Namespace

@@ -3,7 +3,6 @@ Imports System.Data.SqlClient
 Imports FastReport
 Imports Microsoft.VisualBasic.CompilerServices
 
-Namespace Global.OBTAZA
 Partial Class FrmBestand
     Inherits System.Windows.Forms.Form
 
@@ -786,4 +785,3 @@ Partial Class FrmBestand
     End Function
 
 End Class
-End Namespace

@@ -1,7 +1,6 @@
 Imports HPR6
 Imports System.IO
 
-Namespace Global.OBTAZA
 ''' <summary>
 ''' Wraps one add-on library loaded from disk. Lookups, calls and property sets swallow every
 ''' exception, so callers get Nothing (or the type's default) instead of an error.
@@ -236,4 +235,3 @@ Public Class LateBinding
         End Try
     End Sub
 End Class
-End Namespace

@@ -1,6 +1,5 @@
 Imports HPR6
-Namespace Global.OBTAZA
-Public Class NorrerioApi
+Public Class HprApi
     Inherits BaseAPI
     Public Const KEY = "<api-key-placeholder>"
     Sub New(baseUrl As String)
@@ -227,4 +226,3 @@ Public Class NorrerioApi
         Public Property person_tw As String
     End Class
 End Class
-End Namespace

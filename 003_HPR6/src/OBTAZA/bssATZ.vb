@@ -2,13 +2,12 @@ Option Strict Off
 Option Explicit On
 
 Imports HPR6
-Imports OBTAZA.PrAllg
+Imports HPR6.PrAllg
 Imports System.Data.OleDb
 Imports System.Windows.Forms
-Imports OBTAZA.BSS
+Imports HPR6.BSS
 Imports System.Data
 
-Namespace Global.OBTAZA
 Module bssATZ
     ''' <summary>
     ''' Key order of the record fields; position i here pairs with position i in captionsATZ, and
@@ -402,4 +401,3 @@ L0:
     End Function
 
 End Module
-End Namespace

@@ -1,7 +1,6 @@
 Imports HPR6
 Imports System.Windows.Forms
 
-Namespace Global.OBTAZA
 Module bssTORLALIN
 
     Friend bssDIHKdatenAusJahr As Date
@@ -1285,7 +1284,7 @@ l0:
 l0:
         Return ""
     End Function
-    Friend Function bausteine2Anwartschaft(ByVal persId As Int64, ByRef drPerson As DataRow, ByRef drPersDyn As DataRow, renteCache As OBTAZA.cache) As Collection
+    Friend Function bausteine2Anwartschaft(ByVal persId As Int64, ByRef drPerson As DataRow, ByRef drPersDyn As DataRow, renteCache As cache) As Collection
         Dim bausteine As Collection = getSummBausteine(persId)
         Dim alterImAusJahr As Int32
 
@@ -1326,4 +1325,3 @@ l0:
     End Function
 
 End Module
-End Namespace

@@ -3,11 +3,8 @@ Imports System.Data.DataColumn
 Imports System.Data.SqlClient
 Imports System.Collections.Generic
 Imports System.Math
-Imports OBTAZA.XlApp
-Imports OBTAZA.XlSheet
-Imports OBTAZA.HPRDB
+Imports HPR6.HPRDB
 
-Namespace Global.OBTAZA
 Friend Module jub
     Private jubiFaktor As Integer
 
@@ -847,4 +844,3 @@ Friend Module jub
     End Sub
 
 End Module
-End Namespace

@@ -1,8 +1,6 @@
 Imports HPR6
 Imports System.Data.SqlClient
-Imports OBTAZA
 
-Namespace Global.OBTAZA
 Partial Module vma
     Private Sub vektoren_aktualisieren()
         ' Row 0 is also filled for active or temporary civil servants when Jubilaeum is set, even
@@ -429,4 +427,3 @@ Exitpoint:
     End Function
 
 End Module
-End Namespace

@@ -1,90 +1,6 @@
 Imports HPR6
-Imports OBTAZA.vmg
 
-Namespace Global.OBTAZA
 Partial Module vmb
-	
-	Friend d As DD
-	Friend Const BeginAktiv As Integer = 12
-	Friend glob_Indxy As Boolean
-	Friend glob_Diff_x_y As Integer
-	Friend qx As WW
-	Friend QY As WW
-	Friend a As aa
-	Friend rgDominanzAnrechnung As Boolean
-	Friend rgBerechnungsStichTag As Date
-	Friend rgRichtTafel As String
-	Friend opt_vtalter As Boolean
-	Friend rgPUCBewertung As vmb.PUC
-	
-	'var Bewertung PUC
-	Friend startDatDegressiv As Date
-	
-	'lab_BE - Label der Berechnung
-	Friend lab_tw_folgejahr As Long
-	
-	'Buffer
-	Friend buf_EhegatteGebDat As String
-	Friend buf_gebdat As Date
-	Friend buf_sd_versregel As String
-	Friend buf_anrbeg As String
-	Friend buf_sd_dv As String
-	Friend buf_eintritt As String
-	Friend buf_sd_status As String
-	Friend buf_sd_fehler As String
-	Friend lab_BE_KTZ As Single
-	Friend lab_BE_kfaktor1 As Single
-	Friend lab_BE_jgehalt As Single
-	Friend lab_BE_x0 As Double
-	Friend lab_BE_altxm As Double
-	Friend lab_BE_gesamt As Long
-	Friend lab_BE_gesamt2 As Long
-	Friend lab_BE_kopraemie As Integer
-	Friend lab_BE_bw65 As Long
-	Friend lab_BE_bw652 As Long
-	Friend buf_sd_zusdat As String
-
-	Friend labTWJub As Long
-	Friend labTWJubFJ As Long
-	Friend labModRtProjektionsEnde As Boolean
-
-	'=====================ATZ
-	'2fix gab es in der Version 6.5.0.4 weil ATZBarwert sehr groß..
-	'=====================ATZ
-	'22.08.2022 - wird es benötigt
-	Friend lab_ATZBarwert As Long
-	Friend lab_ATZBarwertFJ As Long
-	Friend lab_ATZErfRckStd As Long
-	Friend lab_ATZAufstck As Long
-	Friend lab_ATZEinmalAufw As Long
-	
-	Friend labBwfE As Integer
-	Friend labBwfL As Integer
-	Friend lab_Unverfallbar As String
-	Friend lab_Unverfallbargrund As String
-	Friend xmg As Integer
-	
-	'DD In der Agentur wird EErund in Rund geändert. Also Runden
-	Friend glob_DD As Double
-
-	Friend useFluktuation As Boolean
-	Friend labGRVBBG As Single
-	Friend labGRVRentenwert As Single
-	Friend labGRVGD As Single
-	Friend labMindesVersorgung As String
-	Friend labEhAktKZ As Single
-	
-	Friend labGehaltsTrendFaktor65 As Double
-	Friend labPrognose65 As Double
-	Friend labGehaltsTrendStart As Integer
-	Friend buf_tws() As Date
-	
-	Friend rgEndRentner As Integer
-	
-	'ResFilenamen
-	Friend buf_Bemerk As String
-	
-	Friend glob_z As Integer
 	
 	Friend Function fn_Dxyrw(X As Integer, Y As Integer, ersatzzins As Double, f_i_sigma_t As Double) As Double
 		Dim qxr(rgEndRentner), Lxr(rgEndRentner) As Double
@@ -191,7 +107,7 @@ Partial Module vmb
 
 		' The Dach and Orig arrays are only allocated when the setting is "nach Heubeck". Any code
 		' reading them must check the same setting.
-		If OBTAZA.fluktuation.rgMitFluktuation = "nach Heubeck" Then
+		If HPR6.fluktuation.rgMitFluktuation = "nach Heubeck" Then
 			ReDim d.dxgDach(pEndRentner)
 			ReDim d.dxrDach(pEndRentner)
 			ReDim a.aywDach(pEndRentner)
@@ -226,7 +142,7 @@ Partial Module vmb
 		ReDim qx.yx(pEndRentner)
 		ReDim qx.hx(pEndRentner)
 
-		If OBTAZA.fluktuation.rgMitFluktuation = "nach Heubeck" Then
+		If HPR6.fluktuation.rgMitFluktuation = "nach Heubeck" Then
 			' These four arrays have a fixed upper bound of 70, independent of pEndRentner.
 			ReDim qx.IXDach(70)
 			ReDim qx.qxaaDach(70)
@@ -520,4 +436,3 @@ Partial Module vmb
 	End Function
 	
 End Module
-End Namespace
