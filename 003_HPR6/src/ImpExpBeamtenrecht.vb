@@ -54,7 +54,7 @@ Public Class ImpExpBeamtenrecht
                             ' getDataBEA has to run directly before putDataBEA for the same row.
                             ' get_atzdaten keeps the ATZ values in shared BSS fields, not in the
                             ' model, and fill_aktive reads them from there.
-                            Dim mitglied As ImpExpModel = getDataBEA(spaltenNamenWerte, i)
+                            Dim mitglied As bssBestand = getDataBEA(spaltenNamenWerte, i)
                             putDataBEA(mds, i, mitglied)
 
                         Catch ex As Exception
@@ -96,12 +96,12 @@ Public Class ImpExpBeamtenrecht
     ''' Returns "N" for a new row, "U" for an update and "F" for a failure, and appends the message
     ''' to Ergebnis.
     ''' </summary>
-    Private Function putDataBEA(ByRef mds As clsMultiDS, zeile As Integer, item As ImpExpModel) As String
+    Private Function putDataBEA(ByRef mds As clsMultiDS, zeile As Integer, item As bssBestand) As String
 
         Dim statusNeu As String = ""
 
 
-        Dim mitglied As ImpExpModel = item
+        Dim mitglied As bssBestand = item
 
         Dim dr As DataRow
         Dim drPersDyn As DataRow
@@ -307,7 +307,7 @@ Public Class ImpExpBeamtenrecht
     ''' Fills Person and PersDyn for active and former members. This person's PersTZ, PersVek and
     ''' PersJub rows are replaced.
     ''' </summary>
-    Private Sub fill_aktive(ByVal bssItem As ImpExpModel, ByRef drPerson As DataRow,
+    Private Sub fill_aktive(ByVal bssItem As bssBestand, ByRef drPerson As DataRow,
                             ByRef drPersDyn As DataRow, ByRef dtJub As DataTable, ByVal dtTZ As DataTable, ByVal dtpersvek As DataTable)
 
         Dim pid As Long
@@ -526,7 +526,7 @@ Public Class ImpExpBeamtenrecht
     ''' Fills Person and PersDyn for pension recipients. Entitlement amounts come from arwert,
     ''' either as a percentage or in EUR depending on the type.
     ''' </summary>
-    Private Sub fill_rentner(ByVal bssItem As ImpExpModel, ByVal drPerson As DataRow,
+    Private Sub fill_rentner(ByVal bssItem As bssBestand, ByVal drPerson As DataRow,
                              ByVal drPersDyn As DataRow)
 
         Select Case bssItem.anspruchsArt
@@ -724,7 +724,7 @@ Public Class ImpExpBeamtenrecht
 
     End Sub
 
-    Private Sub fillRentenEintrittRentnerx(bssItem As ImpExpModel, ByVal drPerson As DataRow)
+    Private Sub fillRentenEintrittRentnerx(bssItem As bssBestand, ByVal drPerson As DataRow)
         Dim renteAbPerson As String
 
         ' Rentenbeginn anpassen
@@ -860,7 +860,7 @@ Public Class ImpExpBeamtenrecht
     ''' <summary>
     ''' Replaces all PersTZ rows of the person with the part-time years from the model.
     ''' </summary>
-    Private Sub putDataTZ(ByVal bssItem As ImpExpModel, ByVal dtPersTz As DataTable, persid As Long, drPerson As DataRow)
+    Private Sub putDataTZ(ByVal bssItem As bssBestand, ByVal dtPersTz As DataTable, persid As Long, drPerson As DataRow)
         Dim i As Integer
         Dim dr As DataRow
 
@@ -894,7 +894,7 @@ Public Class ImpExpBeamtenrecht
     End Sub
 
 
-    Private Sub fillRentenEintrittAktivex(bssItem As ImpExpModel, ByVal drPerson As DataRow)
+    Private Sub fillRentenEintrittAktivex(bssItem As bssBestand, ByVal drPerson As DataRow)
         Dim renteAbPerson As String
 
         ' Rentenbeginn anpassen
@@ -926,13 +926,13 @@ Public Class ImpExpBeamtenrecht
     End Sub
 
 
-    Private Function getDataBEA(varr As Dictionary(Of String, String), zeile As Integer) As ImpExpModel
-        Dim bssItem As ImpExpModel
+    Private Function getDataBEA(varr As Dictionary(Of String, String), zeile As Integer) As bssBestand
+        Dim bssItem As bssBestand
         Dim gebd As String
 
 
         Try
-            bssItem = New ImpExpModel
+            bssItem = New bssBestand
             bssItem.privZeile = zeile
             bssItem.importLogik = "Beamtenrecht"
 
@@ -1090,7 +1090,7 @@ Public Class ImpExpBeamtenrecht
     ''' Maps the grade from the file to laufbahn and BSG. Errors are logged with BSS.schreibe_fehler
     ''' and not thrown.
     ''' </summary>
-    Private Function get_laufbahndaten(bssItem As ImpExpModel, varr As Dictionary(Of String, String), zeile As Integer) As Boolean
+    Private Function get_laufbahndaten(bssItem As bssBestand, varr As Dictionary(Of String, String), zeile As Integer) As Boolean
 
         Dim rv As Boolean
         Dim amt As Boolean
@@ -1241,7 +1241,7 @@ Public Class ImpExpBeamtenrecht
 
     End Function
 
-    Private Function get_gehalt(bssItem As ImpExpModel, varr As Dictionary(Of String, String), zeile As Integer) As Boolean
+    Private Function get_gehalt(bssItem As bssBestand, varr As Dictionary(Of String, String), zeile As Integer) As Boolean
 
         Dim rgf As String = ""
         ' Any conversion error jumps to Err_gehaltroutine. It is logged as "ungültiges Gehalt" and
@@ -1289,7 +1289,7 @@ Err_gehaltroutine:
     ''' <summary>
     ''' True only for laufbahn 2, 4 or 6; a non-numeric value counts as False.
     ''' </summary>
-    Private Function get_amtszulage(bssItem As ImpExpModel, varr As Dictionary(Of String, String), zeile As Integer) As Boolean
+    Private Function get_amtszulage(bssItem As bssBestand, varr As Dictionary(Of String, String), zeile As Integer) As Boolean
         Dim rv As Boolean = False
         If Not IsNumeric(varr("laufbahn")) Then
             rv = False
@@ -1445,7 +1445,7 @@ Err_gehaltroutine:
 
     End Sub
 
-    Private Function convertMitgliedToMid(mitglied As ImpExpModel, ByRef mds As clsMultiDS) As Long
+    Private Function convertMitgliedToMid(mitglied As bssBestand, ByRef mds As clsMultiDS) As Long
         Dim dr As DataRow
         Dim pid As Integer = 0
         ' Doubling single quotes keeps mnr inside the SQL string literal.
