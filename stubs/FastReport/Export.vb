@@ -19,35 +19,35 @@ End Namespace
 Namespace Export.Pdf
 
     ''' <summary>
-    ''' A4, Helvetica 9 pt; die Zellen stehen an ihrer Position aus der Vorlage (1/96 Zoll).
+    ''' A4, 9 pt; die Zellen stehen an ihrer Position aus der Vorlage (1/96 Zoll). Die Schrift ist eine
+    ''' TrueType-Schrift des Systems (eingebettet), ohne eine solche Helvetica mit nur ASCII-Zeichen.
     ''' </summary>
     Public Class PDFExport
         Inherits ExportBase
         Public Property EmbeddingFonts As Boolean
 
+        Private Shared ReadOnly schriften() As String = {
+            Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Fonts), "arial.ttf"),
+            "/usr/share/fonts/truetype/dejavu/DejaVuSans.ttf"}
+
         Friend Overrides Sub Export(pages As List(Of PreparedPage), fileName As String)
             Dim builder As New PdfDocumentBuilder
-            Dim font = builder.AddStandard14Font(Standard14Font.Helvetica)
+            Dim ttf = schriften.FirstOrDefault(Function(f) File.Exists(f))
+            Dim font = If(ttf Is Nothing, builder.AddStandard14Font(Standard14Font.Helvetica), builder.AddTrueTypeFont(File.ReadAllBytes(ttf)))
             For Each page In pages
                 Dim pdfPage = builder.AddPage(PageSize.A4)
                 Dim y As Double = pdfPage.PageSize.Height - 40
                 For Each line In page.Lines
                     For Each cell In line
-                        pdfPage.AddText(WinAnsi(cell.Text), 9, New PdfPoint(40 + cell.Left * 0.75, y), font)
+                        Dim text = cell.Text.Replace(vbTab, " ")
+                        If ttf Is Nothing Then text = New String(text.Select(Function(c) If(AscW(c) < 32 Or AscW(c) > 126, "?"c, c)).ToArray)
+                        pdfPage.AddText(text, 9, New PdfPoint(40 + cell.Left * 0.75, y), font)
                     Next
                     y -= 12
                 Next
             Next
             File.WriteAllBytes(fileName, builder.Build())
         End Sub
-
-        ''' <summary>
-        ''' Die Standardschrift kennt nur Windows-1252; andere Zeichen werden zu "?".
-        ''' </summary>
-        Private Shared Function WinAnsi(text As String) As String
-            Dim enc = System.Text.Encoding.GetEncoding(1252)
-            Return enc.GetString(enc.GetBytes(text)).Replace(vbTab, " ")
-        End Function
     End Class
 
 End Namespace

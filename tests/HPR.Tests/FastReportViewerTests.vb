@@ -1,0 +1,114 @@
+Imports FastReportViewer
+Imports UglyToad.PdfPig
+
+''' <summary>
+''' Berichtskatalog und Export von FastReportViewer (002), so wie HPR6 sie aufruft.
+''' </summary>
+Public Class FastReportViewerTests
+    Implements IDisposable
+
+    Private ReadOnly ordner As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hprfr" & Guid.NewGuid.ToString("N"))).FullName
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(ordner, True)
+    End Sub
+
+    ''' <summary>
+    ''' Schreibt eine kleine .frx-Vorlage: ReportInfo, Parameter, eine Verbindung mit Tabelle und eine
+    ''' Seite mit Titel und einem DataBand über Person.
+    ''' </summary>
+    Private Function frx(datei As String, name As String, beschreibung As String) As String
+        Dim pfad = Path.Combine(ordner, datei)
+        Dim desc = System.Security.SecurityElement.Escape(beschreibung).Replace(vbCrLf, "&#13;&#10;")
+        File.WriteAllText(pfad,
+            "<?xml version=""1.0"" encoding=""utf-8""?>" & vbCrLf &
+            "<Report ReportInfo.Name=""" & name & """ ReportInfo.Version=""2.1"" ReportInfo.Description=""" & desc & """>" &
+            "<Dictionary><MsAccessDataConnection Name=""Daten"" ConnectionString="""">" &
+            "<TableDataSource Name=""Person"" Alias=""Person"" SelectCommand=""SELECT P.Name FROM [Person] P WHERE P.ID=@pid""><CommandParameter Name=""pid"" /></TableDataSource>" &
+            "</MsAccessDataConnection><Parameter Name=""Headline"" /><Parameter Name=""ID"" /></Dictionary>" &
+            "<ReportPage Name=""Page1""><ReportTitleBand Name=""Titel""><TextObject Name=""T1"" Top=""0"" Text=""[Headline] Nr. [ID]"" /></ReportTitleBand>" &
+            "<DataBand Name=""Daten1"" DataSource=""Person""><TextObject Name=""T2"" Left=""0"" Text=""[Person.Name]"" /><TextObject Name=""T3"" Left=""200"" Text=""[Person.Ort]"" /></DataBand>" &
+            "</ReportPage></Report>")
+        Return pfad
+    End Function
+
+    <Fact>
+    Public Sub Katalog_aus_den_ReportInfo_der_Vorlagen()
+        frx("HPR611.frx", "Beihilfe Übersicht", "Person" & vbCrLf & "Beihilfe" & vbCrLf & "Suchworte: bh, beihilfe")
+        frx("HPR612.frx", "Bestandsliste", "Bestand")
+        frx("Deckblatt1.frx", "Deckblatt", "Bestand")
+
+        Dim katalog = ReportVerwaltung.loadReports(ordner, "")
+
+        ' Ein Personenbericht steht auch unter Mandant und Bestand; nur HPR*.frx zählen.
+        Assert.Equal({"611", "612"}, katalog(ReportVerwaltung.BESTAND).Select(Function(r) r.Number))
+        Assert.Equal({"611"}, katalog(ReportVerwaltung.MANDANT).Select(Function(r) r.Number))
+        Dim rp = katalog(ReportVerwaltung.PERSON).Single
+        Assert.Equal("611 | Beihilfe Übersicht", rp.ToString)
+        Assert.Equal("2.1", rp.Version)
+        Assert.Equal("Beihilfe", rp.Category)
+        Assert.Equal("bh, beihilfe", rp.Keywords)
+        Assert.Equal("Bestand", katalog(ReportVerwaltung.BESTAND)(1).Type)
+
+        ' Suche über Suchworte
+        Assert.Equal({"611"}, ReportVerwaltung.loadReports(ordner, "bh")(ReportVerwaltung.BESTAND).Select(Function(r) r.Number))
+    End Sub
+
+    <Fact>
+    Public Sub Katalog_liest_eine_Vorlage_erst_nach_Aenderung_neu()
+        Dim pfad = frx("HPR650.frx", "Alt", "Bestand")
+        Dim zeit = File.GetLastWriteTimeUtc(pfad)
+        Assert.Equal("Alt", ReportVerwaltung.getReports(ordner, "H", True).Single.Name)
+
+        frx("HPR650.frx", "Neu", "Bestand")
+        File.SetLastWriteTimeUtc(pfad, zeit)
+        Assert.Equal("Alt", ReportVerwaltung.getReports(ordner, "H", True).Single.Name)
+        Assert.Equal("Neu", ReportVerwaltung.getReports(ordner, "H", False).Single.Name)
+
+        frx("HPR650.frx", "Neuer", "Bestand")
+        File.SetLastWriteTimeUtc(pfad, zeit.AddMinutes(1))
+        Assert.Equal("Neuer", ReportVerwaltung.getReports(ordner, "H", True).Single.Name)
+    End Sub
+
+    <Fact>
+    Public Sub Katalogeintrag_uebersteht_den_Cache()
+        Dim rp As New ReportElement(frx("HPR605.frx", "Vektoren", "Person"))
+        rp.Name = "Vektoren"
+        rp.Category = "Versorgung"
+        rp.Keywords = "vektor"
+        rp.Visibility = False
+
+        Dim kopie As New ReportElement()
+        kopie.DeserializeData(rp.SerializeData())
+
+        Assert.Equal(rp.SerializeData(), kopie.SerializeData())
+        Assert.Equal("605", kopie.Number)
+        Assert.False(kopie.Visibility)
+        Assert.True(General.DateTimeEquals(rp.LastChangeTimeUTC.Value, kopie.LastChangeTimeUTC.Value))
+    End Sub
+
+    <Fact>
+    Public Sub Bericht_mit_Parametern_und_Daten_als_PDF()
+        Dim personen As New DataSet
+        Dim tbl = personen.Tables.Add("Person")
+        tbl.Columns.Add("Name")
+        tbl.Columns.Add("Ort")
+        tbl.Rows.Add("Müller", "Köln")
+        tbl.Rows.Add("Schmidt", "Bonn")
+        Dim pdf = Path.Combine(ordner, "HPR611.pdf")
+
+        Dim fr As New FRViewer
+        fr.loadReport(frx("HPR611.frx", "Gutachten", "Mandant"))
+        fr.changeConnection(personen)
+        fr.setParam("Headline", "Gutachten 2024")
+        fr.setParam("ID", 7)
+        fr.showReport()
+        fr.exportReportToPDF(pdf)
+
+        Using doc = PdfDocument.Open(pdf)
+            Dim text = String.Join(" ", doc.GetPages().Select(Function(p) String.Join(" ", p.GetWords().Select(Function(w) w.Text))))
+            Assert.Equal("Gutachten 2024 Nr. 7 Müller Köln Schmidt Bonn", text)
+        End Using
+    End Sub
+
+End Class
