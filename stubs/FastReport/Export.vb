@@ -64,7 +64,7 @@ Namespace Export.OoXML
 
         Friend Overrides Sub Export(pages As List(Of PreparedPage), fileName As String)
             Dim wb As New XSSFWorkbook
-            Dim sheet = wb.CreateSheet(If(BaseName = "", "Bericht", BaseName))
+            Dim sheet = wb.CreateSheet("Bericht")
             Dim r As Integer = 0
             For Each page In pages
                 For Each line In page.Lines

@@ -30,6 +30,7 @@ Namespace Preview
                 Next
             Next
             txt.Text = sb.ToString
+            txt.Select(0, 0)
         End Sub
     End Class
 

@@ -345,10 +345,14 @@ Public Class Report
     End Sub
 
     ''' <summary>
-    ''' Druckt die aufbereiteten Seiten über das Drucksystem; mit PrintToFile in PrintFileName.
+    ''' Druckt die aufbereiteten Seiten über das Drucksystem; mit PrintToFile als PDF in PrintFileName.
     ''' </summary>
     Public Sub PrintPrepared(settings As PrinterSettings)
         If PreparedPages.Count = 0 Then Return
+        If settings.PrintToFile AndAlso settings.PrintFileName <> "" Then
+            Export(New Global.FastReport.Export.Pdf.PDFExport, settings.PrintFileName)
+            Return
+        End If
         Dim index As Integer = 0
         Using doc As New PrintDocument With {.PrinterSettings = settings, .DocumentName = ReportInfo.Name},
               font As New System.Drawing.Font("Arial", 9)
