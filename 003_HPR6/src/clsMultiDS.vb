@@ -1,0 +1,227 @@
+Imports System.Runtime.InteropServices
+'*****************************************************
+''' <summary>
+''' Mehrtabellen-DataSet über einer clsConn: jede Tabelle wird mit ihrem eigenen SQL gelesen und
+''' über DataAdapter und CommandBuilder des Providers (providerFactory) zurückgeschrieben.
+''' Ein zweites Add mit demselben Tabellennamen ersetzt die Tabelle.
+''' </summary>
+<ComVisibleAttribute(False)> _
+Public Class clsMultiDS
+
+    Private privDS As New Data.DataSet
+    Private privConn As clsConn
+    Private privSQL As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    Private privTableName As String
+
+    Public Sub New()
+    End Sub
+
+    ''' <param name="isSP">das SQL ist der Name einer Stored Procedure</param>
+    ''' <param name="pArr">Parameterliste; alle Aufrufer geben Nothing, sie wird nicht ausgewertet</param>
+    ''' <param name="leaveOpen">die Verbindung bleibt nach dem Lesen offen</param>
+    Public Sub New(ByVal sql As String, ByVal tableName As String, ByVal conn As clsConn,
+                   Optional ByVal isSP As Boolean = False, Optional ByVal pArr As Object = Nothing,
+                   Optional ByVal leaveOpen As Boolean = False)
+        setFromTo(sql, tableName, conn, isSP, pArr, leaveOpen)
+    End Sub
+
+    Public Sub setFromTo(ByVal sql As String, ByVal tableName As String, ByVal conn As clsConn,
+                         Optional ByVal isSP As Boolean = False, Optional ByVal pArr As Object = Nothing,
+                         Optional ByVal leaveOpen As Boolean = False)
+        privConn = conn
+        Add(sql, tableName, isSP, pArr, leaveOpen)
+    End Sub
+
+    ''' <summary>
+    ''' Liest das Ergebnis von sql als Tabelle tableName ein.
+    ''' </summary>
+    Public Sub Add(ByVal sql As String, ByVal tableName As String,
+                   Optional ByVal isSP As Boolean = False, Optional ByVal pArr As Object = Nothing,
+                   Optional ByVal leaveOpen As Boolean = False)
+        privTableName = tableName
+        DeleteTable(tableName)
+        Dim da As Common.DbDataAdapter = providerFactory.GetDataAdapter(privConn.Provider)
+        da.SelectCommand = getCommand(sql, isSP)
+        Try
+            da.Fill(privDS, tableName)
+            privSQL(tableName) = sql
+        Finally
+            closeUnless(leaveOpen)
+        End Try
+    End Sub
+
+    Public Function DataTable(ByVal tableName As String) As Data.DataTable
+        Return privDS.Tables(tableName)
+    End Function
+
+    Public Function get_DataTable(ByVal tableName As String) As Data.DataTable
+        Return privDS.Tables(tableName)
+    End Function
+
+    Public Function getDataTable(ByVal tableName As String) As Data.DataTable
+        Return privDS.Tables(tableName)
+    End Function
+
+    ''' <summary>
+    ''' Das Schema der Tabelle (eine Zeile je Spalte mit ColumnName, ColumnSize, DataType, ...),
+    ''' mit ColumnName als Schlüssel für Rows.Find.
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal tableName As String, Optional ByVal leaveOpen As Boolean = False) As Data.DataTable
+        Get
+            Try
+                Using rd As IDataReader = getCommand(privSQL(tableName)).ExecuteReader(CommandBehavior.SchemaOnly)
+                    Dim schema As Data.DataTable = rd.GetSchemaTable()
+                    schema.PrimaryKey = New DataColumn() {schema.Columns("ColumnName")}
+                    Return schema
+                End Using
+            Finally
+                closeUnless(leaveOpen)
+            End Try
+        End Get
+    End Property
+
+    Public ReadOnly Property Tables() As DataTableCollection
+        Get
+            Return privDS.Tables
+        End Get
+    End Property
+
+    Public ReadOnly Property DataSet() As Data.DataSet
+        Get
+            Return privDS
+        End Get
+    End Property
+
+    Public ReadOnly Property Conn() As clsConn
+        Get
+            Return privConn
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Name der zuletzt gelesenen Tabelle.
+    ''' </summary>
+    Public ReadOnly Property tableName() As String
+        Get
+            Return privTableName
+        End Get
+    End Property
+
+    Public Sub DeleteTable(ByVal tableName As String)
+        If privDS.Tables.Contains(tableName) Then privDS.Tables.Remove(tableName)
+        privSQL.Remove(tableName)
+    End Sub
+
+    ''' <summary>
+    ''' Schreibt die geänderten, neuen und gelöschten Zeilen der Tabelle über den CommandBuilder
+    ''' in die Datenbank und gibt die Anzahl der geschriebenen Zeilen zurück.
+    ''' </summary>
+    Public Function Update(ByVal tableName As String) As Integer
+        Dim da As Common.DbDataAdapter = providerFactory.GetDataAdapter(privConn.Provider)
+        da.SelectCommand = getCommand(privSQL(tableName))
+        Dim cb As Common.DbCommandBuilder = providerFactory.GetCommandBuilder(privConn.Provider)
+        cb.DataAdapter = da
+        Try
+            Return da.Update(privDS.Tables(tableName))
+        Finally
+            closeUnless(False)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Die nächste Id für die Tabelle: bei Access aus der Tabelle Sequences, beim SQL Server aus
+    ''' der Prozedur x_nextval.
+    ''' </summary>
+    Public Function GetNextSequence(ByVal tName As String, Optional ByVal leaveOpen As Boolean = False) As Long
+        If privConn.server = serverTyp.ACCESS Then Return GetNextSeqAccess(tName, leaveOpen)
+        Return privConn.GetNextSeq(tName, leaveOpen)
+    End Function
+
+    ''' <summary>
+    ''' Sequences hält je Tabelle die zuletzt vergebene Id (lastid). Fehlt die Zeile, z.B. nach
+    ''' "Delete from Sequences", beginnt die Folge hinter der größten Id der Tabelle.
+    ''' </summary>
+    Public Function GetNextSeqAccess(ByVal tName As String, Optional ByVal leaveOpen As Boolean = False) As Long
+        Dim cmd As IDbCommand = getCommand("SELECT lastid FROM Sequences WHERE tabelle=?")
+        addParameter(cmd, tName)
+        Try
+            Dim last As Object = cmd.ExecuteScalar()
+            Dim nextId As Long
+            If last Is Nothing OrElse IsDBNull(last) Then
+                Dim maxId As Object = getCommand("SELECT MAX(id) FROM [" & tName & "]").ExecuteScalar()
+                nextId = If(IsDBNull(maxId), 0, CLng(maxId)) + 1
+            Else
+                nextId = CLng(last) + 1
+            End If
+            cmd.Parameters.Clear()
+            If last Is Nothing Then
+                cmd.CommandText = "INSERT INTO Sequences (lastid, tabelle) VALUES (?, ?)"
+            Else
+                cmd.CommandText = "UPDATE Sequences SET lastid=? WHERE tabelle=?"
+            End If
+            addParameter(cmd, nextId)
+            addParameter(cmd, tName)
+            cmd.ExecuteNonQuery()
+            Return nextId
+        Finally
+            closeUnless(leaveOpen)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' SQL Server 2008: die neuen Zeilen der Tabelle in einem INSERT mit mehreren VALUES-Zeilen.
+    ''' Werte gleich nullDate oder nullInt werden als NULL geschrieben.
+    ''' </summary>
+    Public Sub SQLSERVERsaveMultipleInsert(ByVal dt As Data.DataTable, ByVal acceptChanges As Boolean,
+                                           ByVal nullDate As Date, ByVal nullInt As Integer)
+        Dim rows As DataRow() = dt.Select("", "", DataViewRowState.Added)
+        Dim cols As String = String.Join(",", dt.Columns.Cast(Of DataColumn).Select(Function(c) "[" & c.ColumnName & "]"))
+        ' Der SQL Server nimmt höchstens 1000 Zeilen und 2100 Parameter je Anweisung.
+        Dim perBatch As Integer = Math.Max(1, Math.Min(1000, 2000 \ Math.Max(1, dt.Columns.Count)))
+        Try
+            For start As Integer = 0 To rows.Length - 1 Step perBatch
+                Dim cmd As IDbCommand = getCommand("")
+                Dim values As New List(Of String)
+                For Each dr As DataRow In rows.Skip(start).Take(perBatch)
+                    Dim names As New List(Of String)
+                    For Each v As Object In dr.ItemArray
+                        If (TypeOf v Is Date AndAlso v = nullDate) OrElse (TypeOf v Is Integer AndAlso v = nullInt) Then v = DBNull.Value
+                        names.Add(addParameter(cmd, v))
+                    Next
+                    values.Add("(" & String.Join(",", names) & ")")
+                Next
+                cmd.CommandText = "INSERT INTO [" & dt.TableName & "] (" & cols & ") VALUES " & String.Join(",", values)
+                cmd.ExecuteNonQuery()
+            Next
+            If acceptChanges Then dt.AcceptChanges()
+        Finally
+            closeUnless(False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Ein Befehl auf der Verbindung der clsConn; die Verbindung wird dabei geöffnet.
+    ''' </summary>
+    Private Function getCommand(ByVal sql As String, Optional ByVal isSP As Boolean = False) As IDbCommand
+        Dim cmd As IDbCommand = providerFactory.GetCommand(privConn.Provider, sql, privConn.Conn)
+        If isSP Then cmd.CommandType = CommandType.StoredProcedure
+        If cmd.Connection.State = ConnectionState.Closed Then cmd.Connection.Open()
+        Return cmd
+    End Function
+
+    ''' <summary>
+    ''' Hängt einen Parameter an und gibt seinen Platzhalter zurück (OleDb: ?, SQL Server: @pN).
+    ''' </summary>
+    Private Function addParameter(ByVal cmd As IDbCommand, ByVal value As Object) As String
+        Dim p As IDbDataParameter = cmd.CreateParameter()
+        p.ParameterName = "@p" & cmd.Parameters.Count
+        p.Value = value
+        cmd.Parameters.Add(p)
+        Return If(privConn.Provider = providerFactory.AdoNetProvider.SQLClient, p.ParameterName, "?")
+    End Function
+
+    Private Sub closeUnless(ByVal leaveOpen As Boolean)
+        If Not leaveOpen AndAlso privConn.Conn.State = ConnectionState.Open Then privConn.Conn.Close()
+    End Sub
+
+End Class
