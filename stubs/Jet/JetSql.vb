@@ -1,0 +1,256 @@
+' Stand-in für den Jet/ACE-OLE-DB-Provider (System.Data.OleDb) über SQLite: übersetzt das
+' Access-SQL, das HPR sendet, dort wo SQLite anders ist, und stellt die Access-Funktionen bereit,
+' die es benutzt (Year, Month, Day, Right, Len).
+Imports System.Globalization
+Imports Mono.Data.Sqlite
+
+Namespace Global.System.Data.OleDb
+
+    Friend Module JetSql
+
+        ''' <summary>
+        ''' So schreibt Mono.Data.Sqlite Datumswerte; #Datum#-Literale werden gleich geschrieben.
+        ''' </summary>
+        Private Const dateFormat As String = "yyyy-MM-dd HH:mm:ss"
+
+        ''' <summary>
+        ''' Access-Spaltentypen, die SQLite bzw. Mono.Data.Sqlite nicht kennt. COUNTER und
+        ''' AUTOINCREMENT werden INTEGER, damit die Spalte mit PRIMARY KEY fortlaufend gezählt wird.
+        ''' </summary>
+        Private ReadOnly columnTypes As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
+            {"SINGLE", "REAL"}, {"SMALLDATETIME", "DATETIME"}, {"COUNTER", "INTEGER"}, {"AUTOINCREMENT", "INTEGER"}}
+
+        Private registered As Boolean
+
+        ''' <summary>
+        ''' Das SQL für SQLite, oder Nothing, wenn SQLite nichts zu tun hat (ALTER COLUMN: SQLite
+        ''' prüft keine Spaltenlängen und Typen).
+        ''' </summary>
+        Friend Function translate(ByVal sql As String) As String
+            Dim toks As List(Of String) = tokenize(sql)
+            Dim words As List(Of String) = toks.Where(Function(t) Char.IsLetter(t(0))).Select(Function(t) t.ToUpperInvariant).ToList
+            If words.Count = 0 Then Return sql
+            Dim isDDL As Boolean = words(0) = "CREATE" OrElse words(0) = "ALTER"
+            If words(0) = "ALTER" AndAlso words.Count > 4 AndAlso words(3) = "ALTER" Then Return Nothing
+
+            Dim sb As New Text.StringBuilder
+            Dim prefix As String = ""
+            Dim limit As String = Nothing
+            Dim depth As Integer = 0
+            Dim concat As New Dictionary(Of Integer, Boolean)
+            Dim lastWord As String = ""
+            Dim i As Integer = 0
+            While i < toks.Count
+                Dim t As String = toks(i)
+                Dim u As String = t.ToUpperInvariant
+                Dim nextIdx As Integer = i + 1
+                While nextIdx < toks.Count AndAlso Char.IsWhiteSpace(toks(nextIdx)(0))
+                    nextIdx += 1
+                End While
+                Dim nextTok As String = If(nextIdx < toks.Count, toks(nextIdx), "")
+                Select Case True
+                    Case t = "("
+                        depth += 1
+                        concat(depth) = False
+                    Case t = ")"
+                        depth -= 1
+                    Case u = "TOP" AndAlso depth = 0 AndAlso (lastWord = "SELECT" OrElse lastWord = "DISTINCT") AndAlso IsNumeric(nextTok)
+                        ' SELECT TOP n ... wird ... LIMIT n
+                        limit = nextTok
+                        i = nextIdx + 1
+                        Continue While
+                    Case u = "INTO" AndAlso depth = 0 AndAlso words(0) = "SELECT"
+                        ' SELECT ... INTO t FROM ... wird CREATE TABLE t AS SELECT ... FROM ...
+                        prefix = "CREATE TABLE " & bracketName(nextTok) & " AS "
+                        i = nextIdx + 1
+                        Continue While
+                    Case u = "TRUE" OrElse u = "FALSE"
+                        ' Access speichert Ja als -1
+                        t = If(u = "TRUE", "-1", "0")
+                    Case u = "AND" OrElse u = "OR" OrElse u = "WHERE" OrElse u = "ON" OrElse t = ","
+                        concat(depth) = False
+                    Case t = "&"
+                        t = "||"
+                        concat(depth) = True
+                    Case t = "<" OrElse t = ">" OrElse t = "=" OrElse t = "<=" OrElse t = ">=" OrElse t = "<>"
+                        ' Access vergleicht einen mit & gebildeten Text mit einer Zahl als Zahl,
+                        ' SQLite nach Typen (Zahl vor Text); die Zahl wird als Text gleicher Länge
+                        ' verglichen.
+                        If concat.ContainsKey(depth) AndAlso concat(depth) AndAlso nextTok.Length > 0 AndAlso nextTok.All(Function(c) Char.IsDigit(c)) Then
+                            sb.Append(t).Append("'").Append(nextTok).Append("'")
+                            i = nextIdx + 1
+                            Continue While
+                        End If
+                    Case t = "@" AndAlso nextIdx = i + 1 AndAlso nextTok.Length > 0 AndAlso Char.IsLetter(nextTok(0))
+                        ' benannte Parameter bindet OLE DB nach der Reihenfolge
+                        t = "?"
+                        i = nextIdx
+                    Case t(0) = """"c
+                        t = "'" & t.Substring(1, t.Length - 2).Replace("""""", """").Replace("'", "''") & "'"
+                    Case t(0) = "#"c
+                        t = "'" & jetDate(t.Trim("#"c)).ToString(dateFormat, CultureInfo.InvariantCulture) & "'"
+                    Case Char.IsDigit(t(0)) AndAlso Not t.All(Function(c) Char.IsDigit(c))
+                        ' Tabellennamen wie 2_TrendM
+                        t = "[" & t & "]"
+                    Case u = "RIGHT" AndAlso nextTok = "("
+                        ' RIGHT ist in SQLite ein Schlüsselwort (RIGHT JOIN)
+                        t = "jet_right"
+                    Case isDDL AndAlso columnTypes.ContainsKey(t)
+                        t = columnTypes(t)
+                End Select
+                If Char.IsLetter(t(0)) Then lastWord = u
+                sb.Append(t)
+                i += 1
+            End While
+            Dim result As String = prefix & sb.ToString.TrimEnd().TrimEnd(";"c)
+            If limit IsNot Nothing Then result &= " LIMIT " & limit
+            Return result
+        End Function
+
+        ''' <summary>
+        ''' Zerlegt das SQL in Wörter, Zahlen, Zeichenketten ('..' und ".."), [Namen], #Datum#,
+        ''' Leerraum und Operatoren.
+        ''' </summary>
+        Private Function tokenize(ByVal sql As String) As List(Of String)
+            Dim toks As New List(Of String)
+            Dim i As Integer = 0
+            While i < sql.Length
+                Dim c As Char = sql(i)
+                Dim j As Integer = i + 1
+                If c = "'"c OrElse c = """"c Then
+                    While j < sql.Length
+                        If sql(j) = c Then
+                            If j + 1 < sql.Length AndAlso sql(j + 1) = c Then j += 1 Else Exit While
+                        End If
+                        j += 1
+                    End While
+                    j += 1
+                ElseIf c = "["c OrElse c = "#"c Then
+                    j = sql.IndexOf(If(c = "["c, "]"c, "#"c), i + 1) + 1
+                    If j = 0 Then j = sql.Length
+                ElseIf Char.IsLetterOrDigit(c) OrElse c = "_"c Then
+                    While j < sql.Length AndAlso (Char.IsLetterOrDigit(sql(j)) OrElse sql(j) = "_"c)
+                        j += 1
+                    End While
+                ElseIf Char.IsWhiteSpace(c) Then
+                    While j < sql.Length AndAlso Char.IsWhiteSpace(sql(j))
+                        j += 1
+                    End While
+                ElseIf (c = "<"c OrElse c = ">"c) AndAlso j < sql.Length AndAlso (sql(j) = "="c OrElse sql(j) = ">"c) Then
+                    j += 1
+                End If
+                j = Math.Min(j, sql.Length)
+                toks.Add(sql.Substring(i, j - i))
+                i = j
+            End While
+            Return toks
+        End Function
+
+        Private Function bracketName(ByVal name As String) As String
+            Return If(name.StartsWith("["), name, "[" & name & "]")
+        End Function
+
+        ''' <summary>
+        ''' Ein Access-Datumsliteral: Monat/Tag/Jahr, wenn das ein gültiges Datum ist, sonst
+        ''' Tag/Monat/Jahr; auch Jahr-Monat-Tag; mit oder ohne Uhrzeit.
+        ''' </summary>
+        Friend Function jetDate(ByVal s As String) As Date
+            Dim parts As String() = s.Trim().Split(New Char() {" "c}, 2)
+            Dim d As String() = parts(0).Split("/"c, "-"c, "."c)
+            Dim y, m, t As Integer
+            If d(0).Length = 4 Then
+                y = CInt(d(0)) : m = CInt(d(1)) : t = CInt(d(2))
+            Else
+                m = CInt(d(0)) : t = CInt(d(1)) : y = CInt(d(2))
+                If m > 12 Then
+                    Dim tmp As Integer = m : m = t : t = tmp
+                End If
+                If y < 100 Then y += If(y < 30, 2000, 1900)
+            End If
+            Dim result As New Date(y, m, t)
+            If parts.Length > 1 Then result = result.Add(Date.Parse(parts(1), CultureInfo.InvariantCulture).TimeOfDay)
+            Return result
+        End Function
+
+        ''' <summary>
+        ''' Ein Parameterwert so, wie Access ihn speichert: Ja/Nein als -1/0, Währung und Single als
+        ''' Double.
+        ''' </summary>
+        Friend Function toSqlite(ByVal value As Object) As Object
+            If TypeOf value Is Boolean Then Return If(CBool(value), -1, 0)
+            If TypeOf value Is Decimal OrElse TypeOf value Is Single Then Return Convert.ToDouble(value)
+            If value Is Nothing Then Return DBNull.Value
+            Return value
+        End Function
+
+        Friend Function tableNames(ByVal cn As SqliteConnection) As List(Of String)
+            Dim names As New List(Of String)
+            Using cmd As New SqliteCommand("SELECT name FROM sqlite_master WHERE type='table' AND name NOT LIKE 'sqlite_%' ORDER BY name", cn), rd As SqliteDataReader = cmd.ExecuteReader()
+                While rd.Read()
+                    names.Add(rd.GetString(0))
+                End While
+            End Using
+            Return names
+        End Function
+
+        Friend Sub registerFunctions()
+            If registered Then Return
+            For Each f As Type In {GetType(JetYear), GetType(JetMonth), GetType(JetDay), GetType(JetRight), GetType(JetLen)}
+                SqliteFunction.RegisterFunction(f)
+            Next
+            registered = True
+        End Sub
+
+        Friend Function toDate(ByVal v As Object) As Date
+            If TypeOf v Is String Then Return Date.Parse(CStr(v), CultureInfo.InvariantCulture)
+            Return CDate(v)
+        End Function
+
+    End Module
+
+    <SqliteFunction(Name:="year", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    Friend Class JetYear
+        Inherits SqliteFunction
+        Public Overrides Function Invoke(ByVal args() As Object) As Object
+            If IsDBNull(args(0)) Then Return DBNull.Value
+            Return toDate(args(0)).Year
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="month", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    Friend Class JetMonth
+        Inherits SqliteFunction
+        Public Overrides Function Invoke(ByVal args() As Object) As Object
+            If IsDBNull(args(0)) Then Return DBNull.Value
+            Return toDate(args(0)).Month
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="day", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    Friend Class JetDay
+        Inherits SqliteFunction
+        Public Overrides Function Invoke(ByVal args() As Object) As Object
+            If IsDBNull(args(0)) Then Return DBNull.Value
+            Return toDate(args(0)).Day
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="jet_right", Arguments:=2, FuncType:=FunctionType.Scalar)>
+    Friend Class JetRight
+        Inherits SqliteFunction
+        Public Overrides Function Invoke(ByVal args() As Object) As Object
+            If IsDBNull(args(0)) Then Return DBNull.Value
+            Return Strings.Right(CStr(args(0)), CInt(args(1)))
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="len", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    Friend Class JetLen
+        Inherits SqliteFunction
+        Public Overrides Function Invoke(ByVal args() As Object) As Object
+            If IsDBNull(args(0)) Then Return DBNull.Value
+            Return Len(CStr(args(0)))
+        End Function
+    End Class
+
+End Namespace
