@@ -1,4 +1,3 @@
-Imports Dynamsoft.DotNet.TWAIN
 Imports Dynamsoft.DotNet.TWAIN.Enums
 
 Module Eakte

@@ -2,8 +2,6 @@ Imports System.Data.SqlClient
 Imports System.Math
 Imports Microsoft.VisualBasic.DateAndTime
 Imports HPR6.PRCONFIG
-Imports DynamicDotNetTWAIN
-Imports DynamicDotNetTWAIN.Enums
 
 Partial Friend Class FrmBestand
     Inherits System.Windows.Forms.Form

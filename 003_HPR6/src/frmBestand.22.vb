@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports System.Data.SqlClient
-Imports DynamicDotNetTWAIN
 Imports FastReport
 
 Partial Friend Class FrmBestand

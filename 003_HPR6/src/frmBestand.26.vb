@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Math
-Imports Dynamsoft
 
 Partial Friend Class FrmBestand
     Inherits System.Windows.Forms.Form

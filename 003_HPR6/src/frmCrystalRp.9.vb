@@ -1,5 +1,4 @@
 Imports CrystalDecisions.CrystalReports.Engine
-Imports DynamicDotNetTWAIN
 
 
 Partial Friend Class frmCrystalRp

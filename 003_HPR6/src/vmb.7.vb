@@ -3,7 +3,6 @@ Imports HPR6._modGlobaleKonstanten.tariflohn
 Imports System.Globalization.CultureInfo
 Imports System.Math
 Imports HPR6._modBundesland
-Imports Microsoft.Office.Interop
 Partial Module vmb
     '### Fluktuation########################################################################################
 
