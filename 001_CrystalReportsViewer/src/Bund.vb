@@ -53,7 +53,7 @@ Public Class Bund
         End Select
     End Function
 
-    Private Function getRentenEintrittsDatum(ByVal renteAb As Single, ByVal gebDat As Date) As Date
+    Friend Function getRentenEintrittsDatum(ByVal renteAb As Single, ByVal gebDat As Date) As Date
         Dim ganzeJahre As Single = Fix(renteAb)
         Dim tageNachJahresanfang As Single = (renteAb - ganzeJahre) * 365
 

@@ -93,7 +93,7 @@ Public Class CRLatebinding
         Return Nothing
     End Function
 
-    Public Function newObject(cls As String, Optional parameters() As Object = Nothing) As Object
+    Public Function newObject(cls As String, ParamArray parameters() As Object) As Object
         ' cls must contain a dot; without one Substring throws.
         Dim sAssembly As String = SplitClassName(cls)
         If dictAssembly.ContainsKey(sAssembly) Then

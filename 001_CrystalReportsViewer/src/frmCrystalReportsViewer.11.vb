@@ -234,8 +234,8 @@ Partial Public Class frmCrystalReportsViewer
                         End If
                     Case "PRINTZA"
                         ' This is True only when the selected interest-share text equals
-                        ' zaBRASAFEN.
-                        If cmbZinsanteil.Text = zaBRASAFEN Then
+                        ' zaKPMG.
+                        If cmbZinsanteil.Text = zaKPMG Then
                             pf.CurrentValues.AddValue(True)
                         Else
                             pf.CurrentValues.AddValue(False)

@@ -148,7 +148,7 @@ Partial Public Class frmCrystalReportsViewer
             Dim mids As String = String.Join(",", ids)
             mdsReport = New clsMultiDS("Select * from Mandant where id in (" & mids &
                                           ") order by Mitglied,MandantName", "Mandant", _
-                   General.norrerio5conn, False, Nothing, False)
+                   General.hpr5conn, False, Nothing, False)
         Catch ex As Exception
             MsgBox("Fehler in Zeile " & 1363 & ": " & ex.Message, MsgBoxStyle.Information, "")
         End Try

@@ -150,7 +150,7 @@ Partial Public Class frmCrystalReportsViewer
 
         ' With evaluates the client table once, so reassigning mds inside the loop does not change
         ' the rows being iterated.
-        With mds.get_DataTable("mandant")
+        With mds.DataTable("mandant")
             For Each drMandant In .Rows
 
                 exRS = False : laRS = False : rs2018G = False
@@ -173,7 +173,7 @@ Partial Public Class frmCrystalReportsViewer
 
                 mds = New clsMultiDS(sqlstr, "perstw", General.hpr5conn, False, Nothing, False)
 
-                dtPerstw = mds.get_DataTable("perstw")
+                dtPerstw = mds.DataTable("perstw")
                 For Each drPerstw In dtPerstw.Rows
                     tmpStichtag = drPerstw("stichtag")
                     ' Index is the year offset from the valuation date. The query keeps years from

@@ -130,8 +130,8 @@ Partial Public Class frmCrystalReportsViewer
 
             ' Subreport tables are checked the same way. A table used in the main report and in
             ' subreports can list the same missing field more than once.
-            For Each Report In rptDocument.Subreports
-                For Each crxTable In Report.Database.Tables
+            For Each subReport As Object In rptDocument.Subreports
+                For Each crxTable In subReport.Database.Tables
                     ds = New clsMultiDS("Select * from [" & CStr(crxTable.Name).Replace("]", "]]") & "] WHERE 1=2", crxTable.Name, hpr5conn, False, Nothing, False)
                     dt = ds.DataTable(crxTable.Name)
 

@@ -62,10 +62,10 @@ Partial Public Class frmCrystalReportsViewer
                 End If
 
                 If reps.ContainsKey(kategorie) Then
-                    ' The remembered report is matched by Name2 first, then by display text. Only
+                    ' The remembered report is matched by Name first, then by display text. Only
                     ' visible entries count, and if neither matches, the first item is used.
                     Dim rpEl = reps(kategorie).Find(Function(z)
-                                                        Return z.Visibility AndAlso z.Name2 = letzterReport
+                                                        Return z.Visibility AndAlso z.Name = letzterReport
                                                     End Function)
 
                     If rpEl IsNot Nothing Then

@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 Partial Public Class frmCrystalReportsViewer
     Inherits Form
 
-    Private Function getSectionByName(ByVal name As String, ByVal doc) As Object
+    Private Function getSectionByName(ByVal name As String, ByVal doc As Object) As Object
 
         ' Returns the section holding the first report object with this name, or Nothing if no
         ' object has that name. The Try means one failing object does not stop the search.

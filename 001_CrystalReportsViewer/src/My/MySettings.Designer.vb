@@ -295,5 +295,30 @@ Namespace My
                 Me("Anonymisierung") = value
             End Set
         End Property
+        
+        ''' <summary>
+        ''' Ordner der Crystal Reports Laufzeit; ein relativer Pfad gilt ab dem Ordner dieser Bibliothek.
+        ''' </summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute(".")>  _
+        Public ReadOnly Property CRLaufzeitPfad() As String
+            Get
+                Return CType(Me("CRLaufzeitPfad"),String)
+            End Get
+        End Property
     End Class
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.CrystalReportsViewer.My.MySettings
+            Get
+                Return Global.CrystalReportsViewer.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
