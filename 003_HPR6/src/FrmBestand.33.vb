@@ -395,7 +395,7 @@ Partial Friend Class FrmBestand
                 Case tabPageLizenz.Name
                     ' End stops the whole process at once, so an expired or invalid licence leaves
                     ' no way back into the program.
-                    Select Case checkLicence(General.licenceString)
+                    Select Case StartModul.checkLicence(General.licenceString)
                         Case licenceState.abgelaufen, licenceState.ungültig
                             Me.Close()
                             End

@@ -459,7 +459,7 @@ Partial Friend Class FrmBestand
 
         changeDb("C:\Eigene Dateien\HPR\HPR5_ReleaseTest.mdb")
 
-        remoteBerechnen("")
+        remoteBerechnen()
         persTwZufPrintPR()
         persTwZufPrintATZ()
         doReleaseTest()

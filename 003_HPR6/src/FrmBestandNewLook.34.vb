@@ -280,17 +280,6 @@ Partial Friend Class FrmBestandNewLook
 		e.Item = New ListViewItem(e.ItemIndex.ToString())
 	End Sub
 
-	Private Sub btnInfoFortsetzen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInfoFortsetzen.Click
-		' The button is not re-enabled in this handler, so a second click cannot start another
-		' run.
-		btnInfoFortsetzen.Enabled = False
-		Try
-			berechnen()
-		Catch exp As Exception
-			MsgBox("Fehler in Zeile 14952: " & exp.Message & vbCrLf & exp.StackTrace, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
-		End Try
-	End Sub
-
 	Private Sub ToolStripMenuGrdErgebnisKopieren_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuGrdErgebnisKopieren.Click
 		' GetClipboardContent copies only the selected cells, so everything is selected first.
 		grdErgebnis.SelectAll()
@@ -331,17 +320,6 @@ Partial Friend Class FrmBestandNewLook
 	End Sub
 
 	Private Sub txtRgfGehaltEingabe_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRgfGehaltEingabe.TextChanged
-	End Sub
-
-	Private Sub btnSupport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSupport.Click
-		Dim mID As Long
-		' This relies on implicit conversion, so the text must be numeric.
-		mID = txtPersonMID.Text
-		' A False result stops here, and the panels and list are not refreshed.
-		If support.speichereWerte(mdsPersonen, mID) = False Then Exit Sub
-		fillPnlPerson(-1)
-		fillPnlEigeneFelder(-1)
-		personenFillLstVw(False, "", False, False)    'alles
 	End Sub
 
 	Private Sub mandantKopieren()
@@ -413,22 +391,6 @@ Partial Friend Class FrmBestandNewLook
 		End If
 	End Sub
 
-	Private Sub pnlVersorgungsArt_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles gbVersorgungsart.Validating
-		If FormHelper.isDatenCacheChanged(gbVersorgungsart) Then
-			lblStatus.Text = "Geändert"
-			lblAendDatum.Text = Now
-			personIsDirty = True
-		End If
-	End Sub
-
-	Private Sub pnlDienstverhältnis_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles gbDienstverhaeltnis.Validating
-		If FormHelper.isDatenCacheChanged(gbDienstverhaeltnis) Then
-			lblStatus.Text = "Geändert"
-			lblAendDatum.Text = Now
-			personIsDirty = True
-		End If
-	End Sub
-
 	Private Sub pnlBezuegeBeamten_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles gbBezuegeBeamten.Validating
 		If FormHelper.isDatenCacheChanged(gbBezuegeBeamten) Then
 			lblStatus.Text = "Geändert"
@@ -489,19 +451,6 @@ Partial Friend Class FrmBestandNewLook
 		mandantKopieren()
 	End Sub
 
-	Private Sub mnuReports_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuReports.Click
-		Try
-			ScreenWait(True, "")
-			ReportsVerwaltung.fillPnlReports()
-			alllowTabControlDeselect = True
-			tbcRG.SelectTab(TabPageReports)
-			alllowTabControlDeselect = False
-		Catch Exp As Exception
-		End Try
-		' This runs after the swallowed exception too, so the wait screen is always cleared.
-		ScreenWait(False, "")
-	End Sub
-
 	Private Sub btnOptionenHPRFarben_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		gbOpt.ForeColor = Color.Black
 		Panel3.BackColor = Color.SlateGray
@@ -519,15 +468,6 @@ Partial Friend Class FrmBestandNewLook
 
 	Private Sub lstPersonen_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstPersonen.SelectedIndexChanged
 		frmBestandFunc.personIndexChanged()
-	End Sub
-
-	Private Sub txtEndeAmtszeit_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles txtEndeAmtszeit.Validating
-		PrAllg.normalize_date(sender)
-		' CanFocus is False while the control or a parent is hidden or disabled. In that case the
-		' vector is not redrawn.
-		If Me.txtDatumErstZugang.CanFocus Then
-			Me.updateBeamtenVektorOnScreen()
-		End If
 	End Sub
 
 	Dim tabLetztesAktivesName As String = "tabMandant"

@@ -568,38 +568,4 @@ ende:
         End If
     End Sub
 
-    Private Sub buildMandantGutachten(ByVal mdsPersonen As clsMultiDS)
-        Dim rfrmCrystalRp As New frmCrystalRp
-        Try
-            frmBestandFunc.globFrmBestand.ScreenWait(True)
-            rfrmCrystalRp.init(My.Settings.LetztePersonen, "Mandant", CDate(getDrRGa("Stichtag", defStichtag)), mdsPersonen, lblPersonZusatz1.Text, lblPersonZusatz2.Text, 0)
-            rfrmCrystalRp.showReport("Gutachten", "Mandant", mdsPersonen, My.Settings.LetzteMandanten)
-            rfrmCrystalRp.ShowDialog()
-        Catch ex As Exception
-            MsgBox("Fehler in Zeile 15230: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
-            ' Exit Sub inside Catch still runs Finally, so the wait state is released.
-            Exit Sub
-        Finally
-            rfrmCrystalRp.closeMe()
-            rfrmCrystalRp.Close()
-            rfrmCrystalRp.Dispose()
-            rfrmCrystalRp = Nothing
-            frmBestandFunc.globFrmBestand.ScreenWait(False)
-            If tbcRG.SelectedTab.Text = TabPageEAkte.Text Then
-                fillPnlEakte()
-            End If
-    End Try
-    End Sub
-
-    Private Sub Berech_RentEnd_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles Berech_RentEnd.Validating
-        ' The end age is capped at 115. Otherwise it must be above Berech_AktEnd, e.g. AktEnd 65
-        ' and RentEnd 60 gives 66.
-        If IsNumeric(Berech_RentEnd.Text) AndAlso CDbl(Berech_RentEnd.Text) > 115 Then
-            Beep()
-            Berech_RentEnd.Text = 115
-        ElseIf Val("0" & Berech_RentEnd.Text) <= Val("0" & Berech_AktEnd.Text) Then
-            Beep()
-            Berech_RentEnd.Text = CDbl(Berech_AktEnd.Text) + 1
-        End If
-    End Sub
 End Class

@@ -112,7 +112,7 @@ Partial Friend Class FrmBestand
             If isRemote Then
                 Try
                     buildStartScreenRemote()
-                    remoteBerechnen("")
+                    remoteBerechnen()
                     Me.Close()
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
