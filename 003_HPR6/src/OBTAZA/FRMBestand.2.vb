@@ -511,8 +511,8 @@ Partial Friend Class FrmBestand
         On Error Resume Next
         If licenceString <> "" Then txtLicence.Text = licenceString
 
-        txtBenutzerName.Text = NORRERIOSettings.registrierterBenutzerName
-        txtBenutzerFirma.Text = NORRERIOSettings.firma
+        txtBenutzerName.Text = HPRSettings.registrierterBenutzerName
+        txtBenutzerFirma.Text = HPRSettings.firma
 
         AcceptButton = btnLicenceOk
         CancelButton = btnLicenceCancel
