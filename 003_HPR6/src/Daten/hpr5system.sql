@@ -1,0 +1,57 @@
+-- Daten\hpr5system.mdb: Systemtabellen (systemTabellen.hpr5SystemConn, modGekuendigteAbos).
+-- Der Build macht daraus die SQLite-Datei Daten\hpr5system.mdb, nachdem er Daten\bestand.hpr gebaut hat
+-- (FldInfo wird von dort uebernommen; das Skript laeuft im Ausgabeordner Daten).
+-- Die Rechengroessen der gesetzlichen Rentenversicherung stehen fuer die Stichtage 2002 und 2023 bis 2025
+-- (allgemeine RV, jaehrlich; Durchschnittsentgelt vorlaeufig); ein Jahr dazwischen nimmt den letzten
+-- frueheren Wert, so wie systemTabellen liest.
+-- Besoldungs-, Anpassungs-, Familienzuschlags-, Zulagen- und SV-Tabellen kommen mit den Abonnements
+-- (Abos Bund/Land); hier steht nur ihr Schema ohne Zeilen, ebenso ohne die Spalten je
+-- Besoldungsgruppe.
+
+CREATE TABLE Properties (id INTEGER PRIMARY KEY, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
+INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31', 'Systemtabellen');
+
+CREATE TABLE Abos (id INTEGER PRIMARY KEY, Lizenz VARCHAR(255), Typ VARCHAR(255), BeginnAm VARCHAR(20), EndeAm VARCHAR(20));
+
+ATTACH 'bestand.hpr' AS b;
+CREATE TABLE FldInfo (id INTEGER PRIMARY KEY, lfdnr INT, FldName VARCHAR(50), FldDescription VARCHAR(255), TableName VARCHAR(50),
+ FldExcluded BIT, DatenTyp VARCHAR(20));
+INSERT INTO FldInfo SELECT * FROM b.FldInfo;
+DETACH b;
+
+CREATE TABLE Rentenwert (id INTEGER PRIMARY KEY, Stichtag DATETIME, West REAL, Ost REAL);
+INSERT INTO Rentenwert (Stichtag, West, Ost) VALUES ('2002-07-01', 25.86, 22.7), ('2023-07-01', 37.6, 37.6), ('2024-07-01', 39.32, 39.32),
+ ('2025-07-01', 40.79, 40.79);
+CREATE TABLE Bemessungsgrenze (id INTEGER PRIMARY KEY, Jahr SMALLINT, West REAL, Ost REAL);
+INSERT INTO Bemessungsgrenze (Jahr, West, Ost) VALUES (2002, 54000, 45000), (2023, 87600, 85200), (2024, 90600, 89400), (2025, 96600, 96600);
+CREATE TABLE Durchschnittsentgelt (id INTEGER PRIMARY KEY, Jahr SMALLINT, West REAL, Ost REAL);
+INSERT INTO Durchschnittsentgelt (Jahr, West, Ost) VALUES (2002, 28626, 28626), (2023, 43142, 43142), (2024, 45358, 45358),
+ (2025, 50493, 50493);
+CREATE TABLE SV (id INTEGER PRIMARY KEY, Ab DATETIME, Bemessungsgrundlage REAL, Kuerzungsfaktor REAL, Waehrung VARCHAR(3));
+
+CREATE TABLE AnpassungenBund (id INTEGER PRIMARY KEY, ab DATETIME, zum DATETIME, Kommentar VARCHAR(255), vorhanden BIT);
+CREATE TABLE AnpassungenLand (id INTEGER PRIMARY KEY, Bundesland VARCHAR(50), ab DATETIME, zum DATETIME, Kommentar VARCHAR(255), vorhanden BIT);
+CREATE TABLE BsgA (id INTEGER PRIMARY KEY, secid INT, ab DATETIME, zum DATETIME, Waehrung VARCHAR(3), mindestversorgung REAL);
+CREATE TABLE BsgABundesland (id INTEGER PRIMARY KEY, secid INT, Bundesland VARCHAR(50), ab DATETIME, zum DATETIME, mindestversorgung REAL);
+CREATE TABLE BsgB (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3));
+CREATE TABLE BsgBBundesland (id INTEGER PRIMARY KEY, secid INT);
+CREATE TABLE BsgC (id INTEGER PRIMARY KEY, secid INT, ab DATETIME, zum DATETIME, Waehrung VARCHAR(3));
+CREATE TABLE BsgCBundesland (id INTEGER PRIMARY KEY, secid INT);
+CREATE TABLE BsgR (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3));
+CREATE TABLE BsgRBundesland (id INTEGER PRIMARY KEY, secid INT);
+CREATE TABLE BsgV (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3));
+CREATE TABLE BsgVBundesland (id INTEGER PRIMARY KEY, secid INT);
+CREATE TABLE BsgW (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3));
+CREATE TABLE BsgWBundesland (id INTEGER PRIMARY KEY, secid INT);
+CREATE TABLE BesoldungRP (id INTEGER PRIMARY KEY, secid INT, A04RP REAL);
+CREATE TABLE FamilienzuschlagA (id INTEGER PRIMARY KEY, secid INT, sid INT, Waehrung VARCHAR(3));
+CREATE TABLE FamilienzuschlagABundesland (id INTEGER PRIMARY KEY, secid INT, sid INT);
+CREATE TABLE FamilienzuschlagB (id INTEGER PRIMARY KEY, secid INT, sid INT, Waehrung VARCHAR(3));
+CREATE TABLE FamilienzuschlagBBundesland (id INTEGER PRIMARY KEY, secid INT, sid INT);
+CREATE TABLE FamilienzuschlagC (id INTEGER PRIMARY KEY, secid INT, sid INT, ab DATETIME, zum DATETIME);
+CREATE TABLE FamilienzuschlagCBundesland (id INTEGER PRIMARY KEY, secid INT, sid INT);
+CREATE TABLE FamilienzuschlagBayern (id INTEGER PRIMARY KEY, secid INT, sid INT);
+CREATE TABLE Feuerwehrzulage (id INTEGER PRIMARY KEY, secid INT, Zulage REAL, Waehrung VARCHAR(3));
+CREATE TABLE FeuerwehrzulageBundesland (id INTEGER PRIMARY KEY, secid INT, Zulage REAL, A6 REAL, A7A8 REAL, A9 REAL);
+CREATE TABLE AmtZu (id INTEGER PRIMARY KEY, secid INT, Zulageart21 REAL, Zulageart31 REAL, Waehrung VARCHAR(3));
+CREATE TABLE AmtZuBundesland (id INTEGER PRIMARY KEY, secid INT, Zulageart21 REAL, Zulageart31 REAL);
