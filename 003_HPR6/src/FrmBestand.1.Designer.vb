@@ -1,5 +1,4 @@
 ' Das Hauptfenster: Anlegen und Anordnen aller Steuerelemente, die der Code von FrmBestand deklariert und verwendet.
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class FrmBestand
     Inherits System.Windows.Forms.Form
 
@@ -12,8 +11,6 @@ Partial Friend Class FrmBestand
         frmBestandFunc.globFrmBestand = Me
 
     End Sub
-
-    Private components As System.ComponentModel.IContainer
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
