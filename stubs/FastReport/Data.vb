@@ -21,7 +21,7 @@ Namespace Data
         Inherits Base
         Public Property [Alias] As String = ""
         Public Property SelectCommand As String = ""
-        Public ReadOnly Property Parameters As New CommandParameterCollection
+        Public ReadOnly Property Parameters As New NamedCollection(Of CommandParameter)
     End Class
 
     Public Class CommandParameter
@@ -29,11 +29,11 @@ Namespace Data
     End Class
 
     ''' <summary>
-    ''' FindByName vergleicht Groß-/Kleinschreibung genau.
+    ''' Parameter der Vorlage bzw. einer Tabelle; FindByName vergleicht Groß-/Kleinschreibung genau.
     ''' </summary>
-    Public Class CommandParameterCollection
-        Inherits List(Of CommandParameter)
-        Public Function FindByName(name As String) As CommandParameter
+    Public Class NamedCollection(Of T As Base)
+        Inherits List(Of T)
+        Public Function FindByName(name As String) As T
             Return Find(Function(p) p.Name = name)
         End Function
     End Class
@@ -42,13 +42,6 @@ Namespace Data
         Inherits Base
         Public Property Value As Object
         Public Property Description As String = ""
-    End Class
-
-    Public Class ParameterCollection
-        Inherits List(Of Parameter)
-        Public Function FindByName(name As String) As Parameter
-            Return Find(Function(p) p.Name = name)
-        End Function
     End Class
 
 End Namespace

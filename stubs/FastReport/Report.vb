@@ -82,7 +82,7 @@ Public Class Report
 
     Public ReadOnly Property ReportInfo As New ReportInfo
     Public ReadOnly Property Dictionary As New Dictionary
-    Public ReadOnly Property Parameters As New ParameterCollection
+    Public ReadOnly Property Parameters As New NamedCollection(Of Parameter)
     Public ReadOnly Property AllObjects As New List(Of Base)
     Public Property DoublePass As Boolean
     Public Property Preview As Global.FastReport.Preview.PreviewControl
