@@ -154,6 +154,9 @@ INSERT INTO ListViewProperties (Tabelle, Feld, Beschriftung, Breite) VALUES ('Ma
  ('Person', 'GebDat', 'Geburtsdatum', 90);
 UPDATE ListViewProperties SET Ausrichtung = 'rechts' WHERE Feld IN ('PersNr', 'Datum');
 
+-- letzte vergebene id je Tabelle (ImportExport.updateSequence)
+CREATE TABLE Sequences (id INTEGER PRIMARY KEY, tabelle VARCHAR(50), lastid INT);
+INSERT INTO Sequences (tabelle, lastid) VALUES ('Person', 2);
 CREATE TABLE Sperren (id INTEGER PRIMARY KEY, Mitglied VARCHAR(50), PersNr VARCHAR(50), Datum DATETIME, Anwender VARCHAR(50));
 CREATE TABLE Benutzer (id INTEGER PRIMARY KEY, Datum DATETIME, Lizenz VARCHAR(200));
 -- Kennwoerter und Rechte der Benutzerverwaltung (kn = Name, kk = Kennwort; 'hpruniv' ist das Datenbankkennwort)

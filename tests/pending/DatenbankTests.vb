@@ -1,0 +1,102 @@
+Imports HPR6
+
+''' <summary>
+''' Die Datenbanken, die der Build aus 003_HPR6/src/Daten/*.sql nach bin/Debug/Daten macht: Bestandsvorlage,
+''' Systemtabellen und Richttafeln, gelesen über den Jet-Ersatz so, wie HPR6 sie beim Start öffnet.
+''' Jeder Test arbeitet auf einer Kopie in einem eigenen Ordner.
+''' </summary>
+Public Class DatenbankTests
+    Implements IDisposable
+
+    Private ReadOnly ordner As String = Path.Combine(Path.GetTempPath(), "hpr6db_" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        Dim daten As String = AppContext.BaseDirectory
+        Do Until File.Exists(Path.Combine(daten, "HPR6.sln"))
+            daten = Path.GetDirectoryName(daten.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        daten = Path.Combine(daten, "003_HPR6", "src", "bin", "Debug", "Daten")
+        Directory.CreateDirectory(ordner)
+        For Each datei As String In Directory.GetFiles(daten)
+            File.Copy(datei, Path.Combine(ordner, Path.GetFileName(datei)))
+        Next
+        For Each endung As String In New String() {"hpr", "mdb", "accdb"}
+            If Not HPRDB.provider.Contains(endung) Then HPRDB.provider.Add(providerFactory.AdoNetProvider.JET, endung)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(ordner, True)
+    End Sub
+
+    Private Function datei(name As String) As String
+        Return Path.Combine(ordner, name)
+    End Function
+
+    Private Function spalten(conn As clsConn) As String
+        Dim ds As New clsMultiDS("SELECT * FROM Person WHERE 1=2", "Person", conn, False, Nothing, True)
+        For Each tabelle As String In New String() {"PersDyn", "PersErg", "PersErg2", "PersTW", "Mandant", "Prognose", "RechengrundlagenAllgemein"}
+            ds.Add("SELECT * FROM " & tabelle & " WHERE 1=2", tabelle, False, Nothing, True)
+        Next
+        Return String.Join(";", New String() {"Person", "PersDyn", "PersErg", "PersErg2", "PersTW", "Mandant", "Prognose", "RechengrundlagenAllgemein"}.
+                           Select(Function(t) t & ":" & String.Join(",", ds.DataTable(t).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))))
+    End Function
+
+    <Theory>
+    <InlineData("bestand.hpr")>
+    <InlineData("HPR6.accdb")>
+    Public Sub BestandIstGueltigeHPR6Datenbank(name As String)
+        Dim ergebnis As Collection = HPRDB.isHPR6ValidDB(datei(name))
+
+        Assert.Equal(0, CInt(ergebnis("ret")))
+        Assert.Equal("", CStr(ergebnis("message")))
+    End Sub
+
+    <Fact>
+    Public Sub DateiOhneSysparIstKeineHPR6Datenbank()
+        Dim ergebnis As Collection = HPRDB.isHPR6ValidDB(datei("hpr5db2.accdb"))
+
+        Assert.Equal(2, CInt(ergebnis("ret")))
+    End Sub
+
+    <Fact>
+    Public Sub CheckDatabasesFindetNichtsZuAktualisieren()
+        GlobalVars.DATA_MDB = datei("bestand.hpr")
+        GlobalVars.DATA_MDB_RTN = datei("hprhn.accdb")
+        GlobalVars.hpr5Conn = HPRDB.getAccessConn(GlobalVars.DATA_MDB)
+        Dim vorher As String = spalten(GlobalVars.hpr5Conn)
+
+        Assert.True(StartModul.checkDatabases(GlobalVars.hpr5Conn, -1))
+
+        Assert.Equal(vorher, spalten(GlobalVars.hpr5Conn))
+        Dim ds As New clsMultiDS("Select * from syspar where Code='Release'", "syspar", GlobalVars.hpr5Conn, False, Nothing, True)
+        Assert.Equal("158", CStr(ds.DataTable("syspar").Rows(0)("Wert")))
+    End Sub
+
+    <Fact>
+    Public Sub BeispielpersonLiestSichMitIhrenLeistungen()
+        Dim conn As clsConn = HPRDB.getAccessConn(datei("bestand.hpr"))
+
+        Dim ds As New clsMultiDS("SELECT * FROM Person WHERE PersNr='1001'", "Person", conn, False, Nothing, True)
+        Dim person As DataRow = ds.DataTable("Person").Rows(0)
+        ds.Add("SELECT * FROM PersDyn WHERE PersId=" & CStr(person("id")), "PersDyn", False, Nothing, True)
+        Dim leistung As DataRow = ds.DataTable("PersDyn").Rows(0)
+
+        Assert.Equal(New Date(1970, 3, 15), CDate(person("GebDat")))
+        Assert.Equal("männlich", CStr(person("Geschlecht")))
+        Assert.Equal(1, ds.DataTable("PersDyn").Rows.Count)
+        Assert.True(CBool(leistung("ArJN")))
+        Assert.Equal(500.0, CDbl(leistung("ArWert")))
+        Assert.Equal("%", CStr(leistung("HrWertArt")))
+    End Sub
+
+    <Fact>
+    Public Sub GenerationentafelnReichenBisZumProjektionsende()
+        GlobalVars.hprhnConn = HPRDB.getAccessConn(datei("hprhn.accdb"))
+
+        Assert.Equal(2050, heub2018G.getMaxGebJahr())
+        Assert.Equal(2015, heub2005G.getMaxGebJahr())
+        Dim ds As New clsMultiDS("Select * from 2018W2050", "2018W2050", GlobalVars.hprhnConn, False, Nothing, True)
+        Assert.Equal(96, ds.DataTable("2018W2050").Rows.Count)
+    End Sub
+End Class
