@@ -5,7 +5,6 @@ Imports System.IO
 
 Imports HPRDB
 
-Namespace Global.OBTAZA
 Partial Friend Class FrmBestand
     Inherits System.Windows.Forms.Form
 
@@ -511,8 +510,8 @@ Partial Friend Class FrmBestand
         On Error Resume Next
         If licenceString <> "" Then txtLicence.Text = licenceString
 
-        txtBenutzerName.Text = NORRERIOSettings.registrierterBenutzerName
-        txtBenutzerFirma.Text = NORRERIOSettings.firma
+        txtBenutzerName.Text = HPRSettings.registrierterBenutzerName
+        txtBenutzerFirma.Text = HPRSettings.firma
 
         AcceptButton = btnLicenceOk
         CancelButton = btnLicenceCancel
@@ -567,4 +566,3 @@ Partial Friend Class FrmBestand
 
     End Sub
 End Class
-End Namespace
