@@ -7,10 +7,10 @@
 -- Tabelle vektoren). Die Beispieldaten sind ein Mandant mit zwei Personen; AccessCreateNewDB bietet an,
 -- sie zu loeschen.
 -- Typen: INT = Access Long, REAL = Single, DOUBLE = Double, BIT = Ja/Nein, DATETIME = Datum,
--- VARCHAR/TEXT = Text/Memo; Ja/Nein-Werte stehen als 1/0.
+-- VARCHAR/TEXT = Text/Memo; Ja/Nein steht wie in Access als -1/0, ein Datum als 'yyyy-MM-dd HH:mm:ss'.
 
 CREATE TABLE Properties (id INTEGER PRIMARY KEY, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
-INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31', 'Bestandsvorlage');
+INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31 00:00:00', 'Bestandsvorlage');
 
 CREATE TABLE syspar (id INTEGER PRIMARY KEY, Code VARCHAR(255), Wert VARCHAR(255));
 INSERT INTO syspar (Code, Wert) VALUES ('Release', '158'), ('aktVorlage', 'EStG Teilwertverfahren'),
@@ -125,7 +125,7 @@ CREATE TABLE RechengrundlagenAllgemein (id INTEGER PRIMARY KEY, Altersgenauigkei
  Stichtag DATETIME, SVAnrechEUR DOUBLE, WaisenEndAlter SMALLINT, rente45DJ BIT, Amtszeitregelung BIT, Verteilung BIT, ghTrendKap BIT,
  ghTrendTechnRentner BIT DEFAULT 0, rente45DJneu VARCHAR(1));
 INSERT INTO RechengrundlagenAllgemein (Altersgenauigkeit, AnzZahlungen, BilMon, HrWert, RenteAb, Richttafel, Stichtag, rente45DJ, rente45DJneu)
- VALUES ('vt', 12, 12, 60, '65', 'Demorichttafel', '2024-12-31', 0, 'N');
+ VALUES ('vt', 12, 12, 60, '65', 'Demorichttafel', '2024-12-31 00:00:00', 0, 'N');
 -- Vorlagen aus HPR5 (nur noch fuer die Umstellung gelesen), leer
 CREATE TABLE RGVorlagen (id INTEGER PRIMARY KEY, Code VARCHAR(50) NOT NULL, Wert VARCHAR(100), Vorlage VARCHAR(50));
 
@@ -170,7 +170,7 @@ CREATE TABLE schema_conv (ID INTEGER PRIMARY KEY, name TEXT, nummer INT NOT NULL
 CREATE TABLE FldInfo (id INTEGER PRIMARY KEY, lfdnr INT, FldName VARCHAR(50), FldDescription VARCHAR(255), TableName VARCHAR(50),
  FldExcluded BIT, DatenTyp VARCHAR(20));
 INSERT INTO FldInfo (FldName, FldDescription, TableName, FldExcluded, DatenTyp)
- SELECT c.name, c.name, t.name, c.name IN ('id', 'MID', 'PersId', 'persid', 'AendDatum', 'SQLBestand'),
+ SELECT c.name, c.name, t.name, -(c.name IN ('id', 'MID', 'PersId', 'persid', 'AendDatum', 'SQLBestand')),
   CASE WHEN c.type = 'BIT' THEN 'Boolean' WHEN c.type IN ('INT', 'SMALLINT', 'TINYINT') THEN 'Integer'
    WHEN c.type IN ('REAL', 'DOUBLE') THEN 'Single' WHEN c.type = 'DATETIME' THEN 'Date' ELSE '' END
  FROM (SELECT 1 AS n, 'Mandant' AS name UNION ALL SELECT 2, 'Person' UNION ALL SELECT 3, 'PersDyn' UNION ALL SELECT 4, 'PersErg2') t,
@@ -185,8 +185,8 @@ CREATE TABLE impExpSchema (ID INTEGER PRIMARY KEY, name VARCHAR(255) NOT NULL, s
 CREATE TABLE schema_field (ID INTEGER PRIMARY KEY, schema INT NOT NULL REFERENCES impExpSchema(ID), defaultValue TEXT,
  feldWerteIgnorieren INT, field INT NOT NULL REFERENCES FldInfo(id), Alias VARCHAR(255) DEFAULT '');
 INSERT INTO impExpSchema (name, separator, pfad, logDatei, personenAnlegen, versorgungsart, eingebaut) VALUES
- ('Mandant', ';', '', '', 1, '', 1), ('ATZ Angestellte', ';', '', '', 1, '', 1), ('Kapitalzusage', ';', '', '', 1, 'Kapitalzusage', 1),
- ('Jubiläum', ';', '', '', 1, '', 1), ('Dynamik', ';', '', '', 1, 'Dynamik', 1), ('Beamtenrecht', ';', '', '', 1, 'Beamtenversorgung', 1);
+ ('Mandant', ';', '', '', -1, '', -1), ('ATZ Angestellte', ';', '', '', -1, '', -1), ('Kapitalzusage', ';', '', '', -1, 'Kapitalzusage', -1),
+ ('Jubiläum', ';', '', '', -1, '', -1), ('Dynamik', ';', '', '', -1, 'Dynamik', -1), ('Beamtenrecht', ';', '', '', -1, 'Beamtenversorgung', -1);
 CREATE TEMP TABLE sf (s VARCHAR(50), f VARCHAR(100));
 INSERT INTO sf SELECT name, 'Mandant.' || value FROM impExpSchema,
  json_each('["Mitglied","Orgeinheit","MandantName","MandantStrasse","MandantPLZ","MandantOrt"]');
@@ -228,7 +228,7 @@ INSERT INTO Mandant (id, Mitglied, MandantName, MandantStrasse, MandantPLZ, Mand
  VALUES (1, '1', 'Beispiel GmbH', 'Musterweg 1', '10115', 'Berlin', 'Bund', 12, '65', 'EStG', 6, 5.5, 5.5, 12, 60, 'EStG Teilwertverfahren');
 INSERT INTO Person (id, MID, PersNr, Name, GebDat, Geschlecht, Versorgungsart, Personengruppe, DatumErstZugang, DatumZusage, RenteAb,
  AnzZahlungen, KuerzErrechnen, RgfGehaltErrechnen, AbgangAusBv, BeihilfeVJN, BeihilfePJN, ATZJN, altersgeld, BeamterAufZeit)
- VALUES (1, 1, '1001', 'Muster, Max', '1970-03-15', 'männlich', 'Dynamik', 'Aktive(r)', '1995-04-01', '1995-04-01', '65', 12, 0, 0, 0, 0, 0, 0, 0, 0),
- (2, 1, '1002', 'Beispiel, Erika', '1955-08-20', 'weiblich', 'Dynamik', 'Rentner(in)', '1980-01-01', '1980-01-01', '65', 12, 0, 0, 0, 0, 0, 0, 0, 0);
+ VALUES (1, 1, '1001', 'Muster, Max', '1970-03-15 00:00:00', 'männlich', 'Dynamik', 'Aktive(r)', '1995-04-01 00:00:00', '1995-04-01 00:00:00', '65', 12, 0, 0, 0, 0, 0, 0, 0, 0),
+ (2, 1, '1002', 'Beispiel, Erika', '1955-08-20 00:00:00', 'weiblich', 'Dynamik', 'Rentner(in)', '1980-01-01 00:00:00', '1980-01-01 00:00:00', '65', 12, 0, 0, 0, 0, 0, 0, 0, 0);
 INSERT INTO PersDyn (PersId, ArJN, ArWert, IrJN, IrWert, IrWertArt, HrJN, HrWert, HrWertArt, ArhJN, IrhJN, StgJN, ArNurAktiver, IrAbgekuerzt, VwJN)
- VALUES (1, 1, 500, 1, 500, 'EUR', 1, 60, '%', 0, 0, 0, 0, 0, 0), (2, 1, 800, 0, 0, 'EUR', 1, 60, '%', 0, 0, 0, 0, 0, 0);
+ VALUES (1, -1, 500, -1, 500, 'EUR', -1, 60, '%', 0, 0, 0, 0, 0, 0), (2, -1, 800, 0, 0, 'EUR', -1, 60, '%', 0, 0, 0, 0, 0, 0);

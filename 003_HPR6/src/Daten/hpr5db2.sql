@@ -5,7 +5,7 @@
 -- Eingabegitter (x = Mann, y = Frau), id steht zuletzt, weil das Gitter die letzte Spalte nicht schreibt.
 
 CREATE TABLE Properties (id INTEGER PRIMARY KEY, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
-INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31', 'individuelle Richttafeln');
+INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31 00:00:00', 'individuelle Richttafeln');
 
 CREATE TABLE Richttafeln (id INTEGER PRIMARY KEY, Name VARCHAR(255));
 

@@ -9,7 +9,7 @@
 -- Besoldungsgruppe.
 
 CREATE TABLE Properties (id INTEGER PRIMARY KEY, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
-INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31', 'Systemtabellen');
+INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31 00:00:00', 'Systemtabellen');
 
 CREATE TABLE Abos (id INTEGER PRIMARY KEY, Lizenz VARCHAR(255), Typ VARCHAR(255), BeginnAm VARCHAR(20), EndeAm VARCHAR(20));
 
@@ -20,8 +20,8 @@ INSERT INTO FldInfo SELECT * FROM b.FldInfo;
 DETACH b;
 
 CREATE TABLE Rentenwert (id INTEGER PRIMARY KEY, Stichtag DATETIME, West REAL, Ost REAL);
-INSERT INTO Rentenwert (Stichtag, West, Ost) VALUES ('2002-07-01', 25.86, 22.7), ('2023-07-01', 37.6, 37.6), ('2024-07-01', 39.32, 39.32),
- ('2025-07-01', 40.79, 40.79);
+INSERT INTO Rentenwert (Stichtag, West, Ost) VALUES ('2002-07-01 00:00:00', 25.86, 22.7), ('2023-07-01 00:00:00', 37.6, 37.6), ('2024-07-01 00:00:00', 39.32, 39.32),
+ ('2025-07-01 00:00:00', 40.79, 40.79);
 CREATE TABLE Bemessungsgrenze (id INTEGER PRIMARY KEY, Jahr SMALLINT, West REAL, Ost REAL);
 INSERT INTO Bemessungsgrenze (Jahr, West, Ost) VALUES (2002, 54000, 45000), (2023, 87600, 85200), (2024, 90600, 89400), (2025, 96600, 96600);
 CREATE TABLE Durchschnittsentgelt (id INTEGER PRIMARY KEY, Jahr SMALLINT, West REAL, Ost REAL);

@@ -14,7 +14,7 @@
 -- Sichten auf dieselbe Tafel.
 
 CREATE TABLE Properties (id INTEGER PRIMARY KEY, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
-INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31', 'Platzhalter-Richttafeln (Gompertz-Makeham), keine veroeffentlichten Tafeln');
+INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31 00:00:00', 'Platzhalter-Richttafeln (Gompertz-Makeham), keine veroeffentlichten Tafeln');
 
 -- Projektion/Projektion2018: letzte Geburtsjahre der Generationentafeln (heub2005G/heub2018G.getMaxGebJahr),
 -- Version: Stand der 2018 G-Tafeln (heub2018G.checkAktual)
