@@ -91,6 +91,18 @@ Public Class DatenbankTests
     End Sub
 
     <Fact>
+    Public Sub RechengroessenDerRentenversicherungNachOstUndWest()
+        systemTabellen.hpr5SystemConn = HPRDB.getAccessConn(datei("hpr5system.mdb"))
+
+        Assert.Equal(90600.0F, systemTabellen.getBBG(2024, "Bayern"))
+        Assert.Equal(89400.0F, systemTabellen.getBBG(2024, "Sachsen"))
+        ' ein Jahr ohne Zeile nimmt das letzte fruehere
+        Assert.Equal(96600.0F, systemTabellen.getBBG(2030, "Hessen"))
+        Assert.Equal(39.32F, systemTabellen.getRentenwert(New Date(2024, 12, 31), "Hessen"))
+        Assert.Equal(37.6F, systemTabellen.getRentenwert(New Date(2024, 6, 30), "Thüringen"))
+    End Sub
+
+    <Fact>
     Public Sub GenerationentafelnReichenBisZumProjektionsende()
         GlobalVars.hprhnConn = HPRDB.getAccessConn(datei("hprhn.accdb"))
 

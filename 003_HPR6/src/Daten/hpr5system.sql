@@ -5,8 +5,8 @@
 -- (allgemeine RV, jaehrlich; Durchschnittsentgelt vorlaeufig); ein Jahr dazwischen nimmt den letzten
 -- frueheren Wert, so wie systemTabellen liest.
 -- Besoldungs-, Anpassungs-, Familienzuschlags-, Zulagen- und SV-Tabellen kommen mit den Abonnements
--- (Abos Bund/Land); hier steht nur ihr Schema ohne Zeilen, ebenso ohne die Spalten je
--- Besoldungsgruppe.
+-- (Abos Bund/Land); hier steht nur ihr Schema ohne Zeilen (Spalten je Besoldungsgruppe wie PrConst.Tab_BSG,
+-- A09m/A13g wie systemTabellen.getBsgA).
 
 CREATE TABLE Properties (id INTEGER PRIMARY KEY, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
 INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31 00:00:00', 'Systemtabellen');
@@ -31,12 +31,14 @@ CREATE TABLE SV (id INTEGER PRIMARY KEY, Ab DATETIME, Bemessungsgrundlage REAL, 
 
 CREATE TABLE AnpassungenBund (id INTEGER PRIMARY KEY, ab DATETIME, zum DATETIME, Kommentar VARCHAR(255), vorhanden BIT);
 CREATE TABLE AnpassungenLand (id INTEGER PRIMARY KEY, Bundesland VARCHAR(50), ab DATETIME, zum DATETIME, Kommentar VARCHAR(255), vorhanden BIT);
-CREATE TABLE BsgA (id INTEGER PRIMARY KEY, secid INT, ab DATETIME, zum DATETIME, Waehrung VARCHAR(3), mindestversorgung REAL);
-CREATE TABLE BsgABundesland (id INTEGER PRIMARY KEY, secid INT, Bundesland VARCHAR(50), ab DATETIME, zum DATETIME, mindestversorgung REAL);
-CREATE TABLE BsgB (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3));
-CREATE TABLE BsgBBundesland (id INTEGER PRIMARY KEY, secid INT);
-CREATE TABLE BsgC (id INTEGER PRIMARY KEY, secid INT, ab DATETIME, zum DATETIME, Waehrung VARCHAR(3));
-CREATE TABLE BsgCBundesland (id INTEGER PRIMARY KEY, secid INT);
+CREATE TABLE BsgA (id INTEGER PRIMARY KEY, secid INT, ab DATETIME, zum DATETIME, Waehrung VARCHAR(3), mindestversorgung REAL,
+ A01 REAL, A02 REAL, A03 REAL, A04 REAL, A05 REAL, A06 REAL, A07 REAL, A08 REAL, A09 REAL, A10 REAL, A11 REAL, A12 REAL, A13 REAL, A14 REAL, A15 REAL, A16 REAL, A09m REAL, A13g REAL);
+CREATE TABLE BsgABundesland (id INTEGER PRIMARY KEY, secid INT, Bundesland VARCHAR(50), ab DATETIME, zum DATETIME, mindestversorgung REAL,
+ A01 REAL, A02 REAL, A03 REAL, A04 REAL, A05 REAL, A06 REAL, A07 REAL, A08 REAL, A09 REAL, A10 REAL, A11 REAL, A12 REAL, A13 REAL, A14 REAL, A15 REAL, A16 REAL, A09m REAL, A13g REAL);
+CREATE TABLE BsgB (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3), B01 REAL, B02 REAL, B03 REAL, B04 REAL, B05 REAL, B06 REAL, B07 REAL, B08 REAL, B09 REAL, B10 REAL, B11 REAL);
+CREATE TABLE BsgBBundesland (id INTEGER PRIMARY KEY, secid INT, B01 REAL, B02 REAL, B03 REAL, B04 REAL, B05 REAL, B06 REAL, B07 REAL, B08 REAL, B09 REAL, B10 REAL, B11 REAL);
+CREATE TABLE BsgC (id INTEGER PRIMARY KEY, secid INT, ab DATETIME, zum DATETIME, Waehrung VARCHAR(3), C01 REAL, C02 REAL, C03 REAL, C04 REAL);
+CREATE TABLE BsgCBundesland (id INTEGER PRIMARY KEY, secid INT, C01 REAL, C02 REAL, C03 REAL, C04 REAL);
 CREATE TABLE BsgR (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3));
 CREATE TABLE BsgRBundesland (id INTEGER PRIMARY KEY, secid INT);
 CREATE TABLE BsgV (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3));
