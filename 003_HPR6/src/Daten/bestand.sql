@@ -178,6 +178,18 @@ INSERT INTO FldInfo (FldName, FldDescription, TableName, FldExcluded, DatenTyp)
 INSERT INTO FldInfo (FldName, FldDescription, TableName, FldExcluded, DatenTyp) VALUES ('jubilaeum', 'Jubiläum', 'PersJub', 0, ''),
  ('vektoren', 'Vektoren', 'PersVek', 0, ''), ('Teilzeit', 'Teilzeit', 'PersTZ', 0, '');
 UPDATE FldInfo SET lfdnr = id;
+UPDATE FldInfo SET FldDescription = (SELECT value ->> 1 FROM json_each('[["Orgeinheit","Organisationseinheit"],["MandantName","Name Mandant"],
+ ["MandantStrasse","Strasse Mandant"],["MandantPLZ","PLZ Mandant"],["MandantOrt","Ort Mandant"],["BilMon","Bilanzmonat"],["RenteAb","Rente ab"],
+ ["WaisenEndAlter","Endalter für Waisenbezüge"],["ZinsGrundLage","Zinsgrundlage"],["RechnungsZins","Rechnungszins für Versorgung"],
+ ["RechnungsZinsBH","Rechnungszins für Beihilfe"],["RechnungsZinsATZ","Rechnungszins für ATZ"],["AnrSVProzent","Rechnungsfaktor GRV"],
+ ["AnzZahlungen","Anzahl Zahlungen p.a."],["HrWert","Hinterbliebenen Versorgungssatz"],["textnr","Textnr"],["finBeg","Finanzierungsbeginn"]]')
+ WHERE value ->> 0 = FldName) WHERE TableName = 'Mandant' AND FldName IN ('Orgeinheit', 'MandantName', 'MandantStrasse', 'MandantPLZ',
+ 'MandantOrt', 'BilMon', 'RenteAb', 'WaisenEndAlter', 'ZinsGrundLage', 'RechnungsZins', 'RechnungsZinsBH', 'RechnungsZinsATZ', 'AnrSVProzent',
+ 'AnzZahlungen', 'HrWert', 'textnr', 'finBeg');
+UPDATE FldInfo SET FldDescription = CASE FldName WHEN 'RenteBis' THEN 'Rente bis Alter' WHEN 'ATZBerArt' THEN 'ATZ Berechnungsvariante'
+ WHEN 'JubiStart' THEN 'Startdatum Jubiläum' WHEN 'Wahldatum' THEN 'Wahldatum Beamter auf Zeit' WHEN 'BeamterAufZeit' THEN 'Beamter auf Zeit'
+ WHEN 'altersgeld' THEN 'Altersgeld' WHEN 'SockelBetragPROZ' THEN 'Prozentualer Sockelbetrag' END
+ WHERE FldName IN ('RenteBis', 'ATZBerArt', 'JubiStart', 'Wahldatum', 'BeamterAufZeit', 'altersgeld', 'SockelBetragPROZ');
 
 -- eingebaute Import/Export-Schemata (ImportExport.updateDatabase/updateSchemas1)
 CREATE TABLE impExpSchema (ID INTEGER PRIMARY KEY, name VARCHAR(255) NOT NULL, separator VARCHAR(5) NOT NULL, pfad TEXT, logDatei TEXT,
