@@ -20,9 +20,7 @@ Public Class DatenbankTests
         For Each datei As String In Directory.GetFiles(daten)
             File.Copy(datei, Path.Combine(ordner, Path.GetFileName(datei)))
         Next
-        For Each endung As String In New String() {"hpr", "mdb", "accdb"}
-            If Not HPRDB.provider.Contains(endung) Then HPRDB.provider.Add(providerFactory.AdoNetProvider.JET, endung)
-        Next
+        PrConst.init()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
