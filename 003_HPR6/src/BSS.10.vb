@@ -1,5 +1,5 @@
 Imports HPR5
-Imports CoreServices.clsMultiDS
+Imports HPR6.clsMultiDS
 Partial Module BSS
 
     ''' <summary>

@@ -108,7 +108,7 @@ Partial Friend Class FrmBestand
     ''' rounds the result to a whole number.
     ''' </summary>
     Friend Function getBhtAlternativ(ByVal typ As String) As Integer
-        Dim multiDs As DBAccess.clsMultiDS = New DBAccess.clsMultiDS("SELECT * FROM BhtAlternativ WHERE Typ='" & typ.Replace("'", "''") & "'", "BhtAlternativ", hpr5Conn, False, Nothing, False)
+        Dim multiDs As clsMultiDS = New clsMultiDS("SELECT * FROM BhtAlternativ WHERE Typ='" & typ.Replace("'", "''") & "'", "BhtAlternativ", hpr5Conn, False, Nothing, False)
         Dim dt As DataTable = multiDs.DataTable("BhtAlternativ")
         Dim anzahl As Integer = 0
         Dim zahlungen As Double = 0.0

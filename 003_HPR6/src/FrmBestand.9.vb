@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Data.OleDb
-Imports DBAccess
 
 Imports HPR6.My.Resources
 Imports System.IO

@@ -1,5 +1,3 @@
-Imports HR.Intranet.Server.Apps
-Imports HR.Intranet.Server
 
 Module modGekuendigteAbos
     ''' <summary>
@@ -10,13 +8,13 @@ Module modGekuendigteAbos
     Private Sub init()
         Try
             Dim file As String = General.getProgramData & "\Daten\hpr5system.mdb"
-            Dim provider As HR.Intranet.Server.Enums.providerFactory.AdoNetProvider = HR.Intranet.Server.Enums.providerFactory.AdoNetProvider.JET
-            Dim login As New HR.Intranet.Server.clsLogin("admin", HPRDB.hppw, "", file, provider, "", False, False)
-            Dim conn As New HR.Intranet.Server.clsConn
+            Dim provider As providerFactory.AdoNetProvider = providerFactory.AdoNetProvider.JET
+            Dim login As New clsLogin("admin", HPRDB.hppw, "", file, provider, "", False, False)
+            Dim conn As New clsConn
             conn.Provider = provider
             conn.SetConn(login.GetConnStr)
             conn.OpenConn()
-            Dim ds As New HR.Intranet.Server.clsMultiDS("SELECT * FROM Properties", "Properties", conn, False, Nothing, False)
+            Dim ds As New clsMultiDS("SELECT * FROM Properties", "Properties", conn, False, Nothing, False)
             ' Only databases at release 92 or lower are migrated: Lizenz and Typ are encrypted in
             ' place and the release is raised to 93, so the step runs once per database.
             If ds.DataTable("Properties").Rows(0)("Release") <= 92 Then
@@ -83,13 +81,13 @@ Module modGekuendigteAbos
     Private Sub loadTable()
         If (abos Is Nothing And abos Is Nothing) Then
             Dim file As String = General.getProgramData & "\Daten\hpr5system.mdb"
-            Dim provider As HR.Intranet.Server.Enums.providerFactory.AdoNetProvider = HR.Intranet.Server.Enums.providerFactory.AdoNetProvider.JET
-            Dim login As New HR.Intranet.Server.clsLogin("admin", HPRDB.hppw, "", file, provider, "", False, False)
-            Dim conn As New HR.Intranet.Server.clsConn
+            Dim provider As providerFactory.AdoNetProvider = providerFactory.AdoNetProvider.JET
+            Dim login As New clsLogin("admin", HPRDB.hppw, "", file, provider, "", False, False)
+            Dim conn As New clsConn
             conn.Provider = provider
             conn.SetConn(login.GetConnStr)
             conn.OpenConn()
-            Dim ds As New HR.Intranet.Server.clsMultiDS("SELECT * FROM Abos", "Abos", conn, False, Nothing, False)
+            Dim ds As New clsMultiDS("SELECT * FROM Abos", "Abos", conn, False, Nothing, False)
 
             abos = New List(Of Abo)
             ' Tabelle durchlaufen und dann selektieren

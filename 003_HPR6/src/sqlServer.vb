@@ -104,7 +104,7 @@ Module sqlServer
     Dim callResult As Object
     Dim newConnStr As String
     Dim dtDB As DataTable
-    Dim mdlDB As QUALELIO.Framework.DAL.Model.clsMultiDS
+    Dim mdlDB As clsMultiDS
     Dim frmLogin1 As New frmLogin
     Dim checkLogin As New frmLogin
     Dim checkConn As clsConn
@@ -144,7 +144,7 @@ Module sqlServer
       liConn.SetConn(lili.GetConnStr)
       ' The existence check runs against master, because the new database can't be connected to
       ' yet.
-      mdlDB = New QUALELIO.Framework.DAL.Model.clsMultiDS("SELECT [name] FROM sysdatabases where name='" & sqlText(checkConn.db) & "'", "sysdatabases", liConn, False, Nothing, False)
+      mdlDB = New clsMultiDS("SELECT [name] FROM sysdatabases where name='" & sqlText(checkConn.db) & "'", "sysdatabases", liConn, False, Nothing, False)
       dtDB = mdlDB.DataTable("sysdatabases")
       If dtDB.Rows.Count > 0 Then
         MsgBox("Datenbank schon vorhanden", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
@@ -175,7 +175,7 @@ Module sqlServer
       PrAllg.NativeMethods.Sleep(100)
       Try
         mdlDB = Nothing
-        mdlDB = New QUALELIO.Framework.DAL.Model.clsMultiDS("SELECT SERVERPROPERTY('productversion') as productversion", "X", checkConn, False, Nothing, False)
+        mdlDB = New clsMultiDS("SELECT SERVERPROPERTY('productversion') as productversion", "X", checkConn, False, Nothing, False)
       Catch ex As Exception
         If result = 100 Then
           MsgBox(ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
@@ -264,7 +264,7 @@ Module sqlServer
   Friend Sub checkSQLDatabase()
     Dim dt As DataTable
     ' WHERE 1=2 loads only the column layout, no rows.
-    Dim X As New QUALELIO.Framework.DAL.Model.clsMultiDS("Select * from elakte WHERE 1=2", "Elakte", GlobalVars.hpr5Conn, False, Nothing, False)
+    Dim X As New clsMultiDS("Select * from elakte WHERE 1=2", "Elakte", GlobalVars.hpr5Conn, False, Nothing, False)
 
     dt = X.DataTable("elakte")
     If dt.Columns.Contains("SQLBestand") = False Then
@@ -303,21 +303,21 @@ Module sqlServer
       Dim dt, dtAccess As DataTable
       Dim sqlConn As clsConn
       Dim sqllogin As New clsLogin("admin", HPRDB.hppw(), "", My.Settings.defaultNewSQLDB, HPRDB.getProvider("hpr.mdb"), "", False, False)
-      Dim sqlDS, accAdapter As QUALELIO.Framework.DAL.Model.clsMultiDS
+      Dim sqlDS, accAdapter As clsMultiDS
 
       sqlConn = sqllogin.GetConn
       sqlConn.Provider = HPRDB.getProvider("hpr.mdb")
       sqlConn.SetConn(sqllogin.GetConnStr)
 
       Try
-        accAdapter = New QUALELIO.Framework.DAL.Model.clsMultiDS("Select * from " & tableName, tableName, sqlConn, False, Nothing, False)
+        accAdapter = New clsMultiDS("Select * from " & tableName, tableName, sqlConn, False, Nothing, False)
       Catch exp As Exception
         MsgBox("Tabelle für " & tableName & " nicht verfügbar", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         ' A table missing in the seed data counts as done, so the other tables are still filled.
         Return True
       End Try
 
-      sqlDS = New QUALELIO.Framework.DAL.Model.clsMultiDS("Select * from " & tableName, tableName, locConn, False, Nothing, False)
+      sqlDS = New clsMultiDS("Select * from " & tableName, tableName, locConn, False, Nothing, False)
 
       dt = accAdapter.DataTable(tableName)
       dtAccess = sqlDS.DataTable(tableName)
@@ -347,7 +347,7 @@ Module sqlServer
   Private Sub copyBeihilfe(connSQL As clsConn)
     Dim sqlConn As clsConn
     Dim sqllogin As New clsLogin("admin", HPRDB.hppw(), "", My.Settings.defaultNewSQLDB, HPRDB.getProvider("hpr.mdb"), "", False, False)
-    Dim sqlDS, accAdapter As QUALELIO.Framework.DAL.Model.clsMultiDS
+    Dim sqlDS, accAdapter As clsMultiDS
     Dim dt As DataTable
     Dim dtAccess As DataTable
     Dim row As DataRow
@@ -358,8 +358,8 @@ Module sqlServer
     sqlConn.Provider = HPRDB.getProvider("hpr.mdb")
     sqlConn.SetConn(sqllogin.GetConnStr)
 
-    accAdapter = New QUALELIO.Framework.DAL.Model.clsMultiDS("Select * from bhtarif", "bhtarif", sqlConn, False, Nothing, False)
-    sqlDS = New QUALELIO.Framework.DAL.Model.clsMultiDS("Select * from bhtarif", "bhtarif", connSQL, False, Nothing, False)
+    accAdapter = New clsMultiDS("Select * from bhtarif", "bhtarif", sqlConn, False, Nothing, False)
+    sqlDS = New clsMultiDS("Select * from bhtarif", "bhtarif", connSQL, False, Nothing, False)
 
     dt = accAdapter.DataTable("bhtarif")
     dtAccess = sqlDS.DataTable("bhtarif")
@@ -372,7 +372,7 @@ Module sqlServer
       ' that copyBeihilfeWerte can look up by name.
       sqlDS.Update("bhtarif")
 
-      dtWert = New QUALELIO.Framework.DAL.Model.clsMultiDS("Select * from bhtwerte WHERE bhtid=" & row!id, "bhtWerte", sqlConn, False, Nothing, False).DataTable("bhtWerte")
+      dtWert = New clsMultiDS("Select * from bhtwerte WHERE bhtid=" & row!id, "bhtWerte", sqlConn, False, Nothing, False).DataTable("bhtWerte")
       copyBeihilfeWerte(connSQL, sqlConn, newRow!Name, dtWert)
     Next
   End Sub
@@ -381,10 +381,10 @@ Module sqlServer
     Dim dtAccess As DataTable
     Dim col As DataColumn
     Dim newRow, row As DataRow
-    Dim mds As QUALELIO.Framework.DAL.Model.clsMultiDS
+    Dim mds As clsMultiDS
     Dim bhID As Integer
 
-    mds = New QUALELIO.Framework.DAL.Model.clsMultiDS("Select id from bhtarif WHERE name='" & sqlText(bhName) & "'", "bhttarif", connSQL, False, Nothing, False)
+    mds = New clsMultiDS("Select id from bhtarif WHERE name='" & sqlText(bhName) & "'", "bhttarif", connSQL, False, Nothing, False)
     dtAccess = mds.DataTable("bhttarif")
     ' Takes the first match, so tariff names are expected to be unique in the target.
     bhID = dtAccess.Rows(0)!id
@@ -411,7 +411,7 @@ Module sqlServer
     Try
       Dim dt As DataTable
       Dim result As New List(Of String)
-      Dim ds As New QUALELIO.Framework.DAL.Model.clsMultiDS("SELECT name FROM sys.databases ORDER BY name ASC", "databases", conn, False, Nothing, True)
+      Dim ds As New clsMultiDS("SELECT name FROM sys.databases ORDER BY name ASC", "databases", conn, False, Nothing, True)
       Dim db As String
 
       dt = ds.DataTable("databases")
@@ -448,13 +448,13 @@ Module sqlServer
     Try
       If GlobalVars.hpr5Conn.isClosed = False Then GlobalVars.hpr5Conn.CloseConn()
       GC.Collect()
-      dt = New QUALELIO.Framework.DAL.Model.clsMultiDS("RESTORE FILELISTONLY FROM DISK = '" & sqlText(bakupfile) & "' WITH FILE = 1", "X", GlobalVars.hpr5Conn, False, Nothing, False).DataTable("x")
+      dt = New clsMultiDS("RESTORE FILELISTONLY FROM DISK = '" & sqlText(bakupfile) & "' WITH FILE = 1", "X", GlobalVars.hpr5Conn, False, Nothing, False).DataTable("x")
 
       command = "SELECT db.name AS DBName," &
                 "(select mf.Physical_Name FROM sys.master_files mf where mf.type_desc = 'ROWS' and db.database_id = mf.database_id ) as DataFile," &
                 "(select mf.Physical_Name FROM sys.master_files mf where mf.type_desc = 'LOG' and db.database_id = mf.database_id ) as LogFile " &
                 "FROM sys.databases db WHERE db.name='" & sqlText(GlobalVars.hpr5Conn.db) & "'"
-      dt1 = New QUALELIO.Framework.DAL.Model.clsMultiDS(command, "X", GlobalVars.hpr5Conn, False, Nothing, False).DataTable("X")
+      dt1 = New clsMultiDS(command, "X", GlobalVars.hpr5Conn, False, Nothing, False).DataTable("X")
 
       killConnections(dbName, GlobalVars.hpr5Conn.Conn)
 
@@ -528,7 +528,7 @@ Module sqlServer
     Try
       Dim newUserLogin = New frmLogin
       Dim result As Object
-      Dim msDS As QUALELIO.Framework.DAL.Model.clsMultiDS
+      Dim msDS As clsMultiDS
       Dim dt As DataTable
       Dim row As DataRow
 
@@ -538,7 +538,7 @@ Module sqlServer
         If newUserLogin.cancelAction = True Then
           Return False
         End If
-        msDS = New QUALELIO.Framework.DAL.Model.clsMultiDS("sp_helpuser", "sp_helpuser", hpr5SQLConn, True, Nothing, False)
+        msDS = New clsMultiDS("sp_helpuser", "sp_helpuser", hpr5SQLConn, True, Nothing, False)
 
         dt = msDS.DataTable("sp_helpuser")
         For Each row In dt.Rows
@@ -558,7 +558,7 @@ Module sqlServer
 retry01:
       Loop
 
-      msDS = New QUALELIO.Framework.DAL.Model.clsMultiDS("SELECT name FROM master.sys.syslogins WHERE name='" & sqlText(newUserLogin.txtUser.Text) & "'", "syslogins", hpr5SQLConn, False, Nothing, False)
+      msDS = New clsMultiDS("SELECT name FROM master.sys.syslogins WHERE name='" & sqlText(newUserLogin.txtUser.Text) & "'", "syslogins", hpr5SQLConn, False, Nothing, False)
       dt = msDS.DataTable("syslogins")
       ' A login is created only if the server doesn't have one yet; a name containing a backslash
       ' is treated as a Windows account, any other name gets an SQL login with the password.
