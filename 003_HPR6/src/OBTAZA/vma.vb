@@ -1,8 +1,6 @@
 Imports HPR6
 Imports System.Data.SqlClient
-Imports OBTAZA
 
-Namespace Global.OBTAZA
 Partial Module vma
     Private Sub vektoren_aktualisieren()
         ' Row 0 is also filled for active or temporary civil servants when Jubilaeum is set, even
@@ -424,9 +422,8 @@ Exitpoint:
 
         ' The correction also applies to the fallback value. It runs before _modBundesland.init,
         ' so the init receives the corrected name for stichtag.
-        getBundesland = NORRERIOSettings.korrigiereSachsen(getBundesland)
+        getBundesland = HPRSettings.korrigiereSachsen(getBundesland)
         _modBundesland.init(getBundesland, stichtag)
     End Function
 
 End Module
-End Namespace
