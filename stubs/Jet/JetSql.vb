@@ -8,10 +8,6 @@ Namespace Global.System.Data.OleDb
 
     Friend Module JetSql
 
-        ''' <summary>
-        ''' So schreibt Mono.Data.Sqlite Datumswerte; #Datum#-Literale werden gleich geschrieben.
-        ''' </summary>
-        Private Const dateFormat As String = "yyyy-MM-dd HH:mm:ss"
 
         ''' <summary>
         ''' Access-Spaltentypen, die SQLite bzw. Mono.Data.Sqlite nicht kennt. COUNTER und
@@ -88,7 +84,7 @@ Namespace Global.System.Data.OleDb
                     Case t(0) = """"c
                         t = "'" & t.Substring(1, t.Length - 2).Replace("""""", """").Replace("'", "''") & "'"
                     Case t(0) = "#"c
-                        t = "'" & jetDate(t.Trim("#"c)).ToString(dateFormat, CultureInfo.InvariantCulture) & "'"
+                        t = "'" & dateText(jetDate(t.Trim("#"c))) & "'"
                     Case Char.IsDigit(t(0)) AndAlso Not t.All(Function(c) Char.IsDigit(c))
                         ' Tabellennamen wie 2_TrendM
                         t = "[" & t & "]"
@@ -173,12 +169,21 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>
-        ''' Ein Parameterwert so, wie Access ihn speichert: Ja/Nein als -1/0, Währung und Single als
-        ''' Double.
+        ''' Ein Datum als Text, wie es in den SQLite-Dateien steht: yyyy-MM-dd, mit Uhrzeit
+        ''' yyyy-MM-dd HH:mm:ss. So sind gleiche Tage gleicher Text, und Text ordnet wie Datum.
+        ''' </summary>
+        Friend Function dateText(ByVal d As Date) As String
+            Return d.ToString(If(d.TimeOfDay = TimeSpan.Zero, "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss"), CultureInfo.InvariantCulture)
+        End Function
+
+        ''' <summary>
+        ''' Ein Parameterwert so, wie Access ihn speichert: Ja/Nein als -1/0, Datum als Text
+        ''' (dateText), Währung und Single als Double.
         ''' </summary>
         Friend Function toSqlite(ByVal value As Object) As Object
             If TypeOf value Is Boolean Then Return If(CBool(value), -1, 0)
-            If TypeOf value Is Decimal OrElse TypeOf value Is Single Then Return Convert.ToDouble(value)
+            If TypeOf value Is Date Then Return dateText(CDate(value))
+            If TypeOf value Is Decimal OrElse TypeOf value Is Single Then Return Convert.ToDouble(CDec(value))
             If value Is Nothing Then Return DBNull.Value
             Return value
         End Function

@@ -29,9 +29,15 @@ Namespace Global.System.Data.OleDb
     Public NotInheritable Class OleDbCommandBuilder
         Inherits DbCommandBuilder
 
+        ''' <summary>
+        ''' UPDATE und DELETE suchen die Zeile nur über ihren Schlüssel: SQLite vergleicht die
+        ''' gespeicherten Werte nach ihrer Schreibweise (Single, Datum, Ja/Nein), nicht nach dem
+        ''' Access-Typ, und fände mit allen Werten im WHERE Zeilen nicht wieder.
+        ''' </summary>
         Public Sub New()
             QuotePrefix = "["
             QuoteSuffix = "]"
+            ConflictOption = ConflictOption.OverwriteChanges
         End Sub
 
         Public Sub New(ByVal adapter As OleDbDataAdapter)
