@@ -55,7 +55,8 @@ Namespace Global.System.Data.OleDb
             Next
 
             Dim dt As New DataTable(name & "$")
-            For c As Integer = 0 To lastCol - firstCol
+            For col As Integer = 0 To lastCol - firstCol
+                Dim c As Integer = col
                 Dim colName As String = "F" & (c + 1)
                 If hdr AndAlso values.Count > 0 AndAlso Not IsDBNull(values(0)(c)) Then colName = CStr(values(0)(c))
                 If dt.Columns.Contains(colName) Then colName = "F" & (c + 1)

@@ -27,7 +27,7 @@ Namespace Global.System.Data.OleDb
             Dim words As List(Of String) = toks.Where(Function(t) Char.IsLetter(t(0))).Select(Function(t) t.ToUpperInvariant).ToList
             If words.Count = 0 Then Return sql
             Dim isDDL As Boolean = words(0) = "CREATE" OrElse words(0) = "ALTER"
-            If words(0) = "ALTER" AndAlso words.Count > 4 AndAlso words(3) = "ALTER" Then Return Nothing
+            If words(0) = "ALTER" AndAlso words.Skip(1).Contains("ALTER") Then Return Nothing
 
             Dim sb As New Text.StringBuilder
             Dim prefix As String = ""
