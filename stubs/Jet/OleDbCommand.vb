@@ -6,7 +6,7 @@ Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
-    Public NotInheritable Class OleDbCommand
+    Friend NotInheritable Class OleDbCommand
         Inherits DbCommand
 
         Private conn As OleDbConnection

@@ -6,7 +6,7 @@ Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
-    Public NotInheritable Class OleDbConnection
+    Friend NotInheritable Class OleDbConnection
         Inherits DbConnection
 
         Private connStr As String = ""
@@ -141,7 +141,7 @@ Namespace Global.System.Data.OleDb
 
     End Class
 
-    Public NotInheritable Class OleDbSchemaGuid
+    Friend NotInheritable Class OleDbSchemaGuid
         Public Shared ReadOnly Tables As Guid = Guid.NewGuid()
         Public Shared ReadOnly Foreign_Keys As Guid = Guid.NewGuid()
     End Class

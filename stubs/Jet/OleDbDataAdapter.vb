@@ -5,7 +5,7 @@ Imports System.Data.Common
 
 Namespace Global.System.Data.OleDb
 
-    Public NotInheritable Class OleDbDataAdapter
+    Friend NotInheritable Class OleDbDataAdapter
         Inherits DbDataAdapter
 
         Public Event RowUpdating(ByVal sender As Object, ByVal e As RowUpdatingEventArgs)
@@ -26,7 +26,7 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
-    Public NotInheritable Class OleDbCommandBuilder
+    Friend NotInheritable Class OleDbCommandBuilder
         Inherits DbCommandBuilder
 
         ''' <summary>

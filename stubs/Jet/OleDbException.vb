@@ -5,7 +5,7 @@ Imports System.Data.Common
 Namespace Global.System.Data.OleDb
 
     <Serializable>
-    Public NotInheritable Class OleDbException
+    Friend NotInheritable Class OleDbException
         Inherits DbException
 
         Public Sub New(ByVal message As String, ByVal inner As Exception)

@@ -5,7 +5,7 @@ Imports System.Data.Common
 
 Namespace Global.System.Data.OleDb
 
-    Public Enum OleDbType
+    Friend Enum OleDbType
         SmallInt = 2
         [Integer] = 3
         [Date] = 7
@@ -20,7 +20,7 @@ Namespace Global.System.Data.OleDb
         LongVarWChar = 203
     End Enum
 
-    Public NotInheritable Class OleDbParameter
+    Friend NotInheritable Class OleDbParameter
         Inherits DbParameter
 
         Public Sub New()
@@ -57,7 +57,7 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
-    Public NotInheritable Class OleDbParameterCollection
+    Friend NotInheritable Class OleDbParameterCollection
         Inherits DbParameterCollection
 
         Private items As New List(Of DbParameter)
