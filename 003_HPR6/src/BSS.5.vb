@@ -7,6 +7,7 @@ Imports HPR6.Utils
 Partial Module BSS
 
     Private Const bssSolveza As String = "Münster"
+    Private Const bssSolveza2 As String = "Münster2"
 
     Private privRechenZinsPerson As Object
     Private privRechenZinsATZ As Object
@@ -69,10 +70,10 @@ Partial Module BSS
             rowD("PersId") = rnr
             fill_recordset(rowP, rowD, mds.DataTable("PersJub"))
 
-            ' An empty or blank personnel number is replaced by the value from jub.new_persnr for
+            ' An empty or blank personnel number is replaced by the value from jub.get_new_persnr for
             ' this client.
             If (rowP("PersNr") & "").ToString.Trim = "" Then
-                rowP("PersNr") = jub.new_persnr(mid, True)
+                rowP("PersNr") = jub.get_new_persnr(mid, True)
             End If
             dtPersDyn.Rows.Add(rowD)
         Else

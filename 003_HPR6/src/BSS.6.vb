@@ -382,7 +382,7 @@ Partial Module BSS
             Case bssMandantIL
                 getData = bssMandant.getDataMandant(varr, zeile)
             Case bssWelser
-                getData = getWelser(zeile)
+                getData = getDataPerson(zeile)
             Case bssTORLALINBestand
                 getData = HPR6.bssTORLALIN.getDataTORLALINBestand(varr, zeile)
             Case bssDyn
@@ -413,7 +413,7 @@ Partial Module BSS
     ''' The return codes are 0 for ok, 1 for a field error in an Excel row, 2 for end of data and 3
     ''' for an empty line.
     ''' </summary>
-    Private Function get_next_line(ByVal zeile As Integer) As Integer
+    Private Function get_next_line(Optional ByVal zeile As Integer = 0) As Integer
         Dim result As Integer = 0
         On Error GoTo L0 'default
 

@@ -144,7 +144,7 @@ fehler:
         ' unchanged. Example: with vgMindestalterEintritt 17, born 01.06.1990 and entry
         ' 01.09.2006, the date becomes 01.06.2007.
         If vgMindestalterEintritt > 0 AndAlso IsDate(eindatum) Then
-            Dim mindDatum As Date = DateAdd(DateInterval.Year, vgMindestalterEintritt, gebdatum)
+            Dim mindDatum As Date = DateAdd(DateInterval.Year, vgMindestalterEintritt, CDate(gebdatum))
             If eindatum < mindDatum Then
                 eindatum = mindDatum
                 schreibe_fehler(zeile, "Eintrittsdatum wg. Mindestalter geändert auf: " & eindatum)
@@ -423,7 +423,7 @@ fehler:
             herr = True
         End If
         If vgMindestalterEintritt > 0 AndAlso herr Then
-            mindDatum = DateAdd(DateInterval.Year, vgMindestalterEintritt, gebdatum)
+            mindDatum = DateAdd(DateInterval.Year, vgMindestalterEintritt, CDate(gebdatum))
             ' Unlike the entry date, the promise date is raised to the minimum-age date without a
             ' log entry.
             If zusdatum < mindDatum Then zusdatum = mindDatum

@@ -1,4 +1,4 @@
-Module Baustein
+Module Produkt
 
     'Konstanten
     Friend Const productID As String = "PR50" 'interns

@@ -547,7 +547,7 @@ Partial Friend Class FrmBestand
         ' The question is asked only when all of these hold: the type differs from the buffered
         ' value, a buffered value exists, vector rows exist, and the new type is not
         ' Beamtenversorgung.
-        If Me.cmbVersorgungsart.Text <> vmb.buf_sd_versregel AndAlso Me.vmb.buf_sd_versregel <> Nothing Then
+        If Me.cmbVersorgungsart.Text <> vmb.buf_sd_versregel AndAlso vmb.buf_sd_versregel <> Nothing Then
             If mdsPersonen.DataTable("PersVek").Rows.Count > 0 Then
                 If Me.cmbVersorgungsart.Text <> "Beamtenversorgung" Then
                     Dim tmpv As DataView = mdsPersonen.DataTable("PersVek").DefaultView

@@ -79,7 +79,7 @@ Partial Class FrmBestand
             Dim s1 As String = rechengrundlagen.getSettetRG("BundesLand", bundesLand(0))
             Me.cmbRGBundesLand.Text = korrigiereSachsen(s1)
 
-            If Me.glob_beamt Then
+            If glob_beamt Then
                 Dim rente45DJ = rechengrundlagen.getSettetRG("rente45DJ", "False")
                 If rente45DJ = "N" Then '2004 nur ein Boolean-Feld
                 End If

@@ -131,7 +131,7 @@ Partial Friend Class FrmBestand
                                 zinsPerson = -1
                             End If
                             Dim bclass As New cache
-                            Dim drVorsorge As DataRow
+                            Dim drVorsorge As Collection
                             ' buf_mid 0 means unset and is taken from the first Mandant row. -1 is
                             ' then replaced by the Tag of the selected client, if one is selected.
                             If buf_mid = 0 Then buf_mid = mdsPersonen.DataTable("Mandant").Rows(0)("id")
@@ -279,7 +279,7 @@ Partial Friend Class FrmBestand
             Cursor = Cursors.WaitCursor
             ' Entries are separated by ';' and each has three comma-separated fields, e.g.
             ' "Alter,45,True". The 20 entries are in grid column order, starting at column 0.
-            ergebnis_HeadPaint("Stichtag,75,True;Alter,45,True;Teilwert,65,True;Barwert,65,True;" & "BW AR,65,True;BW ARh,65,True;BW IR,65,True;BW IRh,65,True;BW HR,65,True;BW Stg,65,True;Teilw Beih,65,True;BW BeihVers,65,True;BW BeihEp,65,True;BW ATZ,65,True;ATZ ER,65,True;ATZ Auf,65,True;ATZ EA,65,True;TW Jub,50,True;Prognoseerhöhung ges.,80,false;Rechenzins,75,false".Split(";"), grdErgebnis)
+            ergebnis_HeadPaint(("Stichtag,75,True;Alter,45,True;Teilwert,65,True;Barwert,65,True;" & "BW AR,65,True;BW ARh,65,True;BW IR,65,True;BW IRh,65,True;BW HR,65,True;BW Stg,65,True;Teilw Beih,65,True;BW BeihVers,65,True;BW BeihEp,65,True;BW ATZ,65,True;ATZ ER,65,True;ATZ Auf,65,True;ATZ EA,65,True;TW Jub,50,True;Prognoseerhöhung ges.,80,false;Rechenzins,75,false").Split(";"), grdErgebnis)
 
             Application.DoEvents()
 

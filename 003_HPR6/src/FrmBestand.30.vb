@@ -165,7 +165,7 @@ Partial Class FrmBestand
 
         msDS = New clsMultiDS("SELECT id FROM Mandant WHERE Mitglied in (" & str & ")", "Mandant", hpr5Conn)
         getNummernFromMitglieder = ""
-        For Each d In msDS.DataTable("Mandant").Rows
+        For Each d As DataRow In msDS.DataTable("Mandant").Rows
             getNummernFromMitglieder &= d("id") & ", "
         Next
         ' The trailing separator is removed by adding ")" and replacing ", )". For ids 3 and 7,

@@ -567,9 +567,9 @@ Partial Friend Class FrmBestand
                         ' throws, the error is ignored, and the caches already filled are kept.
                         Try
                             If GlobalVars.glob_NurAtz Then
-                                cacheDaten(tabPerson.Controls("pnlAtz").Controls("pnlATZArt"))
-                                cacheDaten(tabPerson.Controls("pnlAtz").Controls("pnlATZDatum"))
-                                cacheDaten(tabPerson.Controls("pnlAtz").Controls("pnlATZBetrag"))
+                                cacheDaten(CType(tabPerson.Controls("pnlAtz").Controls("pnlATZArt"), Panel))
+                                cacheDaten(CType(tabPerson.Controls("pnlAtz").Controls("pnlATZDatum"), Panel))
+                                cacheDaten(CType(tabPerson.Controls("pnlAtz").Controls("pnlATZBetrag"), Panel))
                             End If
                         Catch ex As Exception
 

@@ -266,7 +266,7 @@ Partial Class FrmBestand
         abbrechen()
     End Sub
 
-    Private Sub listenDruck(ByVal kategorie As String)
+    Private Sub listenDruck(ByVal kategorie As String, Optional ByVal custom As String = "")
         Dim frm As frmCrystalRp = Nothing
         Dim selPerson As String
         Try
@@ -282,6 +282,8 @@ Partial Class FrmBestand
             Else
                 selPerson = "0" & My.Settings.LetztePersonen
             End If
+            ' A list of selected persons such as "(12,40)" is passed on as "12;40".
+            If kategorie = "Person" AndAlso custom <> "" Then selPerson = custom.Trim("("c, ")"c).Replace(","c, ";"c)
             If kategorie = "Person" Then
                 If isPersonNew Then
                     kategorie = "NewPerson"
@@ -314,6 +316,25 @@ Partial Class FrmBestand
 		Catch exp As Exception
 			MsgBox("Fehler in Zeile 14952: " & exp.Message & vbCrLf & exp.StackTrace, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
 		End Try
+	End Sub
+
+	''' <summary>
+	''' Selects the next person in the info list after the selected one whose status begins with
+	''' "Fehler"; after the last entry the search goes on from the top.
+	''' </summary>
+	Private Sub btnInfoNaechsterFehler_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInfoNaechsterFehler.Click
+		Dim start As Integer = 0
+		If lstInfo.SelectedIndices.Count > 0 Then start = lstInfo.SelectedIndices(0) + 1
+		For i As Integer = 0 To lstInfo.Items.Count - 1
+			Dim itm As ListViewItem = lstInfo.Items((start + i) Mod lstInfo.Items.Count)
+			If itm.SubItems("Status") IsNot Nothing AndAlso itm.SubItems("Status").Text.StartsWith("Fehler") Then
+				lstInfo.SelectedItems.Clear()
+				itm.Selected = True
+				lstInfo.EnsureVisible(itm.Index)
+				lstInfo.Focus()
+				Exit Sub
+			End If
+		Next
 	End Sub
 
 	Private Sub btnSupport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSupport.Click
@@ -996,5 +1017,27 @@ Partial Class FrmBestand
         End Function
 
     End Class
+
+    Private Sub checkBesoldung()
+        Select Case clsbundesland.name
+
+            Case bundesLand(9)
+                ' The first item is checked as a marker for all three, so they are never added
+                ' twice or removed singly.
+                If Not cmbZulage.Items.Contains("HVB bis 10.000 Einw.") Then
+                    cmbZulage.Items.Add("HVB bis 10.000 Einw.")
+                    cmbZulage.Items.Add("HVB ab 400.000 Einw.")
+                    cmbZulage.Items.Add("Regionspräsident(in)")
+                End If
+            Case Else
+                ' All other states drop the three items if they are present.
+                If cmbZulage.Items.Contains("HVB bis 10.000 Einw.") Then
+                    cmbZulage.Items.Remove("HVB bis 10.000 Einw.")
+                    cmbZulage.Items.Remove("HVB ab 400.000 Einw.")
+                    cmbZulage.Items.Remove("Regionspräsident(in)")
+                End If
+        End Select
+
+    End Sub
 
 End Class

@@ -109,28 +109,6 @@ Partial Friend Class FrmBestandNewLook
         checkBesoldung()
     End Sub
 
-    Private Sub checkBesoldung()
-        Select Case clsbundesland.name
-
-            Case bundesLand(9)
-                ' The first item is checked as a marker for all three, so they are never added
-                ' twice or removed singly.
-                If Not cmbZulage.Items.Contains("HVB bis 10.000 Einw.") Then
-                    cmbZulage.Items.Add("HVB bis 10.000 Einw.")
-                    cmbZulage.Items.Add("HVB ab 400.000 Einw.")
-                    cmbZulage.Items.Add("Regionspräsident(in)")
-                End If
-            Case Else
-                ' All other states drop the three items if they are present.
-                If cmbZulage.Items.Contains("HVB bis 10.000 Einw.") Then
-                    cmbZulage.Items.Remove("HVB bis 10.000 Einw.")
-                    cmbZulage.Items.Remove("HVB ab 400.000 Einw.")
-                    cmbZulage.Items.Remove("Regionspräsident(in)")
-                End If
-        End Select
-
-    End Sub
-
     Private Sub txtArWert_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtStgWert.Validating, txtIrWert.Validating, txtIrhWert.Validating, txtHrWert.Validating, txtArWert.Validating, txtArhWert.Validating
         Dim box As TextBox
         box = DirectCast(sender, TextBox)

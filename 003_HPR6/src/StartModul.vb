@@ -60,7 +60,7 @@ Module StartModul
                 isDemoLizenz = False
             End If
 
-            Baustein.ausbauStufe(myLizenz)
+            Produkt.ausbauStufe(myLizenz)
 
 
             PrConst.showRentnerEndalter = False

@@ -26,7 +26,7 @@ Partial Module BSS
             Case bssAtzAngestellte : bssATZ.initATZ()
             Case bssDyn : bssDynamik.initDyn()
             Case bssKapital : bssKapitalzusage.initKapitalzusage()
-            Case bssEvtaVik : bssEVTAVIK.initEVTAVIK()
+            Case bssEvtaVik : HPR6.bssEVTAVIK.initEVTAVIK()
             Case bssBEA : If Not glob_beamt Then MsgBox("Lizenz nicht für Beamtenrecht vorgesehen", MsgBoxStyle.Information, "HPR Pensionsrückstellung") : Exit Sub
                 bssBeamtenrecht.initBEA()
             Case bssMandantIL : bssMandant.initMAN()
@@ -75,7 +75,7 @@ gueltig:        ' nichts
                 Else
                     HPR6.bssTORLALIN.bssDIHKdatenAusJahr = "01.01.1000"
                 End If
-            Case bssRENSAVIA : BssVKDa.initRENSAVIA()
+            Case bssVKD : BssVKDa.initVKD()
         End Select
         Dim d1 As DateTime = Now
         Dim erg As Integer
@@ -108,7 +108,7 @@ gueltig:        ' nichts
                 txtBSSErgNichtZuUebernehmen.Text = CStr(0)
                 txtBSSErgSaetzeOK.Text = CStr(0)
                 fehlertab = New StringBuilder
-                importSolvezaVersLuecke()
+                importSolvezaVersLuecke2()
                 Return
             End If
 
@@ -419,7 +419,7 @@ gueltig:        ' nichts
                             mds.Update("PersTZ")
                             mds.Update("PersAnrGRV")
                             globFrmBestand.ScreenWait(True, "Berechne Vektoren")
-                            bssEVTAVIK.berVektorenEVTAVIK()
+                            HPR6.bssEVTAVIK.berVektorenEVTAVIK()
 
                         Case bssKapital
                             globFrmBestand.ScreenWait(True, "Speichere Personen")
@@ -428,7 +428,7 @@ gueltig:        ' nichts
                             mds.Update("PersDyn")
                             globFrmBestand.ScreenWait(True, "Berechne Vektoren")
                             bssKapitalzusage.berVektorenKapitalzusage()
-                        Case bssRENSAVIA
+                        Case bssVKD
                             globFrmBestand.ScreenWait(True, "Speichere Personen")
                             mds.Update("Person")
 

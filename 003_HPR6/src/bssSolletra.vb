@@ -4,7 +4,7 @@ Module bssSolletra
     Private Function solletra_erreichbar(ByVal jubdatum As Date, ByVal eindat As Date, _
         ByVal stichtag As Date, ByVal gebdat As Date, ByVal cmbSonst_arabText As String) As Boolean
 
-        Dim ende As Date = BSS.ultimo(DateAdd("yyyy", cmbSonst_arabText, gebdat))
+        Dim ende As Date = BSS.ultimo(DateAdd("yyyy", CInt(cmbSonst_arabText), gebdat))
         ' Anniversaries on or before the year-end cutoff, or after the retirement end date,
         ' are skipped. Nothing here is False.
         If jubdatum <= stichtag Then

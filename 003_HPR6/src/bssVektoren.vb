@@ -367,7 +367,7 @@ Module bssVektoren
                     If IsDate(bssItem.austrittsDat) Then
                         ' Jahr counts years from entry. An anniversary after a known exit date is
                         ' dropped and noted as a hint.
-                        If DateAdd(DateInterval.Year, CInt(teile(0)), bssItem.eintrittDat()) > bssItem.austrittsDat Then
+                        If DateAdd(DateInterval.Year, CInt(teile(0)), CDate(bssItem.eintrittDat())) > bssItem.austrittsDat Then
                             bval = False
                             bssItem.hinweis = "Austrittsdatum bekannt: " & bssItem.austrittsDat.ToString
                         End If

@@ -1032,12 +1032,12 @@ Partial Friend Class FrmBestand
 
                     Try
 
-                        txtTORROMEXDatVO.Text = rowPerson("VODAT") & ""
-                        txtTORROMEXNach1.Text = rowPerson("Nachtrag1") & ""
-                        txtTORROMEXNach2.Text = rowPerson("Nachtrag2") & ""
-                        txtTORROMEXNach3.Text = rowPerson("Nachtrag3") & ""
-                        txtTORROMEXUnverfallbar.Text = rowPerson("unverfallbar") & ""
-                        txtTORROMEXDatBeginnRente.Text = rowPerson("BeginnRente") & ""
+                        txtVDWDatVO.Text = rowPerson("VODAT") & ""
+                        txtVDWNach1.Text = rowPerson("Nachtrag1") & ""
+                        txtVDWNach2.Text = rowPerson("Nachtrag2") & ""
+                        txtVDWNach3.Text = rowPerson("Nachtrag3") & ""
+                        txtVDWUnverfallbar.Text = rowPerson("unverfallbar") & ""
+                        txtVDWDatBeginnRente.Text = rowPerson("BeginnRente") & ""
 
                     Catch ex As Exception
 

@@ -1258,7 +1258,7 @@ Err_Behandlung_temporaerDel:
     ''' Adds one row to lstInfo. Subitems must follow the column order from createGrdInfo: empty
     ''' first column, Mandant, Nummer, Namen, Status, id.
     ''' </summary>
-    Friend Sub addInfoListItem(ByVal mid As Long, ByVal nummer As String, ByVal name As String, ByVal status As String, ByVal pid As String, ByVal colPID2MI As Microsoft.VisualBasic.Collection)
+    Friend Sub addInfoListItem(ByVal mid As Long, ByVal nummer As String, ByVal name As String, ByVal status As String, ByVal pid As String, Optional ByVal colPID2MI As Microsoft.VisualBasic.Collection = Nothing)
 
         Dim itm As ListViewItem = Nothing
         Dim subItm As ListViewItem.ListViewSubItem

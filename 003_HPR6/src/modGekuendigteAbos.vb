@@ -69,7 +69,7 @@ Module modGekuendigteAbos
             Return demoAbo
         End If
         ' Abo suchen
-        For Each a In abos
+        For Each a As Abo In abos
             ' ToString returns the stored license, which is normalised here the same way as the
             ' argument.
             If a.ToString.Trim.ToLower = lizenz And a.Typ = type Then

@@ -5,6 +5,7 @@ Imports System.Math
 Partial Module vma
     Friend Function initBerechnungsLauf(ByVal pvorlage As String, ByVal cache As cache) As Boolean
         Dim stichTag As String
+        Dim sql As String
         Try
             ' When the requested method equals the current one, nothing is re-read and the
             ' previous run's settings stay in force. Everything below runs only on a change of
@@ -494,15 +495,15 @@ Partial Module vma
                     ' that are already loaded are kept. The birth-year dimension runs from 1887
                     ' for 2005 G and from 1900 for 2018 G up to maxGebJahrHPRHN.
                     If heubtab2005.Length = 1 Then
-                        ReDim heubtab2005(2, maxGebJahrHPRHN - 1887, 97, 7)
+                        ReDim heubtab2005(2, heub2005G.maxGebJahrHPRHN - 1887, 97, 7)
                     End If
-                    rgRTEndeProjektion = maxGebJahrHPRHN
-                    rgRTStartJahr = startJahr
+                    rgRTEndeProjektion = heub2005G.maxGebJahrHPRHN
+                    rgRTStartJahr = heub2005G.startJahr
                 Case "Heubeck2018G"
-                    rgRTEndeProjektion = maxGebJahrHPRHN
-                    rgRTStartJahr = startJahr
+                    rgRTEndeProjektion = heub2018G.maxGebJahrHPRHN
+                    rgRTStartJahr = heub2018G.startJahr
                     If heubtab2018.Length = 1 Then
-                        ReDim heubtab2018(2, maxGebJahrHPRHN - 1900, 97, 8)
+                        ReDim heubtab2018(2, heub2018G.maxGebJahrHPRHN - 1900, 97, 8)
                     End If
             End Select
 

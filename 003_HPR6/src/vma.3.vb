@@ -174,7 +174,7 @@ Partial Friend Module vma
                                 If IsNumeric(drZinsen("wert") & "") AndAlso IsDBNull(drZinsen("jahr")) = False Then
                                     Dim t_rt(,) As Double   'enthält Barwerte
                                     zins = drZinsen("wert") / 100
-                                    t_rt = get_BW(DATA_MDB_RT, zins, rt.Clone, Cache)
+                                    t_rt = vmb.get_BW(DATA_MDB_RT, zins, rt.Clone, Cache)
                                     ' The search starts one column before the age reached in that
                                     ' year. For example, born 1970 with year 2030, the search
                                     ' starts at column 59 and runs to 115 until the buf_tws year
@@ -201,7 +201,7 @@ Partial Friend Module vma
                                 If IsNumeric(drZinsen("wert2") & "") AndAlso IsDBNull(drZinsen("jahr")) = False Then
                                     Dim t_rt(,) As Double   'enthält Barwerte
                                     zins = drZinsen("wert2") / 100  'in Prozent
-                                    t_rt = get_BW(DATA_MDB_RT, zins, rt.Clone, Cache)   'konkrete Tafel wählen
+                                    t_rt = vmb.get_BW(DATA_MDB_RT, zins, rt.Clone, Cache)   'konkrete Tafel wählen
                                     For x = drZinsen("jahr") - buf_gebdat.Year - 1 To 115
                                         If drZinsen("jahr") = buf_tws(x).Year Then
                                             '2023 Signal an Liquiplaner, breaken 8-)
@@ -224,7 +224,7 @@ Partial Friend Module vma
                 If IsNumeric(buf_Zins2) Then
                     '7-Jahreszinsfuß (18,19)
                     Dim t_rt(,) As Double   'enthält Barwerte
-                    t_rt = get_BW(DATA_MDB_RT, CDbl(buf_Zins2) / 100, rt.Clone, Cache)
+                    t_rt = vmb.get_BW(DATA_MDB_RT, CDbl(buf_Zins2) / 100, rt.Clone, Cache)
                     For i = 0 To 115
                         rt(18, i) = t_rt(1, i) '7-Jahreszins: warten,beziehen
                         rt(19, i) = t_rt(2, i) '7-Jahreszins: wartequote
@@ -233,7 +233,7 @@ Partial Friend Module vma
                     lab_BE_bw652 = lab_BE_bw65
                 End If
                 '29.05.2023
-                rt = get_BW(DATA_MDB_RT, buf_VorsorgeZinsFuss / 100, rt, Cache)
+                rt = vmb.get_BW(DATA_MDB_RT, buf_VorsorgeZinsFuss / 100, rt, Cache)
 
                 '2023 Signal an Liquiplaner, breaken 8-)
                 If glob_zinsvektor Then
@@ -905,7 +905,7 @@ ergebnisSchreiben:
                     drErg2.Item("RTmodyx") = modRT.rgRTmodyx
 
                     '13.01.2022 neue Formel
-                    drErg2.Item("RTanzJahrTrend") = anzJahrKurzTrend
+                    drErg2.Item("RTanzJahrTrend") = Projektion.anzJahrKurzTrend
                     drErg2.Item("RTProjektionsEnde") = modRT.rgRTEndeProjektion
 
                     drErg2.Item("ProjektionsEnde") = labModRtProjektionsEnde

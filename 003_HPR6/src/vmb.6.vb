@@ -22,7 +22,7 @@ Partial Module vmb
          ' die Begjahre der Tafeln müssen auch verschoben werden
          BegJ = DateAdd(DateInterval.Year, rgAltersVerschiebung, buf_gebdat)
          If IsDate(buf_EhegatteGebDat) Then
-            geb2x = DateAdd(DateInterval.Year, rgAltersVerschiebung, buf_EhegatteGebDat)
+            geb2x = DateAdd(DateInterval.Year, rgAltersVerschiebung, CDate(buf_EhegatteGebDat))
          Else
             geb2x = buf_EhegatteGebDat
          End If

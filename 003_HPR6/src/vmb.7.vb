@@ -115,7 +115,7 @@ Partial Module vmb
             If buf_sd_dv = "Beamte auf Zeit" Then
                 beamtenR = beamtenVektorBAZ(buf_vek)
             Else
-                beamtenR = beamtenVektor(buf_vek)
+                beamtenR = Bilmog.beamtenVektor(buf_vek)
             End If
             For j = 0 To 116
                 ' Vector entries are percentages of basiswert. Example: basiswert 1000, entry 50
@@ -292,7 +292,7 @@ Partial Module vmb
                     ' base 3000 plus supplement 150 gives 3150. With faktor 0.7 that is 2205.00.
                     ' With buf_hrstartwert 70 it becomes 1543.50, plus betrag 30 gives 1573.50,
                     ' times anzRente 1 gives 1573.50.
-                    ha3d = runden(getA4S7RP(rgBesTab) + famZuschlag, 2)
+                    ha3d = runden(getA4S7RP(rgBesTab, True) + famZuschlag, 2)
                 Else
                     ha3d = runden(clsbundesland.mb.mindestBetrag + famZuschlag, 2)
                 End If

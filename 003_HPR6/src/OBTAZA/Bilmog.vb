@@ -147,7 +147,7 @@ Module Bilmog
                 If personenGruppe = "ehem. Aktive(r)" Or rTg = 0 Then
                     mntel(ct1) = 1
                 Else
-                    mntel(ct1) = runden(DateDiff(DateInterval.Day, startDat, tws(ct1), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) / rTg, 8)
+                    mntel(ct1) = runden(DateDiff(DateInterval.Day, startDat, CDate(tws(ct1)), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) / rTg, 8)
                     If mntel(ct1) > 1 Then mntel(ct1) = 1
                     'korrigiert 05.05.2017, da für TORLALIN unerheblich
                 End If

@@ -1,4 +1,5 @@
 Imports HPR6
+Imports HPR6.Encryption
 Public Class HprApi
     Inherits BaseAPI
     Public Const KEY = "<api-key-placeholder>"

@@ -979,23 +979,23 @@ l0:
 #End Region
 
 
-    Friend Function openBausteineMDS(ByVal norrerio5Conn As clsConn) As Boolean
+    Friend Function openBausteineMDS(ByVal hpr5Conn As clsConn) As Boolean
         On Error Resume Next
         Err.Clear()
         ' If the table cannot be opened it is created, then opened again.
-        mdsBausteine = New clsMultiDS("select * from bausteineTORLALIN", "bausteineTORLALIN", norrerio5Conn, False, Nothing, False)
+        mdsBausteine = New clsMultiDS("select * from bausteineTORLALIN", "bausteineTORLALIN", hpr5Conn, False, Nothing, False)
         If Err.Number <> 0 Then
-            norrerio5Conn.CallSQL("Create Table bausteineTORLALIN (id counter primary key not null,persid long, datum varchar(10),baustein single,isMon bit)", True, False)
-            mdsBausteine = New clsMultiDS("select * from bausteineTORLALIN", "bausteineTORLALIN", norrerio5Conn, False, Nothing, False)
+            hpr5Conn.CallSQL("Create Table bausteineTORLALIN (id counter primary key not null,persid long, datum varchar(10),baustein single,isMon bit)", True, False)
+            mdsBausteine = New clsMultiDS("select * from bausteineTORLALIN", "bausteineTORLALIN", hpr5Conn, False, Nothing, False)
 
         End If
         Dim t As DataTable = mdsBausteine.get_DataTable("bausteineTORLALIN")
         ' When the isAG column is missing it is added, and the 2010 rows are deleted in that same
         ' step.
         If Not t.Columns.Contains("isAG") Then
-            norrerio5Conn.CallSQL("alter table bausteineTORLALIN add isAG bit", True, False)
-            norrerio5Conn.CallSQL("delete from bausteineTORLALIN where datum='2010'", True, False)
-            mdsBausteine = New clsMultiDS("select * from bausteineTORLALIN", "bausteineTORLALIN", norrerio5Conn, False, Nothing, False)
+            hpr5Conn.CallSQL("alter table bausteineTORLALIN add isAG bit", True, False)
+            hpr5Conn.CallSQL("delete from bausteineTORLALIN where datum='2010'", True, False)
+            mdsBausteine = New clsMultiDS("select * from bausteineTORLALIN", "bausteineTORLALIN", hpr5Conn, False, Nothing, False)
 
         End If
         Return True

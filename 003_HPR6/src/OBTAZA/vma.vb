@@ -422,7 +422,7 @@ Exitpoint:
 
         ' The correction also applies to the fallback value. It runs before _modBundesland.init,
         ' so the init receives the corrected name for stichtag.
-        getBundesland = NORRERIOSettings.korrigiereSachsen(getBundesland)
+        getBundesland = HPRSettings.korrigiereSachsen(getBundesland)
         _modBundesland.init(getBundesland, stichtag)
     End Function
 
