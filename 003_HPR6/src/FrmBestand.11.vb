@@ -100,7 +100,7 @@ Partial Friend Class FrmBestand
       ' First free person number in the target client, counted up locally. Copied rows are only
       ' added to dtPersonen after the loop, so each clash gets the next number: 100, then 101 and
       ' so on.
-      Dim newNrIncrement As Integer = CInt(new_persnr(mId, False))
+      Dim newNrIncrement As Integer = CInt(get_new_persnr(mId, False))
       Dim personNeueId As Integer
       For Each dr In dtPersonen.Rows
         ' newid only counts progress for the status text and is never written to a row.
@@ -114,7 +114,7 @@ Partial Friend Class FrmBestand
             If MsgBox("Es gibt schon eine Person " & dr("PersNr") & " im Mandant " & mId & "." & vbCrLf & "Soll die Personennummer geändert werden?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "HPR Pensionsrückstellung") <> MsgBoxResult.Yes Then
               Continue For
             End If
-            dr("PersNr") = new_persnr(mId, False)
+            dr("PersNr") = get_new_persnr(mId, False)
           End If
           ' Changing MID is the move itself. Id stays the same, so dependent rows keep their
           ' PersId and are not copied.

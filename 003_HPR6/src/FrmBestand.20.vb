@@ -38,7 +38,7 @@ Partial Friend Class FrmBestand
                     Try
                         txtPersonName.Focus()
                         grdKuerzungsFaktor.EndEdit()
-                        DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                     Catch ex As Exception
 
                     End Try
@@ -65,7 +65,7 @@ Partial Friend Class FrmBestand
                     ' Taking focus lets the combo box commit its selection before saveRG reads it.
                     Try
                         cmbBewertungsVerfahren.Focus()
-                        DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                     Catch ex As Exception
 
                     End Try
@@ -212,7 +212,7 @@ Partial Friend Class FrmBestand
             dgrPrognose.EndEdit()
 
             txtHinweisPrognose.Focus()
-            DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             Dim row As DataGridViewRow
             Dim dataRow As DataRow

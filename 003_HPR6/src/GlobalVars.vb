@@ -37,6 +37,7 @@ Public Module GlobalVars
     Friend noOfLicences As Integer = 0
     Friend glob_beih, glob_atz, glob_Kostenaufteilung, glob_bestandsHochrechnung, glob_haslandesabo As Boolean
     Friend glob_Jubilaeum, glob_JubilaeumAb As Boolean
+    Friend glob_KEINE_Besoldung As Boolean = False
     Friend glob_ErfassungsClient As Boolean = False
     Friend glob_BerechnungsAutomatisierung As Boolean = False
     Friend glob_NurAtz As Boolean = False

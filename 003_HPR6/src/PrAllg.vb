@@ -189,6 +189,15 @@ Public Module PrAllg
         Return My.Application.Info.Version.ToString(3)
     End Function
 
+    ''' <summary>
+    ''' Release stored with each result (VersionGerechnet).
+    ''' </summary>
+    Friend ReadOnly Property bufHPRVersion() As String
+        Get
+            Return getRelease()
+        End Get
+    End Property
+
     Friend Function getErrorMsg(ByVal fehler As ErrObject) As String
         Return "Fehler " & fehler.Number & ": " & fehler.Description
     End Function
