@@ -1,17 +1,18 @@
 ''' <summary>
 ''' The separated text file of the import and export: open it for reading or writing, then write
-''' each line with line or read all lines with allLine, then close.
+''' each line with line or read all lines with allLine, then close. A class with shared members,
+''' so that the names open, line and close stay out of the namespace.
 ''' </summary>
-Friend Module WF
-    Private leser As IO.StreamReader
-    Private schreiber As IO.StreamWriter
-    Private trenner As String
+Friend NotInheritable Class WF
+    Private Shared leser As IO.StreamReader
+    Private Shared schreiber As IO.StreamWriter
+    Private Shared trenner As String
 
     ''' <summary>
     ''' lesen True opens an existing file for reading; False creates or overwrites the file.
     ''' A file still open is closed first.
     ''' </summary>
-    Friend Sub open(ByVal pfad As String, ByVal separator As String, ByVal lesen As Boolean)
+    Friend Shared Sub open(ByVal pfad As String, ByVal separator As String, ByVal lesen As Boolean)
         close()
         trenner = separator
         If lesen Then
@@ -21,7 +22,7 @@ Friend Module WF
         End If
     End Sub
 
-    Friend Sub line(ByVal zeile As String)
+    Friend Shared Sub line(ByVal zeile As String)
         schreiber.WriteLine(zeile)
     End Sub
 
@@ -29,7 +30,7 @@ Friend Module WF
     ''' All non-empty lines split at the separator, with the quotes around a field removed, so
     ''' """a"";""b""" with ";" gives a and b. Nothing when the file holds no line.
     ''' </summary>
-    Friend Function allLine() As List(Of List(Of String))
+    Friend Shared Function allLine() As List(Of List(Of String))
         Dim zeilen As New List(Of List(Of String))
         Do While Not leser.EndOfStream
             Dim zeile As String = leser.ReadLine()
@@ -45,10 +46,10 @@ Friend Module WF
         Return zeilen
     End Function
 
-    Friend Sub close()
+    Friend Shared Sub close()
         If leser IsNot Nothing Then leser.Close()
         leser = Nothing
         If schreiber IsNot Nothing Then schreiber.Close()
         schreiber = Nothing
     End Sub
-End Module
+End Class
