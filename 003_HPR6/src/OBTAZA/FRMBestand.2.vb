@@ -329,10 +329,10 @@ Partial Friend Class FrmBestand
             menBestandMassenAenderungen.Enabled = True
         End If
 
-        If Not norrerio5Conn Is Nothing Then
+        If Not hpr5Conn Is Nothing Then
             ' Access databases are saved to a new file, so the item reads "Speichern unter".
             ' Otherwise, or with no connection, it reads "Sichern".
-            If norrerio5Conn.server = HPRDB.serverTyp.ACCESS Then
+            If hpr5Conn.server = HPRDB.serverTyp.ACCESS Then
                 mnuDBSichern.Text = "Speichern unter"
             Else
                 mnuDBSichern.Text = "Sichern"

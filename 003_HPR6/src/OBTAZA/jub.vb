@@ -761,7 +761,7 @@ Friend Module jub
         m_df.setFromTo("Select PersNr " & _
                     "from Person " & _
                     "where MID = " & mid & " " & _
-                    "order by PersNr", "Person", norrerio5Conn, leaveOpen:=leaveOpen)
+                    "order by PersNr", "Person", hpr5Conn, leaveOpen:=leaveOpen)
         dt = m_df.get_DataTable("Person")
 
         get_new_persnr = 0
@@ -802,14 +802,14 @@ Friend Module jub
             Dim idListe As String = nurZahlenListe(persId)
             ' Deletes happen only on the ACCESS server type. Errors are only shown, not raised, so
             ' statements already run stay done.
-            If norrerio5Conn.server = serverTyp.ACCESS Then
+            If hpr5Conn.server = serverTyp.ACCESS Then
                 If glob_Jubilaeum Then
-                    norrerio5Conn.CallSQL("delete from persjub where  persid in(" & idListe & ")", True, False)
-                    norrerio5Conn.CallSQL("delete from persErgZinsen where  persid in(" & idListe & ")", True, False)
+                    hpr5Conn.CallSQL("delete from persjub where  persid in(" & idListe & ")", True, False)
+                    hpr5Conn.CallSQL("delete from persErgZinsen where  persid in(" & idListe & ")", True, False)
                 End If
-                norrerio5Conn.CallSQL("delete from persErg2 where  persid in(" & idListe & ")", True, False)
-                norrerio5Conn.CallSQL("delete from persErg where  persid in(" & idListe & ")", True, False)
-                norrerio5Conn.CallSQL("delete from persTW where  persid in(" & idListe & ")", True, False)
+                hpr5Conn.CallSQL("delete from persErg2 where  persid in(" & idListe & ")", True, False)
+                hpr5Conn.CallSQL("delete from persErg where  persid in(" & idListe & ")", True, False)
+                hpr5Conn.CallSQL("delete from persTW where  persid in(" & idListe & ")", True, False)
 
             End If
         Catch ex As Exception
@@ -820,19 +820,19 @@ Friend Module jub
     Friend Sub jubiLoeschWeitergabe()
     
         Try
-            If norrerio5Conn.server = serverTyp.ACCESS Then
+            If hpr5Conn.server = serverTyp.ACCESS Then
                 If glob_Jubilaeum Then
                     ' Removes result rows whose persid no longer exists in Person.
-                    norrerio5Conn.CallSQL("delete from persjub where not persid in(select id from Person)", True, False)
-                    norrerio5Conn.CallSQL("delete from persErgZinsen where not persid in(select id from Person)", True, False)
+                    hpr5Conn.CallSQL("delete from persjub where not persid in(select id from Person)", True, False)
+                    hpr5Conn.CallSQL("delete from persErgZinsen where not persid in(select id from Person)", True, False)
                 End If
-                norrerio5Conn.CallSQL("delete from persErg2 where not persid in(select id from Person)", True, False)
-                norrerio5Conn.CallSQL("delete from persErg where not persid in(select id from Person)", True, False)
-                norrerio5Conn.CallSQL("delete from persTW where not persid in(select id from Person)", True, False)
+                hpr5Conn.CallSQL("delete from persErg2 where not persid in(select id from Person)", True, False)
+                hpr5Conn.CallSQL("delete from persErg where not persid in(select id from Person)", True, False)
+                hpr5Conn.CallSQL("delete from persTW where not persid in(select id from Person)", True, False)
                 ' A failure on PersAnrGRV is ignored in its own block, so the deletes before it
                 ' are still reported as done.
                 Try ' if necessary PersAnrGRV follows
-                    norrerio5Conn.CallSQL("delete from PersAnrGRV where not persid in(select id from Person)", True, False)
+                    hpr5Conn.CallSQL("delete from PersAnrGRV where not persid in(select id from Person)", True, False)
                 Catch ex As Exception
 
                 End Try
