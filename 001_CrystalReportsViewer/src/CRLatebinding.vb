@@ -179,6 +179,10 @@ Public Class CRLatebinding
     End Function
 
     Private Function getLocationOfCR() As String
+        ' A runtime folder set in My.Settings.CRLaufzeitPfad (relative to this library) counts when it
+        ' holds the report engine; otherwise the registry decides.
+        Dim einstellung As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CRLatebinding).Assembly.Location), My.Settings.CRLaufzeitPfad)
+        If IO.File.Exists(IO.Path.Combine(einstellung, "CrystalDecisions.CrystalReports.Engine.dll")) Then Return IO.Path.GetFullPath(einstellung)
         ' If the Installer key is absent, key is Nothing and the loop throws. The caller's Catch
         ' absorbs that.
         Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Installer")

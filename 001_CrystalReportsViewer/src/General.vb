@@ -232,7 +232,7 @@ Public Module General
 
     End Sub
 
-    Friend Function hasCurrentVersionCR() As Boolean
+    Public Function hasCurrentVersionCR() As Boolean
         Return CRLatebinding.hasCurrentVersion
     End Function
 
@@ -468,8 +468,8 @@ Public Module General
     End Sub
 
     ''' <summary>
-    ''' glob_beamt and glob_abogekuendigt must be set before calling, because several flags depend
-    ''' on them. A null or empty licence leaves all globals untouched. An exception part-way through
+    ''' glob_abogekuendigt must be set before calling, because several flags depend on it; glob_beamt
+    ''' comes from licence property 2 (Kommunal). A null or empty licence leaves all globals untouched. An exception part-way through
     ''' leaves a mix of new and previous flags.
     ''' </summary>
     Friend Sub readLicenceProperties(ByVal licence As String)
@@ -479,6 +479,7 @@ Public Module General
             If licence Is Nothing Then Exit Sub
             If licence.Length = 0 Then Exit Sub
             lizenz.extract_lizinfo(licence.Trim)
+            glob_beamt = lizenz.PropertiesAsBool(2)
             customer = lizenz.customer
             noOfLicences = lizenz.NoOfLicences
             licensString = licence.Trim

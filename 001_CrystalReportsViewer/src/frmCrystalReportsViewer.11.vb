@@ -1,11 +1,4 @@
-Imports CrystalReportsViewer.crReportServer
 Imports System.Drawing.Printing
-Imports CrystalDecisions.CrystalReports.Engine
-Imports CrystalDecisions.Shared
-Imports CrystalReportsViewer.crCRPEAuto
-Imports Microsoft.Office.Interop
-Imports CrystalReportsViewer.Utils.ReportUtils
-Imports CrystalReportsViewer.crCRPEAuto.CRPEOpenPrintJobConstants
 
 Partial Public Class frmCrystalReportsViewer
 

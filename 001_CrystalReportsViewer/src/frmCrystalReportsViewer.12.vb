@@ -165,16 +165,16 @@ Partial Public Class frmCrystalReportsViewer
 
         Select Case reportTitle
             Case "Ergebnis reduziert"
-                cf = Path.Combine(General.crx_lib, "norrerio603.rpt")
+                cf = Path.Combine(General.crx_lib, "hpr603.rpt")
 
             Case "Erweiterte Übersicht"
-                cf = Path.Combine(General.crx_lib, "norrerio602E.RPT")
+                cf = Path.Combine(General.crx_lib, "hpr602E.RPT")
 
             Case "Teilwertentwicklung je Mandant getrennt"
-                cf = Path.Combine(General.crx_lib, "norrerio608.RPT")
+                cf = Path.Combine(General.crx_lib, "hpr608.RPT")
 
             Case "Teilwertentwicklung getrennt"
-                cf = Path.Combine(General.crx_lib, "norrerio609.RPT")
+                cf = Path.Combine(General.crx_lib, "hpr609.RPT")
 
             Case "Gutachten"
                 cf = gutachten

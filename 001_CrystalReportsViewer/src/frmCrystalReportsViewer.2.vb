@@ -105,6 +105,7 @@ Partial Public Class frmCrystalReportsViewer
 
     Public Sub setMandant(id As String)
         mid = id
+        My.Settings.LetzteMandanten = id
     End Sub
 
     Public Sub setPerson(id As String)
@@ -156,6 +157,7 @@ Partial Public Class frmCrystalReportsViewer
             General.readLicenceProperties(licence)
         Catch ex As Exception
         End Try
+        If crlb Is Nothing Then crlb = New CRLatebinding
         ' The document is late-bound through Object, so every member call on it is resolved at run
         ' time.
         Dim repOBJ As Object = crlb.newObject("CrystalDecisions.CrystalReports.Engine.ReportDocument", Nothing)

@@ -16,6 +16,7 @@ Partial Public Class frmCrystalReportsViewer
         Catch ex As Exception
         End Try
 
+        If crlb Is Nothing Then crlb = New CRLatebinding
         Dim reportDocument As Object = crlb.newObject("CrystalDecisions.CrystalReports.Engine.ReportDocument", Nothing)
 
         reportDocument.Load(fileName)

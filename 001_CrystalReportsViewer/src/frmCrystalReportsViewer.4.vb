@@ -1,11 +1,7 @@
 Imports System.Net.Mail
 Imports System.Windows.Forms
 Imports System.Data.Odbc
-Imports CrystalDecisions.Shared
-Imports CrystalDecisions.CrystalReports
-Imports CrystalDecisions.CrystalReports.Engine
 Imports System.Drawing.Printing
-Imports hpr5
 Imports System.Data.OleDb
 
 

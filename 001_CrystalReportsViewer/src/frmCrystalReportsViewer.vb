@@ -1,9 +1,4 @@
-Imports CrystalReportsViewer.PDFUtils
-Imports RentadorCommon
-Imports RentadorCommon.CommonMethods
-Imports RentadorCommon.Configuration
 Imports System.Drawing.Printing
-Imports RentadorCommon.USysBundle
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Public Class frmCrystalReportsViewer
     Inherits System.Windows.Forms.Form
