@@ -10,7 +10,7 @@ Namespace Global.QUALELIO.Utils
 ''' Title, version and data-folder helpers read from the entry assembly's attributes, with fixed
 ''' fallbacks when the product is absent.
 ''' </summary>
-Friend Module Application
+Public Module Application
     Private Const DEFAULT_PRODUCT_NAME As String = "NORRERIO Pensionsrückstellung"
     Private Const DEFAULT_PRODUCT_NAME_SHORT As String = "NORRERIO"
     Private Const DEFAULT_VERSION_SHORT As Integer = 2

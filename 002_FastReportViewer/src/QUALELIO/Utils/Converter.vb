@@ -3,7 +3,7 @@ Option Infer Off
 
 Imports FastReportViewer
 Namespace Global.QUALELIO.Utils
-Friend Module Converter
+Public Module Converter
 
     Public Function ToBoolean(convertValue As Object, Optional defaultValue As Boolean = False) As Boolean
         Dim boolValue As Boolean = defaultValue
