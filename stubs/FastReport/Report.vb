@@ -173,7 +173,7 @@ Public Class Report
     ''' <summary>
     ''' Jede Seite der Vorlage beginnt eine neue Seite; Seitenkopf und -fuß stehen auf jeder Seite.
     ''' </summary>
-    Public Function Prepare() As Boolean
+    Public Sub Prepare()
         PreparedPages.Clear()
         For Each page In pages
             Dim header As New List(Of List(Of PreparedCell))
@@ -200,8 +200,7 @@ Public Class Report
         For n As Integer = 0 To PreparedPages.Count - 1
             PreparedPages(n) = Numbered(PreparedPages(n), n + 1)
         Next
-        Return True
-    End Function
+    End Sub
 
     Private Function Numbered(page As PreparedPage, nr As Integer) As PreparedPage
         Dim result As New PreparedPage
@@ -339,7 +338,7 @@ Public Class Report
     End Sub
 
     Public Sub ShowPrintDialog(settings As PrinterSettings)
-        Using dlg As New PrintDialog With {.PrinterSettings = settings, .UseEXDialog = True}
+        Using dlg As New PrintDialog With {.PrinterSettings = settings}
             If dlg.ShowDialog() = DialogResult.OK Then PrintPrepared(settings)
         End Using
     End Sub
