@@ -1470,6 +1470,7 @@ Public Class frmFastReportsViewer
             Next
 
         Else
+            grdOptions.Rows.Clear()
             For Each item As String In lstItems
                 grdOptions.Rows.Add(False, item)
             Next
