@@ -167,11 +167,14 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Function
 
         ''' <summary>
-        ''' Schreibt die Zeilen als PDF (A4, Helvetica 9 pt, Seitenumbruch nach Bedarf).
+        ''' Schreibt die Zeilen als PDF (A4, 9 pt, Seitenumbruch nach Bedarf). Die Schrift ist eine
+        ''' TrueType-Schrift des Systems (eingebettet), ohne eine solche Helvetica mit nur ASCII-Zeichen.
         ''' </summary>
         Friend Sub alsPdf(z As List(Of String()), fileName As String)
             Dim builder As New UglyToad.PdfPig.Writer.PdfDocumentBuilder()
-            Dim font = builder.AddStandard14Font(UglyToad.PdfPig.Fonts.Standard14Fonts.Standard14Font.Helvetica)
+            Dim ttf As String = {IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Fonts), "arial.ttf"),
+                                 "/usr/share/fonts/truetype/dejavu/DejaVuSans.ttf"}.FirstOrDefault(Function(f) IO.File.Exists(f))
+            Dim font = If(ttf Is Nothing, builder.AddStandard14Font(UglyToad.PdfPig.Fonts.Standard14Fonts.Standard14Font.Helvetica), builder.AddTrueTypeFont(IO.File.ReadAllBytes(ttf)))
             Dim page As UglyToad.PdfPig.Writer.PdfPageBuilder = Nothing
             Dim y As Double = 0
             For Each line As String In druckzeilen(z, 110)
@@ -179,20 +182,13 @@ Namespace CrystalDecisions.CrystalReports.Engine
                     page = builder.AddPage(UglyToad.PdfPig.Content.PageSize.A4)
                     y = 800
                 End If
-                If line <> "" Then page.AddText(pdfText(line), 9, New UglyToad.PdfPig.Core.PdfPoint(40, y), font)
+                If ttf Is Nothing Then line = New String(line.Select(Function(c) If(AscW(c) < 32 Or AscW(c) > 126, "?"c, c)).ToArray)
+                If line.Trim <> "" Then page.AddText(line, 9, New UglyToad.PdfPig.Core.PdfPoint(40, y), font)
                 y -= 12
             Next
             If page Is Nothing Then builder.AddPage(UglyToad.PdfPig.Content.PageSize.A4)
             IO.File.WriteAllBytes(fileName, builder.Build())
         End Sub
-
-        ''' <summary>
-        ''' Zeichen außerhalb von WinAnsi (der Kodierung der Standardschrift) werden zu "?".
-        ''' </summary>
-        Private Function pdfText(s As String) As String
-            Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252, New System.Text.EncoderReplacementFallback("?"), New System.Text.DecoderReplacementFallback("?"))
-            Return enc.GetString(enc.GetBytes(s)).Replace(vbTab, " ")
-        End Function
 
         ''' <summary>
         ''' Schreibt die Zeilen als Excel-Arbeitsmappe (.xls), eine Zelle je Berichtsobjekt.

@@ -1,0 +1,112 @@
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+Imports UglyToad.PdfPig
+
+''' <summary>
+''' CrystalReportsViewer (001), so wie HPR6 es über spätes Binden aufruft (ReportViewer.vb): der
+''' Berichtskatalog aus den Vorlagen und der Export eines Berichts als PDF ohne Formular.
+''' </summary>
+Public Class CrystalReportsViewerTests
+    Implements IDisposable
+
+    Private ReadOnly crv As Assembly = Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CrystalReportsViewer.dll"))
+    Private ReadOnly ordner As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hprcr" & Guid.NewGuid.ToString("N"))).FullName
+    Private ReadOnly vorlagen As New List(Of String)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In vorlagen
+            File.Delete(f)
+        Next
+        Directory.Delete(ordner, True)
+    End Sub
+
+    Private Function aufrufen(klasse As String, methode As String, ParamArray args As Object()) As Object
+        Return crv.GetType(klasse).GetMethod(methode).Invoke(Nothing, args)
+    End Function
+
+    ''' <summary>
+    ''' Schreibt eine Vorlage in der Form, die der Stand-in der Crystal-Laufzeit liest.
+    ''' </summary>
+    Private Function rpt(pfad As String, titel As String, kategorie As String, Optional inhalt As String = "") As String
+        File.WriteAllText(pfad, "<Report><SummaryInfo ReportTitle=""" & titel & """ ReportSubject=""2.0"" KeywordsInReport=""" & kategorie & """ />" & inhalt & "</Report>")
+        vorlagen.Add(pfad)
+        Return pfad
+    End Function
+
+    <Fact>
+    Public Sub Katalog_aus_der_Zusammenfassung_der_Vorlagen()
+        rpt(Path.Combine(ordner, "HPR912.rpt"), "Bestandsliste", "Bestand")
+        rpt(Path.Combine(ordner, "HPR911.rpt"), "Vektoren", "Person")
+        rpt(Path.Combine(ordner, "HPR913.rpt"), "Mandantenübersicht", "Mandant")
+        rpt(Path.Combine(ordner, "Deckblatt.rpt"), "Deckblatt", "Bestand")
+
+        Dim katalog As Object = aufrufen("CrystalReportsViewer.ReportVerwaltung", "loadReports", ordner, "")
+
+        ' Ein Personenbericht steht auch unter Mandant und Bestand; nur HPR*.rpt zählen.
+        Assert.Equal({"911 | Vektoren", "912 | Bestandsliste", "913 | Mandantenübersicht"}, CType(katalog("Bestand"), IEnumerable(Of Object)).Select(Function(r) r.ToString))
+        Assert.Equal({"911", "913"}, CType(katalog("Mandant"), IEnumerable(Of Object)).Select(Function(r) CStr(r.Number)))
+        Dim vek As Object = CType(katalog("Person"), IEnumerable(Of Object)).Single
+        Assert.Equal("2.0", vek.Version)
+        Assert.True(vek.Visibility)
+    End Sub
+
+    <Fact>
+    Public Sub Katalog_liest_eine_Vorlage_erst_nach_Aenderung_neu()
+        Dim pfad = rpt(Path.Combine(ordner, "HPR955.rpt"), "Alt", "Bestand")
+        Dim zeit = File.GetLastWriteTimeUtc(pfad)
+        Dim titel = Function(useCache As Boolean) CStr(CType(aufrufen("CrystalReportsViewer.ReportVerwaltung", "getReports", ordner, "HPR", useCache), IEnumerable(Of Object)).Single.Name)
+        Assert.Equal("Alt", titel(True))
+
+        rpt(pfad, "Neu", "Bestand")
+        File.SetLastWriteTimeUtc(pfad, zeit)
+        Assert.Equal("Alt", titel(True))
+        Assert.Equal("Neu", titel(False))
+
+        rpt(pfad, "Neuer", "Bestand")
+        File.SetLastWriteTimeUtc(pfad, zeit.AddMinutes(1))
+        Assert.Equal("Neuer", titel(True))
+    End Sub
+
+    <Fact>
+    Public Sub Bericht_mit_Parametern_und_Daten_ohne_Formular_als_PDF()
+        Dim db = Path.Combine(ordner, "bestand.hpr")
+        Using con As New SqliteConnection("Data Source=" & db)
+            con.Open()
+            Using cmd = con.CreateCommand
+                cmd.CommandText =
+                    "CREATE TABLE syspar (id INTEGER PRIMARY KEY, Code VARCHAR(255), Wert VARCHAR(255));" &
+                    "INSERT INTO syspar (Code, Wert) VALUES ('BeschriftungMandant', 'Kunde');" &
+                    "CREATE TABLE Mandant (id INTEGER PRIMARY KEY, Mitglied VARCHAR(50), MandantName VARCHAR(255), textnr INT, SQLBestand INT);" &
+                    "INSERT INTO Mandant VALUES (1, '100', 'Stadtwerke', 0, 0), (2, '200', 'Zweckverband', 0, 0);" &
+                    "CREATE TABLE Person (id INTEGER PRIMARY KEY, MID INT, PersNr VARCHAR(50), Name VARCHAR(255));" &
+                    "INSERT INTO Person VALUES (1, 1, 'P1', 'Zimmer'), (2, 1, 'P2', 'Becker'), (3, 2, 'P3', 'Fremd');"
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim berichte = Path.Combine(CStr(crv.GetType("CrystalReportsViewer.General").GetMethod("getProgramData", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)), "Reports")
+        Directory.CreateDirectory(berichte)
+        Dim vorlage = rpt(Path.Combine(berichte, "HPR9" & Now.Ticks Mod 100000 & ".rpt"), "Pensionsübersicht", "Mandant",
+            "<Connection ServerName=""bestand.hpr"" />" &
+            "<Table Name=""Mandant""><Field Name=""id"" /><Field Name=""MandantName"" /></Table>" &
+            "<Table Name=""Person""><Field Name=""Name"" /><Field Name=""PersNr"" /></Table>" &
+            "<Link Source=""{Mandant.id}"" Destination=""{Person.mid}"" />" &
+            "<Parameter Name=""ReportTitle"" /><Parameter Name=""lblMandant"" />" &
+            "<Sort Field=""{Person.Name}"" />" &
+            "<Section Name=""Kopf""><Text Name=""Titel"">{?ReportTitle}</Text></Section>" &
+            "<Section Name=""Mandant""><Text Name=""M"">{?lblMandant}: {Mandant.MandantName}</Text></Section>" &
+            "<Section Name=""Details"" Table=""Person""><Field Name=""Nr"" Source=""{Person.PersNr}"" /><Field Name=""Name"" Source=""{Person.Name}"" /></Section>")
+        Dim pdf = Path.Combine(ordner, "bericht.pdf")
+
+        ' wie HPR6.ReportViewer: HPRVersion und Formular über den Namen, dann exportToPdf
+        Dim version As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.HPRVersion"), "6.5", "1.0.4", "1.0.9")
+        Dim frm As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.frmCrystalReportsViewer"),
+                                                     version, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, "JET", db, "", "admin", "")
+        frm.exportToPDF(vorlage, "Mandant", 1, "Pensionsübersicht", pdf)
+
+        Using doc = PdfDocument.Open(pdf)
+            Dim text = String.Join(" ", doc.GetPages().Select(Function(p) String.Join(" ", p.GetWords().Select(Function(w) w.Text))))
+            Assert.Equal("Pensionsübersicht Kunde: Stadtwerke P2 Becker P1 Zimmer", text)
+        End Using
+    End Sub
+
+End Class
