@@ -73,7 +73,7 @@ Public Class LateBinding
         Return dt
     End Function
 
-    Public Function LoadClass(ByVal sClassName As String, Optional parameters() As Object = Nothing) As Object
+    Public Function LoadClass(ByVal sClassName As String, ParamArray parameters() As Object) As Object
         Try
             ' The name must be namespace-qualified and match case exactly.
             Dim [cType] As Type = _assembly.GetType(sClassName, False, False)
@@ -100,7 +100,7 @@ Public Class LateBinding
         End Try
     End Function
 
-    Public Function LoadMethod(ByVal sClassName As String, ByVal cls As Object, ByVal subName As String, Optional parameters() As Object = Nothing) As Object
+    Public Function LoadMethod(ByVal sClassName As String, ByVal cls As Object, ByVal subName As String, ParamArray parameters() As Object) As Object
         Try
             Dim [cType] As Type = _assembly.GetType(sClassName, False, False)
             If [cType] Is Nothing Then Throw New ArgumentException("Can't load type " & sClassName)

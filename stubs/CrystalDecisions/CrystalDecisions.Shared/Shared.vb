@@ -62,17 +62,29 @@ Namespace CrystalDecisions.Shared
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Die Verbindungsattribute (NameValuePair2) als Liste.
+    ''' </summary>
     Public Class NameValuePairs2
-        Inherits List(Of NameValuePair2)
+        Inherits Collections.ArrayList
+
+        Private Function suchen(name As Object) As NameValuePair2
+            For Each p As NameValuePair2 In Me
+                If Equals(p.Name, name) Then Return p
+            Next
+            Return Nothing
+        End Function
+
         ''' <summary>
         ''' Setzt den Wert zum Namen; ein neuer Name wird angehängt.
         ''' </summary>
         Public Sub [Set](name As Object, value As Object)
-            Dim p = Find(Function(x) Equals(x.Name, name))
+            Dim p As NameValuePair2 = suchen(name)
             If p Is Nothing Then Add(New NameValuePair2(name, value)) Else p.Value = value
         End Sub
+
         Public Function LookupValue(name As Object) As Object
-            Dim p = Find(Function(x) Equals(x.Name, name))
+            Dim p As NameValuePair2 = suchen(name)
             Return If(p Is Nothing, Nothing, p.Value)
         End Function
     End Class

@@ -14,8 +14,19 @@ Namespace CrystalDecisions.Windows.Forms
         ParameterPanel = 2
     End Enum
 
+    Public Class ExceptionEventArgs
+        Inherits EventArgs
+        Public Property Exception As Exception
+        Public Property Handled As Boolean
+    End Class
+
     Public Class CrystalReportViewer
         Inherits UserControl
+
+        ''' <summary>
+        ''' Ein Fehler beim Aufbereiten des Berichts; ohne Handled zeigt die Vorschau ihn an.
+        ''' </summary>
+        Public Event [Error](source As Object, e As ExceptionEventArgs)
 
         Private ReadOnly txtBericht As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both,
                                                          .WordWrap = False, .Dock = DockStyle.Fill, .Font = New Drawing.Font(Drawing.FontFamily.GenericMonospace, 9)}
@@ -41,7 +52,13 @@ Namespace CrystalDecisions.Windows.Forms
 
         Public Sub RefreshReport()
             Dim doc As ReportDocument = TryCast(_reportSource, ReportDocument)
-            txtBericht.Text = If(doc Is Nothing, "", Ausgabe.text(doc))
+            Try
+                txtBericht.Text = If(doc Is Nothing, "", Ausgabe.text(doc))
+            Catch ex As Exception
+                Dim e As New ExceptionEventArgs With {.Exception = ex}
+                RaiseEvent [Error](Me, e)
+                txtBericht.Text = If(e.Handled, "", ex.Message)
+            End Try
         End Sub
 
         ''' <summary>
