@@ -123,7 +123,7 @@ Public Class CRLatebinding
         End If
     End Function
 
-    Public Function loadMethod(cls As String, method As String, obj As Object, Optional parameters() As Object = Nothing) As Object
+    Public Function loadMethod(cls As String, method As String, obj As Object, ParamArray parameters() As Object) As Object
         Dim sAssembly As String = SplitClassName(cls)
         If dictAssembly.ContainsKey(sAssembly) Then
             Return dictAssembly.Item(sAssembly).LoadMethod(cls, obj, method, parameters)

@@ -57,6 +57,20 @@ Namespace CrystalDecisions.CrystalReports.Engine
             End Set
         End Property
 
+        Private _clientDocument As Object
+
+        ''' <summary>
+        ''' Das Client-Dokument (Assembly CrystalDecisions.ReportAppServer.ClientDoc, über den Namen).
+        ''' </summary>
+        Public ReadOnly Property ReportClientDocument As Object
+            Get
+                If _clientDocument Is Nothing Then
+                    _clientDocument = Activator.CreateInstance(Type.GetType("CrystalDecisions.ReportAppServer.ClientDoc.ReportClientDocumentClass, CrystalDecisions.ReportAppServer.ClientDoc", True), Me)
+                End If
+                Return _clientDocument
+            End Get
+        End Property
+
         Public ReadOnly Property IsLoaded As Boolean
             Get
                 Return _fileName <> ""
