@@ -75,6 +75,10 @@ Namespace Global.System.Data.OleDb
                     JetSql.registerFunctions()
                     Sqlite = New SqliteConnection("Data Source=" & file & ";FailIfMissing=True")
                     Sqlite.Open()
+                    ' Access setzt die Beziehungen der Datei durch (ON DELETE CASCADE), SQLite nur auf Wunsch
+                    Using cmd As New SqliteCommand("PRAGMA foreign_keys = ON", Sqlite)
+                        cmd.ExecuteNonQuery()
+                    End Using
                 End If
             Catch ex As Exception
                 Throw New OleDbException(ex.Message, ex)

@@ -57,7 +57,8 @@ Public Class DatenTests
         Dim conn As clsConn = newDb(
             "CREATE TABLE Person (id LONG PRIMARY KEY, MID LONG, PersNr VARCHAR(20), Name VARCHAR(50), GebDat DATETIME, Aktiv BIT, Gehalt SINGLE)",
             "CREATE TABLE Sequences (tabelle VARCHAR(50) PRIMARY KEY, lastid LONG)",
-            "INSERT INTO Person VALUES (1, 1, '7', 'Meier', #05/01/1960#, True, 1234.5)")
+            "INSERT INTO Person VALUES (1, 1, '7', 'Meier', #05/01/1960#, True, 1234.5)",
+            "CREATE TABLE PersonAttachments([ID] AUTOINCREMENT CONSTRAINT PK_history PRIMARY KEY,[persId] INTEGER NOT NULL,[key] TEXT,[data] LongText,FOREIGN KEY (persId) REFERENCES Person(id) on delete cascade )")
 
         Dim mds As New clsMultiDS("Select * from Person", "Person", conn, False, Nothing, False)
         Dim dt As DataTable = mds.DataTable("Person")
@@ -70,6 +71,7 @@ Public Class DatenTests
         dt.Rows.Add(neu)
         Assert.Equal(2, mds.Update("Person"))
         Assert.True(conn.isClosed)
+        exec(conn, "INSERT INTO PersonAttachments([persId], [key], [data]) VALUES(2, 'k', 'x')")
 
         Dim zurueck As DataTable = New clsMultiDS("Select * from Person order by id", "Person", conn).DataTable("Person")
         Assert.Equal({"Müller", "Neu"}, zurueck.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Name"))).ToArray)
@@ -82,8 +84,10 @@ Public Class DatenTests
         ' Länge eines Textfelds aus dem Schema (GetFieldLengthFromSchema)
         Assert.Equal(50, CInt(mds("Person", False).Rows.Find("Name")("ColumnSize")))
 
+        ' das Löschen einer Person nimmt ihre Anhänge mit (Upload.vb)
         dt.Rows(1).Delete()
         Assert.Equal(1, mds.Update("Person"))
+        Assert.Equal(0, New clsMultiDS("SELECT * FROM PersonAttachments", "PersonAttachments", conn).DataTable("PersonAttachments").Rows.Count)
         mds.DeleteTable("Person")
         Assert.Null(mds.DataTable("Person"))
         Assert.Equal(1, New clsMultiDS("Select * from Person", "Person", conn).DataTable("Person").Rows.Count)
