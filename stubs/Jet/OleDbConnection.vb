@@ -66,7 +66,7 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Public Overrides Sub Open()
-            Dim file As String = DataSource.Replace("\"c, IO.Path.DirectorySeparatorChar)
+            Dim file As String = realPath(DataSource.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Try
                 If getKey("Extended Properties").StartsWith("Excel", StringComparison.OrdinalIgnoreCase) Then
                     Excel = New JetExcel(file, Not getKey("Extended Properties").ToUpper.Replace(" ", "").Contains("HDR=NO"))
@@ -85,6 +85,25 @@ Namespace Global.System.Data.OleDb
             End Try
             privState = ConnectionState.Open
         End Sub
+
+        ''' <summary>
+        ''' Der Pfad mit der Schreibweise der Dateien auf der Platte: Windows-Pfade kümmern sich nicht
+        ''' um Groß- und Kleinschreibung, und SQLite öffnet die Datei ohne MONO_IOMAP.
+        ''' </summary>
+        Private Shared Function realPath(ByVal p As String) As String
+            Dim full As String = IO.Path.GetFullPath(p)
+            Dim parent As String = IO.Path.GetDirectoryName(full)
+            If parent Is Nothing Then Return full
+            parent = realPath(parent)
+            Dim name As String = IO.Path.GetFileName(full)
+            If IO.Directory.Exists(parent) Then
+                Dim entries As String() = IO.Directory.GetFileSystemEntries(parent)
+                Dim hit As String = If(entries.FirstOrDefault(Function(e) IO.Path.GetFileName(e) = name),
+                                       entries.FirstOrDefault(Function(e) String.Equals(IO.Path.GetFileName(e), name, StringComparison.OrdinalIgnoreCase)))
+                If hit IsNot Nothing Then Return hit
+            End If
+            Return IO.Path.Combine(parent, name)
+        End Function
 
         Public Overrides Sub Close()
             If Sqlite IsNot Nothing Then Sqlite.Dispose()

@@ -130,10 +130,12 @@ Public Class DatenTests
     End Sub
 
     <Fact>
-    Public Sub Fehler_im_SQL_und_fehlende_Datei()
+    Public Sub Dateiname_SQL_Fehler_und_fehlende_Datei()
         Dim conn As clsConn = newDb("CREATE TABLE syspar (id COUNTER PRIMARY KEY, Code VARCHAR(50), Wert VARCHAR(50))")
         Dim ex As Exception = Record.Exception(Sub() exec(conn, "UPDATE fehlt SET wert='' WHERE code='X'"))
         Assert.Equal("OleDbException", ex.GetType.Name)
+        ' Windows-Dateinamen ohne Rücksicht auf die Schreibweise (Daten\hpr5System.mdb)
+        Assert.Equal(0, New clsMultiDS("Select * from syspar", "syspar", openConn(Path.Combine(dir, "BESTAND.HPR"))).DataTable("syspar").Rows.Count)
         ' Jet legt keine Datenbank an
         Dim fehlt As clsConn = openConn(Path.Combine(dir, "fehlt.mdb"))
         Assert.ThrowsAny(Of Exception)(Function() New clsMultiDS("Select * from syspar", "syspar", fehlt))
