@@ -213,47 +213,54 @@ Namespace Global.System.Data.OleDb
 
     End Module
 
-    <SqliteFunction(Name:="year", Arguments:=1, FuncType:=FunctionType.Scalar)>
-    Friend Class JetYear
+    ''' <summary>
+    ''' Eine Access-Funktion in SQLite: NULL ergibt NULL.
+    ''' </summary>
+    Friend MustInherit Class JetFunction
         Inherits SqliteFunction
+        Protected MustOverride Function jet(ByVal args() As Object) As Object
         Public Overrides Function Invoke(ByVal args() As Object) As Object
             If IsDBNull(args(0)) Then Return DBNull.Value
+            Return jet(args)
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="year", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    Friend Class JetYear
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return toDate(args(0)).Year
         End Function
     End Class
 
     <SqliteFunction(Name:="month", Arguments:=1, FuncType:=FunctionType.Scalar)>
     Friend Class JetMonth
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            If IsDBNull(args(0)) Then Return DBNull.Value
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return toDate(args(0)).Month
         End Function
     End Class
 
     <SqliteFunction(Name:="day", Arguments:=1, FuncType:=FunctionType.Scalar)>
     Friend Class JetDay
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            If IsDBNull(args(0)) Then Return DBNull.Value
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return toDate(args(0)).Day
         End Function
     End Class
 
     <SqliteFunction(Name:="jet_right", Arguments:=2, FuncType:=FunctionType.Scalar)>
     Friend Class JetRight
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            If IsDBNull(args(0)) Then Return DBNull.Value
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return Strings.Right(CStr(args(0)), CInt(args(1)))
         End Function
     End Class
 
     <SqliteFunction(Name:="len", Arguments:=1, FuncType:=FunctionType.Scalar)>
     Friend Class JetLen
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            If IsDBNull(args(0)) Then Return DBNull.Value
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return Len(CStr(args(0)))
         End Function
     End Class
