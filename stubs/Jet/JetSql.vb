@@ -16,6 +16,9 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly columnTypes As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
             {"SINGLE", "REAL"}, {"SMALLDATETIME", "DATETIME"}, {"COUNTER", "INTEGER"}, {"AUTOINCREMENT", "INTEGER"}}
 
+        Private ReadOnly keywords As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
+            "IN", "EXISTS", "FROM", "JOIN", "AND", "OR", "NOT", "WHERE", "ON", "AS", "UNION", "ALL", "ANY", "SOME", "SELECT"}
+
         Private registered As Boolean
 
         ''' <summary>
@@ -35,6 +38,8 @@ Namespace Global.System.Data.OleDb
             Dim depth As Integer = 0
             Dim concat As New Dictionary(Of Integer, Boolean)
             Dim lastWord As String = ""
+            Dim prevTok As String = ""
+            Dim wrapped As New Stack(Of Boolean)
             Dim i As Integer = 0
             While i < toks.Count
                 Dim t As String = toks(i)
@@ -48,8 +53,16 @@ Namespace Global.System.Data.OleDb
                     Case t = "("
                         depth += 1
                         concat(depth) = False
+                        ' count(SELECT ...): eine Unterabfrage als Argument braucht in SQLite eigene Klammern
+                        Dim wrap As Boolean = nextTok.ToUpperInvariant = "SELECT" AndAlso prevTok.Length > 0 AndAlso Char.IsLetter(prevTok(0)) AndAlso Not keywords.Contains(prevTok)
+                        wrapped.Push(wrap)
+                        If wrap Then t = "(("
                     Case t = ")"
                         depth -= 1
+                        If wrapped.Count > 0 AndAlso wrapped.Pop() Then t = "))"
+                    Case u = "ALTER" AndAlso words(0) <> "ALTER"
+                        ' eine Spalte namens alter (BhtWerte)
+                        t = "[" & t & "]"
                     Case u = "TOP" AndAlso depth = 0 AndAlso (lastWord = "SELECT" OrElse lastWord = "DISTINCT") AndAlso IsNumeric(nextTok)
                         ' SELECT TOP n ... wird ... LIMIT n
                         limit = nextTok
@@ -95,6 +108,7 @@ Namespace Global.System.Data.OleDb
                         t = columnTypes(t)
                 End Select
                 If Char.IsLetter(t(0)) Then lastWord = u
+                If Not Char.IsWhiteSpace(t(0)) Then prevTok = toks(i)
                 sb.Append(t)
                 i += 1
             End While
