@@ -220,10 +220,6 @@ Partial Friend Class FrmBestand
 
                 initCounter = 9
 
-                ' Anbieter je Dateiendung, wie sie HPRDB.getProvider nachschlägt
-                HPRDB.provider.Add(providerFactory.AdoNetProvider.JET, "mdb")
-                HPRDB.provider.Add(providerFactory.AdoNetProvider.JET, "hpr")
-                HPRDB.provider.Add(providerFactory.AdoNetProvider.OLEDB, "accdb")
                 PrConst.init()
 
                 initCounter = 10

@@ -81,6 +81,12 @@ Namespace Global.System.Data.OleDb
                     Case t = "&"
                         t = "||"
                         concat(depth) = True
+                    Case (t = "=" OrElse t = "<>") AndAlso nextTok.ToUpperInvariant = "TRUE" AndAlso words(0) <> "UPDATE"
+                        ' Ja/Nein-Felder halten bei Access nur -1 und 0: "= True" heißt "<> 0", so
+                        ' dass auch mit 1 gespeicherte Ja-Werte passen
+                        sb.Append(If(t = "=", "<>0", "=0"))
+                        i = nextIdx + 1
+                        Continue While
                     Case t = "<" OrElse t = ">" OrElse t = "=" OrElse t = "<=" OrElse t = ">=" OrElse t = "<>"
                         ' Access vergleicht einen mit & gebildeten Text mit einer Zahl als Zahl,
                         ' SQLite nach Typen (Zahl vor Text); die Zahl wird als Text gleicher Länge

@@ -112,19 +112,21 @@ Public Class DatenTests
             "INSERT INTO 2_TrendM (flds, fldqsa, ab, vorhanden) VALUES (60, 0.5, #12/31/2019#, True)",
             "INSERT INTO 2_TrendM (flds, fldqsa, ab, vorhanden) VALUES (61, 0.25, #31/12/2020#, True)",
             "INSERT INTO 2_TrendM (flds, fldqsa, ab, vorhanden) VALUES (62, 0.75, #01/01/2022#, False)",
+            "INSERT INTO 2_TrendM (flds, fldqsa, ab, vorhanden) VALUES (63, 0.8, #06/30/2021#, 1)",
             "ALTER table 2_TrendM ADD fldqsgrPA Single")
 
         Dim mds As New clsMultiDS("Select * from 2_TrendM order by flds", "2_TrendM", conn, False, Nothing, True)
         Dim dt As DataTable = mds.DataTable("2_TrendM")
-        Assert.Equal(3, dt.Rows.Count)
+        Assert.Equal(4, dt.Rows.Count)
         Assert.True(dt.Columns.Contains("fldqsgrPA"))
         Assert.Equal(New Date(2020, 12, 31), dt.Rows(1)("ab"))
 
         ' systemTabellen: Stichtag als Zahl gegen einen mit & gebildeten Text, TOP und vorhanden=-1
         mds.Add("SELECT top 1 flds FROM 2_TrendM WHERE year(ab) & right('00' & month(ab), 2) & right('00' & day(ab), 2) <=20201231 AND vorhanden=-1 order by ab desc;", "X")
         Assert.Equal(61, CInt(mds.DataTable("X").Rows(0)("flds")))
-        mds.Add("Select flds from 2_TrendM where ab >= #1/1/2020# and vorhanden=true", "Y")
-        Assert.Equal(61, CInt(mds.DataTable("Y").Rows.Cast(Of DataRow).Single()("flds")))
+        ' Ja ist bei Access -1; ein mit 1 gespeichertes Ja zählt auch
+        mds.Add("Select flds from 2_TrendM where ab >= #1/1/2020# and vorhanden=true order by flds", "Y")
+        Assert.Equal({61, 63}, mds.DataTable("Y").Rows.Cast(Of DataRow).Select(Function(r) CInt(r("flds"))).ToArray)
         ' ALTER COLUMN ändert nur die Länge, SQLite prüft keine
         exec(conn, "alter table 2_TrendM alter column ab text(255)")
     End Sub
