@@ -60,6 +60,9 @@ Namespace Global.System.Data.OleDb
                     Case t = ")"
                         depth -= 1
                         If wrapped.Count > 0 AndAlso wrapped.Pop() Then t = "))"
+                    Case u = "ON" AndAlso words(0) = "DROP"
+                        ' DROP INDEX i ON t: in SQLite gehört der Index-Name der ganzen Datei
+                        Exit While
                     Case u = "ALTER" AndAlso words(0) <> "ALTER"
                         ' eine Spalte namens alter (BhtWerte)
                         t = "[" & t & "]"
