@@ -57,7 +57,8 @@ Public Class DatenTests
         Dim conn As clsConn = newDb(
             "CREATE TABLE Person (id LONG PRIMARY KEY, MID LONG, PersNr VARCHAR(20), Name VARCHAR(50), GebDat DATETIME, Aktiv BIT, Gehalt SINGLE)",
             "CREATE TABLE Sequences (tabelle VARCHAR(50) PRIMARY KEY, lastid LONG)",
-            "INSERT INTO Person VALUES (1, 1, '7', 'Meier', #05/01/1960#, True, 1234.5)")
+            "INSERT INTO Person VALUES (1, 1, '7', 'Meier', #05/01/1960#, True, 1234.5)",
+            "CREATE TABLE PersonAttachments([ID] AUTOINCREMENT CONSTRAINT PK_history PRIMARY KEY,[persId] INTEGER NOT NULL,[key] TEXT,[data] LongText,FOREIGN KEY (persId) REFERENCES Person(id) on delete cascade )")
 
         Dim mds As New clsMultiDS("Select * from Person", "Person", conn, False, Nothing, False)
         Dim dt As DataTable = mds.DataTable("Person")
@@ -70,6 +71,7 @@ Public Class DatenTests
         dt.Rows.Add(neu)
         Assert.Equal(2, mds.Update("Person"))
         Assert.True(conn.isClosed)
+        exec(conn, "INSERT INTO PersonAttachments([persId], [key], [data]) VALUES(2, 'k', 'x')")
 
         Dim zurueck As DataTable = New clsMultiDS("Select * from Person order by id", "Person", conn).DataTable("Person")
         Assert.Equal({"Müller", "Neu"}, zurueck.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Name"))).ToArray)
@@ -82,8 +84,10 @@ Public Class DatenTests
         ' Länge eines Textfelds aus dem Schema (GetFieldLengthFromSchema)
         Assert.Equal(50, CInt(mds("Person", False).Rows.Find("Name")("ColumnSize")))
 
+        ' das Löschen einer Person nimmt ihre Anhänge mit (Upload.vb)
         dt.Rows(1).Delete()
         Assert.Equal(1, mds.Update("Person"))
+        Assert.Equal(0, New clsMultiDS("SELECT * FROM PersonAttachments", "PersonAttachments", conn).DataTable("PersonAttachments").Rows.Count)
         mds.DeleteTable("Person")
         Assert.Null(mds.DataTable("Person"))
         Assert.Equal(1, New clsMultiDS("Select * from Person", "Person", conn).DataTable("Person").Rows.Count)
@@ -108,28 +112,32 @@ Public Class DatenTests
             "INSERT INTO 2_TrendM (flds, fldqsa, ab, vorhanden) VALUES (60, 0.5, #12/31/2019#, True)",
             "INSERT INTO 2_TrendM (flds, fldqsa, ab, vorhanden) VALUES (61, 0.25, #31/12/2020#, True)",
             "INSERT INTO 2_TrendM (flds, fldqsa, ab, vorhanden) VALUES (62, 0.75, #01/01/2022#, False)",
+            "INSERT INTO 2_TrendM (flds, fldqsa, ab, vorhanden) VALUES (63, 0.8, #06/30/2021#, 1)",
             "ALTER table 2_TrendM ADD fldqsgrPA Single")
 
         Dim mds As New clsMultiDS("Select * from 2_TrendM order by flds", "2_TrendM", conn, False, Nothing, True)
         Dim dt As DataTable = mds.DataTable("2_TrendM")
-        Assert.Equal(3, dt.Rows.Count)
+        Assert.Equal(4, dt.Rows.Count)
         Assert.True(dt.Columns.Contains("fldqsgrPA"))
         Assert.Equal(New Date(2020, 12, 31), dt.Rows(1)("ab"))
 
         ' systemTabellen: Stichtag als Zahl gegen einen mit & gebildeten Text, TOP und vorhanden=-1
         mds.Add("SELECT top 1 flds FROM 2_TrendM WHERE year(ab) & right('00' & month(ab), 2) & right('00' & day(ab), 2) <=20201231 AND vorhanden=-1 order by ab desc;", "X")
         Assert.Equal(61, CInt(mds.DataTable("X").Rows(0)("flds")))
-        mds.Add("Select flds from 2_TrendM where ab >= #1/1/2020# and vorhanden=true", "Y")
-        Assert.Equal(61, CInt(mds.DataTable("Y").Rows.Cast(Of DataRow).Single()("flds")))
+        ' Ja ist bei Access -1; ein mit 1 gespeichertes Ja zählt auch
+        mds.Add("Select flds from 2_TrendM where ab >= #1/1/2020# and vorhanden=true order by flds", "Y")
+        Assert.Equal({61, 63}, mds.DataTable("Y").Rows.Cast(Of DataRow).Select(Function(r) CInt(r("flds"))).ToArray)
         ' ALTER COLUMN ändert nur die Länge, SQLite prüft keine
         exec(conn, "alter table 2_TrendM alter column ab text(255)")
     End Sub
 
     <Fact>
-    Public Sub Fehler_im_SQL_und_fehlende_Datei()
+    Public Sub Dateiname_SQL_Fehler_und_fehlende_Datei()
         Dim conn As clsConn = newDb("CREATE TABLE syspar (id COUNTER PRIMARY KEY, Code VARCHAR(50), Wert VARCHAR(50))")
         Dim ex As Exception = Record.Exception(Sub() exec(conn, "UPDATE fehlt SET wert='' WHERE code='X'"))
         Assert.Equal("OleDbException", ex.GetType.Name)
+        ' Windows-Dateinamen ohne Rücksicht auf die Schreibweise (Daten\hpr5System.mdb)
+        Assert.Equal(0, New clsMultiDS("Select * from syspar", "syspar", openConn(Path.Combine(dir, "BESTAND.HPR"))).DataTable("syspar").Rows.Count)
         ' Jet legt keine Datenbank an
         Dim fehlt As clsConn = openConn(Path.Combine(dir, "fehlt.mdb"))
         Assert.ThrowsAny(Of Exception)(Function() New clsMultiDS("Select * from syspar", "syspar", fehlt))
