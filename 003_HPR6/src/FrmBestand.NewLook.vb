@@ -2,12 +2,12 @@ Imports System.IO
 
 Partial Class FrmBestand
 
-    Private Sub buildMandantGutachten(ByVal mdsPersonen As clsMultiDS)
+    Private Sub buildMandantGutachten(ByVal mid As Integer)
         Dim rfrmCrystalRp As New frmCrystalRp
         Try
             frmBestandFunc.globFrmBestand.ScreenWait(True)
             rfrmCrystalRp.init(My.Settings.LetztePersonen, "Mandant", CDate(getDrRGa("Stichtag", defStichtag)), mdsPersonen, lblPersonZusatz1.Text, lblPersonZusatz2.Text, 0)
-            rfrmCrystalRp.showReport("Gutachten", "Mandant", mdsPersonen, My.Settings.LetzteMandanten)
+            rfrmCrystalRp.showReport("Gutachten", "Mandant", mdsPersonen, CStr(mid))
             rfrmCrystalRp.ShowDialog()
         Catch ex As Exception
             MsgBox("Fehler in Zeile 15230: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")

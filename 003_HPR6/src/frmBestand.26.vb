@@ -366,7 +366,7 @@ Partial Friend Class FrmBestand
                             beispiel.Start()
 
                         Catch ex As Exception
-                            PrAllg.show_msg(ex.Message, MsgBoxStyle.Information, True, 48)
+                            PrAllg.show_msg(ex.Message, Nothing, True, 48)
                         End Try
                         Exit Sub
 
