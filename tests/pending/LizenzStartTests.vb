@@ -2,7 +2,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Lizenzprüfung des Programms über StartModul.checkLicence/readLicenceProperties und
-''' Baustein.IsLizenzPropertySet. Die Module sind Friend und werden über Reflection erreicht.
+''' Produkt.IsLizenzPropertySet. Die Module sind Friend und werden über Reflection erreicht.
 ''' Braucht im Testprojekt eine Referenz auf HPR6.
 ''' </summary>
 Public Class LizenzStartTests
@@ -63,7 +63,7 @@ Public Class LizenzStartTests
 
     <Fact>
     Public Sub Gefaelschter_Bausteinschluessel_setzt_kein_Merkmal()
-        Assert.False(CBool(aufruf("Baustein", "IsLizenzPropertySet", gefaelscht("HPRB"), 1)))
+        Assert.False(CBool(aufruf("Produkt", "IsLizenzPropertySet", gefaelscht("HPRB"), 1)))
     End Sub
 
 End Class
