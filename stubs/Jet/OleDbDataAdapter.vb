@@ -5,7 +5,7 @@ Imports System.Data.Common
 
 Namespace Global.System.Data.OleDb
 
-    Public NotInheritable Class OleDbDataAdapter
+    Friend NotInheritable Class OleDbDataAdapter
         Inherits DbDataAdapter
 
         Public Event RowUpdating(ByVal sender As Object, ByVal e As RowUpdatingEventArgs)
@@ -26,12 +26,18 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
-    Public NotInheritable Class OleDbCommandBuilder
+    Friend NotInheritable Class OleDbCommandBuilder
         Inherits DbCommandBuilder
 
+        ''' <summary>
+        ''' UPDATE und DELETE suchen die Zeile nur über ihren Schlüssel: SQLite vergleicht die
+        ''' gespeicherten Werte nach ihrer Schreibweise (Single, Datum, Ja/Nein), nicht nach dem
+        ''' Access-Typ, und fände mit allen Werten im WHERE Zeilen nicht wieder.
+        ''' </summary>
         Public Sub New()
             QuotePrefix = "["
             QuoteSuffix = "]"
+            ConflictOption = ConflictOption.OverwriteChanges
         End Sub
 
         Public Sub New(ByVal adapter As OleDbDataAdapter)
