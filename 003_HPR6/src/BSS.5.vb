@@ -69,10 +69,10 @@ Partial Module BSS
             rowD("PersId") = rnr
             fill_recordset(rowP, rowD, mds.DataTable("PersJub"))
 
-            ' An empty or blank personnel number is replaced by the value from jub.new_persnr for
+            ' An empty or blank personnel number is replaced by the value from jub.get_new_persnr for
             ' this client.
             If (rowP("PersNr") & "").ToString.Trim = "" Then
-                rowP("PersNr") = jub.new_persnr(mid, True)
+                rowP("PersNr") = jub.get_new_persnr(mid, True)
             End If
             dtPersDyn.Rows.Add(rowD)
         Else

@@ -41,16 +41,18 @@ Public Module PrAllg
     End Function
 
     ''' <summary>
-    ''' Shows msg and returns False, so a check can end with "Return show_msg(...)". With fokus the
-    ''' control ctl gets the focus and its text is selected.
+    ''' Shows msg and returns False, so a check can end with "Return show_msg(...)". With fokus a
+    ''' control passed as ctl gets the focus and its text is selected; anything else in ctl is
+    ''' ignored.
     ''' </summary>
-    Friend Function show_msg(ByVal msg As String, Optional ByVal ctl As Control = Nothing, Optional ByVal fokus As Boolean = True,
+    Friend Function show_msg(ByVal msg As String, Optional ByVal ctl As Object = Nothing, Optional ByVal fokus As Boolean = True,
                              Optional ByVal style As MsgBoxStyle = MsgBoxStyle.Exclamation) As Boolean
         MsgBox(msg, style, PrConst.msgHead)
-        If fokus AndAlso ctl IsNot Nothing Then
+        Dim feld As Control = TryCast(ctl, Control)
+        If fokus AndAlso feld IsNot Nothing Then
             Try
-                ctl.Focus()
-                If TypeOf ctl Is TextBoxBase Then CType(ctl, TextBoxBase).SelectAll()
+                feld.Focus()
+                If TypeOf feld Is TextBoxBase Then CType(feld, TextBoxBase).SelectAll()
             Catch ex As Exception
             End Try
         End If

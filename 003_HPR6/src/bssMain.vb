@@ -75,7 +75,7 @@ gueltig:        ' nichts
                 Else
                     HPR6.bssTORLALIN.bssDIHKdatenAusJahr = "01.01.1000"
                 End If
-            Case bssRENSAVIA : BssVKDa.initRENSAVIA()
+            Case bssRENSAVIA : BssVKDa.initVKD()
         End Select
         Dim d1 As DateTime = Now
         Dim erg As Integer
