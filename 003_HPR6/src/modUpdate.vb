@@ -195,6 +195,29 @@ Module modUpdate
 
 #End Region
 
+#Region "Datenbanken"
+    ''' <summary>
+    ''' Downloads the database file dateiName from the update folder into Daten of the program data.
+    ''' The old file is replaced only after the download has succeeded.
+    ''' </summary>
+    Friend Sub loadDB(ByVal dateiName As String)
+        Dim ziel As String = Path.Combine(General.getProgramData(), "Daten", dateiName)
+        Dim neu As String = ziel & ".neu"
+        Using wc As New WebClient
+            wc.DownloadFile(General.OnlineUpdateFolder & dateiName, neu)
+        End Using
+        If File.Exists(ziel) Then File.Delete(ziel)
+        File.Move(neu, ziel)
+    End Sub
+
+    ''' <summary>
+    ''' Updates replace the program and its databases, so they need the right to maintain databases.
+    ''' </summary>
+    Friend Function checkBerechtigungen() As Boolean
+        Return HPRSettings.berechtigungDBPflege
+    End Function
+#End Region
+
 #Region "Class OnlineUpdate"
     Class OnlineUpdate
         Public result As Dictionary(Of String, Boolean)
