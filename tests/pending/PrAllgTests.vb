@@ -1,0 +1,165 @@
+Imports System.Globalization
+Imports System.Threading
+Imports System.Windows.Forms
+Imports HPR6
+
+''' <summary>
+''' Rules of PrAllg and PrConst that the screens, imports and calculations rest on. The program
+''' works with German number and date formats, so the tests run under de-DE.
+''' </summary>
+Public Class PrAllgTests
+    Implements IDisposable
+
+    Private ReadOnly alteKultur As CultureInfo = Thread.CurrentThread.CurrentCulture
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Thread.CurrentThread.CurrentCulture = alteKultur
+    End Sub
+
+    <Fact>
+    Public Sub BetragAusDerMaskeKommtAlsZahlInDieDatenbankUndZurueck()
+        ' FrmBestand.13/frmATZ: numToText fills the field, screenToDb writes it back to a number column.
+        Dim dt As New DataTable("Person")
+        dt.Columns.Add("AufstockungsBetrag", GetType(Double))
+        Dim dr As DataRow = dt.NewRow
+        Dim text As String = PrAllg.numToText(1234.5, "JJ2J", 1)
+        Assert.Equal("1.234,50", text)
+        dr("AufstockungsBetrag") = PrAllg.screenToDb(text)
+        Assert.Equal(1234.5, CDbl(dr("AufstockungsBetrag")))
+        dr("AufstockungsBetrag") = PrAllg.screenToDb("   ")
+        Assert.True(IsDBNull(dr("AufstockungsBetrag")))
+    End Sub
+
+    <Fact>
+    Public Sub ScreenToDbLaesstWahrheitswerteUndTexteDurch()
+        Assert.Equal(True, PrAllg.screenToDb(True))
+        Assert.Equal("Bayern", PrAllg.screenToDb(" Bayern "))
+        Assert.True(IsDBNull(PrAllg.screenToDb(Nothing)))
+    End Sub
+
+    <Fact>
+    Public Sub NumToTextFormate()
+        Assert.Equal("1.500", PrAllg.numToText(1500, "JN2J", 1))
+        Assert.Equal("1.500,5", PrAllg.numToText(1500.5, "JN2J", 1))
+        Assert.Equal("12.346", PrAllg.numToText("12345,6", "JN", 1))
+        Assert.Equal("", PrAllg.numToText(0, "JJ2N", 1))
+        Assert.Equal("0,00", PrAllg.numToText(0, "JJ2J", 1))
+        Assert.Equal("", PrAllg.numToText(DBNull.Value, "JJ2J", 1))
+    End Sub
+
+    <Fact>
+    Public Sub TextToNumTeiltUndIgnoriertEinheiten()
+        Assert.Equal(0.125, PrAllg.texttonum("12,5 %", 100), 6)
+        Assert.Equal(65.0, PrAllg.texttonum("65", 1))
+        Assert.Equal(0.0, PrAllg.texttonum("", 1))
+        Assert.Equal(0.0, PrAllg.texttonum("G", 1))
+    End Sub
+
+    <Fact>
+    Public Sub IsDatumPrueftDieEingabe()
+        ' An empty leaving date is allowed (FrmBestand.23, frmBestandFunc).
+        Assert.True(PrAllg.isDatum(""))
+        Assert.True(PrAllg.isDatum("15.03.1960"))
+        Assert.False(PrAllg.isDatum("31.02.2020"))
+        Assert.False(PrAllg.isDatum("01.01.1899"))
+        Assert.False(PrAllg.isDatum("abc"))
+        Assert.False(PrAllg.isDatum(Date.MinValue))
+        Assert.True(PrAllg.isDatum(New Date(2023, 12, 31)))
+    End Sub
+
+    <Fact>
+    Public Sub NormalizeDateErgaenztKurzeingaben()
+        Assert.Equal("01.02.2020", PrAllg.normalize_date("010220"))
+        Assert.Equal("01.02.2020", PrAllg.normalize_date("01022020"))
+        Assert.Equal("01.02.2020", PrAllg.normalize_date("1.2.2020"))
+        Assert.Equal("kein Datum", PrAllg.normalize_date("kein Datum"))
+        Dim tb As New TextBox With {.Text = "311223"}
+        PrAllg.normalize_date(tb)
+        Assert.Equal("31.12.2023", tb.Text)
+    End Sub
+
+    <Fact>
+    Public Sub MinimumUndMaximum()
+        Assert.Equal(12.0, PrAllg.maximum(12, PrAllg.minimum2(115, 7)))
+        Assert.Equal(3.0, PrAllg.minimum(75, 3, 4))
+    End Sub
+
+    <Fact>
+    Public Sub DatenCacheErkenntAenderungen()
+        ' frmATZ caches three panels into one collection and asks before closing.
+        Dim pnl As New Panel
+        Dim grp As New GroupBox
+        Dim betrag As New TextBox With {.Name = "txtBetrag", .Text = "100"}
+        Dim chk As New CheckBox With {.Name = "chkJN", .Checked = False}
+        grp.Controls.Add(betrag)
+        pnl.Controls.Add(grp)
+        pnl.Controls.Add(chk)
+        Dim daten As New Collection
+        PrAllg.cacheDaten(pnl, daten)
+        Assert.False(PrAllg.isDatenCacheChanged(pnl, daten))
+        betrag.Text = "200"
+        Assert.True(PrAllg.isDatenCacheChanged(pnl, daten))
+        PrAllg.cacheDaten(pnl, daten)
+        Assert.False(PrAllg.isDatenCacheChanged(pnl, daten))
+        chk.Checked = True
+        Assert.True(PrAllg.isDatenCacheChanged(pnl, daten))
+        Assert.False(PrAllg.isDatenCacheChanged(pnl, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub BundeslaenderPassenZuDenRegelklassen()
+        ' _modBundesland picks the rule class by these names; the classes report their index.
+        Assert.Equal(18, PrConst.bundesLand.Length)
+        Assert.Equal("Bund", PrConst.bundesLand(0))
+        Assert.Equal("Sachsen", PrConst.bundesLand(13))
+        Assert.Equal("", PrConst.bundesLand(14))
+        Assert.Equal("Thüringen", PrConst.bundesLand(BundeslandIndex.Thueringen))
+        Assert.Contains("Sachsen", PrConst.bundesLandOst)
+        Assert.DoesNotContain("Bayern", PrConst.bundesLandOst)
+    End Sub
+
+    <Fact>
+    Public Sub BesoldungsgruppenSindDieSpaltenDerBesoldungstabellen()
+        ' systemTabellen.getBsgA reads the column named by the grade; bssBestand.BSG checks 1 to 31.
+        Assert.Equal(31, UBound(PrConst.Tab_BSG))
+        Assert.Equal("A04", PrConst.Tab_BSG(4))
+        Assert.Equal("A09", PrConst.Tab_BSG(9))
+        Assert.Equal("A13", PrConst.Tab_BSG(13))
+        Assert.Equal("B01", PrConst.Tab_BSG(17))
+        Assert.Equal("C04", PrConst.Tab_BSG(31))
+    End Sub
+
+    <Fact>
+    Public Sub FeuerwehrAltersgrenzeBerlinNachLaufbahn()
+        Assert.Equal(60, AltersgrenzeFeuerwehr.AGFberlin(PrConst.Tab_LBS(2)))
+        Assert.Equal(61, AltersgrenzeFeuerwehr.AGFberlin(PrConst.Tab_LBS(6)))
+        Assert.Equal(63, AltersgrenzeFeuerwehr.AGFberlin(PrConst.Tab_LBS(4)))
+        Assert.Equal(0, AltersgrenzeFeuerwehr.AGFberlin(PrConst.Tab_LBS(0)))
+        Assert.Equal(0, AltersgrenzeFeuerwehr.AGFberlin("unbekannt"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportdateiMitAnfuehrungszeichenWirdZerlegt()
+        ' ImpExpGenerell writes quoted fields with WF.line and reads them back with WF.allLine.
+        Dim datei As String = Path.GetTempFileName()
+        Try
+            WF.open(datei, ";", False)
+            WF.line(String.Join(";", {"""PersNr""", """Mitglied"""}))
+            WF.line("")
+            WF.line(String.Join(";", {"""7""", """12*sep*3"""}))
+            WF.close()
+            WF.open(datei, ";", True)
+            Dim zeilen As List(Of List(Of String)) = WF.allLine()
+            WF.close()
+            Assert.Equal(2, zeilen.Count)
+            Assert.Equal({"PersNr", "Mitglied"}, zeilen(0).ToArray)
+            Assert.Equal({"7", "12*sep*3"}, zeilen(1).ToArray)
+        Finally
+            File.Delete(datei)
+        End Try
+    End Sub
+End Class
