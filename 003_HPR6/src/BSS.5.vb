@@ -7,6 +7,7 @@ Imports HPR6.Utils
 Partial Module BSS
 
     Private Const bssSolveza As String = "Münster"
+    Private Const bssSolveza2 As String = "Münster2"
 
     Private privRechenZinsPerson As Object
     Private privRechenZinsATZ As Object

@@ -319,14 +319,14 @@ Partial Friend Class FrmBestand
         ' unchanged without skipping the result of the earlier checks.
         If glob_NurAtz Then
           Dim pnl As Panel
-          pnl = CType(tabPerson.Controls("grpAtz").Controls("pnlATZArt"), Panel)
+          pnl = CType(tabPerson.Controls("pnlAtz").Controls("pnlATZArt"), Panel)
 
           If isDatenCacheChanged(pnl) Then Return True
 
-          pnl = CType(tabPerson.Controls("grpAtz").Controls("pnlATZDatum"), Panel)
+          pnl = CType(tabPerson.Controls("pnlAtz").Controls("pnlATZDatum"), Panel)
           If isDatenCacheChanged(pnl) Then Return True
 
-          pnl = CType(tabPerson.Controls("grpAtz").Controls("pnlATZBetrag"), Panel)
+          pnl = CType(tabPerson.Controls("pnlAtz").Controls("pnlATZBetrag"), Panel)
           If isDatenCacheChanged(pnl) Then Return True
         End If
       Catch ex As Exception

@@ -138,7 +138,7 @@ Friend Module jub
             Dim kXm As Double
             ' Persoenliche Elternzeit wurde noch in initgehalt uebernommen
             kXm = xm - xmg
-            getKapitalleistung(bufJubiMath, rechnungsZinsSatz, kXm, bufAlter, kBetrag, True,
+            vmb.getKapitalleistung(bufJubiMath, rechnungsZinsSatz, kXm, bufAlter, kBetrag, True,
                                buf_ktab)
 
             buf_Altersrente_ab = CInt(bufAltersrente_ab)
