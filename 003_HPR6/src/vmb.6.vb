@@ -608,45 +608,46 @@ Partial Module vmb
    End Sub
 
    ''' <summary>
-   ''' Reads a mortality table of the Richttafel format (table of the same name in hpr5db2, one row
-   ''' per age "Jahr" with the x columns for men and the y columns for women) into
+   ''' Reads a mortality table of the Richttafel format (table of the same name behind conn, one
+   ''' row per age "Jahr" with the x columns for men and the y columns for women) into
    ''' tab(sex, age - 20, column) for ages 20 to 120. Columns: 0 qxg, 1 qxi, 2 qxaa, 3 ix, 4 hx,
    ''' 5 yx, 6 qxw, as fn_lade_sterbetafeln reads them.
    ''' </summary>
-   Private Sub ladeRichttafel(ByVal richtTafel As String, ByRef tab(,,) As Double)
+   Private Sub ladeRichttafel(ByVal richtTafel As String, ByVal conn As clsConn, ByRef tab(,,) As Double)
       Dim spalten()() As String = {New String() {"qxg", "qxi", "qxaa", "ix", "hx", "yx", "qxw"},
                                    New String() {"qyg", "qyi", "qyaa", "iy", "hy", "xy", "qyw"}}
       Dim tabName As String = richtTafel.Replace(" ", "_")
-      Dim mds As New clsMultiDS("Select * from [" & tabName.Replace("]", "]]") & "]", tabName, hpr5db2Conn, False, Nothing, False)
+      Dim mds As New clsMultiDS("Select * from [" & tabName.Replace("]", "]]") & "]", tabName, conn, False, Nothing, False)
       ReDim tab(1, 100, 6)
       For Each dr As DataRow In mds.DataTable(tabName).Rows
          Dim h As Integer = CInt(dr("Jahr")) - 20
          If h < 0 OrElse h > 100 Then Continue For
          For g As Integer = 0 To 1
             For c As Integer = 0 To 6
-               tab(g, h, c) = CDbl("0" & dr(spalten(g)(c)).ToString)
+               tab(g, h, c) = If(IsDBNull(dr(spalten(g)(c))), 0, CDbl(dr(spalten(g)(c))))
             Next
          Next
       Next
    End Sub
 
    ''' <summary>
-   ''' Loads "Heubeck1998" into heubtab1998 and any other name (the demo table) into demotab1998.
+   ''' Loads the standard table "Heubeck1998" of hprhn into heubtab1998 and any other name (the demo
+   ''' table) into demotab1998.
    ''' </summary>
    Friend Sub lade_heubecktafeln1998(ByVal richtTafel As String)
       If richtTafel = "Heubeck1998" Then
-         ladeRichttafel(richtTafel, heubtab1998)
+         ladeRichttafel(richtTafel, hprhnConn, heubtab1998)
       Else
-         ladeRichttafel(richtTafel, demotab1998)
+         ladeRichttafel(richtTafel, hprhnConn, demotab1998)
       End If
    End Sub
 
    ''' <summary>
-   ''' Loads an individual mortality table into othertab.
+   ''' Loads an individual mortality table of hpr5db2 into othertab.
    ''' </summary>
    Friend Sub lade_othertafeln(ByVal richtTafel As String)
       Dim tab(,,) As Double = Nothing
-      ladeRichttafel(richtTafel, tab)
+      ladeRichttafel(richtTafel, hpr5db2Conn, tab)
       ReDim othertab(1, 100, 6)
       For g As Integer = 0 To 1
          For h As Integer = 0 To 100
@@ -658,23 +659,23 @@ Partial Module vmb
    End Sub
 
    ''' <summary>
-   ''' DAV 2004 R: the rates of table "DAV_2004_R" (Jahr = age 0 to 121, qxg men, qyg women) into
-   ''' dav2004tab, and the age shift per birth year of table "DAV_2004_R_AV" (Jahr, AVx, AVy) into
+   ''' DAV 2004 R from hprhn: the rates of table DAV2004R (x = age 0 to 121, qx men, qy women) into
+   ''' dav2004tab, and the age shift per birth year of table DAV2004RAV (Jahr, AVx, AVy) into
    ''' dav2004AVx and dav2004AVy under the key "j" and the year.
    ''' </summary>
    Friend Sub ladeDAV2004()
-      Dim mds As New clsMultiDS("Select * from DAV_2004_R", "DAV_2004_R", hpr5db2Conn, False, Nothing, False)
-      mds.Add("Select * from DAV_2004_R_AV", "DAV_2004_R_AV", False, Nothing, False)
+      Dim mds As New clsMultiDS("Select * from DAV2004R", "DAV2004R", hprhnConn, False, Nothing, False)
+      mds.Add("Select * from DAV2004RAV", "DAV2004RAV", False, Nothing, False)
       ReDim dav2004tab(1, 121)
-      For Each dr As DataRow In mds.DataTable("DAV_2004_R").Rows
-         Dim alter As Integer = CInt(dr("Jahr"))
+      For Each dr As DataRow In mds.DataTable("DAV2004R").Rows
+         Dim alter As Integer = CInt(dr("x"))
          If alter < 0 OrElse alter > 121 Then Continue For
-         dav2004tab(0, alter) = CSng("0" & dr("qxg").ToString)
-         dav2004tab(1, alter) = CSng("0" & dr("qyg").ToString)
+         dav2004tab(0, alter) = If(IsDBNull(dr("qx")), 0, CSng(dr("qx")))
+         dav2004tab(1, alter) = If(IsDBNull(dr("qy")), 0, CSng(dr("qy")))
       Next
       dav2004AVx = New Collection
       dav2004AVy = New Collection
-      For Each dr As DataRow In mds.DataTable("DAV_2004_R_AV").Rows
+      For Each dr As DataRow In mds.DataTable("DAV2004RAV").Rows
          dav2004AVx.Add(CInt(dr("AVx")), "j" & dr("Jahr"))
          dav2004AVy.Add(CInt(dr("AVy")), "j" & dr("Jahr"))
       Next
