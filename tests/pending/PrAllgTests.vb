@@ -163,3 +163,60 @@ Public Class PrAllgTests
         End Try
     End Sub
 End Class
+
+''' <summary>
+''' The calculation reads its mortality tables through vmb.lade_heubecktafeln1998 and
+''' lade_othertafeln (vma.2, BerechnungsAutomatisierung). The test makes a small Access file (a
+''' SQLite file for the Jet replacement) in the format of the Richttafel tables.
+''' </summary>
+Public Class RichttafelTests
+    Implements IDisposable
+
+    Private ReadOnly datei As String = Path.Combine(Path.GetTempPath(), "rt" & Guid.NewGuid.ToString("N") & ".accdb")
+
+    Public Sub New()
+        Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & datei)
+            con.Open()
+            Using cmd As Mono.Data.Sqlite.SqliteCommand = con.CreateCommand()
+                cmd.CommandText = "CREATE TABLE Demorichttafel (Jahr INT, qxaa DOUBLE, ix DOUBLE, qxi DOUBLE, qxg DOUBLE, qxr DOUBLE, yx DOUBLE, hx DOUBLE, qxw DOUBLE, " &
+                                  "qyaa DOUBLE, iy DOUBLE, qyi DOUBLE, qyg DOUBLE, qyr DOUBLE, xy DOUBLE, hy DOUBLE, qyw DOUBLE, qz DOUBLE, id INTEGER PRIMARY KEY);" &
+                                  "INSERT INTO Demorichttafel (Jahr, qxaa, ix, qxi, qxg, qxr, yx, hx, qxw, qyaa, iy, qyi, qyg, qyr, xy, hy, qyw, qz) VALUES " &
+                                  "(19, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 0)," &
+                                  "(65, 0.011, 0.002, 0.022, 0.012, 0.012, 62, 0.8, 0.009, 0.007, 0.001, 0.014, 0.008, 0.008, 68, 0.6, 0.013, 0);" &
+                                  "CREATE TABLE Eigene AS SELECT * FROM Demorichttafel;"
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        PrConst.init()
+        GlobalVars.hprhnConn = HPRDB.getAccessConn(datei)
+        GlobalVars.hpr5db2Conn = HPRDB.getAccessConn(datei)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GlobalVars.hprhnConn = Nothing
+        GlobalVars.hpr5db2Conn = Nothing
+        File.Delete(datei)
+    End Sub
+
+    <Fact>
+    Public Sub DemotafelLiegtNachAlterUndGeschlechtBereit()
+        vmb.lade_heubecktafeln1998("Demorichttafel")
+        ' row = age - 20; columns 0 qxg, 1 qxi, 2 qxaa, 3 ix, 4 hx, 5 yx, 6 qxw (vmb.fn_lade_sterbetafeln)
+        Assert.Equal(0.012, vmb.demotab1998(0, 45, 0), 6)
+        Assert.Equal(0.022, vmb.demotab1998(0, 45, 1), 6)
+        Assert.Equal(0.011, vmb.demotab1998(0, 45, 2), 6)
+        Assert.Equal(62.0, vmb.demotab1998(0, 45, 5), 6)
+        Assert.Equal(0.008, vmb.demotab1998(1, 45, 0), 6)
+        Assert.Equal(68.0, vmb.demotab1998(1, 45, 5), 6)
+        ' ages below 20 are not read, later ages up to 120 have their place
+        Assert.Equal(0.0, vmb.demotab1998(0, 0, 0), 6)
+        Assert.Equal(100, UBound(vmb.demotab1998, 2))
+    End Sub
+
+    <Fact>
+    Public Sub IndividuelleTafelKommtInOthertab()
+        vmb.lade_othertafeln("Eigene")
+        Assert.Equal(0.013F, vmb.othertab(1, 45, 6))
+        Assert.Equal(0.8F, vmb.othertab(0, 45, 4))
+    End Sub
+End Class
