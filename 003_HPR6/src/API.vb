@@ -400,7 +400,7 @@ Module API
         umsetzungsLogiken.Add("Kapitalzusage", New ImpExpKapitalzusage(bwImpExp))
         umsetzungsLogiken.Add("Mandant", New ImpExpMandant(bwImpExp))
         umsetzungsLogiken.Add("Vektoren", New ImpExpVektoren(bwImpExp))
-        umsetzungsLogiken = EigeneSchemas.ladeSchemas(umsetzungsLogiken)
+        umsetzungsLogiken = EigeneSchemas.ladeSchemas(umsetzungsLogiken, bwImpExp)
     End Sub
     Private Sub ladeUmsetzungslogikenInBoxen()
         cmbImpExpSchema.Items.Clear()

@@ -662,8 +662,8 @@ Module BeamtenVektor
         ' Each date becomes a fractional year: month × 1/12 and day × 1/360, minus the same
         ' offset, so 01.01.YYYY maps to YYYY itself. For example, 01.01.1980 to 31.12.1991 gives
         ' 12.0000008, which rounds to 12 whole years.
-        jah = Year(CDate(a)) + Month(CDate(a)) * 0.0833334 + Day(CDate(a)) * 0.0027777 - 0.0861111
-        jede = Year(CDate(b)) + Month(CDate(b)) * 0.0833334 + Day(CDate(b)) * 0.0027777 - 0.0861111
+        jah = Year(CDate(a)) + Month(CDate(a)) * 0.0833334 + DateAndTime.Day(CDate(a)) * 0.0027777 - 0.0861111
+        jede = Year(CDate(b)) + Month(CDate(b)) * 0.0833334 + DateAndTime.Day(CDate(b)) * 0.0027777 - 0.0861111
         ' The difference is first truncated to six decimals so the float drift of the constants
         ' does not tip the rounding at .5.
         F_AlterVT = Int(Int((jede - jah) * 1000000) / 1000000 + 0.5)

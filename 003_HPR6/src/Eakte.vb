@@ -124,7 +124,7 @@ Module Eakte
             ' "where 1=2" loads only the schema, so the column length can be read without rows.
             Dim eakte_ms As New clsMultiDS("Select Inhalt from elAkte where 1=2", "elAkte", hpr5Conn, False)
             Dim dt As DataTable = eakte_ms.DataTable("elAkte")
-            dummy_stellen = GetFieldLengthFromSchema(dt, eakte_ms, "Inhalt")
+            dummy_stellen = GetFieldLengthFromSchema(dt, eakte_ms, "Inhalt", False)
             ' A text column shorter than 200 characters is widened once to 255, together with Pfad
             ' and Datei.
             If dummy_stellen < 200 Then
@@ -566,8 +566,8 @@ Module Eakte
                         dr = eaktereport_ms.DataTable("EAkteReports").NewRow
                         eaktereport_ms.DataTable("EAkteReports").Rows.Add(dr)
                     End If
-                    If Len(dgr.Cells.Item(0).Value) > GetFieldLengthFromSchema(eaktereport_ms.DataTable("EAkteReports"), eaktereport_ms, "Beschreibung") Then
-                        dr.Item("ReportTitle") = Mid(dgr.Cells.Item(0).Value, 1, GetFieldLengthFromSchema(eaktereport_ms.DataTable("EAkteReports"), eaktereport_ms, "Beschreibung"))
+                    If Len(dgr.Cells.Item(0).Value) > GetFieldLengthFromSchema(eaktereport_ms.DataTable("EAkteReports"), eaktereport_ms, "Beschreibung", False) Then
+                        dr.Item("ReportTitle") = Mid(dgr.Cells.Item(0).Value, 1, GetFieldLengthFromSchema(eaktereport_ms.DataTable("EAkteReports"), eaktereport_ms, "Beschreibung", False))
                     Else
                         dr.Item("ReportTitle") = dgr.Cells.Item(0).Value
                     End If

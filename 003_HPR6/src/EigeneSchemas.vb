@@ -1,7 +1,7 @@
 Module EigeneSchemas
 
     ' Läd alle eigenen Schemas aus SQL DB und legt diese in dict ab
-    Function ladeSchemas(ByVal dict As Dictionary(Of String, ImpExpBasis)) As Dictionary(Of String, ImpExpBasis)
+    Function ladeSchemas(ByVal dict As Dictionary(Of String, ImpExpBasis), ByVal worker As System.ComponentModel.BackgroundWorker) As Dictionary(Of String, ImpExpBasis)
 
         ' The loaded schemas are added to the dictionary passed in, and that same instance is
         ' returned.
@@ -12,7 +12,7 @@ Module EigeneSchemas
             ' Names are trimmed before use as keys. Dictionary.Add throws on a duplicate key, so
             ' two stored names that match after trimming, or a name the caller's dictionary
             ' already holds, abort the whole load.
-            dict.Add(strName, New ImpExpGenerell(strName))
+            dict.Add(strName, New ImpExpGenerell(worker, strName))
         Next
 
         Return dict

@@ -47,7 +47,7 @@ Public Class ImpExpJubilaeum
                         If Single.Parse(aryJubiItem(0)) > 0 And Single.Parse(aryJubiItem(1)) > 0 Then
                             ' An entry whose anniversary, counted from eintrittDat, falls after a
                             ' known leaving date is skipped and noted in hinweis.
-                            If IsDate(BSS.bssItem.austrittsDat) AndAlso DateAdd(DateInterval.Year, CInt(aryJubiItem(0)), BSS.bssItem.eintrittDat) > BSS.bssItem.austrittsDat Then
+                            If IsDate(BSS.bssItem.austrittsDat) AndAlso DateAdd(DateInterval.Year, CInt(aryJubiItem(0)), CDate(BSS.bssItem.eintrittDat)) > BSS.bssItem.austrittsDat Then
                                 addThisItem = False
                                 BSS.bssItem.hinweis = "Austrittsdatum bekannt: " & BSS.bssItem.austrittsDat.ToString
                             End If

@@ -775,7 +775,7 @@ Module ImportExport
             Dim summeArWert As Double
             Try
                 ' A lookup failure for one person stores 0 instead of stopping the loop.
-                summeArWert = vmb.fn_g_a_b("" & dataRow("Besoldungsgruppe"), "" & dataRow("Familienzuschlag"), "" & dataRow("Laufbahn"), "" & dataRow("Zulage"), stichtag)
+                summeArWert = vmb.fn_g_a_b("" & dataRow("Besoldungsgruppe"), "" & dataRow("Familienzuschlag"), "" & dataRow("Laufbahn"), "" & dataRow("Zulage"), stichtag, False)
             Catch ex As Exception
                 summeArWert = 0.0
             End Try

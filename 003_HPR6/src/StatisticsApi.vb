@@ -37,7 +37,7 @@ Public Class StatisticsApi
             ' sent in the header, so the header and the key must use one token value.
             hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(hpr6ApiToken, "YOUR_ENCRYPTION_KEY"))
 
-            Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", , "DeserializeObject", hpr6ApiTokenCrypt)
+            Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {hpr6ApiTokenCrypt})
 
 
             ' Each record has its own Try, so a record that fails is reported and skipped while
@@ -94,7 +94,7 @@ Public Class StatisticsApi
             Dim result As Object = executeGetRequest("get", headers)
             hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(hpr6ApiToken, "YOUR_ENCRYPTION_KEY"))
 
-            Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", , "DeserializeObject", hpr6ApiTokenCrypt)
+            Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {hpr6ApiTokenCrypt})
 
 
             For i As Integer = 0 To responseObject.Count - 1
@@ -157,7 +157,7 @@ Public Class StatisticsApi
             Dim result As Object = executeGetRequest("get", headers)
             hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(token, "YOUR_ENCRYPTION_KEY"))
 
-            Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", , "DeserializeObject", hpr6ApiTokenCrypt)
+            Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {hpr6ApiTokenCrypt})
 
 
             For i As Integer = 0 To responseObject.Count - 1

@@ -161,7 +161,7 @@ Public Class clsConn
     ''' <returns></returns>
     ''' <remarks>
     ''' </remarks>
-    Friend Function CallSQL(ByVal SQL As String, ByVal isQuery As Boolean, Optional ByVal leaveConnOpen As Boolean = False) As Object
+    Friend Function CallSQL(ByVal SQL As String, Optional ByVal isQuery As Boolean = False, Optional ByVal leaveConnOpen As Boolean = False) As Object
         Dim cmd As IDbCommand
         Dim aobjResult As Object
 

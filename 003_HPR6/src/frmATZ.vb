@@ -23,7 +23,7 @@ Friend Class frmATZ
     'updated 4.7
     Private Sub frmATZ_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Or evaluates all three panels. A change in any one of them triggers a save.
-        If isDatenCacheChanged(pnlATZArt, daten) Or isDatenCacheChanged(pnlATZBetrag, daten) Or isDatenCacheChanged(pnlATZDatum, daten) Then
+        If PrAllg.isDatenCacheChanged(pnlATZArt, daten) Or PrAllg.isDatenCacheChanged(pnlATZBetrag, daten) Or PrAllg.isDatenCacheChanged(pnlATZDatum, daten) Then
             ' Fields are written into the row one after another. If a later field fails, the
             ' earlier ones are already stored in the row while False still cancels the close.
             If Not saveATZ(drPerson) Then

@@ -268,9 +268,9 @@ Module modInstallationCheck
         Try
             ' Any failure while connecting, querying or converting the Release value returns 0
             ' from the catch.
-            Dim login As New HR.Intranet.Server.clsLogin("admin", HPRDB.hppw, "", path, HR.Intranet.Server.Enums.providerFactory.AdoNetProvider.JET, "", False, False)
-            Dim conn As New HR.Intranet.Server.clsConn
-            conn.Provider = HR.Intranet.Server.Enums.providerFactory.AdoNetProvider.JET
+            Dim login As New clsLogin("admin", HPRDB.hppw, "", path, providerFactory.AdoNetProvider.JET, "", False, False)
+            Dim conn As New clsConn
+            conn.Provider = providerFactory.AdoNetProvider.JET
             conn.SetConn(login.GetConnStr)
             conn.OpenConn()
             Dim version As Long = CLng(conn.CallSQL("SELECT Release from Properties", True, False))

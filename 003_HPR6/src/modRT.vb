@@ -20,8 +20,8 @@ Module modRT
         Try
             ' The projection is opened only for Heubeck2005G, but anzJahrKurzTrend is set to 10
             ' for every table, and the connection is closed in Finally even after an error.
-            If rgRichtTafel = "Heubeck2005G" Then openProjektion()
-            anzJahrKurzTrend = 10
+            If rgRichtTafel = "Heubeck2005G" Then Projektion.openProjektion()
+            Projektion.anzJahrKurzTrend = 10
         Catch ex As Exception
             MsgBox("Fehler in Zeile 33: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         Finally
@@ -108,7 +108,7 @@ Module modRT
             For x = 20 To 115 '''116 - 20
 
                 If rgRichtTafel = "Heubeck2005G" Then
-                    qx.qxw(x) = Math.Round(getFLDQSW(strG, G, x, CSng(rgRTmodqxw)), 6)
+                    qx.qxw(x) = Math.Round(Projektion.getFLDQSW(strG, G, x, CSng(rgRTmodqxw)), 6)
                 Else
                     qx.qxw(x) = Math.Round(qx.qxw(x) * rgRTmodqxw, 6)
                 End If
@@ -214,7 +214,7 @@ Module modRT
             End If
             For x = start_rgRentner_modi To 114
                 If rgRichtTafel = "Heubeck2005G" Then
-                    qx.qxr(x) = Math.Round(getFLDQSG(strG, G, x, 0, 0, 0, CSng(rgRTmodqxr), 74), 6)
+                    qx.qxr(x) = Math.Round(Projektion.getFLDQSG(strG, G, x, 0, 0, 0, CSng(rgRTmodqxr), 74), 6)
                 Else
                     qx.qxr(x) = qx.qxr(x) * rgRTmodqxr * modi
                 End If

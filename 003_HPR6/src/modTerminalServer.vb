@@ -173,7 +173,7 @@ Module modTerminalServer
         noOfLicences = lz.GetNoOfLicences
         sessions = getDataFromFile()
         occ = 0
-        For Each s In sessions
+        For Each s As String() In sessions
             If s(2) = licenceString Then
                 occ += 1
             End If
@@ -228,7 +228,7 @@ Module modTerminalServer
             data = getDataFromFile()
             For Each l In data
                 active = False
-                For Each s In activeSessions
+                For Each s As Session In activeSessions
                     If l(1) = s.ws_name Then
                         active = True
                         Exit For
