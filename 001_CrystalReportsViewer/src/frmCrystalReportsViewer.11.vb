@@ -1,11 +1,4 @@
-Imports CrystalReportsViewer.crReportServer
 Imports System.Drawing.Printing
-Imports CrystalDecisions.CrystalReports.Engine
-Imports CrystalDecisions.Shared
-Imports CrystalReportsViewer.crCRPEAuto
-Imports Microsoft.Office.Interop
-Imports CrystalReportsViewer.Utils.ReportUtils
-Imports CrystalReportsViewer.crCRPEAuto.CRPEOpenPrintJobConstants
 
 Partial Public Class frmCrystalReportsViewer
 
@@ -234,8 +227,8 @@ Partial Public Class frmCrystalReportsViewer
                         End If
                     Case "PRINTZA"
                         ' This is True only when the selected interest-share text equals
-                        ' zaBRASAFEN.
-                        If cmbZinsanteil.Text = zaBRASAFEN Then
+                        ' zaKPMG.
+                        If cmbZinsanteil.Text = zaKPMG Then
                             pf.CurrentValues.AddValue(True)
                         Else
                             pf.CurrentValues.AddValue(False)
