@@ -143,7 +143,7 @@ Module BerechnungsAutomatisierung
                     obj("rg") = DataRowToJsonString(mds.DataTable("Rechengrundlagen").Rows(0), loadLib)
                     obj("rga") = DataRowToJsonString(mds.DataTable("RechengrundlagenAllgemein").Rows(0), loadLib)
                     obj("mandant") = DataViewToJsonString(dvMandant, loadLib)
-                    inputEntity.person_rg = loadLib.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", New Object() {obj})
+                    inputEntity.person_rg = loadLib.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", obj)
                     inputs.Add(inputEntity)
                     pb.Value += 1
                     Application.DoEvents()
@@ -486,7 +486,7 @@ Module BerechnungsAutomatisierung
         ' JObject. An empty array raises an exception, which initRechengrundlagen turns into
         ' False.
         Dim arrayText As String = item(name).ToString()
-        Dim ele = lb.LoadMethod("Newtonsoft.Json.Linq.JArray", Nothing, "Parse", New Object() {arrayText})(0)
+        Dim ele = lb.LoadMethod("Newtonsoft.Json.Linq.JArray", Nothing, "Parse", arrayText)(0)
         Return lb.LoadGenericMethod("Newtonsoft.Json.Linq.JArray", ele, "ToObject", "Newtonsoft.Json.Linq.JObject", Nothing)
     End Function
 
@@ -503,7 +503,7 @@ Module BerechnungsAutomatisierung
         Try
             Dim loadLib = New LateBinding(ASSEMBLY)
             ' Parse failures return False before any calculation global has been changed.
-            Dim obj = loadLib.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {rgString})
+            Dim obj = loadLib.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", rgString)
             rgObject = stringToObject(obj, "rg", loadLib)
             rgaObject = stringToObject(obj, "rga", loadLib)
         Catch ex As Exception
@@ -1016,9 +1016,9 @@ Module BerechnungsAutomatisierung
                 mandantenDictionary.Add(member & userName, result)
                 Try
                     Dim loadLib As LateBinding = New LateBinding(ASSEMBLY)
-                    Dim tmpRg As Object = loadLib.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {rg})
+                    Dim tmpRg As Object = loadLib.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", rg)
                     ' The mandant member is itself JSON text, so it is deserialized a second time.
-                    Dim tmpMandanten As Object = loadLib.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {tmpRg("mandant").ToString()})
+                    Dim tmpMandanten As Object = loadLib.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", tmpRg("mandant").ToString())
                     Dim tmpMandantObject As Object = tmpMandanten(0)
                     Dim mData As clsMultiDS = New clsMultiDS("SELECT * FROM Mandant where id=" & result, "Mandant", hpr5Conn, False, Nothing, False)
                     Dim row As DataRow = mData.DataTable("Mandant").Rows(0)
@@ -1198,7 +1198,7 @@ Module BerechnungsAutomatisierung
 
     Private Function jsonToDataRow(content As String, mds As clsMultiDS, dt As DataTable, lb As LateBinding, Optional persId As Integer = -1, Optional mid As Integer = -1) As DataTable
         Dim table As DataTable = dt.Clone
-        table = lb.LoadMethod(Of DataTable)("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {content})
+        table = lb.LoadMethod(Of DataTable)("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", content)
         For Each row As DataRow In table.Rows
             ' Ids from the JSON are overwritten by the next local sequence value. Child rows are
             ' then linked through persId rather than through any id from the sender.
@@ -1225,11 +1225,11 @@ Module BerechnungsAutomatisierung
         For Each rowView As DataRowView In dv
             Dim obj As Object = lb.LoadClass("Newtonsoft.Json.Linq.JObject", Nothing)
             For Each column As DataColumn In rowView.Row.Table.Columns
-                obj.Add(column.ColumnName, lb.LoadMethod("Newtonsoft.Json.Linq.JToken", Nothing, "FromObject", New Object() {rowView(column.ColumnName)}))
+                obj.Add(column.ColumnName, lb.LoadMethod("Newtonsoft.Json.Linq.JToken", Nothing, "FromObject", rowView(column.ColumnName)))
             Next
             jsonArray.Add(obj)
         Next
-        Return lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", New Object() {jsonArray})
+        Return lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", jsonArray)
     End Function
 
     Private Function DataRowToJsonString(row As DataRow, lb As LateBinding) As String
@@ -1243,11 +1243,11 @@ Module BerechnungsAutomatisierung
             If column.ColumnName.ToLower() = "name" Then
                 obj(column.ColumnName) = "xxx"
             Else
-                obj.Add(column.ColumnName, lb.LoadMethod("Newtonsoft.Json.Linq.JToken", Nothing, "FromObject", New Object() {row(column.ColumnName)}))
+                obj.Add(column.ColumnName, lb.LoadMethod("Newtonsoft.Json.Linq.JToken", Nothing, "FromObject", row(column.ColumnName)))
             End If
         Next
         jsonArray.Add(obj)
-        Return lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", New Object() {jsonArray})
+        Return lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", jsonArray)
     End Function
 
     Private Function jsonToDB(token As Object, column As DataColumn) As Object
