@@ -348,7 +348,7 @@ Partial Friend Class FrmBestand
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub lstPersonen_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub lstPersonen_KeyPress(sender As Object, e As KeyPressEventArgs) Handles lstPersonen.KeyPress
         personInListeSuchen(e)
     End Sub
     Private Sub personAnzeigen()
@@ -400,7 +400,7 @@ Partial Friend Class FrmBestand
         Me.personAnzeigen()
         setBerechtigungen()
     End Sub
-    Private Sub ctxPersonenAusschneiden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxPersonenAusschneiden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxPersonenAusschneiden.Click
         Dim s As String
         s = ""
         For i As Integer = 0 To Me.lstPersonen.SelectedItems.Count - 1
@@ -417,7 +417,7 @@ Partial Friend Class FrmBestand
         ' with False.
         selectedPersonen4move = True
     End Sub
-    Private Sub ctxPersonenKopieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxPersonenKopieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxPersonenKopieren.Click
         Dim s As String
         s = ""
         For i As Integer = 0 To Me.lstPersonen.SelectedItems.Count - 1

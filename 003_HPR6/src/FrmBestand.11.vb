@@ -279,7 +279,7 @@ Partial Friend Class FrmBestand
     Next
   End Sub
 
-  Private Sub ctxMandantPersonenEinfügen_Click(sender As Object, e As EventArgs)
+  Private Sub ctxMandantPersonenEinfügen_Click(sender As Object, e As EventArgs) Handles ctxMandantPersonenEinfügen.Click
     personenEinfügen()
   End Sub
 

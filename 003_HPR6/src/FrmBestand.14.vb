@@ -385,7 +385,7 @@ Partial Friend Class FrmBestand
     End Function
 
 
-    Private Sub ctxMandantNeu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxMandantNeu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMandantNeu.Click
         fillPnlMandant("")
     End Sub
     ''' <summary>

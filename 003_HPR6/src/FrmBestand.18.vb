@@ -130,11 +130,11 @@ Partial Friend Class FrmBestand
         '20051205
         fillPnlMandant("")
     End Sub
-    Private Sub mnuMandantHinzufügen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMandantHinzufügen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMandantHinzufügen.Click
         '20051205
         fillPnlMandant("")
     End Sub
-    Private Sub mnuMandantDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMandantDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMandantDelete.Click
 
         MandantenDelete()
 
@@ -241,7 +241,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub ctxMandantenDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxMandantenDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMandantenDelete.Click
         MandantenDelete()
     End Sub
 
@@ -293,7 +293,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub mnuDBKomprimieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuDBKomprimieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDBKomprimieren.Click
         If GlobalVars.hpr5Conn.server = HPRDB.serverTyp.ACCESS Then
             frmBestandFunc.komprimiereMDB()
         Else
@@ -308,7 +308,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub mnuDBSichern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuDBSichern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDBSichern.Click
         Try
 
 
@@ -367,7 +367,7 @@ Partial Friend Class FrmBestand
             fillPnlPerson(-1)
         End If
     End Sub
-    Private Sub ctxPersonenDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxPersonenDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxPersonenDelete.Click
         personenDelete()
     End Sub
 
@@ -395,7 +395,7 @@ Partial Friend Class FrmBestand
         End If
 
     End Sub
-    Private Sub mnuMandant_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMandant_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMandant.Click
         mandantMnuBerechtigungen()
 
     End Sub
@@ -421,11 +421,11 @@ Partial Friend Class FrmBestand
         End If
 
     End Sub
-    Private Sub mnuPerson_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPerson_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPerson.Click
         personenMnuBerechtigungen()
         setMnuInfolist()
     End Sub
-    Private Sub ctxPersonPersonenEinfügen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxPersonPersonenEinfügen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxPersonPersonenEinfügen.Click
         personenEinfügen()
     End Sub
     Private Sub delete()
@@ -454,7 +454,7 @@ Partial Friend Class FrmBestand
         Handles toolDelete.Click
         delete()
     End Sub
-    Private Sub FrmBestand_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmBestand_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         If tabControl1.SelectedTab.Name = tabPageLizenz.Name Then txtLicence.Focus()
 
     End Sub

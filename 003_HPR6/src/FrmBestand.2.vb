@@ -22,7 +22,7 @@ Partial Friend Class FrmBestand
     ''' least once and the planning run has not been started. With On Error Resume Next, a failed
     ''' query or lookup ends silently without a message.
     ''' </summary>
-    Private Sub FrmBestand_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmBestand_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
 
         Dim resTable As DataTable
         Dim sql As String
@@ -92,11 +92,11 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub FrmBestand_Deactivate(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmBestand_Deactivate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Deactivate
         frmDeactiveated = True
     End Sub
 
-    Private Sub FrmBestand_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub FrmBestand_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragDrop
         Dim sDatei As String
         Dim files() As String
         Dim ext As String
@@ -158,7 +158,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub FrmBestand_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub FrmBestand_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim files As Object
             Dim ext As String

@@ -36,7 +36,7 @@ Partial Friend Class FrmBestand
     ''' through. The message quotes the caption of lblARH, so renaming that label changes the
     ''' message.
     ''' </summary>
-    Private Sub btnAltersHinterBliebenenRente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAltersHinterBliebenenRente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAltersHinterBliebenenRente.Click
 
         If Me.txtArhWert.TextLength = 0 Then
             MsgBox("Bitte geben Sie einen Betrag in das Feld '" & Me.lblARH.Text & "' ein.", MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
@@ -50,7 +50,7 @@ Partial Friend Class FrmBestand
         buildPnlVektor("")
 
     End Sub
-    Private Sub btnInvalidenRente_Click(sender As Object, e As EventArgs)
+    Private Sub btnInvalidenRente_Click(sender As Object, e As EventArgs) Handles btnInvalidenRente.Click
 
         ' This message quotes the check box caption, not a separate label.
         If Me.txtIrWert.TextLength = 0 Then
@@ -63,7 +63,7 @@ Partial Friend Class FrmBestand
         buildPnlVektor("")
 
     End Sub
-    Private Sub btnInvalidenHinterbliebenenRente_Click(sender As Object, e As EventArgs)
+    Private Sub btnInvalidenHinterbliebenenRente_Click(sender As Object, e As EventArgs) Handles btnInvalidenHinterbliebenenRente.Click
 
         If Me.txtIrhWert.TextLength = 0 Then
             MsgBox("Bitte geben Sie einen Betrag in das Feld '" & Me.lblIRH.Text & "' ein.", MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
@@ -76,7 +76,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub btnHinterbliebenenRente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnHinterbliebenenRente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHinterbliebenenRente.Click
 
         If Me.txtHrWert.TextLength = 0 Then
             MsgBox("Bitte geben Sie einen Betrag in das Feld '" & Me.chkHrJN.Text & "' ein.", MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
@@ -89,7 +89,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub btnSterbeGeld_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSterbeGeld_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSterbeGeld.Click
 
         If Me.txtStgWert.TextLength = 0 Then
             MsgBox("Bitte geben Sie einen Betrag in das Feld '" & Me.chkStgJN.Text & "' ein.", MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
@@ -454,7 +454,7 @@ L1:
 
     End Sub
 
-    Private Sub cmbLaufbahn_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbLaufbahn_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbLaufbahn.SelectedIndexChanged
 
         updatTxtRechnerischOnScreen()
         rebuildCmbLaufbahn()
@@ -464,14 +464,14 @@ L1:
 
     End Sub
 
-    Private Sub cmbFamilienZuschlag_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbFamilienZuschlag_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbFamilienZuschlag.SelectedIndexChanged
         ' While doNothing is set, changes to this list trigger no recalculation.
         ' updatTxtRechnerischOnScreen checks the same flag for the handlers that skip it.
         If doNothing Then Exit Sub
         updatTxtRechnerischOnScreen()
     End Sub
 
-    Private Sub cmbZulage_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbZulage_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbZulage.SelectedIndexChanged
         updatTxtRechnerischOnScreen()
     End Sub
     ''' <summary>
@@ -513,7 +513,7 @@ L1:
         End Try
     End Sub
 
-    Private Sub cmbBesoldungsGruppe_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbBesoldungsGruppe_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbBesoldungsGruppe.SelectedIndexChanged
         If doNothing Then Exit Sub
 
         updatTxtRechnerischOnScreen()

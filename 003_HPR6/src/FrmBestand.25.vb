@@ -429,7 +429,7 @@ Partial Class FrmBestand
 
         Me.Cursor = Cursors.Default
     End Sub
-    Private Sub ctxElAkte_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ctxElAkte_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctxElAkte.Click
         ' Requires exactly one selected client. Its Tag supplies the client id.
         If Not (Me.lstMandanten.SelectedItems.Count() = 1) Then Exit Sub
         Me.txt_mp_MandantId.Text = Me.lstMandanten.SelectedItems(0).Tag

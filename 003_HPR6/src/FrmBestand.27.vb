@@ -13,7 +13,7 @@ Partial Friend Class FrmBestand
     ''' Restores the portfolio. Access overwrites DATA_MDB with a chosen .mdb file, SQL Server
     ''' restores hpr5Conn.db from a .bak file.
     ''' </summary>
-    Private Sub mnuDBWiederherstellen_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuDBWiederherstellen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDBWiederherstellen.Click
         Dim myOpenFileDialog As New OpenFileDialog
         Dim connMngr As clsConn = Nothing
         Dim loginDlg As clsLogin
@@ -307,7 +307,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub toolDrucken_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub toolDrucken_Click(ByVal sender As Object, ByVal e As EventArgs) Handles toolDrucken.Click
         ' The client and info tabs print the client list; every other tab prints the person list.
         Select Case tabControl1.SelectedTab.Name
 

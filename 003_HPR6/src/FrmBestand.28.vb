@@ -215,7 +215,7 @@ Partial Friend Class FrmBestand
     ''' AutoClose is restored before closing, then the column layout is saved under the current
     ''' client id.
     ''' </summary>
-    Private Sub ContextMenuGrdErgebnis_Closing(sender As Object, e As ToolStripDropDownClosingEventArgs)
+    Private Sub ContextMenuGrdErgebnis_Closing(sender As Object, e As ToolStripDropDownClosingEventArgs) Handles ContextMenuGrdErgebnis.Closing
         Try
             Cursor = Cursors.WaitCursor
             Application.DoEvents()
@@ -235,7 +235,7 @@ Partial Friend Class FrmBestand
     ''' <summary>
     ''' Items tagged "text" are labels, not column toggles.
     ''' </summary>
-    Private Sub ContextMenuGrdErgebnis_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs)
+    Private Sub ContextMenuGrdErgebnis_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ContextMenuGrdErgebnis.ItemClicked
         Dim i As Integer = 0
         Dim ts As ToolStripMenuItem
         If e.ClickedItem.Tag = "text" Then Exit Sub
@@ -258,7 +258,7 @@ Partial Friend Class FrmBestand
 
         End Try
     End Sub
-    Private Sub ContextMenuGrdErgebnis_Opening(sender As Object, e As CancelEventArgs)
+    Private Sub ContextMenuGrdErgebnis_Opening(sender As Object, e As CancelEventArgs) Handles ContextMenuGrdErgebnis.Opening
         openContextMenuGrdErgebnis(ContextMenuGrdErgebnis, grdErgebnis)
     End Sub
     Private Sub ToolStripMenuGrdErgebnisReset_Click(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -215,7 +215,7 @@ Partial Friend Class FrmBestand
 
     End Function
 
-    Private Sub FrmBestand_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub FrmBestand_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         On Error Resume Next
 
         Err.Clear()
@@ -319,7 +319,7 @@ Partial Friend Class FrmBestand
         If isTerminalServer() = True Then Call deleteSession()
     End Sub
 
-    Private Sub FrmBestand_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub FrmBestand_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         ' Without save permission, every key press is swallowed except on the license tab.
         If berechtigungSpeichern = False Then
             If Not tabControl1.SelectedTab Is tabPageLizenz Then e.SuppressKeyPress = True
@@ -328,7 +328,7 @@ Partial Friend Class FrmBestand
     End Sub
 
     <System.Runtime.InteropServices.ComVisible(False)>
-    Private Sub FrmBestand_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub FrmBestand_KeyUp(sender As Object, e As KeyEventArgs) Handles MyBase.KeyUp
         On Error Resume Next
         If isRemote Then Exit Sub
         If e.Control Then

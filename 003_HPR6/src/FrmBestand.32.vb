@@ -518,7 +518,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub mnuBestandBerechnen_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuBestandBerechnen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuBestandBerechnen.Click
         Try
             fillPnlInfo("Bestand", "")
             ' alllowTabControlDeselect is true only around SelectTab, so the tab switch is
@@ -533,7 +533,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub mnuMandantBerechnen_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuMandantBerechnen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMandantBerechnen.Click
         Try
             alllowTabControlDeselect = True
             tabControl1.SelectTab(tabMandant)
@@ -614,7 +614,7 @@ Partial Friend Class FrmBestand
 #Region "Menüaufrufe"
 
 
-    Private Sub mnuProgrammBeenden_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuProgrammBeenden_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuProgrammBeenden.Click
         Me.Close()
     End Sub
 
@@ -634,7 +634,7 @@ Partial Friend Class FrmBestand
     ''' Exceptions are dropped silently. ScreenWait(False) sits outside the Try, so the wait state
     ''' always ends.
     ''' </summary>
-    Private Sub mnuOptionen_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuOptionen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOptionen.Click
         Try
             ScreenWait(True, "")
             fillPnlOptionen()
@@ -646,7 +646,7 @@ Partial Friend Class FrmBestand
         ScreenWait(False, "")
     End Sub
 
-    Private Sub mnuEinstellungen_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuEinstellungen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEinstellungen.Click
         Try
             ScreenWait(True, "")
             fillPnlEinstellungen()

@@ -130,14 +130,14 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub mnuPersonNeu_Click(sender As Object, e As EventArgs)
+    Private Sub mnuPersonNeu_Click(sender As Object, e As EventArgs) Handles mnuPersonNeu.Click
         alllowTabControlDeselect = True
         tabControl1.SelectTab(tabPerson)
         alllowTabControlDeselect = False
         fillPnlPerson(-1)
     End Sub
 
-    Private Sub mnuPersonNeuKopie_Click(sender As Object, e As EventArgs)
+    Private Sub mnuPersonNeuKopie_Click(sender As Object, e As EventArgs) Handles mnuPersonNeuKopie.Click
         personKopieren()
     End Sub
 
@@ -152,11 +152,11 @@ Partial Friend Class FrmBestand
         personKopieren()
     End Sub
 
-    Private Sub mnuPersonDrucken_Click(sender As Object, e As EventArgs)
+    Private Sub mnuPersonDrucken_Click(sender As Object, e As EventArgs) Handles mnuPersonDrucken.Click
         listenDruck("Person")
     End Sub
 
-    Private Sub mnuMandantDrucken_Click(sender As Object, e As EventArgs)
+    Private Sub mnuMandantDrucken_Click(sender As Object, e As EventArgs) Handles mnuMandantDrucken.Click
         Dim Ergebnis As MsgBoxResult
         ' Saving is asked only while the person tab is active; Cancel stops the print.
         If tabControl1.SelectedTab.Name = tabPerson.Name Then
@@ -303,7 +303,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub mnuGutachtenErstellen_Click(sender As Object, e As EventArgs)
+    Private Sub mnuGutachtenErstellen_Click(sender As Object, e As EventArgs) Handles mnuGutachtenErstellen.Click
         ' A True value in GUTADrucken means no printing, as the question text below shows, and it
         ' is passed on as nichtDrucken.
         Dim noPrint As Boolean = CBool(getSysPar("GUTADrucken", False))
@@ -330,7 +330,7 @@ Partial Friend Class FrmBestand
         Me.fillBhtGrid()
     End Sub
 
-    Private Sub mnuMandantGutachten_Click(sender As Object, e As EventArgs)
+    Private Sub mnuMandantGutachten_Click(sender As Object, e As EventArgs) Handles mnuMandantGutachten.Click
         If lstMandanten.SelectedItems.Count = 0 Then
             Exit Sub
         End If
@@ -648,11 +648,11 @@ Partial Friend Class FrmBestand
         Call eakteVorgangAnzeigen()
     End Sub
 
-    Private Sub ctxEAkteHinzufuegen_Click(sender As Object, e As EventArgs)
+    Private Sub ctxEAkteHinzufuegen_Click(sender As Object, e As EventArgs) Handles ctxEAkteHinzufuegen.Click
         Call eakteVorgangHinzufuegen()
     End Sub
 
-    Private Sub ctxEAkteScannen_Click(sender As Object, e As EventArgs)
+    Private Sub ctxEAkteScannen_Click(sender As Object, e As EventArgs) Handles ctxEAkteScannen.Click
         Call clearEakte("scannen")
         ' Only a successful scan keeps the scan state; otherwise the e-Akte panel returns to its
         ' start state.
@@ -689,7 +689,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub lstPersonen_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub lstPersonen_KeyUp(sender As Object, e As KeyEventArgs) Handles lstPersonen.KeyUp
 
         Select Case e.KeyCode
             Case Keys.Delete

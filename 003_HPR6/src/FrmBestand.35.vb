@@ -95,7 +95,7 @@ Partial Friend Class FrmBestand
         End Using
     End Sub
 
-    Private Sub tlRechengrundlagen_Click(sender As Object, e As EventArgs)
+    Private Sub tlRechengrundlagen_Click(sender As Object, e As EventArgs) Handles tlRechengrundlagen.Click
         showRG()
     End Sub
 

@@ -101,7 +101,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub mnuVerrentungsFaktoren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuVerrentungsFaktoren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVerrentungsFaktoren.Click
         Try
             Dim frmVerrentung As New frmVerrentungsFaktoren()
 
@@ -113,7 +113,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub ctxJubiLöschen_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ctxJubiLöschen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ctxJubiLöschen.Click
         If grdJubi.SelectedRows.Count = 0 Then Exit Sub
         Dim theRow As DataGridViewRow = grdJubi.SelectedRows(0)
         ' The grid's placeholder row for new entries cannot be removed, so it is skipped. Only the
@@ -121,7 +121,7 @@ Partial Friend Class FrmBestand
         If Not theRow.IsNewRow Then grdJubi.Rows.Remove(theRow)
     End Sub
 
-    Private Sub ctxmJubi_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub ctxmJubi_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ctxmJubi.Opening
         If grdJubi.SelectedRows.Count = 0 Then Exit Sub
         Dim theRow As DataGridViewRow = grdJubi.SelectedRows(0)
         ' The first cell holds the year shown in the menu text. An empty cell gives the plain
@@ -195,7 +195,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub mnuMandantSuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMandantSuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMandantSuchen.Click
         mandantenSuchmaskeOpen()
     End Sub
 
@@ -314,7 +314,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub mnuBausteine_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuBausteine_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBausteine.Click
         Dim strMsg As New Text.StringBuilder()
 
         Dim TORLALINBausteinHistory As New frmTORLALINBausteinHistory
@@ -402,7 +402,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub mnuTORLALINBausteineHochrechnung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuTORLALINBausteineHochrechnung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTORLALINBausteineHochrechnung.Click
         If txtPersonId.Text = "" Then Exit Sub
         Try
             ' The projection is recalculated only when it belongs to a different person. A
@@ -421,7 +421,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub grdVektoren_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub grdVektoren_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdVektoren.MouseDoubleClick
         updateBeamtenVektorOnScreen()
     End Sub
 
@@ -443,12 +443,12 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub mnuBerechnungZA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuBerechnungZA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBerechnungZA.Click
         Dim frmZinsausweis As New frmZinsausweis
         frmZinsausweis.ShowDialog()
     End Sub
 
-    Private Sub mnuDrucken_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuDrucken_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDrucken.DropDownOpening
         Dim kategorie As String
         Try
 
@@ -592,7 +592,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub mnuATZMaske_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuATZMaske_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuATZMaske.Click
         If glob_atz Then
             Try
                 ' Entering the view prepares it before buildStartScreen runs. Leaving rolls back
@@ -645,12 +645,12 @@ Partial Friend Class FrmBestand
         abbrechen()
     End Sub
 
-    Private Sub mnuEliQaExport_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuEliQaExport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEliQaExport.Click
         bssBRIVOFEN.doEliQaExport()
 
     End Sub
 
-    Private Sub tlUNICancel_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub tlUNICancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tlUNICancel.Click
         ' goBack runs only while glob_break is set.
         If glob_break Then globFrmBestand.goBack()
     End Sub

@@ -12,31 +12,31 @@ Partial Friend Class FrmBestand
     Private WithEvents txtRTmodix As TextBox
     Private WithEvents txtRTmodqxaa As TextBox
 
-    Private Sub txtMandantWaisenEA_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtMandantWaisenEA_TextChanged(sender As Object, e As EventArgs) Handles txtMandantWaisenEA.TextChanged
         mandantTextColor(sender)
     End Sub
 
-    Private Sub txtMandantAnzRen_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtMandantAnzRen_TextChanged(sender As Object, e As EventArgs) Handles txtMandantAnzRen.TextChanged
         mandantTextColor(sender)
     End Sub
 
-    Private Sub cmb_mp_BundesLand_TextChanged(sender As Object, e As EventArgs)
+    Private Sub cmb_mp_BundesLand_TextChanged(sender As Object, e As EventArgs) Handles cmb_mp_BundesLand.TextChanged
         mandantTextColor(sender)
     End Sub
 
-    Private Sub txtMandantAnrechGesRenteProz_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtMandantAnrechGesRenteProz_TextChanged(sender As Object, e As EventArgs) Handles txtMandantAnrechGesRenteProz.TextChanged
         mandantTextColor(sender)
     End Sub
 
-    Private Sub txtMandantHRWert_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtMandantHRWert_TextChanged(sender As Object, e As EventArgs) Handles txtMandantHRWert.TextChanged
         mandantTextColor(sender)
     End Sub
 
-    Private Sub txt_mp_Gutachten_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txt_mp_Gutachten_TextChanged(sender As Object, e As EventArgs) Handles txt_mp_Gutachten.TextChanged
         mandantTextColor(sender)
     End Sub
 
-    Private Sub cmbMandantFinBeg_TextChanged(sender As Object, e As EventArgs)
+    Private Sub cmbMandantFinBeg_TextChanged(sender As Object, e As EventArgs) Handles cmbMandantFinBeg.TextChanged
         mandantTextColor(sender)
     End Sub
 
@@ -202,7 +202,7 @@ Partial Friend Class FrmBestand
         goBack()
     End Sub
 
-    Private Sub mnuBestandsanalyse_Click(sender As Object, e As EventArgs)
+    Private Sub mnuBestandsanalyse_Click(sender As Object, e As EventArgs) Handles mnuBestandsanalyse.Click
         Try
             If File.Exists(Path.Combine(applicationPath, "HPRBestandsanalyse.exe")) Then
                 ' Rechengrundlagen are written to the database before the external program starts.
@@ -561,15 +561,15 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub txtKennwortBisher_Enter(sender As Object, e As EventArgs)
+    Private Sub txtKennwortBisher_Enter(sender As Object, e As EventArgs) Handles txtKennwortBisher.Enter
         txtKennwortBisher.SelectAll()
     End Sub
 
-    Private Sub txtNeuesKennwort_Enter(sender As Object, e As EventArgs)
+    Private Sub txtNeuesKennwort_Enter(sender As Object, e As EventArgs) Handles txtNeuesKennwort.Enter
         txtNeuesKennwort.SelectAll()
     End Sub
 
-    Private Sub txtNeuesKennwortBest_Enter(sender As Object, e As EventArgs)
+    Private Sub txtNeuesKennwortBest_Enter(sender As Object, e As EventArgs) Handles txtNeuesKennwortBest.Enter
         txtNeuesKennwortBest.SelectAll()
     End Sub
 

@@ -254,7 +254,7 @@ Partial Friend Class FrmBestand
         fillBhtGrid()
     End Sub
 
-    Private Sub cmbEinstellungenScanner_DropDown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbEinstellungenScanner_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbEinstellungenScanner.DropDown
         Dim lngCount As Integer
         Dim scanner As DynamicDotNetTwain = Nothing
 
@@ -276,7 +276,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub txtRgBerech_STG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtRgBerech_STG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRgBerech_STG.KeyPress
         ' ChrW(22) and ChrW(3) are the characters that Ctrl+V and Ctrl+C deliver to KeyPress, so
         ' paste and copy still work. Pasted text raises no KeyPress per character, so it passes
         ' unfiltered.
@@ -285,7 +285,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub Label118_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Label118_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label118.Click
         chkEhemAktiveBereitsRatierlich.Checked = Not chkEhemAktiveBereitsRatierlich.Checked
     End Sub
 
@@ -350,7 +350,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub txtBezIrWert_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtBezIrWert_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBezIrWert.KeyPress
         If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
@@ -466,7 +466,7 @@ Partial Friend Class FrmBestand
         changeDb(dbLast)
         MsgBox("Fertig")
     End Sub
-    Private Sub chkImpBestand_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkImpBestand_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkImpBestand.CheckedChanged
         handleImpInfoDelete()
     End Sub
 

@@ -36,7 +36,7 @@ Partial Friend Class FrmBestand
     Private WithEvents chkAbwStg As CheckBox
     Private WithEvents chkAbwHBL As CheckBox
 
-    Private Sub FrmBestand_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmBestand_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim initCounter As Int32
         Dim f As FrmHprInfo

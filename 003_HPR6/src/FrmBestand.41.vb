@@ -306,12 +306,12 @@ Partial Friend Class FrmBestand
     End Sub
 
     'Stellt sicher, dass der Vektor immer in Zeile passt. 
-    Private Sub FrmBestand_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmBestand_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         resizeVektorToFillRow()
         resizeATZBildschirm()
     End Sub
 
-	Private Sub grpBezuege_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub grpBezuege_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grpBezuege.VisibleChanged
         resizeVektorToFillRow()
         resizeATZBildschirm()
 
@@ -326,7 +326,7 @@ Partial Friend Class FrmBestand
         Panel20.BackColor = obj_Dlg.Color
     End Sub
 
-    Private Sub lblFehlertext_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblFehlertext_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblFehlertext.TextChanged
         ' Text made only of whitespace counts as no error and brings the result labels back.
         If lblFehlertext.Text.Trim <> "" Then
             lblFehlertext.Visible = True
@@ -339,7 +339,7 @@ Partial Friend Class FrmBestand
 		End If
     End Sub
 
-    Private Sub grpErgebnis_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub grpErgebnis_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles grpErgebnis.Resize
         do_grpErgebnis_Resize()
     End Sub
 
@@ -352,7 +352,7 @@ Partial Friend Class FrmBestand
         txtRechengrundlagen.Size = New Size(grpErgebnis.Width - (txtRechengrundlagen.Location.X + 4), grpErgebnis.Height - (txtRechengrundlagen.Location.Y + 4))
     End Sub
 
-    Private Sub chkArJN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkArJN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkArJN.CheckedChanged
         ' The grid is rebuilt only while reactOnChanges is True. Toggling the boxes while it is
         ' False leaves the grid as it is.
         If reactOnChanges = True Then
@@ -360,25 +360,25 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub chkIrJN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkIrJN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIrJN.CheckedChanged
         If reactOnChanges = True Then
             buildPnlVektor("")
         End If
     End Sub
 
-    Private Sub chkHrJN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkHrJN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkHrJN.CheckedChanged
         If reactOnChanges = True Then
             buildPnlVektor("")
         End If
     End Sub
 
-	Private Sub chkStgJN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub chkStgJN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkStgJN.CheckedChanged
 		If reactOnChanges = True Then
 			buildPnlVektor("")
 		End If
 	End Sub
 
-    Private Sub Panel14_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Panel14_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel14.Click
         ' The prompt appears only when both report options are disabled.
         If rbFastReports.Enabled = False And rbCrystalReports.Enabled = False Then 'Dann Crystal Reports installieren
             Dim msgboxtxt As MsgBoxResult = MsgBox("Crystal Reports ist nicht installiert. Wollen Sie das jetzt nachholen?", MsgBoxStyle.YesNo)
@@ -452,7 +452,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub StatusStripDatenbank_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub StatusStripDatenbank_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StatusStripDatenbank.Click
         ' The status text is read as a database file path. Its folder is opened only if the file
         ' exists.
         If My.Computer.FileSystem.FileExists(StatusStripDatenbank.Text) Then
@@ -578,7 +578,7 @@ Partial Friend Class FrmBestand
         menUebertragung.ForeColor = System.Drawing.SystemColors.ControlText
     End Sub
 
-    Private Sub ctxMandantSpalten_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ctxMandantSpalten_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctxMandantSpalten.DropDownOpening
         Try
             ' All items are made visible first, so items hidden on an earlier opening come back.
             For Each m As ToolStripItem In ctxMandantSpalten.DropDownItems

@@ -107,7 +107,7 @@ Partial Friend Class FrmBestand
 
 #Region "Context Menu Mandanten"
 
-    Private Sub ContextMenuStripMandanten_Opening(sender As System.Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub ContextMenuStripMandanten_Opening(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStripMandanten.Opening
         mandantenContextBerechtigungen()
 
         'disable einstellungen ändern for Standard
@@ -417,11 +417,11 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub lstMandanten_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub lstMandanten_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles lstMandanten.KeyPress
         mandantInListeSuchen(e)
     End Sub
 
-    Private Sub lstMandanten_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub lstMandanten_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstMandanten.KeyUp
         If e.KeyCode = Keys.Delete Then MandantenDelete()
     End Sub
 

@@ -260,7 +260,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub txtGebDatPartner_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub txtGebDatPartner_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtGebDatPartner.Validating
         PrAllg.normalize_date(sender)
     End Sub
 

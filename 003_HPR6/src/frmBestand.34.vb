@@ -62,7 +62,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub mnuDBOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuDBOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDBOpen.Click
         searchDatabase()
     End Sub
 
@@ -242,7 +242,7 @@ Partial Friend Class FrmBestand
         suchenPerson()
     End Sub
 
-    Private Sub mnuPersonSuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPersonSuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPersonSuchen.Click
         ' The flag is raised only for the duration of the SelectTab call and reset afterwards.
         alllowTabControlDeselect = True
         pnlSuchenPerson.Visible = True
@@ -316,7 +316,7 @@ Partial Friend Class FrmBestand
         alllowTabControlDeselect = False
     End Sub
 
-    Private Sub mnuSystem_DropDownOpening(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuSystem_DropDownOpening(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSystem.DropDownOpening
         ' Removing a lock is offered only while the lock icon is shown and the person or client
         ' tab is active.
         If StatusStripLockedIcon.Visible Then
@@ -345,7 +345,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub ctxPersonBerechnen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxPersonBerechnen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxPersonBerechnen.Click
         Try
             berechnen("")
         Catch ex As Exception
@@ -353,7 +353,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub ctxPersonDrucken_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxPersonDrucken_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxPersonDrucken.Click
         Dim strKriterium As String = ""
         ' Builds an id list from the selected row tags. Example: tags 12 and 34 give "(12,34)".
         ' With no selection an empty string is passed.
@@ -369,7 +369,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub ctxMandantDrucken_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxMandantDrucken_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMandantDrucken.Click
         listenDruck("Mandant", buildCustom)
     End Sub
 
@@ -395,7 +395,7 @@ Partial Friend Class FrmBestand
     End Function
 
 
-    Private Sub ctxMandantBerechnen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ctxMandantBerechnen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMandantBerechnen.Click
         Try
             berechnen("")
         Catch ex As Exception
@@ -416,7 +416,7 @@ Partial Friend Class FrmBestand
 
 #Region "UPDATE"
 
-    Private Sub tlUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tlUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlUpdate.Click
 
         Dim Updatequelle As New WebClient
         Dim verfuegbareVersion As String = ""

@@ -148,7 +148,7 @@ Partial Friend Class FrmBestand
         End With
     End Sub
 
-    Private Sub cmdMandantInfoAlleAnz_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdMandantInfoAlleAnz_Click(sender As System.Object, e As System.EventArgs) Handles cmdMandantInfoAlleAnz.Click
         personenFillLstVw(True, "", False, False)
     End Sub
 
@@ -397,7 +397,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub chkAbwStg_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub chkAbwStg_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkAbwStg.CheckedChanged
         showStgAbw(chkAbwStg.Checked)
         ' The vector panel is only rebuilt when reactOnChanges is set. When it is not, only the
         ' field states change.
@@ -408,7 +408,7 @@ Partial Friend Class FrmBestand
 
 
 
-    Private Sub cmdVekArSg_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdVekArSg_Click(sender As System.Object, e As System.EventArgs) Handles cmdVekArSg.Click
         ' The vector form needs an amount, so an empty field stops here and returns focus to it.
         If txtArStg.TextLength = 0 Then
             MsgBox("Bitte geben Sie einen Betrag in das Feld '" & lblIrSg.Text & "' ein.", MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
@@ -419,7 +419,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub cmdVekIrSg_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdVekIrSg_Click(sender As System.Object, e As System.EventArgs) Handles cmdVekIrSg.Click
         If txtIrStg.TextLength = 0 Then
             MsgBox("Bitte geben Sie einen Betrag in das Feld '" & lblArSg.Text & "' ein.", MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
             txtIrStg.Focus()
@@ -429,7 +429,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub cmbArStgWertArt_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub cmbArStgWertArt_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbArStgWertArt.SelectedIndexChanged
         ' A percentage value type has no vector, so the vector button is only enabled for other
         ' value types.
         If cmbArStgWertArt.Text = "%" Then
@@ -439,7 +439,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub cmbIrStgWertArt_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub cmbIrStgWertArt_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbIrStgWertArt.SelectedIndexChanged
         If cmbIrStgWertArt.Text = "%" Then
             cmdVekIrSg.Enabled = False
         Else
@@ -447,7 +447,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub chkAbwHBL_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub chkAbwHBL_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkAbwHBL.CheckedChanged
         showHibliAbw(chkAbwHBL.Checked)
         If reactOnChanges Then
             buildPnlVektor("")

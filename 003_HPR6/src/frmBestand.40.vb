@@ -13,7 +13,7 @@ Partial Friend Class FrmBestand
 
 
 #Region "Events"
-    Private Sub cmbJubiAllgemein_SelectedValueChanged(sender As Object, e As EventArgs)
+    Private Sub cmbJubiAllgemein_SelectedValueChanged(sender As Object, e As EventArgs) Handles cmbJubiAllgemein.SelectedValueChanged
         ' Any other text leaves JubiAllg unchanged, but the person view is still rebuilt.
         Select Case cmbJubiAllgemein.Text
             Case "immer verwenden"
@@ -108,7 +108,7 @@ Partial Friend Class FrmBestand
         f.Show()
     End Sub
 
-    Private Sub menBestandMassenAenderungen_Click(sender As Object, e As EventArgs)
+    Private Sub menBestandMassenAenderungen_Click(sender As Object, e As EventArgs) Handles menBestandMassenAenderungen.Click
         Dim f As New frmMassenAenderungen("")
         f.Show()
 
@@ -145,7 +145,7 @@ Partial Friend Class FrmBestand
         personenFillLstVw(True, filterBed & filtervalue.Substring(0, filtervalue.Length - 2) & ")", False, False)
     End Sub
 
-    Private Sub NeuAufbauenToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub NeuAufbauenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NeuAufbauenToolStripMenuItem.Click
         ' All rows of BhtAlternativ are deleted first, so the refill starts from an empty table.
         GlobalVars.hpr5Conn.CallSQL("DELETE FROM BhtAlternativ", False, False)
         fillBhtAlternativ()
@@ -153,7 +153,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub cmdPersonenSuchen_Click(sender As Object, e As EventArgs)
+    Private Sub cmdPersonenSuchen_Click(sender As Object, e As EventArgs) Handles cmdPersonenSuchen.Click
         ' The red back colour marks an active search filter; a click then clears the filter
         ' instead of opening the search.
         If cmdPersonenSuchen.BackColor <> Color.Red Then
@@ -167,12 +167,12 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub mnuEvtenor_Click(sender As Object, e As EventArgs)
+    Private Sub mnuEvtenor_Click(sender As Object, e As EventArgs) Handles mnuEvtenor.Click
         Dim t As New frmEvtenorAnalyse
         t.ShowDialog()
 
     End Sub
-    Private Sub lstMandanten_DragEnter(sender As Object, e As DragEventArgs)
+    Private Sub lstMandanten_DragEnter(sender As Object, e As DragEventArgs) Handles lstMandanten.DragEnter
 
         ' Check for the custom DataFormats.
         If e.Data.GetDataPresent("System.Windows.Forms.ListView+SelectedListViewItemCollection") Then
@@ -180,7 +180,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub lstMandanten_DragDrop(sender As Object, e As DragEventArgs)
+    Private Sub lstMandanten_DragDrop(sender As Object, e As DragEventArgs) Handles lstMandanten.DragDrop
         ' Translate from screen coordinates
         ' to client area coordinates.
         Dim clientpoint As Point = New Point(e.X, e.Y)
@@ -217,7 +217,7 @@ Partial Friend Class FrmBestand
         Return result.ToString
     End Function
 
-    Private Sub cmbMandantVersorgungsart_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbMandantVersorgungsart_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbMandantVersorgungsart.SelectedIndexChanged
         Dim text = cmbMandantVersorgungsart.Text.Trim
         If text = "Beamtenversorgung" Then
             With cmbMandantPersonengruppe.Items
@@ -273,7 +273,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub ctxPersonHistorie_Click(sender As Object, e As EventArgs)
+    Private Sub ctxPersonHistorie_Click(sender As Object, e As EventArgs) Handles ctxPersonHistorie.Click
         If lstPersonen.SelectedItems.Count = 1 Then
             Dim historieFrm As New frmHistorie(CInt(lstPersonen.SelectedItems(0).Tag))
             historieFrm.ShowDialog()
@@ -282,13 +282,13 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub lstPersonen_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub lstPersonen_MouseLeave(sender As Object, e As EventArgs) Handles lstPersonen.MouseLeave
         ' The drag starts as soon as the pointer leaves the list and carries the currently
         ' selected items, and DoDragDrop returns only when the drag has ended.
         lstPersonen.DoDragDrop(lstPersonen.SelectedItems, DragDropEffects.Copy)
     End Sub
 
-    Private Sub txtRechengrundlagen_Click(sender As Object, e As EventArgs)
+    Private Sub txtRechengrundlagen_Click(sender As Object, e As EventArgs) Handles txtRechengrundlagen.Click
         MessageBox.Show(txtRechengrundlagen.Text, "Hinweise", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
@@ -379,32 +379,32 @@ Partial Friend Class FrmBestand
 
 #Region "Validierungen"
 
-    Private Sub txtBemerkungen_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtBemerkungen_TextChanged(sender As Object, e As EventArgs) Handles txtBemerkungen.TextChanged
         tabHinweis.ToolTipText = txtBemerkungen.Text
         execute(tabHinweis)
     End Sub
 
 #Region "Teilzeit"
-    Private Sub optKuerzNichtErrechnen_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optKuerzNichtErrechnen_CheckedChanged(sender As Object, e As EventArgs) Handles optKuerzNichtErrechnen.CheckedChanged
         execute(tabTeilzeit)
     End Sub
 
-    Private Sub txtKuerzfaktor_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtKuerzfaktor_TextChanged(sender As Object, e As EventArgs) Handles txtKuerzfaktor.TextChanged
         execute(tabTeilzeit)
     End Sub
 
-    Private Sub grdKuerzungsFaktor_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub grdKuerzungsFaktor_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles grdKuerzungsFaktor.CellValueChanged
         execute(tabTeilzeit)
     End Sub
 
 #End Region
 
 #Region "Jubiläum"
-    Private Sub grdJubi_RowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs)
+    Private Sub grdJubi_RowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs) Handles grdJubi.RowsAdded
         execute(tabJubilaeum)
     End Sub
 
-    Private Sub grdJubi_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs)
+    Private Sub grdJubi_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles grdJubi.RowsRemoved
         execute(tabJubilaeum)
     End Sub
 
@@ -416,24 +416,24 @@ Partial Friend Class FrmBestand
 
 #Region "Beihilfe"
 
-    Private Sub chkBeihilfeVBetrag_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkBeihilfeVBetrag_CheckedChanged(sender As Object, e As EventArgs) Handles chkBeihilfeVBetrag.CheckedChanged
         execute(tabBeihilfePerson)
     End Sub
 
-    Private Sub chkBeihilfePBetrag_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkBeihilfePBetrag_CheckedChanged(sender As Object, e As EventArgs) Handles chkBeihilfePBetrag.CheckedChanged
         execute(tabBeihilfePerson)
     End Sub
 
 #End Region
 #Region "Abweich HBL"
-    Private Sub chkAbwHBL_checkchanged(sender As Object, e As EventArgs)
+    Private Sub chkAbwHBL_checkchanged(sender As Object, e As EventArgs) Handles chkAbwHBL.CheckedChanged
         execute(tabAbwZusagen)
     End Sub
 
 
 #End Region
 #Region "Abweich stg"
-    Private Sub chkAbwstg_checkchanged(sender As Object, e As EventArgs)
+    Private Sub chkAbwstg_checkchanged(sender As Object, e As EventArgs) Handles chkAbwStg.CheckedChanged
         execute(tabAbwZusagen)
     End Sub
 
@@ -441,7 +441,7 @@ Partial Friend Class FrmBestand
 #End Region
 
 #Region "abweich"
-    Private Sub txtPersonZinsFuss_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtPersonZinsFuss_TextChanged(sender As Object, e As EventArgs) Handles txtPersonZinsFuss.TextChanged
         execute(tabAbweichungen)
     End Sub
 #End Region
@@ -530,12 +530,12 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub chkATZ_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkATZ_CheckedChanged(sender As Object, e As EventArgs) Handles chkATZ.CheckedChanged
         execute(tabATZ)
     End Sub
 
 
-    Private Sub tbcErweiterungen_DrawItem(sender As Object, e As DrawItemEventArgs)
+    Private Sub tbcErweiterungen_DrawItem(sender As Object, e As DrawItemEventArgs) Handles tbcErweiterungen.DrawItem
         Dim back As Color
         Dim fore As Color
         ' Outside Access, both colours are read via getDBInfo, with the local setting passed along

@@ -133,12 +133,12 @@ BADKENNWORT:
 
     End Sub
 
-    Private Sub btnKennwortEingabeOk_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnKennwortEingabeOk_Click(sender As System.Object, e As System.EventArgs) Handles btnKennwortEingabeOk.Click
         saveKennwortEingabe()
 
     End Sub
 
-    Private Sub btnKennwortEingabeAbbruch_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnKennwortEingabeAbbruch_Click(sender As System.Object, e As System.EventArgs) Handles btnKennwortEingabeAbbruch.Click
         'restore
         abbrechen()
 
@@ -269,12 +269,12 @@ BADKENNWORT:
         End If
     End Function
 
-    Private Sub btnKennwortVerwaltungOk_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnKennwortVerwaltungOk_Click(sender As System.Object, e As System.EventArgs) Handles btnKennwortVerwaltungOk.Click
         save()
 
     End Sub
 
-    Private Sub btnKennwortVerwaltungCancel_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnKennwortVerwaltungCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnKennwortVerwaltungCancel.Click
         'restore
         abbrechen()
 
@@ -533,7 +533,7 @@ BADKENNWORT:
         Panel2.BackColor = colorDialog.Color
     End Sub
 
-    Private Sub Panel3_Click(sender As Object, e As EventArgs)
+    Private Sub Panel3_Click(sender As Object, e As EventArgs) Handles Panel3.Click
         Dim colorDialog As ColorDialog
 
         colorDialog = New ColorDialog

@@ -10,7 +10,7 @@ Partial Friend Class FrmBestand
     ''' Prepares the newly selected page. Page errors are shown but do not stop the caching check
     ''' and the rights update. Errors from those two are swallowed, and the cursor is always reset.
     ''' </summary>
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabControl1.SelectedIndexChanged
 
 
         Try
@@ -253,7 +253,7 @@ Partial Friend Class FrmBestand
     ''' The splitter distance is persisted only while the form can take focus, so moves made during
     ''' loading or while hidden do not overwrite the saved value.
     ''' </summary>
-    Private Sub SplitContainer2_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs)
+    Private Sub SplitContainer2_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles SplitContainer2.SplitterMoved
         If CanFocus Then
             My.Settings.SplitterDistance2 = SplitContainer2.SplitterDistance
             resizeTabControl()
@@ -261,7 +261,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub SplitContainer1_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs)
+    Private Sub SplitContainer1_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles SplitContainer1.SplitterMoved
         If CanFocus Then
             My.Settings.SplitterDistance1 = SplitContainer1.SplitterDistance
             resizeTabControl()
@@ -353,7 +353,7 @@ Partial Friend Class FrmBestand
     ''' mandantenSortieren then reads that value, so clicking a new column after an ascending sort
     ''' sorts it descending.
     ''' </summary>
-    Private Sub lstMandanten_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub lstMandanten_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lstMandanten.ColumnClick
         removeSortIcon(e.Column, lstMandanten)
 
         '23.05.2023:
@@ -367,7 +367,7 @@ Partial Friend Class FrmBestand
         mandantenSortieren(e.Column)
     End Sub
 
-    Private Sub lstMandanten_ColumnReordered(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnReorderedEventArgs)
+    Private Sub lstMandanten_ColumnReordered(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnReorderedEventArgs) Handles lstMandanten.ColumnReordered
 
         ' No column may be dropped at display position 0. The beep signals that the move was
         ' refused.
@@ -377,7 +377,7 @@ Partial Friend Class FrmBestand
             Exit Sub
         End If
     End Sub
-    Private Sub lstMandanten_ColumnWidthChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnWidthChangedEventArgs)
+    Private Sub lstMandanten_ColumnWidthChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles lstMandanten.ColumnWidthChanged
         Call frmBestandFunc.columnWidthChanged(lstMandanten, e)
     End Sub
 
@@ -433,7 +433,7 @@ Partial Friend Class FrmBestand
         Next
     End Sub
 
-    Private Sub lstPersonen_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub lstPersonen_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lstPersonen.ColumnClick
         ' Other headers lose their arrow, but the clicked one keeps its icon so personenSortieren
         ' can toggle from it.
         removeSortIcon(e.Column, lstPersonen)
@@ -441,7 +441,7 @@ Partial Friend Class FrmBestand
         personenSortieren(e.Column)
     End Sub
 
-    Private Sub lstPersonen_ColumnReordered(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnReorderedEventArgs)
+    Private Sub lstPersonen_ColumnReordered(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnReorderedEventArgs) Handles lstPersonen.ColumnReordered
         ' Same rule as the client list: display position 0 cannot be taken by a moved column.
         If e.NewDisplayIndex = 0 Then
             e.Cancel = True
@@ -450,7 +450,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub lstPersonen_ColumnWidthChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnWidthChangedEventArgs)
+    Private Sub lstPersonen_ColumnWidthChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles lstPersonen.ColumnWidthChanged
         Call frmBestandFunc.columnWidthChanged(lstPersonen, e)
     End Sub
 
@@ -612,7 +612,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub ContextMenuStripPersonen_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub ContextMenuStripPersonen_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStripPersonen.Opening
         Call personenContextBerechtigungen()
 
 

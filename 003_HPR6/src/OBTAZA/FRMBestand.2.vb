@@ -309,7 +309,7 @@ Partial Friend Class FrmBestand
 
 #End Region
 
-    Private Sub mnuBestand_DropDownOpening(sender As Object, e As EventArgs)
+    Private Sub mnuBestand_DropDownOpening(sender As Object, e As EventArgs) Handles mnuBestand.DropDownOpening
         buildRecentlistMenu()
         setMnuInfolist()
         ' Recent list, info list and item visibility are rebuilt each time the menu opens.
@@ -341,11 +341,11 @@ Partial Friend Class FrmBestand
             mnuDBSichern.Text = "Sichern"
         End If
     End Sub
-    Private Sub mnuAuswertung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAuswertung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAuswertung.Click
         If Not mnuAuswBestandsEntw.Visible Then showAuswertung()
     End Sub
 
-    Private Sub mnuBeihilfe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuBeihilfe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBeihilfe.Click
         Try
             Me.Cursor = Cursors.WaitCursor
             If tabControl1.SelectedTab Is tabPerson Then
@@ -441,7 +441,7 @@ Partial Friend Class FrmBestand
         End Try
 
     End Function
-    Private Sub txtRenteAb_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub txtRenteAb_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtRenteAb.Validating
         Dim txtbox As TextBox = CType(sender, Windows.Forms.TextBox)
         txtbox.Text = Trim(txtbox.Text)
         ' Beihilfe and the vectors are refreshed only after a successful recalculation.
@@ -479,7 +479,7 @@ Partial Friend Class FrmBestand
         End Select
     End Sub
 
-    Private Sub cmdRgReportGuta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdRgReportGuta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRgReportGuta.Click
         Try
             Dim gutachten As String
             gutachten = selectGutachten()
@@ -539,7 +539,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub mnuPrognose_Click(sender As Object, e As EventArgs)
+    Private Sub mnuPrognose_Click(sender As Object, e As EventArgs) Handles mnuPrognose.Click
 
         Try
             Me.Cursor = Cursors.WaitCursor
