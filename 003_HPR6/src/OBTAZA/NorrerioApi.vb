@@ -1,5 +1,4 @@
 Imports HPR6
-Imports HPR6.Encryption
 Public Class HprApi
     Inherits BaseAPI
     Public Const KEY = "<api-key-placeholder>"
