@@ -167,8 +167,11 @@ End Class
 ''' <summary>
 ''' The calculation reads its mortality tables through vmb.lade_heubecktafeln1998 and
 ''' lade_othertafeln (vma.2, BerechnungsAutomatisierung). The test makes a small Access file (a
-''' SQLite file for the Jet replacement) in the format of the Richttafel tables.
+''' SQLite file for the Jet replacement) in the format of the Richttafel tables. It sets the
+''' connections in GlobalVars, so it runs in the collection "GlobalVars", not beside other tests
+''' that set them.
 ''' </summary>
+<Collection("GlobalVars")>
 Public Class RichttafelTests
     Implements IDisposable
 
