@@ -16,6 +16,9 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly columnTypes As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
             {"SINGLE", "REAL"}, {"SMALLDATETIME", "DATETIME"}, {"COUNTER", "INTEGER"}, {"AUTOINCREMENT", "INTEGER"}}
 
+        Private ReadOnly keywords As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
+            "IN", "EXISTS", "FROM", "JOIN", "AND", "OR", "NOT", "WHERE", "ON", "AS", "UNION", "ALL", "ANY", "SOME", "SELECT"}
+
         Private registered As Boolean
 
         ''' <summary>
@@ -35,6 +38,8 @@ Namespace Global.System.Data.OleDb
             Dim depth As Integer = 0
             Dim concat As New Dictionary(Of Integer, Boolean)
             Dim lastWord As String = ""
+            Dim prevTok As String = ""
+            Dim wrapped As New Stack(Of Boolean)
             Dim i As Integer = 0
             While i < toks.Count
                 Dim t As String = toks(i)
@@ -48,8 +53,19 @@ Namespace Global.System.Data.OleDb
                     Case t = "("
                         depth += 1
                         concat(depth) = False
+                        ' count(SELECT ...): eine Unterabfrage als Argument braucht in SQLite eigene Klammern
+                        Dim wrap As Boolean = nextTok.ToUpperInvariant = "SELECT" AndAlso prevTok.Length > 0 AndAlso Char.IsLetter(prevTok(0)) AndAlso Not keywords.Contains(prevTok)
+                        wrapped.Push(wrap)
+                        If wrap Then t = "(("
                     Case t = ")"
                         depth -= 1
+                        If wrapped.Count > 0 AndAlso wrapped.Pop() Then t = "))"
+                    Case u = "ON" AndAlso words(0) = "DROP"
+                        ' DROP INDEX i ON t: in SQLite gehört der Index-Name der ganzen Datei
+                        Exit While
+                    Case u = "ALTER" AndAlso words(0) <> "ALTER"
+                        ' eine Spalte namens alter (BhtWerte)
+                        t = "[" & t & "]"
                     Case u = "TOP" AndAlso depth = 0 AndAlso (lastWord = "SELECT" OrElse lastWord = "DISTINCT") AndAlso IsNumeric(nextTok)
                         ' SELECT TOP n ... wird ... LIMIT n
                         limit = nextTok
@@ -68,6 +84,12 @@ Namespace Global.System.Data.OleDb
                     Case t = "&"
                         t = "||"
                         concat(depth) = True
+                    Case (t = "=" OrElse t = "<>") AndAlso nextTok.ToUpperInvariant = "TRUE" AndAlso words(0) <> "UPDATE"
+                        ' Ja/Nein-Felder halten bei Access nur -1 und 0: "= True" heißt "<> 0", so
+                        ' dass auch mit 1 gespeicherte Ja-Werte passen
+                        sb.Append(If(t = "=", "<>0", "=0"))
+                        i = nextIdx + 1
+                        Continue While
                     Case t = "<" OrElse t = ">" OrElse t = "=" OrElse t = "<=" OrElse t = ">=" OrElse t = "<>"
                         ' Access vergleicht einen mit & gebildeten Text mit einer Zahl als Zahl,
                         ' SQLite nach Typen (Zahl vor Text); die Zahl wird als Text gleicher Länge
@@ -95,6 +117,7 @@ Namespace Global.System.Data.OleDb
                         t = columnTypes(t)
                 End Select
                 If Char.IsLetter(t(0)) Then lastWord = u
+                If Not Char.IsWhiteSpace(t(0)) Then prevTok = toks(i)
                 sb.Append(t)
                 i += 1
             End While
@@ -213,47 +236,54 @@ Namespace Global.System.Data.OleDb
 
     End Module
 
-    <SqliteFunction(Name:="year", Arguments:=1, FuncType:=FunctionType.Scalar)>
-    Friend Class JetYear
+    ''' <summary>
+    ''' Eine Access-Funktion in SQLite: NULL ergibt NULL.
+    ''' </summary>
+    Friend MustInherit Class JetFunction
         Inherits SqliteFunction
+        Protected MustOverride Function jet(ByVal args() As Object) As Object
         Public Overrides Function Invoke(ByVal args() As Object) As Object
             If IsDBNull(args(0)) Then Return DBNull.Value
+            Return jet(args)
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="year", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    Friend Class JetYear
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return toDate(args(0)).Year
         End Function
     End Class
 
     <SqliteFunction(Name:="month", Arguments:=1, FuncType:=FunctionType.Scalar)>
     Friend Class JetMonth
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            If IsDBNull(args(0)) Then Return DBNull.Value
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return toDate(args(0)).Month
         End Function
     End Class
 
     <SqliteFunction(Name:="day", Arguments:=1, FuncType:=FunctionType.Scalar)>
     Friend Class JetDay
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            If IsDBNull(args(0)) Then Return DBNull.Value
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return toDate(args(0)).Day
         End Function
     End Class
 
     <SqliteFunction(Name:="jet_right", Arguments:=2, FuncType:=FunctionType.Scalar)>
     Friend Class JetRight
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            If IsDBNull(args(0)) Then Return DBNull.Value
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return Strings.Right(CStr(args(0)), CInt(args(1)))
         End Function
     End Class
 
     <SqliteFunction(Name:="len", Arguments:=1, FuncType:=FunctionType.Scalar)>
     Friend Class JetLen
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args() As Object) As Object
-            If IsDBNull(args(0)) Then Return DBNull.Value
+        Inherits JetFunction
+        Protected Overrides Function jet(ByVal args() As Object) As Object
             Return Len(CStr(args(0)))
         End Function
     End Class
