@@ -68,6 +68,13 @@ Public Class CrystalReportsViewerTests
     End Sub
 
     <Fact>
+    Public Sub Laufzeitpruefung_ueber_die_oeffentliche_Methode()
+        ' wie HPR6.ReportViewer.hasCurrentCRVersion: die erste öffentliche Methode des Namens
+        Dim pruefung = crv.GetType("CrystalReportsViewer.General").GetMethods().First(Function(m) m.Name = "hasCurrentVersionCR")
+        Assert.True(CBool(pruefung.Invoke(Nothing, Nothing)))
+    End Sub
+
+    <Fact>
     Public Sub Bericht_mit_Parametern_und_Daten_ohne_Formular_als_PDF()
         Dim db = Path.Combine(ordner, "bestand.hpr")
         Using con As New SqliteConnection("Data Source=" & db)

@@ -188,6 +188,18 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Eine Liste über die Position oder den Namen (ohne Groß-/Kleinschreibung).
+    ''' </summary>
+    Public Class BenannteListe(Of T)
+        Inherits List(Of T)
+        Default Public Overloads ReadOnly Property Item(name As String) As T
+            Get
+                Return Find(Function(x) String.Equals(CallByName(x, "Name", CallType.Get), name, StringComparison.OrdinalIgnoreCase))
+            End Get
+        End Property
+    End Class
+
     Public Class SummaryInfo
         Public Property ReportTitle As String = ""
         Public Property ReportSubject As String = ""
@@ -205,12 +217,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     ''' Die Tabellen eines Berichts, über die Position oder den Namen (ohne Groß-/Kleinschreibung).
     ''' </summary>
     Public Class Tables
-        Inherits List(Of Table)
-        Default Public Overloads ReadOnly Property Item(name As String) As Table
-            Get
-                Return Find(Function(t) String.Equals(t.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of Table)
     End Class
 
     ''' <summary>
@@ -269,21 +276,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class DatabaseFieldDefinitions
-        Inherits List(Of DatabaseFieldDefinition)
-        Default Public Overloads ReadOnly Property Item(name As String) As DatabaseFieldDefinition
-            Get
-                Return Find(Function(f) String.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of DatabaseFieldDefinition)
     End Class
 
     Public Class FormulaFieldDefinitions
-        Inherits List(Of FormulaFieldDefinition)
-        Default Public Overloads ReadOnly Property Item(name As String) As FormulaFieldDefinition
-            Get
-                Return Find(Function(f) String.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of FormulaFieldDefinition)
     End Class
 
     Public Class TableLink
@@ -347,12 +344,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class Sections
-        Inherits List(Of Section)
-        Default Public Overloads ReadOnly Property Item(name As String) As Section
-            Get
-                Return Find(Function(s) String.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of Section)
     End Class
 
     Public MustInherit Class ReportObject
@@ -386,21 +378,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class ReportObjects
-        Inherits List(Of ReportObject)
-        Default Public Overloads ReadOnly Property Item(name As String) As ReportObject
-            Get
-                Return Find(Function(o) String.Equals(o.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of ReportObject)
     End Class
 
     Public Class Subreports
-        Inherits List(Of ReportDocument)
-        Default Public Overloads ReadOnly Property Item(name As String) As ReportDocument
-            Get
-                Return Find(Function(r) String.Equals(r.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of ReportDocument)
     End Class
 
     Public Class DataSourceConnections
