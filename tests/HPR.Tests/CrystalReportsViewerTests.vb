@@ -2,6 +2,10 @@ Imports System.Reflection
 Imports Mono.Data.Sqlite
 Imports UglyToad.PdfPig
 
+' Die Berichtsbibliotheken speichern ihre My.Settings in dieselbe user.config des Testprozesses;
+' gleichzeitiges Speichern aus parallelen Testklassen zerstört sie.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' CrystalReportsViewer (001), so wie HPR6 es über spätes Binden aufruft (ReportViewer.vb): der
 ''' Berichtskatalog aus den Vorlagen und der Export eines Berichts als PDF ohne Formular.

@@ -77,7 +77,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
             End Get
         End Property
 
-        Public Overridable Sub Load(filename As String)
+        Public Sub Load(filename As String)
             If Not IO.File.Exists(filename) Then Throw New IO.FileNotFoundException("Die Berichtsdatei wurde nicht gefunden.", filename)
             Using s As IO.Stream = IO.File.OpenRead(filename)
                 Vorlage.lesen(Me, Xml.Linq.XElement.Load(s))
@@ -123,13 +123,8 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
         Public Sub SetDatabaseLogon(user As String, password As String)
             For Each t As Table In Database.Tables
-                t.LogOnInfo.ConnectionInfo.SetLogon(user, password)
-            Next
-        End Sub
-
-        Public Sub SetDatabaseLogon(user As String, password As String, server As String, database As String)
-            For Each t As Table In Me.Database.Tables
-                t.LogOnInfo.ConnectionInfo.SetConnection(server, database, user, password)
+                t.LogOnInfo.ConnectionInfo.UserID = user
+                t.LogOnInfo.ConnectionInfo.Password = password
             Next
         End Sub
 
@@ -167,7 +162,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     ''' <summary>
-    ''' Ein in ein Programm eingebetteter Bericht; die Vorlage ist eine Ressource seiner Assembly.
+    ''' Ein in ein Programm eingebetteter Bericht.
     ''' </summary>
     Public Class ReportClass
         Inherits ReportDocument
@@ -175,17 +170,6 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public Overridable Property ResourceName As String = ""
         Public Overridable Property NewGenerator As Boolean
         Public Overridable Property FullResourceName As String = ""
-
-        Public Overrides Sub Load(filename As String)
-            If IO.File.Exists(filename) OrElse FullResourceName = "" Then
-                MyBase.Load(filename)
-            Else
-                Using s As IO.Stream = Me.GetType().Assembly.GetManifestResourceStream(FullResourceName)
-                    If s Is Nothing Then Throw New IO.FileNotFoundException("Die Berichtsressource wurde nicht gefunden.", FullResourceName)
-                    Vorlage.lesen(Me, Xml.Linq.XElement.Load(s))
-                End Using
-            End If
-        End Sub
     End Class
 
     ''' <summary>
@@ -229,12 +213,6 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public ReadOnly Property Fields As New DatabaseFieldDefinitions
         Public Property LogOnInfo As New TableLogOnInfo
         Friend Property Data As DataTable
-
-        Public ReadOnly Property Location As String
-            Get
-                Return Name
-            End Get
-        End Property
 
         Public Sub ApplyLogOnInfo(logOnInfo As TableLogOnInfo)
             Me.LogOnInfo = logOnInfo

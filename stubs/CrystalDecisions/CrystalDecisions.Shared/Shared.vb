@@ -82,11 +82,6 @@ Namespace CrystalDecisions.Shared
             Dim p As NameValuePair2 = suchen(name)
             If p Is Nothing Then Add(New NameValuePair2(name, value)) Else p.Value = value
         End Sub
-
-        Public Function LookupValue(name As Object) As Object
-            Dim p As NameValuePair2 = suchen(name)
-            Return If(p Is Nothing, Nothing, p.Value)
-        End Function
     End Class
 
     Public Class DbConnectionAttributes
@@ -104,16 +99,6 @@ Namespace CrystalDecisions.Shared
         Public Property IntegratedSecurity As Boolean
         Public Property Type As ConnectionInfoType = ConnectionInfoType.CRQE
         Public Property Attributes As New DbConnectionAttributes
-
-        Public Sub SetConnection(server As String, database As String, user As String, password As String)
-            ServerName = server : DatabaseName = database : UserID = user : Me.Password = password
-        End Sub
-        Public Sub SetConnection(server As String, database As String, integratedSecurity As Boolean)
-            ServerName = server : DatabaseName = database : Me.IntegratedSecurity = integratedSecurity
-        End Sub
-        Public Sub SetLogon(user As String, password As String)
-            UserID = user : Me.Password = password
-        End Sub
     End Class
 
     Public Class TableLogOnInfo
@@ -145,7 +130,6 @@ Namespace CrystalDecisions.Shared
         Public Property Name As String Implements IParameterField.Name
         Public Property ParameterValueType As ParameterValueKind = ParameterValueKind.StringParameter
         Public Property CurrentValues As New ParameterValues Implements IParameterField.CurrentValues
-        Public Property PromptText As String = ""
 
         Public ReadOnly Property ParameterFieldName As String
             Get
@@ -176,7 +160,6 @@ Namespace CrystalDecisions.Shared
     End Class
 
     Public Class ExportOptions
-        Public Property ExportFormatType As ExportFormatType
     End Class
 
     Public Class RequestContext
