@@ -5,11 +5,11 @@
 Friend Module TechnRentnerZuVersorgungsempfaenger
 
     ''' <summary>
-    ''' Die Bundesländer in der Reihenfolge, in der die Berichte sie abfragen (Index 0 = Bund).
+    ''' Die Bundesländer in der Reihenfolge von HPR6 (PrConst.bundesLand): Index 0 der Bund, 14 leer.
     ''' </summary>
     Friend ReadOnly bundesLand() As String = {"Bund", "Baden-Württemberg", "Bayern", "Berlin", "Brandenburg", "Bremen", "Hamburg", "Hessen",
                                                  "Mecklenburg-Vorpommern", "Niedersachsen", "Nordrhein-Westfalen", "Rheinland-Pfalz", "Saarland",
-                                                 "Sachsen", "Sachsen-Anhalt", "Schleswig-Holstein", "Thüringen", "Thüringen"}
+                                                 "Sachsen", "", "Sachsen-Anhalt", "Schleswig-Holstein", "Thüringen"}
 
     ''' <summary>
     ''' Das Bundesland der Rechengrundlagen des Bestands; ohne Eintrag gilt der Bund.
