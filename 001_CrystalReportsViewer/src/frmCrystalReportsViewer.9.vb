@@ -55,7 +55,7 @@ Partial Public Class frmCrystalReportsViewer
             rPerson.PName = rPers("PName")
             rPerson.PNummer = rPers("PNummer")
             rPerson.MName = rPers("MName")
-            rPerson.PNummer = rPers("MNummer")
+            rPerson.MNummer = rPers("MNummer")
             ds.Person.Rows.Add(rPerson)
 
             vPerson = mds.DataTable("PersVek").DefaultView
