@@ -469,8 +469,8 @@ Public Module General
 
     ''' <summary>
     ''' glob_abogekuendigt must be set before calling, because several flags depend on it; glob_beamt
-    ''' comes from licence property 2 (Kommunal). A null or empty licence leaves all globals untouched. An exception part-way through
-    ''' leaves a mix of new and previous flags.
+    ''' comes from licence property 2 (Kommunal). A null or empty licence leaves all globals
+    ''' untouched. An exception part-way through leaves a mix of new and previous flags.
     ''' </summary>
     Friend Sub readLicenceProperties(ByVal licence As String)
 
