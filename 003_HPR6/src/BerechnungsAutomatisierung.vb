@@ -234,7 +234,7 @@ Module BerechnungsAutomatisierung
         End Try
     End Sub
 
-    Public Sub sendOutputData(pb As ToolStripProgressBar, icon As NotifyIcon, lblState As ToolStripLabel, users As String)
+    Public Sub sendOutputData(pb As ToolStripProgressBar, icon As NotifyIcon, lblState As ToolStripLabel, Optional users As String = "")
         Try
             CANCEL = False
             IS_CANCELLED = False
