@@ -209,10 +209,14 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Sub
 
         ''' <summary>
-        ''' Druckt die Zeilen mit den Drucker- und Seiteneinstellungen (auch in eine Datei, wenn die
-        ''' Einstellungen das verlangen).
+        ''' Druckt die Zeilen über das Drucksystem mit den Drucker- und Seiteneinstellungen; mit
+        ''' PrintToFile als PDF in PrintFileName.
         ''' </summary>
         Friend Sub drucken(z As List(Of String()), printerSettings As Drawing.Printing.PrinterSettings, pageSettings As Drawing.Printing.PageSettings)
+            If printerSettings.PrintToFile AndAlso printerSettings.PrintFileName <> "" Then
+                alsPdf(z, printerSettings.PrintFileName)
+                Return
+            End If
             Dim lines As List(Of String) = druckzeilen(z, 100)
             Dim next1 As Integer = 0
             Using pd As New Drawing.Printing.PrintDocument
