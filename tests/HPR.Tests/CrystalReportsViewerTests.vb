@@ -2,6 +2,10 @@ Imports System.Reflection
 Imports Mono.Data.Sqlite
 Imports UglyToad.PdfPig
 
+' Die Berichtsbibliotheken speichern ihre My.Settings in dieselbe user.config des Testprozesses;
+' gleichzeitiges Speichern aus parallelen Testklassen zerstört sie.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' CrystalReportsViewer (001), so wie HPR6 es über spätes Binden aufruft (ReportViewer.vb): der
 ''' Berichtskatalog aus den Vorlagen und der Export eines Berichts als PDF ohne Formular.
@@ -65,6 +69,13 @@ Public Class CrystalReportsViewerTests
         rpt(pfad, "Neuer", "Bestand")
         File.SetLastWriteTimeUtc(pfad, zeit.AddMinutes(1))
         Assert.Equal("Neuer", titel(True))
+    End Sub
+
+    <Fact>
+    Public Sub Laufzeitpruefung_ueber_die_oeffentliche_Methode()
+        ' wie HPR6.ReportViewer.hasCurrentCRVersion: die erste öffentliche Methode des Namens
+        Dim pruefung = crv.GetType("CrystalReportsViewer.General").GetMethods().First(Function(m) m.Name = "hasCurrentVersionCR")
+        Assert.True(CBool(pruefung.Invoke(Nothing, Nothing)))
     End Sub
 
     <Fact>

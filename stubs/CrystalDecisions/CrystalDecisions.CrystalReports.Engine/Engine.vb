@@ -77,7 +77,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
             End Get
         End Property
 
-        Public Overridable Sub Load(filename As String)
+        Public Sub Load(filename As String)
             If Not IO.File.Exists(filename) Then Throw New IO.FileNotFoundException("Die Berichtsdatei wurde nicht gefunden.", filename)
             Using s As IO.Stream = IO.File.OpenRead(filename)
                 Vorlage.lesen(Me, Xml.Linq.XElement.Load(s))
@@ -123,13 +123,8 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
         Public Sub SetDatabaseLogon(user As String, password As String)
             For Each t As Table In Database.Tables
-                t.LogOnInfo.ConnectionInfo.SetLogon(user, password)
-            Next
-        End Sub
-
-        Public Sub SetDatabaseLogon(user As String, password As String, server As String, database As String)
-            For Each t As Table In Me.Database.Tables
-                t.LogOnInfo.ConnectionInfo.SetConnection(server, database, user, password)
+                t.LogOnInfo.ConnectionInfo.UserID = user
+                t.LogOnInfo.ConnectionInfo.Password = password
             Next
         End Sub
 
@@ -167,7 +162,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     ''' <summary>
-    ''' Ein in ein Programm eingebetteter Bericht; die Vorlage ist eine Ressource seiner Assembly.
+    ''' Ein in ein Programm eingebetteter Bericht.
     ''' </summary>
     Public Class ReportClass
         Inherits ReportDocument
@@ -175,17 +170,18 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public Overridable Property ResourceName As String = ""
         Public Overridable Property NewGenerator As Boolean
         Public Overridable Property FullResourceName As String = ""
+    End Class
 
-        Public Overrides Sub Load(filename As String)
-            If IO.File.Exists(filename) OrElse FullResourceName = "" Then
-                MyBase.Load(filename)
-            Else
-                Using s As IO.Stream = Me.GetType().Assembly.GetManifestResourceStream(FullResourceName)
-                    If s Is Nothing Then Throw New IO.FileNotFoundException("Die Berichtsressource wurde nicht gefunden.", FullResourceName)
-                    Vorlage.lesen(Me, Xml.Linq.XElement.Load(s))
-                End Using
-            End If
-        End Sub
+    ''' <summary>
+    ''' Eine Liste über die Position oder den Namen (ohne Groß-/Kleinschreibung).
+    ''' </summary>
+    Public Class BenannteListe(Of T)
+        Inherits List(Of T)
+        Default Public Overloads ReadOnly Property Item(name As String) As T
+            Get
+                Return Find(Function(x) String.Equals(CallByName(x, "Name", CallType.Get), name, StringComparison.OrdinalIgnoreCase))
+            End Get
+        End Property
     End Class
 
     Public Class SummaryInfo
@@ -205,12 +201,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     ''' Die Tabellen eines Berichts, über die Position oder den Namen (ohne Groß-/Kleinschreibung).
     ''' </summary>
     Public Class Tables
-        Inherits List(Of Table)
-        Default Public Overloads ReadOnly Property Item(name As String) As Table
-            Get
-                Return Find(Function(t) String.Equals(t.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of Table)
     End Class
 
     ''' <summary>
@@ -222,12 +213,6 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public ReadOnly Property Fields As New DatabaseFieldDefinitions
         Public Property LogOnInfo As New TableLogOnInfo
         Friend Property Data As DataTable
-
-        Public ReadOnly Property Location As String
-            Get
-                Return Name
-            End Get
-        End Property
 
         Public Sub ApplyLogOnInfo(logOnInfo As TableLogOnInfo)
             Me.LogOnInfo = logOnInfo
@@ -269,21 +254,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class DatabaseFieldDefinitions
-        Inherits List(Of DatabaseFieldDefinition)
-        Default Public Overloads ReadOnly Property Item(name As String) As DatabaseFieldDefinition
-            Get
-                Return Find(Function(f) String.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of DatabaseFieldDefinition)
     End Class
 
     Public Class FormulaFieldDefinitions
-        Inherits List(Of FormulaFieldDefinition)
-        Default Public Overloads ReadOnly Property Item(name As String) As FormulaFieldDefinition
-            Get
-                Return Find(Function(f) String.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of FormulaFieldDefinition)
     End Class
 
     Public Class TableLink
@@ -347,12 +322,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class Sections
-        Inherits List(Of Section)
-        Default Public Overloads ReadOnly Property Item(name As String) As Section
-            Get
-                Return Find(Function(s) String.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of Section)
     End Class
 
     Public MustInherit Class ReportObject
@@ -386,21 +356,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class ReportObjects
-        Inherits List(Of ReportObject)
-        Default Public Overloads ReadOnly Property Item(name As String) As ReportObject
-            Get
-                Return Find(Function(o) String.Equals(o.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of ReportObject)
     End Class
 
     Public Class Subreports
-        Inherits List(Of ReportDocument)
-        Default Public Overloads ReadOnly Property Item(name As String) As ReportDocument
-            Get
-                Return Find(Function(r) String.Equals(r.Name, name, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
+        Inherits BenannteListe(Of ReportDocument)
     End Class
 
     Public Class DataSourceConnections
