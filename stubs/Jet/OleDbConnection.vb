@@ -71,9 +71,10 @@ Namespace Global.System.Data.OleDb
                 If getKey("Extended Properties").StartsWith("Excel", StringComparison.OrdinalIgnoreCase) Then
                     Excel = New JetExcel(file, Not getKey("Extended Properties").ToUpper.Replace(" ", "").Contains("HDR=NO"))
                 Else
-                    ' Jet legt keine Datei an: eine fehlende Datenbank ist ein Fehler.
+                    ' Jet legt keine Datei an: eine fehlende Datenbank ist ein Fehler. Wie bei OLE DB
+                    ' bleiben geschlossene Verbindungen im Pool (ReleaseObjectPool gibt sie frei).
                     JetSql.registerFunctions()
-                    Sqlite = New SqliteConnection("Data Source=" & file & ";FailIfMissing=True")
+                    Sqlite = New SqliteConnection("Data Source=" & file & ";FailIfMissing=True;Pooling=True")
                     Sqlite.Open()
                     ' Access setzt die Beziehungen der Datei durch (ON DELETE CASCADE), SQLite nur auf Wunsch
                     Using cmd As New SqliteCommand("PRAGMA foreign_keys = ON", Sqlite)
@@ -90,8 +91,13 @@ Namespace Global.System.Data.OleDb
         ''' Der Pfad mit der Schreibweise der Dateien auf der Platte: Windows-Pfade kümmern sich nicht
         ''' um Groß- und Kleinschreibung, und SQLite öffnet die Datei ohne MONO_IOMAP.
         ''' </summary>
+        Private Shared ReadOnly realPaths As New Dictionary(Of String, String)
+
         Private Shared Function realPath(ByVal p As String) As String
             Dim full As String = IO.Path.GetFullPath(p)
+            SyncLock realPaths
+                If realPaths.ContainsKey(full) Then Return realPaths(full)
+            End SyncLock
             Dim parent As String = IO.Path.GetDirectoryName(full)
             If parent Is Nothing Then Return full
             parent = realPath(parent)
@@ -100,7 +106,12 @@ Namespace Global.System.Data.OleDb
                 Dim entries As String() = IO.Directory.GetFileSystemEntries(parent)
                 Dim hit As String = If(entries.FirstOrDefault(Function(e) IO.Path.GetFileName(e) = name),
                                        entries.FirstOrDefault(Function(e) String.Equals(IO.Path.GetFileName(e), name, StringComparison.OrdinalIgnoreCase)))
-                If hit IsNot Nothing Then Return hit
+                If hit IsNot Nothing Then
+                    SyncLock realPaths
+                        realPaths(full) = hit
+                    End SyncLock
+                    Return hit
+                End If
             End If
             Return IO.Path.Combine(parent, name)
         End Function
