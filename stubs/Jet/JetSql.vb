@@ -192,11 +192,11 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>
-        ''' Ein Datum als Text, wie es in den SQLite-Dateien steht: yyyy-MM-dd, mit Uhrzeit
-        ''' yyyy-MM-dd HH:mm:ss. So sind gleiche Tage gleicher Text, und Text ordnet wie Datum.
+        ''' Ein Datum als Text, wie es in den SQLite-Dateien steht (so schreibt auch Mono.Data.Sqlite):
+        ''' yyyy-MM-dd HH:mm:ss. Gleiche Zeitpunkte sind gleicher Text, und Text ordnet wie Datum.
         ''' </summary>
         Friend Function dateText(ByVal d As Date) As String
-            Return d.ToString(If(d.TimeOfDay = TimeSpan.Zero, "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss"), CultureInfo.InvariantCulture)
+            Return d.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
         End Function
 
         ''' <summary>
