@@ -19,6 +19,8 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly keywords As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
             "IN", "EXISTS", "FROM", "JOIN", "AND", "OR", "NOT", "WHERE", "ON", "AS", "UNION", "ALL", "ANY", "SOME", "SELECT"}
 
+        Private ReadOnly comparisons As New HashSet(Of String) From {"=", "<>", "<", ">", "<=", ">="}
+
         Private registered As Boolean
 
         ''' <summary>
@@ -116,6 +118,8 @@ Namespace Global.System.Data.OleDb
                     Case isDDL AndAlso columnTypes.ContainsKey(t)
                         t = columnTypes(t)
                 End Select
+                ' Access vergleicht Text ohne Rücksicht auf Groß- und Kleinschreibung
+                If (t(0) = "'"c OrElse t = "?") AndAlso comparisons.Contains(prevTok) Then t &= " COLLATE NOCASE"
                 If Char.IsLetter(t(0)) Then lastWord = u
                 If Not Char.IsWhiteSpace(t(0)) Then prevTok = toks(i)
                 sb.Append(t)

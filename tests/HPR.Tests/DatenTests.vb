@@ -103,6 +103,8 @@ Public Class DatenTests
         Dim mds As New clsMultiDS("Select * from Person", "Person", conn)
         Assert.Equal(42L, mds.GetNextSequence("Person"))
         Assert.Equal(43L, mds.GetNextSeqAccess("Person", False))
+        ' Access vergleicht Text ohne Rücksicht auf die Schreibweise: dieselbe Folge
+        Assert.Equal(44L, mds.GetNextSeqAccess("person", False))
     End Sub
 
     <Fact>
