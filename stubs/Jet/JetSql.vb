@@ -19,6 +19,8 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly keywords As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
             "IN", "EXISTS", "FROM", "JOIN", "AND", "OR", "NOT", "WHERE", "ON", "AS", "UNION", "ALL", "ANY", "SOME", "SELECT"}
 
+        Private ReadOnly comparisons As New HashSet(Of String) From {"=", "<>", "<", ">", "<=", ">="}
+
         Private registered As Boolean
 
         ''' <summary>
@@ -116,6 +118,8 @@ Namespace Global.System.Data.OleDb
                     Case isDDL AndAlso columnTypes.ContainsKey(t)
                         t = columnTypes(t)
                 End Select
+                ' Access vergleicht Text ohne Rücksicht auf Groß- und Kleinschreibung
+                If (t(0) = "'"c OrElse t = "?") AndAlso comparisons.Contains(prevTok) Then t &= " COLLATE NOCASE"
                 If Char.IsLetter(t(0)) Then lastWord = u
                 If Not Char.IsWhiteSpace(t(0)) Then prevTok = toks(i)
                 sb.Append(t)
@@ -192,11 +196,11 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>
-        ''' Ein Datum als Text, wie es in den SQLite-Dateien steht: yyyy-MM-dd, mit Uhrzeit
-        ''' yyyy-MM-dd HH:mm:ss. So sind gleiche Tage gleicher Text, und Text ordnet wie Datum.
+        ''' Ein Datum als Text, wie es in den SQLite-Dateien steht (so schreibt auch Mono.Data.Sqlite):
+        ''' yyyy-MM-dd HH:mm:ss. Gleiche Zeitpunkte sind gleicher Text, und Text ordnet wie Datum.
         ''' </summary>
         Friend Function dateText(ByVal d As Date) As String
-            Return d.ToString(If(d.TimeOfDay = TimeSpan.Zero, "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss"), CultureInfo.InvariantCulture)
+            Return d.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
         End Function
 
         ''' <summary>
