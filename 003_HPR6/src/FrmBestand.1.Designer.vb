@@ -2149,7 +2149,6 @@ Partial Friend Class FrmBestand
         Me.Panel20.Controls.Add(Me.optDefMandant)
         Me.Panel20.Controls.Add(Me.cmdRgReportGuta)
         Me.Panel20.Controls.Add(Me.txtEmailAdresse)
-        Me.Panel20.Controls.Add(Me.rbCrystalReports)
         Me.Panel20.Controls.Add(Me.rbFastReports)
         Me.Panel20.Controls.Add(Me.chkNurRelevanteBerichte)
         Me.Panel20.Controls.Add(Me.chkAnoZusatz)
@@ -3571,14 +3570,14 @@ Partial Friend Class FrmBestand
         'txtKuerzfaktor
         '
         Me.txtKuerzfaktor.Name = "txtKuerzfaktor"
-        Me.txtKuerzfaktor.Location = New System.Drawing.Point(576, 210)
+        Me.txtKuerzfaktor.Location = New System.Drawing.Point(8, 8)
         Me.txtKuerzfaktor.Size = New System.Drawing.Size(120, 20)
         '
         'optKuerzNichtErrechnen
         '
         Me.optKuerzNichtErrechnen.Name = "optKuerzNichtErrechnen"
         Me.optKuerzNichtErrechnen.Text = "Kuerz Nicht Errechnen"
-        Me.optKuerzNichtErrechnen.Location = New System.Drawing.Point(8, 236)
+        Me.optKuerzNichtErrechnen.Location = New System.Drawing.Point(134, 8)
         Me.optKuerzNichtErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'grdJubi
@@ -4885,7 +4884,7 @@ Partial Friend Class FrmBestand
         'pnlMandantInfo
         '
         Me.pnlMandantInfo.Name = "pnlMandantInfo"
-        Me.pnlMandantInfo.Location = New System.Drawing.Point(214, 236)
+        Me.pnlMandantInfo.Location = New System.Drawing.Point(576, 210)
         Me.pnlMandantInfo.Size = New System.Drawing.Size(166, 45)
         Me.pnlMandantInfo.AutoScroll = True
         Me.pnlMandantInfo.Controls.Add(Me.lblMandantInfo)
@@ -5796,7 +5795,7 @@ Partial Friend Class FrmBestand
         'pnlContent
         '
         Me.pnlContent.Name = "pnlContent"
-        Me.pnlContent.Location = New System.Drawing.Point(386, 236)
+        Me.pnlContent.Location = New System.Drawing.Point(748, 210)
         Me.pnlContent.Size = New System.Drawing.Size(108, 30)
         Me.pnlContent.AutoScroll = True
         '
@@ -5833,7 +5832,7 @@ Partial Friend Class FrmBestand
         'pnlLicence
         '
         Me.pnlLicence.Name = "pnlLicence"
-        Me.pnlLicence.Location = New System.Drawing.Point(500, 236)
+        Me.pnlLicence.Location = New System.Drawing.Point(8, 261)
         Me.pnlLicence.Size = New System.Drawing.Size(108, 30)
         Me.pnlLicence.AutoScroll = True
         '
@@ -5874,7 +5873,7 @@ Partial Friend Class FrmBestand
         'pnlKennwortEingabe
         '
         Me.pnlKennwortEingabe.Name = "pnlKennwortEingabe"
-        Me.pnlKennwortEingabe.Location = New System.Drawing.Point(614, 236)
+        Me.pnlKennwortEingabe.Location = New System.Drawing.Point(122, 261)
         Me.pnlKennwortEingabe.Size = New System.Drawing.Size(108, 30)
         Me.pnlKennwortEingabe.AutoScroll = True
         '
@@ -5902,14 +5901,14 @@ Partial Friend Class FrmBestand
         '
         Me.btnKennwortEingabeAbbruch.Name = "btnKennwortEingabeAbbruch"
         Me.btnKennwortEingabeAbbruch.Text = "Kennwort Eingabe Abbruch"
-        Me.btnKennwortEingabeAbbruch.Location = New System.Drawing.Point(728, 236)
+        Me.btnKennwortEingabeAbbruch.Location = New System.Drawing.Point(236, 261)
         Me.btnKennwortEingabeAbbruch.Size = New System.Drawing.Size(120, 25)
         '
         'btnKennwortEingabeOk
         '
         Me.btnKennwortEingabeOk.Name = "btnKennwortEingabeOk"
         Me.btnKennwortEingabeOk.Text = "Kennwort Eingabe Ok"
-        Me.btnKennwortEingabeOk.Location = New System.Drawing.Point(8, 287)
+        Me.btnKennwortEingabeOk.Location = New System.Drawing.Point(362, 261)
         Me.btnKennwortEingabeOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblKennwortEingabeDBKennwortDesc
@@ -5923,7 +5922,7 @@ Partial Friend Class FrmBestand
         'pnlDatenBankFehler
         '
         Me.pnlDatenBankFehler.Name = "pnlDatenBankFehler"
-        Me.pnlDatenBankFehler.Location = New System.Drawing.Point(134, 287)
+        Me.pnlDatenBankFehler.Location = New System.Drawing.Point(488, 261)
         Me.pnlDatenBankFehler.Size = New System.Drawing.Size(108, 30)
         Me.pnlDatenBankFehler.AutoScroll = True
         '
@@ -6011,7 +6010,7 @@ Partial Friend Class FrmBestand
         'pnlKennwortVerwaltung
         '
         Me.pnlKennwortVerwaltung.Name = "pnlKennwortVerwaltung"
-        Me.pnlKennwortVerwaltung.Location = New System.Drawing.Point(248, 287)
+        Me.pnlKennwortVerwaltung.Location = New System.Drawing.Point(602, 261)
         Me.pnlKennwortVerwaltung.Size = New System.Drawing.Size(108, 30)
         Me.pnlKennwortVerwaltung.AutoScroll = True
         '
@@ -6027,21 +6026,21 @@ Partial Friend Class FrmBestand
         '
         Me.btnKennwortVerwaltungCancel.Name = "btnKennwortVerwaltungCancel"
         Me.btnKennwortVerwaltungCancel.Text = "Kennwort Verwaltung Cancel"
-        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(362, 287)
+        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(716, 261)
         Me.btnKennwortVerwaltungCancel.Size = New System.Drawing.Size(120, 25)
         '
         'btnKennwortVerwaltungOk
         '
         Me.btnKennwortVerwaltungOk.Name = "btnKennwortVerwaltungOk"
         Me.btnKennwortVerwaltungOk.Text = "Kennwort Verwaltung Ok"
-        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(488, 287)
+        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(8, 297)
         Me.btnKennwortVerwaltungOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblNeuesKennwort
         '
         Me.lblNeuesKennwort.Name = "lblNeuesKennwort"
         Me.lblNeuesKennwort.Text = "Neues Kennwort"
-        Me.lblNeuesKennwort.Location = New System.Drawing.Point(614, 287)
+        Me.lblNeuesKennwort.Location = New System.Drawing.Point(134, 297)
         Me.lblNeuesKennwort.Size = New System.Drawing.Size(150, 17)
         Me.lblNeuesKennwort.AutoSize = False
         '
@@ -6072,14 +6071,14 @@ Partial Friend Class FrmBestand
         'pnlOptionen
         '
         Me.pnlOptionen.Name = "pnlOptionen"
-        Me.pnlOptionen.Location = New System.Drawing.Point(770, 287)
+        Me.pnlOptionen.Location = New System.Drawing.Point(290, 297)
         Me.pnlOptionen.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionen.AutoScroll = True
         '
         'Panel16
         '
         Me.Panel16.Name = "Panel16"
-        Me.Panel16.Location = New System.Drawing.Point(8, 323)
+        Me.Panel16.Location = New System.Drawing.Point(404, 297)
         Me.Panel16.Size = New System.Drawing.Size(108, 30)
         Me.Panel16.AutoScroll = True
         '
@@ -6087,7 +6086,7 @@ Partial Friend Class FrmBestand
         '
         Me.fbAlterImportExport.Name = "fbAlterImportExport"
         Me.fbAlterImportExport.Text = "fb Alter Import Export"
-        Me.fbAlterImportExport.Location = New System.Drawing.Point(122, 323)
+        Me.fbAlterImportExport.Location = New System.Drawing.Point(518, 297)
         Me.fbAlterImportExport.Size = New System.Drawing.Size(200, 20)
         '
         'rbNeuerImportExport
@@ -6100,7 +6099,7 @@ Partial Friend Class FrmBestand
         'Panel15
         '
         Me.Panel15.Name = "Panel15"
-        Me.Panel15.Location = New System.Drawing.Point(328, 323)
+        Me.Panel15.Location = New System.Drawing.Point(724, 297)
         Me.Panel15.Size = New System.Drawing.Size(108, 30)
         Me.Panel15.AutoScroll = True
         '
@@ -6134,29 +6133,30 @@ Partial Friend Class FrmBestand
         'Panel14
         '
         Me.Panel14.Name = "Panel14"
-        Me.Panel14.Location = New System.Drawing.Point(442, 323)
-        Me.Panel14.Size = New System.Drawing.Size(108, 30)
+        Me.Panel14.Location = New System.Drawing.Point(8, 333)
+        Me.Panel14.Size = New System.Drawing.Size(216, 48)
         Me.Panel14.AutoScroll = True
+        Me.Panel14.Controls.Add(Me.rbCrystalReports)
         '
         'rbCrystalReports
         '
         Me.rbCrystalReports.Name = "rbCrystalReports"
         Me.rbCrystalReports.Text = "Crystal Reports"
-        Me.rbCrystalReports.Location = New System.Drawing.Point(260, 114)
+        Me.rbCrystalReports.Location = New System.Drawing.Point(8, 8)
         Me.rbCrystalReports.Size = New System.Drawing.Size(200, 20)
         '
         'rbFastReports
         '
         Me.rbFastReports.Name = "rbFastReports"
         Me.rbFastReports.Text = "Fast Reports"
-        Me.rbFastReports.Location = New System.Drawing.Point(466, 114)
+        Me.rbFastReports.Location = New System.Drawing.Point(260, 114)
         Me.rbFastReports.Size = New System.Drawing.Size(200, 20)
         '
         'chkNurRelevanteBerichte
         '
         Me.chkNurRelevanteBerichte.Name = "chkNurRelevanteBerichte"
         Me.chkNurRelevanteBerichte.Text = "Nur Relevante Berichte"
-        Me.chkNurRelevanteBerichte.Location = New System.Drawing.Point(672, 114)
+        Me.chkNurRelevanteBerichte.Location = New System.Drawing.Point(466, 114)
         Me.chkNurRelevanteBerichte.Size = New System.Drawing.Size(200, 20)
         '
         'chkRGFlukJubi
@@ -6228,8 +6228,6 @@ Partial Friend Class FrmBestand
         Me.tabPerson.Controls.Add(Me.lblBAZWahl)
         Me.tabPerson.Controls.Add(Me.chkIsBeamterAufZeit)
         Me.tabPerson.Controls.Add(Me.chkAbgangAusBv)
-        Me.tabPerson.Controls.Add(Me.txtKuerzfaktor)
-        Me.tabPerson.Controls.Add(Me.optKuerzNichtErrechnen)
         Me.tabPerson.Controls.Add(Me.pnlMandantInfo)
         Me.tabPerson.Controls.Add(Me.pnlContent)
         Me.tabPerson.Controls.Add(Me.pnlLicence)
@@ -6468,7 +6466,7 @@ Partial Friend Class FrmBestand
         '
         Me.optRgfGehaltNichtErrechnen.Name = "optRgfGehaltNichtErrechnen"
         Me.optRgfGehaltNichtErrechnen.Text = "Rgf Gehalt Nicht Errechnen"
-        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(556, 323)
+        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(230, 333)
         Me.optRgfGehaltNichtErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'grpVersorgungsLeistungen
@@ -6476,7 +6474,7 @@ Partial Friend Class FrmBestand
         Me.grpVersorgungsLeistungen.Name = "grpVersorgungsLeistungen"
         Me.grpVersorgungsLeistungen.Text = "Versorgungs Leistungen"
         Me.grpVersorgungsLeistungen.Location = New System.Drawing.Point(8, 8)
-        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(900, 1567)
+        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(900, 1518)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.grpBezuegeBeamte)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblRechnerisch)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblZulage)
@@ -6489,19 +6487,8 @@ Partial Friend Class FrmBestand
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWUnverfallbar)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWWRente)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWWZinsaufwand)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWNach2)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWDatVO)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWDatBeginnRente)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWNach3)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWNach1)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label173)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label176)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label175)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label174)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label172)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label171)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label170)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label118)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblHrWertBeamte)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblBezArWert)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.Label136)
@@ -6513,28 +6500,28 @@ Partial Friend Class FrmBestand
         '
         Me.btnHinterbliebenenRente.Name = "btnHinterbliebenenRente"
         Me.btnHinterbliebenenRente.Text = "Hinterbliebenen Rente"
-        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 1581)
+        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 1532)
         Me.btnHinterbliebenenRente.Size = New System.Drawing.Size(120, 25)
         '
         'btnInvalidenRente
         '
         Me.btnInvalidenRente.Name = "btnInvalidenRente"
         Me.btnInvalidenRente.Text = "Invaliden Rente"
-        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 1581)
+        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 1532)
         Me.btnInvalidenRente.Size = New System.Drawing.Size(120, 25)
         '
         'chkNurAktiver
         '
         Me.chkNurAktiver.Name = "chkNurAktiver"
         Me.chkNurAktiver.Text = "Nur Aktiver"
-        Me.chkNurAktiver.Location = New System.Drawing.Point(8, 359)
+        Me.chkNurAktiver.Location = New System.Drawing.Point(436, 333)
         Me.chkNurAktiver.Size = New System.Drawing.Size(200, 20)
         '
         'grpErgebnis
         '
         Me.grpErgebnis.Name = "grpErgebnis"
         Me.grpErgebnis.Text = "Ergebnis"
-        Me.grpErgebnis.Location = New System.Drawing.Point(8, 385)
+        Me.grpErgebnis.Location = New System.Drawing.Point(8, 387)
         Me.grpErgebnis.Size = New System.Drawing.Size(840, 95)
         Me.grpErgebnis.Controls.Add(Me.lblStatus)
         Me.grpErgebnis.Controls.Add(Me.cmbJubiAllgemein)
@@ -6553,7 +6540,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblErgebnisDatum.Name = "lblErgebnisDatum"
         Me.lblErgebnisDatum.Text = "Ergebnis Datum"
-        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 486)
+        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 488)
         Me.lblErgebnisDatum.Size = New System.Drawing.Size(150, 17)
         Me.lblErgebnisDatum.AutoSize = False
         '
@@ -6642,7 +6629,7 @@ Partial Friend Class FrmBestand
         'pnlImpACCSelect
         '
         Me.pnlImpACCSelect.Name = "pnlImpACCSelect"
-        Me.pnlImpACCSelect.Location = New System.Drawing.Point(8, 509)
+        Me.pnlImpACCSelect.Location = New System.Drawing.Point(8, 511)
         Me.pnlImpACCSelect.Size = New System.Drawing.Size(784, 74)
         Me.pnlImpACCSelect.AutoScroll = True
         Me.pnlImpACCSelect.Controls.Add(Me.optSelect)
@@ -6656,14 +6643,14 @@ Partial Friend Class FrmBestand
         '
         Me.chkImpUni.Name = "chkImpUni"
         Me.chkImpUni.Text = "Imp Uni"
-        Me.chkImpUni.Location = New System.Drawing.Point(8, 589)
+        Me.chkImpUni.Location = New System.Drawing.Point(8, 591)
         Me.chkImpUni.Size = New System.Drawing.Size(200, 20)
         '
         'chkImpRGRechengrundlagen
         '
         Me.chkImpRGRechengrundlagen.Name = "chkImpRGRechengrundlagen"
         Me.chkImpRGRechengrundlagen.Text = "Imp RGRechengrundlagen"
-        Me.chkImpRGRechengrundlagen.Location = New System.Drawing.Point(214, 589)
+        Me.chkImpRGRechengrundlagen.Location = New System.Drawing.Point(214, 591)
         Me.chkImpRGRechengrundlagen.Size = New System.Drawing.Size(200, 20)
         '
         'optSelect
@@ -6718,28 +6705,28 @@ Partial Friend Class FrmBestand
         'Panel10
         '
         Me.Panel10.Name = "Panel10"
-        Me.Panel10.Location = New System.Drawing.Point(420, 589)
+        Me.Panel10.Location = New System.Drawing.Point(420, 591)
         Me.Panel10.Size = New System.Drawing.Size(108, 30)
         Me.Panel10.AutoScroll = True
         '
         'Panel11
         '
         Me.Panel11.Name = "Panel11"
-        Me.Panel11.Location = New System.Drawing.Point(534, 589)
+        Me.Panel11.Location = New System.Drawing.Point(534, 591)
         Me.Panel11.Size = New System.Drawing.Size(108, 30)
         Me.Panel11.AutoScroll = True
         '
         'Panel17
         '
         Me.Panel17.Name = "Panel17"
-        Me.Panel17.Location = New System.Drawing.Point(648, 589)
+        Me.Panel17.Location = New System.Drawing.Point(648, 591)
         Me.Panel17.Size = New System.Drawing.Size(108, 30)
         Me.Panel17.AutoScroll = True
         '
         'Panel19
         '
         Me.Panel19.Name = "Panel19"
-        Me.Panel19.Location = New System.Drawing.Point(762, 589)
+        Me.Panel19.Location = New System.Drawing.Point(762, 591)
         Me.Panel19.Size = New System.Drawing.Size(108, 30)
         Me.Panel19.AutoScroll = True
         '
@@ -6837,7 +6824,7 @@ Partial Friend Class FrmBestand
         Me.grpDynVektoren.Name = "grpDynVektoren"
         Me.grpDynVektoren.Text = "Dyn Vektoren"
         Me.grpDynVektoren.Location = New System.Drawing.Point(8, 8)
-        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 1761)
+        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 1712)
         Me.grpDynVektoren.Controls.Add(Me.grpVersorgungsLeistungen)
         Me.grpDynVektoren.Controls.Add(Me.btnHinterbliebenenRente)
         Me.grpDynVektoren.Controls.Add(Me.btnInvalidenRente)
@@ -6846,7 +6833,7 @@ Partial Friend Class FrmBestand
         'grdVektoren
         '
         Me.grdVektoren.Name = "grdVektoren"
-        Me.grdVektoren.Location = New System.Drawing.Point(260, 1581)
+        Me.grdVektoren.Location = New System.Drawing.Point(260, 1532)
         Me.grdVektoren.Size = New System.Drawing.Size(560, 160)
         Me.grdVektoren.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn8, Me.cJubiUrlaubstage, Me.DataGridViewTextBoxColumn9, Me.DataGridViewTextBoxColumn10, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4, Me.cJubiJahr, Me.cUrlaubstage, Me.cJubiBetrag, Me.cJubiZins})
         '
@@ -6864,7 +6851,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label203.Name = "Label203"
         Me.Label203.Text = ""
-        Me.Label203.Location = New System.Drawing.Point(8, 625)
+        Me.Label203.Location = New System.Drawing.Point(8, 627)
         Me.Label203.Size = New System.Drawing.Size(150, 17)
         Me.Label203.AutoSize = False
         '
@@ -6872,7 +6859,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label73.Name = "Label73"
         Me.Label73.Text = ""
-        Me.Label73.Location = New System.Drawing.Point(164, 625)
+        Me.Label73.Location = New System.Drawing.Point(164, 627)
         Me.Label73.Size = New System.Drawing.Size(150, 17)
         Me.Label73.AutoSize = False
         '
@@ -6920,6 +6907,8 @@ Partial Friend Class FrmBestand
         Me.tabTeilzeit.Name = "tabTeilzeit"
         Me.tabTeilzeit.Text = "Teilzeit"
         Me.tabTeilzeit.AutoScroll = True
+        Me.tabTeilzeit.Controls.Add(Me.txtKuerzfaktor)
+        Me.tabTeilzeit.Controls.Add(Me.optKuerzNichtErrechnen)
         '
         'DataGridViewTextBoxColumn3
         '
@@ -7097,6 +7086,17 @@ Partial Friend Class FrmBestand
         Me.tabVerteilung.Controls.Add(Me.txtPersonZusatzInfo1)
         Me.tabVerteilung.Controls.Add(Me.lblPersonEditMeldung)
         Me.tabVerteilung.Controls.Add(Me.lblAendDatum)
+        Me.tabVerteilung.Controls.Add(Me.txtVDWNach2)
+        Me.tabVerteilung.Controls.Add(Me.txtVDWNach3)
+        Me.tabVerteilung.Controls.Add(Me.txtVDWNach1)
+        Me.tabVerteilung.Controls.Add(Me.Label173)
+        Me.tabVerteilung.Controls.Add(Me.Label176)
+        Me.tabVerteilung.Controls.Add(Me.Label175)
+        Me.tabVerteilung.Controls.Add(Me.Label174)
+        Me.tabVerteilung.Controls.Add(Me.Label172)
+        Me.tabVerteilung.Controls.Add(Me.Label171)
+        Me.tabVerteilung.Controls.Add(Me.Label170)
+        Me.tabVerteilung.Controls.Add(Me.Label118)
         Me.tabVerteilung.Controls.Add(Me.txtZinsHerkunft)
         Me.tabVerteilung.Controls.Add(Me.lblBeteiligungsfaktor)
         Me.tabVerteilung.Controls.Add(Me.txtArStg)
@@ -7190,38 +7190,38 @@ Partial Friend Class FrmBestand
         'txtVDWNach2
         '
         Me.txtVDWNach2.Name = "txtVDWNach2"
-        Me.txtVDWNach2.Location = New System.Drawing.Point(752, 1414)
+        Me.txtVDWNach2.Location = New System.Drawing.Point(572, 8)
         Me.txtVDWNach2.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWDatVO
         '
         Me.txtVDWDatVO.Name = "txtVDWDatVO"
-        Me.txtVDWDatVO.Location = New System.Drawing.Point(8, 1450)
+        Me.txtVDWDatVO.Location = New System.Drawing.Point(752, 1414)
         Me.txtVDWDatVO.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWDatBeginnRente
         '
         Me.txtVDWDatBeginnRente.Name = "txtVDWDatBeginnRente"
-        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(134, 1450)
+        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(8, 1450)
         Me.txtVDWDatBeginnRente.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWNach3
         '
         Me.txtVDWNach3.Name = "txtVDWNach3"
-        Me.txtVDWNach3.Location = New System.Drawing.Point(260, 1450)
+        Me.txtVDWNach3.Location = New System.Drawing.Point(698, 8)
         Me.txtVDWNach3.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWNach1
         '
         Me.txtVDWNach1.Name = "txtVDWNach1"
-        Me.txtVDWNach1.Location = New System.Drawing.Point(386, 1450)
+        Me.txtVDWNach1.Location = New System.Drawing.Point(8, 34)
         Me.txtVDWNach1.Size = New System.Drawing.Size(120, 20)
         '
         'Label173
         '
         Me.Label173.Name = "Label173"
         Me.Label173.Text = ""
-        Me.Label173.Location = New System.Drawing.Point(512, 1450)
+        Me.Label173.Location = New System.Drawing.Point(134, 34)
         Me.Label173.Size = New System.Drawing.Size(150, 17)
         Me.Label173.AutoSize = False
         '
@@ -7229,7 +7229,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label176.Name = "Label176"
         Me.Label176.Text = ""
-        Me.Label176.Location = New System.Drawing.Point(668, 1450)
+        Me.Label176.Location = New System.Drawing.Point(290, 34)
         Me.Label176.Size = New System.Drawing.Size(150, 17)
         Me.Label176.AutoSize = False
         '
@@ -7237,7 +7237,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label175.Name = "Label175"
         Me.Label175.Text = ""
-        Me.Label175.Location = New System.Drawing.Point(8, 1476)
+        Me.Label175.Location = New System.Drawing.Point(446, 34)
         Me.Label175.Size = New System.Drawing.Size(150, 17)
         Me.Label175.AutoSize = False
         '
@@ -7245,7 +7245,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label174.Name = "Label174"
         Me.Label174.Text = ""
-        Me.Label174.Location = New System.Drawing.Point(164, 1476)
+        Me.Label174.Location = New System.Drawing.Point(602, 34)
         Me.Label174.Size = New System.Drawing.Size(150, 17)
         Me.Label174.AutoSize = False
         '
@@ -7253,7 +7253,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label172.Name = "Label172"
         Me.Label172.Text = ""
-        Me.Label172.Location = New System.Drawing.Point(320, 1476)
+        Me.Label172.Location = New System.Drawing.Point(8, 60)
         Me.Label172.Size = New System.Drawing.Size(150, 17)
         Me.Label172.AutoSize = False
         '
@@ -7261,7 +7261,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label171.Name = "Label171"
         Me.Label171.Text = ""
-        Me.Label171.Location = New System.Drawing.Point(476, 1476)
+        Me.Label171.Location = New System.Drawing.Point(164, 60)
         Me.Label171.Size = New System.Drawing.Size(150, 17)
         Me.Label171.AutoSize = False
         '
@@ -7269,7 +7269,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label170.Name = "Label170"
         Me.Label170.Text = ""
-        Me.Label170.Location = New System.Drawing.Point(632, 1476)
+        Me.Label170.Location = New System.Drawing.Point(320, 60)
         Me.Label170.Size = New System.Drawing.Size(150, 17)
         Me.Label170.AutoSize = False
         '
@@ -7277,7 +7277,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label118.Name = "Label118"
         Me.Label118.Text = ""
-        Me.Label118.Location = New System.Drawing.Point(8, 1499)
+        Me.Label118.Location = New System.Drawing.Point(476, 60)
         Me.Label118.Size = New System.Drawing.Size(150, 17)
         Me.Label118.AutoSize = False
         '
@@ -7294,14 +7294,14 @@ Partial Friend Class FrmBestand
         'txtZinsHerkunft
         '
         Me.txtZinsHerkunft.Name = "txtZinsHerkunft"
-        Me.txtZinsHerkunft.Location = New System.Drawing.Point(572, 8)
+        Me.txtZinsHerkunft.Location = New System.Drawing.Point(632, 60)
         Me.txtZinsHerkunft.Size = New System.Drawing.Size(120, 20)
         '
         'lblBeteiligungsfaktor
         '
         Me.lblBeteiligungsfaktor.Name = "lblBeteiligungsfaktor"
         Me.lblBeteiligungsfaktor.Text = "Beteiligungsfaktor"
-        Me.lblBeteiligungsfaktor.Location = New System.Drawing.Point(698, 8)
+        Me.lblBeteiligungsfaktor.Location = New System.Drawing.Point(8, 86)
         Me.lblBeteiligungsfaktor.Size = New System.Drawing.Size(150, 17)
         Me.lblBeteiligungsfaktor.AutoSize = False
         '
@@ -7365,7 +7365,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblHrWertBeamte.Name = "lblHrWertBeamte"
         Me.lblHrWertBeamte.Text = "Hr Wert Beamte"
-        Me.lblHrWertBeamte.Location = New System.Drawing.Point(164, 1499)
+        Me.lblHrWertBeamte.Location = New System.Drawing.Point(134, 1450)
         Me.lblHrWertBeamte.Size = New System.Drawing.Size(150, 17)
         Me.lblHrWertBeamte.AutoSize = False
         '
@@ -7497,28 +7497,28 @@ Partial Friend Class FrmBestand
         'Panel18
         '
         Me.Panel18.Name = "Panel18"
-        Me.Panel18.Location = New System.Drawing.Point(320, 625)
+        Me.Panel18.Location = New System.Drawing.Point(320, 627)
         Me.Panel18.Size = New System.Drawing.Size(108, 30)
         Me.Panel18.AutoScroll = True
         '
         'Panel21
         '
         Me.Panel21.Name = "Panel21"
-        Me.Panel21.Location = New System.Drawing.Point(434, 625)
+        Me.Panel21.Location = New System.Drawing.Point(434, 627)
         Me.Panel21.Size = New System.Drawing.Size(108, 30)
         Me.Panel21.AutoScroll = True
         '
         'Panel22
         '
         Me.Panel22.Name = "Panel22"
-        Me.Panel22.Location = New System.Drawing.Point(548, 625)
+        Me.Panel22.Location = New System.Drawing.Point(548, 627)
         Me.Panel22.Size = New System.Drawing.Size(108, 30)
         Me.Panel22.AutoScroll = True
         '
         'Panel23
         '
         Me.Panel23.Name = "Panel23"
-        Me.Panel23.Location = New System.Drawing.Point(662, 625)
+        Me.Panel23.Location = New System.Drawing.Point(662, 627)
         Me.Panel23.Size = New System.Drawing.Size(108, 30)
         Me.Panel23.AutoScroll = True
         '
@@ -7526,7 +7526,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label208.Name = "Label208"
         Me.Label208.Text = ""
-        Me.Label208.Location = New System.Drawing.Point(8, 661)
+        Me.Label208.Location = New System.Drawing.Point(8, 663)
         Me.Label208.Size = New System.Drawing.Size(150, 17)
         Me.Label208.AutoSize = False
         '
@@ -7534,7 +7534,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBezArWert.Name = "lblBezArWert"
         Me.lblBezArWert.Text = "Bez Ar Wert"
-        Me.lblBezArWert.Location = New System.Drawing.Point(320, 1499)
+        Me.lblBezArWert.Location = New System.Drawing.Point(290, 1450)
         Me.lblBezArWert.Size = New System.Drawing.Size(150, 17)
         Me.lblBezArWert.AutoSize = False
         '
@@ -7542,7 +7542,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label136.Name = "Label136"
         Me.Label136.Text = ""
-        Me.Label136.Location = New System.Drawing.Point(476, 1499)
+        Me.Label136.Location = New System.Drawing.Point(446, 1450)
         Me.Label136.Size = New System.Drawing.Size(150, 17)
         Me.Label136.AutoSize = False
         '
@@ -7670,7 +7670,7 @@ Partial Friend Class FrmBestand
         'pnlAuto
         '
         Me.pnlAuto.Name = "pnlAuto"
-        Me.pnlAuto.Location = New System.Drawing.Point(8, 684)
+        Me.pnlAuto.Location = New System.Drawing.Point(8, 686)
         Me.pnlAuto.Size = New System.Drawing.Size(860, 49)
         Me.pnlAuto.AutoScroll = True
         Me.pnlAuto.Controls.Add(Me.chkEinstellungenUpdatesOnStart)
@@ -7683,7 +7683,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label209.Name = "Label209"
         Me.Label209.Text = ""
-        Me.Label209.Location = New System.Drawing.Point(8, 739)
+        Me.Label209.Location = New System.Drawing.Point(8, 741)
         Me.Label209.Size = New System.Drawing.Size(150, 17)
         Me.Label209.AutoSize = False
         '
@@ -7821,21 +7821,21 @@ Partial Friend Class FrmBestand
         '
         Me.chkAnoZusatz.Name = "chkAnoZusatz"
         Me.chkAnoZusatz.Text = "Ano Zusatz"
-        Me.chkAnoZusatz.Location = New System.Drawing.Point(8, 145)
+        Me.chkAnoZusatz.Location = New System.Drawing.Point(672, 114)
         Me.chkAnoZusatz.Size = New System.Drawing.Size(200, 20)
         '
         'chkAnoName
         '
         Me.chkAnoName.Name = "chkAnoName"
         Me.chkAnoName.Text = "Ano Name"
-        Me.chkAnoName.Location = New System.Drawing.Point(214, 145)
+        Me.chkAnoName.Location = New System.Drawing.Point(8, 145)
         Me.chkAnoName.Size = New System.Drawing.Size(200, 20)
         '
         'chkAnoPersNr
         '
         Me.chkAnoPersNr.Name = "chkAnoPersNr"
         Me.chkAnoPersNr.Text = "Ano Pers Nr"
-        Me.chkAnoPersNr.Location = New System.Drawing.Point(420, 145)
+        Me.chkAnoPersNr.Location = New System.Drawing.Point(214, 145)
         Me.chkAnoPersNr.Size = New System.Drawing.Size(200, 20)
         '
         'mnuUpdateRuntime
@@ -7847,47 +7847,47 @@ Partial Friend Class FrmBestand
         '
         Me.Button3.Name = "Button3"
         Me.Button3.Text = ""
-        Me.Button3.Location = New System.Drawing.Point(626, 145)
+        Me.Button3.Location = New System.Drawing.Point(420, 145)
         Me.Button3.Size = New System.Drawing.Size(120, 25)
         '
         'Button4
         '
         Me.Button4.Name = "Button4"
         Me.Button4.Text = ""
-        Me.Button4.Location = New System.Drawing.Point(752, 145)
+        Me.Button4.Location = New System.Drawing.Point(546, 145)
         Me.Button4.Size = New System.Drawing.Size(120, 25)
         '
         'TextBox2
         '
         Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Location = New System.Drawing.Point(8, 176)
+        Me.TextBox2.Location = New System.Drawing.Point(672, 145)
         Me.TextBox2.Size = New System.Drawing.Size(120, 20)
         '
         'Label1
         '
         Me.Label1.Name = "Label1"
         Me.Label1.Text = ""
-        Me.Label1.Location = New System.Drawing.Point(134, 176)
+        Me.Label1.Location = New System.Drawing.Point(8, 176)
         Me.Label1.Size = New System.Drawing.Size(150, 17)
         Me.Label1.AutoSize = False
         '
         'TextBox3
         '
         Me.TextBox3.Name = "TextBox3"
-        Me.TextBox3.Location = New System.Drawing.Point(290, 176)
+        Me.TextBox3.Location = New System.Drawing.Point(164, 176)
         Me.TextBox3.Size = New System.Drawing.Size(120, 20)
         '
         'TextBox4
         '
         Me.TextBox4.Name = "TextBox4"
-        Me.TextBox4.Location = New System.Drawing.Point(416, 176)
+        Me.TextBox4.Location = New System.Drawing.Point(290, 176)
         Me.TextBox4.Size = New System.Drawing.Size(120, 20)
         '
         'Label2
         '
         Me.Label2.Name = "Label2"
         Me.Label2.Text = ""
-        Me.Label2.Location = New System.Drawing.Point(542, 176)
+        Me.Label2.Location = New System.Drawing.Point(416, 176)
         Me.Label2.Size = New System.Drawing.Size(150, 17)
         Me.Label2.AutoSize = False
         '
@@ -7895,7 +7895,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label3.Name = "Label3"
         Me.Label3.Text = ""
-        Me.Label3.Location = New System.Drawing.Point(698, 176)
+        Me.Label3.Location = New System.Drawing.Point(572, 176)
         Me.Label3.Size = New System.Drawing.Size(150, 17)
         Me.Label3.AutoSize = False
         '
@@ -7903,7 +7903,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label4.Name = "Label4"
         Me.Label4.Text = ""
-        Me.Label4.Location = New System.Drawing.Point(8, 202)
+        Me.Label4.Location = New System.Drawing.Point(728, 176)
         Me.Label4.Size = New System.Drawing.Size(150, 17)
         Me.Label4.AutoSize = False
         '
@@ -7911,7 +7911,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label5.Name = "Label5"
         Me.Label5.Text = ""
-        Me.Label5.Location = New System.Drawing.Point(164, 202)
+        Me.Label5.Location = New System.Drawing.Point(8, 202)
         Me.Label5.Size = New System.Drawing.Size(150, 17)
         Me.Label5.AutoSize = False
         '
@@ -7974,7 +7974,7 @@ Partial Friend Class FrmBestand
         'DataGridView1
         '
         Me.DataGridView1.Name = "DataGridView1"
-        Me.DataGridView1.Location = New System.Drawing.Point(320, 202)
+        Me.DataGridView1.Location = New System.Drawing.Point(164, 202)
         Me.DataGridView1.Size = New System.Drawing.Size(560, 160)
         Me.DataGridView1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colLiqHR, Me.colLiqJub, Me.colLiqATZ, Me.DataGridViewTextBoxColumn1, Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn5, Me.DataGridViewCheckBoxColumn1, Me.DataGridViewCheckBoxColumn2, Me.DataGridViewCheckBoxColumn3})
         '
@@ -8012,7 +8012,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label35.Name = "Label35"
         Me.Label35.Text = ""
-        Me.Label35.Location = New System.Drawing.Point(8, 368)
+        Me.Label35.Location = New System.Drawing.Point(730, 202)
         Me.Label35.Size = New System.Drawing.Size(150, 17)
         Me.Label35.AutoSize = False
         '
@@ -8020,7 +8020,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label36.Name = "Label36"
         Me.Label36.Text = ""
-        Me.Label36.Location = New System.Drawing.Point(164, 368)
+        Me.Label36.Location = New System.Drawing.Point(8, 368)
         Me.Label36.Size = New System.Drawing.Size(150, 17)
         Me.Label36.AutoSize = False
         '
@@ -8028,14 +8028,14 @@ Partial Friend Class FrmBestand
         '
         Me.Button6.Name = "Button6"
         Me.Button6.Text = ""
-        Me.Button6.Location = New System.Drawing.Point(320, 368)
+        Me.Button6.Location = New System.Drawing.Point(164, 368)
         Me.Button6.Size = New System.Drawing.Size(120, 25)
         '
         'Button7
         '
         Me.Button7.Name = "Button7"
         Me.Button7.Text = ""
-        Me.Button7.Location = New System.Drawing.Point(446, 368)
+        Me.Button7.Location = New System.Drawing.Point(290, 368)
         Me.Button7.Size = New System.Drawing.Size(120, 25)
         '
         'tlEakteScannen
@@ -8225,52 +8225,52 @@ Partial Friend Class FrmBestand
         'txtArStg
         '
         Me.txtArStg.Name = "txtArStg"
-        Me.txtArStg.Location = New System.Drawing.Point(8, 34)
+        Me.txtArStg.Location = New System.Drawing.Point(164, 86)
         Me.txtArStg.Size = New System.Drawing.Size(120, 20)
         '
         'txtIrStg
         '
         Me.txtIrStg.Name = "txtIrStg"
-        Me.txtIrStg.Location = New System.Drawing.Point(134, 34)
+        Me.txtIrStg.Location = New System.Drawing.Point(290, 86)
         Me.txtIrStg.Size = New System.Drawing.Size(120, 20)
         '
         'grdSystemJubi
         '
         Me.grdSystemJubi.Name = "grdSystemJubi"
-        Me.grdSystemJubi.Location = New System.Drawing.Point(260, 34)
+        Me.grdSystemJubi.Location = New System.Drawing.Point(8, 112)
         Me.grdSystemJubi.Size = New System.Drawing.Size(560, 160)
         '
         'cmdVekIrSg
         '
         Me.cmdVekIrSg.Name = "cmdVekIrSg"
         Me.cmdVekIrSg.Text = "Vek Ir Sg"
-        Me.cmdVekIrSg.Location = New System.Drawing.Point(8, 200)
+        Me.cmdVekIrSg.Location = New System.Drawing.Point(574, 112)
         Me.cmdVekIrSg.Size = New System.Drawing.Size(120, 25)
         '
         'cmdVekArSg
         '
         Me.cmdVekArSg.Name = "cmdVekArSg"
         Me.cmdVekArSg.Text = "Vek Ar Sg"
-        Me.cmdVekArSg.Location = New System.Drawing.Point(134, 200)
+        Me.cmdVekArSg.Location = New System.Drawing.Point(700, 112)
         Me.cmdVekArSg.Size = New System.Drawing.Size(120, 25)
         '
         'cmbIrStgWertArt
         '
         Me.cmbIrStgWertArt.Name = "cmbIrStgWertArt"
-        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(632, 1499)
+        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(602, 1450)
         Me.cmbIrStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbArStgWertArt
         '
         Me.cmbArStgWertArt.Name = "cmbArStgWertArt"
-        Me.cmbArStgWertArt.Location = New System.Drawing.Point(8, 1526)
+        Me.cmbArStgWertArt.Location = New System.Drawing.Point(8, 1477)
         Me.cmbArStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'labatzswitch
         '
         Me.labatzswitch.Name = "labatzswitch"
         Me.labatzswitch.Text = "labatzswitch"
-        Me.labatzswitch.Location = New System.Drawing.Point(164, 1526)
+        Me.labatzswitch.Location = New System.Drawing.Point(164, 1477)
         Me.labatzswitch.Size = New System.Drawing.Size(150, 17)
         Me.labatzswitch.AutoSize = False
         '

@@ -458,7 +458,7 @@ Partial Friend Class FrmBestand
     ''' optional names go through TryGetValue or ContainsKey. Assigning through the indexer adds or
     ''' overwrites, while Add with an existing key throws ArgumentException.
     ''' </summary>
-    Private tbcErweiterungenIndex As Dictionary(Of String, Integer)
+    Private tbcErweiterungenIndex As New Dictionary(Of String, Integer)
     Private reactOnChanges As Boolean 'steuerung, ob reaktion von controls ausgelöst werden soll
     Private viewer As ReportViewer
     Friend mdsPersonen As clsMultiDS

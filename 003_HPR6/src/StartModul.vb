@@ -1451,11 +1451,11 @@ L3:
 
         End If
 
-        If IO.File.Exists(data_lib & "\hpr6.accdb") Then
+        If IO.File.Exists(data_lib & "\HPR6.accdb") Then
             dbFilename = "HPR6.accdb"
 
         Else
-            If IO.File.Exists(data_lib & "\hpr6.mdb") Then
+            If IO.File.Exists(data_lib & "\HPR6.mdb") Then
                 dbFilename = "HPR6.mdb"
             Else
                 dbFilename = "HPR5.mdb"

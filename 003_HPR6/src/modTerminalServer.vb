@@ -97,7 +97,7 @@ Module modTerminalServer
                 Return sess.ws_name
             End If
         Next
-        Return Environment.GetEnvironmentVariable("SESSIONNAME")
+        Return Environment.GetEnvironmentVariable("SESSIONNAME") & ""
     End Function
     Public Sub addSession()
         Dim user As String
