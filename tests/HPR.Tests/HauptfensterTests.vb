@@ -1,19 +1,11 @@
-Imports System.Reflection
+Imports HPR6
 
 ''' <summary>
 ''' Teile, die das Hauptfenster aus anderen Dateien bezieht: die Aktualisierungsprüfung liest
-''' update.xml in die Klassen Version und Message (modUpdate), und LateBinding lädt Klassen und
-''' ruft Methoden einer Bibliothek mit einzeln übergebenen Argumenten auf (ReportViewer).
-''' Braucht im Testprojekt eine Referenz auf HPR6.
+''' update.xml in die Klassen Version und Message (modUpdate), und LateBinding lädt den
+''' CrystalReportsViewer so, wie ReportViewer es tut.
 ''' </summary>
 Public Class HauptfensterTests
-
-    Private Shared ReadOnly hpr6 As Assembly = GetType(HPR6.GlobalVars).Assembly
-    Private Const statisch As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static
-
-    Private Shared Function aufruf(ByVal modul As String, ByVal methode As String, ByVal ParamArray args() As Object) As Object
-        Return hpr6.GetType("HPR6." & modul).GetMethod(methode, statisch).Invoke(Nothing, args)
-    End Function
 
     <Fact>
     Public Sub Updatedatei_liefert_Version_und_Nachricht_zum_Schluessel()
@@ -28,16 +20,16 @@ Public Class HauptfensterTests
             "</update>")
         Try
             Dim url As String = New Uri(datei).AbsoluteUri
-            Dim reports As HPR6.Version = CType(aufruf("modUpdate", "getVersion", HPR6.UpdateName.reports, url), HPR6.Version)
+            Dim reports As Version = modUpdate.getVersion(UpdateName.reports, url)
             Assert.Equal("42", reports.id)
             Assert.Equal("Neue Berichte", reports.description)
 
-            Dim nachricht As HPR6.Message = CType(aufruf("modUpdate", "getMessage", HPR6.UpdateName.fr, url), HPR6.Message)
+            Dim nachricht As Message = modUpdate.getMessage(UpdateName.fr, url)
             Assert.Equal("Hinweis", nachricht.title)
             Assert.Equal("https://example.org/info", nachricht.link)
 
             ' Ein Schlüssel ohne Eintrag gibt Nothing.
-            Assert.Null(aufruf("modUpdate", "getVersion", HPR6.UpdateName.hnDB, url))
+            Assert.Null(modUpdate.getVersion(UpdateName.hnDB, url))
         Finally
             File.Delete(datei)
         End Try
@@ -45,10 +37,12 @@ Public Class HauptfensterTests
 
     <Fact>
     Public Sub LateBinding_nimmt_einzelne_Argumente_fuer_Konstruktor_und_Methode()
-        Dim lb As New HPR6.LateBinding("FastReportViewer.dll")
-        Dim version As Object = lb.LoadClass("FastReportViewer.HPRVersion", "6.5.0", "1.0.4", "1.0.9")
+        ' HPR6 läuft aus seinem Programmordner; dort liegt CrystalReportsViewer.dll.
+        Directory.SetCurrentDirectory(AppContext.BaseDirectory)
+        Dim lb As New LateBinding("CrystalReportsViewer.dll")
+        Dim version As Object = lb.LoadClass("CrystalReportsViewer.HPRVersion", "6.5.0", "1.0.4", "1.0.9")
         Assert.NotNull(version)
-        Assert.Equal("1.0.4", lb.LoadMethod("FastReportViewer.HPRVersion", version, "getKern"))
+        Assert.Equal("1.0.4", lb.LoadMethod("CrystalReportsViewer.HPRVersion", version, "getKern"))
     End Sub
 
 End Class
