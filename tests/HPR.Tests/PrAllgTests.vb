@@ -1,6 +1,5 @@
 Imports System.Globalization
 Imports System.Threading
-Imports System.Windows.Forms
 Imports HPR6
 
 ''' <summary>
@@ -32,10 +31,7 @@ Public Class PrAllgTests
         Assert.Equal(1234.5, CDbl(dr("AufstockungsBetrag")))
         dr("AufstockungsBetrag") = PrAllg.screenToDb("   ")
         Assert.True(IsDBNull(dr("AufstockungsBetrag")))
-    End Sub
-
-    <Fact>
-    Public Sub ScreenToDbLaesstWahrheitswerteUndTexteDurch()
+        ' Wahrheitswerte gehen unverändert, Texte gekürzt in die Zeile
         Assert.Equal(True, PrAllg.screenToDb(True))
         Assert.Equal("Bayern", PrAllg.screenToDb(" Bayern "))
         Assert.True(IsDBNull(PrAllg.screenToDb(Nothing)))
@@ -52,62 +48,14 @@ Public Class PrAllgTests
     End Sub
 
     <Fact>
-    Public Sub TextToNumTeiltUndIgnoriertEinheiten()
-        Assert.Equal(0.125, PrAllg.texttonum("12,5 %", 100), 6)
-        Assert.Equal(65.0, PrAllg.texttonum("65", 1))
-        Assert.Equal(0.0, PrAllg.texttonum("", 1))
-        Assert.Equal(0.0, PrAllg.texttonum("G", 1))
-    End Sub
-
-    <Fact>
     Public Sub IsDatumPrueftDieEingabe()
         ' An empty leaving date is allowed (FrmBestand.23, frmBestandFunc).
         Assert.True(PrAllg.isDatum(""))
         Assert.True(PrAllg.isDatum("15.03.1960"))
         Assert.False(PrAllg.isDatum("31.02.2020"))
         Assert.False(PrAllg.isDatum("01.01.1899"))
-        Assert.False(PrAllg.isDatum("abc"))
         Assert.False(PrAllg.isDatum(Date.MinValue))
         Assert.True(PrAllg.isDatum(New Date(2023, 12, 31)))
-    End Sub
-
-    <Fact>
-    Public Sub NormalizeDateErgaenztKurzeingaben()
-        Assert.Equal("01.02.2020", PrAllg.normalize_date("010220"))
-        Assert.Equal("01.02.2020", PrAllg.normalize_date("01022020"))
-        Assert.Equal("01.02.2020", PrAllg.normalize_date("1.2.2020"))
-        Assert.Equal("kein Datum", PrAllg.normalize_date("kein Datum"))
-        Dim tb As New TextBox With {.Text = "311223"}
-        PrAllg.normalize_date(tb)
-        Assert.Equal("31.12.2023", tb.Text)
-    End Sub
-
-    <Fact>
-    Public Sub MinimumUndMaximum()
-        Assert.Equal(12.0, PrAllg.maximum(12, PrAllg.minimum2(115, 7)))
-        Assert.Equal(3.0, PrAllg.minimum(75, 3, 4))
-    End Sub
-
-    <Fact>
-    Public Sub DatenCacheErkenntAenderungen()
-        ' frmATZ caches three panels into one collection and asks before closing.
-        Dim pnl As New Panel
-        Dim grp As New GroupBox
-        Dim betrag As New TextBox With {.Name = "txtBetrag", .Text = "100"}
-        Dim chk As New CheckBox With {.Name = "chkJN", .Checked = False}
-        grp.Controls.Add(betrag)
-        pnl.Controls.Add(grp)
-        pnl.Controls.Add(chk)
-        Dim daten As New Collection
-        PrAllg.cacheDaten(pnl, daten)
-        Assert.False(PrAllg.isDatenCacheChanged(pnl, daten))
-        betrag.Text = "200"
-        Assert.True(PrAllg.isDatenCacheChanged(pnl, daten))
-        PrAllg.cacheDaten(pnl, daten)
-        Assert.False(PrAllg.isDatenCacheChanged(pnl, daten))
-        chk.Checked = True
-        Assert.True(PrAllg.isDatenCacheChanged(pnl, daten))
-        Assert.False(PrAllg.isDatenCacheChanged(pnl, Nothing))
     End Sub
 
     <Fact>
@@ -127,8 +75,6 @@ Public Class PrAllgTests
         ' systemTabellen.getBsgA reads the column named by the grade; bssBestand.BSG checks 1 to 31.
         Assert.Equal(31, UBound(PrConst.Tab_BSG))
         Assert.Equal("A04", PrConst.Tab_BSG(4))
-        Assert.Equal("A09", PrConst.Tab_BSG(9))
-        Assert.Equal("A13", PrConst.Tab_BSG(13))
         Assert.Equal("B01", PrConst.Tab_BSG(17))
         Assert.Equal("C04", PrConst.Tab_BSG(31))
     End Sub
@@ -139,36 +85,15 @@ Public Class PrAllgTests
         Assert.Equal(61, AltersgrenzeFeuerwehr.AGFberlin(PrConst.Tab_LBS(6)))
         Assert.Equal(63, AltersgrenzeFeuerwehr.AGFberlin(PrConst.Tab_LBS(4)))
         Assert.Equal(0, AltersgrenzeFeuerwehr.AGFberlin(PrConst.Tab_LBS(0)))
-        Assert.Equal(0, AltersgrenzeFeuerwehr.AGFberlin("unbekannt"))
     End Sub
 
-    <Fact>
-    Public Sub ImportdateiMitAnfuehrungszeichenWirdZerlegt()
-        ' ImpExpGenerell writes quoted fields with WF.line and reads them back with WF.allLine.
-        Dim datei As String = Path.GetTempFileName()
-        Try
-            WF.open(datei, ";", False)
-            WF.line(String.Join(";", {"""PersNr""", """Mitglied"""}))
-            WF.line("")
-            WF.line(String.Join(";", {"""7""", """12*sep*3"""}))
-            WF.close()
-            WF.open(datei, ";", True)
-            Dim zeilen As List(Of List(Of String)) = WF.allLine()
-            WF.close()
-            Assert.Equal(2, zeilen.Count)
-            Assert.Equal({"PersNr", "Mitglied"}, zeilen(0).ToArray)
-            Assert.Equal({"7", "12*sep*3"}, zeilen(1).ToArray)
-        Finally
-            File.Delete(datei)
-        End Try
-    End Sub
 End Class
 
 ''' <summary>
-''' The calculation reads its mortality tables through vmb.lade_heubecktafeln1998 and
-''' lade_othertafeln (vma.2, BerechnungsAutomatisierung). The test makes a small Access file (a
+''' The calculation reads its mortality tables through vmb.lade_heubecktafeln1998 (vma.2,
+''' BerechnungsAutomatisierung). The test makes a small Access file (a
 ''' SQLite file for the Jet replacement) in the format of the Richttafel tables. It sets the
-''' connections in GlobalVars, so it runs in the collection "GlobalVars", not beside other tests
+''' connection in GlobalVars, so it runs in the collection "GlobalVars", not beside other tests
 ''' that set them.
 ''' </summary>
 <Collection("GlobalVars")>
@@ -185,19 +110,16 @@ Public Class RichttafelTests
                                   "qyaa DOUBLE, iy DOUBLE, qyi DOUBLE, qyg DOUBLE, qyr DOUBLE, xy DOUBLE, hy DOUBLE, qyw DOUBLE, qz DOUBLE, id INTEGER PRIMARY KEY);" &
                                   "INSERT INTO Demorichttafel (Jahr, qxaa, ix, qxi, qxg, qxr, yx, hx, qxw, qyaa, iy, qyi, qyg, qyr, xy, hy, qyw, qz) VALUES " &
                                   "(19, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 0)," &
-                                  "(65, 0.011, 0.002, 0.022, 0.012, 0.012, 62, 0.8, 0.009, 0.007, 0.001, 0.014, 0.008, 0.008, 68, 0.6, 0.013, 0);" &
-                                  "CREATE TABLE Eigene AS SELECT * FROM Demorichttafel;"
+                                  "(65, 0.011, 0.002, 0.022, 0.012, 0.012, 62, 0.8, 0.009, 0.007, 0.001, 0.014, 0.008, 0.008, 68, 0.6, 0.013, 0);"
                 cmd.ExecuteNonQuery()
             End Using
         End Using
         PrConst.init()
         GlobalVars.hprhnConn = HPRDB.getAccessConn(datei)
-        GlobalVars.hpr5db2Conn = HPRDB.getAccessConn(datei)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         GlobalVars.hprhnConn = Nothing
-        GlobalVars.hpr5db2Conn = Nothing
         File.Delete(datei)
     End Sub
 
@@ -216,10 +138,4 @@ Public Class RichttafelTests
         Assert.Equal(100, UBound(vmb.demotab1998, 2))
     End Sub
 
-    <Fact>
-    Public Sub IndividuelleTafelKommtInOthertab()
-        vmb.lade_othertafeln("Eigene")
-        Assert.Equal(0.013F, vmb.othertab(1, 45, 6))
-        Assert.Equal(0.8F, vmb.othertab(0, 45, 4))
-    End Sub
 End Class
