@@ -1246,13 +1246,13 @@ Partial Friend Class FrmBestand
         'txtBezRenteAb
         '
         Me.txtBezRenteAb.Name = "txtBezRenteAb"
-        Me.txtBezRenteAb.Location = New System.Drawing.Point(134, 8)
+        Me.txtBezRenteAb.Location = New System.Drawing.Point(8, 8)
         Me.txtBezRenteAb.Size = New System.Drawing.Size(120, 20)
         '
         'txtRgfGehaltEingabe
         '
         Me.txtRgfGehaltEingabe.Name = "txtRgfGehaltEingabe"
-        Me.txtRgfGehaltEingabe.Location = New System.Drawing.Point(260, 8)
+        Me.txtRgfGehaltEingabe.Location = New System.Drawing.Point(134, 8)
         Me.txtRgfGehaltEingabe.Size = New System.Drawing.Size(120, 20)
         '
         'cmbStgWertArt
@@ -1270,49 +1270,49 @@ Partial Friend Class FrmBestand
         'txtHrWert
         '
         Me.txtHrWert.Name = "txtHrWert"
-        Me.txtHrWert.Location = New System.Drawing.Point(386, 8)
+        Me.txtHrWert.Location = New System.Drawing.Point(260, 8)
         Me.txtHrWert.Size = New System.Drawing.Size(120, 20)
         '
         'cmbHrWertArt
         '
         Me.cmbHrWertArt.Name = "cmbHrWertArt"
-        Me.cmbHrWertArt.Location = New System.Drawing.Point(512, 8)
+        Me.cmbHrWertArt.Location = New System.Drawing.Point(386, 8)
         Me.cmbHrWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbIrWertArt
         '
         Me.cmbIrWertArt.Name = "cmbIrWertArt"
-        Me.cmbIrWertArt.Location = New System.Drawing.Point(668, 8)
+        Me.cmbIrWertArt.Location = New System.Drawing.Point(542, 8)
         Me.cmbIrWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'txtIrWert
         '
         Me.txtIrWert.Name = "txtIrWert"
-        Me.txtIrWert.Location = New System.Drawing.Point(8, 35)
+        Me.txtIrWert.Location = New System.Drawing.Point(698, 8)
         Me.txtIrWert.Size = New System.Drawing.Size(120, 20)
         '
         'txtArWert
         '
         Me.txtArWert.Name = "txtArWert"
-        Me.txtArWert.Location = New System.Drawing.Point(134, 35)
+        Me.txtArWert.Location = New System.Drawing.Point(8, 35)
         Me.txtArWert.Size = New System.Drawing.Size(120, 20)
         '
         'cmbArWertArt
         '
         Me.cmbArWertArt.Name = "cmbArWertArt"
-        Me.cmbArWertArt.Location = New System.Drawing.Point(260, 35)
+        Me.cmbArWertArt.Location = New System.Drawing.Point(134, 35)
         Me.cmbArWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'txtGebDat
         '
         Me.txtGebDat.Name = "txtGebDat"
-        Me.txtGebDat.Location = New System.Drawing.Point(416, 35)
+        Me.txtGebDat.Location = New System.Drawing.Point(8, 8)
         Me.txtGebDat.Size = New System.Drawing.Size(120, 20)
         '
         'cmbGeschlecht
         '
         Me.cmbGeschlecht.Name = "cmbGeschlecht"
-        Me.cmbGeschlecht.Location = New System.Drawing.Point(542, 35)
+        Me.cmbGeschlecht.Location = New System.Drawing.Point(290, 35)
         Me.cmbGeschlecht.Size = New System.Drawing.Size(150, 21)
         '
         'pnlATZDatum
@@ -1358,25 +1358,25 @@ Partial Friend Class FrmBestand
         'txtIrhWert
         '
         Me.txtIrhWert.Name = "txtIrhWert"
-        Me.txtIrhWert.Location = New System.Drawing.Point(698, 35)
+        Me.txtIrhWert.Location = New System.Drawing.Point(446, 35)
         Me.txtIrhWert.Size = New System.Drawing.Size(120, 20)
         '
         'txtArhWert
         '
         Me.txtArhWert.Name = "txtArhWert"
-        Me.txtArhWert.Location = New System.Drawing.Point(8, 62)
+        Me.txtArhWert.Location = New System.Drawing.Point(572, 35)
         Me.txtArhWert.Size = New System.Drawing.Size(120, 20)
         '
         'cmbIrhWertArt
         '
         Me.cmbIrhWertArt.Name = "cmbIrhWertArt"
-        Me.cmbIrhWertArt.Location = New System.Drawing.Point(134, 62)
+        Me.cmbIrhWertArt.Location = New System.Drawing.Point(698, 35)
         Me.cmbIrhWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbArhWertArt
         '
         Me.cmbArhWertArt.Name = "cmbArhWertArt"
-        Me.cmbArhWertArt.Location = New System.Drawing.Point(290, 62)
+        Me.cmbArhWertArt.Location = New System.Drawing.Point(8, 62)
         Me.cmbArhWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'txtATZHerkunft
@@ -1578,7 +1578,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblRenteAb.Name = "lblRenteAb"
         Me.lblRenteAb.Text = "Rente Ab"
-        Me.lblRenteAb.Location = New System.Drawing.Point(8, 171)
+        Me.lblRenteAb.Location = New System.Drawing.Point(8, 8)
         Me.lblRenteAb.Size = New System.Drawing.Size(150, 17)
         Me.lblRenteAb.AutoSize = False
         '
@@ -1887,7 +1887,7 @@ Partial Friend Class FrmBestand
         '
         Me.chkIEMandantenAnlegen.Name = "chkIEMandantenAnlegen"
         Me.chkIEMandantenAnlegen.Text = "IEMandanten Anlegen"
-        Me.chkIEMandantenAnlegen.Location = New System.Drawing.Point(134, 8)
+        Me.chkIEMandantenAnlegen.Location = New System.Drawing.Point(8, 8)
         Me.chkIEMandantenAnlegen.Size = New System.Drawing.Size(200, 20)
         '
         'opt_genauesalter
@@ -1909,6 +1909,7 @@ Partial Friend Class FrmBestand
         Me.tabStart.Name = "tabStart"
         Me.tabStart.Text = "Start"
         Me.tabStart.AutoScroll = True
+        Me.tabStart.Controls.Add(Me.lstInfo)
         '
         'tabPageKennwortEingabe
         '
@@ -1918,6 +1919,8 @@ Partial Friend Class FrmBestand
         Me.tabPageKennwortEingabe.Controls.Add(Me.txtKennWortName)
         Me.tabPageKennwortEingabe.Controls.Add(Me.lblKennwortEingabeUserKennwortDesc)
         Me.tabPageKennwortEingabe.Controls.Add(Me.txtKennWort)
+        Me.tabPageKennwortEingabe.Controls.Add(Me.btnKennwortEingabeAbbruch)
+        Me.tabPageKennwortEingabe.Controls.Add(Me.btnKennwortEingabeOk)
         Me.tabPageKennwortEingabe.Controls.Add(Me.lblKennwortEingabeDBKennwortDesc)
         '
         'tabPageKennwortVerwaltung
@@ -2015,7 +2018,7 @@ Partial Friend Class FrmBestand
         'Panel3
         '
         Me.Panel3.Name = "Panel3"
-        Me.Panel3.Location = New System.Drawing.Point(340, 8)
+        Me.Panel3.Location = New System.Drawing.Point(214, 8)
         Me.Panel3.Size = New System.Drawing.Size(166, 45)
         Me.Panel3.AutoScroll = True
         Me.Panel3.Controls.Add(Me.Label12)
@@ -2066,14 +2069,14 @@ Partial Friend Class FrmBestand
         '
         Me.lblBesTab.Name = "lblBesTab"
         Me.lblBesTab.Text = "Bes Tab"
-        Me.lblBesTab.Location = New System.Drawing.Point(8, 8)
+        Me.lblBesTab.Location = New System.Drawing.Point(8, 171)
         Me.lblBesTab.Size = New System.Drawing.Size(150, 17)
         Me.lblBesTab.AutoSize = False
         '
         'txtRechnerisch
         '
         Me.txtRechnerisch.Name = "txtRechnerisch"
-        Me.txtRechnerisch.Location = New System.Drawing.Point(446, 62)
+        Me.txtRechnerisch.Location = New System.Drawing.Point(164, 62)
         Me.txtRechnerisch.Size = New System.Drawing.Size(120, 20)
         '
         'lblStatus
@@ -2114,14 +2117,12 @@ Partial Friend Class FrmBestand
         '
         Me.Panel2.Name = "Panel2"
         Me.Panel2.Location = New System.Drawing.Point(8, 8)
-        Me.Panel2.Size = New System.Drawing.Size(900, 528)
+        Me.Panel2.Size = New System.Drawing.Size(900, 515)
         Me.Panel2.AutoScroll = True
-        Me.Panel2.Controls.Add(Me.txtLicence)
         Me.Panel2.Controls.Add(Me.chkIEMandantenAnlegen)
         Me.Panel2.Controls.Add(Me.Panel3)
         Me.Panel2.Controls.Add(Me.Panel20)
         Me.Panel2.Controls.Add(Me.lblDatabaseErrorMessage)
-        Me.Panel2.Controls.Add(Me.Panel1)
         '
         'Panel20
         '
@@ -2149,8 +2150,9 @@ Partial Friend Class FrmBestand
         Me.Panel20.Controls.Add(Me.optDefMandant)
         Me.Panel20.Controls.Add(Me.cmdRgReportGuta)
         Me.Panel20.Controls.Add(Me.txtEmailAdresse)
-        Me.Panel20.Controls.Add(Me.rbFastReports)
         Me.Panel20.Controls.Add(Me.chkNurRelevanteBerichte)
+        Me.Panel20.Controls.Add(Me.lblPersonZusatz2)
+        Me.Panel20.Controls.Add(Me.lblPersonZusatz1)
         Me.Panel20.Controls.Add(Me.chkAnoZusatz)
         Me.Panel20.Controls.Add(Me.chkAnoName)
         Me.Panel20.Controls.Add(Me.chkAnoPersNr)
@@ -2174,7 +2176,7 @@ Partial Friend Class FrmBestand
         '
         Me.optKuerzErrechnen.Name = "optKuerzErrechnen"
         Me.optKuerzErrechnen.Text = "Kuerz Errechnen"
-        Me.optKuerzErrechnen.Location = New System.Drawing.Point(164, 8)
+        Me.optKuerzErrechnen.Location = New System.Drawing.Point(164, 171)
         Me.optKuerzErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'lblDatabaseErrorMessage
@@ -2226,33 +2228,33 @@ Partial Friend Class FrmBestand
         'cmbFluktuation
         '
         Me.cmbFluktuation.Name = "cmbFluktuation"
-        Me.cmbFluktuation.Location = New System.Drawing.Point(420, 8)
+        Me.cmbFluktuation.Location = New System.Drawing.Point(8, 8)
         Me.cmbFluktuation.Size = New System.Drawing.Size(150, 21)
         '
         'Label121
         '
         Me.Label121.Name = "Label121"
         Me.Label121.Text = ""
-        Me.Label121.Location = New System.Drawing.Point(576, 8)
+        Me.Label121.Location = New System.Drawing.Point(164, 8)
         Me.Label121.Size = New System.Drawing.Size(150, 17)
         Me.Label121.AutoSize = False
         '
         'txtRgFlukWahrscheinlichkeit
         '
         Me.txtRgFlukWahrscheinlichkeit.Name = "txtRgFlukWahrscheinlichkeit"
-        Me.txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(732, 8)
+        Me.txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(420, 8)
         Me.txtRgFlukWahrscheinlichkeit.Size = New System.Drawing.Size(120, 20)
         '
         'txtRgFLukEndAlter
         '
         Me.txtRgFLukEndAlter.Name = "txtRgFLukEndAlter"
-        Me.txtRgFLukEndAlter.Location = New System.Drawing.Point(8, 35)
+        Me.txtRgFLukEndAlter.Location = New System.Drawing.Point(546, 8)
         Me.txtRgFLukEndAlter.Size = New System.Drawing.Size(120, 20)
         '
         'Panel7
         '
         Me.Panel7.Name = "Panel7"
-        Me.Panel7.Location = New System.Drawing.Point(8, 8)
+        Me.Panel7.Location = New System.Drawing.Point(320, 8)
         Me.Panel7.Size = New System.Drawing.Size(166, 49)
         Me.Panel7.AutoScroll = True
         Me.Panel7.Controls.Add(Me.cmbRgFluktESTG)
@@ -2261,91 +2263,123 @@ Partial Friend Class FrmBestand
         '
         Me.chkRgmntelBeih.Name = "chkRgmntelBeih"
         Me.chkRgmntelBeih.Text = "Rgmntel Beih"
-        Me.chkRgmntelBeih.Location = New System.Drawing.Point(134, 35)
+        Me.chkRgmntelBeih.Location = New System.Drawing.Point(492, 8)
         Me.chkRgmntelBeih.Size = New System.Drawing.Size(200, 20)
         '
         'cmbMntelVersorgung
         '
         Me.cmbMntelVersorgung.Name = "cmbMntelVersorgung"
-        Me.cmbMntelVersorgung.Location = New System.Drawing.Point(340, 35)
+        Me.cmbMntelVersorgung.Location = New System.Drawing.Point(698, 8)
         Me.cmbMntelVersorgung.Size = New System.Drawing.Size(150, 21)
         '
         'pnlRgBilmog
         '
         Me.pnlRgBilmog.Name = "pnlRgBilmog"
         Me.pnlRgBilmog.Location = New System.Drawing.Point(8, 8)
-        Me.pnlRgBilmog.Size = New System.Drawing.Size(494, 77)
+        Me.pnlRgBilmog.Size = New System.Drawing.Size(886, 240)
         Me.pnlRgBilmog.AutoScroll = True
+        Me.pnlRgBilmog.Controls.Add(Me.cmbFluktuation)
+        Me.pnlRgBilmog.Controls.Add(Me.Label121)
         Me.pnlRgBilmog.Controls.Add(Me.Panel7)
+        Me.pnlRgBilmog.Controls.Add(Me.chkRgmntelBeih)
+        Me.pnlRgBilmog.Controls.Add(Me.cmbMntelVersorgung)
+        Me.pnlRgBilmog.Controls.Add(Me.chkRgGhEhAktive)
+        Me.pnlRgBilmog.Controls.Add(Me.chkGehaltstrendATZ)
+        Me.pnlRgBilmog.Controls.Add(Me.chkGehaltsTrendJubi)
         Me.pnlRgBilmog.Controls.Add(Me.lblRGRentenTrend)
+        Me.pnlRgBilmog.Controls.Add(Me.txtRGBilmogGehaltstrend)
+        Me.pnlRgBilmog.Controls.Add(Me.optDominanzAnrechnung)
+        Me.pnlRgBilmog.Controls.Add(Me.optDominanzEintritt)
+        Me.pnlRgBilmog.Controls.Add(Me.cmbBewertungsVerfahren)
+        Me.pnlRgBilmog.Controls.Add(Me.txtRGZinsVers2)
+        Me.pnlRgBilmog.Controls.Add(Me.cmdZinsKurve)
+        Me.pnlRgBilmog.Controls.Add(Me.cmbRgBilmon)
+        Me.pnlRgBilmog.Controls.Add(Me.Label107)
+        Me.pnlRgBilmog.Controls.Add(Me.Label106)
+        Me.pnlRgBilmog.Controls.Add(Me.Label105)
+        Me.pnlRgBilmog.Controls.Add(Me.Label104)
+        Me.pnlRgBilmog.Controls.Add(Me.Label96)
+        Me.pnlRgBilmog.Controls.Add(Me.txtZinsJubi)
+        Me.pnlRgBilmog.Controls.Add(Me.lblZinsJubi)
+        Me.pnlRgBilmog.Controls.Add(Me.txtZinsVers)
+        Me.pnlRgBilmog.Controls.Add(Me.txtZinsBH)
+        Me.pnlRgBilmog.Controls.Add(Me.txtZinsATZ)
+        Me.pnlRgBilmog.Controls.Add(Me.Label34)
+        Me.pnlRgBilmog.Controls.Add(Me.Label33)
+        Me.pnlRgBilmog.Controls.Add(Me.fbeginn)
+        Me.pnlRgBilmog.Controls.Add(Me.cmbfbeg)
+        Me.pnlRgBilmog.Controls.Add(Me.lblFbeg)
+        Me.pnlRgBilmog.Controls.Add(Me.Berech_WaiEnd)
+        Me.pnlRgBilmog.Controls.Add(Me.Label16)
         Me.pnlRgBilmog.Controls.Add(Me.lblRGZins7Jahre)
+        Me.pnlRgBilmog.Controls.Add(Me.chkEhemAktiveBereitsRatierlich)
         '
         'chkRgGhTechRentner
         '
         Me.chkRgGhTechRentner.Name = "chkRgGhTechRentner"
         Me.chkRgGhTechRentner.Text = "Rg Gh Tech Rentner"
-        Me.chkRgGhTechRentner.Location = New System.Drawing.Point(496, 35)
+        Me.chkRgGhTechRentner.Location = New System.Drawing.Point(672, 8)
         Me.chkRgGhTechRentner.Size = New System.Drawing.Size(200, 20)
         '
         'chkRgGHKapital
         '
         Me.chkRgGHKapital.Name = "chkRgGHKapital"
         Me.chkRgGHKapital.Text = "Rg GHKapital"
-        Me.chkRgGHKapital.Location = New System.Drawing.Point(8, 62)
+        Me.chkRgGHKapital.Location = New System.Drawing.Point(8, 34)
         Me.chkRgGHKapital.Size = New System.Drawing.Size(200, 20)
         '
         'chkTrendBeih
         '
         Me.chkTrendBeih.Name = "chkTrendBeih"
         Me.chkTrendBeih.Text = "Trend Beih"
-        Me.chkTrendBeih.Location = New System.Drawing.Point(214, 62)
+        Me.chkTrendBeih.Location = New System.Drawing.Point(214, 34)
         Me.chkTrendBeih.Size = New System.Drawing.Size(200, 20)
         '
         'txtRGBilmogRententrend
         '
         Me.txtRGBilmogRententrend.Name = "txtRGBilmogRententrend"
-        Me.txtRGBilmogRententrend.Location = New System.Drawing.Point(420, 62)
+        Me.txtRGBilmogRententrend.Location = New System.Drawing.Point(420, 34)
         Me.txtRGBilmogRententrend.Size = New System.Drawing.Size(120, 20)
         '
         'chkRgGhEhAktive
         '
         Me.chkRgGhEhAktive.Name = "chkRgGhEhAktive"
         Me.chkRgGhEhAktive.Text = "Rg Gh Eh Aktive"
-        Me.chkRgGhEhAktive.Location = New System.Drawing.Point(546, 62)
+        Me.chkRgGhEhAktive.Location = New System.Drawing.Point(8, 63)
         Me.chkRgGhEhAktive.Size = New System.Drawing.Size(200, 20)
         '
         'chkGehaltstrendATZ
         '
         Me.chkGehaltstrendATZ.Name = "chkGehaltstrendATZ"
         Me.chkGehaltstrendATZ.Text = "Gehaltstrend ATZ"
-        Me.chkGehaltstrendATZ.Location = New System.Drawing.Point(8, 88)
+        Me.chkGehaltstrendATZ.Location = New System.Drawing.Point(214, 63)
         Me.chkGehaltstrendATZ.Size = New System.Drawing.Size(200, 20)
         '
         'chkGehaltsTrendJubi
         '
         Me.chkGehaltsTrendJubi.Name = "chkGehaltsTrendJubi"
         Me.chkGehaltsTrendJubi.Text = "Gehalts Trend Jubi"
-        Me.chkGehaltsTrendJubi.Location = New System.Drawing.Point(214, 88)
+        Me.chkGehaltsTrendJubi.Location = New System.Drawing.Point(420, 63)
         Me.chkGehaltsTrendJubi.Size = New System.Drawing.Size(200, 20)
         '
         'lblRGRentenTrend
         '
         Me.lblRGRentenTrend.Name = "lblRGRentenTrend"
         Me.lblRGRentenTrend.Text = "RGRenten Trend"
-        Me.lblRGRentenTrend.Location = New System.Drawing.Point(180, 8)
+        Me.lblRGRentenTrend.Location = New System.Drawing.Point(626, 63)
         Me.lblRGRentenTrend.Size = New System.Drawing.Size(150, 17)
         Me.lblRGRentenTrend.AutoSize = False
         '
         'txtRGBilmogGehaltstrend
         '
         Me.txtRGBilmogGehaltstrend.Name = "txtRGBilmogGehaltstrend"
-        Me.txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(420, 88)
+        Me.txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(8, 89)
         Me.txtRGBilmogGehaltstrend.Size = New System.Drawing.Size(120, 20)
         '
         'pnlRechenGrundLageBeamten
         '
         Me.pnlRechenGrundLageBeamten.Name = "pnlRechenGrundLageBeamten"
-        Me.pnlRechenGrundLageBeamten.Location = New System.Drawing.Point(8, 8)
+        Me.pnlRechenGrundLageBeamten.Location = New System.Drawing.Point(370, 171)
         Me.pnlRechenGrundLageBeamten.Size = New System.Drawing.Size(108, 30)
         Me.pnlRechenGrundLageBeamten.AutoScroll = True
         '
@@ -2353,142 +2387,134 @@ Partial Friend Class FrmBestand
         '
         Me.chkRGAmtszeitBeachten.Name = "chkRGAmtszeitBeachten"
         Me.chkRGAmtszeitBeachten.Text = "RGAmtszeit Beachten"
-        Me.chkRGAmtszeitBeachten.Location = New System.Drawing.Point(546, 88)
+        Me.chkRGAmtszeitBeachten.Location = New System.Drawing.Point(546, 34)
         Me.chkRGAmtszeitBeachten.Size = New System.Drawing.Size(200, 20)
         '
         'optDominanzAnrechnung
         '
         Me.optDominanzAnrechnung.Name = "optDominanzAnrechnung"
         Me.optDominanzAnrechnung.Text = "Dominanz Anrechnung"
-        Me.optDominanzAnrechnung.Location = New System.Drawing.Point(8, 114)
+        Me.optDominanzAnrechnung.Location = New System.Drawing.Point(134, 89)
         Me.optDominanzAnrechnung.Size = New System.Drawing.Size(200, 20)
         '
         'chkRG45Dienstjahre
         '
         Me.chkRG45Dienstjahre.Name = "chkRG45Dienstjahre"
         Me.chkRG45Dienstjahre.Text = "RG45 Dienstjahre"
-        Me.chkRG45Dienstjahre.Location = New System.Drawing.Point(214, 114)
+        Me.chkRG45Dienstjahre.Location = New System.Drawing.Point(8, 60)
         Me.chkRG45Dienstjahre.Size = New System.Drawing.Size(200, 20)
         '
         'chkRentenEinIR
         '
         Me.chkRentenEinIR.Name = "chkRentenEinIR"
         Me.chkRentenEinIR.Text = "Renten Ein IR"
-        Me.chkRentenEinIR.Location = New System.Drawing.Point(420, 114)
+        Me.chkRentenEinIR.Location = New System.Drawing.Point(214, 60)
         Me.chkRentenEinIR.Size = New System.Drawing.Size(200, 20)
         '
         'optDominanzEintritt
         '
         Me.optDominanzEintritt.Name = "optDominanzEintritt"
         Me.optDominanzEintritt.Text = "Dominanz Eintritt"
-        Me.optDominanzEintritt.Location = New System.Drawing.Point(626, 114)
+        Me.optDominanzEintritt.Location = New System.Drawing.Point(340, 89)
         Me.optDominanzEintritt.Size = New System.Drawing.Size(200, 20)
         '
         'cmbRGBundesLand
         '
         Me.cmbRGBundesLand.Name = "cmbRGBundesLand"
-        Me.cmbRGBundesLand.Location = New System.Drawing.Point(8, 140)
+        Me.cmbRGBundesLand.Location = New System.Drawing.Point(420, 60)
         Me.cmbRGBundesLand.Size = New System.Drawing.Size(150, 21)
         '
         'berech_hblproz
         '
         Me.berech_hblproz.Name = "berech_hblproz"
-        Me.berech_hblproz.Location = New System.Drawing.Point(164, 140)
+        Me.berech_hblproz.Location = New System.Drawing.Point(576, 60)
         Me.berech_hblproz.Size = New System.Drawing.Size(120, 20)
         '
         'txtRgEndalterFWB
         '
         Me.txtRgEndalterFWB.Name = "txtRgEndalterFWB"
-        Me.txtRgEndalterFWB.Location = New System.Drawing.Point(290, 140)
+        Me.txtRgEndalterFWB.Location = New System.Drawing.Point(702, 60)
         Me.txtRgEndalterFWB.Size = New System.Drawing.Size(120, 20)
         '
         'cmbBesTabelle
         '
         Me.cmbBesTabelle.Name = "cmbBesTabelle"
-        Me.cmbBesTabelle.Location = New System.Drawing.Point(416, 140)
+        Me.cmbBesTabelle.Location = New System.Drawing.Point(8, 87)
         Me.cmbBesTabelle.Size = New System.Drawing.Size(150, 21)
         '
         'chkMindestversorgung
         '
         Me.chkMindestversorgung.Name = "chkMindestversorgung"
         Me.chkMindestversorgung.Text = "Mindestversorgung"
-        Me.chkMindestversorgung.Location = New System.Drawing.Point(572, 140)
+        Me.chkMindestversorgung.Location = New System.Drawing.Point(164, 87)
         Me.chkMindestversorgung.Size = New System.Drawing.Size(200, 20)
         '
         'Berech_MaxAnrRente_EUR
         '
         Me.Berech_MaxAnrRente_EUR.Name = "Berech_MaxAnrRente_EUR"
-        Me.Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(778, 140)
+        Me.Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(370, 87)
         Me.Berech_MaxAnrRente_EUR.Size = New System.Drawing.Size(120, 20)
         '
         'Berech_AnrSV
         '
         Me.Berech_AnrSV.Name = "Berech_AnrSV"
-        Me.Berech_AnrSV.Location = New System.Drawing.Point(8, 167)
+        Me.Berech_AnrSV.Location = New System.Drawing.Point(496, 87)
         Me.Berech_AnrSV.Size = New System.Drawing.Size(120, 20)
         '
         'cmbErmittlungGRV
         '
         Me.cmbErmittlungGRV.Name = "cmbErmittlungGRV"
-        Me.cmbErmittlungGRV.Location = New System.Drawing.Point(134, 167)
+        Me.cmbErmittlungGRV.Location = New System.Drawing.Point(622, 87)
         Me.cmbErmittlungGRV.Size = New System.Drawing.Size(150, 21)
         '
         'pnlRGBerVariante
         '
         Me.pnlRGBerVariante.Name = "pnlRGBerVariante"
-        Me.pnlRGBerVariante.Location = New System.Drawing.Point(508, 8)
+        Me.pnlRGBerVariante.Location = New System.Drawing.Point(8, 254)
         Me.pnlRGBerVariante.Size = New System.Drawing.Size(108, 30)
         Me.pnlRGBerVariante.AutoScroll = True
         '
         'cmbBewertungsVerfahren
         '
         Me.cmbBewertungsVerfahren.Name = "cmbBewertungsVerfahren"
-        Me.cmbBewertungsVerfahren.Location = New System.Drawing.Point(290, 167)
+        Me.cmbBewertungsVerfahren.Location = New System.Drawing.Point(546, 89)
         Me.cmbBewertungsVerfahren.Size = New System.Drawing.Size(150, 21)
         '
         'chkJubiRatierlich
         '
         Me.chkJubiRatierlich.Name = "chkJubiRatierlich"
         Me.chkJubiRatierlich.Text = "Jubi Ratierlich"
-        Me.chkJubiRatierlich.Location = New System.Drawing.Point(446, 167)
+        Me.chkJubiRatierlich.Location = New System.Drawing.Point(8, 114)
         Me.chkJubiRatierlich.Size = New System.Drawing.Size(200, 20)
         '
         'cmbRgATZBerech
         '
         Me.cmbRgATZBerech.Name = "cmbRgATZBerech"
-        Me.cmbRgATZBerech.Location = New System.Drawing.Point(652, 167)
+        Me.cmbRgATZBerech.Location = New System.Drawing.Point(214, 114)
         Me.cmbRgATZBerech.Size = New System.Drawing.Size(150, 21)
         '
         'pnlRGAltersVerschiebung
         '
         Me.pnlRGAltersVerschiebung.Name = "pnlRGAltersVerschiebung"
-        Me.pnlRGAltersVerschiebung.Location = New System.Drawing.Point(8, 542)
-        Me.pnlRGAltersVerschiebung.Size = New System.Drawing.Size(856, 84)
+        Me.pnlRGAltersVerschiebung.Location = New System.Drawing.Point(134, 8)
+        Me.pnlRGAltersVerschiebung.Size = New System.Drawing.Size(604, 53)
         Me.pnlRGAltersVerschiebung.AutoScroll = True
         Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblProjektSpez)
         Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblProjektSpezDimension)
         Me.pnlRGAltersVerschiebung.Controls.Add(Me.cmdRGZinsVektor)
         Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblZins2)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.cmdZinsKurve)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.txtBenutzerFirma)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.txtBenutzerName)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.btnLicenceCancel)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.btnLicenceOk)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblLicenceDescription)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblPersonZusatz2)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblPersonZusatz1)
         '
         'txtRgAltersVerschiebung
         '
         Me.txtRgAltersVerschiebung.Name = "txtRgAltersVerschiebung"
-        Me.txtRgAltersVerschiebung.Location = New System.Drawing.Point(8, 194)
+        Me.txtRgAltersVerschiebung.Location = New System.Drawing.Point(370, 114)
         Me.txtRgAltersVerschiebung.Size = New System.Drawing.Size(120, 20)
         '
         'lblRgRisiko
         '
         Me.lblRgRisiko.Name = "lblRgRisiko"
         Me.lblRgRisiko.Text = "Rg Risiko"
-        Me.lblRgRisiko.Location = New System.Drawing.Point(134, 194)
+        Me.lblRgRisiko.Location = New System.Drawing.Point(496, 114)
         Me.lblRgRisiko.Size = New System.Drawing.Size(150, 17)
         Me.lblRgRisiko.AutoSize = False
         '
@@ -2496,41 +2522,41 @@ Partial Friend Class FrmBestand
         '
         Me.lblRgRisiko2.Name = "lblRgRisiko2"
         Me.lblRgRisiko2.Text = "Rg Risiko2"
-        Me.lblRgRisiko2.Location = New System.Drawing.Point(290, 194)
+        Me.lblRgRisiko2.Location = New System.Drawing.Point(652, 114)
         Me.lblRgRisiko2.Size = New System.Drawing.Size(150, 17)
         Me.lblRgRisiko2.AutoSize = False
         '
         'cmbRgBeihilfetarif
         '
         Me.cmbRgBeihilfetarif.Name = "cmbRgBeihilfetarif"
-        Me.cmbRgBeihilfetarif.Location = New System.Drawing.Point(446, 194)
+        Me.cmbRgBeihilfetarif.Location = New System.Drawing.Point(8, 141)
         Me.cmbRgBeihilfetarif.Size = New System.Drawing.Size(150, 21)
         '
         'chkRgATZAbfindung
         '
         Me.chkRgATZAbfindung.Name = "chkRgATZAbfindung"
         Me.chkRgATZAbfindung.Text = "Rg ATZAbfindung"
-        Me.chkRgATZAbfindung.Location = New System.Drawing.Point(602, 194)
+        Me.chkRgATZAbfindung.Location = New System.Drawing.Point(164, 141)
         Me.chkRgATZAbfindung.Size = New System.Drawing.Size(200, 20)
         '
         'cmbRGJubi
         '
         Me.cmbRGJubi.Name = "cmbRGJubi"
-        Me.cmbRGJubi.Location = New System.Drawing.Point(8, 221)
+        Me.cmbRGJubi.Location = New System.Drawing.Point(370, 141)
         Me.cmbRGJubi.Size = New System.Drawing.Size(150, 21)
         '
         'lblJubiVariante
         '
         Me.lblJubiVariante.Name = "lblJubiVariante"
         Me.lblJubiVariante.Text = "Jubi Variante"
-        Me.lblJubiVariante.Location = New System.Drawing.Point(164, 221)
+        Me.lblJubiVariante.Location = New System.Drawing.Point(526, 141)
         Me.lblJubiVariante.Size = New System.Drawing.Size(150, 17)
         Me.lblJubiVariante.AutoSize = False
         '
         'txtProjektSpez
         '
         Me.txtProjektSpez.Name = "txtProjektSpez"
-        Me.txtProjektSpez.Location = New System.Drawing.Point(320, 221)
+        Me.txtProjektSpez.Location = New System.Drawing.Point(682, 141)
         Me.txtProjektSpez.Size = New System.Drawing.Size(120, 20)
         '
         'lblProjektSpez
@@ -2552,7 +2578,7 @@ Partial Friend Class FrmBestand
         'pnlRechenGrundLageAllg
         '
         Me.pnlRechenGrundLageAllg.Name = "pnlRechenGrundLageAllg"
-        Me.pnlRechenGrundLageAllg.Location = New System.Drawing.Point(370, 8)
+        Me.pnlRechenGrundLageAllg.Location = New System.Drawing.Point(484, 171)
         Me.pnlRechenGrundLageAllg.Size = New System.Drawing.Size(108, 30)
         Me.pnlRechenGrundLageAllg.AutoScroll = True
         '
@@ -2560,7 +2586,7 @@ Partial Friend Class FrmBestand
         '
         Me.chkRGVerteilung.Name = "chkRGVerteilung"
         Me.chkRGVerteilung.Text = "RGVerteilung"
-        Me.chkRGVerteilung.Location = New System.Drawing.Point(446, 221)
+        Me.chkRGVerteilung.Location = New System.Drawing.Point(8, 168)
         Me.chkRGVerteilung.Size = New System.Drawing.Size(200, 20)
         '
         'cmdRGZinsVektor
@@ -2581,33 +2607,33 @@ Partial Friend Class FrmBestand
         'txtRGZinsVers2
         '
         Me.txtRGZinsVers2.Name = "txtRGZinsVers2"
-        Me.txtRGZinsVers2.Location = New System.Drawing.Point(652, 221)
+        Me.txtRGZinsVers2.Location = New System.Drawing.Point(702, 89)
         Me.txtRGZinsVers2.Size = New System.Drawing.Size(120, 20)
         '
         'cmdZinsKurve
         '
         Me.cmdZinsKurve.Name = "cmdZinsKurve"
         Me.cmdZinsKurve.Text = "Zins Kurve"
-        Me.cmdZinsKurve.Location = New System.Drawing.Point(602, 8)
+        Me.cmdZinsKurve.Location = New System.Drawing.Point(8, 116)
         Me.cmdZinsKurve.Size = New System.Drawing.Size(120, 25)
         '
         'Berech_RentEnd
         '
         Me.Berech_RentEnd.Name = "Berech_RentEnd"
-        Me.Berech_RentEnd.Location = New System.Drawing.Point(778, 221)
+        Me.Berech_RentEnd.Location = New System.Drawing.Point(214, 168)
         Me.Berech_RentEnd.Size = New System.Drawing.Size(120, 20)
         '
         'cmbRgBilmon
         '
         Me.cmbRgBilmon.Name = "cmbRgBilmon"
-        Me.cmbRgBilmon.Location = New System.Drawing.Point(8, 248)
+        Me.cmbRgBilmon.Location = New System.Drawing.Point(134, 116)
         Me.cmbRgBilmon.Size = New System.Drawing.Size(150, 21)
         '
         'Label107
         '
         Me.Label107.Name = "Label107"
         Me.Label107.Text = ""
-        Me.Label107.Location = New System.Drawing.Point(164, 248)
+        Me.Label107.Location = New System.Drawing.Point(290, 116)
         Me.Label107.Size = New System.Drawing.Size(150, 17)
         Me.Label107.AutoSize = False
         '
@@ -2615,7 +2641,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label106.Name = "Label106"
         Me.Label106.Text = ""
-        Me.Label106.Location = New System.Drawing.Point(320, 248)
+        Me.Label106.Location = New System.Drawing.Point(446, 116)
         Me.Label106.Size = New System.Drawing.Size(150, 17)
         Me.Label106.AutoSize = False
         '
@@ -2623,7 +2649,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label105.Name = "Label105"
         Me.Label105.Text = ""
-        Me.Label105.Location = New System.Drawing.Point(476, 248)
+        Me.Label105.Location = New System.Drawing.Point(602, 116)
         Me.Label105.Size = New System.Drawing.Size(150, 17)
         Me.Label105.AutoSize = False
         '
@@ -2631,7 +2657,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label104.Name = "Label104"
         Me.Label104.Text = ""
-        Me.Label104.Location = New System.Drawing.Point(632, 248)
+        Me.Label104.Location = New System.Drawing.Point(8, 147)
         Me.Label104.Size = New System.Drawing.Size(150, 17)
         Me.Label104.AutoSize = False
         '
@@ -2639,47 +2665,47 @@ Partial Friend Class FrmBestand
         '
         Me.Label96.Name = "Label96"
         Me.Label96.Text = ""
-        Me.Label96.Location = New System.Drawing.Point(8, 275)
+        Me.Label96.Location = New System.Drawing.Point(164, 147)
         Me.Label96.Size = New System.Drawing.Size(150, 17)
         Me.Label96.AutoSize = False
         '
         'txtZinsJubi
         '
         Me.txtZinsJubi.Name = "txtZinsJubi"
-        Me.txtZinsJubi.Location = New System.Drawing.Point(164, 275)
+        Me.txtZinsJubi.Location = New System.Drawing.Point(320, 147)
         Me.txtZinsJubi.Size = New System.Drawing.Size(120, 20)
         '
         'lblZinsJubi
         '
         Me.lblZinsJubi.Name = "lblZinsJubi"
         Me.lblZinsJubi.Text = "Zins Jubi"
-        Me.lblZinsJubi.Location = New System.Drawing.Point(290, 275)
+        Me.lblZinsJubi.Location = New System.Drawing.Point(446, 147)
         Me.lblZinsJubi.Size = New System.Drawing.Size(150, 17)
         Me.lblZinsJubi.AutoSize = False
         '
         'txtZinsVers
         '
         Me.txtZinsVers.Name = "txtZinsVers"
-        Me.txtZinsVers.Location = New System.Drawing.Point(446, 275)
+        Me.txtZinsVers.Location = New System.Drawing.Point(602, 147)
         Me.txtZinsVers.Size = New System.Drawing.Size(120, 20)
         '
         'txtZinsBH
         '
         Me.txtZinsBH.Name = "txtZinsBH"
-        Me.txtZinsBH.Location = New System.Drawing.Point(572, 275)
+        Me.txtZinsBH.Location = New System.Drawing.Point(728, 147)
         Me.txtZinsBH.Size = New System.Drawing.Size(120, 20)
         '
         'txtZinsATZ
         '
         Me.txtZinsATZ.Name = "txtZinsATZ"
-        Me.txtZinsATZ.Location = New System.Drawing.Point(698, 275)
+        Me.txtZinsATZ.Location = New System.Drawing.Point(8, 173)
         Me.txtZinsATZ.Size = New System.Drawing.Size(120, 20)
         '
         'Label34
         '
         Me.Label34.Name = "Label34"
         Me.Label34.Text = ""
-        Me.Label34.Location = New System.Drawing.Point(8, 301)
+        Me.Label34.Location = New System.Drawing.Point(134, 173)
         Me.Label34.Size = New System.Drawing.Size(150, 17)
         Me.Label34.AutoSize = False
         '
@@ -2687,59 +2713,59 @@ Partial Friend Class FrmBestand
         '
         Me.Label33.Name = "Label33"
         Me.Label33.Text = ""
-        Me.Label33.Location = New System.Drawing.Point(164, 301)
+        Me.Label33.Location = New System.Drawing.Point(290, 173)
         Me.Label33.Size = New System.Drawing.Size(150, 17)
         Me.Label33.AutoSize = False
         '
         'berech_anzren
         '
         Me.berech_anzren.Name = "berech_anzren"
-        Me.berech_anzren.Location = New System.Drawing.Point(320, 301)
+        Me.berech_anzren.Location = New System.Drawing.Point(340, 168)
         Me.berech_anzren.Size = New System.Drawing.Size(120, 20)
         '
         'fbeginn
         '
         Me.fbeginn.Name = "fbeginn"
-        Me.fbeginn.Location = New System.Drawing.Point(446, 301)
+        Me.fbeginn.Location = New System.Drawing.Point(446, 173)
         Me.fbeginn.Size = New System.Drawing.Size(120, 20)
         '
         'cmbdynart
         '
         Me.cmbdynart.Name = "cmbdynart"
-        Me.cmbdynart.Location = New System.Drawing.Point(572, 301)
+        Me.cmbdynart.Location = New System.Drawing.Point(466, 168)
         Me.cmbdynart.Size = New System.Drawing.Size(150, 21)
         '
         'cmbanspgew
         '
         Me.cmbanspgew.Name = "cmbanspgew"
-        Me.cmbanspgew.Location = New System.Drawing.Point(728, 301)
+        Me.cmbanspgew.Location = New System.Drawing.Point(622, 168)
         Me.cmbanspgew.Size = New System.Drawing.Size(150, 21)
         '
         'cmbfbeg
         '
         Me.cmbfbeg.Name = "cmbfbeg"
-        Me.cmbfbeg.Location = New System.Drawing.Point(8, 328)
+        Me.cmbfbeg.Location = New System.Drawing.Point(572, 173)
         Me.cmbfbeg.Size = New System.Drawing.Size(150, 21)
         '
         'lblFbeg
         '
         Me.lblFbeg.Name = "lblFbeg"
         Me.lblFbeg.Text = "Fbeg"
-        Me.lblFbeg.Location = New System.Drawing.Point(164, 328)
+        Me.lblFbeg.Location = New System.Drawing.Point(728, 173)
         Me.lblFbeg.Size = New System.Drawing.Size(150, 17)
         Me.lblFbeg.AutoSize = False
         '
         'Berech_AktEnd
         '
         Me.Berech_AktEnd.Name = "Berech_AktEnd"
-        Me.Berech_AktEnd.Location = New System.Drawing.Point(320, 328)
+        Me.Berech_AktEnd.Location = New System.Drawing.Point(778, 168)
         Me.Berech_AktEnd.Size = New System.Drawing.Size(120, 20)
         '
         'Label17
         '
         Me.Label17.Name = "Label17"
         Me.Label17.Text = ""
-        Me.Label17.Location = New System.Drawing.Point(446, 328)
+        Me.Label17.Location = New System.Drawing.Point(8, 195)
         Me.Label17.Size = New System.Drawing.Size(150, 17)
         Me.Label17.AutoSize = False
         '
@@ -2763,8 +2789,13 @@ Partial Friend Class FrmBestand
         Me.tabPageLizenz.Name = "tabPageLizenz"
         Me.tabPageLizenz.Text = "Page Lizenz"
         Me.tabPageLizenz.AutoScroll = True
-        Me.tabPageLizenz.Controls.Add(Me.Panel2)
+        Me.tabPageLizenz.Controls.Add(Me.txtLicence)
         Me.tabPageLizenz.Controls.Add(Me.pnlRGAltersVerschiebung)
+        Me.tabPageLizenz.Controls.Add(Me.txtBenutzerFirma)
+        Me.tabPageLizenz.Controls.Add(Me.txtBenutzerName)
+        Me.tabPageLizenz.Controls.Add(Me.btnLicenceCancel)
+        Me.tabPageLizenz.Controls.Add(Me.btnLicenceOk)
+        Me.tabPageLizenz.Controls.Add(Me.lblLicenceDescription)
         '
         'tabMandant
         '
@@ -2781,7 +2812,6 @@ Partial Friend Class FrmBestand
         Me.tabMandant.Controls.Add(Me.txtRTmodqxaa)
         Me.tabMandant.Controls.Add(Me.lblDauer)
         Me.tabMandant.Controls.Add(Me.btnInfoFortsetzen)
-        Me.tabMandant.Controls.Add(Me.lstInfo)
         Me.tabMandant.Controls.Add(Me.Panel5)
         Me.tabMandant.Controls.Add(Me.cmdMandantInfoAlleAnz)
         Me.tabMandant.Controls.Add(Me.Label76)
@@ -2824,11 +2854,13 @@ Partial Friend Class FrmBestand
         Me.tabOptionen.Name = "tabOptionen"
         Me.tabOptionen.Text = "Optionen"
         Me.tabOptionen.AutoScroll = True
+        Me.tabOptionen.Controls.Add(Me.pnlAnsichtErgebnis)
+        Me.tabOptionen.Controls.Add(Me.pnlOptionenEMailAdresse)
         '
         'pnlAnsichtErgebnis
         '
         Me.pnlAnsichtErgebnis.Name = "pnlAnsichtErgebnis"
-        Me.pnlAnsichtErgebnis.Location = New System.Drawing.Point(122, 8)
+        Me.pnlAnsichtErgebnis.Location = New System.Drawing.Point(8, 8)
         Me.pnlAnsichtErgebnis.Size = New System.Drawing.Size(108, 30)
         Me.pnlAnsichtErgebnis.AutoScroll = True
         '
@@ -2836,16 +2868,13 @@ Partial Friend Class FrmBestand
         '
         Me.pnlOptionenGutachten.Name = "pnlOptionenGutachten"
         Me.pnlOptionenGutachten.Location = New System.Drawing.Point(8, 8)
-        Me.pnlOptionenGutachten.Size = New System.Drawing.Size(352, 58)
+        Me.pnlOptionenGutachten.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenGutachten.AutoScroll = True
-        Me.pnlOptionenGutachten.Controls.Add(Me.pnlRechenGrundLageBeamten)
-        Me.pnlOptionenGutachten.Controls.Add(Me.pnlAnsichtErgebnis)
-        Me.pnlOptionenGutachten.Controls.Add(Me.pnlOptionenEMailAdresse)
         '
         'pnlOptionenEMailAdresse
         '
         Me.pnlOptionenEMailAdresse.Name = "pnlOptionenEMailAdresse"
-        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(236, 8)
+        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(122, 8)
         Me.pnlOptionenEMailAdresse.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenEMailAdresse.AutoScroll = True
         '
@@ -2853,7 +2882,7 @@ Partial Friend Class FrmBestand
         '
         Me.pnlOptionenBeschrZusatzinfo.Name = "pnlOptionenBeschrZusatzinfo"
         Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(8, 8)
-        Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(368, 86)
+        Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(124, 58)
         Me.pnlOptionenBeschrZusatzinfo.AutoScroll = True
         Me.pnlOptionenBeschrZusatzinfo.Controls.Add(Me.pnlOptionenGutachten)
         '
@@ -2861,23 +2890,21 @@ Partial Friend Class FrmBestand
         '
         Me.pnlOptionenDrucken.Name = "pnlOptionenDrucken"
         Me.pnlOptionenDrucken.Location = New System.Drawing.Point(8, 8)
-        Me.pnlOptionenDrucken.Size = New System.Drawing.Size(514, 114)
+        Me.pnlOptionenDrucken.Size = New System.Drawing.Size(140, 86)
         Me.pnlOptionenDrucken.AutoScroll = True
         Me.pnlOptionenDrucken.Controls.Add(Me.pnlOptionenBeschrZusatzinfo)
-        Me.pnlOptionenDrucken.Controls.Add(Me.pnlOptionenFarben)
         '
         'pnlOptionenFarben
         '
         Me.pnlOptionenFarben.Name = "pnlOptionenFarben"
-        Me.pnlOptionenFarben.Location = New System.Drawing.Point(382, 8)
-        Me.pnlOptionenFarben.Size = New System.Drawing.Size(124, 58)
+        Me.pnlOptionenFarben.Location = New System.Drawing.Point(8, 8)
+        Me.pnlOptionenFarben.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenFarben.AutoScroll = True
-        Me.pnlOptionenFarben.Controls.Add(Me.pnlOptionenAnsicht)
         '
         'pnlOptionenAnsicht
         '
         Me.pnlOptionenAnsicht.Name = "pnlOptionenAnsicht"
-        Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(8, 8)
+        Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(122, 8)
         Me.pnlOptionenAnsicht.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenAnsicht.AutoScroll = True
         '
@@ -2886,11 +2913,14 @@ Partial Friend Class FrmBestand
         Me.tabRechenGrundLage.Name = "tabRechenGrundLage"
         Me.tabRechenGrundLage.Text = "Rechen Grund Lage"
         Me.tabRechenGrundLage.AutoScroll = True
+        Me.tabRechenGrundLage.Controls.Add(Me.pnlOptionenFarben)
+        Me.tabRechenGrundLage.Controls.Add(Me.pnlOptionenAnsicht)
+        Me.tabRechenGrundLage.Controls.Add(Me.pnlRG)
         '
         'pnlRG
         '
         Me.pnlRG.Name = "pnlRG"
-        Me.pnlRG.Location = New System.Drawing.Point(528, 8)
+        Me.pnlRG.Location = New System.Drawing.Point(236, 8)
         Me.pnlRG.Size = New System.Drawing.Size(108, 30)
         Me.pnlRG.AutoScroll = True
         '
@@ -2898,27 +2928,20 @@ Partial Friend Class FrmBestand
         '
         Me.pnlEinstellungenEakte.Name = "pnlEinstellungenEakte"
         Me.pnlEinstellungenEakte.Location = New System.Drawing.Point(8, 8)
-        Me.pnlEinstellungenEakte.Size = New System.Drawing.Size(900, 334)
+        Me.pnlEinstellungenEakte.Size = New System.Drawing.Size(156, 114)
         Me.pnlEinstellungenEakte.AutoScroll = True
         Me.pnlEinstellungenEakte.Controls.Add(Me.pnlOptionenDrucken)
-        Me.pnlEinstellungenEakte.Controls.Add(Me.pnlRG)
-        Me.pnlEinstellungenEakte.Controls.Add(Me.pnlEAkteParam)
-        Me.pnlEinstellungenEakte.Controls.Add(Me.grdEAkteParam)
-        Me.pnlEinstellungenEakte.Controls.Add(Me.txtstellen)
-        Me.pnlEinstellungenEakte.Controls.Add(Me.chkgruppierung)
-        Me.pnlEinstellungenEakte.Controls.Add(Me.chkunterordner)
-        Me.pnlEinstellungenEakte.Controls.Add(Me.txtpfad)
         '
         'txtPersonNummer
         '
         Me.txtPersonNummer.Name = "txtPersonNummer"
-        Me.txtPersonNummer.Location = New System.Drawing.Point(572, 62)
+        Me.txtPersonNummer.Location = New System.Drawing.Point(290, 62)
         Me.txtPersonNummer.Size = New System.Drawing.Size(120, 20)
         '
         'txtPersonName
         '
         Me.txtPersonName.Name = "txtPersonName"
-        Me.txtPersonName.Location = New System.Drawing.Point(698, 62)
+        Me.txtPersonName.Location = New System.Drawing.Point(416, 62)
         Me.txtPersonName.Size = New System.Drawing.Size(120, 20)
         '
         'grdErgebnis
@@ -2931,7 +2954,7 @@ Partial Friend Class FrmBestand
         'grdKuerzungsFaktor
         '
         Me.grdKuerzungsFaktor.Name = "grdKuerzungsFaktor"
-        Me.grdKuerzungsFaktor.Location = New System.Drawing.Point(8, 44)
+        Me.grdKuerzungsFaktor.Location = New System.Drawing.Point(8, 8)
         Me.grdKuerzungsFaktor.Size = New System.Drawing.Size(560, 160)
         Me.grdKuerzungsFaktor.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Jahr})
         '
@@ -2986,9 +3009,8 @@ Partial Friend Class FrmBestand
         '
         Me.grpDienstverhältnis.Name = "grpDienstverhältnis"
         Me.grpDienstverhältnis.Text = "Dienstverhältnis"
-        Me.grpDienstverhältnis.Location = New System.Drawing.Point(8, 8)
-        Me.grpDienstverhältnis.Size = New System.Drawing.Size(896, 208)
-        Me.grpDienstverhältnis.Controls.Add(Me.pnlATZBetrag)
+        Me.grpDienstverhältnis.Location = New System.Drawing.Point(598, 171)
+        Me.grpDienstverhältnis.Size = New System.Drawing.Size(166, 45)
         Me.grpDienstverhältnis.Controls.Add(Me.lblRenteAb)
         '
         'txtJubiStart
@@ -3008,20 +3030,20 @@ Partial Friend Class FrmBestand
         'txtDatumAbgang
         '
         Me.txtDatumAbgang.Name = "txtDatumAbgang"
-        Me.txtDatumAbgang.Location = New System.Drawing.Point(8, 89)
+        Me.txtDatumAbgang.Location = New System.Drawing.Point(542, 62)
         Me.txtDatumAbgang.Size = New System.Drawing.Size(120, 20)
         '
         'txtEndeAmtszeit
         '
         Me.txtEndeAmtszeit.Name = "txtEndeAmtszeit"
-        Me.txtEndeAmtszeit.Location = New System.Drawing.Point(134, 89)
+        Me.txtEndeAmtszeit.Location = New System.Drawing.Point(668, 62)
         Me.txtEndeAmtszeit.Size = New System.Drawing.Size(120, 20)
         '
         'lblEndeAmtszeit
         '
         Me.lblEndeAmtszeit.Name = "lblEndeAmtszeit"
         Me.lblEndeAmtszeit.Text = "Ende Amtszeit"
-        Me.lblEndeAmtszeit.Location = New System.Drawing.Point(260, 89)
+        Me.lblEndeAmtszeit.Location = New System.Drawing.Point(8, 89)
         Me.lblEndeAmtszeit.Size = New System.Drawing.Size(150, 17)
         Me.lblEndeAmtszeit.AutoSize = False
         '
@@ -3029,21 +3051,21 @@ Partial Friend Class FrmBestand
         '
         Me.lblDatumAbgang.Name = "lblDatumAbgang"
         Me.lblDatumAbgang.Text = "Datum Abgang"
-        Me.lblDatumAbgang.Location = New System.Drawing.Point(416, 89)
+        Me.lblDatumAbgang.Location = New System.Drawing.Point(164, 89)
         Me.lblDatumAbgang.Size = New System.Drawing.Size(150, 17)
         Me.lblDatumAbgang.AutoSize = False
         '
         'txtDatumAnrBeg
         '
         Me.txtDatumAnrBeg.Name = "txtDatumAnrBeg"
-        Me.txtDatumAnrBeg.Location = New System.Drawing.Point(572, 89)
+        Me.txtDatumAnrBeg.Location = New System.Drawing.Point(320, 89)
         Me.txtDatumAnrBeg.Size = New System.Drawing.Size(120, 20)
         '
         'lblDatumAnrBeg
         '
         Me.lblDatumAnrBeg.Name = "lblDatumAnrBeg"
         Me.lblDatumAnrBeg.Text = "Datum Anr Beg"
-        Me.lblDatumAnrBeg.Location = New System.Drawing.Point(698, 89)
+        Me.lblDatumAnrBeg.Location = New System.Drawing.Point(446, 89)
         Me.lblDatumAnrBeg.Size = New System.Drawing.Size(150, 17)
         Me.lblDatumAnrBeg.AutoSize = False
         '
@@ -3051,27 +3073,27 @@ Partial Friend Class FrmBestand
         '
         Me.lblDatumZusage.Name = "lblDatumZusage"
         Me.lblDatumZusage.Text = "Datum Zusage"
-        Me.lblDatumZusage.Location = New System.Drawing.Point(8, 222)
+        Me.lblDatumZusage.Location = New System.Drawing.Point(8, 8)
         Me.lblDatumZusage.Size = New System.Drawing.Size(150, 17)
         Me.lblDatumZusage.AutoSize = False
         '
         'txtDatumZusage
         '
         Me.txtDatumZusage.Name = "txtDatumZusage"
-        Me.txtDatumZusage.Location = New System.Drawing.Point(8, 115)
+        Me.txtDatumZusage.Location = New System.Drawing.Point(602, 89)
         Me.txtDatumZusage.Size = New System.Drawing.Size(120, 20)
         '
         'txtDatumErstZugang
         '
         Me.txtDatumErstZugang.Name = "txtDatumErstZugang"
-        Me.txtDatumErstZugang.Location = New System.Drawing.Point(134, 115)
+        Me.txtDatumErstZugang.Location = New System.Drawing.Point(134, 8)
         Me.txtDatumErstZugang.Size = New System.Drawing.Size(120, 20)
         '
         'lblDatumErstZugang
         '
         Me.lblDatumErstZugang.Name = "lblDatumErstZugang"
         Me.lblDatumErstZugang.Text = "Datum Erst Zugang"
-        Me.lblDatumErstZugang.Location = New System.Drawing.Point(164, 222)
+        Me.lblDatumErstZugang.Location = New System.Drawing.Point(164, 8)
         Me.lblDatumErstZugang.Size = New System.Drawing.Size(150, 17)
         Me.lblDatumErstZugang.AutoSize = False
         '
@@ -3079,14 +3101,11 @@ Partial Friend Class FrmBestand
         '
         Me.grpVersorgungsart.Name = "grpVersorgungsart"
         Me.grpVersorgungsart.Text = "Versorgungsart"
-        Me.grpVersorgungsart.Location = New System.Drawing.Point(8, 141)
-        Me.grpVersorgungsart.Size = New System.Drawing.Size(900, 719)
-        Me.grpVersorgungsart.Controls.Add(Me.grpDienstverhältnis)
+        Me.grpVersorgungsart.Location = New System.Drawing.Point(8, 290)
+        Me.grpVersorgungsart.Size = New System.Drawing.Size(826, 75)
         Me.grpVersorgungsart.Controls.Add(Me.lblDatumZusage)
         Me.grpVersorgungsart.Controls.Add(Me.lblDatumErstZugang)
         Me.grpVersorgungsart.Controls.Add(Me.txtBemerkungen)
-        Me.grpVersorgungsart.Controls.Add(Me.cmdReportsSpeichern)
-        Me.grpVersorgungsart.Controls.Add(Me.pnlRgBhT)
         Me.grpVersorgungsart.Controls.Add(Me.txtMandantZinsATZ)
         Me.grpVersorgungsart.Controls.Add(Me.txtMandantZinsBH)
         Me.grpVersorgungsart.Controls.Add(Me.txtMandantZinsVers)
@@ -3100,27 +3119,29 @@ Partial Friend Class FrmBestand
         '
         Me.chkisAltersgeld.Name = "chkisAltersgeld"
         Me.chkisAltersgeld.Text = "is Altersgeld"
-        Me.chkisAltersgeld.Location = New System.Drawing.Point(574, 44)
+        Me.chkisAltersgeld.Location = New System.Drawing.Point(8, 222)
         Me.chkisAltersgeld.Size = New System.Drawing.Size(200, 20)
         '
         'pnlBAZ
         '
         Me.pnlBAZ.Name = "pnlBAZ"
         Me.pnlBAZ.Location = New System.Drawing.Point(8, 8)
-        Me.pnlBAZ.Size = New System.Drawing.Size(108, 30)
+        Me.pnlBAZ.Size = New System.Drawing.Size(322, 49)
         Me.pnlBAZ.AutoScroll = True
+        Me.pnlBAZ.Controls.Add(Me.cmbPersonenGruppe)
+        Me.pnlBAZ.Controls.Add(Me.cmbVersorgungsart)
         '
         'txtBAZWahl
         '
         Me.txtBAZWahl.Name = "txtBAZWahl"
-        Me.txtBAZWahl.Location = New System.Drawing.Point(780, 44)
+        Me.txtBAZWahl.Location = New System.Drawing.Point(214, 222)
         Me.txtBAZWahl.Size = New System.Drawing.Size(120, 20)
         '
         'lblBAZWahl
         '
         Me.lblBAZWahl.Name = "lblBAZWahl"
         Me.lblBAZWahl.Text = "BAZWahl"
-        Me.lblBAZWahl.Location = New System.Drawing.Point(8, 210)
+        Me.lblBAZWahl.Location = New System.Drawing.Point(340, 222)
         Me.lblBAZWahl.Size = New System.Drawing.Size(150, 17)
         Me.lblBAZWahl.AutoSize = False
         '
@@ -3128,26 +3149,26 @@ Partial Friend Class FrmBestand
         '
         Me.chkIsBeamterAufZeit.Name = "chkIsBeamterAufZeit"
         Me.chkIsBeamterAufZeit.Text = "Is Beamter Auf Zeit"
-        Me.chkIsBeamterAufZeit.Location = New System.Drawing.Point(164, 210)
+        Me.chkIsBeamterAufZeit.Location = New System.Drawing.Point(496, 222)
         Me.chkIsBeamterAufZeit.Size = New System.Drawing.Size(200, 20)
         '
         'chkAbgangAusBv
         '
         Me.chkAbgangAusBv.Name = "chkAbgangAusBv"
         Me.chkAbgangAusBv.Text = "Abgang Aus Bv"
-        Me.chkAbgangAusBv.Location = New System.Drawing.Point(370, 210)
+        Me.chkAbgangAusBv.Location = New System.Drawing.Point(8, 248)
         Me.chkAbgangAusBv.Size = New System.Drawing.Size(200, 20)
         '
         'cmbPersonenGruppe
         '
         Me.cmbPersonenGruppe.Name = "cmbPersonenGruppe"
-        Me.cmbPersonenGruppe.Location = New System.Drawing.Point(8, 866)
+        Me.cmbPersonenGruppe.Location = New System.Drawing.Point(8, 8)
         Me.cmbPersonenGruppe.Size = New System.Drawing.Size(150, 21)
         '
         'cmbVersorgungsart
         '
         Me.cmbVersorgungsart.Name = "cmbVersorgungsart"
-        Me.cmbVersorgungsart.Location = New System.Drawing.Point(164, 866)
+        Me.cmbVersorgungsart.Location = New System.Drawing.Point(164, 8)
         Me.cmbVersorgungsart.Size = New System.Drawing.Size(150, 21)
         '
         'cmdReportsVersioning
@@ -3177,7 +3198,7 @@ Partial Friend Class FrmBestand
         'pnlBVSqlServer
         '
         Me.pnlBVSqlServer.Name = "pnlBVSqlServer"
-        Me.pnlBVSqlServer.Location = New System.Drawing.Point(122, 8)
+        Me.pnlBVSqlServer.Location = New System.Drawing.Point(336, 8)
         Me.pnlBVSqlServer.Size = New System.Drawing.Size(108, 30)
         Me.pnlBVSqlServer.AutoScroll = True
         '
@@ -3185,13 +3206,13 @@ Partial Friend Class FrmBestand
         '
         Me.cmdBVSqlServerAddUser.Name = "cmdBVSqlServerAddUser"
         Me.cmdBVSqlServerAddUser.Text = "BVSql Server Add User"
-        Me.cmdBVSqlServerAddUser.Location = New System.Drawing.Point(236, 8)
+        Me.cmdBVSqlServerAddUser.Location = New System.Drawing.Point(450, 8)
         Me.cmdBVSqlServerAddUser.Size = New System.Drawing.Size(120, 25)
         '
         'grdBVSqlServer
         '
         Me.grdBVSqlServer.Name = "grdBVSqlServer"
-        Me.grdBVSqlServer.Location = New System.Drawing.Point(8, 44)
+        Me.grdBVSqlServer.Location = New System.Drawing.Point(8, 63)
         Me.grdBVSqlServer.Size = New System.Drawing.Size(560, 160)
         Me.grdBVSqlServer.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn6, Me.DataGridViewTextBoxColumn7, Me.dbCreator, Me.sysAdmin, Me.db_reader, Me.db_writer, Me.db_owner})
         '
@@ -3234,20 +3255,20 @@ Partial Friend Class FrmBestand
         '
         Me.cmdBVSqlServerCancel.Name = "cmdBVSqlServerCancel"
         Me.cmdBVSqlServerCancel.Text = "BVSql Server Cancel"
-        Me.cmdBVSqlServerCancel.Location = New System.Drawing.Point(622, 8)
+        Me.cmdBVSqlServerCancel.Location = New System.Drawing.Point(8, 371)
         Me.cmdBVSqlServerCancel.Size = New System.Drawing.Size(120, 25)
         '
         'cmdBVSqlServerOK
         '
         Me.cmdBVSqlServerOK.Name = "cmdBVSqlServerOK"
         Me.cmdBVSqlServerOK.Text = "BVSql Server OK"
-        Me.cmdBVSqlServerOK.Location = New System.Drawing.Point(748, 8)
+        Me.cmdBVSqlServerOK.Location = New System.Drawing.Point(134, 371)
         Me.cmdBVSqlServerOK.Size = New System.Drawing.Size(120, 25)
         '
         'pnlBVAccess
         '
         Me.pnlBVAccess.Name = "pnlBVAccess"
-        Me.pnlBVAccess.Location = New System.Drawing.Point(8, 91)
+        Me.pnlBVAccess.Location = New System.Drawing.Point(260, 371)
         Me.pnlBVAccess.Size = New System.Drawing.Size(108, 30)
         Me.pnlBVAccess.AutoScroll = True
         '
@@ -3310,18 +3331,24 @@ Partial Friend Class FrmBestand
         Me.TabPageEAP.Controls.Add(Me.btnBVAccessCancel)
         Me.TabPageEAP.Controls.Add(Me.btnBVAccessOK)
         Me.TabPageEAP.Controls.Add(Me.grdBVAccess)
+        Me.TabPageEAP.Controls.Add(Me.pnlEAkteParam)
+        Me.TabPageEAP.Controls.Add(Me.grdEAkteParam)
+        Me.TabPageEAP.Controls.Add(Me.txtstellen)
+        Me.TabPageEAP.Controls.Add(Me.chkgruppierung)
+        Me.TabPageEAP.Controls.Add(Me.chkunterordner)
+        Me.TabPageEAP.Controls.Add(Me.txtpfad)
         '
         'pnlEAkteParam
         '
         Me.pnlEAkteParam.Name = "pnlEAkteParam"
-        Me.pnlEAkteParam.Location = New System.Drawing.Point(642, 8)
+        Me.pnlEAkteParam.Location = New System.Drawing.Point(8, 174)
         Me.pnlEAkteParam.Size = New System.Drawing.Size(108, 30)
         Me.pnlEAkteParam.AutoScroll = True
         '
         'grdEAkteParam
         '
         Me.grdEAkteParam.Name = "grdEAkteParam"
-        Me.grdEAkteParam.Location = New System.Drawing.Point(8, 128)
+        Me.grdEAkteParam.Location = New System.Drawing.Point(122, 174)
         Me.grdEAkteParam.Size = New System.Drawing.Size(560, 160)
         Me.grdEAkteParam.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Rechnen, Me.Admin, Me.grdEakteColListe, Me.grdEakteColBeschreibung, Me.grdEAkteColIndividuell, Me.ReportName})
         '
@@ -3348,27 +3375,27 @@ Partial Friend Class FrmBestand
         'txtstellen
         '
         Me.txtstellen.Name = "txtstellen"
-        Me.txtstellen.Location = New System.Drawing.Point(574, 128)
+        Me.txtstellen.Location = New System.Drawing.Point(688, 174)
         Me.txtstellen.Size = New System.Drawing.Size(120, 20)
         '
         'chkgruppierung
         '
         Me.chkgruppierung.Name = "chkgruppierung"
         Me.chkgruppierung.Text = "gruppierung"
-        Me.chkgruppierung.Location = New System.Drawing.Point(700, 128)
+        Me.chkgruppierung.Location = New System.Drawing.Point(8, 340)
         Me.chkgruppierung.Size = New System.Drawing.Size(200, 20)
         '
         'chkunterordner
         '
         Me.chkunterordner.Name = "chkunterordner"
         Me.chkunterordner.Text = "unterordner"
-        Me.chkunterordner.Location = New System.Drawing.Point(8, 294)
+        Me.chkunterordner.Location = New System.Drawing.Point(214, 340)
         Me.chkunterordner.Size = New System.Drawing.Size(200, 20)
         '
         'txtpfad
         '
         Me.txtpfad.Name = "txtpfad"
-        Me.txtpfad.Location = New System.Drawing.Point(214, 294)
+        Me.txtpfad.Location = New System.Drawing.Point(420, 340)
         Me.txtpfad.Size = New System.Drawing.Size(120, 20)
         '
         'TabPageEAkte
@@ -3458,25 +3485,23 @@ Partial Friend Class FrmBestand
         'pnlImpExp
         '
         Me.pnlImpExp.Name = "pnlImpExp"
-        Me.pnlImpExp.Location = New System.Drawing.Point(122, 91)
-        Me.pnlImpExp.Size = New System.Drawing.Size(628, 48)
+        Me.pnlImpExp.Location = New System.Drawing.Point(374, 371)
+        Me.pnlImpExp.Size = New System.Drawing.Size(216, 48)
         Me.pnlImpExp.AutoScroll = True
-        Me.pnlImpExp.Controls.Add(Me.chkBeihilfePBetrag)
-        Me.pnlImpExp.Controls.Add(Me.chkBeihilfeVBetrag)
         Me.pnlImpExp.Controls.Add(Me.chkATZ)
         '
         'btnIEExport
         '
         Me.btnIEExport.Name = "btnIEExport"
         Me.btnIEExport.Text = "IEExport"
-        Me.btnIEExport.Location = New System.Drawing.Point(756, 91)
+        Me.btnIEExport.Location = New System.Drawing.Point(596, 371)
         Me.btnIEExport.Size = New System.Drawing.Size(120, 25)
         '
         'Label186
         '
         Me.Label186.Name = "Label186"
         Me.Label186.Text = ""
-        Me.Label186.Location = New System.Drawing.Point(8, 145)
+        Me.Label186.Location = New System.Drawing.Point(722, 371)
         Me.Label186.Size = New System.Drawing.Size(150, 17)
         Me.Label186.AutoSize = False
         '
@@ -3484,20 +3509,20 @@ Partial Friend Class FrmBestand
         '
         Me.btnIEImport.Name = "btnIEImport"
         Me.btnIEImport.Text = "IEImport"
-        Me.btnIEImport.Location = New System.Drawing.Point(164, 145)
+        Me.btnIEImport.Location = New System.Drawing.Point(8, 425)
         Me.btnIEImport.Size = New System.Drawing.Size(120, 25)
         '
         'chkIEAlle
         '
         Me.chkIEAlle.Name = "chkIEAlle"
         Me.chkIEAlle.Text = "IEAlle"
-        Me.chkIEAlle.Location = New System.Drawing.Point(290, 145)
+        Me.chkIEAlle.Location = New System.Drawing.Point(134, 425)
         Me.chkIEAlle.Size = New System.Drawing.Size(200, 20)
         '
         'grdIEFelder
         '
         Me.grdIEFelder.Name = "grdIEFelder"
-        Me.grdIEFelder.Location = New System.Drawing.Point(8, 176)
+        Me.grdIEFelder.Location = New System.Drawing.Point(340, 425)
         Me.grdIEFelder.Size = New System.Drawing.Size(560, 160)
         Me.grdIEFelder.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.IEExportieren})
         '
@@ -3564,26 +3589,26 @@ Partial Friend Class FrmBestand
         'txtBemerkungen
         '
         Me.txtBemerkungen.Name = "txtBemerkungen"
-        Me.txtBemerkungen.Location = New System.Drawing.Point(320, 222)
+        Me.txtBemerkungen.Location = New System.Drawing.Point(320, 8)
         Me.txtBemerkungen.Size = New System.Drawing.Size(120, 20)
         '
         'txtKuerzfaktor
         '
         Me.txtKuerzfaktor.Name = "txtKuerzfaktor"
-        Me.txtKuerzfaktor.Location = New System.Drawing.Point(8, 8)
+        Me.txtKuerzfaktor.Location = New System.Drawing.Point(574, 8)
         Me.txtKuerzfaktor.Size = New System.Drawing.Size(120, 20)
         '
         'optKuerzNichtErrechnen
         '
         Me.optKuerzNichtErrechnen.Name = "optKuerzNichtErrechnen"
         Me.optKuerzNichtErrechnen.Text = "Kuerz Nicht Errechnen"
-        Me.optKuerzNichtErrechnen.Location = New System.Drawing.Point(134, 8)
+        Me.optKuerzNichtErrechnen.Location = New System.Drawing.Point(700, 8)
         Me.optKuerzNichtErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'grdJubi
         '
         Me.grdJubi.Name = "grdJubi"
-        Me.grdJubi.Location = New System.Drawing.Point(320, 866)
+        Me.grdJubi.Location = New System.Drawing.Point(8, 115)
         Me.grdJubi.Size = New System.Drawing.Size(560, 160)
         Me.grdJubi.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.IEFeldname, Me.DBFeldName, Me.TableName, Me.FeldTyp, Me.Nr})
         '
@@ -3591,87 +3616,87 @@ Partial Friend Class FrmBestand
         '
         Me.chkBeihilfePBetrag.Name = "chkBeihilfePBetrag"
         Me.chkBeihilfePBetrag.Text = "Beihilfe PBetrag"
-        Me.chkBeihilfePBetrag.Location = New System.Drawing.Point(8, 8)
+        Me.chkBeihilfePBetrag.Location = New System.Drawing.Point(574, 115)
         Me.chkBeihilfePBetrag.Size = New System.Drawing.Size(200, 20)
         '
         'chkBeihilfeVBetrag
         '
         Me.chkBeihilfeVBetrag.Name = "chkBeihilfeVBetrag"
         Me.chkBeihilfeVBetrag.Text = "Beihilfe VBetrag"
-        Me.chkBeihilfeVBetrag.Location = New System.Drawing.Point(214, 8)
+        Me.chkBeihilfeVBetrag.Location = New System.Drawing.Point(8, 281)
         Me.chkBeihilfeVBetrag.Size = New System.Drawing.Size(200, 20)
         '
         'chkATZ
         '
         Me.chkATZ.Name = "chkATZ"
         Me.chkATZ.Text = "ATZ"
-        Me.chkATZ.Location = New System.Drawing.Point(420, 8)
+        Me.chkATZ.Location = New System.Drawing.Point(8, 8)
         Me.chkATZ.Size = New System.Drawing.Size(200, 20)
         '
         'txtBeteiligungsfaktor
         '
         Me.txtBeteiligungsfaktor.Name = "txtBeteiligungsfaktor"
-        Me.txtBeteiligungsfaktor.Location = New System.Drawing.Point(8, 1032)
+        Me.txtBeteiligungsfaktor.Location = New System.Drawing.Point(214, 281)
         Me.txtBeteiligungsfaktor.Size = New System.Drawing.Size(120, 20)
         '
         'txtGebDatPartner
         '
         Me.txtGebDatPartner.Name = "txtGebDatPartner"
-        Me.txtGebDatPartner.Location = New System.Drawing.Point(134, 1032)
+        Me.txtGebDatPartner.Location = New System.Drawing.Point(340, 281)
         Me.txtGebDatPartner.Size = New System.Drawing.Size(120, 20)
         '
         'txtRenteBis
         '
         Me.txtRenteBis.Name = "txtRenteBis"
-        Me.txtRenteBis.Location = New System.Drawing.Point(260, 1032)
+        Me.txtRenteBis.Location = New System.Drawing.Point(134, 8)
         Me.txtRenteBis.Size = New System.Drawing.Size(120, 20)
         '
         'txtArRenDynProz
         '
         Me.txtArRenDynProz.Name = "txtArRenDynProz"
-        Me.txtArRenDynProz.Location = New System.Drawing.Point(386, 1032)
+        Me.txtArRenDynProz.Location = New System.Drawing.Point(260, 8)
         Me.txtArRenDynProz.Size = New System.Drawing.Size(120, 20)
         '
         'txtAnrSVProzent
         '
         Me.txtAnrSVProzent.Name = "txtAnrSVProzent"
-        Me.txtAnrSVProzent.Location = New System.Drawing.Point(512, 1032)
+        Me.txtAnrSVProzent.Location = New System.Drawing.Point(386, 8)
         Me.txtAnrSVProzent.Size = New System.Drawing.Size(120, 20)
         '
         'txtAnrSVJahre
         '
         Me.txtAnrSVJahre.Name = "txtAnrSVJahre"
-        Me.txtAnrSVJahre.Location = New System.Drawing.Point(638, 1032)
+        Me.txtAnrSVJahre.Location = New System.Drawing.Point(466, 281)
         Me.txtAnrSVJahre.Size = New System.Drawing.Size(120, 20)
         '
         'txtPersonZinsFuss
         '
         Me.txtPersonZinsFuss.Name = "txtPersonZinsFuss"
-        Me.txtPersonZinsFuss.Location = New System.Drawing.Point(764, 1032)
+        Me.txtPersonZinsFuss.Location = New System.Drawing.Point(592, 281)
         Me.txtPersonZinsFuss.Size = New System.Drawing.Size(120, 20)
         '
         'txtRenteAb
         '
         Me.txtRenteAb.Name = "txtRenteAb"
-        Me.txtRenteAb.Location = New System.Drawing.Point(8, 1058)
+        Me.txtRenteAb.Location = New System.Drawing.Point(512, 8)
         Me.txtRenteAb.Size = New System.Drawing.Size(120, 20)
         '
         'txtAnzZahlungen
         '
         Me.txtAnzZahlungen.Name = "txtAnzZahlungen"
-        Me.txtAnzZahlungen.Location = New System.Drawing.Point(134, 1058)
+        Me.txtAnzZahlungen.Location = New System.Drawing.Point(638, 8)
         Me.txtAnzZahlungen.Size = New System.Drawing.Size(120, 20)
         '
         'txtHrWertBeamte
         '
         Me.txtHrWertBeamte.Name = "txtHrWertBeamte"
-        Me.txtHrWertBeamte.Location = New System.Drawing.Point(260, 1058)
+        Me.txtHrWertBeamte.Location = New System.Drawing.Point(764, 8)
         Me.txtHrWertBeamte.Size = New System.Drawing.Size(120, 20)
         '
         'cmbFinanzierungsBeginn
         '
         Me.cmbFinanzierungsBeginn.Name = "cmbFinanzierungsBeginn"
-        Me.cmbFinanzierungsBeginn.Location = New System.Drawing.Point(8, 8)
+        Me.cmbFinanzierungsBeginn.Location = New System.Drawing.Point(8, 34)
         Me.cmbFinanzierungsBeginn.Size = New System.Drawing.Size(150, 21)
         '
         'cmdZusageEntw
@@ -3888,7 +3913,7 @@ Partial Friend Class FrmBestand
         'pnlBSS
         '
         Me.pnlBSS.Name = "pnlBSS"
-        Me.pnlBSS.Location = New System.Drawing.Point(8, 342)
+        Me.pnlBSS.Location = New System.Drawing.Point(8, 591)
         Me.pnlBSS.Size = New System.Drawing.Size(810, 102)
         Me.pnlBSS.AutoScroll = True
         Me.pnlBSS.Controls.Add(Me.txtIEKVBWGebJahr)
@@ -4182,7 +4207,7 @@ Partial Friend Class FrmBestand
         'lstInfo
         '
         Me.lstInfo.Name = "lstInfo"
-        Me.lstInfo.Location = New System.Drawing.Point(290, 281)
+        Me.lstInfo.Location = New System.Drawing.Point(8, 8)
         Me.lstInfo.Size = New System.Drawing.Size(560, 200)
         Me.lstInfo.View = System.Windows.Forms.View.Details
         Me.lstInfo.FullRowSelect = True
@@ -4194,7 +4219,7 @@ Partial Friend Class FrmBestand
         '
         Me.btnInfoOk.Name = "btnInfoOk"
         Me.btnInfoOk.Text = "Info Ok"
-        Me.btnInfoOk.Location = New System.Drawing.Point(8, 348)
+        Me.btnInfoOk.Location = New System.Drawing.Point(170, 8)
         Me.btnInfoOk.Size = New System.Drawing.Size(120, 25)
         '
         'btnInfoAbbrechen
@@ -4237,6 +4262,7 @@ Partial Friend Class FrmBestand
         Me.TabPageSuchen.Name = "TabPageSuchen"
         Me.TabPageSuchen.Text = "Tab Page Suchen"
         Me.TabPageSuchen.AutoScroll = True
+        Me.TabPageSuchen.Controls.Add(Me.pnlSuchenPerson)
         Me.TabPageSuchen.Controls.Add(Me.cmdSuchenPerson)
         Me.TabPageSuchen.Controls.Add(Me.cmbSuchenPerson)
         Me.TabPageSuchen.Controls.Add(Me.pnlSuchenMandant)
@@ -4293,40 +4319,39 @@ Partial Friend Class FrmBestand
         '
         Me.cmdSuchenPerson.Name = "cmdSuchenPerson"
         Me.cmdSuchenPerson.Text = "Suchen Person"
-        Me.cmdSuchenPerson.Location = New System.Drawing.Point(8, 8)
+        Me.cmdSuchenPerson.Location = New System.Drawing.Point(122, 8)
         Me.cmdSuchenPerson.Size = New System.Drawing.Size(120, 25)
         '
         'cmbSuchenPerson
         '
         Me.cmbSuchenPerson.Name = "cmbSuchenPerson"
-        Me.cmbSuchenPerson.Location = New System.Drawing.Point(134, 8)
+        Me.cmbSuchenPerson.Location = New System.Drawing.Point(248, 8)
         Me.cmbSuchenPerson.Size = New System.Drawing.Size(150, 21)
         '
         'pnlSuchenMandant
         '
         Me.pnlSuchenMandant.Name = "pnlSuchenMandant"
-        Me.pnlSuchenMandant.Location = New System.Drawing.Point(290, 8)
-        Me.pnlSuchenMandant.Size = New System.Drawing.Size(124, 58)
+        Me.pnlSuchenMandant.Location = New System.Drawing.Point(404, 8)
+        Me.pnlSuchenMandant.Size = New System.Drawing.Size(108, 30)
         Me.pnlSuchenMandant.AutoScroll = True
-        Me.pnlSuchenMandant.Controls.Add(Me.pnlSuchenPerson)
         '
         'txtSuchenMandant
         '
         Me.txtSuchenMandant.Name = "txtSuchenMandant"
-        Me.txtSuchenMandant.Location = New System.Drawing.Point(420, 8)
+        Me.txtSuchenMandant.Location = New System.Drawing.Point(518, 8)
         Me.txtSuchenMandant.Size = New System.Drawing.Size(120, 20)
         '
         'cmdSuchenMandant
         '
         Me.cmdSuchenMandant.Name = "cmdSuchenMandant"
         Me.cmdSuchenMandant.Text = "Suchen Mandant"
-        Me.cmdSuchenMandant.Location = New System.Drawing.Point(546, 8)
+        Me.cmdSuchenMandant.Location = New System.Drawing.Point(644, 8)
         Me.cmdSuchenMandant.Size = New System.Drawing.Size(120, 25)
         '
         'cmbSuchenMandant
         '
         Me.cmbSuchenMandant.Name = "cmbSuchenMandant"
-        Me.cmbSuchenMandant.Location = New System.Drawing.Point(672, 8)
+        Me.cmbSuchenMandant.Location = New System.Drawing.Point(8, 44)
         Me.cmbSuchenMandant.Size = New System.Drawing.Size(150, 21)
         '
         'TabPageReports
@@ -4434,7 +4459,7 @@ Partial Friend Class FrmBestand
         '
         Me.cmdReportsSpeichern.Name = "cmdReportsSpeichern"
         Me.cmdReportsSpeichern.Text = "Reports Speichern"
-        Me.cmdReportsSpeichern.Location = New System.Drawing.Point(446, 222)
+        Me.cmdReportsSpeichern.Location = New System.Drawing.Point(8, 8)
         Me.cmdReportsSpeichern.Size = New System.Drawing.Size(120, 25)
         '
         'tabBeihilfe
@@ -4442,12 +4467,14 @@ Partial Friend Class FrmBestand
         Me.tabBeihilfe.Name = "tabBeihilfe"
         Me.tabBeihilfe.Text = "Beihilfe"
         Me.tabBeihilfe.AutoScroll = True
+        Me.tabBeihilfe.Controls.Add(Me.cmdReportsSpeichern)
+        Me.tabBeihilfe.Controls.Add(Me.pnlRgBhT)
         '
         'pnlRgBhT
         '
         Me.pnlRgBhT.Name = "pnlRgBhT"
-        Me.pnlRgBhT.Location = New System.Drawing.Point(8, 253)
-        Me.pnlRgBhT.Size = New System.Drawing.Size(900, 393)
+        Me.pnlRgBhT.Location = New System.Drawing.Point(134, 8)
+        Me.pnlRgBhT.Size = New System.Drawing.Size(298, 142)
         Me.pnlRgBhT.AutoScroll = True
         Me.pnlRgBhT.Controls.Add(Me.pnlEinstellungenEakte)
         Me.pnlRgBhT.Controls.Add(Me.btnInfoOk)
@@ -4884,7 +4911,7 @@ Partial Friend Class FrmBestand
         'pnlMandantInfo
         '
         Me.pnlMandantInfo.Name = "pnlMandantInfo"
-        Me.pnlMandantInfo.Location = New System.Drawing.Point(576, 210)
+        Me.pnlMandantInfo.Location = New System.Drawing.Point(214, 248)
         Me.pnlMandantInfo.Size = New System.Drawing.Size(166, 45)
         Me.pnlMandantInfo.AutoScroll = True
         Me.pnlMandantInfo.Controls.Add(Me.lblMandantInfo)
@@ -4961,78 +4988,78 @@ Partial Friend Class FrmBestand
         'txtMandantZinsATZ
         '
         Me.txtMandantZinsATZ.Name = "txtMandantZinsATZ"
-        Me.txtMandantZinsATZ.Location = New System.Drawing.Point(8, 652)
+        Me.txtMandantZinsATZ.Location = New System.Drawing.Point(446, 8)
         Me.txtMandantZinsATZ.Size = New System.Drawing.Size(120, 20)
         '
         'txtMandantZinsBH
         '
         Me.txtMandantZinsBH.Name = "txtMandantZinsBH"
-        Me.txtMandantZinsBH.Location = New System.Drawing.Point(134, 652)
+        Me.txtMandantZinsBH.Location = New System.Drawing.Point(572, 8)
         Me.txtMandantZinsBH.Size = New System.Drawing.Size(120, 20)
         '
         'lblMandantAnrechGesRenteProzCapt
         '
         Me.lblMandantAnrechGesRenteProzCapt.Name = "lblMandantAnrechGesRenteProzCapt"
         Me.lblMandantAnrechGesRenteProzCapt.Text = "Mandant Anrech Ges Rente Proz Capt"
-        Me.lblMandantAnrechGesRenteProzCapt.Location = New System.Drawing.Point(602, 328)
+        Me.lblMandantAnrechGesRenteProzCapt.Location = New System.Drawing.Point(164, 195)
         Me.lblMandantAnrechGesRenteProzCapt.Size = New System.Drawing.Size(150, 17)
         Me.lblMandantAnrechGesRenteProzCapt.AutoSize = False
         '
         'txtMandantZinsVers
         '
         Me.txtMandantZinsVers.Name = "txtMandantZinsVers"
-        Me.txtMandantZinsVers.Location = New System.Drawing.Point(260, 652)
+        Me.txtMandantZinsVers.Location = New System.Drawing.Point(698, 8)
         Me.txtMandantZinsVers.Size = New System.Drawing.Size(120, 20)
         '
         'txt_mp_Gutachten
         '
         Me.txt_mp_Gutachten.Name = "txt_mp_Gutachten"
-        Me.txt_mp_Gutachten.Location = New System.Drawing.Point(758, 328)
+        Me.txt_mp_Gutachten.Location = New System.Drawing.Point(8, 8)
         Me.txt_mp_Gutachten.Size = New System.Drawing.Size(120, 20)
         '
         'txtMandantHRWert
         '
         Me.txtMandantHRWert.Name = "txtMandantHRWert"
-        Me.txtMandantHRWert.Location = New System.Drawing.Point(386, 652)
+        Me.txtMandantHRWert.Location = New System.Drawing.Point(8, 34)
         Me.txtMandantHRWert.Size = New System.Drawing.Size(120, 20)
         '
         'txtMandantAnzRen
         '
         Me.txtMandantAnzRen.Name = "txtMandantAnzRen"
-        Me.txtMandantAnzRen.Location = New System.Drawing.Point(512, 652)
+        Me.txtMandantAnzRen.Location = New System.Drawing.Point(134, 34)
         Me.txtMandantAnzRen.Size = New System.Drawing.Size(120, 20)
         '
         'txtMandantAnrechGesRenteProz
         '
         Me.txtMandantAnrechGesRenteProz.Name = "txtMandantAnrechGesRenteProz"
-        Me.txtMandantAnrechGesRenteProz.Location = New System.Drawing.Point(638, 652)
+        Me.txtMandantAnrechGesRenteProz.Location = New System.Drawing.Point(260, 34)
         Me.txtMandantAnrechGesRenteProz.Size = New System.Drawing.Size(120, 20)
         '
         'lblMandantHRWertCapt
         '
         Me.lblMandantHRWertCapt.Name = "lblMandantHRWertCapt"
         Me.lblMandantHRWertCapt.Text = "Mandant HRWert Capt"
-        Me.lblMandantHRWertCapt.Location = New System.Drawing.Point(8, 355)
+        Me.lblMandantHRWertCapt.Location = New System.Drawing.Point(320, 195)
         Me.lblMandantHRWertCapt.Size = New System.Drawing.Size(150, 17)
         Me.lblMandantHRWertCapt.AutoSize = False
         '
         'cmb_mp_BundesLand
         '
         Me.cmb_mp_BundesLand.Name = "cmb_mp_BundesLand"
-        Me.cmb_mp_BundesLand.Location = New System.Drawing.Point(8, 678)
+        Me.cmb_mp_BundesLand.Location = New System.Drawing.Point(386, 34)
         Me.cmb_mp_BundesLand.Size = New System.Drawing.Size(150, 21)
         '
         'txtMandantWaisenEA
         '
         Me.txtMandantWaisenEA.Name = "txtMandantWaisenEA"
-        Me.txtMandantWaisenEA.Location = New System.Drawing.Point(164, 678)
+        Me.txtMandantWaisenEA.Location = New System.Drawing.Point(542, 34)
         Me.txtMandantWaisenEA.Size = New System.Drawing.Size(120, 20)
         '
         'lblBundesLand
         '
         Me.lblBundesLand.Name = "lblBundesLand"
         Me.lblBundesLand.Text = "Bundes Land"
-        Me.lblBundesLand.Location = New System.Drawing.Point(164, 355)
+        Me.lblBundesLand.Location = New System.Drawing.Point(476, 195)
         Me.lblBundesLand.Size = New System.Drawing.Size(150, 17)
         Me.lblBundesLand.AutoSize = False
         '
@@ -5040,7 +5067,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblMandantAnrechGesRenteProz.Name = "lblMandantAnrechGesRenteProz"
         Me.lblMandantAnrechGesRenteProz.Text = "Mandant Anrech Ges Rente Proz"
-        Me.lblMandantAnrechGesRenteProz.Location = New System.Drawing.Point(320, 355)
+        Me.lblMandantAnrechGesRenteProz.Location = New System.Drawing.Point(632, 195)
         Me.lblMandantAnrechGesRenteProz.Size = New System.Drawing.Size(150, 17)
         Me.lblMandantAnrechGesRenteProz.AutoSize = False
         '
@@ -5048,7 +5075,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblMandantGutachten.Name = "lblMandantGutachten"
         Me.lblMandantGutachten.Text = "Mandant Gutachten"
-        Me.lblMandantGutachten.Location = New System.Drawing.Point(476, 355)
+        Me.lblMandantGutachten.Location = New System.Drawing.Point(8, 218)
         Me.lblMandantGutachten.Size = New System.Drawing.Size(150, 17)
         Me.lblMandantGutachten.AutoSize = False
         '
@@ -5056,37 +5083,27 @@ Partial Friend Class FrmBestand
         '
         Me.lblMandantHRWert.Name = "lblMandantHRWert"
         Me.lblMandantHRWert.Text = "Mandant HRWert"
-        Me.lblMandantHRWert.Location = New System.Drawing.Point(632, 355)
+        Me.lblMandantHRWert.Location = New System.Drawing.Point(164, 218)
         Me.lblMandantHRWert.Size = New System.Drawing.Size(150, 17)
         Me.lblMandantHRWert.AutoSize = False
         '
         'pnlRgFluktuation
         '
         Me.pnlRgFluktuation.Name = "pnlRgFluktuation"
-        Me.pnlRgFluktuation.Location = New System.Drawing.Point(8, 450)
-        Me.pnlRgFluktuation.Size = New System.Drawing.Size(900, 473)
+        Me.pnlRgFluktuation.Location = New System.Drawing.Point(8, 699)
+        Me.pnlRgFluktuation.Size = New System.Drawing.Size(900, 313)
         Me.pnlRgFluktuation.AutoScroll = True
         Me.pnlRgFluktuation.Controls.Add(Me.opt_genauesalter)
         Me.pnlRgFluktuation.Controls.Add(Me.opt_vtalter)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbFluktuation)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label121)
         Me.pnlRgFluktuation.Controls.Add(Me.txtRgFlukWahrscheinlichkeit)
         Me.pnlRgFluktuation.Controls.Add(Me.txtRgFLukEndAlter)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRgmntelBeih)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbMntelVersorgung)
         Me.pnlRgFluktuation.Controls.Add(Me.chkRgGhTechRentner)
         Me.pnlRgFluktuation.Controls.Add(Me.chkRgGHKapital)
         Me.pnlRgFluktuation.Controls.Add(Me.chkTrendBeih)
         Me.pnlRgFluktuation.Controls.Add(Me.txtRGBilmogRententrend)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRgGhEhAktive)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkGehaltstrendATZ)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkGehaltsTrendJubi)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtRGBilmogGehaltstrend)
         Me.pnlRgFluktuation.Controls.Add(Me.chkRGAmtszeitBeachten)
-        Me.pnlRgFluktuation.Controls.Add(Me.optDominanzAnrechnung)
         Me.pnlRgFluktuation.Controls.Add(Me.chkRG45Dienstjahre)
         Me.pnlRgFluktuation.Controls.Add(Me.chkRentenEinIR)
-        Me.pnlRgFluktuation.Controls.Add(Me.optDominanzEintritt)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbRGBundesLand)
         Me.pnlRgFluktuation.Controls.Add(Me.berech_hblproz)
         Me.pnlRgFluktuation.Controls.Add(Me.txtRgEndalterFWB)
@@ -5095,7 +5112,6 @@ Partial Friend Class FrmBestand
         Me.pnlRgFluktuation.Controls.Add(Me.Berech_MaxAnrRente_EUR)
         Me.pnlRgFluktuation.Controls.Add(Me.Berech_AnrSV)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbErmittlungGRV)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbBewertungsVerfahren)
         Me.pnlRgFluktuation.Controls.Add(Me.chkJubiRatierlich)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbRgATZBerech)
         Me.pnlRgFluktuation.Controls.Add(Me.txtRgAltersVerschiebung)
@@ -5107,31 +5123,13 @@ Partial Friend Class FrmBestand
         Me.pnlRgFluktuation.Controls.Add(Me.lblJubiVariante)
         Me.pnlRgFluktuation.Controls.Add(Me.txtProjektSpez)
         Me.pnlRgFluktuation.Controls.Add(Me.chkRGVerteilung)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtRGZinsVers2)
         Me.pnlRgFluktuation.Controls.Add(Me.Berech_RentEnd)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbRgBilmon)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label107)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label106)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label105)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label104)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label96)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtZinsJubi)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblZinsJubi)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtZinsVers)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtZinsBH)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtZinsATZ)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label34)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label33)
         Me.pnlRgFluktuation.Controls.Add(Me.berech_anzren)
-        Me.pnlRgFluktuation.Controls.Add(Me.fbeginn)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbdynart)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbanspgew)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbfbeg)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblFbeg)
         Me.pnlRgFluktuation.Controls.Add(Me.Berech_AktEnd)
         Me.pnlRgFluktuation.Controls.Add(Me.Label17)
         Me.pnlRgFluktuation.Controls.Add(Me.lblMandantAnrechGesRenteProzCapt)
-        Me.pnlRgFluktuation.Controls.Add(Me.txt_mp_Gutachten)
         Me.pnlRgFluktuation.Controls.Add(Me.lblMandantHRWertCapt)
         Me.pnlRgFluktuation.Controls.Add(Me.lblBundesLand)
         Me.pnlRgFluktuation.Controls.Add(Me.lblMandantAnrechGesRenteProz)
@@ -5141,46 +5139,42 @@ Partial Friend Class FrmBestand
         Me.pnlRgFluktuation.Controls.Add(Me.cmbFamilienZuschlag)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbBesoldungsGruppe)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbLaufbahn)
-        Me.pnlRgFluktuation.Controls.Add(Me.optRgfGehaltErrechnen)
         Me.pnlRgFluktuation.Controls.Add(Me.chkRGFlukJubi)
         Me.pnlRgFluktuation.Controls.Add(Me.chkRGFlukBeih)
-        Me.pnlRgFluktuation.Controls.Add(Me.Berech_WaiEnd)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label16)
         Me.pnlRgFluktuation.Controls.Add(Me.Combo_RT)
         Me.pnlRgFluktuation.Controls.Add(Me.txtRgBerech_STG)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkEhemAktiveBereitsRatierlich)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbRG45Dienstjahre)
         Me.pnlRgFluktuation.Controls.Add(Me.Label57)
         '
         'cmbZulage
         '
         Me.cmbZulage.Name = "cmbZulage"
-        Me.cmbZulage.Location = New System.Drawing.Point(8, 378)
+        Me.cmbZulage.Location = New System.Drawing.Point(320, 218)
         Me.cmbZulage.Size = New System.Drawing.Size(150, 21)
         '
         'cmbFamilienZuschlag
         '
         Me.cmbFamilienZuschlag.Name = "cmbFamilienZuschlag"
-        Me.cmbFamilienZuschlag.Location = New System.Drawing.Point(164, 378)
+        Me.cmbFamilienZuschlag.Location = New System.Drawing.Point(476, 218)
         Me.cmbFamilienZuschlag.Size = New System.Drawing.Size(150, 21)
         '
         'cmbBesoldungsGruppe
         '
         Me.cmbBesoldungsGruppe.Name = "cmbBesoldungsGruppe"
-        Me.cmbBesoldungsGruppe.Location = New System.Drawing.Point(320, 378)
+        Me.cmbBesoldungsGruppe.Location = New System.Drawing.Point(632, 218)
         Me.cmbBesoldungsGruppe.Size = New System.Drawing.Size(150, 21)
         '
         'cmbLaufbahn
         '
         Me.cmbLaufbahn.Name = "cmbLaufbahn"
-        Me.cmbLaufbahn.Location = New System.Drawing.Point(476, 378)
+        Me.cmbLaufbahn.Location = New System.Drawing.Point(8, 245)
         Me.cmbLaufbahn.Size = New System.Drawing.Size(150, 21)
         '
         'optRgfGehaltErrechnen
         '
         Me.optRgfGehaltErrechnen.Name = "optRgfGehaltErrechnen"
         Me.optRgfGehaltErrechnen.Text = "Rgf Gehalt Errechnen"
-        Me.optRgfGehaltErrechnen.Location = New System.Drawing.Point(632, 378)
+        Me.optRgfGehaltErrechnen.Location = New System.Drawing.Point(8, 307)
         Me.optRgfGehaltErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'chkImpRGBeih
@@ -5214,7 +5208,7 @@ Partial Friend Class FrmBestand
         'pnlEinstellungenMSSQL
         '
         Me.pnlEinstellungenMSSQL.Name = "pnlEinstellungenMSSQL"
-        Me.pnlEinstellungenMSSQL.Location = New System.Drawing.Point(8, 929)
+        Me.pnlEinstellungenMSSQL.Location = New System.Drawing.Point(8, 1018)
         Me.pnlEinstellungenMSSQL.Size = New System.Drawing.Size(834, 48)
         Me.pnlEinstellungenMSSQL.AutoScroll = True
         Me.pnlEinstellungenMSSQL.Controls.Add(Me.chkImpRGBeih)
@@ -5795,7 +5789,7 @@ Partial Friend Class FrmBestand
         'pnlContent
         '
         Me.pnlContent.Name = "pnlContent"
-        Me.pnlContent.Location = New System.Drawing.Point(748, 210)
+        Me.pnlContent.Location = New System.Drawing.Point(386, 248)
         Me.pnlContent.Size = New System.Drawing.Size(108, 30)
         Me.pnlContent.AutoScroll = True
         '
@@ -5832,48 +5826,48 @@ Partial Friend Class FrmBestand
         'pnlLicence
         '
         Me.pnlLicence.Name = "pnlLicence"
-        Me.pnlLicence.Location = New System.Drawing.Point(8, 261)
+        Me.pnlLicence.Location = New System.Drawing.Point(500, 248)
         Me.pnlLicence.Size = New System.Drawing.Size(108, 30)
         Me.pnlLicence.AutoScroll = True
         '
         'txtBenutzerFirma
         '
         Me.txtBenutzerFirma.Name = "txtBenutzerFirma"
-        Me.txtBenutzerFirma.Location = New System.Drawing.Point(728, 8)
+        Me.txtBenutzerFirma.Location = New System.Drawing.Point(744, 8)
         Me.txtBenutzerFirma.Size = New System.Drawing.Size(120, 20)
         '
         'txtBenutzerName
         '
         Me.txtBenutzerName.Name = "txtBenutzerName"
-        Me.txtBenutzerName.Location = New System.Drawing.Point(8, 39)
+        Me.txtBenutzerName.Location = New System.Drawing.Point(8, 67)
         Me.txtBenutzerName.Size = New System.Drawing.Size(120, 20)
         '
         'btnLicenceCancel
         '
         Me.btnLicenceCancel.Name = "btnLicenceCancel"
         Me.btnLicenceCancel.Text = "Licence Cancel"
-        Me.btnLicenceCancel.Location = New System.Drawing.Point(134, 39)
+        Me.btnLicenceCancel.Location = New System.Drawing.Point(134, 67)
         Me.btnLicenceCancel.Size = New System.Drawing.Size(120, 25)
         '
         'btnLicenceOk
         '
         Me.btnLicenceOk.Name = "btnLicenceOk"
         Me.btnLicenceOk.Text = "Licence Ok"
-        Me.btnLicenceOk.Location = New System.Drawing.Point(260, 39)
+        Me.btnLicenceOk.Location = New System.Drawing.Point(260, 67)
         Me.btnLicenceOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblLicenceDescription
         '
         Me.lblLicenceDescription.Name = "lblLicenceDescription"
         Me.lblLicenceDescription.Text = "Licence Description"
-        Me.lblLicenceDescription.Location = New System.Drawing.Point(386, 39)
+        Me.lblLicenceDescription.Location = New System.Drawing.Point(386, 67)
         Me.lblLicenceDescription.Size = New System.Drawing.Size(150, 17)
         Me.lblLicenceDescription.AutoSize = False
         '
         'pnlKennwortEingabe
         '
         Me.pnlKennwortEingabe.Name = "pnlKennwortEingabe"
-        Me.pnlKennwortEingabe.Location = New System.Drawing.Point(122, 261)
+        Me.pnlKennwortEingabe.Location = New System.Drawing.Point(614, 248)
         Me.pnlKennwortEingabe.Size = New System.Drawing.Size(108, 30)
         Me.pnlKennwortEingabe.AutoScroll = True
         '
@@ -5901,37 +5895,38 @@ Partial Friend Class FrmBestand
         '
         Me.btnKennwortEingabeAbbruch.Name = "btnKennwortEingabeAbbruch"
         Me.btnKennwortEingabeAbbruch.Text = "Kennwort Eingabe Abbruch"
-        Me.btnKennwortEingabeAbbruch.Location = New System.Drawing.Point(236, 261)
+        Me.btnKennwortEingabeAbbruch.Location = New System.Drawing.Point(416, 8)
         Me.btnKennwortEingabeAbbruch.Size = New System.Drawing.Size(120, 25)
         '
         'btnKennwortEingabeOk
         '
         Me.btnKennwortEingabeOk.Name = "btnKennwortEingabeOk"
         Me.btnKennwortEingabeOk.Text = "Kennwort Eingabe Ok"
-        Me.btnKennwortEingabeOk.Location = New System.Drawing.Point(362, 261)
+        Me.btnKennwortEingabeOk.Location = New System.Drawing.Point(542, 8)
         Me.btnKennwortEingabeOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblKennwortEingabeDBKennwortDesc
         '
         Me.lblKennwortEingabeDBKennwortDesc.Name = "lblKennwortEingabeDBKennwortDesc"
         Me.lblKennwortEingabeDBKennwortDesc.Text = "Kennwort Eingabe DBKennwort Desc"
-        Me.lblKennwortEingabeDBKennwortDesc.Location = New System.Drawing.Point(416, 8)
+        Me.lblKennwortEingabeDBKennwortDesc.Location = New System.Drawing.Point(668, 8)
         Me.lblKennwortEingabeDBKennwortDesc.Size = New System.Drawing.Size(150, 17)
         Me.lblKennwortEingabeDBKennwortDesc.AutoSize = False
         '
         'pnlDatenBankFehler
         '
         Me.pnlDatenBankFehler.Name = "pnlDatenBankFehler"
-        Me.pnlDatenBankFehler.Location = New System.Drawing.Point(488, 261)
+        Me.pnlDatenBankFehler.Location = New System.Drawing.Point(728, 248)
         Me.pnlDatenBankFehler.Size = New System.Drawing.Size(108, 30)
         Me.pnlDatenBankFehler.AutoScroll = True
         '
         'Panel5
         '
         Me.Panel5.Name = "Panel5"
-        Me.Panel5.Location = New System.Drawing.Point(8, 487)
+        Me.Panel5.Location = New System.Drawing.Point(8, 312)
         Me.Panel5.Size = New System.Drawing.Size(888, 281)
         Me.Panel5.AutoScroll = True
+        Me.Panel5.Controls.Add(Me.txt_mp_Gutachten)
         Me.Panel5.Controls.Add(Me.cmb_mp_BilMon)
         Me.Panel5.Controls.Add(Me.Label147)
         Me.Panel5.Controls.Add(Me.cmbMandantPersonengruppe)
@@ -5947,48 +5942,48 @@ Partial Friend Class FrmBestand
         '
         Me.cmdMandantInfoAlleAnz.Name = "cmdMandantInfoAlleAnz"
         Me.cmdMandantInfoAlleAnz.Text = "Mandant Info Alle Anz"
-        Me.cmdMandantInfoAlleAnz.Location = New System.Drawing.Point(8, 774)
+        Me.cmdMandantInfoAlleAnz.Location = New System.Drawing.Point(8, 599)
         Me.cmdMandantInfoAlleAnz.Size = New System.Drawing.Size(120, 25)
         '
         'Label76
         '
         Me.Label76.Name = "Label76"
         Me.Label76.Text = ""
-        Me.Label76.Location = New System.Drawing.Point(134, 774)
+        Me.Label76.Location = New System.Drawing.Point(134, 599)
         Me.Label76.Size = New System.Drawing.Size(150, 17)
         Me.Label76.AutoSize = False
         '
         'cmb_mp_BilMon
         '
         Me.cmb_mp_BilMon.Name = "cmb_mp_BilMon"
-        Me.cmb_mp_BilMon.Location = New System.Drawing.Point(8, 8)
+        Me.cmb_mp_BilMon.Location = New System.Drawing.Point(134, 8)
         Me.cmb_mp_BilMon.Size = New System.Drawing.Size(150, 21)
         '
         'Label147
         '
         Me.Label147.Name = "Label147"
         Me.Label147.Text = ""
-        Me.Label147.Location = New System.Drawing.Point(164, 8)
+        Me.Label147.Location = New System.Drawing.Point(290, 8)
         Me.Label147.Size = New System.Drawing.Size(150, 17)
         Me.Label147.AutoSize = False
         '
         'cmbMandantPersonengruppe
         '
         Me.cmbMandantPersonengruppe.Name = "cmbMandantPersonengruppe"
-        Me.cmbMandantPersonengruppe.Location = New System.Drawing.Point(320, 8)
+        Me.cmbMandantPersonengruppe.Location = New System.Drawing.Point(446, 8)
         Me.cmbMandantPersonengruppe.Size = New System.Drawing.Size(150, 21)
         '
         'cmbMandantVersorgungsart
         '
         Me.cmbMandantVersorgungsart.Name = "cmbMandantVersorgungsart"
-        Me.cmbMandantVersorgungsart.Location = New System.Drawing.Point(476, 8)
+        Me.cmbMandantVersorgungsart.Location = New System.Drawing.Point(602, 8)
         Me.cmbMandantVersorgungsart.Size = New System.Drawing.Size(150, 21)
         '
         'Label187
         '
         Me.Label187.Name = "Label187"
         Me.Label187.Text = ""
-        Me.Label187.Location = New System.Drawing.Point(632, 8)
+        Me.Label187.Location = New System.Drawing.Point(8, 35)
         Me.Label187.Size = New System.Drawing.Size(150, 17)
         Me.Label187.AutoSize = False
         '
@@ -5996,21 +5991,21 @@ Partial Friend Class FrmBestand
         '
         Me.chkMandantArchiviert.Name = "chkMandantArchiviert"
         Me.chkMandantArchiviert.Text = "Mandant Archiviert"
-        Me.chkMandantArchiviert.Location = New System.Drawing.Point(8, 35)
+        Me.chkMandantArchiviert.Location = New System.Drawing.Point(164, 35)
         Me.chkMandantArchiviert.Size = New System.Drawing.Size(200, 20)
         '
         'lblMandantBearbeitenDescription
         '
         Me.lblMandantBearbeitenDescription.Name = "lblMandantBearbeitenDescription"
         Me.lblMandantBearbeitenDescription.Text = "Mandant Bearbeiten Description"
-        Me.lblMandantBearbeitenDescription.Location = New System.Drawing.Point(214, 35)
+        Me.lblMandantBearbeitenDescription.Location = New System.Drawing.Point(370, 35)
         Me.lblMandantBearbeitenDescription.Size = New System.Drawing.Size(150, 17)
         Me.lblMandantBearbeitenDescription.AutoSize = False
         '
         'pnlKennwortVerwaltung
         '
         Me.pnlKennwortVerwaltung.Name = "pnlKennwortVerwaltung"
-        Me.pnlKennwortVerwaltung.Location = New System.Drawing.Point(602, 261)
+        Me.pnlKennwortVerwaltung.Location = New System.Drawing.Point(8, 299)
         Me.pnlKennwortVerwaltung.Size = New System.Drawing.Size(108, 30)
         Me.pnlKennwortVerwaltung.AutoScroll = True
         '
@@ -6026,21 +6021,21 @@ Partial Friend Class FrmBestand
         '
         Me.btnKennwortVerwaltungCancel.Name = "btnKennwortVerwaltungCancel"
         Me.btnKennwortVerwaltungCancel.Text = "Kennwort Verwaltung Cancel"
-        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(716, 261)
+        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(122, 299)
         Me.btnKennwortVerwaltungCancel.Size = New System.Drawing.Size(120, 25)
         '
         'btnKennwortVerwaltungOk
         '
         Me.btnKennwortVerwaltungOk.Name = "btnKennwortVerwaltungOk"
         Me.btnKennwortVerwaltungOk.Text = "Kennwort Verwaltung Ok"
-        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(8, 297)
+        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(248, 299)
         Me.btnKennwortVerwaltungOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblNeuesKennwort
         '
         Me.lblNeuesKennwort.Name = "lblNeuesKennwort"
         Me.lblNeuesKennwort.Text = "Neues Kennwort"
-        Me.lblNeuesKennwort.Location = New System.Drawing.Point(134, 297)
+        Me.lblNeuesKennwort.Location = New System.Drawing.Point(374, 299)
         Me.lblNeuesKennwort.Size = New System.Drawing.Size(150, 17)
         Me.lblNeuesKennwort.AutoSize = False
         '
@@ -6071,14 +6066,14 @@ Partial Friend Class FrmBestand
         'pnlOptionen
         '
         Me.pnlOptionen.Name = "pnlOptionen"
-        Me.pnlOptionen.Location = New System.Drawing.Point(290, 297)
+        Me.pnlOptionen.Location = New System.Drawing.Point(530, 299)
         Me.pnlOptionen.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionen.AutoScroll = True
         '
         'Panel16
         '
         Me.Panel16.Name = "Panel16"
-        Me.Panel16.Location = New System.Drawing.Point(404, 297)
+        Me.Panel16.Location = New System.Drawing.Point(644, 299)
         Me.Panel16.Size = New System.Drawing.Size(108, 30)
         Me.Panel16.AutoScroll = True
         '
@@ -6086,7 +6081,7 @@ Partial Friend Class FrmBestand
         '
         Me.fbAlterImportExport.Name = "fbAlterImportExport"
         Me.fbAlterImportExport.Text = "fb Alter Import Export"
-        Me.fbAlterImportExport.Location = New System.Drawing.Point(518, 297)
+        Me.fbAlterImportExport.Location = New System.Drawing.Point(8, 335)
         Me.fbAlterImportExport.Size = New System.Drawing.Size(200, 20)
         '
         'rbNeuerImportExport
@@ -6099,7 +6094,7 @@ Partial Friend Class FrmBestand
         'Panel15
         '
         Me.Panel15.Name = "Panel15"
-        Me.Panel15.Location = New System.Drawing.Point(724, 297)
+        Me.Panel15.Location = New System.Drawing.Point(214, 335)
         Me.Panel15.Size = New System.Drawing.Size(108, 30)
         Me.Panel15.AutoScroll = True
         '
@@ -6133,10 +6128,11 @@ Partial Friend Class FrmBestand
         'Panel14
         '
         Me.Panel14.Name = "Panel14"
-        Me.Panel14.Location = New System.Drawing.Point(8, 333)
-        Me.Panel14.Size = New System.Drawing.Size(216, 48)
+        Me.Panel14.Location = New System.Drawing.Point(328, 335)
+        Me.Panel14.Size = New System.Drawing.Size(422, 48)
         Me.Panel14.AutoScroll = True
         Me.Panel14.Controls.Add(Me.rbCrystalReports)
+        Me.Panel14.Controls.Add(Me.rbFastReports)
         '
         'rbCrystalReports
         '
@@ -6149,61 +6145,61 @@ Partial Friend Class FrmBestand
         '
         Me.rbFastReports.Name = "rbFastReports"
         Me.rbFastReports.Text = "Fast Reports"
-        Me.rbFastReports.Location = New System.Drawing.Point(260, 114)
+        Me.rbFastReports.Location = New System.Drawing.Point(214, 8)
         Me.rbFastReports.Size = New System.Drawing.Size(200, 20)
         '
         'chkNurRelevanteBerichte
         '
         Me.chkNurRelevanteBerichte.Name = "chkNurRelevanteBerichte"
         Me.chkNurRelevanteBerichte.Text = "Nur Relevante Berichte"
-        Me.chkNurRelevanteBerichte.Location = New System.Drawing.Point(466, 114)
+        Me.chkNurRelevanteBerichte.Location = New System.Drawing.Point(260, 114)
         Me.chkNurRelevanteBerichte.Size = New System.Drawing.Size(200, 20)
         '
         'chkRGFlukJubi
         '
         Me.chkRGFlukJubi.Name = "chkRGFlukJubi"
         Me.chkRGFlukJubi.Text = "RGFluk Jubi"
-        Me.chkRGFlukJubi.Location = New System.Drawing.Point(8, 405)
+        Me.chkRGFlukJubi.Location = New System.Drawing.Point(164, 245)
         Me.chkRGFlukJubi.Size = New System.Drawing.Size(200, 20)
         '
         'chkRGFlukBeih
         '
         Me.chkRGFlukBeih.Name = "chkRGFlukBeih"
         Me.chkRGFlukBeih.Text = "RGFluk Beih"
-        Me.chkRGFlukBeih.Location = New System.Drawing.Point(214, 405)
+        Me.chkRGFlukBeih.Location = New System.Drawing.Point(370, 245)
         Me.chkRGFlukBeih.Size = New System.Drawing.Size(200, 20)
         '
         'Berech_WaiEnd
         '
         Me.Berech_WaiEnd.Name = "Berech_WaiEnd"
-        Me.Berech_WaiEnd.Location = New System.Drawing.Point(420, 405)
+        Me.Berech_WaiEnd.Location = New System.Drawing.Point(8, 200)
         Me.Berech_WaiEnd.Size = New System.Drawing.Size(120, 20)
         '
         'Label16
         '
         Me.Label16.Name = "Label16"
         Me.Label16.Text = ""
-        Me.Label16.Location = New System.Drawing.Point(546, 405)
+        Me.Label16.Location = New System.Drawing.Point(134, 200)
         Me.Label16.Size = New System.Drawing.Size(150, 17)
         Me.Label16.AutoSize = False
         '
         'Combo_RT
         '
         Me.Combo_RT.Name = "Combo_RT"
-        Me.Combo_RT.Location = New System.Drawing.Point(702, 405)
+        Me.Combo_RT.Location = New System.Drawing.Point(576, 245)
         Me.Combo_RT.Size = New System.Drawing.Size(150, 21)
         '
         'txtRgBerech_STG
         '
         Me.txtRgBerech_STG.Name = "txtRgBerech_STG"
-        Me.txtRgBerech_STG.Location = New System.Drawing.Point(8, 432)
+        Me.txtRgBerech_STG.Location = New System.Drawing.Point(732, 245)
         Me.txtRgBerech_STG.Size = New System.Drawing.Size(120, 20)
         '
         'lblRGZins7Jahre
         '
         Me.lblRGZins7Jahre.Name = "lblRGZins7Jahre"
         Me.lblRGZins7Jahre.Text = "RGZins7 Jahre"
-        Me.lblRGZins7Jahre.Location = New System.Drawing.Point(336, 8)
+        Me.lblRGZins7Jahre.Location = New System.Drawing.Point(290, 200)
         Me.lblRGZins7Jahre.Size = New System.Drawing.Size(150, 17)
         Me.lblRGZins7Jahre.AutoSize = False
         '
@@ -6211,7 +6207,7 @@ Partial Friend Class FrmBestand
         '
         Me.chkEhemAktiveBereitsRatierlich.Name = "chkEhemAktiveBereitsRatierlich"
         Me.chkEhemAktiveBereitsRatierlich.Text = "Ehem Aktive Bereits Ratierlich"
-        Me.chkEhemAktiveBereitsRatierlich.Location = New System.Drawing.Point(134, 432)
+        Me.chkEhemAktiveBereitsRatierlich.Location = New System.Drawing.Point(446, 200)
         Me.chkEhemAktiveBereitsRatierlich.Size = New System.Drawing.Size(200, 20)
         '
         'tabPerson
@@ -6219,10 +6215,12 @@ Partial Friend Class FrmBestand
         Me.tabPerson.Name = "tabPerson"
         Me.tabPerson.Text = "Person"
         Me.tabPerson.AutoScroll = True
+        Me.tabPerson.Controls.Add(Me.pnlATZBetrag)
         Me.tabPerson.Controls.Add(Me.lblBesTab)
         Me.tabPerson.Controls.Add(Me.optKuerzErrechnen)
+        Me.tabPerson.Controls.Add(Me.pnlRechenGrundLageBeamten)
         Me.tabPerson.Controls.Add(Me.pnlRechenGrundLageAllg)
-        Me.tabPerson.Controls.Add(Me.grdKuerzungsFaktor)
+        Me.tabPerson.Controls.Add(Me.grpDienstverhältnis)
         Me.tabPerson.Controls.Add(Me.chkisAltersgeld)
         Me.tabPerson.Controls.Add(Me.txtBAZWahl)
         Me.tabPerson.Controls.Add(Me.lblBAZWahl)
@@ -6232,8 +6230,6 @@ Partial Friend Class FrmBestand
         Me.tabPerson.Controls.Add(Me.pnlContent)
         Me.tabPerson.Controls.Add(Me.pnlLicence)
         Me.tabPerson.Controls.Add(Me.pnlKennwortEingabe)
-        Me.tabPerson.Controls.Add(Me.btnKennwortEingabeAbbruch)
-        Me.tabPerson.Controls.Add(Me.btnKennwortEingabeOk)
         Me.tabPerson.Controls.Add(Me.pnlDatenBankFehler)
         Me.tabPerson.Controls.Add(Me.pnlKennwortVerwaltung)
         Me.tabPerson.Controls.Add(Me.btnKennwortVerwaltungCancel)
@@ -6256,6 +6252,7 @@ Partial Friend Class FrmBestand
         Me.tabPerson.Controls.Add(Me.Panel17)
         Me.tabPerson.Controls.Add(Me.Panel19)
         Me.tabPerson.Controls.Add(Me.splData)
+        Me.tabPerson.Controls.Add(Me.Panel1)
         Me.tabPerson.Controls.Add(Me.Label203)
         Me.tabPerson.Controls.Add(Me.Label73)
         Me.tabPerson.Controls.Add(Me.tbcErweiterungen)
@@ -6270,7 +6267,7 @@ Partial Friend Class FrmBestand
         'flwPnl
         '
         Me.flwPnl.Name = "flwPnl"
-        Me.flwPnl.Location = New System.Drawing.Point(386, 1058)
+        Me.flwPnl.Location = New System.Drawing.Point(214, 307)
         Me.flwPnl.Size = New System.Drawing.Size(108, 30)
         Me.flwPnl.AutoScroll = True
         '
@@ -6279,9 +6276,8 @@ Partial Friend Class FrmBestand
         Me.grpBezuege.Name = "grpBezuege"
         Me.grpBezuege.Text = "Bezuege"
         Me.grpBezuege.Location = New System.Drawing.Point(8, 118)
-        Me.grpBezuege.Size = New System.Drawing.Size(900, 1135)
+        Me.grpBezuege.Size = New System.Drawing.Size(856, 384)
         Me.grpBezuege.Controls.Add(Me.txtBezIrWert)
-        Me.grpBezuege.Controls.Add(Me.txtBezRenteAb)
         Me.grpBezuege.Controls.Add(Me.txtRgfGehaltEingabe)
         Me.grpBezuege.Controls.Add(Me.txtHrWert)
         Me.grpBezuege.Controls.Add(Me.cmbHrWertArt)
@@ -6289,7 +6285,6 @@ Partial Friend Class FrmBestand
         Me.grpBezuege.Controls.Add(Me.txtIrWert)
         Me.grpBezuege.Controls.Add(Me.txtArWert)
         Me.grpBezuege.Controls.Add(Me.cmbArWertArt)
-        Me.grpBezuege.Controls.Add(Me.txtGebDat)
         Me.grpBezuege.Controls.Add(Me.cmbGeschlecht)
         Me.grpBezuege.Controls.Add(Me.txtIrhWert)
         Me.grpBezuege.Controls.Add(Me.txtArhWert)
@@ -6305,21 +6300,14 @@ Partial Friend Class FrmBestand
         Me.grpBezuege.Controls.Add(Me.txtDatumAnrBeg)
         Me.grpBezuege.Controls.Add(Me.lblDatumAnrBeg)
         Me.grpBezuege.Controls.Add(Me.txtDatumZusage)
-        Me.grpBezuege.Controls.Add(Me.txtDatumErstZugang)
-        Me.grpBezuege.Controls.Add(Me.grpVersorgungsart)
-        Me.grpBezuege.Controls.Add(Me.cmbPersonenGruppe)
-        Me.grpBezuege.Controls.Add(Me.cmbVersorgungsart)
         Me.grpBezuege.Controls.Add(Me.grdJubi)
+        Me.grpBezuege.Controls.Add(Me.chkBeihilfePBetrag)
+        Me.grpBezuege.Controls.Add(Me.chkBeihilfeVBetrag)
         Me.grpBezuege.Controls.Add(Me.txtBeteiligungsfaktor)
         Me.grpBezuege.Controls.Add(Me.txtGebDatPartner)
-        Me.grpBezuege.Controls.Add(Me.txtRenteBis)
-        Me.grpBezuege.Controls.Add(Me.txtArRenDynProz)
-        Me.grpBezuege.Controls.Add(Me.txtAnrSVProzent)
         Me.grpBezuege.Controls.Add(Me.txtAnrSVJahre)
         Me.grpBezuege.Controls.Add(Me.txtPersonZinsFuss)
-        Me.grpBezuege.Controls.Add(Me.txtRenteAb)
-        Me.grpBezuege.Controls.Add(Me.txtAnzZahlungen)
-        Me.grpBezuege.Controls.Add(Me.txtHrWertBeamte)
+        Me.grpBezuege.Controls.Add(Me.optRgfGehaltErrechnen)
         Me.grpBezuege.Controls.Add(Me.flwPnl)
         Me.grpBezuege.Controls.Add(Me.cmbBezStgWertArt)
         Me.grpBezuege.Controls.Add(Me.chkBezStgJN)
@@ -6331,46 +6319,46 @@ Partial Friend Class FrmBestand
         'cmbBezStgWertArt
         '
         Me.cmbBezStgWertArt.Name = "cmbBezStgWertArt"
-        Me.cmbBezStgWertArt.Location = New System.Drawing.Point(500, 1058)
+        Me.cmbBezStgWertArt.Location = New System.Drawing.Point(328, 307)
         Me.cmbBezStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'chkBezStgJN
         '
         Me.chkBezStgJN.Name = "chkBezStgJN"
         Me.chkBezStgJN.Text = "Bez Stg JN"
-        Me.chkBezStgJN.Location = New System.Drawing.Point(656, 1058)
+        Me.chkBezStgJN.Location = New System.Drawing.Point(484, 307)
         Me.chkBezStgJN.Size = New System.Drawing.Size(200, 20)
         '
         'txtBezStgWert
         '
         Me.txtBezStgWert.Name = "txtBezStgWert"
-        Me.txtBezStgWert.Location = New System.Drawing.Point(8, 1094)
+        Me.txtBezStgWert.Location = New System.Drawing.Point(690, 307)
         Me.txtBezStgWert.Size = New System.Drawing.Size(120, 20)
         '
         'txtBezHrWert
         '
         Me.txtBezHrWert.Name = "txtBezHrWert"
-        Me.txtBezHrWert.Location = New System.Drawing.Point(134, 1094)
+        Me.txtBezHrWert.Location = New System.Drawing.Point(8, 343)
         Me.txtBezHrWert.Size = New System.Drawing.Size(120, 20)
         '
         'cmbBezHrWertArt
         '
         Me.cmbBezHrWertArt.Name = "cmbBezHrWertArt"
-        Me.cmbBezHrWertArt.Location = New System.Drawing.Point(260, 1094)
+        Me.cmbBezHrWertArt.Location = New System.Drawing.Point(134, 343)
         Me.cmbBezHrWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'chkBezHrJN
         '
         Me.chkBezHrJN.Name = "chkBezHrJN"
         Me.chkBezHrJN.Text = "Bez Hr JN"
-        Me.chkBezHrJN.Location = New System.Drawing.Point(416, 1094)
+        Me.chkBezHrJN.Location = New System.Drawing.Point(290, 343)
         Me.chkBezHrJN.Size = New System.Drawing.Size(200, 20)
         '
         'lblBezWertEUR
         '
         Me.lblBezWertEUR.Name = "lblBezWertEUR"
         Me.lblBezWertEUR.Text = "Bez Wert EUR"
-        Me.lblBezWertEUR.Location = New System.Drawing.Point(8, 1259)
+        Me.lblBezWertEUR.Location = New System.Drawing.Point(8, 508)
         Me.lblBezWertEUR.Size = New System.Drawing.Size(150, 17)
         Me.lblBezWertEUR.AutoSize = False
         '
@@ -6378,28 +6366,28 @@ Partial Friend Class FrmBestand
         '
         Me.chkBezIrJN.Name = "chkBezIrJN"
         Me.chkBezIrJN.Text = "Bez Ir JN"
-        Me.chkBezIrJN.Location = New System.Drawing.Point(164, 1259)
+        Me.chkBezIrJN.Location = New System.Drawing.Point(164, 508)
         Me.chkBezIrJN.Size = New System.Drawing.Size(200, 20)
         '
         'lblBezArWertEUR
         '
         Me.lblBezArWertEUR.Name = "lblBezArWertEUR"
         Me.lblBezArWertEUR.Text = "Bez Ar Wert EUR"
-        Me.lblBezArWertEUR.Location = New System.Drawing.Point(370, 1259)
+        Me.lblBezArWertEUR.Location = New System.Drawing.Point(370, 508)
         Me.lblBezArWertEUR.Size = New System.Drawing.Size(150, 17)
         Me.lblBezArWertEUR.AutoSize = False
         '
         'txtBezArWert
         '
         Me.txtBezArWert.Name = "txtBezArWert"
-        Me.txtBezArWert.Location = New System.Drawing.Point(526, 1259)
+        Me.txtBezArWert.Location = New System.Drawing.Point(526, 508)
         Me.txtBezArWert.Size = New System.Drawing.Size(120, 20)
         '
         'chkBezRenteAb
         '
         Me.chkBezRenteAb.Name = "chkBezRenteAb"
         Me.chkBezRenteAb.Text = "Bez Rente Ab"
-        Me.chkBezRenteAb.Location = New System.Drawing.Point(652, 1259)
+        Me.chkBezRenteAb.Location = New System.Drawing.Point(652, 508)
         Me.chkBezRenteAb.Size = New System.Drawing.Size(200, 20)
         '
         'grpBezuegeBeamte
@@ -6407,7 +6395,7 @@ Partial Friend Class FrmBestand
         Me.grpBezuegeBeamte.Name = "grpBezuegeBeamte"
         Me.grpBezuegeBeamte.Text = "Bezuege Beamte"
         Me.grpBezuegeBeamte.Location = New System.Drawing.Point(8, 8)
-        Me.grpBezuegeBeamte.Size = New System.Drawing.Size(900, 1299)
+        Me.grpBezuegeBeamte.Size = New System.Drawing.Size(872, 548)
         Me.grpBezuegeBeamte.Controls.Add(Me.cmbStgWertArt)
         Me.grpBezuegeBeamte.Controls.Add(Me.txtStgWert)
         Me.grpBezuegeBeamte.Controls.Add(Me.btnSterbeGeld)
@@ -6434,7 +6422,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblRechnerisch.Name = "lblRechnerisch"
         Me.lblRechnerisch.Text = "Rechnerisch"
-        Me.lblRechnerisch.Location = New System.Drawing.Point(8, 1313)
+        Me.lblRechnerisch.Location = New System.Drawing.Point(8, 562)
         Me.lblRechnerisch.Size = New System.Drawing.Size(150, 17)
         Me.lblRechnerisch.AutoSize = False
         '
@@ -6442,7 +6430,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblZulage.Name = "lblZulage"
         Me.lblZulage.Text = "Zulage"
-        Me.lblZulage.Location = New System.Drawing.Point(164, 1313)
+        Me.lblZulage.Location = New System.Drawing.Point(164, 562)
         Me.lblZulage.Size = New System.Drawing.Size(150, 17)
         Me.lblZulage.AutoSize = False
         '
@@ -6450,7 +6438,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblFamilienZuschlag.Name = "lblFamilienZuschlag"
         Me.lblFamilienZuschlag.Text = "Familien Zuschlag"
-        Me.lblFamilienZuschlag.Location = New System.Drawing.Point(320, 1313)
+        Me.lblFamilienZuschlag.Location = New System.Drawing.Point(320, 562)
         Me.lblFamilienZuschlag.Size = New System.Drawing.Size(150, 17)
         Me.lblFamilienZuschlag.AutoSize = False
         '
@@ -6458,7 +6446,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBesoldungsGruppe.Name = "lblBesoldungsGruppe"
         Me.lblBesoldungsGruppe.Text = "Besoldungs Gruppe"
-        Me.lblBesoldungsGruppe.Location = New System.Drawing.Point(476, 1313)
+        Me.lblBesoldungsGruppe.Location = New System.Drawing.Point(476, 562)
         Me.lblBesoldungsGruppe.Size = New System.Drawing.Size(150, 17)
         Me.lblBesoldungsGruppe.AutoSize = False
         '
@@ -6466,15 +6454,15 @@ Partial Friend Class FrmBestand
         '
         Me.optRgfGehaltNichtErrechnen.Name = "optRgfGehaltNichtErrechnen"
         Me.optRgfGehaltNichtErrechnen.Text = "Rgf Gehalt Nicht Errechnen"
-        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(230, 333)
+        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(8, 389)
         Me.optRgfGehaltNichtErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'grpVersorgungsLeistungen
         '
         Me.grpVersorgungsLeistungen.Name = "grpVersorgungsLeistungen"
         Me.grpVersorgungsLeistungen.Text = "Versorgungs Leistungen"
-        Me.grpVersorgungsLeistungen.Location = New System.Drawing.Point(8, 8)
-        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(900, 1518)
+        Me.grpVersorgungsLeistungen.Location = New System.Drawing.Point(8, 34)
+        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(900, 779)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.grpBezuegeBeamte)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblRechnerisch)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblZulage)
@@ -6483,7 +6471,6 @@ Partial Friend Class FrmBestand
         Me.grpVersorgungsLeistungen.Controls.Add(Me.grpPersonenDaten)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtBeihilfePBetrag)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtBeihilfeVBetrag)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.pnlAtz)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWUnverfallbar)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWWRente)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWWZinsaufwand)
@@ -6500,28 +6487,28 @@ Partial Friend Class FrmBestand
         '
         Me.btnHinterbliebenenRente.Name = "btnHinterbliebenenRente"
         Me.btnHinterbliebenenRente.Text = "Hinterbliebenen Rente"
-        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 1532)
+        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 819)
         Me.btnHinterbliebenenRente.Size = New System.Drawing.Size(120, 25)
         '
         'btnInvalidenRente
         '
         Me.btnInvalidenRente.Name = "btnInvalidenRente"
         Me.btnInvalidenRente.Text = "Invaliden Rente"
-        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 1532)
+        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 819)
         Me.btnInvalidenRente.Size = New System.Drawing.Size(120, 25)
         '
         'chkNurAktiver
         '
         Me.chkNurAktiver.Name = "chkNurAktiver"
         Me.chkNurAktiver.Text = "Nur Aktiver"
-        Me.chkNurAktiver.Location = New System.Drawing.Point(436, 333)
+        Me.chkNurAktiver.Location = New System.Drawing.Point(214, 389)
         Me.chkNurAktiver.Size = New System.Drawing.Size(200, 20)
         '
         'grpErgebnis
         '
         Me.grpErgebnis.Name = "grpErgebnis"
         Me.grpErgebnis.Text = "Ergebnis"
-        Me.grpErgebnis.Location = New System.Drawing.Point(8, 387)
+        Me.grpErgebnis.Location = New System.Drawing.Point(8, 415)
         Me.grpErgebnis.Size = New System.Drawing.Size(840, 95)
         Me.grpErgebnis.Controls.Add(Me.lblStatus)
         Me.grpErgebnis.Controls.Add(Me.cmbJubiAllgemein)
@@ -6540,7 +6527,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblErgebnisDatum.Name = "lblErgebnisDatum"
         Me.lblErgebnisDatum.Text = "Ergebnis Datum"
-        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 488)
+        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 516)
         Me.lblErgebnisDatum.Size = New System.Drawing.Size(150, 17)
         Me.lblErgebnisDatum.AutoSize = False
         '
@@ -6629,7 +6616,7 @@ Partial Friend Class FrmBestand
         'pnlImpACCSelect
         '
         Me.pnlImpACCSelect.Name = "pnlImpACCSelect"
-        Me.pnlImpACCSelect.Location = New System.Drawing.Point(8, 511)
+        Me.pnlImpACCSelect.Location = New System.Drawing.Point(8, 539)
         Me.pnlImpACCSelect.Size = New System.Drawing.Size(784, 74)
         Me.pnlImpACCSelect.AutoScroll = True
         Me.pnlImpACCSelect.Controls.Add(Me.optSelect)
@@ -6643,14 +6630,14 @@ Partial Friend Class FrmBestand
         '
         Me.chkImpUni.Name = "chkImpUni"
         Me.chkImpUni.Text = "Imp Uni"
-        Me.chkImpUni.Location = New System.Drawing.Point(8, 591)
+        Me.chkImpUni.Location = New System.Drawing.Point(8, 619)
         Me.chkImpUni.Size = New System.Drawing.Size(200, 20)
         '
         'chkImpRGRechengrundlagen
         '
         Me.chkImpRGRechengrundlagen.Name = "chkImpRGRechengrundlagen"
         Me.chkImpRGRechengrundlagen.Text = "Imp RGRechengrundlagen"
-        Me.chkImpRGRechengrundlagen.Location = New System.Drawing.Point(214, 591)
+        Me.chkImpRGRechengrundlagen.Location = New System.Drawing.Point(214, 619)
         Me.chkImpRGRechengrundlagen.Size = New System.Drawing.Size(200, 20)
         '
         'optSelect
@@ -6705,28 +6692,28 @@ Partial Friend Class FrmBestand
         'Panel10
         '
         Me.Panel10.Name = "Panel10"
-        Me.Panel10.Location = New System.Drawing.Point(420, 591)
+        Me.Panel10.Location = New System.Drawing.Point(420, 619)
         Me.Panel10.Size = New System.Drawing.Size(108, 30)
         Me.Panel10.AutoScroll = True
         '
         'Panel11
         '
         Me.Panel11.Name = "Panel11"
-        Me.Panel11.Location = New System.Drawing.Point(534, 591)
+        Me.Panel11.Location = New System.Drawing.Point(534, 619)
         Me.Panel11.Size = New System.Drawing.Size(108, 30)
         Me.Panel11.AutoScroll = True
         '
         'Panel17
         '
         Me.Panel17.Name = "Panel17"
-        Me.Panel17.Location = New System.Drawing.Point(648, 591)
+        Me.Panel17.Location = New System.Drawing.Point(648, 619)
         Me.Panel17.Size = New System.Drawing.Size(108, 30)
         Me.Panel17.AutoScroll = True
         '
         'Panel19
         '
         Me.Panel19.Name = "Panel19"
-        Me.Panel19.Location = New System.Drawing.Point(762, 591)
+        Me.Panel19.Location = New System.Drawing.Point(762, 619)
         Me.Panel19.Size = New System.Drawing.Size(108, 30)
         Me.Panel19.AutoScroll = True
         '
@@ -6743,16 +6730,24 @@ Partial Friend Class FrmBestand
         'Panel1
         '
         Me.Panel1.Name = "Panel1"
-        Me.Panel1.Location = New System.Drawing.Point(164, 478)
-        Me.Panel1.Size = New System.Drawing.Size(108, 30)
+        Me.Panel1.Location = New System.Drawing.Point(8, 655)
+        Me.Panel1.Size = New System.Drawing.Size(900, 543)
         Me.Panel1.AutoScroll = True
+        Me.Panel1.Controls.Add(Me.Panel2)
         '
         'grpPersonenDaten
         '
         Me.grpPersonenDaten.Name = "grpPersonenDaten"
         Me.grpPersonenDaten.Text = "Personen Daten"
-        Me.grpPersonenDaten.Location = New System.Drawing.Point(8, 1336)
-        Me.grpPersonenDaten.Size = New System.Drawing.Size(856, 72)
+        Me.grpPersonenDaten.Location = New System.Drawing.Point(8, 585)
+        Me.grpPersonenDaten.Size = New System.Drawing.Size(892, 98)
+        Me.grpPersonenDaten.Controls.Add(Me.txtBezRenteAb)
+        Me.grpPersonenDaten.Controls.Add(Me.txtRenteBis)
+        Me.grpPersonenDaten.Controls.Add(Me.txtArRenDynProz)
+        Me.grpPersonenDaten.Controls.Add(Me.txtAnrSVProzent)
+        Me.grpPersonenDaten.Controls.Add(Me.txtRenteAb)
+        Me.grpPersonenDaten.Controls.Add(Me.txtAnzZahlungen)
+        Me.grpPersonenDaten.Controls.Add(Me.txtHrWertBeamte)
         Me.grpPersonenDaten.Controls.Add(Me.cmbFinanzierungsBeginn)
         Me.grpPersonenDaten.Controls.Add(Me.txtTWFolgejahr)
         Me.grpPersonenDaten.Controls.Add(Me.txtTWUbergang)
@@ -6779,7 +6774,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblPersonZusatz2.Name = "lblPersonZusatz2"
         Me.lblPersonZusatz2.Text = "Person Zusatz2"
-        Me.lblPersonZusatz2.Location = New System.Drawing.Point(542, 39)
+        Me.lblPersonZusatz2.Location = New System.Drawing.Point(466, 114)
         Me.lblPersonZusatz2.Size = New System.Drawing.Size(150, 17)
         Me.lblPersonZusatz2.AutoSize = False
         '
@@ -6793,7 +6788,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblPersonZusatz1.Name = "lblPersonZusatz1"
         Me.lblPersonZusatz1.Text = "Person Zusatz1"
-        Me.lblPersonZusatz1.Location = New System.Drawing.Point(698, 39)
+        Me.lblPersonZusatz1.Location = New System.Drawing.Point(622, 114)
         Me.lblPersonZusatz1.Size = New System.Drawing.Size(150, 17)
         Me.lblPersonZusatz1.AutoSize = False
         '
@@ -6824,7 +6819,9 @@ Partial Friend Class FrmBestand
         Me.grpDynVektoren.Name = "grpDynVektoren"
         Me.grpDynVektoren.Text = "Dyn Vektoren"
         Me.grpDynVektoren.Location = New System.Drawing.Point(8, 8)
-        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 1712)
+        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 999)
+        Me.grpDynVektoren.Controls.Add(Me.txtGebDat)
+        Me.grpDynVektoren.Controls.Add(Me.txtDatumErstZugang)
         Me.grpDynVektoren.Controls.Add(Me.grpVersorgungsLeistungen)
         Me.grpDynVektoren.Controls.Add(Me.btnHinterbliebenenRente)
         Me.grpDynVektoren.Controls.Add(Me.btnInvalidenRente)
@@ -6833,7 +6830,7 @@ Partial Friend Class FrmBestand
         'grdVektoren
         '
         Me.grdVektoren.Name = "grdVektoren"
-        Me.grdVektoren.Location = New System.Drawing.Point(260, 1532)
+        Me.grdVektoren.Location = New System.Drawing.Point(260, 819)
         Me.grdVektoren.Size = New System.Drawing.Size(560, 160)
         Me.grdVektoren.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn8, Me.cJubiUrlaubstage, Me.DataGridViewTextBoxColumn9, Me.DataGridViewTextBoxColumn10, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4, Me.cJubiJahr, Me.cUrlaubstage, Me.cJubiBetrag, Me.cJubiZins})
         '
@@ -6851,7 +6848,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label203.Name = "Label203"
         Me.Label203.Text = ""
-        Me.Label203.Location = New System.Drawing.Point(8, 627)
+        Me.Label203.Location = New System.Drawing.Point(8, 1204)
         Me.Label203.Size = New System.Drawing.Size(150, 17)
         Me.Label203.AutoSize = False
         '
@@ -6859,7 +6856,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label73.Name = "Label73"
         Me.Label73.Text = ""
-        Me.Label73.Location = New System.Drawing.Point(164, 627)
+        Me.Label73.Location = New System.Drawing.Point(164, 1204)
         Me.Label73.Size = New System.Drawing.Size(150, 17)
         Me.Label73.AutoSize = False
         '
@@ -6907,6 +6904,7 @@ Partial Friend Class FrmBestand
         Me.tabTeilzeit.Name = "tabTeilzeit"
         Me.tabTeilzeit.Text = "Teilzeit"
         Me.tabTeilzeit.AutoScroll = True
+        Me.tabTeilzeit.Controls.Add(Me.grdKuerzungsFaktor)
         Me.tabTeilzeit.Controls.Add(Me.txtKuerzfaktor)
         Me.tabTeilzeit.Controls.Add(Me.optKuerzNichtErrechnen)
         '
@@ -6953,6 +6951,7 @@ Partial Friend Class FrmBestand
         Me.tabBeihilfePerson.AutoScroll = True
         Me.tabBeihilfePerson.Controls.Add(Me.pnlRgBilmog)
         Me.tabBeihilfePerson.Controls.Add(Me.pnlRGBerVariante)
+        Me.tabBeihilfePerson.Controls.Add(Me.grpVersorgungsart)
         Me.tabBeihilfePerson.Controls.Add(Me.cmdBVSqlServerCancel)
         Me.tabBeihilfePerson.Controls.Add(Me.cmdBVSqlServerOK)
         Me.tabBeihilfePerson.Controls.Add(Me.pnlBVAccess)
@@ -6965,17 +6964,18 @@ Partial Friend Class FrmBestand
         Me.tabBeihilfePerson.Controls.Add(Me.pnlBSS)
         Me.tabBeihilfePerson.Controls.Add(Me.pnlRgFluktuation)
         Me.tabBeihilfePerson.Controls.Add(Me.pnlEinstellungenMSSQL)
+        Me.tabBeihilfePerson.Controls.Add(Me.pnlAtz)
         '
         'txtBeihilfePBetrag
         '
         Me.txtBeihilfePBetrag.Name = "txtBeihilfePBetrag"
-        Me.txtBeihilfePBetrag.Location = New System.Drawing.Point(8, 1414)
+        Me.txtBeihilfePBetrag.Location = New System.Drawing.Point(8, 689)
         Me.txtBeihilfePBetrag.Size = New System.Drawing.Size(120, 20)
         '
         'txtBeihilfeVBetrag
         '
         Me.txtBeihilfeVBetrag.Name = "txtBeihilfeVBetrag"
-        Me.txtBeihilfeVBetrag.Location = New System.Drawing.Point(134, 1414)
+        Me.txtBeihilfeVBetrag.Location = New System.Drawing.Point(134, 689)
         Me.txtBeihilfeVBetrag.Size = New System.Drawing.Size(120, 20)
         '
         'tabATZ
@@ -6987,7 +6987,7 @@ Partial Friend Class FrmBestand
         'pnlAtz
         '
         Me.pnlAtz.Name = "pnlAtz"
-        Me.pnlAtz.Location = New System.Drawing.Point(260, 1414)
+        Me.pnlAtz.Location = New System.Drawing.Point(8, 1072)
         Me.pnlAtz.Size = New System.Drawing.Size(108, 30)
         Me.pnlAtz.AutoScroll = True
         '
@@ -7124,26 +7124,26 @@ Partial Friend Class FrmBestand
         'txtTWFolgejahr
         '
         Me.txtTWFolgejahr.Name = "txtTWFolgejahr"
-        Me.txtTWFolgejahr.Location = New System.Drawing.Point(164, 8)
+        Me.txtTWFolgejahr.Location = New System.Drawing.Point(164, 34)
         Me.txtTWFolgejahr.Size = New System.Drawing.Size(120, 20)
         '
         'txtTWUbergang
         '
         Me.txtTWUbergang.Name = "txtTWUbergang"
-        Me.txtTWUbergang.Location = New System.Drawing.Point(290, 8)
+        Me.txtTWUbergang.Location = New System.Drawing.Point(290, 34)
         Me.txtTWUbergang.Size = New System.Drawing.Size(120, 20)
         '
         'txtUbergangsJahr
         '
         Me.txtUbergangsJahr.Name = "txtUbergangsJahr"
-        Me.txtUbergangsJahr.Location = New System.Drawing.Point(416, 8)
+        Me.txtUbergangsJahr.Location = New System.Drawing.Point(416, 34)
         Me.txtUbergangsJahr.Size = New System.Drawing.Size(120, 20)
         '
         'Label177
         '
         Me.Label177.Name = "Label177"
         Me.Label177.Text = ""
-        Me.Label177.Location = New System.Drawing.Point(542, 8)
+        Me.Label177.Location = New System.Drawing.Point(542, 34)
         Me.Label177.Size = New System.Drawing.Size(150, 17)
         Me.Label177.AutoSize = False
         '
@@ -7151,7 +7151,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label165.Name = "Label165"
         Me.Label165.Text = ""
-        Me.Label165.Location = New System.Drawing.Point(698, 8)
+        Me.Label165.Location = New System.Drawing.Point(698, 34)
         Me.Label165.Size = New System.Drawing.Size(150, 17)
         Me.Label165.AutoSize = False
         '
@@ -7159,7 +7159,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label142.Name = "Label142"
         Me.Label142.Text = ""
-        Me.Label142.Location = New System.Drawing.Point(8, 35)
+        Me.Label142.Location = New System.Drawing.Point(8, 61)
         Me.Label142.Size = New System.Drawing.Size(150, 17)
         Me.Label142.AutoSize = False
         '
@@ -7172,19 +7172,19 @@ Partial Friend Class FrmBestand
         'txtVDWUnverfallbar
         '
         Me.txtVDWUnverfallbar.Name = "txtVDWUnverfallbar"
-        Me.txtVDWUnverfallbar.Location = New System.Drawing.Point(374, 1414)
+        Me.txtVDWUnverfallbar.Location = New System.Drawing.Point(260, 689)
         Me.txtVDWUnverfallbar.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWWRente
         '
         Me.txtVDWWRente.Name = "txtVDWWRente"
-        Me.txtVDWWRente.Location = New System.Drawing.Point(500, 1414)
+        Me.txtVDWWRente.Location = New System.Drawing.Point(386, 689)
         Me.txtVDWWRente.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWWZinsaufwand
         '
         Me.txtVDWWZinsaufwand.Name = "txtVDWWZinsaufwand"
-        Me.txtVDWWZinsaufwand.Location = New System.Drawing.Point(626, 1414)
+        Me.txtVDWWZinsaufwand.Location = New System.Drawing.Point(512, 689)
         Me.txtVDWWZinsaufwand.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWNach2
@@ -7196,13 +7196,13 @@ Partial Friend Class FrmBestand
         'txtVDWDatVO
         '
         Me.txtVDWDatVO.Name = "txtVDWDatVO"
-        Me.txtVDWDatVO.Location = New System.Drawing.Point(752, 1414)
+        Me.txtVDWDatVO.Location = New System.Drawing.Point(638, 689)
         Me.txtVDWDatVO.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWDatBeginnRente
         '
         Me.txtVDWDatBeginnRente.Name = "txtVDWDatBeginnRente"
-        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(8, 1450)
+        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(764, 689)
         Me.txtVDWDatBeginnRente.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWNach3
@@ -7365,7 +7365,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblHrWertBeamte.Name = "lblHrWertBeamte"
         Me.lblHrWertBeamte.Text = "Hr Wert Beamte"
-        Me.lblHrWertBeamte.Location = New System.Drawing.Point(134, 1450)
+        Me.lblHrWertBeamte.Location = New System.Drawing.Point(8, 715)
         Me.lblHrWertBeamte.Size = New System.Drawing.Size(150, 17)
         Me.lblHrWertBeamte.AutoSize = False
         '
@@ -7497,28 +7497,28 @@ Partial Friend Class FrmBestand
         'Panel18
         '
         Me.Panel18.Name = "Panel18"
-        Me.Panel18.Location = New System.Drawing.Point(320, 627)
+        Me.Panel18.Location = New System.Drawing.Point(320, 1204)
         Me.Panel18.Size = New System.Drawing.Size(108, 30)
         Me.Panel18.AutoScroll = True
         '
         'Panel21
         '
         Me.Panel21.Name = "Panel21"
-        Me.Panel21.Location = New System.Drawing.Point(434, 627)
+        Me.Panel21.Location = New System.Drawing.Point(434, 1204)
         Me.Panel21.Size = New System.Drawing.Size(108, 30)
         Me.Panel21.AutoScroll = True
         '
         'Panel22
         '
         Me.Panel22.Name = "Panel22"
-        Me.Panel22.Location = New System.Drawing.Point(548, 627)
+        Me.Panel22.Location = New System.Drawing.Point(548, 1204)
         Me.Panel22.Size = New System.Drawing.Size(108, 30)
         Me.Panel22.AutoScroll = True
         '
         'Panel23
         '
         Me.Panel23.Name = "Panel23"
-        Me.Panel23.Location = New System.Drawing.Point(662, 627)
+        Me.Panel23.Location = New System.Drawing.Point(662, 1204)
         Me.Panel23.Size = New System.Drawing.Size(108, 30)
         Me.Panel23.AutoScroll = True
         '
@@ -7526,7 +7526,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label208.Name = "Label208"
         Me.Label208.Text = ""
-        Me.Label208.Location = New System.Drawing.Point(8, 663)
+        Me.Label208.Location = New System.Drawing.Point(8, 1240)
         Me.Label208.Size = New System.Drawing.Size(150, 17)
         Me.Label208.AutoSize = False
         '
@@ -7534,7 +7534,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBezArWert.Name = "lblBezArWert"
         Me.lblBezArWert.Text = "Bez Ar Wert"
-        Me.lblBezArWert.Location = New System.Drawing.Point(290, 1450)
+        Me.lblBezArWert.Location = New System.Drawing.Point(164, 715)
         Me.lblBezArWert.Size = New System.Drawing.Size(150, 17)
         Me.lblBezArWert.AutoSize = False
         '
@@ -7542,7 +7542,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label136.Name = "Label136"
         Me.Label136.Text = ""
-        Me.Label136.Location = New System.Drawing.Point(446, 1450)
+        Me.Label136.Location = New System.Drawing.Point(320, 715)
         Me.Label136.Size = New System.Drawing.Size(150, 17)
         Me.Label136.AutoSize = False
         '
@@ -7562,14 +7562,14 @@ Partial Friend Class FrmBestand
         'cmbRG45Dienstjahre
         '
         Me.cmbRG45Dienstjahre.Name = "cmbRG45Dienstjahre"
-        Me.cmbRG45Dienstjahre.Location = New System.Drawing.Point(340, 432)
+        Me.cmbRG45Dienstjahre.Location = New System.Drawing.Point(8, 272)
         Me.cmbRG45Dienstjahre.Size = New System.Drawing.Size(150, 21)
         '
         'Label57
         '
         Me.Label57.Name = "Label57"
         Me.Label57.Text = ""
-        Me.Label57.Location = New System.Drawing.Point(496, 432)
+        Me.Label57.Location = New System.Drawing.Point(164, 272)
         Me.Label57.Size = New System.Drawing.Size(150, 17)
         Me.Label57.AutoSize = False
         '
@@ -7670,7 +7670,7 @@ Partial Friend Class FrmBestand
         'pnlAuto
         '
         Me.pnlAuto.Name = "pnlAuto"
-        Me.pnlAuto.Location = New System.Drawing.Point(8, 686)
+        Me.pnlAuto.Location = New System.Drawing.Point(8, 1263)
         Me.pnlAuto.Size = New System.Drawing.Size(860, 49)
         Me.pnlAuto.AutoScroll = True
         Me.pnlAuto.Controls.Add(Me.chkEinstellungenUpdatesOnStart)
@@ -7683,7 +7683,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label209.Name = "Label209"
         Me.Label209.Text = ""
-        Me.Label209.Location = New System.Drawing.Point(8, 741)
+        Me.Label209.Location = New System.Drawing.Point(8, 1318)
         Me.Label209.Size = New System.Drawing.Size(150, 17)
         Me.Label209.AutoSize = False
         '
@@ -7821,21 +7821,21 @@ Partial Friend Class FrmBestand
         '
         Me.chkAnoZusatz.Name = "chkAnoZusatz"
         Me.chkAnoZusatz.Text = "Ano Zusatz"
-        Me.chkAnoZusatz.Location = New System.Drawing.Point(672, 114)
+        Me.chkAnoZusatz.Location = New System.Drawing.Point(8, 145)
         Me.chkAnoZusatz.Size = New System.Drawing.Size(200, 20)
         '
         'chkAnoName
         '
         Me.chkAnoName.Name = "chkAnoName"
         Me.chkAnoName.Text = "Ano Name"
-        Me.chkAnoName.Location = New System.Drawing.Point(8, 145)
+        Me.chkAnoName.Location = New System.Drawing.Point(214, 145)
         Me.chkAnoName.Size = New System.Drawing.Size(200, 20)
         '
         'chkAnoPersNr
         '
         Me.chkAnoPersNr.Name = "chkAnoPersNr"
         Me.chkAnoPersNr.Text = "Ano Pers Nr"
-        Me.chkAnoPersNr.Location = New System.Drawing.Point(214, 145)
+        Me.chkAnoPersNr.Location = New System.Drawing.Point(420, 145)
         Me.chkAnoPersNr.Size = New System.Drawing.Size(200, 20)
         '
         'mnuUpdateRuntime
@@ -7847,47 +7847,47 @@ Partial Friend Class FrmBestand
         '
         Me.Button3.Name = "Button3"
         Me.Button3.Text = ""
-        Me.Button3.Location = New System.Drawing.Point(420, 145)
+        Me.Button3.Location = New System.Drawing.Point(626, 145)
         Me.Button3.Size = New System.Drawing.Size(120, 25)
         '
         'Button4
         '
         Me.Button4.Name = "Button4"
         Me.Button4.Text = ""
-        Me.Button4.Location = New System.Drawing.Point(546, 145)
+        Me.Button4.Location = New System.Drawing.Point(752, 145)
         Me.Button4.Size = New System.Drawing.Size(120, 25)
         '
         'TextBox2
         '
         Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Location = New System.Drawing.Point(672, 145)
+        Me.TextBox2.Location = New System.Drawing.Point(8, 176)
         Me.TextBox2.Size = New System.Drawing.Size(120, 20)
         '
         'Label1
         '
         Me.Label1.Name = "Label1"
         Me.Label1.Text = ""
-        Me.Label1.Location = New System.Drawing.Point(8, 176)
+        Me.Label1.Location = New System.Drawing.Point(134, 176)
         Me.Label1.Size = New System.Drawing.Size(150, 17)
         Me.Label1.AutoSize = False
         '
         'TextBox3
         '
         Me.TextBox3.Name = "TextBox3"
-        Me.TextBox3.Location = New System.Drawing.Point(164, 176)
+        Me.TextBox3.Location = New System.Drawing.Point(290, 176)
         Me.TextBox3.Size = New System.Drawing.Size(120, 20)
         '
         'TextBox4
         '
         Me.TextBox4.Name = "TextBox4"
-        Me.TextBox4.Location = New System.Drawing.Point(290, 176)
+        Me.TextBox4.Location = New System.Drawing.Point(416, 176)
         Me.TextBox4.Size = New System.Drawing.Size(120, 20)
         '
         'Label2
         '
         Me.Label2.Name = "Label2"
         Me.Label2.Text = ""
-        Me.Label2.Location = New System.Drawing.Point(416, 176)
+        Me.Label2.Location = New System.Drawing.Point(542, 176)
         Me.Label2.Size = New System.Drawing.Size(150, 17)
         Me.Label2.AutoSize = False
         '
@@ -7895,7 +7895,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label3.Name = "Label3"
         Me.Label3.Text = ""
-        Me.Label3.Location = New System.Drawing.Point(572, 176)
+        Me.Label3.Location = New System.Drawing.Point(698, 176)
         Me.Label3.Size = New System.Drawing.Size(150, 17)
         Me.Label3.AutoSize = False
         '
@@ -7903,7 +7903,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label4.Name = "Label4"
         Me.Label4.Text = ""
-        Me.Label4.Location = New System.Drawing.Point(728, 176)
+        Me.Label4.Location = New System.Drawing.Point(8, 202)
         Me.Label4.Size = New System.Drawing.Size(150, 17)
         Me.Label4.AutoSize = False
         '
@@ -7911,7 +7911,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label5.Name = "Label5"
         Me.Label5.Text = ""
-        Me.Label5.Location = New System.Drawing.Point(8, 202)
+        Me.Label5.Location = New System.Drawing.Point(164, 202)
         Me.Label5.Size = New System.Drawing.Size(150, 17)
         Me.Label5.AutoSize = False
         '
@@ -7974,7 +7974,7 @@ Partial Friend Class FrmBestand
         'DataGridView1
         '
         Me.DataGridView1.Name = "DataGridView1"
-        Me.DataGridView1.Location = New System.Drawing.Point(164, 202)
+        Me.DataGridView1.Location = New System.Drawing.Point(320, 202)
         Me.DataGridView1.Size = New System.Drawing.Size(560, 160)
         Me.DataGridView1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colLiqHR, Me.colLiqJub, Me.colLiqATZ, Me.DataGridViewTextBoxColumn1, Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn5, Me.DataGridViewCheckBoxColumn1, Me.DataGridViewCheckBoxColumn2, Me.DataGridViewCheckBoxColumn3})
         '
@@ -8012,7 +8012,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label35.Name = "Label35"
         Me.Label35.Text = ""
-        Me.Label35.Location = New System.Drawing.Point(730, 202)
+        Me.Label35.Location = New System.Drawing.Point(8, 368)
         Me.Label35.Size = New System.Drawing.Size(150, 17)
         Me.Label35.AutoSize = False
         '
@@ -8020,7 +8020,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label36.Name = "Label36"
         Me.Label36.Text = ""
-        Me.Label36.Location = New System.Drawing.Point(8, 368)
+        Me.Label36.Location = New System.Drawing.Point(164, 368)
         Me.Label36.Size = New System.Drawing.Size(150, 17)
         Me.Label36.AutoSize = False
         '
@@ -8028,14 +8028,14 @@ Partial Friend Class FrmBestand
         '
         Me.Button6.Name = "Button6"
         Me.Button6.Text = ""
-        Me.Button6.Location = New System.Drawing.Point(164, 368)
+        Me.Button6.Location = New System.Drawing.Point(320, 368)
         Me.Button6.Size = New System.Drawing.Size(120, 25)
         '
         'Button7
         '
         Me.Button7.Name = "Button7"
         Me.Button7.Text = ""
-        Me.Button7.Location = New System.Drawing.Point(290, 368)
+        Me.Button7.Location = New System.Drawing.Point(446, 368)
         Me.Button7.Size = New System.Drawing.Size(120, 25)
         '
         'tlEakteScannen
@@ -8257,20 +8257,20 @@ Partial Friend Class FrmBestand
         'cmbIrStgWertArt
         '
         Me.cmbIrStgWertArt.Name = "cmbIrStgWertArt"
-        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(602, 1450)
+        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(476, 715)
         Me.cmbIrStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbArStgWertArt
         '
         Me.cmbArStgWertArt.Name = "cmbArStgWertArt"
-        Me.cmbArStgWertArt.Location = New System.Drawing.Point(8, 1477)
+        Me.cmbArStgWertArt.Location = New System.Drawing.Point(632, 715)
         Me.cmbArStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'labatzswitch
         '
         Me.labatzswitch.Name = "labatzswitch"
         Me.labatzswitch.Text = "labatzswitch"
-        Me.labatzswitch.Location = New System.Drawing.Point(164, 1477)
+        Me.labatzswitch.Location = New System.Drawing.Point(8, 742)
         Me.labatzswitch.Size = New System.Drawing.Size(150, 17)
         Me.labatzswitch.AutoSize = False
         '
