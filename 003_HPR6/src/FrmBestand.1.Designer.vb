@@ -1258,6 +1258,7 @@ Partial Friend Class FrmBestand
         'cmbStgWertArt
         '
         Me.cmbStgWertArt.Name = "cmbStgWertArt"
+        Me.cmbStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbStgWertArt.Location = New System.Drawing.Point(8, 8)
         Me.cmbStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
@@ -1276,12 +1277,14 @@ Partial Friend Class FrmBestand
         'cmbHrWertArt
         '
         Me.cmbHrWertArt.Name = "cmbHrWertArt"
+        Me.cmbHrWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbHrWertArt.Location = New System.Drawing.Point(386, 8)
         Me.cmbHrWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbIrWertArt
         '
         Me.cmbIrWertArt.Name = "cmbIrWertArt"
+        Me.cmbIrWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbIrWertArt.Location = New System.Drawing.Point(542, 8)
         Me.cmbIrWertArt.Size = New System.Drawing.Size(150, 21)
         '
@@ -1300,6 +1303,7 @@ Partial Friend Class FrmBestand
         'cmbArWertArt
         '
         Me.cmbArWertArt.Name = "cmbArWertArt"
+        Me.cmbArWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbArWertArt.Location = New System.Drawing.Point(134, 35)
         Me.cmbArWertArt.Size = New System.Drawing.Size(150, 21)
         '
@@ -1370,12 +1374,14 @@ Partial Friend Class FrmBestand
         'cmbIrhWertArt
         '
         Me.cmbIrhWertArt.Name = "cmbIrhWertArt"
+        Me.cmbIrhWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbIrhWertArt.Location = New System.Drawing.Point(698, 35)
         Me.cmbIrhWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbArhWertArt
         '
         Me.cmbArhWertArt.Name = "cmbArhWertArt"
+        Me.cmbArhWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbArhWertArt.Location = New System.Drawing.Point(8, 62)
         Me.cmbArhWertArt.Size = New System.Drawing.Size(150, 21)
         '
@@ -1591,6 +1597,7 @@ Partial Friend Class FrmBestand
         'cmbVermoegensWert
         '
         Me.cmbVermoegensWert.Name = "cmbVermoegensWert"
+        Me.cmbVermoegensWert.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbVermoegensWert.Location = New System.Drawing.Point(8, 65)
         Me.cmbVermoegensWert.Size = New System.Drawing.Size(150, 21)
         '
@@ -2947,6 +2954,7 @@ Partial Friend Class FrmBestand
         'grdErgebnis
         '
         Me.grdErgebnis.Name = "grdErgebnis"
+        Me.grdErgebnis.AllowUserToAddRows = False
         Me.grdErgebnis.Location = New System.Drawing.Point(134, 61)
         Me.grdErgebnis.Size = New System.Drawing.Size(560, 160)
         Me.grdErgebnis.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Version, Me.Alter})
@@ -6319,6 +6327,7 @@ Partial Friend Class FrmBestand
         'cmbBezStgWertArt
         '
         Me.cmbBezStgWertArt.Name = "cmbBezStgWertArt"
+        Me.cmbBezStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbBezStgWertArt.Location = New System.Drawing.Point(328, 307)
         Me.cmbBezStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
@@ -6344,6 +6353,7 @@ Partial Friend Class FrmBestand
         'cmbBezHrWertArt
         '
         Me.cmbBezHrWertArt.Name = "cmbBezHrWertArt"
+        Me.cmbBezHrWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbBezHrWertArt.Location = New System.Drawing.Point(134, 343)
         Me.cmbBezHrWertArt.Size = New System.Drawing.Size(150, 21)
         '
@@ -7591,6 +7601,7 @@ Partial Friend Class FrmBestand
         'grdLiquiditaet
         '
         Me.grdLiquiditaet.Name = "grdLiquiditaet"
+        Me.grdLiquiditaet.AllowUserToAddRows = False
         Me.grdLiquiditaet.Location = New System.Drawing.Point(8, 8)
         Me.grdLiquiditaet.Size = New System.Drawing.Size(560, 160)
         Me.grdLiquiditaet.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colStichtag, Me.colAlterAmSt, Me.colLiqGesamt, Me.colLiqAR, Me.colLiqIR})
@@ -8257,12 +8268,14 @@ Partial Friend Class FrmBestand
         'cmbIrStgWertArt
         '
         Me.cmbIrStgWertArt.Name = "cmbIrStgWertArt"
+        Me.cmbIrStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbIrStgWertArt.Location = New System.Drawing.Point(476, 715)
         Me.cmbIrStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbArStgWertArt
         '
         Me.cmbArStgWertArt.Name = "cmbArStgWertArt"
+        Me.cmbArStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
         Me.cmbArStgWertArt.Location = New System.Drawing.Point(632, 715)
         Me.cmbArStgWertArt.Size = New System.Drawing.Size(150, 21)
         '

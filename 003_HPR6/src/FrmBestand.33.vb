@@ -663,7 +663,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub lstMandanten_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub lstMandanten_MouseClick(sender As Object, e As MouseEventArgs) Handles lstMandanten.MouseClick
         If showRGinterim Then
             goBack()
             Exit Sub
@@ -710,7 +710,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub lstPersonen_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub lstPersonen_MouseClick(sender As Object, e As MouseEventArgs) Handles lstPersonen.MouseClick
         If showRGinterim Then
             goBack()
             Exit Sub
