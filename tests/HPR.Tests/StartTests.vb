@@ -20,6 +20,7 @@ Public Class StartTests
         If Directory.Exists(programmDaten) Then Directory.Delete(programmDaten, True)
         ' Einstellungen und Verbindungen wie beim ersten Start (andere Tests öffnen Kopien der Datenbanken).
         HPR6.My.Settings.Reset()
+        GlobalVars.DATA_MDB = ""
         GlobalVars.hpr5Conn = Nothing
         GlobalVars.hprhnConn = Nothing
         GlobalVars.hpr5db2Conn = Nothing
