@@ -6873,7 +6873,8 @@ Partial Friend Class FrmBestand
         'tbcErweiterungen
         '
         Me.tbcErweiterungen.Name = "tbcErweiterungen"
-        Me.tbcErweiterungen.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tbcErweiterungen.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.tbcErweiterungen.Height = 320
         Me.tbcErweiterungen.Controls.Add(Me.tabJubi)
         Me.tbcErweiterungen.Controls.Add(Me.tabHinweis)
         Me.tbcErweiterungen.Controls.Add(Me.tabTeilzeit)
