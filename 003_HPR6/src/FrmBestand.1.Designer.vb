@@ -1236,6 +1236,7 @@ Partial Friend Class FrmBestand
         Me.tabDatenbank.Name = "tabDatenbank"
         Me.tabDatenbank.Text = "Datenbank"
         Me.tabDatenbank.AutoScroll = True
+        Me.tabDatenbank.Controls.Add(Me.pnlDatenBankFehler)
         '
         'txtBezIrWert
         '
@@ -1329,10 +1330,9 @@ Partial Friend Class FrmBestand
         'pnlATZBetrag
         '
         Me.pnlATZBetrag.Name = "pnlATZBetrag"
-        Me.pnlATZBetrag.Location = New System.Drawing.Point(8, 8)
-        Me.pnlATZBetrag.Size = New System.Drawing.Size(880, 157)
+        Me.pnlATZBetrag.Location = New System.Drawing.Point(8, 44)
+        Me.pnlATZBetrag.Size = New System.Drawing.Size(892, 144)
         Me.pnlATZBetrag.AutoScroll = True
-        Me.pnlATZBetrag.Controls.Add(Me.pnlATZDatum)
         Me.pnlATZBetrag.Controls.Add(Me.txtATZHerkunft)
         Me.pnlATZBetrag.Controls.Add(Me.txtZinsFuss)
         Me.pnlATZBetrag.Controls.Add(Me.txtRentenEintritt)
@@ -1388,73 +1388,73 @@ Partial Friend Class FrmBestand
         'txtATZHerkunft
         '
         Me.txtATZHerkunft.Name = "txtATZHerkunft"
-        Me.txtATZHerkunft.Location = New System.Drawing.Point(122, 8)
+        Me.txtATZHerkunft.Location = New System.Drawing.Point(8, 8)
         Me.txtATZHerkunft.Size = New System.Drawing.Size(120, 20)
         '
         'txtZinsFuss
         '
         Me.txtZinsFuss.Name = "txtZinsFuss"
-        Me.txtZinsFuss.Location = New System.Drawing.Point(248, 8)
+        Me.txtZinsFuss.Location = New System.Drawing.Point(134, 8)
         Me.txtZinsFuss.Size = New System.Drawing.Size(120, 20)
         '
         'txtRentenEintritt
         '
         Me.txtRentenEintritt.Name = "txtRentenEintritt"
-        Me.txtRentenEintritt.Location = New System.Drawing.Point(374, 8)
+        Me.txtRentenEintritt.Location = New System.Drawing.Point(260, 8)
         Me.txtRentenEintritt.Size = New System.Drawing.Size(120, 20)
         '
         'txtBeginnFreistellungsPhase
         '
         Me.txtBeginnFreistellungsPhase.Name = "txtBeginnFreistellungsPhase"
-        Me.txtBeginnFreistellungsPhase.Location = New System.Drawing.Point(500, 8)
+        Me.txtBeginnFreistellungsPhase.Location = New System.Drawing.Point(386, 8)
         Me.txtBeginnFreistellungsPhase.Size = New System.Drawing.Size(120, 20)
         '
         'txtBeginnArbeitsPhase
         '
         Me.txtBeginnArbeitsPhase.Name = "txtBeginnArbeitsPhase"
-        Me.txtBeginnArbeitsPhase.Location = New System.Drawing.Point(626, 8)
+        Me.txtBeginnArbeitsPhase.Location = New System.Drawing.Point(512, 8)
         Me.txtBeginnArbeitsPhase.Size = New System.Drawing.Size(120, 20)
         '
         'txtVertragsDatum
         '
         Me.txtVertragsDatum.Name = "txtVertragsDatum"
-        Me.txtVertragsDatum.Location = New System.Drawing.Point(752, 8)
+        Me.txtVertragsDatum.Location = New System.Drawing.Point(638, 8)
         Me.txtVertragsDatum.Size = New System.Drawing.Size(120, 20)
         '
         'txtATZAnzZahlungen
         '
         Me.txtATZAnzZahlungen.Name = "txtATZAnzZahlungen"
-        Me.txtATZAnzZahlungen.Location = New System.Drawing.Point(8, 44)
+        Me.txtATZAnzZahlungen.Location = New System.Drawing.Point(764, 8)
         Me.txtATZAnzZahlungen.Size = New System.Drawing.Size(120, 20)
         '
         'txtAufstockungsBetrag
         '
         Me.txtAufstockungsBetrag.Name = "txtAufstockungsBetrag"
-        Me.txtAufstockungsBetrag.Location = New System.Drawing.Point(134, 44)
+        Me.txtAufstockungsBetrag.Location = New System.Drawing.Point(8, 34)
         Me.txtAufstockungsBetrag.Size = New System.Drawing.Size(120, 20)
         '
         'txtEinmalAufwand
         '
         Me.txtEinmalAufwand.Name = "txtEinmalAufwand"
-        Me.txtEinmalAufwand.Location = New System.Drawing.Point(260, 44)
+        Me.txtEinmalAufwand.Location = New System.Drawing.Point(134, 34)
         Me.txtEinmalAufwand.Size = New System.Drawing.Size(120, 20)
         '
         'txtZusatzBeitragGRV
         '
         Me.txtZusatzBeitragGRV.Name = "txtZusatzBeitragGRV"
-        Me.txtZusatzBeitragGRV.Location = New System.Drawing.Point(386, 44)
+        Me.txtZusatzBeitragGRV.Location = New System.Drawing.Point(260, 34)
         Me.txtZusatzBeitragGRV.Size = New System.Drawing.Size(120, 20)
         '
         'txtSVBeitraege
         '
         Me.txtSVBeitraege.Name = "txtSVBeitraege"
-        Me.txtSVBeitraege.Location = New System.Drawing.Point(512, 44)
+        Me.txtSVBeitraege.Location = New System.Drawing.Point(386, 34)
         Me.txtSVBeitraege.Size = New System.Drawing.Size(120, 20)
         '
         'txtBruttoTz
         '
         Me.txtBruttoTz.Name = "txtBruttoTz"
-        Me.txtBruttoTz.Location = New System.Drawing.Point(638, 44)
+        Me.txtBruttoTz.Location = New System.Drawing.Point(512, 34)
         Me.txtBruttoTz.Size = New System.Drawing.Size(120, 20)
         '
         'cmbMandantBewertungsverfahren
@@ -1923,6 +1923,7 @@ Partial Friend Class FrmBestand
         Me.tabPageKennwortEingabe.Name = "tabPageKennwortEingabe"
         Me.tabPageKennwortEingabe.Text = "Page Kennwort Eingabe"
         Me.tabPageKennwortEingabe.AutoScroll = True
+        Me.tabPageKennwortEingabe.Controls.Add(Me.pnlKennwortEingabe)
         Me.tabPageKennwortEingabe.Controls.Add(Me.txtKennWortName)
         Me.tabPageKennwortEingabe.Controls.Add(Me.lblKennwortEingabeUserKennwortDesc)
         Me.tabPageKennwortEingabe.Controls.Add(Me.txtKennWort)
@@ -1935,6 +1936,7 @@ Partial Friend Class FrmBestand
         Me.tabPageKennwortVerwaltung.Name = "tabPageKennwortVerwaltung"
         Me.tabPageKennwortVerwaltung.Text = "Page Kennwort Verwaltung"
         Me.tabPageKennwortVerwaltung.AutoScroll = True
+        Me.tabPageKennwortVerwaltung.Controls.Add(Me.pnlKennwortVerwaltung)
         Me.tabPageKennwortVerwaltung.Controls.Add(Me.lblUserKennWtVerwaltung)
         Me.tabPageKennwortVerwaltung.Controls.Add(Me.lblDBKennwortVerwaltungDescription)
         Me.tabPageKennwortVerwaltung.Controls.Add(Me.lblKwBisher)
@@ -1969,6 +1971,8 @@ Partial Friend Class FrmBestand
         Me.tabEinstellungen.Name = "tabEinstellungen"
         Me.tabEinstellungen.Text = "Einstellungen"
         Me.tabEinstellungen.AutoScroll = True
+        Me.tabEinstellungen.Controls.Add(Me.pnlEinstellungenEakte)
+        Me.tabEinstellungen.Controls.Add(Me.pnlEinstellungenMSSQL)
         '
         'chkGutaDruck
         '
@@ -2076,7 +2080,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBesTab.Name = "lblBesTab"
         Me.lblBesTab.Text = "Bes Tab"
-        Me.lblBesTab.Location = New System.Drawing.Point(8, 171)
+        Me.lblBesTab.Location = New System.Drawing.Point(8, 8)
         Me.lblBesTab.Size = New System.Drawing.Size(150, 17)
         Me.lblBesTab.AutoSize = False
         '
@@ -2183,7 +2187,7 @@ Partial Friend Class FrmBestand
         '
         Me.optKuerzErrechnen.Name = "optKuerzErrechnen"
         Me.optKuerzErrechnen.Text = "Kuerz Errechnen"
-        Me.optKuerzErrechnen.Location = New System.Drawing.Point(164, 171)
+        Me.optKuerzErrechnen.Location = New System.Drawing.Point(164, 8)
         Me.optKuerzErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'lblDatabaseErrorMessage
@@ -2386,7 +2390,7 @@ Partial Friend Class FrmBestand
         'pnlRechenGrundLageBeamten
         '
         Me.pnlRechenGrundLageBeamten.Name = "pnlRechenGrundLageBeamten"
-        Me.pnlRechenGrundLageBeamten.Location = New System.Drawing.Point(370, 171)
+        Me.pnlRechenGrundLageBeamten.Location = New System.Drawing.Point(8, 8)
         Me.pnlRechenGrundLageBeamten.Size = New System.Drawing.Size(108, 30)
         Me.pnlRechenGrundLageBeamten.AutoScroll = True
         '
@@ -2585,7 +2589,7 @@ Partial Friend Class FrmBestand
         'pnlRechenGrundLageAllg
         '
         Me.pnlRechenGrundLageAllg.Name = "pnlRechenGrundLageAllg"
-        Me.pnlRechenGrundLageAllg.Location = New System.Drawing.Point(484, 171)
+        Me.pnlRechenGrundLageAllg.Location = New System.Drawing.Point(122, 8)
         Me.pnlRechenGrundLageAllg.Size = New System.Drawing.Size(108, 30)
         Me.pnlRechenGrundLageAllg.AutoScroll = True
         '
@@ -2798,6 +2802,7 @@ Partial Friend Class FrmBestand
         Me.tabPageLizenz.AutoScroll = True
         Me.tabPageLizenz.Controls.Add(Me.txtLicence)
         Me.tabPageLizenz.Controls.Add(Me.pnlRGAltersVerschiebung)
+        Me.tabPageLizenz.Controls.Add(Me.pnlLicence)
         Me.tabPageLizenz.Controls.Add(Me.txtBenutzerFirma)
         Me.tabPageLizenz.Controls.Add(Me.txtBenutzerName)
         Me.tabPageLizenz.Controls.Add(Me.btnLicenceCancel)
@@ -2819,6 +2824,7 @@ Partial Friend Class FrmBestand
         Me.tabMandant.Controls.Add(Me.txtRTmodqxaa)
         Me.tabMandant.Controls.Add(Me.lblDauer)
         Me.tabMandant.Controls.Add(Me.btnInfoFortsetzen)
+        Me.tabMandant.Controls.Add(Me.pnlMandantInfo)
         Me.tabMandant.Controls.Add(Me.Panel5)
         Me.tabMandant.Controls.Add(Me.cmdMandantInfoAlleAnz)
         Me.tabMandant.Controls.Add(Me.Label76)
@@ -2862,7 +2868,13 @@ Partial Friend Class FrmBestand
         Me.tabOptionen.Text = "Optionen"
         Me.tabOptionen.AutoScroll = True
         Me.tabOptionen.Controls.Add(Me.pnlAnsichtErgebnis)
+        Me.tabOptionen.Controls.Add(Me.pnlOptionenGutachten)
         Me.tabOptionen.Controls.Add(Me.pnlOptionenEMailAdresse)
+        Me.tabOptionen.Controls.Add(Me.pnlOptionenBeschrZusatzinfo)
+        Me.tabOptionen.Controls.Add(Me.pnlOptionenDrucken)
+        Me.tabOptionen.Controls.Add(Me.pnlOptionenFarben)
+        Me.tabOptionen.Controls.Add(Me.pnlOptionenAnsicht)
+        Me.tabOptionen.Controls.Add(Me.pnlOptionen)
         '
         'pnlAnsichtErgebnis
         '
@@ -2874,44 +2886,42 @@ Partial Friend Class FrmBestand
         'pnlOptionenGutachten
         '
         Me.pnlOptionenGutachten.Name = "pnlOptionenGutachten"
-        Me.pnlOptionenGutachten.Location = New System.Drawing.Point(8, 8)
+        Me.pnlOptionenGutachten.Location = New System.Drawing.Point(122, 8)
         Me.pnlOptionenGutachten.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenGutachten.AutoScroll = True
         '
         'pnlOptionenEMailAdresse
         '
         Me.pnlOptionenEMailAdresse.Name = "pnlOptionenEMailAdresse"
-        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(122, 8)
+        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(236, 8)
         Me.pnlOptionenEMailAdresse.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenEMailAdresse.AutoScroll = True
         '
         'pnlOptionenBeschrZusatzinfo
         '
         Me.pnlOptionenBeschrZusatzinfo.Name = "pnlOptionenBeschrZusatzinfo"
-        Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(8, 8)
-        Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(124, 58)
+        Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(350, 8)
+        Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenBeschrZusatzinfo.AutoScroll = True
-        Me.pnlOptionenBeschrZusatzinfo.Controls.Add(Me.pnlOptionenGutachten)
         '
         'pnlOptionenDrucken
         '
         Me.pnlOptionenDrucken.Name = "pnlOptionenDrucken"
-        Me.pnlOptionenDrucken.Location = New System.Drawing.Point(8, 8)
-        Me.pnlOptionenDrucken.Size = New System.Drawing.Size(140, 86)
+        Me.pnlOptionenDrucken.Location = New System.Drawing.Point(464, 8)
+        Me.pnlOptionenDrucken.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenDrucken.AutoScroll = True
-        Me.pnlOptionenDrucken.Controls.Add(Me.pnlOptionenBeschrZusatzinfo)
         '
         'pnlOptionenFarben
         '
         Me.pnlOptionenFarben.Name = "pnlOptionenFarben"
-        Me.pnlOptionenFarben.Location = New System.Drawing.Point(8, 8)
+        Me.pnlOptionenFarben.Location = New System.Drawing.Point(578, 8)
         Me.pnlOptionenFarben.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenFarben.AutoScroll = True
         '
         'pnlOptionenAnsicht
         '
         Me.pnlOptionenAnsicht.Name = "pnlOptionenAnsicht"
-        Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(122, 8)
+        Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(692, 8)
         Me.pnlOptionenAnsicht.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenAnsicht.AutoScroll = True
         '
@@ -2920,8 +2930,8 @@ Partial Friend Class FrmBestand
         Me.tabRechenGrundLage.Name = "tabRechenGrundLage"
         Me.tabRechenGrundLage.Text = "Rechen Grund Lage"
         Me.tabRechenGrundLage.AutoScroll = True
-        Me.tabRechenGrundLage.Controls.Add(Me.pnlOptionenFarben)
-        Me.tabRechenGrundLage.Controls.Add(Me.pnlOptionenAnsicht)
+        Me.tabRechenGrundLage.Controls.Add(Me.pnlRechenGrundLageBeamten)
+        Me.tabRechenGrundLage.Controls.Add(Me.pnlRechenGrundLageAllg)
         Me.tabRechenGrundLage.Controls.Add(Me.pnlRG)
         '
         'pnlRG
@@ -2935,9 +2945,10 @@ Partial Friend Class FrmBestand
         '
         Me.pnlEinstellungenEakte.Name = "pnlEinstellungenEakte"
         Me.pnlEinstellungenEakte.Location = New System.Drawing.Point(8, 8)
-        Me.pnlEinstellungenEakte.Size = New System.Drawing.Size(156, 114)
+        Me.pnlEinstellungenEakte.Size = New System.Drawing.Size(278, 81)
         Me.pnlEinstellungenEakte.AutoScroll = True
-        Me.pnlEinstellungenEakte.Controls.Add(Me.pnlOptionenDrucken)
+        Me.pnlEinstellungenEakte.Controls.Add(Me.cmdReportsSpeichern)
+        Me.pnlEinstellungenEakte.Controls.Add(Me.pnlRgBhT)
         '
         'txtPersonNummer
         '
@@ -3017,7 +3028,7 @@ Partial Friend Class FrmBestand
         '
         Me.grpDienstverhältnis.Name = "grpDienstverhältnis"
         Me.grpDienstverhältnis.Text = "Dienstverhältnis"
-        Me.grpDienstverhältnis.Location = New System.Drawing.Point(598, 171)
+        Me.grpDienstverhältnis.Location = New System.Drawing.Point(370, 8)
         Me.grpDienstverhältnis.Size = New System.Drawing.Size(166, 45)
         Me.grpDienstverhältnis.Controls.Add(Me.lblRenteAb)
         '
@@ -3127,7 +3138,7 @@ Partial Friend Class FrmBestand
         '
         Me.chkisAltersgeld.Name = "chkisAltersgeld"
         Me.chkisAltersgeld.Text = "is Altersgeld"
-        Me.chkisAltersgeld.Location = New System.Drawing.Point(8, 222)
+        Me.chkisAltersgeld.Location = New System.Drawing.Point(542, 8)
         Me.chkisAltersgeld.Size = New System.Drawing.Size(200, 20)
         '
         'pnlBAZ
@@ -3142,14 +3153,14 @@ Partial Friend Class FrmBestand
         'txtBAZWahl
         '
         Me.txtBAZWahl.Name = "txtBAZWahl"
-        Me.txtBAZWahl.Location = New System.Drawing.Point(214, 222)
+        Me.txtBAZWahl.Location = New System.Drawing.Point(748, 8)
         Me.txtBAZWahl.Size = New System.Drawing.Size(120, 20)
         '
         'lblBAZWahl
         '
         Me.lblBAZWahl.Name = "lblBAZWahl"
         Me.lblBAZWahl.Text = "BAZWahl"
-        Me.lblBAZWahl.Location = New System.Drawing.Point(340, 222)
+        Me.lblBAZWahl.Location = New System.Drawing.Point(8, 59)
         Me.lblBAZWahl.Size = New System.Drawing.Size(150, 17)
         Me.lblBAZWahl.AutoSize = False
         '
@@ -3157,14 +3168,14 @@ Partial Friend Class FrmBestand
         '
         Me.chkIsBeamterAufZeit.Name = "chkIsBeamterAufZeit"
         Me.chkIsBeamterAufZeit.Text = "Is Beamter Auf Zeit"
-        Me.chkIsBeamterAufZeit.Location = New System.Drawing.Point(496, 222)
+        Me.chkIsBeamterAufZeit.Location = New System.Drawing.Point(164, 59)
         Me.chkIsBeamterAufZeit.Size = New System.Drawing.Size(200, 20)
         '
         'chkAbgangAusBv
         '
         Me.chkAbgangAusBv.Name = "chkAbgangAusBv"
         Me.chkAbgangAusBv.Text = "Abgang Aus Bv"
-        Me.chkAbgangAusBv.Location = New System.Drawing.Point(8, 248)
+        Me.chkAbgangAusBv.Location = New System.Drawing.Point(370, 59)
         Me.chkAbgangAusBv.Size = New System.Drawing.Size(200, 20)
         '
         'cmbPersonenGruppe
@@ -3339,24 +3350,18 @@ Partial Friend Class FrmBestand
         Me.TabPageEAP.Controls.Add(Me.btnBVAccessCancel)
         Me.TabPageEAP.Controls.Add(Me.btnBVAccessOK)
         Me.TabPageEAP.Controls.Add(Me.grdBVAccess)
-        Me.TabPageEAP.Controls.Add(Me.pnlEAkteParam)
-        Me.TabPageEAP.Controls.Add(Me.grdEAkteParam)
-        Me.TabPageEAP.Controls.Add(Me.txtstellen)
-        Me.TabPageEAP.Controls.Add(Me.chkgruppierung)
-        Me.TabPageEAP.Controls.Add(Me.chkunterordner)
-        Me.TabPageEAP.Controls.Add(Me.txtpfad)
         '
         'pnlEAkteParam
         '
         Me.pnlEAkteParam.Name = "pnlEAkteParam"
-        Me.pnlEAkteParam.Location = New System.Drawing.Point(8, 174)
+        Me.pnlEAkteParam.Location = New System.Drawing.Point(8, 8)
         Me.pnlEAkteParam.Size = New System.Drawing.Size(108, 30)
         Me.pnlEAkteParam.AutoScroll = True
         '
         'grdEAkteParam
         '
         Me.grdEAkteParam.Name = "grdEAkteParam"
-        Me.grdEAkteParam.Location = New System.Drawing.Point(122, 174)
+        Me.grdEAkteParam.Location = New System.Drawing.Point(122, 8)
         Me.grdEAkteParam.Size = New System.Drawing.Size(560, 160)
         Me.grdEAkteParam.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Rechnen, Me.Admin, Me.grdEakteColListe, Me.grdEakteColBeschreibung, Me.grdEAkteColIndividuell, Me.ReportName})
         '
@@ -3383,27 +3388,27 @@ Partial Friend Class FrmBestand
         'txtstellen
         '
         Me.txtstellen.Name = "txtstellen"
-        Me.txtstellen.Location = New System.Drawing.Point(688, 174)
+        Me.txtstellen.Location = New System.Drawing.Point(688, 8)
         Me.txtstellen.Size = New System.Drawing.Size(120, 20)
         '
         'chkgruppierung
         '
         Me.chkgruppierung.Name = "chkgruppierung"
         Me.chkgruppierung.Text = "gruppierung"
-        Me.chkgruppierung.Location = New System.Drawing.Point(8, 340)
+        Me.chkgruppierung.Location = New System.Drawing.Point(8, 174)
         Me.chkgruppierung.Size = New System.Drawing.Size(200, 20)
         '
         'chkunterordner
         '
         Me.chkunterordner.Name = "chkunterordner"
         Me.chkunterordner.Text = "unterordner"
-        Me.chkunterordner.Location = New System.Drawing.Point(214, 340)
+        Me.chkunterordner.Location = New System.Drawing.Point(214, 174)
         Me.chkunterordner.Size = New System.Drawing.Size(200, 20)
         '
         'txtpfad
         '
         Me.txtpfad.Name = "txtpfad"
-        Me.txtpfad.Location = New System.Drawing.Point(420, 340)
+        Me.txtpfad.Location = New System.Drawing.Point(420, 174)
         Me.txtpfad.Size = New System.Drawing.Size(120, 20)
         '
         'TabPageEAkte
@@ -3412,13 +3417,19 @@ Partial Friend Class FrmBestand
         Me.TabPageEAkte.Text = "Tab Page EAkte"
         Me.TabPageEAkte.AutoScroll = True
         Me.TabPageEAkte.Controls.Add(Me.toolBarEakte)
+        Me.TabPageEAkte.Controls.Add(Me.pnlEAkteParam)
+        Me.TabPageEAkte.Controls.Add(Me.grdEAkteParam)
+        Me.TabPageEAkte.Controls.Add(Me.txtstellen)
+        Me.TabPageEAkte.Controls.Add(Me.chkgruppierung)
+        Me.TabPageEAkte.Controls.Add(Me.chkunterordner)
+        Me.TabPageEAkte.Controls.Add(Me.txtpfad)
         Me.TabPageEAkte.Controls.Add(Me.pnlEakte)
         Me.TabPageEAkte.Controls.Add(Me.WebBrowser1)
         '
         'pnlEakte
         '
         Me.pnlEakte.Name = "pnlEakte"
-        Me.pnlEakte.Location = New System.Drawing.Point(8, 8)
+        Me.pnlEakte.Location = New System.Drawing.Point(8, 200)
         Me.pnlEakte.Size = New System.Drawing.Size(826, 48)
         Me.pnlEakte.AutoScroll = True
         Me.pnlEakte.Controls.Add(Me.txtElAkteDatum)
@@ -3452,7 +3463,7 @@ Partial Friend Class FrmBestand
         'WebBrowser1
         '
         Me.WebBrowser1.Name = "WebBrowser1"
-        Me.WebBrowser1.Location = New System.Drawing.Point(8, 62)
+        Me.WebBrowser1.Location = New System.Drawing.Point(8, 254)
         Me.WebBrowser1.Size = New System.Drawing.Size(560, 300)
         '
         'lblSeiten
@@ -3488,12 +3499,21 @@ Partial Friend Class FrmBestand
         Me.TabPageImpExp.Name = "TabPageImpExp"
         Me.TabPageImpExp.Text = "Tab Page Imp Exp"
         Me.TabPageImpExp.AutoScroll = True
+        Me.TabPageImpExp.Controls.Add(Me.pnlImpExp)
+        Me.TabPageImpExp.Controls.Add(Me.btnIEExport)
+        Me.TabPageImpExp.Controls.Add(Me.Label186)
+        Me.TabPageImpExp.Controls.Add(Me.btnIEImport)
+        Me.TabPageImpExp.Controls.Add(Me.chkIEAlle)
+        Me.TabPageImpExp.Controls.Add(Me.grdIEFelder)
+        Me.TabPageImpExp.Controls.Add(Me.pnlImpExpKopf)
+        Me.TabPageImpExp.Controls.Add(Me.btnLogDatei)
+        Me.TabPageImpExp.Controls.Add(Me.txtLogDatei)
         Me.TabPageImpExp.Controls.Add(Me.toolBarImpExp)
         '
         'pnlImpExp
         '
         Me.pnlImpExp.Name = "pnlImpExp"
-        Me.pnlImpExp.Location = New System.Drawing.Point(374, 371)
+        Me.pnlImpExp.Location = New System.Drawing.Point(8, 8)
         Me.pnlImpExp.Size = New System.Drawing.Size(216, 48)
         Me.pnlImpExp.AutoScroll = True
         Me.pnlImpExp.Controls.Add(Me.chkATZ)
@@ -3502,14 +3522,14 @@ Partial Friend Class FrmBestand
         '
         Me.btnIEExport.Name = "btnIEExport"
         Me.btnIEExport.Text = "IEExport"
-        Me.btnIEExport.Location = New System.Drawing.Point(596, 371)
+        Me.btnIEExport.Location = New System.Drawing.Point(230, 8)
         Me.btnIEExport.Size = New System.Drawing.Size(120, 25)
         '
         'Label186
         '
         Me.Label186.Name = "Label186"
         Me.Label186.Text = ""
-        Me.Label186.Location = New System.Drawing.Point(722, 371)
+        Me.Label186.Location = New System.Drawing.Point(356, 8)
         Me.Label186.Size = New System.Drawing.Size(150, 17)
         Me.Label186.AutoSize = False
         '
@@ -3517,20 +3537,20 @@ Partial Friend Class FrmBestand
         '
         Me.btnIEImport.Name = "btnIEImport"
         Me.btnIEImport.Text = "IEImport"
-        Me.btnIEImport.Location = New System.Drawing.Point(8, 425)
+        Me.btnIEImport.Location = New System.Drawing.Point(512, 8)
         Me.btnIEImport.Size = New System.Drawing.Size(120, 25)
         '
         'chkIEAlle
         '
         Me.chkIEAlle.Name = "chkIEAlle"
         Me.chkIEAlle.Text = "IEAlle"
-        Me.chkIEAlle.Location = New System.Drawing.Point(134, 425)
+        Me.chkIEAlle.Location = New System.Drawing.Point(638, 8)
         Me.chkIEAlle.Size = New System.Drawing.Size(200, 20)
         '
         'grdIEFelder
         '
         Me.grdIEFelder.Name = "grdIEFelder"
-        Me.grdIEFelder.Location = New System.Drawing.Point(340, 425)
+        Me.grdIEFelder.Location = New System.Drawing.Point(8, 62)
         Me.grdIEFelder.Size = New System.Drawing.Size(560, 160)
         Me.grdIEFelder.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.IEExportieren})
         '
@@ -3756,7 +3776,7 @@ Partial Friend Class FrmBestand
         'pnlImpExpKopf
         '
         Me.pnlImpExpKopf.Name = "pnlImpExpKopf"
-        Me.pnlImpExpKopf.Location = New System.Drawing.Point(8, 8)
+        Me.pnlImpExpKopf.Location = New System.Drawing.Point(574, 62)
         Me.pnlImpExpKopf.Size = New System.Drawing.Size(108, 30)
         Me.pnlImpExpKopf.AutoScroll = True
         '
@@ -3764,13 +3784,13 @@ Partial Friend Class FrmBestand
         '
         Me.btnLogDatei.Name = "btnLogDatei"
         Me.btnLogDatei.Text = "Log Datei"
-        Me.btnLogDatei.Location = New System.Drawing.Point(122, 8)
+        Me.btnLogDatei.Location = New System.Drawing.Point(688, 62)
         Me.btnLogDatei.Size = New System.Drawing.Size(120, 25)
         '
         'txtLogDatei
         '
         Me.txtLogDatei.Name = "txtLogDatei"
-        Me.txtLogDatei.Location = New System.Drawing.Point(248, 8)
+        Me.txtLogDatei.Location = New System.Drawing.Point(8, 228)
         Me.txtLogDatei.Size = New System.Drawing.Size(120, 20)
         '
         'chklbIEVersorgungsart
@@ -3871,9 +3891,6 @@ Partial Friend Class FrmBestand
         Me.TabPageBeamtenSchnittstelle.Name = "TabPageBeamtenSchnittstelle"
         Me.TabPageBeamtenSchnittstelle.Text = "Tab Page Beamten Schnittstelle"
         Me.TabPageBeamtenSchnittstelle.AutoScroll = True
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlImpExpKopf)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.btnLogDatei)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtLogDatei)
         Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlBSSAltersgeld)
         Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSAGEStg)
         Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSAGEAbschlaege)
@@ -3912,16 +3929,12 @@ Partial Friend Class FrmBestand
         Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtfeu_svanr)
         Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtfeu_zurech)
         Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtfeu_arab)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlInfo)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.btnInfoNaechsterFehler)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlKonvert)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.lstKonvert)
         Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.Panel6)
         '
         'pnlBSS
         '
         Me.pnlBSS.Name = "pnlBSS"
-        Me.pnlBSS.Location = New System.Drawing.Point(8, 591)
+        Me.pnlBSS.Location = New System.Drawing.Point(8, 407)
         Me.pnlBSS.Size = New System.Drawing.Size(810, 102)
         Me.pnlBSS.AutoScroll = True
         Me.pnlBSS.Controls.Add(Me.txtIEKVBWGebJahr)
@@ -3939,76 +3952,76 @@ Partial Friend Class FrmBestand
         'pnlBSSAltersgeld
         '
         Me.pnlBSSAltersgeld.Name = "pnlBSSAltersgeld"
-        Me.pnlBSSAltersgeld.Location = New System.Drawing.Point(374, 8)
+        Me.pnlBSSAltersgeld.Location = New System.Drawing.Point(8, 8)
         Me.pnlBSSAltersgeld.Size = New System.Drawing.Size(108, 30)
         Me.pnlBSSAltersgeld.AutoScroll = True
         '
         'txtBSSAGEStg
         '
         Me.txtBSSAGEStg.Name = "txtBSSAGEStg"
-        Me.txtBSSAGEStg.Location = New System.Drawing.Point(488, 8)
+        Me.txtBSSAGEStg.Location = New System.Drawing.Point(122, 8)
         Me.txtBSSAGEStg.Size = New System.Drawing.Size(120, 20)
         '
         'txtBSSAGEAbschlaege
         '
         Me.txtBSSAGEAbschlaege.Name = "txtBSSAGEAbschlaege"
-        Me.txtBSSAGEAbschlaege.Location = New System.Drawing.Point(614, 8)
+        Me.txtBSSAGEAbschlaege.Location = New System.Drawing.Point(248, 8)
         Me.txtBSSAGEAbschlaege.Size = New System.Drawing.Size(120, 20)
         '
         'txtBSSAGEHR
         '
         Me.txtBSSAGEHR.Name = "txtBSSAGEHR"
-        Me.txtBSSAGEHR.Location = New System.Drawing.Point(740, 8)
+        Me.txtBSSAGEHR.Location = New System.Drawing.Point(374, 8)
         Me.txtBSSAGEHR.Size = New System.Drawing.Size(120, 20)
         '
         'txtBSSAGEIR
         '
         Me.txtBSSAGEIR.Name = "txtBSSAGEIR"
-        Me.txtBSSAGEIR.Location = New System.Drawing.Point(8, 44)
+        Me.txtBSSAGEIR.Location = New System.Drawing.Point(500, 8)
         Me.txtBSSAGEIR.Size = New System.Drawing.Size(120, 20)
         '
         'pnlBssKopf
         '
         Me.pnlBssKopf.Name = "pnlBssKopf"
-        Me.pnlBssKopf.Location = New System.Drawing.Point(134, 44)
+        Me.pnlBssKopf.Location = New System.Drawing.Point(626, 8)
         Me.pnlBssKopf.Size = New System.Drawing.Size(108, 30)
         Me.pnlBssKopf.AutoScroll = True
         '
         'txtBSSDatenAusJahr
         '
         Me.txtBSSDatenAusJahr.Name = "txtBSSDatenAusJahr"
-        Me.txtBSSDatenAusJahr.Location = New System.Drawing.Point(248, 44)
+        Me.txtBSSDatenAusJahr.Location = New System.Drawing.Point(740, 8)
         Me.txtBSSDatenAusJahr.Size = New System.Drawing.Size(80, 20)
         '
         'cmbBSSFehlendeMandanten
         '
         Me.cmbBSSFehlendeMandanten.Name = "cmbBSSFehlendeMandanten"
-        Me.cmbBSSFehlendeMandanten.Location = New System.Drawing.Point(334, 44)
+        Me.cmbBSSFehlendeMandanten.Location = New System.Drawing.Point(8, 44)
         Me.cmbBSSFehlendeMandanten.Size = New System.Drawing.Size(150, 21)
         '
         'cmbUmsetzungslogik
         '
         Me.cmbUmsetzungslogik.Name = "cmbUmsetzungslogik"
-        Me.cmbUmsetzungslogik.Location = New System.Drawing.Point(490, 44)
+        Me.cmbUmsetzungslogik.Location = New System.Drawing.Point(164, 44)
         Me.cmbUmsetzungslogik.Size = New System.Drawing.Size(150, 21)
         '
         'txtBSSImportDatei
         '
         Me.txtBSSImportDatei.Name = "txtBSSImportDatei"
-        Me.txtBSSImportDatei.Location = New System.Drawing.Point(646, 44)
+        Me.txtBSSImportDatei.Location = New System.Drawing.Point(320, 44)
         Me.txtBSSImportDatei.Size = New System.Drawing.Size(120, 20)
         '
         'cmbBSSDatenBankLoeschen
         '
         Me.cmbBSSDatenBankLoeschen.Name = "cmbBSSDatenBankLoeschen"
-        Me.cmbBSSDatenBankLoeschen.Location = New System.Drawing.Point(8, 80)
+        Me.cmbBSSDatenBankLoeschen.Location = New System.Drawing.Point(446, 44)
         Me.cmbBSSDatenBankLoeschen.Size = New System.Drawing.Size(150, 21)
         '
         'lblBSSDatenAusJahr
         '
         Me.lblBSSDatenAusJahr.Name = "lblBSSDatenAusJahr"
         Me.lblBSSDatenAusJahr.Text = "BSSDaten Aus Jahr"
-        Me.lblBSSDatenAusJahr.Location = New System.Drawing.Point(164, 80)
+        Me.lblBSSDatenAusJahr.Location = New System.Drawing.Point(602, 44)
         Me.lblBSSDatenAusJahr.Size = New System.Drawing.Size(150, 17)
         Me.lblBSSDatenAusJahr.AutoSize = False
         '
@@ -4016,121 +4029,121 @@ Partial Friend Class FrmBestand
         '
         Me.btnBssSpeichernUnter.Name = "btnBssSpeichernUnter"
         Me.btnBssSpeichernUnter.Text = "Bss Speichern Unter"
-        Me.btnBssSpeichernUnter.Location = New System.Drawing.Point(320, 80)
+        Me.btnBssSpeichernUnter.Location = New System.Drawing.Point(758, 44)
         Me.btnBssSpeichernUnter.Size = New System.Drawing.Size(120, 25)
         '
         'lblBSSDescription
         '
         Me.lblBSSDescription.Name = "lblBSSDescription"
         Me.lblBSSDescription.Text = "BSSDescription"
-        Me.lblBSSDescription.Location = New System.Drawing.Point(446, 80)
+        Me.lblBSSDescription.Location = New System.Drawing.Point(8, 75)
         Me.lblBSSDescription.Size = New System.Drawing.Size(150, 17)
         Me.lblBSSDescription.AutoSize = False
         '
         'lblBssFehlertext
         '
         Me.lblBssFehlertext.Name = "lblBssFehlertext"
-        Me.lblBssFehlertext.Location = New System.Drawing.Point(602, 80)
+        Me.lblBssFehlertext.Location = New System.Drawing.Point(164, 75)
         Me.lblBssFehlertext.Size = New System.Drawing.Size(120, 20)
         '
         'btnBSSOK
         '
         Me.btnBSSOK.Name = "btnBSSOK"
         Me.btnBSSOK.Text = "BSSOK"
-        Me.btnBSSOK.Location = New System.Drawing.Point(728, 80)
+        Me.btnBSSOK.Location = New System.Drawing.Point(290, 75)
         Me.btnBSSOK.Size = New System.Drawing.Size(120, 25)
         '
         'pnlBSSErgebnis
         '
         Me.pnlBSSErgebnis.Name = "pnlBSSErgebnis"
-        Me.pnlBSSErgebnis.Location = New System.Drawing.Point(8, 111)
+        Me.pnlBSSErgebnis.Location = New System.Drawing.Point(416, 75)
         Me.pnlBSSErgebnis.Size = New System.Drawing.Size(108, 30)
         Me.pnlBSSErgebnis.AutoScroll = True
         '
         'txtBSSErgFehlerhaft
         '
         Me.txtBSSErgFehlerhaft.Name = "txtBSSErgFehlerhaft"
-        Me.txtBSSErgFehlerhaft.Location = New System.Drawing.Point(122, 111)
+        Me.txtBSSErgFehlerhaft.Location = New System.Drawing.Point(530, 75)
         Me.txtBSSErgFehlerhaft.Size = New System.Drawing.Size(120, 20)
         '
         'txtBSSErgDSGelesen
         '
         Me.txtBSSErgDSGelesen.Name = "txtBSSErgDSGelesen"
-        Me.txtBSSErgDSGelesen.Location = New System.Drawing.Point(248, 111)
+        Me.txtBSSErgDSGelesen.Location = New System.Drawing.Point(656, 75)
         Me.txtBSSErgDSGelesen.Size = New System.Drawing.Size(120, 20)
         '
         'txtBSSErgAktualisiert
         '
         Me.txtBSSErgAktualisiert.Name = "txtBSSErgAktualisiert"
-        Me.txtBSSErgAktualisiert.Location = New System.Drawing.Point(374, 111)
+        Me.txtBSSErgAktualisiert.Location = New System.Drawing.Point(8, 111)
         Me.txtBSSErgAktualisiert.Size = New System.Drawing.Size(120, 20)
         '
         'txtBSSErgNeu
         '
         Me.txtBSSErgNeu.Name = "txtBSSErgNeu"
-        Me.txtBSSErgNeu.Location = New System.Drawing.Point(500, 111)
+        Me.txtBSSErgNeu.Location = New System.Drawing.Point(134, 111)
         Me.txtBSSErgNeu.Size = New System.Drawing.Size(120, 20)
         '
         'txtBSSErgNichtZuUebernehmen
         '
         Me.txtBSSErgNichtZuUebernehmen.Name = "txtBSSErgNichtZuUebernehmen"
-        Me.txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(626, 111)
+        Me.txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(260, 111)
         Me.txtBSSErgNichtZuUebernehmen.Size = New System.Drawing.Size(120, 20)
         '
         'txtBSSErgSaetzeOK
         '
         Me.txtBSSErgSaetzeOK.Name = "txtBSSErgSaetzeOK"
-        Me.txtBSSErgSaetzeOK.Location = New System.Drawing.Point(752, 111)
+        Me.txtBSSErgSaetzeOK.Location = New System.Drawing.Point(386, 111)
         Me.txtBSSErgSaetzeOK.Size = New System.Drawing.Size(120, 20)
         '
         'pnlBSSSontiges
         '
         Me.pnlBSSSontiges.Name = "pnlBSSSontiges"
-        Me.pnlBSSSontiges.Location = New System.Drawing.Point(8, 147)
+        Me.pnlBSSSontiges.Location = New System.Drawing.Point(512, 111)
         Me.pnlBSSSontiges.Size = New System.Drawing.Size(108, 30)
         Me.pnlBSSSontiges.AutoScroll = True
         '
         'cmbBSSHBLFaktor
         '
         Me.cmbBSSHBLFaktor.Name = "cmbBSSHBLFaktor"
-        Me.cmbBSSHBLFaktor.Location = New System.Drawing.Point(122, 147)
+        Me.cmbBSSHBLFaktor.Location = New System.Drawing.Point(626, 111)
         Me.cmbBSSHBLFaktor.Size = New System.Drawing.Size(150, 21)
         '
         'cmbBSSAnzZahlungenPA
         '
         Me.cmbBSSAnzZahlungenPA.Name = "cmbBSSAnzZahlungenPA"
-        Me.cmbBSSAnzZahlungenPA.Location = New System.Drawing.Point(278, 147)
+        Me.cmbBSSAnzZahlungenPA.Location = New System.Drawing.Point(8, 147)
         Me.cmbBSSAnzZahlungenPA.Size = New System.Drawing.Size(150, 21)
         '
         'cmbSonstArab
         '
         Me.cmbSonstArab.Name = "cmbSonstArab"
-        Me.cmbSonstArab.Location = New System.Drawing.Point(434, 147)
+        Me.cmbSonstArab.Location = New System.Drawing.Point(164, 147)
         Me.cmbSonstArab.Size = New System.Drawing.Size(150, 21)
         '
         'txtMindestalterEintritt
         '
         Me.txtMindestalterEintritt.Name = "txtMindestalterEintritt"
-        Me.txtMindestalterEintritt.Location = New System.Drawing.Point(590, 147)
+        Me.txtMindestalterEintritt.Location = New System.Drawing.Point(320, 147)
         Me.txtMindestalterEintritt.Size = New System.Drawing.Size(120, 20)
         '
         'txtMindestalterAnr
         '
         Me.txtMindestalterAnr.Name = "txtMindestalterAnr"
-        Me.txtMindestalterAnr.Location = New System.Drawing.Point(716, 147)
+        Me.txtMindestalterAnr.Location = New System.Drawing.Point(446, 147)
         Me.txtMindestalterAnr.Size = New System.Drawing.Size(120, 20)
         '
         'txtBssDummy
         '
         Me.txtBssDummy.Name = "txtBssDummy"
-        Me.txtBssDummy.Location = New System.Drawing.Point(8, 183)
+        Me.txtBssDummy.Location = New System.Drawing.Point(572, 147)
         Me.txtBssDummy.Size = New System.Drawing.Size(120, 20)
         '
         'lblBssDummy
         '
         Me.lblBssDummy.Name = "lblBssDummy"
         Me.lblBssDummy.Text = "Bss Dummy"
-        Me.lblBssDummy.Location = New System.Drawing.Point(134, 183)
+        Me.lblBssDummy.Location = New System.Drawing.Point(698, 147)
         Me.lblBssDummy.Size = New System.Drawing.Size(150, 17)
         Me.lblBssDummy.AutoSize = False
         '
@@ -4138,7 +4151,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBssHBLFaktor.Name = "lblBssHBLFaktor"
         Me.lblBssHBLFaktor.Text = "Bss HBLFaktor"
-        Me.lblBssHBLFaktor.Location = New System.Drawing.Point(290, 183)
+        Me.lblBssHBLFaktor.Location = New System.Drawing.Point(8, 174)
         Me.lblBssHBLFaktor.Size = New System.Drawing.Size(150, 17)
         Me.lblBssHBLFaktor.AutoSize = False
         '
@@ -4146,7 +4159,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label59.Name = "Label59"
         Me.Label59.Text = ""
-        Me.Label59.Location = New System.Drawing.Point(446, 183)
+        Me.Label59.Location = New System.Drawing.Point(164, 174)
         Me.Label59.Size = New System.Drawing.Size(150, 17)
         Me.Label59.AutoSize = False
         '
@@ -4154,39 +4167,39 @@ Partial Friend Class FrmBestand
         '
         Me.lblBssAnzZahlungen.Name = "lblBssAnzZahlungen"
         Me.lblBssAnzZahlungen.Text = "Bss Anz Zahlungen"
-        Me.lblBssAnzZahlungen.Location = New System.Drawing.Point(602, 183)
+        Me.lblBssAnzZahlungen.Location = New System.Drawing.Point(320, 174)
         Me.lblBssAnzZahlungen.Size = New System.Drawing.Size(150, 17)
         Me.lblBssAnzZahlungen.AutoSize = False
         '
         'pnlBSSFeuerwehr
         '
         Me.pnlBSSFeuerwehr.Name = "pnlBSSFeuerwehr"
-        Me.pnlBSSFeuerwehr.Location = New System.Drawing.Point(758, 183)
+        Me.pnlBSSFeuerwehr.Location = New System.Drawing.Point(476, 174)
         Me.pnlBSSFeuerwehr.Size = New System.Drawing.Size(108, 30)
         Me.pnlBSSFeuerwehr.AutoScroll = True
         '
         'txtfeu_svanr
         '
         Me.txtfeu_svanr.Name = "txtfeu_svanr"
-        Me.txtfeu_svanr.Location = New System.Drawing.Point(8, 219)
+        Me.txtfeu_svanr.Location = New System.Drawing.Point(590, 174)
         Me.txtfeu_svanr.Size = New System.Drawing.Size(120, 20)
         '
         'txtfeu_zurech
         '
         Me.txtfeu_zurech.Name = "txtfeu_zurech"
-        Me.txtfeu_zurech.Location = New System.Drawing.Point(134, 219)
+        Me.txtfeu_zurech.Location = New System.Drawing.Point(716, 174)
         Me.txtfeu_zurech.Size = New System.Drawing.Size(120, 20)
         '
         'txtfeu_arab
         '
         Me.txtfeu_arab.Name = "txtfeu_arab"
-        Me.txtfeu_arab.Location = New System.Drawing.Point(260, 219)
+        Me.txtfeu_arab.Location = New System.Drawing.Point(8, 210)
         Me.txtfeu_arab.Size = New System.Drawing.Size(120, 20)
         '
         'pnlInfo
         '
         Me.pnlInfo.Name = "pnlInfo"
-        Me.pnlInfo.Location = New System.Drawing.Point(386, 219)
+        Me.pnlInfo.Location = New System.Drawing.Point(8, 8)
         Me.pnlInfo.Size = New System.Drawing.Size(108, 30)
         Me.pnlInfo.AutoScroll = True
         '
@@ -4194,7 +4207,7 @@ Partial Friend Class FrmBestand
         '
         Me.btnInfoNaechsterFehler.Name = "btnInfoNaechsterFehler"
         Me.btnInfoNaechsterFehler.Text = "Info Naechster Fehler"
-        Me.btnInfoNaechsterFehler.Location = New System.Drawing.Point(500, 219)
+        Me.btnInfoNaechsterFehler.Location = New System.Drawing.Point(122, 8)
         Me.btnInfoNaechsterFehler.Size = New System.Drawing.Size(120, 25)
         '
         'lblDauer
@@ -4227,7 +4240,7 @@ Partial Friend Class FrmBestand
         '
         Me.btnInfoOk.Name = "btnInfoOk"
         Me.btnInfoOk.Text = "Info Ok"
-        Me.btnInfoOk.Location = New System.Drawing.Point(170, 8)
+        Me.btnInfoOk.Location = New System.Drawing.Point(8, 8)
         Me.btnInfoOk.Size = New System.Drawing.Size(120, 25)
         '
         'btnInfoAbbrechen
@@ -4243,26 +4256,28 @@ Partial Friend Class FrmBestand
         Me.tabPageKonvert.Text = "Page Konvert"
         Me.tabPageKonvert.AutoScroll = True
         Me.tabPageKonvert.Controls.Add(Me.btnInfoAbbrechen)
+        Me.tabPageKonvert.Controls.Add(Me.pnlKonvert)
+        Me.tabPageKonvert.Controls.Add(Me.lstKonvert)
         Me.tabPageKonvert.Controls.Add(Me.btnKonvertAbbrechen)
         '
         'pnlKonvert
         '
         Me.pnlKonvert.Name = "pnlKonvert"
-        Me.pnlKonvert.Location = New System.Drawing.Point(626, 219)
+        Me.pnlKonvert.Location = New System.Drawing.Point(134, 8)
         Me.pnlKonvert.Size = New System.Drawing.Size(108, 30)
         Me.pnlKonvert.AutoScroll = True
         '
         'lstKonvert
         '
         Me.lstKonvert.Name = "lstKonvert"
-        Me.lstKonvert.Location = New System.Drawing.Point(8, 255)
+        Me.lstKonvert.Location = New System.Drawing.Point(248, 8)
         Me.lstKonvert.Size = New System.Drawing.Size(300, 120)
         '
         'btnKonvertAbbrechen
         '
         Me.btnKonvertAbbrechen.Name = "btnKonvertAbbrechen"
         Me.btnKonvertAbbrechen.Text = "Konvert Abbrechen"
-        Me.btnKonvertAbbrechen.Location = New System.Drawing.Point(134, 8)
+        Me.btnKonvertAbbrechen.Location = New System.Drawing.Point(554, 8)
         Me.btnKonvertAbbrechen.Size = New System.Drawing.Size(120, 25)
         '
         'TabPageSuchen
@@ -4281,7 +4296,7 @@ Partial Friend Class FrmBestand
         'Panel6
         '
         Me.Panel6.Name = "Panel6"
-        Me.Panel6.Location = New System.Drawing.Point(314, 255)
+        Me.Panel6.Location = New System.Drawing.Point(134, 210)
         Me.Panel6.Size = New System.Drawing.Size(108, 30)
         Me.Panel6.AutoScroll = True
         '
@@ -4368,21 +4383,6 @@ Partial Friend Class FrmBestand
         Me.TabPageReports.Text = "Tab Page Reports"
         Me.TabPageReports.AutoScroll = True
         Me.TabPageReports.Controls.Add(Me.pnlReports)
-        Me.TabPageReports.Controls.Add(Me.pnlBeihilfeGetrennt)
-        Me.TabPageReports.Controls.Add(Me.txtRGTarifWABeihM)
-        Me.TabPageReports.Controls.Add(Me.grdBht)
-        Me.TabPageReports.Controls.Add(Me.cmbBhtTabellen)
-        Me.TabPageReports.Controls.Add(Me.txtBeihlfeTarif)
-        Me.TabPageReports.Controls.Add(Me.txtRGTarifWABeihW)
-        Me.TabPageReports.Controls.Add(Me.txtRGTarifIrBeihW)
-        Me.TabPageReports.Controls.Add(Me.txtRGTarifIrBeihM)
-        Me.TabPageReports.Controls.Add(Me.pnlPrognose)
-        Me.TabPageReports.Controls.Add(Me.lblProgBesTab)
-        Me.TabPageReports.Controls.Add(Me.txtHinweisPrognose)
-        Me.TabPageReports.Controls.Add(Me.Button8)
-        Me.TabPageReports.Controls.Add(Me.Button9)
-        Me.TabPageReports.Controls.Add(Me.dgrPrognose)
-        Me.TabPageReports.Controls.Add(Me.Label81)
         Me.TabPageReports.Controls.Add(Me.pnlRT)
         Me.TabPageReports.Controls.Add(Me.Label159)
         Me.TabPageReports.Controls.Add(Me.txtModRtProjektionEnde)
@@ -4475,16 +4475,21 @@ Partial Friend Class FrmBestand
         Me.tabBeihilfe.Name = "tabBeihilfe"
         Me.tabBeihilfe.Text = "Beihilfe"
         Me.tabBeihilfe.AutoScroll = True
-        Me.tabBeihilfe.Controls.Add(Me.cmdReportsSpeichern)
-        Me.tabBeihilfe.Controls.Add(Me.pnlRgBhT)
+        Me.tabBeihilfe.Controls.Add(Me.pnlBeihilfeGetrennt)
+        Me.tabBeihilfe.Controls.Add(Me.txtRGTarifWABeihM)
+        Me.tabBeihilfe.Controls.Add(Me.grdBht)
+        Me.tabBeihilfe.Controls.Add(Me.cmbBhtTabellen)
+        Me.tabBeihilfe.Controls.Add(Me.txtBeihlfeTarif)
+        Me.tabBeihilfe.Controls.Add(Me.txtRGTarifWABeihW)
+        Me.tabBeihilfe.Controls.Add(Me.txtRGTarifIrBeihW)
+        Me.tabBeihilfe.Controls.Add(Me.txtRGTarifIrBeihM)
         '
         'pnlRgBhT
         '
         Me.pnlRgBhT.Name = "pnlRgBhT"
         Me.pnlRgBhT.Location = New System.Drawing.Point(134, 8)
-        Me.pnlRgBhT.Size = New System.Drawing.Size(298, 142)
+        Me.pnlRgBhT.Size = New System.Drawing.Size(136, 53)
         Me.pnlRgBhT.AutoScroll = True
-        Me.pnlRgBhT.Controls.Add(Me.pnlEinstellungenEakte)
         Me.pnlRgBhT.Controls.Add(Me.btnInfoOk)
         '
         'Panel13
@@ -4574,7 +4579,7 @@ Partial Friend Class FrmBestand
         'pnlBeihilfeGetrennt
         '
         Me.pnlBeihilfeGetrennt.Name = "pnlBeihilfeGetrennt"
-        Me.pnlBeihilfeGetrennt.Location = New System.Drawing.Point(8, 202)
+        Me.pnlBeihilfeGetrennt.Location = New System.Drawing.Point(8, 8)
         Me.pnlBeihilfeGetrennt.Size = New System.Drawing.Size(800, 421)
         Me.pnlBeihilfeGetrennt.AutoScroll = True
         Me.pnlBeihilfeGetrennt.Controls.Add(Me.Panel13)
@@ -4592,13 +4597,13 @@ Partial Friend Class FrmBestand
         'txtRGTarifWABeihM
         '
         Me.txtRGTarifWABeihM.Name = "txtRGTarifWABeihM"
-        Me.txtRGTarifWABeihM.Location = New System.Drawing.Point(8, 629)
+        Me.txtRGTarifWABeihM.Location = New System.Drawing.Point(8, 435)
         Me.txtRGTarifWABeihM.Size = New System.Drawing.Size(120, 20)
         '
         'grdBht
         '
         Me.grdBht.Name = "grdBht"
-        Me.grdBht.Location = New System.Drawing.Point(134, 629)
+        Me.grdBht.Location = New System.Drawing.Point(134, 435)
         Me.grdBht.Size = New System.Drawing.Size(560, 160)
         Me.grdBht.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.TarifMann, Me.TarifFrau})
         '
@@ -4620,31 +4625,31 @@ Partial Friend Class FrmBestand
         'cmbBhtTabellen
         '
         Me.cmbBhtTabellen.Name = "cmbBhtTabellen"
-        Me.cmbBhtTabellen.Location = New System.Drawing.Point(700, 629)
+        Me.cmbBhtTabellen.Location = New System.Drawing.Point(700, 435)
         Me.cmbBhtTabellen.Size = New System.Drawing.Size(150, 21)
         '
         'txtBeihlfeTarif
         '
         Me.txtBeihlfeTarif.Name = "txtBeihlfeTarif"
-        Me.txtBeihlfeTarif.Location = New System.Drawing.Point(8, 795)
+        Me.txtBeihlfeTarif.Location = New System.Drawing.Point(8, 601)
         Me.txtBeihlfeTarif.Size = New System.Drawing.Size(120, 20)
         '
         'txtRGTarifWABeihW
         '
         Me.txtRGTarifWABeihW.Name = "txtRGTarifWABeihW"
-        Me.txtRGTarifWABeihW.Location = New System.Drawing.Point(134, 795)
+        Me.txtRGTarifWABeihW.Location = New System.Drawing.Point(134, 601)
         Me.txtRGTarifWABeihW.Size = New System.Drawing.Size(120, 20)
         '
         'txtRGTarifIrBeihW
         '
         Me.txtRGTarifIrBeihW.Name = "txtRGTarifIrBeihW"
-        Me.txtRGTarifIrBeihW.Location = New System.Drawing.Point(260, 795)
+        Me.txtRGTarifIrBeihW.Location = New System.Drawing.Point(260, 601)
         Me.txtRGTarifIrBeihW.Size = New System.Drawing.Size(120, 20)
         '
         'txtRGTarifIrBeihM
         '
         Me.txtRGTarifIrBeihM.Name = "txtRGTarifIrBeihM"
-        Me.txtRGTarifIrBeihM.Location = New System.Drawing.Point(386, 795)
+        Me.txtRGTarifIrBeihM.Location = New System.Drawing.Point(386, 601)
         Me.txtRGTarifIrBeihM.Size = New System.Drawing.Size(120, 20)
         '
         'chkBeihGetrennt
@@ -4686,11 +4691,18 @@ Partial Friend Class FrmBestand
         Me.tabPrognose.Name = "tabPrognose"
         Me.tabPrognose.Text = "Prognose"
         Me.tabPrognose.AutoScroll = True
+        Me.tabPrognose.Controls.Add(Me.pnlPrognose)
+        Me.tabPrognose.Controls.Add(Me.lblProgBesTab)
+        Me.tabPrognose.Controls.Add(Me.txtHinweisPrognose)
+        Me.tabPrognose.Controls.Add(Me.Button8)
+        Me.tabPrognose.Controls.Add(Me.Button9)
+        Me.tabPrognose.Controls.Add(Me.dgrPrognose)
+        Me.tabPrognose.Controls.Add(Me.Label81)
         '
         'pnlPrognose
         '
         Me.pnlPrognose.Name = "pnlPrognose"
-        Me.pnlPrognose.Location = New System.Drawing.Point(512, 795)
+        Me.pnlPrognose.Location = New System.Drawing.Point(8, 8)
         Me.pnlPrognose.Size = New System.Drawing.Size(108, 30)
         Me.pnlPrognose.AutoScroll = True
         '
@@ -4698,34 +4710,34 @@ Partial Friend Class FrmBestand
         '
         Me.lblProgBesTab.Name = "lblProgBesTab"
         Me.lblProgBesTab.Text = "Prog Bes Tab"
-        Me.lblProgBesTab.Location = New System.Drawing.Point(626, 795)
+        Me.lblProgBesTab.Location = New System.Drawing.Point(122, 8)
         Me.lblProgBesTab.Size = New System.Drawing.Size(150, 17)
         Me.lblProgBesTab.AutoSize = False
         '
         'txtHinweisPrognose
         '
         Me.txtHinweisPrognose.Name = "txtHinweisPrognose"
-        Me.txtHinweisPrognose.Location = New System.Drawing.Point(8, 831)
+        Me.txtHinweisPrognose.Location = New System.Drawing.Point(278, 8)
         Me.txtHinweisPrognose.Size = New System.Drawing.Size(120, 20)
         '
         'Button8
         '
         Me.Button8.Name = "Button8"
         Me.Button8.Text = ""
-        Me.Button8.Location = New System.Drawing.Point(134, 831)
+        Me.Button8.Location = New System.Drawing.Point(404, 8)
         Me.Button8.Size = New System.Drawing.Size(120, 25)
         '
         'Button9
         '
         Me.Button9.Name = "Button9"
         Me.Button9.Text = ""
-        Me.Button9.Location = New System.Drawing.Point(260, 831)
+        Me.Button9.Location = New System.Drawing.Point(530, 8)
         Me.Button9.Size = New System.Drawing.Size(120, 25)
         '
         'dgrPrognose
         '
         Me.dgrPrognose.Name = "dgrPrognose"
-        Me.dgrPrognose.Location = New System.Drawing.Point(8, 862)
+        Me.dgrPrognose.Location = New System.Drawing.Point(8, 44)
         Me.dgrPrognose.Size = New System.Drawing.Size(560, 160)
         Me.dgrPrognose.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.cPrognoseId, Me.cProgGueltig, Me.cProgAbBerStichtag, Me.cProgProzent, Me.cProgArt, Me.cProgAktive, Me.cProgLe, Me.cProgBeihilfe, Me.cProgVersorgungsart})
         '
@@ -4733,7 +4745,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label81.Name = "Label81"
         Me.Label81.Text = ""
-        Me.Label81.Location = New System.Drawing.Point(574, 862)
+        Me.Label81.Location = New System.Drawing.Point(574, 44)
         Me.Label81.Size = New System.Drawing.Size(150, 17)
         Me.Label81.AutoSize = False
         '
@@ -4746,7 +4758,7 @@ Partial Friend Class FrmBestand
         'pnlRT
         '
         Me.pnlRT.Name = "pnlRT"
-        Me.pnlRT.Location = New System.Drawing.Point(730, 862)
+        Me.pnlRT.Location = New System.Drawing.Point(8, 202)
         Me.pnlRT.Size = New System.Drawing.Size(108, 30)
         Me.pnlRT.AutoScroll = True
         '
@@ -4754,21 +4766,21 @@ Partial Friend Class FrmBestand
         '
         Me.Label159.Name = "Label159"
         Me.Label159.Text = ""
-        Me.Label159.Location = New System.Drawing.Point(8, 1028)
+        Me.Label159.Location = New System.Drawing.Point(122, 202)
         Me.Label159.Size = New System.Drawing.Size(150, 17)
         Me.Label159.AutoSize = False
         '
         'txtModRtProjektionEnde
         '
         Me.txtModRtProjektionEnde.Name = "txtModRtProjektionEnde"
-        Me.txtModRtProjektionEnde.Location = New System.Drawing.Point(164, 1028)
+        Me.txtModRtProjektionEnde.Location = New System.Drawing.Point(278, 202)
         Me.txtModRtProjektionEnde.Size = New System.Drawing.Size(120, 20)
         '
         'Label77
         '
         Me.Label77.Name = "Label77"
         Me.Label77.Text = ""
-        Me.Label77.Location = New System.Drawing.Point(290, 1028)
+        Me.Label77.Location = New System.Drawing.Point(404, 202)
         Me.Label77.Size = New System.Drawing.Size(150, 17)
         Me.Label77.AutoSize = False
         '
@@ -4776,20 +4788,20 @@ Partial Friend Class FrmBestand
         '
         Me.cmdSaveModRT.Name = "cmdSaveModRT"
         Me.cmdSaveModRT.Text = "Save Mod RT"
-        Me.cmdSaveModRT.Location = New System.Drawing.Point(446, 1028)
+        Me.cmdSaveModRT.Location = New System.Drawing.Point(560, 202)
         Me.cmdSaveModRT.Size = New System.Drawing.Size(120, 25)
         '
         'txtRTmodTrendJahre
         '
         Me.txtRTmodTrendJahre.Name = "txtRTmodTrendJahre"
-        Me.txtRTmodTrendJahre.Location = New System.Drawing.Point(572, 1028)
+        Me.txtRTmodTrendJahre.Location = New System.Drawing.Point(686, 202)
         Me.txtRTmodTrendJahre.Size = New System.Drawing.Size(120, 20)
         '
         'Label123
         '
         Me.Label123.Name = "Label123"
         Me.Label123.Text = ""
-        Me.Label123.Location = New System.Drawing.Point(698, 1028)
+        Me.Label123.Location = New System.Drawing.Point(8, 238)
         Me.Label123.Size = New System.Drawing.Size(150, 17)
         Me.Label123.AutoSize = False
         '
@@ -4797,20 +4809,20 @@ Partial Friend Class FrmBestand
         '
         Me.cmdRTmodAbbruch.Name = "cmdRTmodAbbruch"
         Me.cmdRTmodAbbruch.Text = "RTmod Abbruch"
-        Me.cmdRTmodAbbruch.Location = New System.Drawing.Point(8, 1059)
+        Me.cmdRTmodAbbruch.Location = New System.Drawing.Point(164, 238)
         Me.cmdRTmodAbbruch.Size = New System.Drawing.Size(120, 25)
         '
         'txtRTAltersverschiebung
         '
         Me.txtRTAltersverschiebung.Name = "txtRTAltersverschiebung"
-        Me.txtRTAltersverschiebung.Location = New System.Drawing.Point(134, 1059)
+        Me.txtRTAltersverschiebung.Location = New System.Drawing.Point(290, 238)
         Me.txtRTAltersverschiebung.Size = New System.Drawing.Size(120, 20)
         '
         'Label111
         '
         Me.Label111.Name = "Label111"
         Me.Label111.Text = ""
-        Me.Label111.Location = New System.Drawing.Point(260, 1059)
+        Me.Label111.Location = New System.Drawing.Point(416, 238)
         Me.Label111.Size = New System.Drawing.Size(150, 17)
         Me.Label111.AutoSize = False
         '
@@ -4818,7 +4830,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label115.Name = "Label115"
         Me.Label115.Text = ""
-        Me.Label115.Location = New System.Drawing.Point(416, 1059)
+        Me.Label115.Location = New System.Drawing.Point(572, 238)
         Me.Label115.Size = New System.Drawing.Size(150, 17)
         Me.Label115.AutoSize = False
         '
@@ -4826,20 +4838,20 @@ Partial Friend Class FrmBestand
         '
         Me.cmdRTModStandardWerte.Name = "cmdRTModStandardWerte"
         Me.cmdRTModStandardWerte.Text = "RTMod Standard Werte"
-        Me.cmdRTModStandardWerte.Location = New System.Drawing.Point(572, 1059)
+        Me.cmdRTModStandardWerte.Location = New System.Drawing.Point(728, 238)
         Me.cmdRTModStandardWerte.Size = New System.Drawing.Size(120, 25)
         '
         'txtRtModyx
         '
         Me.txtRtModyx.Name = "txtRtModyx"
-        Me.txtRtModyx.Location = New System.Drawing.Point(698, 1059)
+        Me.txtRtModyx.Location = New System.Drawing.Point(8, 269)
         Me.txtRtModyx.Size = New System.Drawing.Size(120, 20)
         '
         'Label109
         '
         Me.Label109.Name = "Label109"
         Me.Label109.Text = ""
-        Me.Label109.Location = New System.Drawing.Point(8, 1090)
+        Me.Label109.Location = New System.Drawing.Point(134, 269)
         Me.Label109.Size = New System.Drawing.Size(150, 17)
         Me.Label109.AutoSize = False
         '
@@ -4847,49 +4859,49 @@ Partial Friend Class FrmBestand
         '
         Me.Label148.Name = "Label148"
         Me.Label148.Text = ""
-        Me.Label148.Location = New System.Drawing.Point(164, 1090)
+        Me.Label148.Location = New System.Drawing.Point(290, 269)
         Me.Label148.Size = New System.Drawing.Size(150, 17)
         Me.Label148.AutoSize = False
         '
         'txtRtModhx
         '
         Me.txtRtModhx.Name = "txtRtModhx"
-        Me.txtRtModhx.Location = New System.Drawing.Point(320, 1090)
+        Me.txtRtModhx.Location = New System.Drawing.Point(446, 269)
         Me.txtRtModhx.Size = New System.Drawing.Size(120, 20)
         '
         'Label135
         '
         Me.Label135.Name = "Label135"
         Me.Label135.Text = ""
-        Me.Label135.Location = New System.Drawing.Point(446, 1090)
+        Me.Label135.Location = New System.Drawing.Point(572, 269)
         Me.Label135.Size = New System.Drawing.Size(150, 17)
         Me.Label135.AutoSize = False
         '
         'txtRtModqxw
         '
         Me.txtRtModqxw.Name = "txtRtModqxw"
-        Me.txtRtModqxw.Location = New System.Drawing.Point(602, 1090)
+        Me.txtRtModqxw.Location = New System.Drawing.Point(728, 269)
         Me.txtRtModqxw.Size = New System.Drawing.Size(120, 20)
         '
         'Label128
         '
         Me.Label128.Name = "Label128"
         Me.Label128.Text = ""
-        Me.Label128.Location = New System.Drawing.Point(728, 1090)
+        Me.Label128.Location = New System.Drawing.Point(8, 295)
         Me.Label128.Size = New System.Drawing.Size(150, 17)
         Me.Label128.AutoSize = False
         '
         'txtRtModqxr
         '
         Me.txtRtModqxr.Name = "txtRtModqxr"
-        Me.txtRtModqxr.Location = New System.Drawing.Point(8, 1116)
+        Me.txtRtModqxr.Location = New System.Drawing.Point(164, 295)
         Me.txtRtModqxr.Size = New System.Drawing.Size(120, 20)
         '
         'Label124
         '
         Me.Label124.Name = "Label124"
         Me.Label124.Text = ""
-        Me.Label124.Location = New System.Drawing.Point(134, 1116)
+        Me.Label124.Location = New System.Drawing.Point(290, 295)
         Me.Label124.Size = New System.Drawing.Size(150, 17)
         Me.Label124.AutoSize = False
         '
@@ -4897,7 +4909,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label116.Name = "Label116"
         Me.Label116.Text = ""
-        Me.Label116.Location = New System.Drawing.Point(290, 1116)
+        Me.Label116.Location = New System.Drawing.Point(446, 295)
         Me.Label116.Size = New System.Drawing.Size(150, 17)
         Me.Label116.AutoSize = False
         '
@@ -4919,7 +4931,7 @@ Partial Friend Class FrmBestand
         'pnlMandantInfo
         '
         Me.pnlMandantInfo.Name = "pnlMandantInfo"
-        Me.pnlMandantInfo.Location = New System.Drawing.Point(214, 248)
+        Me.pnlMandantInfo.Location = New System.Drawing.Point(290, 281)
         Me.pnlMandantInfo.Size = New System.Drawing.Size(166, 45)
         Me.pnlMandantInfo.AutoScroll = True
         Me.pnlMandantInfo.Controls.Add(Me.lblMandantInfo)
@@ -5098,7 +5110,7 @@ Partial Friend Class FrmBestand
         'pnlRgFluktuation
         '
         Me.pnlRgFluktuation.Name = "pnlRgFluktuation"
-        Me.pnlRgFluktuation.Location = New System.Drawing.Point(8, 699)
+        Me.pnlRgFluktuation.Location = New System.Drawing.Point(8, 515)
         Me.pnlRgFluktuation.Size = New System.Drawing.Size(900, 313)
         Me.pnlRgFluktuation.AutoScroll = True
         Me.pnlRgFluktuation.Controls.Add(Me.opt_genauesalter)
@@ -5216,7 +5228,7 @@ Partial Friend Class FrmBestand
         'pnlEinstellungenMSSQL
         '
         Me.pnlEinstellungenMSSQL.Name = "pnlEinstellungenMSSQL"
-        Me.pnlEinstellungenMSSQL.Location = New System.Drawing.Point(8, 1018)
+        Me.pnlEinstellungenMSSQL.Location = New System.Drawing.Point(8, 95)
         Me.pnlEinstellungenMSSQL.Size = New System.Drawing.Size(834, 48)
         Me.pnlEinstellungenMSSQL.AutoScroll = True
         Me.pnlEinstellungenMSSQL.Controls.Add(Me.chkImpRGBeih)
@@ -5797,7 +5809,7 @@ Partial Friend Class FrmBestand
         'pnlContent
         '
         Me.pnlContent.Name = "pnlContent"
-        Me.pnlContent.Location = New System.Drawing.Point(386, 248)
+        Me.pnlContent.Location = New System.Drawing.Point(576, 59)
         Me.pnlContent.Size = New System.Drawing.Size(108, 30)
         Me.pnlContent.AutoScroll = True
         '
@@ -5834,104 +5846,104 @@ Partial Friend Class FrmBestand
         'pnlLicence
         '
         Me.pnlLicence.Name = "pnlLicence"
-        Me.pnlLicence.Location = New System.Drawing.Point(500, 248)
+        Me.pnlLicence.Location = New System.Drawing.Point(744, 8)
         Me.pnlLicence.Size = New System.Drawing.Size(108, 30)
         Me.pnlLicence.AutoScroll = True
         '
         'txtBenutzerFirma
         '
         Me.txtBenutzerFirma.Name = "txtBenutzerFirma"
-        Me.txtBenutzerFirma.Location = New System.Drawing.Point(744, 8)
+        Me.txtBenutzerFirma.Location = New System.Drawing.Point(8, 67)
         Me.txtBenutzerFirma.Size = New System.Drawing.Size(120, 20)
         '
         'txtBenutzerName
         '
         Me.txtBenutzerName.Name = "txtBenutzerName"
-        Me.txtBenutzerName.Location = New System.Drawing.Point(8, 67)
+        Me.txtBenutzerName.Location = New System.Drawing.Point(134, 67)
         Me.txtBenutzerName.Size = New System.Drawing.Size(120, 20)
         '
         'btnLicenceCancel
         '
         Me.btnLicenceCancel.Name = "btnLicenceCancel"
         Me.btnLicenceCancel.Text = "Licence Cancel"
-        Me.btnLicenceCancel.Location = New System.Drawing.Point(134, 67)
+        Me.btnLicenceCancel.Location = New System.Drawing.Point(260, 67)
         Me.btnLicenceCancel.Size = New System.Drawing.Size(120, 25)
         '
         'btnLicenceOk
         '
         Me.btnLicenceOk.Name = "btnLicenceOk"
         Me.btnLicenceOk.Text = "Licence Ok"
-        Me.btnLicenceOk.Location = New System.Drawing.Point(260, 67)
+        Me.btnLicenceOk.Location = New System.Drawing.Point(386, 67)
         Me.btnLicenceOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblLicenceDescription
         '
         Me.lblLicenceDescription.Name = "lblLicenceDescription"
         Me.lblLicenceDescription.Text = "Licence Description"
-        Me.lblLicenceDescription.Location = New System.Drawing.Point(386, 67)
+        Me.lblLicenceDescription.Location = New System.Drawing.Point(512, 67)
         Me.lblLicenceDescription.Size = New System.Drawing.Size(150, 17)
         Me.lblLicenceDescription.AutoSize = False
         '
         'pnlKennwortEingabe
         '
         Me.pnlKennwortEingabe.Name = "pnlKennwortEingabe"
-        Me.pnlKennwortEingabe.Location = New System.Drawing.Point(614, 248)
+        Me.pnlKennwortEingabe.Location = New System.Drawing.Point(8, 8)
         Me.pnlKennwortEingabe.Size = New System.Drawing.Size(108, 30)
         Me.pnlKennwortEingabe.AutoScroll = True
         '
         'txtKennWortName
         '
         Me.txtKennWortName.Name = "txtKennWortName"
-        Me.txtKennWortName.Location = New System.Drawing.Point(8, 8)
+        Me.txtKennWortName.Location = New System.Drawing.Point(122, 8)
         Me.txtKennWortName.Size = New System.Drawing.Size(120, 20)
         '
         'lblKennwortEingabeUserKennwortDesc
         '
         Me.lblKennwortEingabeUserKennwortDesc.Name = "lblKennwortEingabeUserKennwortDesc"
         Me.lblKennwortEingabeUserKennwortDesc.Text = "Kennwort Eingabe User Kennwort Desc"
-        Me.lblKennwortEingabeUserKennwortDesc.Location = New System.Drawing.Point(134, 8)
+        Me.lblKennwortEingabeUserKennwortDesc.Location = New System.Drawing.Point(248, 8)
         Me.lblKennwortEingabeUserKennwortDesc.Size = New System.Drawing.Size(150, 17)
         Me.lblKennwortEingabeUserKennwortDesc.AutoSize = False
         '
         'txtKennWort
         '
         Me.txtKennWort.Name = "txtKennWort"
-        Me.txtKennWort.Location = New System.Drawing.Point(290, 8)
+        Me.txtKennWort.Location = New System.Drawing.Point(404, 8)
         Me.txtKennWort.Size = New System.Drawing.Size(120, 20)
         '
         'btnKennwortEingabeAbbruch
         '
         Me.btnKennwortEingabeAbbruch.Name = "btnKennwortEingabeAbbruch"
         Me.btnKennwortEingabeAbbruch.Text = "Kennwort Eingabe Abbruch"
-        Me.btnKennwortEingabeAbbruch.Location = New System.Drawing.Point(416, 8)
+        Me.btnKennwortEingabeAbbruch.Location = New System.Drawing.Point(530, 8)
         Me.btnKennwortEingabeAbbruch.Size = New System.Drawing.Size(120, 25)
         '
         'btnKennwortEingabeOk
         '
         Me.btnKennwortEingabeOk.Name = "btnKennwortEingabeOk"
         Me.btnKennwortEingabeOk.Text = "Kennwort Eingabe Ok"
-        Me.btnKennwortEingabeOk.Location = New System.Drawing.Point(542, 8)
+        Me.btnKennwortEingabeOk.Location = New System.Drawing.Point(656, 8)
         Me.btnKennwortEingabeOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblKennwortEingabeDBKennwortDesc
         '
         Me.lblKennwortEingabeDBKennwortDesc.Name = "lblKennwortEingabeDBKennwortDesc"
         Me.lblKennwortEingabeDBKennwortDesc.Text = "Kennwort Eingabe DBKennwort Desc"
-        Me.lblKennwortEingabeDBKennwortDesc.Location = New System.Drawing.Point(668, 8)
+        Me.lblKennwortEingabeDBKennwortDesc.Location = New System.Drawing.Point(8, 44)
         Me.lblKennwortEingabeDBKennwortDesc.Size = New System.Drawing.Size(150, 17)
         Me.lblKennwortEingabeDBKennwortDesc.AutoSize = False
         '
         'pnlDatenBankFehler
         '
         Me.pnlDatenBankFehler.Name = "pnlDatenBankFehler"
-        Me.pnlDatenBankFehler.Location = New System.Drawing.Point(728, 248)
+        Me.pnlDatenBankFehler.Location = New System.Drawing.Point(8, 8)
         Me.pnlDatenBankFehler.Size = New System.Drawing.Size(108, 30)
         Me.pnlDatenBankFehler.AutoScroll = True
         '
         'Panel5
         '
         Me.Panel5.Name = "Panel5"
-        Me.Panel5.Location = New System.Drawing.Point(8, 312)
+        Me.Panel5.Location = New System.Drawing.Point(8, 332)
         Me.Panel5.Size = New System.Drawing.Size(888, 281)
         Me.Panel5.AutoScroll = True
         Me.Panel5.Controls.Add(Me.txt_mp_Gutachten)
@@ -5950,14 +5962,14 @@ Partial Friend Class FrmBestand
         '
         Me.cmdMandantInfoAlleAnz.Name = "cmdMandantInfoAlleAnz"
         Me.cmdMandantInfoAlleAnz.Text = "Mandant Info Alle Anz"
-        Me.cmdMandantInfoAlleAnz.Location = New System.Drawing.Point(8, 599)
+        Me.cmdMandantInfoAlleAnz.Location = New System.Drawing.Point(8, 619)
         Me.cmdMandantInfoAlleAnz.Size = New System.Drawing.Size(120, 25)
         '
         'Label76
         '
         Me.Label76.Name = "Label76"
         Me.Label76.Text = ""
-        Me.Label76.Location = New System.Drawing.Point(134, 599)
+        Me.Label76.Location = New System.Drawing.Point(134, 619)
         Me.Label76.Size = New System.Drawing.Size(150, 17)
         Me.Label76.AutoSize = False
         '
@@ -6013,7 +6025,7 @@ Partial Friend Class FrmBestand
         'pnlKennwortVerwaltung
         '
         Me.pnlKennwortVerwaltung.Name = "pnlKennwortVerwaltung"
-        Me.pnlKennwortVerwaltung.Location = New System.Drawing.Point(8, 299)
+        Me.pnlKennwortVerwaltung.Location = New System.Drawing.Point(8, 8)
         Me.pnlKennwortVerwaltung.Size = New System.Drawing.Size(108, 30)
         Me.pnlKennwortVerwaltung.AutoScroll = True
         '
@@ -6021,7 +6033,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblUserKennWtVerwaltung.Name = "lblUserKennWtVerwaltung"
         Me.lblUserKennWtVerwaltung.Text = "User Kenn Wt Verwaltung"
-        Me.lblUserKennWtVerwaltung.Location = New System.Drawing.Point(8, 8)
+        Me.lblUserKennWtVerwaltung.Location = New System.Drawing.Point(122, 8)
         Me.lblUserKennWtVerwaltung.Size = New System.Drawing.Size(150, 17)
         Me.lblUserKennWtVerwaltung.AutoSize = False
         '
@@ -6029,21 +6041,21 @@ Partial Friend Class FrmBestand
         '
         Me.btnKennwortVerwaltungCancel.Name = "btnKennwortVerwaltungCancel"
         Me.btnKennwortVerwaltungCancel.Text = "Kennwort Verwaltung Cancel"
-        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(122, 299)
+        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(690, 59)
         Me.btnKennwortVerwaltungCancel.Size = New System.Drawing.Size(120, 25)
         '
         'btnKennwortVerwaltungOk
         '
         Me.btnKennwortVerwaltungOk.Name = "btnKennwortVerwaltungOk"
         Me.btnKennwortVerwaltungOk.Text = "Kennwort Verwaltung Ok"
-        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(248, 299)
+        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(8, 95)
         Me.btnKennwortVerwaltungOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblNeuesKennwort
         '
         Me.lblNeuesKennwort.Name = "lblNeuesKennwort"
         Me.lblNeuesKennwort.Text = "Neues Kennwort"
-        Me.lblNeuesKennwort.Location = New System.Drawing.Point(374, 299)
+        Me.lblNeuesKennwort.Location = New System.Drawing.Point(134, 95)
         Me.lblNeuesKennwort.Size = New System.Drawing.Size(150, 17)
         Me.lblNeuesKennwort.AutoSize = False
         '
@@ -6051,7 +6063,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblDBKennwortVerwaltungDescription.Name = "lblDBKennwortVerwaltungDescription"
         Me.lblDBKennwortVerwaltungDescription.Text = "DBKennwort Verwaltung Description"
-        Me.lblDBKennwortVerwaltungDescription.Location = New System.Drawing.Point(164, 8)
+        Me.lblDBKennwortVerwaltungDescription.Location = New System.Drawing.Point(278, 8)
         Me.lblDBKennwortVerwaltungDescription.Size = New System.Drawing.Size(150, 17)
         Me.lblDBKennwortVerwaltungDescription.AutoSize = False
         '
@@ -6059,7 +6071,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblKwBisher.Name = "lblKwBisher"
         Me.lblKwBisher.Text = "Kw Bisher"
-        Me.lblKwBisher.Location = New System.Drawing.Point(320, 8)
+        Me.lblKwBisher.Location = New System.Drawing.Point(434, 8)
         Me.lblKwBisher.Size = New System.Drawing.Size(150, 17)
         Me.lblKwBisher.AutoSize = False
         '
@@ -6067,21 +6079,21 @@ Partial Friend Class FrmBestand
         '
         Me.lblNeuesKennwortBest.Name = "lblNeuesKennwortBest"
         Me.lblNeuesKennwortBest.Text = "Neues Kennwort Best"
-        Me.lblNeuesKennwortBest.Location = New System.Drawing.Point(476, 8)
+        Me.lblNeuesKennwortBest.Location = New System.Drawing.Point(590, 8)
         Me.lblNeuesKennwortBest.Size = New System.Drawing.Size(150, 17)
         Me.lblNeuesKennwortBest.AutoSize = False
         '
         'pnlOptionen
         '
         Me.pnlOptionen.Name = "pnlOptionen"
-        Me.pnlOptionen.Location = New System.Drawing.Point(530, 299)
+        Me.pnlOptionen.Location = New System.Drawing.Point(8, 44)
         Me.pnlOptionen.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionen.AutoScroll = True
         '
         'Panel16
         '
         Me.Panel16.Name = "Panel16"
-        Me.Panel16.Location = New System.Drawing.Point(644, 299)
+        Me.Panel16.Location = New System.Drawing.Point(290, 95)
         Me.Panel16.Size = New System.Drawing.Size(108, 30)
         Me.Panel16.AutoScroll = True
         '
@@ -6089,7 +6101,7 @@ Partial Friend Class FrmBestand
         '
         Me.fbAlterImportExport.Name = "fbAlterImportExport"
         Me.fbAlterImportExport.Text = "fb Alter Import Export"
-        Me.fbAlterImportExport.Location = New System.Drawing.Point(8, 335)
+        Me.fbAlterImportExport.Location = New System.Drawing.Point(404, 95)
         Me.fbAlterImportExport.Size = New System.Drawing.Size(200, 20)
         '
         'rbNeuerImportExport
@@ -6102,7 +6114,7 @@ Partial Friend Class FrmBestand
         'Panel15
         '
         Me.Panel15.Name = "Panel15"
-        Me.Panel15.Location = New System.Drawing.Point(214, 335)
+        Me.Panel15.Location = New System.Drawing.Point(610, 95)
         Me.Panel15.Size = New System.Drawing.Size(108, 30)
         Me.Panel15.AutoScroll = True
         '
@@ -6136,7 +6148,7 @@ Partial Friend Class FrmBestand
         'Panel14
         '
         Me.Panel14.Name = "Panel14"
-        Me.Panel14.Location = New System.Drawing.Point(328, 335)
+        Me.Panel14.Location = New System.Drawing.Point(8, 131)
         Me.Panel14.Size = New System.Drawing.Size(422, 48)
         Me.Panel14.AutoScroll = True
         Me.Panel14.Controls.Add(Me.rbCrystalReports)
@@ -6223,27 +6235,18 @@ Partial Friend Class FrmBestand
         Me.tabPerson.Name = "tabPerson"
         Me.tabPerson.Text = "Person"
         Me.tabPerson.AutoScroll = True
-        Me.tabPerson.Controls.Add(Me.pnlATZBetrag)
         Me.tabPerson.Controls.Add(Me.lblBesTab)
         Me.tabPerson.Controls.Add(Me.optKuerzErrechnen)
-        Me.tabPerson.Controls.Add(Me.pnlRechenGrundLageBeamten)
-        Me.tabPerson.Controls.Add(Me.pnlRechenGrundLageAllg)
         Me.tabPerson.Controls.Add(Me.grpDienstverhältnis)
         Me.tabPerson.Controls.Add(Me.chkisAltersgeld)
         Me.tabPerson.Controls.Add(Me.txtBAZWahl)
         Me.tabPerson.Controls.Add(Me.lblBAZWahl)
         Me.tabPerson.Controls.Add(Me.chkIsBeamterAufZeit)
         Me.tabPerson.Controls.Add(Me.chkAbgangAusBv)
-        Me.tabPerson.Controls.Add(Me.pnlMandantInfo)
         Me.tabPerson.Controls.Add(Me.pnlContent)
-        Me.tabPerson.Controls.Add(Me.pnlLicence)
-        Me.tabPerson.Controls.Add(Me.pnlKennwortEingabe)
-        Me.tabPerson.Controls.Add(Me.pnlDatenBankFehler)
-        Me.tabPerson.Controls.Add(Me.pnlKennwortVerwaltung)
         Me.tabPerson.Controls.Add(Me.btnKennwortVerwaltungCancel)
         Me.tabPerson.Controls.Add(Me.btnKennwortVerwaltungOk)
         Me.tabPerson.Controls.Add(Me.lblNeuesKennwort)
-        Me.tabPerson.Controls.Add(Me.pnlOptionen)
         Me.tabPerson.Controls.Add(Me.Panel16)
         Me.tabPerson.Controls.Add(Me.fbAlterImportExport)
         Me.tabPerson.Controls.Add(Me.Panel15)
@@ -6252,15 +6255,13 @@ Partial Friend Class FrmBestand
         Me.tabPerson.Controls.Add(Me.chkNurAktiver)
         Me.tabPerson.Controls.Add(Me.grpErgebnis)
         Me.tabPerson.Controls.Add(Me.lblErgebnisDatum)
-        Me.tabPerson.Controls.Add(Me.pnlImpACCSelect)
-        Me.tabPerson.Controls.Add(Me.chkImpUni)
-        Me.tabPerson.Controls.Add(Me.chkImpRGRechengrundlagen)
         Me.tabPerson.Controls.Add(Me.Panel10)
         Me.tabPerson.Controls.Add(Me.Panel11)
         Me.tabPerson.Controls.Add(Me.Panel17)
         Me.tabPerson.Controls.Add(Me.Panel19)
         Me.tabPerson.Controls.Add(Me.splData)
         Me.tabPerson.Controls.Add(Me.Panel1)
+        Me.tabPerson.Controls.Add(Me.grpPersonenDaten)
         Me.tabPerson.Controls.Add(Me.Label203)
         Me.tabPerson.Controls.Add(Me.Label73)
         Me.tabPerson.Controls.Add(Me.tbcErweiterungen)
@@ -6464,7 +6465,7 @@ Partial Friend Class FrmBestand
         '
         Me.optRgfGehaltNichtErrechnen.Name = "optRgfGehaltNichtErrechnen"
         Me.optRgfGehaltNichtErrechnen.Text = "Rgf Gehalt Nicht Errechnen"
-        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(8, 389)
+        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(436, 131)
         Me.optRgfGehaltNichtErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'grpVersorgungsLeistungen
@@ -6472,13 +6473,12 @@ Partial Friend Class FrmBestand
         Me.grpVersorgungsLeistungen.Name = "grpVersorgungsLeistungen"
         Me.grpVersorgungsLeistungen.Text = "Versorgungs Leistungen"
         Me.grpVersorgungsLeistungen.Location = New System.Drawing.Point(8, 34)
-        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(900, 779)
+        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(888, 655)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.grpBezuegeBeamte)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblRechnerisch)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblZulage)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblFamilienZuschlag)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblBesoldungsGruppe)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.grpPersonenDaten)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtBeihilfePBetrag)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtBeihilfeVBetrag)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWUnverfallbar)
@@ -6497,28 +6497,28 @@ Partial Friend Class FrmBestand
         '
         Me.btnHinterbliebenenRente.Name = "btnHinterbliebenenRente"
         Me.btnHinterbliebenenRente.Text = "Hinterbliebenen Rente"
-        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 819)
+        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 695)
         Me.btnHinterbliebenenRente.Size = New System.Drawing.Size(120, 25)
         '
         'btnInvalidenRente
         '
         Me.btnInvalidenRente.Name = "btnInvalidenRente"
         Me.btnInvalidenRente.Text = "Invaliden Rente"
-        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 819)
+        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 695)
         Me.btnInvalidenRente.Size = New System.Drawing.Size(120, 25)
         '
         'chkNurAktiver
         '
         Me.chkNurAktiver.Name = "chkNurAktiver"
         Me.chkNurAktiver.Text = "Nur Aktiver"
-        Me.chkNurAktiver.Location = New System.Drawing.Point(214, 389)
+        Me.chkNurAktiver.Location = New System.Drawing.Point(642, 131)
         Me.chkNurAktiver.Size = New System.Drawing.Size(200, 20)
         '
         'grpErgebnis
         '
         Me.grpErgebnis.Name = "grpErgebnis"
         Me.grpErgebnis.Text = "Ergebnis"
-        Me.grpErgebnis.Location = New System.Drawing.Point(8, 415)
+        Me.grpErgebnis.Location = New System.Drawing.Point(8, 185)
         Me.grpErgebnis.Size = New System.Drawing.Size(840, 95)
         Me.grpErgebnis.Controls.Add(Me.lblStatus)
         Me.grpErgebnis.Controls.Add(Me.cmbJubiAllgemein)
@@ -6537,7 +6537,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblErgebnisDatum.Name = "lblErgebnisDatum"
         Me.lblErgebnisDatum.Text = "Ergebnis Datum"
-        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 516)
+        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 286)
         Me.lblErgebnisDatum.Size = New System.Drawing.Size(150, 17)
         Me.lblErgebnisDatum.AutoSize = False
         '
@@ -6622,11 +6622,14 @@ Partial Friend Class FrmBestand
         Me.tabImpACC.Name = "tabImpACC"
         Me.tabImpACC.Text = "Imp ACC"
         Me.tabImpACC.AutoScroll = True
+        Me.tabImpACC.Controls.Add(Me.pnlImpACCSelect)
+        Me.tabImpACC.Controls.Add(Me.chkImpUni)
+        Me.tabImpACC.Controls.Add(Me.chkImpRGRechengrundlagen)
         '
         'pnlImpACCSelect
         '
         Me.pnlImpACCSelect.Name = "pnlImpACCSelect"
-        Me.pnlImpACCSelect.Location = New System.Drawing.Point(8, 539)
+        Me.pnlImpACCSelect.Location = New System.Drawing.Point(8, 8)
         Me.pnlImpACCSelect.Size = New System.Drawing.Size(784, 74)
         Me.pnlImpACCSelect.AutoScroll = True
         Me.pnlImpACCSelect.Controls.Add(Me.optSelect)
@@ -6640,14 +6643,14 @@ Partial Friend Class FrmBestand
         '
         Me.chkImpUni.Name = "chkImpUni"
         Me.chkImpUni.Text = "Imp Uni"
-        Me.chkImpUni.Location = New System.Drawing.Point(8, 619)
+        Me.chkImpUni.Location = New System.Drawing.Point(8, 88)
         Me.chkImpUni.Size = New System.Drawing.Size(200, 20)
         '
         'chkImpRGRechengrundlagen
         '
         Me.chkImpRGRechengrundlagen.Name = "chkImpRGRechengrundlagen"
         Me.chkImpRGRechengrundlagen.Text = "Imp RGRechengrundlagen"
-        Me.chkImpRGRechengrundlagen.Location = New System.Drawing.Point(214, 619)
+        Me.chkImpRGRechengrundlagen.Location = New System.Drawing.Point(214, 88)
         Me.chkImpRGRechengrundlagen.Size = New System.Drawing.Size(200, 20)
         '
         'optSelect
@@ -6702,28 +6705,28 @@ Partial Friend Class FrmBestand
         'Panel10
         '
         Me.Panel10.Name = "Panel10"
-        Me.Panel10.Location = New System.Drawing.Point(420, 619)
+        Me.Panel10.Location = New System.Drawing.Point(164, 286)
         Me.Panel10.Size = New System.Drawing.Size(108, 30)
         Me.Panel10.AutoScroll = True
         '
         'Panel11
         '
         Me.Panel11.Name = "Panel11"
-        Me.Panel11.Location = New System.Drawing.Point(534, 619)
+        Me.Panel11.Location = New System.Drawing.Point(278, 286)
         Me.Panel11.Size = New System.Drawing.Size(108, 30)
         Me.Panel11.AutoScroll = True
         '
         'Panel17
         '
         Me.Panel17.Name = "Panel17"
-        Me.Panel17.Location = New System.Drawing.Point(648, 619)
+        Me.Panel17.Location = New System.Drawing.Point(392, 286)
         Me.Panel17.Size = New System.Drawing.Size(108, 30)
         Me.Panel17.AutoScroll = True
         '
         'Panel19
         '
         Me.Panel19.Name = "Panel19"
-        Me.Panel19.Location = New System.Drawing.Point(762, 619)
+        Me.Panel19.Location = New System.Drawing.Point(506, 286)
         Me.Panel19.Size = New System.Drawing.Size(108, 30)
         Me.Panel19.AutoScroll = True
         '
@@ -6740,7 +6743,7 @@ Partial Friend Class FrmBestand
         'Panel1
         '
         Me.Panel1.Name = "Panel1"
-        Me.Panel1.Location = New System.Drawing.Point(8, 655)
+        Me.Panel1.Location = New System.Drawing.Point(8, 322)
         Me.Panel1.Size = New System.Drawing.Size(900, 543)
         Me.Panel1.AutoScroll = True
         Me.Panel1.Controls.Add(Me.Panel2)
@@ -6749,8 +6752,8 @@ Partial Friend Class FrmBestand
         '
         Me.grpPersonenDaten.Name = "grpPersonenDaten"
         Me.grpPersonenDaten.Text = "Personen Daten"
-        Me.grpPersonenDaten.Location = New System.Drawing.Point(8, 585)
-        Me.grpPersonenDaten.Size = New System.Drawing.Size(892, 98)
+        Me.grpPersonenDaten.Location = New System.Drawing.Point(8, 871)
+        Me.grpPersonenDaten.Size = New System.Drawing.Size(900, 982)
         Me.grpPersonenDaten.Controls.Add(Me.txtBezRenteAb)
         Me.grpPersonenDaten.Controls.Add(Me.txtRenteBis)
         Me.grpPersonenDaten.Controls.Add(Me.txtArRenDynProz)
@@ -6759,6 +6762,7 @@ Partial Friend Class FrmBestand
         Me.grpPersonenDaten.Controls.Add(Me.txtAnzZahlungen)
         Me.grpPersonenDaten.Controls.Add(Me.txtHrWertBeamte)
         Me.grpPersonenDaten.Controls.Add(Me.cmbFinanzierungsBeginn)
+        Me.grpPersonenDaten.Controls.Add(Me.grpDynVektoren)
         Me.grpPersonenDaten.Controls.Add(Me.txtTWFolgejahr)
         Me.grpPersonenDaten.Controls.Add(Me.txtTWUbergang)
         Me.grpPersonenDaten.Controls.Add(Me.txtUbergangsJahr)
@@ -6828,8 +6832,8 @@ Partial Friend Class FrmBestand
         '
         Me.grpDynVektoren.Name = "grpDynVektoren"
         Me.grpDynVektoren.Text = "Dyn Vektoren"
-        Me.grpDynVektoren.Location = New System.Drawing.Point(8, 8)
-        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 999)
+        Me.grpDynVektoren.Location = New System.Drawing.Point(8, 61)
+        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 875)
         Me.grpDynVektoren.Controls.Add(Me.txtGebDat)
         Me.grpDynVektoren.Controls.Add(Me.txtDatumErstZugang)
         Me.grpDynVektoren.Controls.Add(Me.grpVersorgungsLeistungen)
@@ -6840,7 +6844,7 @@ Partial Friend Class FrmBestand
         'grdVektoren
         '
         Me.grdVektoren.Name = "grdVektoren"
-        Me.grdVektoren.Location = New System.Drawing.Point(260, 819)
+        Me.grdVektoren.Location = New System.Drawing.Point(260, 695)
         Me.grdVektoren.Size = New System.Drawing.Size(560, 160)
         Me.grdVektoren.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn8, Me.cJubiUrlaubstage, Me.DataGridViewTextBoxColumn9, Me.DataGridViewTextBoxColumn10, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4, Me.cJubiJahr, Me.cUrlaubstage, Me.cJubiBetrag, Me.cJubiZins})
         '
@@ -6858,7 +6862,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label203.Name = "Label203"
         Me.Label203.Text = ""
-        Me.Label203.Location = New System.Drawing.Point(8, 1204)
+        Me.Label203.Location = New System.Drawing.Point(8, 1859)
         Me.Label203.Size = New System.Drawing.Size(150, 17)
         Me.Label203.AutoSize = False
         '
@@ -6866,7 +6870,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label73.Name = "Label73"
         Me.Label73.Text = ""
-        Me.Label73.Location = New System.Drawing.Point(164, 1204)
+        Me.Label73.Location = New System.Drawing.Point(164, 1859)
         Me.Label73.Size = New System.Drawing.Size(150, 17)
         Me.Label73.AutoSize = False
         '
@@ -6966,27 +6970,19 @@ Partial Friend Class FrmBestand
         Me.tabBeihilfePerson.Controls.Add(Me.cmdBVSqlServerCancel)
         Me.tabBeihilfePerson.Controls.Add(Me.cmdBVSqlServerOK)
         Me.tabBeihilfePerson.Controls.Add(Me.pnlBVAccess)
-        Me.tabBeihilfePerson.Controls.Add(Me.pnlImpExp)
-        Me.tabBeihilfePerson.Controls.Add(Me.btnIEExport)
-        Me.tabBeihilfePerson.Controls.Add(Me.Label186)
-        Me.tabBeihilfePerson.Controls.Add(Me.btnIEImport)
-        Me.tabBeihilfePerson.Controls.Add(Me.chkIEAlle)
-        Me.tabBeihilfePerson.Controls.Add(Me.grdIEFelder)
         Me.tabBeihilfePerson.Controls.Add(Me.pnlBSS)
         Me.tabBeihilfePerson.Controls.Add(Me.pnlRgFluktuation)
-        Me.tabBeihilfePerson.Controls.Add(Me.pnlEinstellungenMSSQL)
-        Me.tabBeihilfePerson.Controls.Add(Me.pnlAtz)
         '
         'txtBeihilfePBetrag
         '
         Me.txtBeihilfePBetrag.Name = "txtBeihilfePBetrag"
-        Me.txtBeihilfePBetrag.Location = New System.Drawing.Point(8, 689)
+        Me.txtBeihilfePBetrag.Location = New System.Drawing.Point(632, 562)
         Me.txtBeihilfePBetrag.Size = New System.Drawing.Size(120, 20)
         '
         'txtBeihilfeVBetrag
         '
         Me.txtBeihilfeVBetrag.Name = "txtBeihilfeVBetrag"
-        Me.txtBeihilfeVBetrag.Location = New System.Drawing.Point(134, 689)
+        Me.txtBeihilfeVBetrag.Location = New System.Drawing.Point(758, 562)
         Me.txtBeihilfeVBetrag.Size = New System.Drawing.Size(120, 20)
         '
         'tabATZ
@@ -6994,25 +6990,28 @@ Partial Friend Class FrmBestand
         Me.tabATZ.Name = "tabATZ"
         Me.tabATZ.Text = "ATZ"
         Me.tabATZ.AutoScroll = True
+        Me.tabATZ.Controls.Add(Me.pnlATZDatum)
+        Me.tabATZ.Controls.Add(Me.pnlATZBetrag)
+        Me.tabATZ.Controls.Add(Me.pnlAtz)
         '
         'pnlAtz
         '
         Me.pnlAtz.Name = "pnlAtz"
-        Me.pnlAtz.Location = New System.Drawing.Point(8, 1072)
+        Me.pnlAtz.Location = New System.Drawing.Point(8, 194)
         Me.pnlAtz.Size = New System.Drawing.Size(108, 30)
         Me.pnlAtz.AutoScroll = True
         '
         'cmbATZArt
         '
         Me.cmbATZArt.Name = "cmbATZArt"
-        Me.cmbATZArt.Location = New System.Drawing.Point(8, 70)
+        Me.cmbATZArt.Location = New System.Drawing.Point(638, 34)
         Me.cmbATZArt.Size = New System.Drawing.Size(150, 21)
         '
         'Label149
         '
         Me.Label149.Name = "Label149"
         Me.Label149.Text = ""
-        Me.Label149.Location = New System.Drawing.Point(164, 70)
+        Me.Label149.Location = New System.Drawing.Point(8, 61)
         Me.Label149.Size = New System.Drawing.Size(150, 17)
         Me.Label149.AutoSize = False
         '
@@ -7020,7 +7019,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label182.Name = "Label182"
         Me.Label182.Text = ""
-        Me.Label182.Location = New System.Drawing.Point(320, 70)
+        Me.Label182.Location = New System.Drawing.Point(164, 61)
         Me.Label182.Size = New System.Drawing.Size(150, 17)
         Me.Label182.AutoSize = False
         '
@@ -7028,7 +7027,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBeginnFrei.Name = "lblBeginnFrei"
         Me.lblBeginnFrei.Text = "Beginn Frei"
-        Me.lblBeginnFrei.Location = New System.Drawing.Point(476, 70)
+        Me.lblBeginnFrei.Location = New System.Drawing.Point(320, 61)
         Me.lblBeginnFrei.Size = New System.Drawing.Size(150, 17)
         Me.lblBeginnFrei.AutoSize = False
         '
@@ -7036,7 +7035,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label185.Name = "Label185"
         Me.Label185.Text = ""
-        Me.Label185.Location = New System.Drawing.Point(632, 70)
+        Me.Label185.Location = New System.Drawing.Point(476, 61)
         Me.Label185.Size = New System.Drawing.Size(150, 17)
         Me.Label185.AutoSize = False
         '
@@ -7044,7 +7043,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label192.Name = "Label192"
         Me.Label192.Text = ""
-        Me.Label192.Location = New System.Drawing.Point(8, 97)
+        Me.Label192.Location = New System.Drawing.Point(632, 61)
         Me.Label192.Size = New System.Drawing.Size(150, 17)
         Me.Label192.AutoSize = False
         '
@@ -7052,7 +7051,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label193.Name = "Label193"
         Me.Label193.Text = ""
-        Me.Label193.Location = New System.Drawing.Point(164, 97)
+        Me.Label193.Location = New System.Drawing.Point(8, 84)
         Me.Label193.Size = New System.Drawing.Size(150, 17)
         Me.Label193.AutoSize = False
         '
@@ -7060,7 +7059,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label194.Name = "Label194"
         Me.Label194.Text = ""
-        Me.Label194.Location = New System.Drawing.Point(320, 97)
+        Me.Label194.Location = New System.Drawing.Point(164, 84)
         Me.Label194.Size = New System.Drawing.Size(150, 17)
         Me.Label194.AutoSize = False
         '
@@ -7068,7 +7067,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label195.Name = "Label195"
         Me.Label195.Text = ""
-        Me.Label195.Location = New System.Drawing.Point(476, 97)
+        Me.Label195.Location = New System.Drawing.Point(320, 84)
         Me.Label195.Size = New System.Drawing.Size(150, 17)
         Me.Label195.AutoSize = False
         '
@@ -7076,7 +7075,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label200.Name = "Label200"
         Me.Label200.Text = ""
-        Me.Label200.Location = New System.Drawing.Point(632, 97)
+        Me.Label200.Location = New System.Drawing.Point(476, 84)
         Me.Label200.Size = New System.Drawing.Size(150, 17)
         Me.Label200.AutoSize = False
         '
@@ -7084,7 +7083,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label202.Name = "Label202"
         Me.Label202.Text = ""
-        Me.Label202.Location = New System.Drawing.Point(8, 120)
+        Me.Label202.Location = New System.Drawing.Point(632, 84)
         Me.Label202.Size = New System.Drawing.Size(150, 17)
         Me.Label202.AutoSize = False
         '
@@ -7120,7 +7119,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label179.Name = "Label179"
         Me.Label179.Text = ""
-        Me.Label179.Location = New System.Drawing.Point(164, 120)
+        Me.Label179.Location = New System.Drawing.Point(8, 107)
         Me.Label179.Size = New System.Drawing.Size(150, 17)
         Me.Label179.AutoSize = False
         '
@@ -7128,33 +7127,33 @@ Partial Friend Class FrmBestand
         '
         Me.Label178.Name = "Label178"
         Me.Label178.Text = ""
-        Me.Label178.Location = New System.Drawing.Point(320, 120)
+        Me.Label178.Location = New System.Drawing.Point(164, 107)
         Me.Label178.Size = New System.Drawing.Size(150, 17)
         Me.Label178.AutoSize = False
         '
         'txtTWFolgejahr
         '
         Me.txtTWFolgejahr.Name = "txtTWFolgejahr"
-        Me.txtTWFolgejahr.Location = New System.Drawing.Point(164, 34)
+        Me.txtTWFolgejahr.Location = New System.Drawing.Point(8, 942)
         Me.txtTWFolgejahr.Size = New System.Drawing.Size(120, 20)
         '
         'txtTWUbergang
         '
         Me.txtTWUbergang.Name = "txtTWUbergang"
-        Me.txtTWUbergang.Location = New System.Drawing.Point(290, 34)
+        Me.txtTWUbergang.Location = New System.Drawing.Point(134, 942)
         Me.txtTWUbergang.Size = New System.Drawing.Size(120, 20)
         '
         'txtUbergangsJahr
         '
         Me.txtUbergangsJahr.Name = "txtUbergangsJahr"
-        Me.txtUbergangsJahr.Location = New System.Drawing.Point(416, 34)
+        Me.txtUbergangsJahr.Location = New System.Drawing.Point(260, 942)
         Me.txtUbergangsJahr.Size = New System.Drawing.Size(120, 20)
         '
         'Label177
         '
         Me.Label177.Name = "Label177"
         Me.Label177.Text = ""
-        Me.Label177.Location = New System.Drawing.Point(542, 34)
+        Me.Label177.Location = New System.Drawing.Point(386, 942)
         Me.Label177.Size = New System.Drawing.Size(150, 17)
         Me.Label177.AutoSize = False
         '
@@ -7162,7 +7161,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label165.Name = "Label165"
         Me.Label165.Text = ""
-        Me.Label165.Location = New System.Drawing.Point(698, 34)
+        Me.Label165.Location = New System.Drawing.Point(542, 942)
         Me.Label165.Size = New System.Drawing.Size(150, 17)
         Me.Label165.AutoSize = False
         '
@@ -7170,7 +7169,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label142.Name = "Label142"
         Me.Label142.Text = ""
-        Me.Label142.Location = New System.Drawing.Point(8, 61)
+        Me.Label142.Location = New System.Drawing.Point(698, 942)
         Me.Label142.Size = New System.Drawing.Size(150, 17)
         Me.Label142.AutoSize = False
         '
@@ -7183,19 +7182,19 @@ Partial Friend Class FrmBestand
         'txtVDWUnverfallbar
         '
         Me.txtVDWUnverfallbar.Name = "txtVDWUnverfallbar"
-        Me.txtVDWUnverfallbar.Location = New System.Drawing.Point(260, 689)
+        Me.txtVDWUnverfallbar.Location = New System.Drawing.Point(8, 588)
         Me.txtVDWUnverfallbar.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWWRente
         '
         Me.txtVDWWRente.Name = "txtVDWWRente"
-        Me.txtVDWWRente.Location = New System.Drawing.Point(386, 689)
+        Me.txtVDWWRente.Location = New System.Drawing.Point(134, 588)
         Me.txtVDWWRente.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWWZinsaufwand
         '
         Me.txtVDWWZinsaufwand.Name = "txtVDWWZinsaufwand"
-        Me.txtVDWWZinsaufwand.Location = New System.Drawing.Point(512, 689)
+        Me.txtVDWWZinsaufwand.Location = New System.Drawing.Point(260, 588)
         Me.txtVDWWZinsaufwand.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWNach2
@@ -7207,13 +7206,13 @@ Partial Friend Class FrmBestand
         'txtVDWDatVO
         '
         Me.txtVDWDatVO.Name = "txtVDWDatVO"
-        Me.txtVDWDatVO.Location = New System.Drawing.Point(638, 689)
+        Me.txtVDWDatVO.Location = New System.Drawing.Point(386, 588)
         Me.txtVDWDatVO.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWDatBeginnRente
         '
         Me.txtVDWDatBeginnRente.Name = "txtVDWDatBeginnRente"
-        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(764, 689)
+        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(512, 588)
         Me.txtVDWDatBeginnRente.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWNach3
@@ -7376,7 +7375,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblHrWertBeamte.Name = "lblHrWertBeamte"
         Me.lblHrWertBeamte.Text = "Hr Wert Beamte"
-        Me.lblHrWertBeamte.Location = New System.Drawing.Point(8, 715)
+        Me.lblHrWertBeamte.Location = New System.Drawing.Point(638, 588)
         Me.lblHrWertBeamte.Size = New System.Drawing.Size(150, 17)
         Me.lblHrWertBeamte.AutoSize = False
         '
@@ -7393,7 +7392,6 @@ Partial Friend Class FrmBestand
         Me.tabVW.Name = "tabVW"
         Me.tabVW.Text = "VW"
         Me.tabVW.AutoScroll = True
-        Me.tabVW.Controls.Add(Me.grpDynVektoren)
         '
         'tabAbwZusagen
         '
@@ -7508,28 +7506,28 @@ Partial Friend Class FrmBestand
         'Panel18
         '
         Me.Panel18.Name = "Panel18"
-        Me.Panel18.Location = New System.Drawing.Point(320, 1204)
+        Me.Panel18.Location = New System.Drawing.Point(320, 1859)
         Me.Panel18.Size = New System.Drawing.Size(108, 30)
         Me.Panel18.AutoScroll = True
         '
         'Panel21
         '
         Me.Panel21.Name = "Panel21"
-        Me.Panel21.Location = New System.Drawing.Point(434, 1204)
+        Me.Panel21.Location = New System.Drawing.Point(434, 1859)
         Me.Panel21.Size = New System.Drawing.Size(108, 30)
         Me.Panel21.AutoScroll = True
         '
         'Panel22
         '
         Me.Panel22.Name = "Panel22"
-        Me.Panel22.Location = New System.Drawing.Point(548, 1204)
+        Me.Panel22.Location = New System.Drawing.Point(548, 1859)
         Me.Panel22.Size = New System.Drawing.Size(108, 30)
         Me.Panel22.AutoScroll = True
         '
         'Panel23
         '
         Me.Panel23.Name = "Panel23"
-        Me.Panel23.Location = New System.Drawing.Point(662, 1204)
+        Me.Panel23.Location = New System.Drawing.Point(662, 1859)
         Me.Panel23.Size = New System.Drawing.Size(108, 30)
         Me.Panel23.AutoScroll = True
         '
@@ -7537,7 +7535,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label208.Name = "Label208"
         Me.Label208.Text = ""
-        Me.Label208.Location = New System.Drawing.Point(8, 1240)
+        Me.Label208.Location = New System.Drawing.Point(8, 1895)
         Me.Label208.Size = New System.Drawing.Size(150, 17)
         Me.Label208.AutoSize = False
         '
@@ -7545,7 +7543,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBezArWert.Name = "lblBezArWert"
         Me.lblBezArWert.Text = "Bez Ar Wert"
-        Me.lblBezArWert.Location = New System.Drawing.Point(164, 715)
+        Me.lblBezArWert.Location = New System.Drawing.Point(8, 614)
         Me.lblBezArWert.Size = New System.Drawing.Size(150, 17)
         Me.lblBezArWert.AutoSize = False
         '
@@ -7553,7 +7551,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label136.Name = "Label136"
         Me.Label136.Text = ""
-        Me.Label136.Location = New System.Drawing.Point(320, 715)
+        Me.Label136.Location = New System.Drawing.Point(164, 614)
         Me.Label136.Size = New System.Drawing.Size(150, 17)
         Me.Label136.AutoSize = False
         '
@@ -7603,7 +7601,7 @@ Partial Friend Class FrmBestand
         '
         Me.grdLiquiditaet.Name = "grdLiquiditaet"
         Me.grdLiquiditaet.AllowUserToAddRows = False
-        Me.grdLiquiditaet.Location = New System.Drawing.Point(8, 8)
+        Me.grdLiquiditaet.Location = New System.Drawing.Point(248, 8)
         Me.grdLiquiditaet.Size = New System.Drawing.Size(560, 160)
         Me.grdLiquiditaet.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colStichtag, Me.colAlterAmSt, Me.colLiqGesamt, Me.colLiqAR, Me.colLiqIR})
         '
@@ -7617,6 +7615,8 @@ Partial Friend Class FrmBestand
         Me.tabPageInfo.Name = "tabPageInfo"
         Me.tabPageInfo.Text = "Page Info"
         Me.tabPageInfo.AutoScroll = True
+        Me.tabPageInfo.Controls.Add(Me.pnlInfo)
+        Me.tabPageInfo.Controls.Add(Me.btnInfoNaechsterFehler)
         Me.tabPageInfo.Controls.Add(Me.grdLiquiditaet)
         '
         'menUebertragung
@@ -7682,7 +7682,7 @@ Partial Friend Class FrmBestand
         'pnlAuto
         '
         Me.pnlAuto.Name = "pnlAuto"
-        Me.pnlAuto.Location = New System.Drawing.Point(8, 1263)
+        Me.pnlAuto.Location = New System.Drawing.Point(8, 1918)
         Me.pnlAuto.Size = New System.Drawing.Size(860, 49)
         Me.pnlAuto.AutoScroll = True
         Me.pnlAuto.Controls.Add(Me.chkEinstellungenUpdatesOnStart)
@@ -7695,7 +7695,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label209.Name = "Label209"
         Me.Label209.Text = ""
-        Me.Label209.Location = New System.Drawing.Point(8, 1318)
+        Me.Label209.Location = New System.Drawing.Point(8, 1973)
         Me.Label209.Size = New System.Drawing.Size(150, 17)
         Me.Label209.AutoSize = False
         '
@@ -8270,21 +8270,21 @@ Partial Friend Class FrmBestand
         '
         Me.cmbIrStgWertArt.Name = "cmbIrStgWertArt"
         Me.cmbIrStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(476, 715)
+        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(320, 614)
         Me.cmbIrStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbArStgWertArt
         '
         Me.cmbArStgWertArt.Name = "cmbArStgWertArt"
         Me.cmbArStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbArStgWertArt.Location = New System.Drawing.Point(632, 715)
+        Me.cmbArStgWertArt.Location = New System.Drawing.Point(476, 614)
         Me.cmbArStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'labatzswitch
         '
         Me.labatzswitch.Name = "labatzswitch"
         Me.labatzswitch.Text = "labatzswitch"
-        Me.labatzswitch.Location = New System.Drawing.Point(8, 742)
+        Me.labatzswitch.Location = New System.Drawing.Point(632, 614)
         Me.labatzswitch.Size = New System.Drawing.Size(150, 17)
         Me.labatzswitch.AutoSize = False
         '
