@@ -1311,13 +1311,13 @@ Partial Friend Class FrmBestand
         'txtGebDat
         '
         Me.txtGebDat.Name = "txtGebDat"
-        Me.txtGebDat.Location = New System.Drawing.Point(8, 8)
+        Me.txtGebDat.Location = New System.Drawing.Point(134, 8)
         Me.txtGebDat.Size = New System.Drawing.Size(120, 20)
         '
         'cmbGeschlecht
         '
         Me.cmbGeschlecht.Name = "cmbGeschlecht"
-        Me.cmbGeschlecht.Location = New System.Drawing.Point(290, 35)
+        Me.cmbGeschlecht.Location = New System.Drawing.Point(260, 8)
         Me.cmbGeschlecht.Size = New System.Drawing.Size(150, 21)
         '
         'pnlATZDatum
@@ -1362,27 +1362,27 @@ Partial Friend Class FrmBestand
         'txtIrhWert
         '
         Me.txtIrhWert.Name = "txtIrhWert"
-        Me.txtIrhWert.Location = New System.Drawing.Point(446, 35)
+        Me.txtIrhWert.Location = New System.Drawing.Point(290, 35)
         Me.txtIrhWert.Size = New System.Drawing.Size(120, 20)
         '
         'txtArhWert
         '
         Me.txtArhWert.Name = "txtArhWert"
-        Me.txtArhWert.Location = New System.Drawing.Point(572, 35)
+        Me.txtArhWert.Location = New System.Drawing.Point(416, 35)
         Me.txtArhWert.Size = New System.Drawing.Size(120, 20)
         '
         'cmbIrhWertArt
         '
         Me.cmbIrhWertArt.Name = "cmbIrhWertArt"
         Me.cmbIrhWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbIrhWertArt.Location = New System.Drawing.Point(698, 35)
+        Me.cmbIrhWertArt.Location = New System.Drawing.Point(542, 35)
         Me.cmbIrhWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbArhWertArt
         '
         Me.cmbArhWertArt.Name = "cmbArhWertArt"
         Me.cmbArhWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbArhWertArt.Location = New System.Drawing.Point(8, 62)
+        Me.cmbArhWertArt.Location = New System.Drawing.Point(698, 35)
         Me.cmbArhWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'txtATZHerkunft
@@ -1535,7 +1535,7 @@ Partial Friend Class FrmBestand
         'txtLicence
         '
         Me.txtLicence.Name = "txtLicence"
-        Me.txtLicence.Location = New System.Drawing.Point(8, 8)
+        Me.txtLicence.Location = New System.Drawing.Point(122, 8)
         Me.txtLicence.Size = New System.Drawing.Size(120, 20)
         '
         'btnSterbeGeld
@@ -2080,14 +2080,14 @@ Partial Friend Class FrmBestand
         '
         Me.lblBesTab.Name = "lblBesTab"
         Me.lblBesTab.Text = "Bes Tab"
-        Me.lblBesTab.Location = New System.Drawing.Point(8, 8)
+        Me.lblBesTab.Location = New System.Drawing.Point(8, 993)
         Me.lblBesTab.Size = New System.Drawing.Size(150, 17)
         Me.lblBesTab.AutoSize = False
         '
         'txtRechnerisch
         '
         Me.txtRechnerisch.Name = "txtRechnerisch"
-        Me.txtRechnerisch.Location = New System.Drawing.Point(164, 62)
+        Me.txtRechnerisch.Location = New System.Drawing.Point(8, 62)
         Me.txtRechnerisch.Size = New System.Drawing.Size(120, 20)
         '
         'lblStatus
@@ -2187,7 +2187,7 @@ Partial Friend Class FrmBestand
         '
         Me.optKuerzErrechnen.Name = "optKuerzErrechnen"
         Me.optKuerzErrechnen.Text = "Kuerz Errechnen"
-        Me.optKuerzErrechnen.Location = New System.Drawing.Point(164, 8)
+        Me.optKuerzErrechnen.Location = New System.Drawing.Point(164, 993)
         Me.optKuerzErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'lblDatabaseErrorMessage
@@ -2507,7 +2507,7 @@ Partial Friend Class FrmBestand
         'pnlRGAltersVerschiebung
         '
         Me.pnlRGAltersVerschiebung.Name = "pnlRGAltersVerschiebung"
-        Me.pnlRGAltersVerschiebung.Location = New System.Drawing.Point(134, 8)
+        Me.pnlRGAltersVerschiebung.Location = New System.Drawing.Point(248, 8)
         Me.pnlRGAltersVerschiebung.Size = New System.Drawing.Size(604, 53)
         Me.pnlRGAltersVerschiebung.AutoScroll = True
         Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblProjektSpez)
@@ -2879,49 +2879,49 @@ Partial Friend Class FrmBestand
         'pnlAnsichtErgebnis
         '
         Me.pnlAnsichtErgebnis.Name = "pnlAnsichtErgebnis"
-        Me.pnlAnsichtErgebnis.Location = New System.Drawing.Point(8, 8)
+        Me.pnlAnsichtErgebnis.Location = New System.Drawing.Point(8, 44)
         Me.pnlAnsichtErgebnis.Size = New System.Drawing.Size(108, 30)
         Me.pnlAnsichtErgebnis.AutoScroll = True
         '
         'pnlOptionenGutachten
         '
         Me.pnlOptionenGutachten.Name = "pnlOptionenGutachten"
-        Me.pnlOptionenGutachten.Location = New System.Drawing.Point(122, 8)
+        Me.pnlOptionenGutachten.Location = New System.Drawing.Point(8, 8)
         Me.pnlOptionenGutachten.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenGutachten.AutoScroll = True
         '
         'pnlOptionenEMailAdresse
         '
         Me.pnlOptionenEMailAdresse.Name = "pnlOptionenEMailAdresse"
-        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(236, 8)
+        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(122, 8)
         Me.pnlOptionenEMailAdresse.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenEMailAdresse.AutoScroll = True
         '
         'pnlOptionenBeschrZusatzinfo
         '
         Me.pnlOptionenBeschrZusatzinfo.Name = "pnlOptionenBeschrZusatzinfo"
-        Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(350, 8)
+        Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(236, 8)
         Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenBeschrZusatzinfo.AutoScroll = True
         '
         'pnlOptionenDrucken
         '
         Me.pnlOptionenDrucken.Name = "pnlOptionenDrucken"
-        Me.pnlOptionenDrucken.Location = New System.Drawing.Point(464, 8)
+        Me.pnlOptionenDrucken.Location = New System.Drawing.Point(350, 8)
         Me.pnlOptionenDrucken.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenDrucken.AutoScroll = True
         '
         'pnlOptionenFarben
         '
         Me.pnlOptionenFarben.Name = "pnlOptionenFarben"
-        Me.pnlOptionenFarben.Location = New System.Drawing.Point(578, 8)
+        Me.pnlOptionenFarben.Location = New System.Drawing.Point(464, 8)
         Me.pnlOptionenFarben.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenFarben.AutoScroll = True
         '
         'pnlOptionenAnsicht
         '
         Me.pnlOptionenAnsicht.Name = "pnlOptionenAnsicht"
-        Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(692, 8)
+        Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(578, 8)
         Me.pnlOptionenAnsicht.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionenAnsicht.AutoScroll = True
         '
@@ -2953,13 +2953,13 @@ Partial Friend Class FrmBestand
         'txtPersonNummer
         '
         Me.txtPersonNummer.Name = "txtPersonNummer"
-        Me.txtPersonNummer.Location = New System.Drawing.Point(290, 62)
+        Me.txtPersonNummer.Location = New System.Drawing.Point(416, 8)
         Me.txtPersonNummer.Size = New System.Drawing.Size(120, 20)
         '
         'txtPersonName
         '
         Me.txtPersonName.Name = "txtPersonName"
-        Me.txtPersonName.Location = New System.Drawing.Point(416, 62)
+        Me.txtPersonName.Location = New System.Drawing.Point(542, 8)
         Me.txtPersonName.Size = New System.Drawing.Size(120, 20)
         '
         'grdErgebnis
@@ -2985,50 +2985,50 @@ Partial Friend Class FrmBestand
         'txtNeuesKennwortBest
         '
         Me.txtNeuesKennwortBest.Name = "txtNeuesKennwortBest"
-        Me.txtNeuesKennwortBest.Location = New System.Drawing.Point(8, 255)
+        Me.txtNeuesKennwortBest.Location = New System.Drawing.Point(180, 255)
         Me.txtNeuesKennwortBest.Size = New System.Drawing.Size(120, 20)
         '
         'txtKennwortBisher
         '
         Me.txtKennwortBisher.Name = "txtKennwortBisher"
-        Me.txtKennwortBisher.Location = New System.Drawing.Point(134, 255)
+        Me.txtKennwortBisher.Location = New System.Drawing.Point(306, 255)
         Me.txtKennwortBisher.Size = New System.Drawing.Size(120, 20)
         '
         'txtNeuesKennwort
         '
         Me.txtNeuesKennwort.Name = "txtNeuesKennwort"
-        Me.txtNeuesKennwort.Location = New System.Drawing.Point(260, 255)
+        Me.txtNeuesKennwort.Location = New System.Drawing.Point(432, 255)
         Me.txtNeuesKennwort.Size = New System.Drawing.Size(120, 20)
         '
         'txtRTmodsx
         '
         Me.txtRTmodsx.Name = "txtRTmodsx"
-        Me.txtRTmodsx.Location = New System.Drawing.Point(386, 255)
+        Me.txtRTmodsx.Location = New System.Drawing.Point(558, 255)
         Me.txtRTmodsx.Size = New System.Drawing.Size(120, 20)
         '
         'txtRTmodqxi
         '
         Me.txtRTmodqxi.Name = "txtRTmodqxi"
-        Me.txtRTmodqxi.Location = New System.Drawing.Point(512, 255)
+        Me.txtRTmodqxi.Location = New System.Drawing.Point(684, 255)
         Me.txtRTmodqxi.Size = New System.Drawing.Size(120, 20)
         '
         'txtRTmodix
         '
         Me.txtRTmodix.Name = "txtRTmodix"
-        Me.txtRTmodix.Location = New System.Drawing.Point(638, 255)
+        Me.txtRTmodix.Location = New System.Drawing.Point(8, 306)
         Me.txtRTmodix.Size = New System.Drawing.Size(120, 20)
         '
         'txtRTmodqxaa
         '
         Me.txtRTmodqxaa.Name = "txtRTmodqxaa"
-        Me.txtRTmodqxaa.Location = New System.Drawing.Point(764, 255)
+        Me.txtRTmodqxaa.Location = New System.Drawing.Point(134, 306)
         Me.txtRTmodqxaa.Size = New System.Drawing.Size(120, 20)
         '
         'grpDienstverhältnis
         '
         Me.grpDienstverhältnis.Name = "grpDienstverhältnis"
         Me.grpDienstverhältnis.Text = "Dienstverhältnis"
-        Me.grpDienstverhältnis.Location = New System.Drawing.Point(370, 8)
+        Me.grpDienstverhältnis.Location = New System.Drawing.Point(370, 993)
         Me.grpDienstverhältnis.Size = New System.Drawing.Size(166, 45)
         Me.grpDienstverhältnis.Controls.Add(Me.lblRenteAb)
         '
@@ -3049,20 +3049,20 @@ Partial Friend Class FrmBestand
         'txtDatumAbgang
         '
         Me.txtDatumAbgang.Name = "txtDatumAbgang"
-        Me.txtDatumAbgang.Location = New System.Drawing.Point(542, 62)
+        Me.txtDatumAbgang.Location = New System.Drawing.Point(134, 62)
         Me.txtDatumAbgang.Size = New System.Drawing.Size(120, 20)
         '
         'txtEndeAmtszeit
         '
         Me.txtEndeAmtszeit.Name = "txtEndeAmtszeit"
-        Me.txtEndeAmtszeit.Location = New System.Drawing.Point(668, 62)
+        Me.txtEndeAmtszeit.Location = New System.Drawing.Point(260, 62)
         Me.txtEndeAmtszeit.Size = New System.Drawing.Size(120, 20)
         '
         'lblEndeAmtszeit
         '
         Me.lblEndeAmtszeit.Name = "lblEndeAmtszeit"
         Me.lblEndeAmtszeit.Text = "Ende Amtszeit"
-        Me.lblEndeAmtszeit.Location = New System.Drawing.Point(8, 89)
+        Me.lblEndeAmtszeit.Location = New System.Drawing.Point(386, 62)
         Me.lblEndeAmtszeit.Size = New System.Drawing.Size(150, 17)
         Me.lblEndeAmtszeit.AutoSize = False
         '
@@ -3070,21 +3070,21 @@ Partial Friend Class FrmBestand
         '
         Me.lblDatumAbgang.Name = "lblDatumAbgang"
         Me.lblDatumAbgang.Text = "Datum Abgang"
-        Me.lblDatumAbgang.Location = New System.Drawing.Point(164, 89)
+        Me.lblDatumAbgang.Location = New System.Drawing.Point(542, 62)
         Me.lblDatumAbgang.Size = New System.Drawing.Size(150, 17)
         Me.lblDatumAbgang.AutoSize = False
         '
         'txtDatumAnrBeg
         '
         Me.txtDatumAnrBeg.Name = "txtDatumAnrBeg"
-        Me.txtDatumAnrBeg.Location = New System.Drawing.Point(320, 89)
+        Me.txtDatumAnrBeg.Location = New System.Drawing.Point(698, 62)
         Me.txtDatumAnrBeg.Size = New System.Drawing.Size(120, 20)
         '
         'lblDatumAnrBeg
         '
         Me.lblDatumAnrBeg.Name = "lblDatumAnrBeg"
         Me.lblDatumAnrBeg.Text = "Datum Anr Beg"
-        Me.lblDatumAnrBeg.Location = New System.Drawing.Point(446, 89)
+        Me.lblDatumAnrBeg.Location = New System.Drawing.Point(8, 88)
         Me.lblDatumAnrBeg.Size = New System.Drawing.Size(150, 17)
         Me.lblDatumAnrBeg.AutoSize = False
         '
@@ -3099,13 +3099,13 @@ Partial Friend Class FrmBestand
         'txtDatumZusage
         '
         Me.txtDatumZusage.Name = "txtDatumZusage"
-        Me.txtDatumZusage.Location = New System.Drawing.Point(602, 89)
+        Me.txtDatumZusage.Location = New System.Drawing.Point(164, 88)
         Me.txtDatumZusage.Size = New System.Drawing.Size(120, 20)
         '
         'txtDatumErstZugang
         '
         Me.txtDatumErstZugang.Name = "txtDatumErstZugang"
-        Me.txtDatumErstZugang.Location = New System.Drawing.Point(134, 8)
+        Me.txtDatumErstZugang.Location = New System.Drawing.Point(8, 8)
         Me.txtDatumErstZugang.Size = New System.Drawing.Size(120, 20)
         '
         'lblDatumErstZugang
@@ -3138,7 +3138,7 @@ Partial Friend Class FrmBestand
         '
         Me.chkisAltersgeld.Name = "chkisAltersgeld"
         Me.chkisAltersgeld.Text = "is Altersgeld"
-        Me.chkisAltersgeld.Location = New System.Drawing.Point(542, 8)
+        Me.chkisAltersgeld.Location = New System.Drawing.Point(542, 993)
         Me.chkisAltersgeld.Size = New System.Drawing.Size(200, 20)
         '
         'pnlBAZ
@@ -3153,14 +3153,14 @@ Partial Friend Class FrmBestand
         'txtBAZWahl
         '
         Me.txtBAZWahl.Name = "txtBAZWahl"
-        Me.txtBAZWahl.Location = New System.Drawing.Point(748, 8)
+        Me.txtBAZWahl.Location = New System.Drawing.Point(748, 993)
         Me.txtBAZWahl.Size = New System.Drawing.Size(120, 20)
         '
         'lblBAZWahl
         '
         Me.lblBAZWahl.Name = "lblBAZWahl"
         Me.lblBAZWahl.Text = "BAZWahl"
-        Me.lblBAZWahl.Location = New System.Drawing.Point(8, 59)
+        Me.lblBAZWahl.Location = New System.Drawing.Point(8, 1044)
         Me.lblBAZWahl.Size = New System.Drawing.Size(150, 17)
         Me.lblBAZWahl.AutoSize = False
         '
@@ -3168,14 +3168,14 @@ Partial Friend Class FrmBestand
         '
         Me.chkIsBeamterAufZeit.Name = "chkIsBeamterAufZeit"
         Me.chkIsBeamterAufZeit.Text = "Is Beamter Auf Zeit"
-        Me.chkIsBeamterAufZeit.Location = New System.Drawing.Point(164, 59)
+        Me.chkIsBeamterAufZeit.Location = New System.Drawing.Point(164, 1044)
         Me.chkIsBeamterAufZeit.Size = New System.Drawing.Size(200, 20)
         '
         'chkAbgangAusBv
         '
         Me.chkAbgangAusBv.Name = "chkAbgangAusBv"
         Me.chkAbgangAusBv.Text = "Abgang Aus Bv"
-        Me.chkAbgangAusBv.Location = New System.Drawing.Point(370, 59)
+        Me.chkAbgangAusBv.Location = New System.Drawing.Point(370, 1044)
         Me.chkAbgangAusBv.Size = New System.Drawing.Size(200, 20)
         '
         'cmbPersonenGruppe
@@ -3361,7 +3361,7 @@ Partial Friend Class FrmBestand
         'grdEAkteParam
         '
         Me.grdEAkteParam.Name = "grdEAkteParam"
-        Me.grdEAkteParam.Location = New System.Drawing.Point(122, 8)
+        Me.grdEAkteParam.Location = New System.Drawing.Point(8, 98)
         Me.grdEAkteParam.Size = New System.Drawing.Size(560, 160)
         Me.grdEAkteParam.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Rechnen, Me.Admin, Me.grdEakteColListe, Me.grdEakteColBeschreibung, Me.grdEAkteColIndividuell, Me.ReportName})
         '
@@ -3388,27 +3388,27 @@ Partial Friend Class FrmBestand
         'txtstellen
         '
         Me.txtstellen.Name = "txtstellen"
-        Me.txtstellen.Location = New System.Drawing.Point(688, 8)
+        Me.txtstellen.Location = New System.Drawing.Point(574, 98)
         Me.txtstellen.Size = New System.Drawing.Size(120, 20)
         '
         'chkgruppierung
         '
         Me.chkgruppierung.Name = "chkgruppierung"
         Me.chkgruppierung.Text = "gruppierung"
-        Me.chkgruppierung.Location = New System.Drawing.Point(8, 174)
+        Me.chkgruppierung.Location = New System.Drawing.Point(700, 98)
         Me.chkgruppierung.Size = New System.Drawing.Size(200, 20)
         '
         'chkunterordner
         '
         Me.chkunterordner.Name = "chkunterordner"
         Me.chkunterordner.Text = "unterordner"
-        Me.chkunterordner.Location = New System.Drawing.Point(214, 174)
+        Me.chkunterordner.Location = New System.Drawing.Point(8, 264)
         Me.chkunterordner.Size = New System.Drawing.Size(200, 20)
         '
         'txtpfad
         '
         Me.txtpfad.Name = "txtpfad"
-        Me.txtpfad.Location = New System.Drawing.Point(420, 174)
+        Me.txtpfad.Location = New System.Drawing.Point(214, 264)
         Me.txtpfad.Size = New System.Drawing.Size(120, 20)
         '
         'TabPageEAkte
@@ -3429,7 +3429,7 @@ Partial Friend Class FrmBestand
         'pnlEakte
         '
         Me.pnlEakte.Name = "pnlEakte"
-        Me.pnlEakte.Location = New System.Drawing.Point(8, 200)
+        Me.pnlEakte.Location = New System.Drawing.Point(8, 44)
         Me.pnlEakte.Size = New System.Drawing.Size(826, 48)
         Me.pnlEakte.AutoScroll = True
         Me.pnlEakte.Controls.Add(Me.txtElAkteDatum)
@@ -3463,7 +3463,7 @@ Partial Friend Class FrmBestand
         'WebBrowser1
         '
         Me.WebBrowser1.Name = "WebBrowser1"
-        Me.WebBrowser1.Location = New System.Drawing.Point(8, 254)
+        Me.WebBrowser1.Location = New System.Drawing.Point(340, 264)
         Me.WebBrowser1.Size = New System.Drawing.Size(560, 300)
         '
         'lblSeiten
@@ -3522,14 +3522,14 @@ Partial Friend Class FrmBestand
         '
         Me.btnIEExport.Name = "btnIEExport"
         Me.btnIEExport.Text = "IEExport"
-        Me.btnIEExport.Location = New System.Drawing.Point(230, 8)
+        Me.btnIEExport.Location = New System.Drawing.Point(344, 8)
         Me.btnIEExport.Size = New System.Drawing.Size(120, 25)
         '
         'Label186
         '
         Me.Label186.Name = "Label186"
         Me.Label186.Text = ""
-        Me.Label186.Location = New System.Drawing.Point(356, 8)
+        Me.Label186.Location = New System.Drawing.Point(470, 8)
         Me.Label186.Size = New System.Drawing.Size(150, 17)
         Me.Label186.AutoSize = False
         '
@@ -3537,20 +3537,20 @@ Partial Friend Class FrmBestand
         '
         Me.btnIEImport.Name = "btnIEImport"
         Me.btnIEImport.Text = "IEImport"
-        Me.btnIEImport.Location = New System.Drawing.Point(512, 8)
+        Me.btnIEImport.Location = New System.Drawing.Point(626, 8)
         Me.btnIEImport.Size = New System.Drawing.Size(120, 25)
         '
         'chkIEAlle
         '
         Me.chkIEAlle.Name = "chkIEAlle"
         Me.chkIEAlle.Text = "IEAlle"
-        Me.chkIEAlle.Location = New System.Drawing.Point(638, 8)
+        Me.chkIEAlle.Location = New System.Drawing.Point(8, 62)
         Me.chkIEAlle.Size = New System.Drawing.Size(200, 20)
         '
         'grdIEFelder
         '
         Me.grdIEFelder.Name = "grdIEFelder"
-        Me.grdIEFelder.Location = New System.Drawing.Point(8, 62)
+        Me.grdIEFelder.Location = New System.Drawing.Point(214, 62)
         Me.grdIEFelder.Size = New System.Drawing.Size(560, 160)
         Me.grdIEFelder.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.IEExportieren})
         '
@@ -3612,7 +3612,6 @@ Partial Friend Class FrmBestand
         Me.pnlDebug.Controls.Add(Me.lblPersonMID)
         Me.pnlDebug.Controls.Add(Me.cmdZusageEntw)
         Me.pnlDebug.Controls.Add(Me.txtPersonId)
-        Me.pnlDebug.Controls.Add(Me.lblGeschlecht)
         '
         'txtBemerkungen
         '
@@ -3636,7 +3635,7 @@ Partial Friend Class FrmBestand
         'grdJubi
         '
         Me.grdJubi.Name = "grdJubi"
-        Me.grdJubi.Location = New System.Drawing.Point(8, 115)
+        Me.grdJubi.Location = New System.Drawing.Point(290, 88)
         Me.grdJubi.Size = New System.Drawing.Size(560, 160)
         Me.grdJubi.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.IEFeldname, Me.DBFeldName, Me.TableName, Me.FeldTyp, Me.Nr})
         '
@@ -3644,14 +3643,14 @@ Partial Friend Class FrmBestand
         '
         Me.chkBeihilfePBetrag.Name = "chkBeihilfePBetrag"
         Me.chkBeihilfePBetrag.Text = "Beihilfe PBetrag"
-        Me.chkBeihilfePBetrag.Location = New System.Drawing.Point(574, 115)
+        Me.chkBeihilfePBetrag.Location = New System.Drawing.Point(8, 254)
         Me.chkBeihilfePBetrag.Size = New System.Drawing.Size(200, 20)
         '
         'chkBeihilfeVBetrag
         '
         Me.chkBeihilfeVBetrag.Name = "chkBeihilfeVBetrag"
         Me.chkBeihilfeVBetrag.Text = "Beihilfe VBetrag"
-        Me.chkBeihilfeVBetrag.Location = New System.Drawing.Point(8, 281)
+        Me.chkBeihilfeVBetrag.Location = New System.Drawing.Point(214, 254)
         Me.chkBeihilfeVBetrag.Size = New System.Drawing.Size(200, 20)
         '
         'chkATZ
@@ -3664,67 +3663,67 @@ Partial Friend Class FrmBestand
         'txtBeteiligungsfaktor
         '
         Me.txtBeteiligungsfaktor.Name = "txtBeteiligungsfaktor"
-        Me.txtBeteiligungsfaktor.Location = New System.Drawing.Point(214, 281)
+        Me.txtBeteiligungsfaktor.Location = New System.Drawing.Point(420, 254)
         Me.txtBeteiligungsfaktor.Size = New System.Drawing.Size(120, 20)
         '
         'txtGebDatPartner
         '
         Me.txtGebDatPartner.Name = "txtGebDatPartner"
-        Me.txtGebDatPartner.Location = New System.Drawing.Point(340, 281)
+        Me.txtGebDatPartner.Location = New System.Drawing.Point(546, 254)
         Me.txtGebDatPartner.Size = New System.Drawing.Size(120, 20)
         '
         'txtRenteBis
         '
         Me.txtRenteBis.Name = "txtRenteBis"
-        Me.txtRenteBis.Location = New System.Drawing.Point(134, 8)
+        Me.txtRenteBis.Location = New System.Drawing.Point(668, 8)
         Me.txtRenteBis.Size = New System.Drawing.Size(120, 20)
         '
         'txtArRenDynProz
         '
         Me.txtArRenDynProz.Name = "txtArRenDynProz"
-        Me.txtArRenDynProz.Location = New System.Drawing.Point(260, 8)
+        Me.txtArRenDynProz.Location = New System.Drawing.Point(8, 35)
         Me.txtArRenDynProz.Size = New System.Drawing.Size(120, 20)
         '
         'txtAnrSVProzent
         '
         Me.txtAnrSVProzent.Name = "txtAnrSVProzent"
-        Me.txtAnrSVProzent.Location = New System.Drawing.Point(386, 8)
+        Me.txtAnrSVProzent.Location = New System.Drawing.Point(134, 35)
         Me.txtAnrSVProzent.Size = New System.Drawing.Size(120, 20)
         '
         'txtAnrSVJahre
         '
         Me.txtAnrSVJahre.Name = "txtAnrSVJahre"
-        Me.txtAnrSVJahre.Location = New System.Drawing.Point(466, 281)
+        Me.txtAnrSVJahre.Location = New System.Drawing.Point(672, 254)
         Me.txtAnrSVJahre.Size = New System.Drawing.Size(120, 20)
         '
         'txtPersonZinsFuss
         '
         Me.txtPersonZinsFuss.Name = "txtPersonZinsFuss"
-        Me.txtPersonZinsFuss.Location = New System.Drawing.Point(592, 281)
+        Me.txtPersonZinsFuss.Location = New System.Drawing.Point(8, 280)
         Me.txtPersonZinsFuss.Size = New System.Drawing.Size(120, 20)
         '
         'txtRenteAb
         '
         Me.txtRenteAb.Name = "txtRenteAb"
-        Me.txtRenteAb.Location = New System.Drawing.Point(512, 8)
+        Me.txtRenteAb.Location = New System.Drawing.Point(260, 35)
         Me.txtRenteAb.Size = New System.Drawing.Size(120, 20)
         '
         'txtAnzZahlungen
         '
         Me.txtAnzZahlungen.Name = "txtAnzZahlungen"
-        Me.txtAnzZahlungen.Location = New System.Drawing.Point(638, 8)
+        Me.txtAnzZahlungen.Location = New System.Drawing.Point(386, 35)
         Me.txtAnzZahlungen.Size = New System.Drawing.Size(120, 20)
         '
         'txtHrWertBeamte
         '
         Me.txtHrWertBeamte.Name = "txtHrWertBeamte"
-        Me.txtHrWertBeamte.Location = New System.Drawing.Point(764, 8)
+        Me.txtHrWertBeamte.Location = New System.Drawing.Point(512, 35)
         Me.txtHrWertBeamte.Size = New System.Drawing.Size(120, 20)
         '
         'cmbFinanzierungsBeginn
         '
         Me.cmbFinanzierungsBeginn.Name = "cmbFinanzierungsBeginn"
-        Me.cmbFinanzierungsBeginn.Location = New System.Drawing.Point(8, 34)
+        Me.cmbFinanzierungsBeginn.Location = New System.Drawing.Point(638, 35)
         Me.cmbFinanzierungsBeginn.Size = New System.Drawing.Size(150, 21)
         '
         'cmdZusageEntw
@@ -3776,7 +3775,7 @@ Partial Friend Class FrmBestand
         'pnlImpExpKopf
         '
         Me.pnlImpExpKopf.Name = "pnlImpExpKopf"
-        Me.pnlImpExpKopf.Location = New System.Drawing.Point(574, 62)
+        Me.pnlImpExpKopf.Location = New System.Drawing.Point(230, 8)
         Me.pnlImpExpKopf.Size = New System.Drawing.Size(108, 30)
         Me.pnlImpExpKopf.AutoScroll = True
         '
@@ -3784,7 +3783,7 @@ Partial Friend Class FrmBestand
         '
         Me.btnLogDatei.Name = "btnLogDatei"
         Me.btnLogDatei.Text = "Log Datei"
-        Me.btnLogDatei.Location = New System.Drawing.Point(688, 62)
+        Me.btnLogDatei.Location = New System.Drawing.Point(780, 62)
         Me.btnLogDatei.Size = New System.Drawing.Size(120, 25)
         '
         'txtLogDatei
@@ -4214,7 +4213,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblDauer.Name = "lblDauer"
         Me.lblDauer.Text = "Dauer"
-        Me.lblDauer.Location = New System.Drawing.Point(8, 281)
+        Me.lblDauer.Location = New System.Drawing.Point(260, 306)
         Me.lblDauer.Size = New System.Drawing.Size(150, 17)
         Me.lblDauer.AutoSize = False
         '
@@ -4222,7 +4221,7 @@ Partial Friend Class FrmBestand
         '
         Me.btnInfoFortsetzen.Name = "btnInfoFortsetzen"
         Me.btnInfoFortsetzen.Text = "Info Fortsetzen"
-        Me.btnInfoFortsetzen.Location = New System.Drawing.Point(164, 281)
+        Me.btnInfoFortsetzen.Location = New System.Drawing.Point(416, 306)
         Me.btnInfoFortsetzen.Size = New System.Drawing.Size(120, 25)
         '
         'lstInfo
@@ -4247,7 +4246,7 @@ Partial Friend Class FrmBestand
         '
         Me.btnInfoAbbrechen.Name = "btnInfoAbbrechen"
         Me.btnInfoAbbrechen.Text = "Info Abbrechen"
-        Me.btnInfoAbbrechen.Location = New System.Drawing.Point(8, 8)
+        Me.btnInfoAbbrechen.Location = New System.Drawing.Point(122, 8)
         Me.btnInfoAbbrechen.Size = New System.Drawing.Size(120, 25)
         '
         'tabPageKonvert
@@ -4263,7 +4262,7 @@ Partial Friend Class FrmBestand
         'pnlKonvert
         '
         Me.pnlKonvert.Name = "pnlKonvert"
-        Me.pnlKonvert.Location = New System.Drawing.Point(134, 8)
+        Me.pnlKonvert.Location = New System.Drawing.Point(8, 8)
         Me.pnlKonvert.Size = New System.Drawing.Size(108, 30)
         Me.pnlKonvert.AutoScroll = True
         '
@@ -4342,19 +4341,19 @@ Partial Friend Class FrmBestand
         '
         Me.cmdSuchenPerson.Name = "cmdSuchenPerson"
         Me.cmdSuchenPerson.Text = "Suchen Person"
-        Me.cmdSuchenPerson.Location = New System.Drawing.Point(122, 8)
+        Me.cmdSuchenPerson.Location = New System.Drawing.Point(236, 8)
         Me.cmdSuchenPerson.Size = New System.Drawing.Size(120, 25)
         '
         'cmbSuchenPerson
         '
         Me.cmbSuchenPerson.Name = "cmbSuchenPerson"
-        Me.cmbSuchenPerson.Location = New System.Drawing.Point(248, 8)
+        Me.cmbSuchenPerson.Location = New System.Drawing.Point(362, 8)
         Me.cmbSuchenPerson.Size = New System.Drawing.Size(150, 21)
         '
         'pnlSuchenMandant
         '
         Me.pnlSuchenMandant.Name = "pnlSuchenMandant"
-        Me.pnlSuchenMandant.Location = New System.Drawing.Point(404, 8)
+        Me.pnlSuchenMandant.Location = New System.Drawing.Point(122, 8)
         Me.pnlSuchenMandant.Size = New System.Drawing.Size(108, 30)
         Me.pnlSuchenMandant.AutoScroll = True
         '
@@ -4931,7 +4930,7 @@ Partial Friend Class FrmBestand
         'pnlMandantInfo
         '
         Me.pnlMandantInfo.Name = "pnlMandantInfo"
-        Me.pnlMandantInfo.Location = New System.Drawing.Point(290, 281)
+        Me.pnlMandantInfo.Location = New System.Drawing.Point(8, 255)
         Me.pnlMandantInfo.Size = New System.Drawing.Size(166, 45)
         Me.pnlMandantInfo.AutoScroll = True
         Me.pnlMandantInfo.Controls.Add(Me.lblMandantInfo)
@@ -5194,7 +5193,7 @@ Partial Friend Class FrmBestand
         '
         Me.optRgfGehaltErrechnen.Name = "optRgfGehaltErrechnen"
         Me.optRgfGehaltErrechnen.Text = "Rgf Gehalt Errechnen"
-        Me.optRgfGehaltErrechnen.Location = New System.Drawing.Point(8, 307)
+        Me.optRgfGehaltErrechnen.Location = New System.Drawing.Point(134, 280)
         Me.optRgfGehaltErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'chkImpRGBeih
@@ -5809,7 +5808,7 @@ Partial Friend Class FrmBestand
         'pnlContent
         '
         Me.pnlContent.Name = "pnlContent"
-        Me.pnlContent.Location = New System.Drawing.Point(576, 59)
+        Me.pnlContent.Location = New System.Drawing.Point(576, 1044)
         Me.pnlContent.Size = New System.Drawing.Size(108, 30)
         Me.pnlContent.AutoScroll = True
         '
@@ -5846,7 +5845,7 @@ Partial Friend Class FrmBestand
         'pnlLicence
         '
         Me.pnlLicence.Name = "pnlLicence"
-        Me.pnlLicence.Location = New System.Drawing.Point(744, 8)
+        Me.pnlLicence.Location = New System.Drawing.Point(8, 8)
         Me.pnlLicence.Size = New System.Drawing.Size(108, 30)
         Me.pnlLicence.AutoScroll = True
         '
@@ -5943,7 +5942,7 @@ Partial Friend Class FrmBestand
         'Panel5
         '
         Me.Panel5.Name = "Panel5"
-        Me.Panel5.Location = New System.Drawing.Point(8, 332)
+        Me.Panel5.Location = New System.Drawing.Point(8, 337)
         Me.Panel5.Size = New System.Drawing.Size(888, 281)
         Me.Panel5.AutoScroll = True
         Me.Panel5.Controls.Add(Me.txt_mp_Gutachten)
@@ -5962,14 +5961,14 @@ Partial Friend Class FrmBestand
         '
         Me.cmdMandantInfoAlleAnz.Name = "cmdMandantInfoAlleAnz"
         Me.cmdMandantInfoAlleAnz.Text = "Mandant Info Alle Anz"
-        Me.cmdMandantInfoAlleAnz.Location = New System.Drawing.Point(8, 619)
+        Me.cmdMandantInfoAlleAnz.Location = New System.Drawing.Point(8, 624)
         Me.cmdMandantInfoAlleAnz.Size = New System.Drawing.Size(120, 25)
         '
         'Label76
         '
         Me.Label76.Name = "Label76"
         Me.Label76.Text = ""
-        Me.Label76.Location = New System.Drawing.Point(134, 619)
+        Me.Label76.Location = New System.Drawing.Point(134, 624)
         Me.Label76.Size = New System.Drawing.Size(150, 17)
         Me.Label76.AutoSize = False
         '
@@ -6041,21 +6040,21 @@ Partial Friend Class FrmBestand
         '
         Me.btnKennwortVerwaltungCancel.Name = "btnKennwortVerwaltungCancel"
         Me.btnKennwortVerwaltungCancel.Text = "Kennwort Verwaltung Cancel"
-        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(690, 59)
+        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(690, 1044)
         Me.btnKennwortVerwaltungCancel.Size = New System.Drawing.Size(120, 25)
         '
         'btnKennwortVerwaltungOk
         '
         Me.btnKennwortVerwaltungOk.Name = "btnKennwortVerwaltungOk"
         Me.btnKennwortVerwaltungOk.Text = "Kennwort Verwaltung Ok"
-        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(8, 95)
+        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(8, 1080)
         Me.btnKennwortVerwaltungOk.Size = New System.Drawing.Size(120, 25)
         '
         'lblNeuesKennwort
         '
         Me.lblNeuesKennwort.Name = "lblNeuesKennwort"
         Me.lblNeuesKennwort.Text = "Neues Kennwort"
-        Me.lblNeuesKennwort.Location = New System.Drawing.Point(134, 95)
+        Me.lblNeuesKennwort.Location = New System.Drawing.Point(134, 1080)
         Me.lblNeuesKennwort.Size = New System.Drawing.Size(150, 17)
         Me.lblNeuesKennwort.AutoSize = False
         '
@@ -6086,14 +6085,14 @@ Partial Friend Class FrmBestand
         'pnlOptionen
         '
         Me.pnlOptionen.Name = "pnlOptionen"
-        Me.pnlOptionen.Location = New System.Drawing.Point(8, 44)
+        Me.pnlOptionen.Location = New System.Drawing.Point(692, 8)
         Me.pnlOptionen.Size = New System.Drawing.Size(108, 30)
         Me.pnlOptionen.AutoScroll = True
         '
         'Panel16
         '
         Me.Panel16.Name = "Panel16"
-        Me.Panel16.Location = New System.Drawing.Point(290, 95)
+        Me.Panel16.Location = New System.Drawing.Point(290, 1080)
         Me.Panel16.Size = New System.Drawing.Size(108, 30)
         Me.Panel16.AutoScroll = True
         '
@@ -6101,7 +6100,7 @@ Partial Friend Class FrmBestand
         '
         Me.fbAlterImportExport.Name = "fbAlterImportExport"
         Me.fbAlterImportExport.Text = "fb Alter Import Export"
-        Me.fbAlterImportExport.Location = New System.Drawing.Point(404, 95)
+        Me.fbAlterImportExport.Location = New System.Drawing.Point(404, 1080)
         Me.fbAlterImportExport.Size = New System.Drawing.Size(200, 20)
         '
         'rbNeuerImportExport
@@ -6114,7 +6113,7 @@ Partial Friend Class FrmBestand
         'Panel15
         '
         Me.Panel15.Name = "Panel15"
-        Me.Panel15.Location = New System.Drawing.Point(610, 95)
+        Me.Panel15.Location = New System.Drawing.Point(610, 1080)
         Me.Panel15.Size = New System.Drawing.Size(108, 30)
         Me.Panel15.AutoScroll = True
         '
@@ -6148,7 +6147,7 @@ Partial Friend Class FrmBestand
         'Panel14
         '
         Me.Panel14.Name = "Panel14"
-        Me.Panel14.Location = New System.Drawing.Point(8, 131)
+        Me.Panel14.Location = New System.Drawing.Point(8, 1116)
         Me.Panel14.Size = New System.Drawing.Size(422, 48)
         Me.Panel14.AutoScroll = True
         Me.Panel14.Controls.Add(Me.rbCrystalReports)
@@ -6276,7 +6275,7 @@ Partial Friend Class FrmBestand
         'flwPnl
         '
         Me.flwPnl.Name = "flwPnl"
-        Me.flwPnl.Location = New System.Drawing.Point(214, 307)
+        Me.flwPnl.Location = New System.Drawing.Point(340, 280)
         Me.flwPnl.Size = New System.Drawing.Size(108, 30)
         Me.flwPnl.AutoScroll = True
         '
@@ -6285,7 +6284,7 @@ Partial Friend Class FrmBestand
         Me.grpBezuege.Name = "grpBezuege"
         Me.grpBezuege.Text = "Bezuege"
         Me.grpBezuege.Location = New System.Drawing.Point(8, 118)
-        Me.grpBezuege.Size = New System.Drawing.Size(856, 384)
+        Me.grpBezuege.Size = New System.Drawing.Size(858, 357)
         Me.grpBezuege.Controls.Add(Me.txtBezIrWert)
         Me.grpBezuege.Controls.Add(Me.txtRgfGehaltEingabe)
         Me.grpBezuege.Controls.Add(Me.txtHrWert)
@@ -6294,14 +6293,11 @@ Partial Friend Class FrmBestand
         Me.grpBezuege.Controls.Add(Me.txtIrWert)
         Me.grpBezuege.Controls.Add(Me.txtArWert)
         Me.grpBezuege.Controls.Add(Me.cmbArWertArt)
-        Me.grpBezuege.Controls.Add(Me.cmbGeschlecht)
         Me.grpBezuege.Controls.Add(Me.txtIrhWert)
         Me.grpBezuege.Controls.Add(Me.txtArhWert)
         Me.grpBezuege.Controls.Add(Me.cmbIrhWertArt)
         Me.grpBezuege.Controls.Add(Me.cmbArhWertArt)
         Me.grpBezuege.Controls.Add(Me.txtRechnerisch)
-        Me.grpBezuege.Controls.Add(Me.txtPersonNummer)
-        Me.grpBezuege.Controls.Add(Me.txtPersonName)
         Me.grpBezuege.Controls.Add(Me.txtDatumAbgang)
         Me.grpBezuege.Controls.Add(Me.txtEndeAmtszeit)
         Me.grpBezuege.Controls.Add(Me.lblEndeAmtszeit)
@@ -6329,47 +6325,47 @@ Partial Friend Class FrmBestand
         '
         Me.cmbBezStgWertArt.Name = "cmbBezStgWertArt"
         Me.cmbBezStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbBezStgWertArt.Location = New System.Drawing.Point(328, 307)
+        Me.cmbBezStgWertArt.Location = New System.Drawing.Point(454, 280)
         Me.cmbBezStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'chkBezStgJN
         '
         Me.chkBezStgJN.Name = "chkBezStgJN"
         Me.chkBezStgJN.Text = "Bez Stg JN"
-        Me.chkBezStgJN.Location = New System.Drawing.Point(484, 307)
+        Me.chkBezStgJN.Location = New System.Drawing.Point(610, 280)
         Me.chkBezStgJN.Size = New System.Drawing.Size(200, 20)
         '
         'txtBezStgWert
         '
         Me.txtBezStgWert.Name = "txtBezStgWert"
-        Me.txtBezStgWert.Location = New System.Drawing.Point(690, 307)
+        Me.txtBezStgWert.Location = New System.Drawing.Point(8, 316)
         Me.txtBezStgWert.Size = New System.Drawing.Size(120, 20)
         '
         'txtBezHrWert
         '
         Me.txtBezHrWert.Name = "txtBezHrWert"
-        Me.txtBezHrWert.Location = New System.Drawing.Point(8, 343)
+        Me.txtBezHrWert.Location = New System.Drawing.Point(134, 316)
         Me.txtBezHrWert.Size = New System.Drawing.Size(120, 20)
         '
         'cmbBezHrWertArt
         '
         Me.cmbBezHrWertArt.Name = "cmbBezHrWertArt"
         Me.cmbBezHrWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbBezHrWertArt.Location = New System.Drawing.Point(134, 343)
+        Me.cmbBezHrWertArt.Location = New System.Drawing.Point(260, 316)
         Me.cmbBezHrWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'chkBezHrJN
         '
         Me.chkBezHrJN.Name = "chkBezHrJN"
         Me.chkBezHrJN.Text = "Bez Hr JN"
-        Me.chkBezHrJN.Location = New System.Drawing.Point(290, 343)
+        Me.chkBezHrJN.Location = New System.Drawing.Point(416, 316)
         Me.chkBezHrJN.Size = New System.Drawing.Size(200, 20)
         '
         'lblBezWertEUR
         '
         Me.lblBezWertEUR.Name = "lblBezWertEUR"
         Me.lblBezWertEUR.Text = "Bez Wert EUR"
-        Me.lblBezWertEUR.Location = New System.Drawing.Point(8, 508)
+        Me.lblBezWertEUR.Location = New System.Drawing.Point(8, 481)
         Me.lblBezWertEUR.Size = New System.Drawing.Size(150, 17)
         Me.lblBezWertEUR.AutoSize = False
         '
@@ -6377,28 +6373,28 @@ Partial Friend Class FrmBestand
         '
         Me.chkBezIrJN.Name = "chkBezIrJN"
         Me.chkBezIrJN.Text = "Bez Ir JN"
-        Me.chkBezIrJN.Location = New System.Drawing.Point(164, 508)
+        Me.chkBezIrJN.Location = New System.Drawing.Point(164, 481)
         Me.chkBezIrJN.Size = New System.Drawing.Size(200, 20)
         '
         'lblBezArWertEUR
         '
         Me.lblBezArWertEUR.Name = "lblBezArWertEUR"
         Me.lblBezArWertEUR.Text = "Bez Ar Wert EUR"
-        Me.lblBezArWertEUR.Location = New System.Drawing.Point(370, 508)
+        Me.lblBezArWertEUR.Location = New System.Drawing.Point(370, 481)
         Me.lblBezArWertEUR.Size = New System.Drawing.Size(150, 17)
         Me.lblBezArWertEUR.AutoSize = False
         '
         'txtBezArWert
         '
         Me.txtBezArWert.Name = "txtBezArWert"
-        Me.txtBezArWert.Location = New System.Drawing.Point(526, 508)
+        Me.txtBezArWert.Location = New System.Drawing.Point(526, 481)
         Me.txtBezArWert.Size = New System.Drawing.Size(120, 20)
         '
         'chkBezRenteAb
         '
         Me.chkBezRenteAb.Name = "chkBezRenteAb"
         Me.chkBezRenteAb.Text = "Bez Rente Ab"
-        Me.chkBezRenteAb.Location = New System.Drawing.Point(652, 508)
+        Me.chkBezRenteAb.Location = New System.Drawing.Point(652, 481)
         Me.chkBezRenteAb.Size = New System.Drawing.Size(200, 20)
         '
         'grpBezuegeBeamte
@@ -6406,7 +6402,7 @@ Partial Friend Class FrmBestand
         Me.grpBezuegeBeamte.Name = "grpBezuegeBeamte"
         Me.grpBezuegeBeamte.Text = "Bezuege Beamte"
         Me.grpBezuegeBeamte.Location = New System.Drawing.Point(8, 8)
-        Me.grpBezuegeBeamte.Size = New System.Drawing.Size(872, 548)
+        Me.grpBezuegeBeamte.Size = New System.Drawing.Size(874, 521)
         Me.grpBezuegeBeamte.Controls.Add(Me.cmbStgWertArt)
         Me.grpBezuegeBeamte.Controls.Add(Me.txtStgWert)
         Me.grpBezuegeBeamte.Controls.Add(Me.btnSterbeGeld)
@@ -6433,7 +6429,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblRechnerisch.Name = "lblRechnerisch"
         Me.lblRechnerisch.Text = "Rechnerisch"
-        Me.lblRechnerisch.Location = New System.Drawing.Point(8, 562)
+        Me.lblRechnerisch.Location = New System.Drawing.Point(8, 535)
         Me.lblRechnerisch.Size = New System.Drawing.Size(150, 17)
         Me.lblRechnerisch.AutoSize = False
         '
@@ -6441,7 +6437,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblZulage.Name = "lblZulage"
         Me.lblZulage.Text = "Zulage"
-        Me.lblZulage.Location = New System.Drawing.Point(164, 562)
+        Me.lblZulage.Location = New System.Drawing.Point(164, 535)
         Me.lblZulage.Size = New System.Drawing.Size(150, 17)
         Me.lblZulage.AutoSize = False
         '
@@ -6449,7 +6445,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblFamilienZuschlag.Name = "lblFamilienZuschlag"
         Me.lblFamilienZuschlag.Text = "Familien Zuschlag"
-        Me.lblFamilienZuschlag.Location = New System.Drawing.Point(320, 562)
+        Me.lblFamilienZuschlag.Location = New System.Drawing.Point(320, 535)
         Me.lblFamilienZuschlag.Size = New System.Drawing.Size(150, 17)
         Me.lblFamilienZuschlag.AutoSize = False
         '
@@ -6457,7 +6453,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBesoldungsGruppe.Name = "lblBesoldungsGruppe"
         Me.lblBesoldungsGruppe.Text = "Besoldungs Gruppe"
-        Me.lblBesoldungsGruppe.Location = New System.Drawing.Point(476, 562)
+        Me.lblBesoldungsGruppe.Location = New System.Drawing.Point(476, 535)
         Me.lblBesoldungsGruppe.Size = New System.Drawing.Size(150, 17)
         Me.lblBesoldungsGruppe.AutoSize = False
         '
@@ -6465,7 +6461,7 @@ Partial Friend Class FrmBestand
         '
         Me.optRgfGehaltNichtErrechnen.Name = "optRgfGehaltNichtErrechnen"
         Me.optRgfGehaltNichtErrechnen.Text = "Rgf Gehalt Nicht Errechnen"
-        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(436, 131)
+        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(436, 1116)
         Me.optRgfGehaltNichtErrechnen.Size = New System.Drawing.Size(200, 20)
         '
         'grpVersorgungsLeistungen
@@ -6473,7 +6469,7 @@ Partial Friend Class FrmBestand
         Me.grpVersorgungsLeistungen.Name = "grpVersorgungsLeistungen"
         Me.grpVersorgungsLeistungen.Text = "Versorgungs Leistungen"
         Me.grpVersorgungsLeistungen.Location = New System.Drawing.Point(8, 34)
-        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(888, 655)
+        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(890, 628)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.grpBezuegeBeamte)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblRechnerisch)
         Me.grpVersorgungsLeistungen.Controls.Add(Me.lblZulage)
@@ -6497,28 +6493,28 @@ Partial Friend Class FrmBestand
         '
         Me.btnHinterbliebenenRente.Name = "btnHinterbliebenenRente"
         Me.btnHinterbliebenenRente.Text = "Hinterbliebenen Rente"
-        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 695)
+        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 668)
         Me.btnHinterbliebenenRente.Size = New System.Drawing.Size(120, 25)
         '
         'btnInvalidenRente
         '
         Me.btnInvalidenRente.Name = "btnInvalidenRente"
         Me.btnInvalidenRente.Text = "Invaliden Rente"
-        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 695)
+        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 668)
         Me.btnInvalidenRente.Size = New System.Drawing.Size(120, 25)
         '
         'chkNurAktiver
         '
         Me.chkNurAktiver.Name = "chkNurAktiver"
         Me.chkNurAktiver.Text = "Nur Aktiver"
-        Me.chkNurAktiver.Location = New System.Drawing.Point(642, 131)
+        Me.chkNurAktiver.Location = New System.Drawing.Point(642, 1116)
         Me.chkNurAktiver.Size = New System.Drawing.Size(200, 20)
         '
         'grpErgebnis
         '
         Me.grpErgebnis.Name = "grpErgebnis"
         Me.grpErgebnis.Text = "Ergebnis"
-        Me.grpErgebnis.Location = New System.Drawing.Point(8, 185)
+        Me.grpErgebnis.Location = New System.Drawing.Point(8, 1170)
         Me.grpErgebnis.Size = New System.Drawing.Size(840, 95)
         Me.grpErgebnis.Controls.Add(Me.lblStatus)
         Me.grpErgebnis.Controls.Add(Me.cmbJubiAllgemein)
@@ -6537,7 +6533,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblErgebnisDatum.Name = "lblErgebnisDatum"
         Me.lblErgebnisDatum.Text = "Ergebnis Datum"
-        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 286)
+        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 1271)
         Me.lblErgebnisDatum.Size = New System.Drawing.Size(150, 17)
         Me.lblErgebnisDatum.AutoSize = False
         '
@@ -6705,28 +6701,28 @@ Partial Friend Class FrmBestand
         'Panel10
         '
         Me.Panel10.Name = "Panel10"
-        Me.Panel10.Location = New System.Drawing.Point(164, 286)
+        Me.Panel10.Location = New System.Drawing.Point(164, 1271)
         Me.Panel10.Size = New System.Drawing.Size(108, 30)
         Me.Panel10.AutoScroll = True
         '
         'Panel11
         '
         Me.Panel11.Name = "Panel11"
-        Me.Panel11.Location = New System.Drawing.Point(278, 286)
+        Me.Panel11.Location = New System.Drawing.Point(278, 1271)
         Me.Panel11.Size = New System.Drawing.Size(108, 30)
         Me.Panel11.AutoScroll = True
         '
         'Panel17
         '
         Me.Panel17.Name = "Panel17"
-        Me.Panel17.Location = New System.Drawing.Point(392, 286)
+        Me.Panel17.Location = New System.Drawing.Point(392, 1271)
         Me.Panel17.Size = New System.Drawing.Size(108, 30)
         Me.Panel17.AutoScroll = True
         '
         'Panel19
         '
         Me.Panel19.Name = "Panel19"
-        Me.Panel19.Location = New System.Drawing.Point(506, 286)
+        Me.Panel19.Location = New System.Drawing.Point(506, 1271)
         Me.Panel19.Size = New System.Drawing.Size(108, 30)
         Me.Panel19.AutoScroll = True
         '
@@ -6743,7 +6739,7 @@ Partial Friend Class FrmBestand
         'Panel1
         '
         Me.Panel1.Name = "Panel1"
-        Me.Panel1.Location = New System.Drawing.Point(8, 322)
+        Me.Panel1.Location = New System.Drawing.Point(8, 1307)
         Me.Panel1.Size = New System.Drawing.Size(900, 543)
         Me.Panel1.AutoScroll = True
         Me.Panel1.Controls.Add(Me.Panel2)
@@ -6752,9 +6748,13 @@ Partial Friend Class FrmBestand
         '
         Me.grpPersonenDaten.Name = "grpPersonenDaten"
         Me.grpPersonenDaten.Text = "Personen Daten"
-        Me.grpPersonenDaten.Location = New System.Drawing.Point(8, 871)
-        Me.grpPersonenDaten.Size = New System.Drawing.Size(900, 982)
+        Me.grpPersonenDaten.Location = New System.Drawing.Point(8, 8)
+        Me.grpPersonenDaten.Size = New System.Drawing.Size(900, 979)
         Me.grpPersonenDaten.Controls.Add(Me.txtBezRenteAb)
+        Me.grpPersonenDaten.Controls.Add(Me.txtGebDat)
+        Me.grpPersonenDaten.Controls.Add(Me.cmbGeschlecht)
+        Me.grpPersonenDaten.Controls.Add(Me.txtPersonNummer)
+        Me.grpPersonenDaten.Controls.Add(Me.txtPersonName)
         Me.grpPersonenDaten.Controls.Add(Me.txtRenteBis)
         Me.grpPersonenDaten.Controls.Add(Me.txtArRenDynProz)
         Me.grpPersonenDaten.Controls.Add(Me.txtAnrSVProzent)
@@ -6762,6 +6762,7 @@ Partial Friend Class FrmBestand
         Me.grpPersonenDaten.Controls.Add(Me.txtAnzZahlungen)
         Me.grpPersonenDaten.Controls.Add(Me.txtHrWertBeamte)
         Me.grpPersonenDaten.Controls.Add(Me.cmbFinanzierungsBeginn)
+        Me.grpPersonenDaten.Controls.Add(Me.lblGeschlecht)
         Me.grpPersonenDaten.Controls.Add(Me.grpDynVektoren)
         Me.grpPersonenDaten.Controls.Add(Me.txtTWFolgejahr)
         Me.grpPersonenDaten.Controls.Add(Me.txtTWUbergang)
@@ -6780,7 +6781,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblGeschlecht.Name = "lblGeschlecht"
         Me.lblGeschlecht.Text = "Geschlecht"
-        Me.lblGeschlecht.Location = New System.Drawing.Point(260, 39)
+        Me.lblGeschlecht.Location = New System.Drawing.Point(8, 62)
         Me.lblGeschlecht.Size = New System.Drawing.Size(150, 17)
         Me.lblGeschlecht.AutoSize = False
         '
@@ -6832,9 +6833,8 @@ Partial Friend Class FrmBestand
         '
         Me.grpDynVektoren.Name = "grpDynVektoren"
         Me.grpDynVektoren.Text = "Dyn Vektoren"
-        Me.grpDynVektoren.Location = New System.Drawing.Point(8, 61)
-        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 875)
-        Me.grpDynVektoren.Controls.Add(Me.txtGebDat)
+        Me.grpDynVektoren.Location = New System.Drawing.Point(8, 85)
+        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 848)
         Me.grpDynVektoren.Controls.Add(Me.txtDatumErstZugang)
         Me.grpDynVektoren.Controls.Add(Me.grpVersorgungsLeistungen)
         Me.grpDynVektoren.Controls.Add(Me.btnHinterbliebenenRente)
@@ -6844,7 +6844,7 @@ Partial Friend Class FrmBestand
         'grdVektoren
         '
         Me.grdVektoren.Name = "grdVektoren"
-        Me.grdVektoren.Location = New System.Drawing.Point(260, 695)
+        Me.grdVektoren.Location = New System.Drawing.Point(260, 668)
         Me.grdVektoren.Size = New System.Drawing.Size(560, 160)
         Me.grdVektoren.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn8, Me.cJubiUrlaubstage, Me.DataGridViewTextBoxColumn9, Me.DataGridViewTextBoxColumn10, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4, Me.cJubiJahr, Me.cUrlaubstage, Me.cJubiBetrag, Me.cJubiZins})
         '
@@ -6862,7 +6862,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label203.Name = "Label203"
         Me.Label203.Text = ""
-        Me.Label203.Location = New System.Drawing.Point(8, 1859)
+        Me.Label203.Location = New System.Drawing.Point(8, 1856)
         Me.Label203.Size = New System.Drawing.Size(150, 17)
         Me.Label203.AutoSize = False
         '
@@ -6870,7 +6870,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label73.Name = "Label73"
         Me.Label73.Text = ""
-        Me.Label73.Location = New System.Drawing.Point(164, 1859)
+        Me.Label73.Location = New System.Drawing.Point(164, 1856)
         Me.Label73.Size = New System.Drawing.Size(150, 17)
         Me.Label73.AutoSize = False
         '
@@ -6976,13 +6976,13 @@ Partial Friend Class FrmBestand
         'txtBeihilfePBetrag
         '
         Me.txtBeihilfePBetrag.Name = "txtBeihilfePBetrag"
-        Me.txtBeihilfePBetrag.Location = New System.Drawing.Point(632, 562)
+        Me.txtBeihilfePBetrag.Location = New System.Drawing.Point(632, 535)
         Me.txtBeihilfePBetrag.Size = New System.Drawing.Size(120, 20)
         '
         'txtBeihilfeVBetrag
         '
         Me.txtBeihilfeVBetrag.Name = "txtBeihilfeVBetrag"
-        Me.txtBeihilfeVBetrag.Location = New System.Drawing.Point(758, 562)
+        Me.txtBeihilfeVBetrag.Location = New System.Drawing.Point(758, 535)
         Me.txtBeihilfeVBetrag.Size = New System.Drawing.Size(120, 20)
         '
         'tabATZ
@@ -7134,26 +7134,26 @@ Partial Friend Class FrmBestand
         'txtTWFolgejahr
         '
         Me.txtTWFolgejahr.Name = "txtTWFolgejahr"
-        Me.txtTWFolgejahr.Location = New System.Drawing.Point(8, 942)
+        Me.txtTWFolgejahr.Location = New System.Drawing.Point(8, 939)
         Me.txtTWFolgejahr.Size = New System.Drawing.Size(120, 20)
         '
         'txtTWUbergang
         '
         Me.txtTWUbergang.Name = "txtTWUbergang"
-        Me.txtTWUbergang.Location = New System.Drawing.Point(134, 942)
+        Me.txtTWUbergang.Location = New System.Drawing.Point(134, 939)
         Me.txtTWUbergang.Size = New System.Drawing.Size(120, 20)
         '
         'txtUbergangsJahr
         '
         Me.txtUbergangsJahr.Name = "txtUbergangsJahr"
-        Me.txtUbergangsJahr.Location = New System.Drawing.Point(260, 942)
+        Me.txtUbergangsJahr.Location = New System.Drawing.Point(260, 939)
         Me.txtUbergangsJahr.Size = New System.Drawing.Size(120, 20)
         '
         'Label177
         '
         Me.Label177.Name = "Label177"
         Me.Label177.Text = ""
-        Me.Label177.Location = New System.Drawing.Point(386, 942)
+        Me.Label177.Location = New System.Drawing.Point(386, 939)
         Me.Label177.Size = New System.Drawing.Size(150, 17)
         Me.Label177.AutoSize = False
         '
@@ -7161,7 +7161,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label165.Name = "Label165"
         Me.Label165.Text = ""
-        Me.Label165.Location = New System.Drawing.Point(542, 942)
+        Me.Label165.Location = New System.Drawing.Point(542, 939)
         Me.Label165.Size = New System.Drawing.Size(150, 17)
         Me.Label165.AutoSize = False
         '
@@ -7169,7 +7169,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label142.Name = "Label142"
         Me.Label142.Text = ""
-        Me.Label142.Location = New System.Drawing.Point(698, 942)
+        Me.Label142.Location = New System.Drawing.Point(698, 939)
         Me.Label142.Size = New System.Drawing.Size(150, 17)
         Me.Label142.AutoSize = False
         '
@@ -7182,19 +7182,19 @@ Partial Friend Class FrmBestand
         'txtVDWUnverfallbar
         '
         Me.txtVDWUnverfallbar.Name = "txtVDWUnverfallbar"
-        Me.txtVDWUnverfallbar.Location = New System.Drawing.Point(8, 588)
+        Me.txtVDWUnverfallbar.Location = New System.Drawing.Point(8, 561)
         Me.txtVDWUnverfallbar.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWWRente
         '
         Me.txtVDWWRente.Name = "txtVDWWRente"
-        Me.txtVDWWRente.Location = New System.Drawing.Point(134, 588)
+        Me.txtVDWWRente.Location = New System.Drawing.Point(134, 561)
         Me.txtVDWWRente.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWWZinsaufwand
         '
         Me.txtVDWWZinsaufwand.Name = "txtVDWWZinsaufwand"
-        Me.txtVDWWZinsaufwand.Location = New System.Drawing.Point(260, 588)
+        Me.txtVDWWZinsaufwand.Location = New System.Drawing.Point(260, 561)
         Me.txtVDWWZinsaufwand.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWNach2
@@ -7206,13 +7206,13 @@ Partial Friend Class FrmBestand
         'txtVDWDatVO
         '
         Me.txtVDWDatVO.Name = "txtVDWDatVO"
-        Me.txtVDWDatVO.Location = New System.Drawing.Point(386, 588)
+        Me.txtVDWDatVO.Location = New System.Drawing.Point(386, 561)
         Me.txtVDWDatVO.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWDatBeginnRente
         '
         Me.txtVDWDatBeginnRente.Name = "txtVDWDatBeginnRente"
-        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(512, 588)
+        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(512, 561)
         Me.txtVDWDatBeginnRente.Size = New System.Drawing.Size(120, 20)
         '
         'txtVDWNach3
@@ -7375,7 +7375,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblHrWertBeamte.Name = "lblHrWertBeamte"
         Me.lblHrWertBeamte.Text = "Hr Wert Beamte"
-        Me.lblHrWertBeamte.Location = New System.Drawing.Point(638, 588)
+        Me.lblHrWertBeamte.Location = New System.Drawing.Point(638, 561)
         Me.lblHrWertBeamte.Size = New System.Drawing.Size(150, 17)
         Me.lblHrWertBeamte.AutoSize = False
         '
@@ -7506,28 +7506,28 @@ Partial Friend Class FrmBestand
         'Panel18
         '
         Me.Panel18.Name = "Panel18"
-        Me.Panel18.Location = New System.Drawing.Point(320, 1859)
+        Me.Panel18.Location = New System.Drawing.Point(320, 1856)
         Me.Panel18.Size = New System.Drawing.Size(108, 30)
         Me.Panel18.AutoScroll = True
         '
         'Panel21
         '
         Me.Panel21.Name = "Panel21"
-        Me.Panel21.Location = New System.Drawing.Point(434, 1859)
+        Me.Panel21.Location = New System.Drawing.Point(434, 1856)
         Me.Panel21.Size = New System.Drawing.Size(108, 30)
         Me.Panel21.AutoScroll = True
         '
         'Panel22
         '
         Me.Panel22.Name = "Panel22"
-        Me.Panel22.Location = New System.Drawing.Point(548, 1859)
+        Me.Panel22.Location = New System.Drawing.Point(548, 1856)
         Me.Panel22.Size = New System.Drawing.Size(108, 30)
         Me.Panel22.AutoScroll = True
         '
         'Panel23
         '
         Me.Panel23.Name = "Panel23"
-        Me.Panel23.Location = New System.Drawing.Point(662, 1859)
+        Me.Panel23.Location = New System.Drawing.Point(662, 1856)
         Me.Panel23.Size = New System.Drawing.Size(108, 30)
         Me.Panel23.AutoScroll = True
         '
@@ -7535,7 +7535,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label208.Name = "Label208"
         Me.Label208.Text = ""
-        Me.Label208.Location = New System.Drawing.Point(8, 1895)
+        Me.Label208.Location = New System.Drawing.Point(8, 1892)
         Me.Label208.Size = New System.Drawing.Size(150, 17)
         Me.Label208.AutoSize = False
         '
@@ -7543,7 +7543,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBezArWert.Name = "lblBezArWert"
         Me.lblBezArWert.Text = "Bez Ar Wert"
-        Me.lblBezArWert.Location = New System.Drawing.Point(8, 614)
+        Me.lblBezArWert.Location = New System.Drawing.Point(8, 587)
         Me.lblBezArWert.Size = New System.Drawing.Size(150, 17)
         Me.lblBezArWert.AutoSize = False
         '
@@ -7551,7 +7551,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label136.Name = "Label136"
         Me.Label136.Text = ""
-        Me.Label136.Location = New System.Drawing.Point(164, 614)
+        Me.Label136.Location = New System.Drawing.Point(164, 587)
         Me.Label136.Size = New System.Drawing.Size(150, 17)
         Me.Label136.AutoSize = False
         '
@@ -7682,7 +7682,7 @@ Partial Friend Class FrmBestand
         'pnlAuto
         '
         Me.pnlAuto.Name = "pnlAuto"
-        Me.pnlAuto.Location = New System.Drawing.Point(8, 1918)
+        Me.pnlAuto.Location = New System.Drawing.Point(8, 1915)
         Me.pnlAuto.Size = New System.Drawing.Size(860, 49)
         Me.pnlAuto.AutoScroll = True
         Me.pnlAuto.Controls.Add(Me.chkEinstellungenUpdatesOnStart)
@@ -7695,7 +7695,7 @@ Partial Friend Class FrmBestand
         '
         Me.Label209.Name = "Label209"
         Me.Label209.Text = ""
-        Me.Label209.Location = New System.Drawing.Point(8, 1973)
+        Me.Label209.Location = New System.Drawing.Point(8, 1970)
         Me.Label209.Size = New System.Drawing.Size(150, 17)
         Me.Label209.AutoSize = False
         '
@@ -8270,21 +8270,21 @@ Partial Friend Class FrmBestand
         '
         Me.cmbIrStgWertArt.Name = "cmbIrStgWertArt"
         Me.cmbIrStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(320, 614)
+        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(320, 587)
         Me.cmbIrStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'cmbArStgWertArt
         '
         Me.cmbArStgWertArt.Name = "cmbArStgWertArt"
         Me.cmbArStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbArStgWertArt.Location = New System.Drawing.Point(476, 614)
+        Me.cmbArStgWertArt.Location = New System.Drawing.Point(476, 587)
         Me.cmbArStgWertArt.Size = New System.Drawing.Size(150, 21)
         '
         'labatzswitch
         '
         Me.labatzswitch.Name = "labatzswitch"
         Me.labatzswitch.Text = "labatzswitch"
-        Me.labatzswitch.Location = New System.Drawing.Point(632, 614)
+        Me.labatzswitch.Location = New System.Drawing.Point(632, 587)
         Me.labatzswitch.Size = New System.Drawing.Size(150, 17)
         Me.labatzswitch.AutoSize = False
         '
