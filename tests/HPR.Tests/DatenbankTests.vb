@@ -10,12 +10,17 @@ Public Class DatenbankTests
 
     Private ReadOnly ordner As String = Path.Combine(Path.GetTempPath(), "hpr6db_" & Guid.NewGuid.ToString("N"))
 
-    Public Sub New()
-        Dim daten As String = AppContext.BaseDirectory
-        Do Until File.Exists(Path.Combine(daten, "HPR6.sln"))
-            daten = Path.GetDirectoryName(daten.TrimEnd(Path.DirectorySeparatorChar))
+    ''' <summary>Der Ausgabeordner von HPR6 (HPR6.exe und Daten) in diesem Arbeitsbaum.</summary>
+    Friend Shared Function hpr6Ausgabe() As String
+        Dim ordner As String = AppContext.BaseDirectory
+        Do Until File.Exists(Path.Combine(ordner, "HPR6.sln"))
+            ordner = Path.GetDirectoryName(ordner.TrimEnd(Path.DirectorySeparatorChar))
         Loop
-        daten = Path.Combine(daten, "003_HPR6", "src", "bin", "Debug", "Daten")
+        Return Path.Combine(ordner, "003_HPR6", "src", "bin", "Debug")
+    End Function
+
+    Public Sub New()
+        Dim daten As String = Path.Combine(hpr6Ausgabe(), "Daten")
         Directory.CreateDirectory(ordner)
         For Each datei As String In Directory.GetFiles(daten)
             File.Copy(datei, Path.Combine(ordner, Path.GetFileName(datei)))

@@ -10,11 +10,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub Start_zeigt_Mandanten_und_Personen_des_Beispielbestands()
-        Dim ausgabe As String = AppContext.BaseDirectory
-        Do Until File.Exists(Path.Combine(ausgabe, "HPR6.sln"))
-            ausgabe = Path.GetDirectoryName(ausgabe.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        ausgabe = Path.Combine(ausgabe, "003_HPR6", "src", "bin", "Debug")
+        Dim ausgabe As String = DatenbankTests.hpr6Ausgabe()
         ' Der Programmdatenordner wird beim ersten Start aus dem Ausgabeordner angelegt; ein Rest früherer Läufe fällt weg.
         Dim programmDaten As String = Path.Combine(New DirectoryInfo(FileIO.SpecialDirectories.AllUsersApplicationData).Parent.FullName, "6.5")
         If Directory.Exists(programmDaten) Then Directory.Delete(programmDaten, True)
