@@ -39,8 +39,10 @@ Partial Public Module ReportVerwaltung
             newCache.Append(rE.SerializeData).Append(vbLf)
          End If
       Next
-      My.Settings.ReportsCache = newCache.ToString
-      My.Settings.Save()
+      If newCache.ToString <> My.Settings.ReportsCache Then
+         My.Settings.ReportsCache = newCache.ToString
+         My.Settings.Save()
+      End If
       Return retVal
    End Function
 
