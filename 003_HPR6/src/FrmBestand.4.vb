@@ -158,11 +158,11 @@ Partial Friend Class FrmBestand
                 initCounter = 5
                 f = New FrmHprInfo
                 initCounter = 6
-                ' A demo licence shows the info on its own thread. Otherwise the info window f is
+                ' A demo licence shows the info with its close button and leaves it open (on this
+                ' thread: Mono's X11 driver hangs with a second UI thread). Otherwise the info window f is
                 ' shown without a cancel button and is closed again further down.
                 If isDemoLizenz Then
-                    Dim thread As New System.Threading.Thread(AddressOf frmBestandFunc.showHPRInfo)
-                    thread.Start()
+                    frmBestandFunc.showHPRInfo()
                 Else
                     f.btnAbbrechen.Visible = False
                     f.Show()

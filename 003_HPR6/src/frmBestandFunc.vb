@@ -1555,7 +1555,7 @@ Err_Behandlung_temporaerDel:
         infoForm.TopMost = True
         infoForm.TopLevel = True
         infoForm.btnAbbrechen.Visible = True
-        Call infoForm.ShowDialog()
+        Call infoForm.Show()
     End Sub
 
     Friend Sub showAuswertung()
