@@ -314,12 +314,12 @@ Partial Friend Class FrmBestand
         End Try
         Return True
     End Function
-    Private Sub mnuMandantSpalten_DropDownItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub mnuMandantSpalten_DropDownItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ctxMandantSpalten.DropDownItemClicked
         toggleColumnVisibility(lstMandanten, sender, e)
         ' Columns are rebuilt after the toggle so the list reflects the changed setting.
         buildLstViewColumns(lstMandanten)
     End Sub
-    Private Sub mnuPersonSpalten_DropDownItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub mnuPersonSpalten_DropDownItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ctxPersonSpalten.DropDownItemClicked
         toggleColumnVisibility(lstPersonen, sender, e)
         ' Columns are rebuilt after the toggle so the list reflects the changed setting.
         buildLstViewColumns(lstPersonen)

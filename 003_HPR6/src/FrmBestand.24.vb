@@ -401,7 +401,7 @@ Partial Friend Class FrmBestand
         hideVariante()
 
     End Sub
-    Private Sub grdKuerzungsFaktor_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub grdKuerzungsFaktor_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdKuerzungsFaktor.CellEndEdit
 
         Dim res As Double
         Dim jahrWert As Integer

@@ -440,7 +440,7 @@ Partial Class FrmBestand
         alllowTabControlDeselect = False
 
     End Sub
-    Private Sub mnuElAkte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuElAkte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMandantEAkte.Click
 
         If Not (Me.lstMandanten.SelectedItems.Count() = 1) Then Exit Sub
         ' Opens the archive tab only when a numeric client id is present.

@@ -306,7 +306,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub txtRgBerech_STG_Validating(ByVal eventSender As Object, ByVal eventArgs As CancelEventArgs)
+    Private Sub txtRgBerech_STG_Validating(ByVal eventSender As Object, ByVal eventArgs As CancelEventArgs) Handles txtRgBerech_STG.Validating
         ' While doNothing is set, the field is not checked at all.
         If doNothing Then Exit Sub
         Try
@@ -325,7 +325,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub txtKuerzfaktor_Validating(ByVal eventSender As Object, ByVal eventArgs As CancelEventArgs)
+    Private Sub txtKuerzfaktor_Validating(ByVal eventSender As Object, ByVal eventArgs As CancelEventArgs) Handles txtKuerzfaktor.Validating
         Dim txtSender As TextBox = CType(eventSender, TextBox)
         txtSender.Text = Trim(txtSender.Text)
 
@@ -336,7 +336,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub optKuerzNichtErrechnen_Validating(ByVal eventSender As Object, ByVal eventArgs As CancelEventArgs)
+    Private Sub optKuerzNichtErrechnen_Validating(ByVal eventSender As Object, ByVal eventArgs As CancelEventArgs) Handles optKuerzNichtErrechnen.Validating
 
         If txtRechnerisch.TextLength > 0 Then
             updateBeamtenVektorOnScreen()
@@ -560,7 +560,7 @@ Partial Friend Class FrmBestand
     ''' A value type of "%" disables the detail button; any other unit enables it. The same rule
     ''' holds for the four handlers below.
     ''' </summary>
-    Private Sub cmbArhWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbArhWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbArhWertArt.SelectedIndexChanged
 
         If cmbArhWertArt.Text = "%" Then
             btnAltersHinterBliebenenRente.Enabled = False
@@ -570,7 +570,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub cmbHrWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbHrWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbHrWertArt.SelectedIndexChanged
 
         If cmbHrWertArt.Text = "%" Then
             btnHinterbliebenenRente.Enabled = False
@@ -580,7 +580,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub cmbIrhWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbIrhWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbIrhWertArt.SelectedIndexChanged
 
         If cmbIrhWertArt.Text = "%" Then
             btnInvalidenHinterbliebenenRente.Enabled = False
@@ -590,7 +590,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub cmbIrWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbIrWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbIrWertArt.SelectedIndexChanged
 
         If cmbIrWertArt.Text = "%" Then
             btnInvalidenRente.Enabled = False
@@ -600,7 +600,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub cmbStgWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbStgWertArt_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbStgWertArt.SelectedIndexChanged
 
         If cmbStgWertArt.Text = "%" Then
             btnSterbeGeld.Enabled = False

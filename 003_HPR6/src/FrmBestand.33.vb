@@ -170,7 +170,7 @@ Partial Friend Class FrmBestand
         listenDruck("Mandant", buildCustom())
     End Sub
 
-    Private Sub mnuBestandDruckenToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub mnuBestandDruckenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mnuBestandDrucken.Click
         Dim Ergebnis As MsgBoxResult
         If tabControl1.SelectedTab.Name = tabPerson.Name Then
             Ergebnis = askPersonSavingOrCancel()

@@ -293,7 +293,7 @@ Partial Friend Class FrmBestand
     ''' Swallows every typed character, including backspace. The Delete key raises no KeyPress, so
     ''' it still removes text.
     ''' </summary>
-    Private Sub mandantNoKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub mandantNoKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_mp_MandantId.KeyPress
         e.Handled = True
     End Sub
 
@@ -331,13 +331,13 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub mandantNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub mandantNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMandantWaisenEA.KeyPress, txt_mp_Gutachten.KeyPress
         If ("1234567890" & vbBack & ChrW(22) & ChrW(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
 
-    Private Sub mandantDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub mandantDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMandantZinsVers.KeyPress, txtMandantZinsBH.KeyPress, txtMandantZinsATZ.KeyPress, txtMandantAnrechGesRenteProz.KeyPress, txtMandantAnzRen.KeyPress, txtMandantHRWert.KeyPress
         If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
@@ -369,7 +369,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub PersonDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub PersonDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtArWert.KeyPress, txtArhWert.KeyPress, txtIrWert.KeyPress, txtIrhWert.KeyPress, txtHrWert.KeyPress, txtStgWert.KeyPress, txtVwWert.KeyPress, txtArStg.KeyPress, txtIrStg.KeyPress, txtBezArWert.KeyPress, txtBezHrWert.KeyPress, txtBezStgWert.KeyPress, txtRgfGehaltEingabe.KeyPress, txtHrWertBeamte.KeyPress
         If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
@@ -384,13 +384,13 @@ Partial Friend Class FrmBestand
     ''' <summary>
     ''' Despite its name, this accepts comma and dot, with no limit on either.
     ''' </summary>
-    Private Sub PersonNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub PersonNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRenteBis.KeyPress, txtAnrSVJahre.KeyPress
         If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
 
-    Private Sub PersonDecimalKeyx_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub PersonDecimalKeyx_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBeteiligungsfaktor.KeyPress, txtArRenDynProz.KeyPress, txtAnrSVProzent.KeyPress, txtAnzZahlungen.KeyPress, txtKuerzfaktor.KeyPress, txtBeihilfePBetrag.KeyPress, txtBeihilfeVBetrag.KeyPress
         If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
@@ -401,7 +401,7 @@ Partial Friend Class FrmBestand
             End If
         End If
     End Sub
-    Private Sub PersonNegativeDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub PersonNegativeDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPersonZinsFuss.KeyPress
         If ("-1234567890,." & vbBack & ChrW(22) & ChrW(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
@@ -645,7 +645,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub optAll_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub optAll_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optAll.CheckedChanged
         handleImpInfoDelete()
         pnlImpACCSelect.Enabled = optSelect.Checked
         chkImpBestand.Enabled = optAll.Checked

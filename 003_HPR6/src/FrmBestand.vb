@@ -452,7 +452,7 @@ Partial Friend Class FrmBestand
     Private fehlerMeldungCRX As String
     Private searchFilter As Boolean 'auf TRUE, wenn die markierten Personen als Suchkriterium die Markierung entfernen sollen (default = FALSE)
     Private errorItem As Integer
-    Private oldZoom As Integer
+    Private oldZoom As Integer = 100
     ''' <summary>
     ''' Nothing until created. The indexer throws KeyNotFoundException for a name never added, so
     ''' optional names go through TryGetValue or ContainsKey. Assigning through the indexer adds or

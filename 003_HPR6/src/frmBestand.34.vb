@@ -403,7 +403,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub cmbGeschlecht_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbGeschlecht_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbGeschlecht.SelectedIndexChanged
         fetchBeihilfe()
     End Sub
 

@@ -302,7 +302,7 @@ Partial Friend Class FrmBestand
         globFrmBestand.goBack()
     End Sub
 
-    Private Sub mnuZoom_Click(sender As Object, e As EventArgs)
+    Private Sub mnuZoom_Click(sender As Object, e As EventArgs) Handles mnuZoom100.Click, mnuZoom150.Click, mnuZoom200.Click
         Dim mnu = DirectCast(sender, ToolStripMenuItem)
         Dim newZoom As Integer = 100
         Select Case mnu.Name
@@ -449,7 +449,7 @@ Partial Friend Class FrmBestand
 
 #End Region
 
-    Private Sub txtVertragsDatum_Validating(sender As Object, e As CancelEventArgs)
+    Private Sub txtVertragsDatum_Validating(sender As Object, e As CancelEventArgs) Handles txtVertragsDatum.Validating
         normalize_date(sender)
     End Sub
 
@@ -457,15 +457,15 @@ Partial Friend Class FrmBestand
         normalize_date(sender)
     End Sub
 
-    Private Sub txtBeginnFreistellungsPhase_Validating(sender As Object, e As CancelEventArgs)
+    Private Sub txtBeginnFreistellungsPhase_Validating(sender As Object, e As CancelEventArgs) Handles txtBeginnFreistellungsPhase.Validating
         normalize_date(sender)
     End Sub
 
-    Private Sub txtBeginnArbeitsPhase_Validating(sender As Object, e As CancelEventArgs)
+    Private Sub txtBeginnArbeitsPhase_Validating(sender As Object, e As CancelEventArgs) Handles txtBeginnArbeitsPhase.Validating
         normalize_date(sender)
     End Sub
 
-    Private Sub txtRentenEintritt_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub txtRentenEintritt_KeyUp(sender As Object, e As KeyEventArgs) Handles txtRentenEintritt.KeyUp
         ' Bracketed text counts as a special entry; once any key is released in the field, all
         ' brackets are removed and the text is treated as a normal entry.
         If txtRentenEintritt.Text.StartsWith("(") Then
@@ -473,14 +473,14 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub txtRentenEintritt_Validating(sender As Object, e As CancelEventArgs)
+    Private Sub txtRentenEintritt_Validating(sender As Object, e As CancelEventArgs) Handles txtRentenEintritt.Validating
         ' Text that still starts with "(" is left as it is and not normalized as a date.
         If Not sender.text.ToString.StartsWith("(") Then
             normalize_date(sender)
         End If
     End Sub
 
-    Private Sub cmbATZArt_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cmbATZArt_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbATZArt.SelectedIndexChanged
         Dim text = cmbATZArt.Text
         If text = "EStG Pauschalwertverfahren" Then
             labatzswitch.Text = "Altersteilzeitaufwand"
@@ -508,7 +508,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub ATZDateKeys_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub ATZDateKeys_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtBeginnFreistellungsPhase.KeyPress, txtBeginnArbeitsPhase.KeyPress, txtVertragsDatum.KeyPress, txtRentenEintritt.KeyPress
 
         ' As with the other key filters, plus "." as the date separator.
         If ("1234567890." & Chr(08) & Chr(22) & Chr(03) & "vcx").IndexOf(e.KeyChar) = -1 Then
@@ -516,7 +516,7 @@ Partial Friend Class FrmBestand
         End If
 
     End Sub
-    Private Sub ATZDecimalKeys_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub ATZDecimalKeys_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtATZAnzZahlungen.KeyPress, txtAufstockungsBetrag.KeyPress, txtEinmalAufwand.KeyPress, txtSVBeitraege.KeyPress, txtZinsFuss.KeyPress, txtBruttoTz.KeyPress, txtZusatzBeitragGRV.KeyPress
 
         If ("1234567890,." & Chr(08) & Chr(22) & Chr(03) & "vcx").IndexOf(e.KeyChar) = -1 Then
             e.Handled = True

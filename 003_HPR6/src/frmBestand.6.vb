@@ -3,7 +3,7 @@ Partial Friend Class FrmBestand
 	
 #Region "Kopie Lizenz Seite General"
 
-	Private Sub btnLicenceOk_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub btnLicenceOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLicenceOk.Click
 
 		Try
 			StartModul.removeMyDbAccount()
@@ -47,7 +47,7 @@ Partial Friend Class FrmBestand
 		ScreenWait(False, "")
 	End Sub
 
-	Private Sub btnLicenceCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub btnLicenceCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLicenceCancel.Click
         'restore
         abbrechen()
 
@@ -513,7 +513,7 @@ BADKENNWORT:
 
     End Sub
 
-    Private Sub Label12_Click(sender As Object, e As EventArgs)
+    Private Sub Label12_Click(sender As Object, e As EventArgs) Handles Label12.Click
         Dim colorDialog As ColorDialog
 
         colorDialog = New ColorDialog
@@ -523,7 +523,7 @@ BADKENNWORT:
         Label12.BackColor = colorDialog.Color
     End Sub
 
-    Private Sub Panel2_Click(sender As Object, e As EventArgs)
+    Private Sub Panel2_Click(sender As Object, e As EventArgs) Handles Panel2.Click
         Dim colorDialog As ColorDialog
 
         colorDialog = New ColorDialog

@@ -296,7 +296,7 @@ Partial Friend Class FrmBestand
             buildRecentlistMenu()
         End If
     End Sub
-    Private Sub cmbGeschlecht_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cmbGeschlecht_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmbGeschlecht.KeyDown
         Select Case e.KeyValue
             ' Keys.D0 is 48, so these cases are 96 and 97 (Keys.NumPad0 and Keys.NumPad1). Only
             ' the number-pad keys 0 and 1 pick the first or second entry.
