@@ -648,6 +648,8 @@ Partial Friend Class FrmBestand
         Me.ContextMenuStripPersonen = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.ctxErgebnisClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuProgram = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuHilfe = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuInfo = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.StatusStripDatenbank = New System.Windows.Forms.ToolStripStatusLabel()
         Me.FaktorPrognosetabelleToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -1200,37 +1202,6 @@ Partial Friend Class FrmBestand
         CType(Me.grdSystemJubi, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'ctxMandantBerechnen
-        '
-        Me.ctxMandantBerechnen.Name = "ctxMandantBerechnen"
-        Me.ctxMandantBerechnen.Text = "Mandant Berechnen"
-        '
-        'ctxMandantDrucken
-        '
-        Me.ctxMandantDrucken.Name = "ctxMandantDrucken"
-        Me.ctxMandantDrucken.Text = "Mandant Drucken"
-        '
-        'ctxPersonenDelete
-        '
-        Me.ctxPersonenDelete.Name = "ctxPersonenDelete"
-        Me.ctxPersonenDelete.Text = "Personen Delete"
-        '
-        'ctxPersonSpalten
-        '
-        Me.ctxPersonSpalten.Name = "ctxPersonSpalten"
-        Me.ctxPersonSpalten.Text = "Person Spalten"
-        '
-        'toolDrucken
-        '
-        Me.toolDrucken.Name = "toolDrucken"
-        Me.toolDrucken.Text = "Drucken"
-        Me.toolDrucken.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'mnuMandantKopieren
-        '
-        Me.mnuMandantKopieren.Name = "mnuMandantKopieren"
-        Me.mnuMandantKopieren.Text = "Kopieren"
-        '
         'tabDatenbank
         '
         Me.tabDatenbank.Name = "tabDatenbank"
@@ -1527,11 +1498,6 @@ Partial Friend Class FrmBestand
         Me.lblMandantHinweis.Size = New System.Drawing.Size(150, 17)
         Me.lblMandantHinweis.AutoSize = False
         '
-        'strBewertung
-        '
-        Me.strBewertung.Name = "strBewertung"
-        Me.strBewertung.Text = "str Bewertung"
-        '
         'txtLicence
         '
         Me.txtLicence.Name = "txtLicence"
@@ -1607,288 +1573,6 @@ Partial Friend Class FrmBestand
         Me.chkVwJN.Text = "Vw JN"
         Me.chkVwJN.Location = New System.Drawing.Point(164, 65)
         Me.chkVwJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'mnuProgAlleDelete
-        '
-        Me.mnuProgAlleDelete.Name = "mnuProgAlleDelete"
-        Me.mnuProgAlleDelete.Text = "Prog Alle Delete"
-        '
-        'mnuProgDelete
-        '
-        Me.mnuProgDelete.Name = "mnuProgDelete"
-        Me.mnuProgDelete.Text = "Prog Delete"
-        '
-        'mnuPersonSuchenZurListe
-        '
-        Me.mnuPersonSuchenZurListe.Name = "mnuPersonSuchenZurListe"
-        Me.mnuPersonSuchenZurListe.Text = "Zur Liste"
-        '
-        'mnuBestandBerechnenZurListe
-        '
-        Me.mnuBestandBerechnenZurListe.Name = "mnuBestandBerechnenZurListe"
-        Me.mnuBestandBerechnenZurListe.Text = "Zur Liste"
-        '
-        'mnuMandantBerechnZurListe
-        '
-        Me.mnuMandantBerechnZurListe.Name = "mnuMandantBerechnZurListe"
-        Me.mnuMandantBerechnZurListe.Text = "Berechn Zur Liste"
-        '
-        'mnuPersonBerechnen
-        '
-        Me.mnuPersonBerechnen.Name = "mnuPersonBerechnen"
-        Me.mnuPersonBerechnen.Text = "Berechnen"
-        '
-        'mnuRTmod
-        '
-        Me.mnuRTmod.Name = "mnuRTmod"
-        Me.mnuRTmod.Text = "RTmod"
-        '
-        'tlSeparatorDBACCESS
-        '
-        Me.tlSeparatorDBACCESS.Name = "tlSeparatorDBACCESS"
-        '
-        'tlSeparatorKennwort
-        '
-        Me.tlSeparatorKennwort.Name = "tlSeparatorKennwort"
-        '
-        'mnuBestandDeletePersonen
-        '
-        Me.mnuBestandDeletePersonen.Name = "mnuBestandDeletePersonen"
-        Me.mnuBestandDeletePersonen.Text = "Delete Personen"
-        '
-        'mnuBestandDeleteMandanten
-        '
-        Me.mnuBestandDeleteMandanten.Name = "mnuBestandDeleteMandanten"
-        Me.mnuBestandDeleteMandanten.Text = "Delete Mandanten"
-        '
-        'mnuBestandDeleteSep
-        '
-        Me.mnuBestandDeleteSep.Name = "mnuBestandDeleteSep"
-        '
-        'mnuSystemJubiDaten
-        '
-        Me.mnuSystemJubiDaten.Name = "mnuSystemJubiDaten"
-        Me.mnuSystemJubiDaten.Text = "Jubi Daten"
-        '
-        'mnuAktOhneInt
-        '
-        Me.mnuAktOhneInt.Name = "mnuAktOhneInt"
-        Me.mnuAktOhneInt.Text = "Akt Ohne Int"
-        '
-        'mnuACCNeuerBestand
-        '
-        Me.mnuACCNeuerBestand.Name = "mnuACCNeuerBestand"
-        Me.mnuACCNeuerBestand.Text = "ACCNeuer Bestand"
-        '
-        'mnuImpRG
-        '
-        Me.mnuImpRG.Name = "mnuImpRG"
-        Me.mnuImpRG.Text = "Imp RG"
-        '
-        'mnuAuswBestandsEntw
-        '
-        Me.mnuAuswBestandsEntw.Name = "mnuAuswBestandsEntw"
-        Me.mnuAuswBestandsEntw.Text = "Ausw Bestands Entw"
-        '
-        'mnuAuswProduktaufteilung
-        '
-        Me.mnuAuswProduktaufteilung.Name = "mnuAuswProduktaufteilung"
-        Me.mnuAuswProduktaufteilung.Text = "Ausw Produktaufteilung"
-        '
-        'mnuSQLServerChangePWD
-        '
-        Me.mnuSQLServerChangePWD.Name = "mnuSQLServerChangePWD"
-        Me.mnuSQLServerChangePWD.Text = "Change PWD"
-        '
-        'ListToolStripMenuItem
-        '
-        Me.ListToolStripMenuItem.Name = "ListToolStripMenuItem"
-        Me.ListToolStripMenuItem.Text = "List"
-        '
-        'mnuSQLKillDB
-        '
-        Me.mnuSQLKillDB.Name = "mnuSQLKillDB"
-        Me.mnuSQLKillDB.Text = "SQLKill DB"
-        '
-        'RechenzinsToolStripMenuItem
-        '
-        Me.RechenzinsToolStripMenuItem.Name = "RechenzinsToolStripMenuItem"
-        Me.RechenzinsToolStripMenuItem.Text = "Rechenzins"
-        '
-        'ToolStripMenuItem16
-        '
-        Me.ToolStripMenuItem16.Name = "ToolStripMenuItem16"
-        Me.ToolStripMenuItem16.Text = ""
-        '
-        'ToolStripMenuItem17
-        '
-        Me.ToolStripMenuItem17.Name = "ToolStripMenuItem17"
-        Me.ToolStripMenuItem17.Text = ""
-        '
-        'tbxCurrentImageIndex
-        '
-        Me.tbxCurrentImageIndex.Name = "tbxCurrentImageIndex"
-        Me.tbxCurrentImageIndex.Text = "tbx Current Image Index"
-        '
-        'tbxTotalImageNum
-        '
-        Me.tbxTotalImageNum.Name = "tbxTotalImageNum"
-        Me.tbxTotalImageNum.Text = "tbx Total Image Num"
-        '
-        'toolBarEakte
-        '
-        Me.toolBarEakte.Name = "toolBarEakte"
-        Me.toolBarEakte.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tlEakteFirst, Me.tlEakteNext, Me.tlEakteLast, Me.tlEaktePrev, Me.tlEakteAbbrechen, Me.tlEakteSaveRemove, Me.tlEakteScannen, Me.tlEakteRotateRight, Me.tlEakteRotateLeft, Me.tlEakteFitToWidth, Me.tlEakteFitToHeight, Me.tlEakteZoomIn, Me.tlEakteZoomOut, Me.tlEakteSeiteLoeschen, Me.tlEakteOpenFile, Me.tlEakteSave})
-        '
-        'tlEakteFirst
-        '
-        Me.tlEakteFirst.Name = "tlEakteFirst"
-        Me.tlEakteFirst.Text = "Eakte First"
-        Me.tlEakteFirst.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteNext
-        '
-        Me.tlEakteNext.Name = "tlEakteNext"
-        Me.tlEakteNext.Text = "Eakte Next"
-        Me.tlEakteNext.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteLast
-        '
-        Me.tlEakteLast.Name = "tlEakteLast"
-        Me.tlEakteLast.Text = "Eakte Last"
-        Me.tlEakteLast.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEaktePrev
-        '
-        Me.tlEaktePrev.Name = "tlEaktePrev"
-        Me.tlEaktePrev.Text = "Eakte Prev"
-        Me.tlEaktePrev.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'ToolStripLabel1
-        '
-        Me.ToolStripLabel1.Name = "ToolStripLabel1"
-        Me.ToolStripLabel1.Text = ""
-        '
-        'mnuRepair
-        '
-        Me.mnuRepair.Name = "mnuRepair"
-        Me.mnuRepair.Text = "Repair"
-        '
-        'PAToolStripMenuItem
-        '
-        Me.PAToolStripMenuItem.Name = "PAToolStripMenuItem"
-        Me.PAToolStripMenuItem.Text = "PA"
-        '
-        'SeperatorPinned
-        '
-        Me.SeperatorPinned.Name = "SeperatorPinned"
-        '
-        'mnuSQLServer
-        '
-        Me.mnuSQLServer.Name = "mnuSQLServer"
-        Me.mnuSQLServer.Text = "SQLServer"
-        Me.mnuSQLServer.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSQLServerChangePWD, Me.ListToolStripMenuItem, Me.mnuSQLKillDB, Me.RechenzinsToolStripMenuItem, Me.mnuSQLServerLogin, Me.mnuSQLBestandOpen, Me.mnuSQLDatenAusACC, Me.mnuSQLServerDBAnlegen, Me.mnuVektorenBerechnen, Me.mnuVekBerMandant, Me.mnuReports, Me.mnuHilfeSupport, Me.mnuExportbaustein})
-        '
-        'ToolStripSeparator22
-        '
-        Me.ToolStripSeparator22.Name = "ToolStripSeparator22"
-        '
-        'ToolStripSeparator17
-        '
-        Me.ToolStripSeparator17.Name = "ToolStripSeparator17"
-        '
-        'mnuSQLServerLogin
-        '
-        Me.mnuSQLServerLogin.Name = "mnuSQLServerLogin"
-        Me.mnuSQLServerLogin.Text = "Login"
-        '
-        'mnuSQLBestandOpen
-        '
-        Me.mnuSQLBestandOpen.Name = "mnuSQLBestandOpen"
-        Me.mnuSQLBestandOpen.Text = "SQLBestand Open"
-        '
-        'mnuSQLDatenAusACC
-        '
-        Me.mnuSQLDatenAusACC.Name = "mnuSQLDatenAusACC"
-        Me.mnuSQLDatenAusACC.Text = "SQLDaten Aus ACC"
-        '
-        'mnuSQLServerDBAnlegen
-        '
-        Me.mnuSQLServerDBAnlegen.Name = "mnuSQLServerDBAnlegen"
-        Me.mnuSQLServerDBAnlegen.Text = "DBAnlegen"
-        '
-        'mnuVektorenBerechnen
-        '
-        Me.mnuVektorenBerechnen.Name = "mnuVektorenBerechnen"
-        Me.mnuVektorenBerechnen.Text = "Vektoren Berechnen"
-        '
-        'mnuVekBerMandant
-        '
-        Me.mnuVekBerMandant.Name = "mnuVekBerMandant"
-        Me.mnuVekBerMandant.Text = "Vek Ber Mandant"
-        '
-        'mnuReports
-        '
-        Me.mnuReports.Name = "mnuReports"
-        Me.mnuReports.Text = "Reports"
-        '
-        'mnuHilfeSupport
-        '
-        Me.mnuHilfeSupport.Name = "mnuHilfeSupport"
-        Me.mnuHilfeSupport.Text = "Hilfe Support"
-        '
-        'mnuExportbaustein
-        '
-        Me.mnuExportbaustein.Name = "mnuExportbaustein"
-        Me.mnuExportbaustein.Text = "Exportbaustein"
-        '
-        'ctxMandantsuchen
-        '
-        Me.ctxMandantsuchen.Name = "ctxMandantsuchen"
-        Me.ctxMandantsuchen.Text = "Mandantsuchen"
-        '
-        'ToolStripSeparator40
-        '
-        Me.ToolStripSeparator40.Name = "ToolStripSeparator40"
-        '
-        'mnuMandantPersonenInsert
-        '
-        Me.mnuMandantPersonenInsert.Name = "mnuMandantPersonenInsert"
-        Me.mnuMandantPersonenInsert.Text = "Personen Insert"
-        '
-        'ctxMandantVektorenBerechnen
-        '
-        Me.ctxMandantVektorenBerechnen.Name = "ctxMandantVektorenBerechnen"
-        Me.ctxMandantVektorenBerechnen.Text = "Mandant Vektoren Berechnen"
-        '
-        'mnuPersonDelete
-        '
-        Me.mnuPersonDelete.Name = "mnuPersonDelete"
-        Me.mnuPersonDelete.Text = "Delete"
-        '
-        'mnuImportExportNeu
-        '
-        Me.mnuImportExportNeu.Name = "mnuImportExportNeu"
-        Me.mnuImportExportNeu.Text = "Neu"
-        '
-        'EinstellungenÄndernToolStripMenuItem
-        '
-        Me.EinstellungenÄndernToolStripMenuItem.Name = "EinstellungenÄndernToolStripMenuItem"
-        Me.EinstellungenÄndernToolStripMenuItem.Text = "Einstellungen Ändern"
-        '
-        'mnuRentenDynamisieren
-        '
-        Me.mnuRentenDynamisieren.Name = "mnuRentenDynamisieren"
-        Me.mnuRentenDynamisieren.Text = "Renten Dynamisieren"
-        '
-        'ctxPersonFiltern
-        '
-        Me.ctxPersonFiltern.Name = "ctxPersonFiltern"
-        Me.ctxPersonFiltern.Text = "Person Filtern"
-        '
-        'ContextMenuBeihAlternativ
-        '
-        Me.ContextMenuBeihAlternativ.Name = "ContextMenuBeihAlternativ"
         '
         'chkIEMandantenAnlegen
         '
@@ -2213,21 +1897,6 @@ Partial Friend Class FrmBestand
         Me.lblRechenergebnis.Location = New System.Drawing.Point(476, 8)
         Me.lblRechenergebnis.Size = New System.Drawing.Size(150, 17)
         Me.lblRechenergebnis.AutoSize = False
-        '
-        'ContextMenuGrdErgebnis
-        '
-        Me.ContextMenuGrdErgebnis.Name = "ContextMenuGrdErgebnis"
-        Me.ContextMenuGrdErgebnis.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuGrdErgebnisKopieren, Me.mnuAuswertung, Me.ctxErgebnisClose})
-        '
-        'ctxEAkteScannen
-        '
-        Me.ctxEAkteScannen.Name = "ctxEAkteScannen"
-        Me.ctxEAkteScannen.Text = "EAkte Scannen"
-        '
-        'ctxEAkteHinzufuegen
-        '
-        Me.ctxEAkteHinzufuegen.Name = "ctxEAkteHinzufuegen"
-        Me.ctxEAkteHinzufuegen.Text = "EAkte Hinzufuegen"
         '
         'chkPrognoseZumStichtag
         '
@@ -2780,21 +2449,6 @@ Partial Friend Class FrmBestand
         Me.Label17.Size = New System.Drawing.Size(150, 17)
         Me.Label17.AutoSize = False
         '
-        'ctxPersonenAusschneiden
-        '
-        Me.ctxPersonenAusschneiden.Name = "ctxPersonenAusschneiden"
-        Me.ctxPersonenAusschneiden.Text = "Personen Ausschneiden"
-        '
-        'ctxPersonenKopieren
-        '
-        Me.ctxPersonenKopieren.Name = "ctxPersonenKopieren"
-        Me.ctxPersonenKopieren.Text = "Personen Kopieren"
-        '
-        'ctxMandantKopieren
-        '
-        Me.ctxMandantKopieren.Name = "ctxMandantKopieren"
-        Me.ctxMandantKopieren.Text = "Mandant Kopieren"
-        '
         'tabPageLizenz
         '
         Me.tabPageLizenz.Name = "tabPageLizenz"
@@ -2976,11 +2630,6 @@ Partial Friend Class FrmBestand
         Me.grdKuerzungsFaktor.Location = New System.Drawing.Point(8, 8)
         Me.grdKuerzungsFaktor.Size = New System.Drawing.Size(560, 160)
         Me.grdKuerzungsFaktor.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Jahr})
-        '
-        'mnuBestandsanalyse
-        '
-        Me.mnuBestandsanalyse.Name = "mnuBestandsanalyse"
-        Me.mnuBestandsanalyse.Text = "sanalyse"
         '
         'txtNeuesKennwortBest
         '
@@ -4912,21 +4561,6 @@ Partial Friend Class FrmBestand
         Me.Label116.Size = New System.Drawing.Size(150, 17)
         Me.Label116.AutoSize = False
         '
-        'ctxMandantPersonenEinfügen
-        '
-        Me.ctxMandantPersonenEinfügen.Name = "ctxMandantPersonenEinfügen"
-        Me.ctxMandantPersonenEinfügen.Text = "Mandant Personen Einfügen"
-        '
-        'ctxMandantNeu
-        '
-        Me.ctxMandantNeu.Name = "ctxMandantNeu"
-        Me.ctxMandantNeu.Text = "Mandant Neu"
-        '
-        'ctxMandantenDelete
-        '
-        Me.ctxMandantenDelete.Name = "ctxMandantenDelete"
-        Me.ctxMandantenDelete.Text = "Mandanten Delete"
-        '
         'pnlMandantInfo
         '
         Me.pnlMandantInfo.Name = "pnlMandantInfo"
@@ -4942,67 +4576,6 @@ Partial Friend Class FrmBestand
         Me.lblMandantInfo.Location = New System.Drawing.Point(8, 8)
         Me.lblMandantInfo.Size = New System.Drawing.Size(150, 17)
         Me.lblMandantInfo.AutoSize = False
-        '
-        'ctxElAkte
-        '
-        Me.ctxElAkte.Name = "ctxElAkte"
-        Me.ctxElAkte.Text = "El Akte"
-        '
-        'tlUpdate
-        '
-        Me.tlUpdate.Name = "tlUpdate"
-        Me.tlUpdate.Text = "Update"
-        '
-        'mnuDBOpen
-        '
-        Me.mnuDBOpen.Name = "mnuDBOpen"
-        Me.mnuDBOpen.Text = "DBOpen"
-        '
-        'mnuBeihilfe
-        '
-        Me.mnuBeihilfe.Name = "mnuBeihilfe"
-        Me.mnuBeihilfe.Text = "Beihilfe"
-        '
-        'mnuPrognose
-        '
-        Me.mnuPrognose.Name = "mnuPrognose"
-        Me.mnuPrognose.Text = "Prognose"
-        '
-        'ToolStrip1
-        '
-        Me.ToolStrip1.Name = "ToolStrip1"
-        Me.ToolStrip1.Dock = System.Windows.Forms.DockStyle.Top
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolDrucken, Me.strBewertung, Me.tlSeparatorDBACCESS, Me.tlSeparatorKennwort, Me.tbxCurrentImageIndex, Me.tbxTotalImageNum, Me.ToolStripLabel1, Me.tlUpdate, Me.mnuDBOpen, Me.mnuBeihilfe, Me.mnuPrognose, Me.tlRechengrundlagen, Me.mnuSeparatorBestBer, Me.mnuBerechnenSepMa, Me.mnuPlanungsBaustein, Me.mnuBerechnungZA, Me.mnuImportExport, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4, Me.ToolStripMenuItem5, Me.ToolStripMenuItem6, Me.ToolStripMenuItem7, Me.ToolStripMenuItem8, Me.ToolStripMenuItem9, Me.tlUNICancel, Me.toolImpProtokoll, Me.toolImpImport, Me.cmdPersonenSuchen, Me.statusBundesland, Me.statusBesTab, Me.lblUsers, Me.toolMandantNeu, Me.toolPersonNeu, Me.toolNeuePersonKopieren, Me.toolDelete, Me.toolSave, Me.toolBerechnen, Me.toolAbbrechen})
-        '
-        'tlRechengrundlagen
-        '
-        Me.tlRechengrundlagen.Name = "tlRechengrundlagen"
-        Me.tlRechengrundlagen.Text = "Rechengrundlagen"
-        Me.tlRechengrundlagen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'mnuSeparatorBestBer
-        '
-        Me.mnuSeparatorBestBer.Name = "mnuSeparatorBestBer"
-        '
-        'mnuBerechnenSepMa
-        '
-        Me.mnuBerechnenSepMa.Name = "mnuBerechnenSepMa"
-        '
-        'mnuPlanungsBaustein
-        '
-        Me.mnuPlanungsBaustein.Name = "mnuPlanungsBaustein"
-        Me.mnuPlanungsBaustein.Text = "Planungs Baustein"
-        '
-        'mnuBerechnungZA
-        '
-        Me.mnuBerechnungZA.Name = "mnuBerechnungZA"
-        Me.mnuBerechnungZA.Text = "Berechnung ZA"
-        '
-        'mnuImportExport
-        '
-        Me.mnuImportExport.Name = "mnuImportExport"
-        Me.mnuImportExport.Text = "Import Export"
-        Me.mnuImportExport.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuImportExportNeu, Me.EinstellungenÄndernToolStripMenuItem, Me.mnuRentenDynamisieren})
         '
         'txtMandantZinsATZ
         '
@@ -5235,71 +4808,6 @@ Partial Friend Class FrmBestand
         Me.pnlEinstellungenMSSQL.Controls.Add(Me.chkImpElAkte)
         Me.pnlEinstellungenMSSQL.Controls.Add(Me.chkImpRGjubi)
         '
-        'ToolStripMenuItem3
-        '
-        Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
-        Me.ToolStripMenuItem3.Text = ""
-        '
-        'ToolStripMenuItem4
-        '
-        Me.ToolStripMenuItem4.Name = "ToolStripMenuItem4"
-        Me.ToolStripMenuItem4.Text = ""
-        '
-        'ToolStripMenuItem5
-        '
-        Me.ToolStripMenuItem5.Name = "ToolStripMenuItem5"
-        Me.ToolStripMenuItem5.Text = ""
-        '
-        'ToolStripMenuItem6
-        '
-        Me.ToolStripMenuItem6.Name = "ToolStripMenuItem6"
-        Me.ToolStripMenuItem6.Text = ""
-        '
-        'ToolStripMenuItem7
-        '
-        Me.ToolStripMenuItem7.Name = "ToolStripMenuItem7"
-        Me.ToolStripMenuItem7.Text = ""
-        '
-        'ToolStripMenuItem8
-        '
-        Me.ToolStripMenuItem8.Name = "ToolStripMenuItem8"
-        Me.ToolStripMenuItem8.Text = ""
-        '
-        'ToolStripMenuItem9
-        '
-        Me.ToolStripMenuItem9.Name = "ToolStripMenuItem9"
-        Me.ToolStripMenuItem9.Text = ""
-        '
-        'ToolStripMenuItem10
-        '
-        Me.ToolStripMenuItem10.Name = "ToolStripMenuItem10"
-        Me.ToolStripMenuItem10.Text = ""
-        '
-        'ToolStripMenuItem11
-        '
-        Me.ToolStripMenuItem11.Name = "ToolStripMenuItem11"
-        Me.ToolStripMenuItem11.Text = ""
-        '
-        'ToolStripMenuItem12
-        '
-        Me.ToolStripMenuItem12.Name = "ToolStripMenuItem12"
-        Me.ToolStripMenuItem12.Text = ""
-        '
-        'ToolStripMenuItem13
-        '
-        Me.ToolStripMenuItem13.Name = "ToolStripMenuItem13"
-        Me.ToolStripMenuItem13.Text = ""
-        '
-        'ToolStripMenuItem14
-        '
-        Me.ToolStripMenuItem14.Name = "ToolStripMenuItem14"
-        Me.ToolStripMenuItem14.Text = ""
-        '
-        'ctxPersonPersonenEinfügen
-        '
-        Me.ctxPersonPersonenEinfügen.Name = "ctxPersonPersonenEinfügen"
-        Me.ctxPersonPersonenEinfügen.Text = "Person Personen Einfügen"
-        '
         'SplitContainer2
         '
         Me.SplitContainer2.Name = "SplitContainer2"
@@ -5307,125 +4815,13 @@ Partial Friend Class FrmBestand
         Me.SplitContainer2.Panel1.Controls.Add(Me.lstMandanten)
         Me.SplitContainer2.Panel2.Controls.Add(Me.lstPersonen)
         '
-        'ctxMandantSpalten
-        '
-        Me.ctxMandantSpalten.Name = "ctxMandantSpalten"
-        Me.ctxMandantSpalten.Text = "Mandant Spalten"
-        '
-        'ctxPersonBerechnen
-        '
-        Me.ctxPersonBerechnen.Name = "ctxPersonBerechnen"
-        Me.ctxPersonBerechnen.Text = "Person Berechnen"
-        '
-        'ctxPersonDrucken
-        '
-        Me.ctxPersonDrucken.Name = "ctxPersonDrucken"
-        Me.ctxPersonDrucken.Text = "Person Drucken"
-        '
         'ToolTip1
         '
-        '
-        'toolImpExpDelete
-        '
-        Me.toolImpExpDelete.Name = "toolImpExpDelete"
-        Me.toolImpExpDelete.Text = "Imp Exp Delete"
-        Me.toolImpExpDelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteAbbrechen
-        '
-        Me.tlEakteAbbrechen.Name = "tlEakteAbbrechen"
-        Me.tlEakteAbbrechen.Text = "Eakte Abbrechen"
-        Me.tlEakteAbbrechen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         '
         'StatusStripInfo
         '
         Me.StatusStripInfo.Name = "StatusStripInfo"
         Me.StatusStripInfo.Text = "Status Strip Info"
-        '
-        'mnuGutachtenErstellen
-        '
-        Me.mnuGutachtenErstellen.Name = "mnuGutachtenErstellen"
-        Me.mnuGutachtenErstellen.Text = "Gutachten Erstellen"
-        '
-        'mnuProgrammBeenden
-        '
-        Me.mnuProgrammBeenden.Name = "mnuProgrammBeenden"
-        Me.mnuProgrammBeenden.Text = "m Beenden"
-        '
-        'mnuBestand
-        '
-        Me.mnuBestand.Name = "mnuBestand"
-        Me.mnuBestand.Text = "Bestand"
-        Me.mnuBestand.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuBestandDeletePersonen, Me.mnuBestandDeleteMandanten, Me.mnuBestandDeleteSep, Me.mnuBestandsanalyse, Me.mnuBestandDrucken, Me.mnuBestandBerechnen, Me.mnuDBKomprimieren, Me.mnuDBSichern, Me.mnuDBWiederherstellen, Me.mnuGutachtenSeparator})
-        '
-        'mnuMandant
-        '
-        Me.mnuMandant.Name = "mnuMandant"
-        Me.mnuMandant.Text = "Mandant"
-        Me.mnuMandant.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuMandantKopieren, Me.mnuProgAlleDelete, Me.mnuProgDelete, Me.mnuMandantBerechnZurListe, Me.mnuMandantPersonenInsert, Me.mnuMandantEAkte, Me.mnuMandantHinzufügen, Me.mnuMandantDelete, Me.mnuMandantBerechnen, Me.mnuMandantDrucken, Me.mnuMandantGutachten, Me.mnuMandantEakteGutachtenSep, Me.mnuMandantSuchen})
-        '
-        'mnuPerson
-        '
-        Me.mnuPerson.Name = "mnuPerson"
-        Me.mnuPerson.Text = "Person"
-        Me.mnuPerson.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPersonBerechnen, Me.mnuRTmod, Me.mnuPersonDelete, Me.mnuPersonNeu, Me.mnuPersonDrucken, Me.mnuPersonSuchen})
-        '
-        'mnuMandantEAkte
-        '
-        Me.mnuMandantEAkte.Name = "mnuMandantEAkte"
-        Me.mnuMandantEAkte.Text = "EAkte"
-        '
-        'mnuMandantHinzufügen
-        '
-        Me.mnuMandantHinzufügen.Name = "mnuMandantHinzufügen"
-        Me.mnuMandantHinzufügen.Text = "Hinzufügen"
-        '
-        'mnuMandantDelete
-        '
-        Me.mnuMandantDelete.Name = "mnuMandantDelete"
-        Me.mnuMandantDelete.Text = "Delete"
-        '
-        'mnuPersonNeu
-        '
-        Me.mnuPersonNeu.Name = "mnuPersonNeu"
-        Me.mnuPersonNeu.Text = "Neu"
-        Me.mnuPersonNeu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPersonNeuKopie})
-        '
-        'mnuPersonNeuKopie
-        '
-        Me.mnuPersonNeuKopie.Name = "mnuPersonNeuKopie"
-        Me.mnuPersonNeuKopie.Text = "Kopie"
-        '
-        'mnuMandantBerechnen
-        '
-        Me.mnuMandantBerechnen.Name = "mnuMandantBerechnen"
-        Me.mnuMandantBerechnen.Text = "Berechnen"
-        '
-        'mnuBestandDrucken
-        '
-        Me.mnuBestandDrucken.Name = "mnuBestandDrucken"
-        Me.mnuBestandDrucken.Text = "Drucken"
-        '
-        'mnuMandantDrucken
-        '
-        Me.mnuMandantDrucken.Name = "mnuMandantDrucken"
-        Me.mnuMandantDrucken.Text = "Drucken"
-        '
-        'mnuPersonDrucken
-        '
-        Me.mnuPersonDrucken.Name = "mnuPersonDrucken"
-        Me.mnuPersonDrucken.Text = "Drucken"
-        '
-        'mnuMandantGutachten
-        '
-        Me.mnuMandantGutachten.Name = "mnuMandantGutachten"
-        Me.mnuMandantGutachten.Text = "Gutachten"
-        '
-        'mnuPersonSuchen
-        '
-        Me.mnuPersonSuchen.Name = "mnuPersonSuchen"
-        Me.mnuPersonSuchen.Text = "Suchen"
-        Me.mnuPersonSuchen.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPersonSuchenZurListe})
         '
         'SplitContainer1
         '
@@ -5434,144 +4830,10 @@ Partial Friend Class FrmBestand
         Me.SplitContainer1.Panel1.Controls.Add(Me.SplitContainer2)
         Me.SplitContainer1.Panel2.Controls.Add(Me.tabControl1)
         '
-        'mnuBestandBerechnen
-        '
-        Me.mnuBestandBerechnen.Name = "mnuBestandBerechnen"
-        Me.mnuBestandBerechnen.Text = "Berechnen"
-        Me.mnuBestandBerechnen.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuBestandBerechnenZurListe})
-        '
-        'mnuDBKomprimieren
-        '
-        Me.mnuDBKomprimieren.Name = "mnuDBKomprimieren"
-        Me.mnuDBKomprimieren.Text = "DBKomprimieren"
-        '
-        'mnuDBSichern
-        '
-        Me.mnuDBSichern.Name = "mnuDBSichern"
-        Me.mnuDBSichern.Text = "DBSichern"
-        '
-        'mnuDBWiederherstellen
-        '
-        Me.mnuDBWiederherstellen.Name = "mnuDBWiederherstellen"
-        Me.mnuDBWiederherstellen.Text = "DBWiederherstellen"
-        '
-        'mnuGutachtenSeparator
-        '
-        Me.mnuGutachtenSeparator.Name = "mnuGutachtenSeparator"
-        '
-        'mnuMandantEakteGutachtenSep
-        '
-        Me.mnuMandantEakteGutachtenSep.Name = "mnuMandantEakteGutachtenSep"
-        '
-        'mnuSystem
-        '
-        Me.mnuSystem.Name = "mnuSystem"
-        Me.mnuSystem.Text = "System"
-        Me.mnuSystem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSystemJubiDaten, Me.mnuAktOhneInt, Me.mnuACCNeuerBestand, Me.mnuImpRG, Me.mnuAuswBestandsEntw, Me.mnuAuswProduktaufteilung})
-        '
-        'mnuProgrammSeparator
-        '
-        Me.mnuProgrammSeparator.Name = "mnuProgrammSeparator"
-        '
-        'mnuImportRG
-        '
-        Me.mnuImportRG.Name = "mnuImportRG"
-        '
-        'ToolStripMenuGrdErgebnisKopieren
-        '
-        Me.ToolStripMenuGrdErgebnisKopieren.Name = "ToolStripMenuGrdErgebnisKopieren"
-        Me.ToolStripMenuGrdErgebnisKopieren.Text = "Tool Strip Menu Grd Ergebnis Kopieren"
-        '
-        'tlEakteSaveRemove
-        '
-        Me.tlEakteSaveRemove.Name = "tlEakteSaveRemove"
-        Me.tlEakteSaveRemove.Text = "Eakte Save Remove"
-        Me.tlEakteSaveRemove.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'mnuAuswertung
-        '
-        Me.mnuAuswertung.Name = "mnuAuswertung"
-        Me.mnuAuswertung.Text = "Auswertung"
-        '
-        'ToolStripMenuItem15
-        '
-        Me.ToolStripMenuItem15.Name = "ToolStripMenuItem15"
-        Me.ToolStripMenuItem15.Text = ""
-        '
-        'ATZErfüllungsrückstandToolStripMenuItem
-        '
-        Me.ATZErfüllungsrückstandToolStripMenuItem.Name = "ATZErfüllungsrückstandToolStripMenuItem"
-        Me.ATZErfüllungsrückstandToolStripMenuItem.Text = "ATZErfüllungsrückstand"
-        '
-        'ATZAufstockungToolStripMenuItem
-        '
-        Me.ATZAufstockungToolStripMenuItem.Name = "ATZAufstockungToolStripMenuItem"
-        Me.ATZAufstockungToolStripMenuItem.Text = "ATZAufstockung"
-        '
-        'ATZEinmalaufwandToolStripMenuItem
-        '
-        Me.ATZEinmalaufwandToolStripMenuItem.Name = "ATZEinmalaufwandToolStripMenuItem"
-        Me.ATZEinmalaufwandToolStripMenuItem.Text = "ATZEinmalaufwand"
-        '
-        'ContextMenuStripMandanten
-        '
-        Me.ContextMenuStripMandanten.Name = "ContextMenuStripMandanten"
-        Me.lstMandanten.ContextMenuStrip = Me.ContextMenuStripMandanten
-        Me.ContextMenuStripMandanten.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxMandantBerechnen, Me.ctxMandantDrucken, Me.ctxMandantsuchen, Me.ToolStripSeparator40, Me.ctxMandantVektorenBerechnen, Me.ctxMandantKopieren, Me.ctxMandantPersonenEinfügen, Me.ctxMandantNeu, Me.ctxMandantenDelete, Me.ctxMandantSpalten, Me.ctxMandantStatistiken, Me.menParameter, Me.menBenutzerverwaltung, Me.menStatistics, Me.ToolStripSeparator44, Me.menStartAutomation, Me.menSend, Me.menReceive, Me.ToolStripSeparator45, Me.sepMandantAuto, Me.ctxMandantGutachten})
-        '
-        'ContextMenuStripPersonen
-        '
-        Me.ContextMenuStripPersonen.Name = "ContextMenuStripPersonen"
-        Me.lstPersonen.ContextMenuStrip = Me.ContextMenuStripPersonen
-        Me.ContextMenuStripPersonen.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxPersonenDelete, Me.ctxPersonSpalten, Me.ctxPersonFiltern, Me.ctxPersonenAusschneiden, Me.ctxPersonenKopieren, Me.ctxPersonPersonenEinfügen, Me.ctxPersonBerechnen, Me.ctxPersonDrucken, Me.mnuGutachtenErstellen, Me.ctxPersonHistorie, Me.menMandantMassenAendeurngen, Me.menBestandMassenAenderungen, Me.ctxPersonStatistiken, Me.ctxPersonenSenden, Me.sepPersonAuto, Me.ctxPersonSenden, Me.mnuUpdateRuntime, Me.mnuDatenbankKennwort, Me.mnuRechenGrundLagen, Me.mnuRichtTafeln, Me.ctxPersonNeu})
-        '
-        'ctxErgebnisClose
-        '
-        Me.ctxErgebnisClose.Name = "ctxErgebnisClose"
-        Me.ctxErgebnisClose.Text = "Ergebnis Close"
-        '
-        'mnuProgram
-        '
-        Me.mnuProgram.Name = "mnuProgram"
-        Me.mnuProgram.Text = "Program"
-        Me.mnuProgram.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuProgrammBeenden, Me.mnuProgrammSeparator, Me.mnuImportRG})
-        '
-        'MenuStrip1
-        '
-        Me.MenuStrip1.Name = "MenuStrip1"
-        Me.MenuStrip1.Dock = System.Windows.Forms.DockStyle.Top
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuBestand, Me.mnuMandant, Me.mnuPerson, Me.mnuSystem, Me.mnuProgram, Me.mnuDrucken})
-        '
         'StatusStripDatenbank
         '
         Me.StatusStripDatenbank.Name = "StatusStripDatenbank"
         Me.StatusStripDatenbank.Text = "Status Strip Datenbank"
-        '
-        'FaktorPrognosetabelleToolStripMenuItem
-        '
-        Me.FaktorPrognosetabelleToolStripMenuItem.Name = "FaktorPrognosetabelleToolStripMenuItem"
-        Me.FaktorPrognosetabelleToolStripMenuItem.Text = "Faktor Prognosetabelle"
-        '
-        'ctxmJubi
-        '
-        Me.ctxmJubi.Name = "ctxmJubi"
-        Me.ctxmJubi.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxJubiLöschen})
-        '
-        'ctxJubiLöschen
-        '
-        Me.ctxJubiLöschen.Name = "ctxJubiLöschen"
-        Me.ctxJubiLöschen.Text = "Jubi Löschen"
-        '
-        'mnuMandantSuchen
-        '
-        Me.mnuMandantSuchen.Name = "mnuMandantSuchen"
-        Me.mnuMandantSuchen.Text = "Suchen"
-        '
-        'mnuDrucken
-        '
-        Me.mnuDrucken.Name = "mnuDrucken"
-        Me.mnuDrucken.Text = "Drucken"
-        Me.mnuDrucken.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDruckenBestand, Me.mnuExtras, Me.mnuEliQaExport, Me.mnuVerrentungsFaktoren, Me.mnuBausteine, Me.mnuTORLALINBausteineHochrechnung, Me.mnuTORLALINCheckIR, Me.NeuAufbauenToolStripMenuItem, Me.ToolStripSeparator41, Me.sepEvtenor, Me.mnuEvtenor, Me.Rechenzins7JToolStripMenuItem, Me.mnuDruckenMandant, Me.mnuDruckenPerson, Me.mnuErweiterungen, Me.mnuInstUndEinst, Me.mnuEinstellungen, Me.mnuOptZoom, Me.mnuZoom100, Me.mnuZoom150, Me.mnuZoom200, Me.ToolStripSeparator38, Me.InstallationÜberprüfenToolStripMenuItem, Me.menUebertragung})
         '
         'lstMandanten
         '
@@ -5596,86 +4858,6 @@ Partial Friend Class FrmBestand
         Me.lstPersonen.UseCompatibleStateImageBehavior = False
         Me.lstPersonen.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.Datum})
         '
-        'mnuATZMaske
-        '
-        Me.mnuATZMaske.Name = "mnuATZMaske"
-        Me.mnuATZMaske.Text = "ATZMaske"
-        '
-        'mnuOptionen
-        '
-        Me.mnuOptionen.Name = "mnuOptionen"
-        Me.mnuOptionen.Text = "Optionen"
-        '
-        'sepATZ
-        '
-        Me.sepATZ.Name = "sepATZ"
-        '
-        'mnuDruckenBestand
-        '
-        Me.mnuDruckenBestand.Name = "mnuDruckenBestand"
-        Me.mnuDruckenBestand.Text = "Bestand"
-        '
-        'mnuExtras
-        '
-        Me.mnuExtras.Name = "mnuExtras"
-        Me.mnuExtras.Text = "Extras"
-        Me.mnuExtras.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FaktorPrognosetabelleToolStripMenuItem, Me.mnuATZMaske, Me.mnuOptionen, Me.sepATZ})
-        '
-        'mnuEliQaExport
-        '
-        Me.mnuEliQaExport.Name = "mnuEliQaExport"
-        Me.mnuEliQaExport.Text = "Eli Qa Export"
-        '
-        'mnuVerrentungsFaktoren
-        '
-        Me.mnuVerrentungsFaktoren.Name = "mnuVerrentungsFaktoren"
-        Me.mnuVerrentungsFaktoren.Text = "Verrentungs Faktoren"
-        '
-        'mnuBausteine
-        '
-        Me.mnuBausteine.Name = "mnuBausteine"
-        Me.mnuBausteine.Text = "Bausteine"
-        '
-        'mnuTORLALINBausteineHochrechnung
-        '
-        Me.mnuTORLALINBausteineHochrechnung.Name = "mnuTORLALINBausteineHochrechnung"
-        Me.mnuTORLALINBausteineHochrechnung.Text = "TORLALINBausteine Hochrechnung"
-        '
-        'tlUNICancel
-        '
-        Me.tlUNICancel.Name = "tlUNICancel"
-        Me.tlUNICancel.Text = "UNICancel"
-        Me.tlUNICancel.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolImpExpSave
-        '
-        Me.toolImpExpSave.Name = "toolImpExpSave"
-        Me.toolImpExpSave.Text = "Imp Exp Save"
-        Me.toolImpExpSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolImpExport
-        '
-        Me.toolImpExport.Name = "toolImpExport"
-        Me.toolImpExport.Text = "Imp Export"
-        Me.toolImpExport.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolImpProtokoll
-        '
-        Me.toolImpProtokoll.Name = "toolImpProtokoll"
-        Me.toolImpProtokoll.Text = "Imp Protokoll"
-        Me.toolImpProtokoll.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolImpImport
-        '
-        Me.toolImpImport.Name = "toolImpImport"
-        Me.toolImpImport.Text = "Imp Import"
-        Me.toolImpImport.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'mnuTORLALINCheckIR
-        '
-        Me.mnuTORLALINCheckIR.Name = "mnuTORLALINCheckIR"
-        Me.mnuTORLALINCheckIR.Text = "TORLALINCheck IR"
-        '
         'lblDebug
         '
         Me.lblDebug.Name = "lblDebug"
@@ -5684,86 +4866,13 @@ Partial Friend Class FrmBestand
         Me.lblDebug.Size = New System.Drawing.Size(150, 17)
         Me.lblDebug.AutoSize = False
         '
-        'ctxPrognose
-        '
-        Me.ctxPrognose.Name = "ctxPrognose"
-        '
-        'NeuAufbauenToolStripMenuItem
-        '
-        Me.NeuAufbauenToolStripMenuItem.Name = "NeuAufbauenToolStripMenuItem"
-        Me.NeuAufbauenToolStripMenuItem.Text = "Neu Aufbauen"
-        '
-        'ToolStripSeparator41
-        '
-        Me.ToolStripSeparator41.Name = "ToolStripSeparator41"
-        '
         'txtListenDaten
         '
         Me.txtListenDaten.Name = "txtListenDaten"
         Me.txtListenDaten.Text = "Listen Daten"
         '
-        'cmdPersonenSuchen
-        '
-        Me.cmdPersonenSuchen.Name = "cmdPersonenSuchen"
-        Me.cmdPersonenSuchen.Text = "Personen Suchen"
-        Me.cmdPersonenSuchen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'sepEvtenor
-        '
-        Me.sepEvtenor.Name = "sepEvtenor"
-        '
-        'mnuEvtenor
-        '
-        Me.mnuEvtenor.Name = "mnuEvtenor"
-        Me.mnuEvtenor.Text = "Evtenor"
-        '
         'bwImpExp
         '
-        '
-        'Rechenzins7JToolStripMenuItem
-        '
-        Me.Rechenzins7JToolStripMenuItem.Name = "Rechenzins7JToolStripMenuItem"
-        Me.Rechenzins7JToolStripMenuItem.Text = "Rechenzins7 J"
-        '
-        'ctxPersonHistorie
-        '
-        Me.ctxPersonHistorie.Name = "ctxPersonHistorie"
-        Me.ctxPersonHistorie.Text = "Person Historie"
-        '
-        'menMandantMassenAendeurngen
-        '
-        Me.menMandantMassenAendeurngen.Name = "menMandantMassenAendeurngen"
-        Me.menMandantMassenAendeurngen.Text = "Mandant Massen Aendeurngen"
-        '
-        'menBestandMassenAenderungen
-        '
-        Me.menBestandMassenAenderungen.Name = "menBestandMassenAenderungen"
-        Me.menBestandMassenAenderungen.Text = "Bestand Massen Aenderungen"
-        '
-        'mnuDruckenMandant
-        '
-        Me.mnuDruckenMandant.Name = "mnuDruckenMandant"
-        Me.mnuDruckenMandant.Text = "Mandant"
-        '
-        'mnuDruckenPerson
-        '
-        Me.mnuDruckenPerson.Name = "mnuDruckenPerson"
-        Me.mnuDruckenPerson.Text = "Person"
-        '
-        'mnuErweiterungen
-        '
-        Me.mnuErweiterungen.Name = "mnuErweiterungen"
-        Me.mnuErweiterungen.Text = "Erweiterungen"
-        '
-        'mnuInstUndEinst
-        '
-        Me.mnuInstUndEinst.Name = "mnuInstUndEinst"
-        Me.mnuInstUndEinst.Text = "Inst Und Einst"
-        '
-        'mnuEinstellungen
-        '
-        Me.mnuEinstellungen.Name = "mnuEinstellungen"
-        Me.mnuEinstellungen.Text = "Einstellungen"
         '
         'BottomToolStripPanel
         '
@@ -5784,26 +4893,6 @@ Partial Friend Class FrmBestand
         'ContentPanel
         '
         Me.ContentPanel.Name = "ContentPanel"
-        '
-        'mnuOptZoom
-        '
-        Me.mnuOptZoom.Name = "mnuOptZoom"
-        Me.mnuOptZoom.Text = "Opt Zoom"
-        '
-        'mnuZoom100
-        '
-        Me.mnuZoom100.Name = "mnuZoom100"
-        Me.mnuZoom100.Text = "Zoom100"
-        '
-        'mnuZoom150
-        '
-        Me.mnuZoom150.Name = "mnuZoom150"
-        Me.mnuZoom150.Text = "Zoom150"
-        '
-        'mnuZoom200
-        '
-        Me.mnuZoom200.Name = "mnuZoom200"
-        Me.mnuZoom200.Text = "Zoom200"
         '
         'pnlContent
         '
@@ -6848,16 +5937,6 @@ Partial Friend Class FrmBestand
         Me.grdVektoren.Size = New System.Drawing.Size(560, 160)
         Me.grdVektoren.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn8, Me.cJubiUrlaubstage, Me.DataGridViewTextBoxColumn9, Me.DataGridViewTextBoxColumn10, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4, Me.cJubiJahr, Me.cUrlaubstage, Me.cJubiBetrag, Me.cJubiZins})
         '
-        'statusBundesland
-        '
-        Me.statusBundesland.Name = "statusBundesland"
-        Me.statusBundesland.Text = "status Bundesland"
-        '
-        'statusBesTab
-        '
-        Me.statusBesTab.Name = "statusBesTab"
-        Me.statusBesTab.Text = "status Bes Tab"
-        '
         'Label203
         '
         Me.Label203.Name = "Label203"
@@ -7582,15 +6661,6 @@ Partial Friend Class FrmBestand
         Me.Label57.Size = New System.Drawing.Size(150, 17)
         Me.Label57.AutoSize = False
         '
-        'lblUsers
-        '
-        Me.lblUsers.Name = "lblUsers"
-        Me.lblUsers.Text = "Users"
-        '
-        'ToolStripSeparator38
-        '
-        Me.ToolStripSeparator38.Name = "ToolStripSeparator38"
-        '
         'tabLiquiditaet
         '
         Me.tabLiquiditaet.Name = "tabLiquiditaet"
@@ -7605,11 +6675,6 @@ Partial Friend Class FrmBestand
         Me.grdLiquiditaet.Size = New System.Drawing.Size(560, 160)
         Me.grdLiquiditaet.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colStichtag, Me.colAlterAmSt, Me.colLiqGesamt, Me.colLiqAR, Me.colLiqIR})
         '
-        'InstallationÜberprüfenToolStripMenuItem
-        '
-        Me.InstallationÜberprüfenToolStripMenuItem.Name = "InstallationÜberprüfenToolStripMenuItem"
-        Me.InstallationÜberprüfenToolStripMenuItem.Text = "Installation Überprüfen"
-        '
         'tabPageInfo
         '
         Me.tabPageInfo.Name = "tabPageInfo"
@@ -7618,21 +6683,6 @@ Partial Friend Class FrmBestand
         Me.tabPageInfo.Controls.Add(Me.pnlInfo)
         Me.tabPageInfo.Controls.Add(Me.btnInfoNaechsterFehler)
         Me.tabPageInfo.Controls.Add(Me.grdLiquiditaet)
-        '
-        'menUebertragung
-        '
-        Me.menUebertragung.Name = "menUebertragung"
-        Me.menUebertragung.Text = "Uebertragung"
-        '
-        'ctxPersonStatistiken
-        '
-        Me.ctxPersonStatistiken.Name = "ctxPersonStatistiken"
-        Me.ctxPersonStatistiken.Text = "Person Statistiken"
-        '
-        'ctxMandantStatistiken
-        '
-        Me.ctxMandantStatistiken.Name = "ctxMandantStatistiken"
-        Me.ctxMandantStatistiken.Text = "Mandant Statistiken"
         '
         'cPrognoseId
         '
@@ -7705,44 +6755,6 @@ Partial Friend Class FrmBestand
         Me.cmbMode.Location = New System.Drawing.Point(702, 8)
         Me.cmbMode.Size = New System.Drawing.Size(150, 21)
         '
-        'menParameter
-        '
-        Me.menParameter.Name = "menParameter"
-        Me.menParameter.Text = "Parameter"
-        '
-        'menBenutzerverwaltung
-        '
-        Me.menBenutzerverwaltung.Name = "menBenutzerverwaltung"
-        Me.menBenutzerverwaltung.Text = "Benutzerverwaltung"
-        '
-        'menStatistics
-        '
-        Me.menStatistics.Name = "menStatistics"
-        Me.menStatistics.Text = "Statistics"
-        '
-        'ToolStripSeparator44
-        '
-        Me.ToolStripSeparator44.Name = "ToolStripSeparator44"
-        '
-        'menStartAutomation
-        '
-        Me.menStartAutomation.Name = "menStartAutomation"
-        Me.menStartAutomation.Text = "Start Automation"
-        '
-        'menSend
-        '
-        Me.menSend.Name = "menSend"
-        Me.menSend.Text = "Send"
-        '
-        'menReceive
-        '
-        Me.menReceive.Name = "menReceive"
-        Me.menReceive.Text = "Receive"
-        '
-        'ToolStripSeparator45
-        '
-        Me.ToolStripSeparator45.Name = "ToolStripSeparator45"
-        '
         'lblApi
         '
         Me.lblApi.Name = "lblApi"
@@ -7807,28 +6819,6 @@ Partial Friend Class FrmBestand
         Me.colLiqATZ.Name = "colLiqATZ"
         Me.colLiqATZ.HeaderText = "col Liq ATZ"
         '
-        'ContextMenuDrucken
-        '
-        Me.ContextMenuDrucken.Name = "ContextMenuDrucken"
-        '
-        'sepMandantAuto
-        '
-        Me.sepMandantAuto.Name = "sepMandantAuto"
-        '
-        'ctxPersonenSenden
-        '
-        Me.ctxPersonenSenden.Name = "ctxPersonenSenden"
-        Me.ctxPersonenSenden.Text = "Personen Senden"
-        '
-        'sepPersonAuto
-        '
-        Me.sepPersonAuto.Name = "sepPersonAuto"
-        '
-        'ctxPersonSenden
-        '
-        Me.ctxPersonSenden.Name = "ctxPersonSenden"
-        Me.ctxPersonSenden.Text = "Person Senden"
-        '
         'chkAnoZusatz
         '
         Me.chkAnoZusatz.Name = "chkAnoZusatz"
@@ -7849,11 +6839,6 @@ Partial Friend Class FrmBestand
         Me.chkAnoPersNr.Text = "Ano Pers Nr"
         Me.chkAnoPersNr.Location = New System.Drawing.Point(420, 145)
         Me.chkAnoPersNr.Size = New System.Drawing.Size(200, 20)
-        '
-        'mnuUpdateRuntime
-        '
-        Me.mnuUpdateRuntime.Name = "mnuUpdateRuntime"
-        Me.mnuUpdateRuntime.Text = "Update Runtime"
         '
         'Button3
         '
@@ -7932,57 +6917,6 @@ Partial Friend Class FrmBestand
         Me.StatusStrip1.Name = "StatusStrip1"
         Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusStripInfo, Me.StatusStripDatenbank, Me.txtListenDaten, Me.lblApi, Me.StatusStripLockedIcon, Me.StatusStripUnlockedIcon, Me.ToolStripProgressBar1})
         '
-        'mnuDatenbankKennwort
-        '
-        Me.mnuDatenbankKennwort.Name = "mnuDatenbankKennwort"
-        Me.mnuDatenbankKennwort.Text = "Datenbank Kennwort"
-        '
-        'mnuRechenGrundLagen
-        '
-        Me.mnuRechenGrundLagen.Name = "mnuRechenGrundLagen"
-        Me.mnuRechenGrundLagen.Text = "Rechen Grund Lagen"
-        '
-        'mnuRichtTafeln
-        '
-        Me.mnuRichtTafeln.Name = "mnuRichtTafeln"
-        Me.mnuRichtTafeln.Text = "Richt Tafeln"
-        Me.mnuRichtTafeln.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuRichtTafelnBearbeiten, Me.mnuRichtTafelnSichern, Me.mnuRichtTafelnWiederherstellen, Me.mnuLizenz, Me.mnuParameterElAkte, Me.mnuBenutzerverwaltung, Me.mnuBenutzerKennwortAendern, Me.mnuUniversalschnittstelleToolStripMenuItem, Me.mnuBSS, Me.mnuDatenAusHPR4Importieren, Me.mnuRichtTafelnImport})
-        '
-        'mnuRichtTafelnBearbeiten
-        '
-        Me.mnuRichtTafelnBearbeiten.Name = "mnuRichtTafelnBearbeiten"
-        Me.mnuRichtTafelnBearbeiten.Text = "Bearbeiten"
-        '
-        'mnuRichtTafelnSichern
-        '
-        Me.mnuRichtTafelnSichern.Name = "mnuRichtTafelnSichern"
-        Me.mnuRichtTafelnSichern.Text = "Sichern"
-        '
-        'mnuRichtTafelnWiederherstellen
-        '
-        Me.mnuRichtTafelnWiederherstellen.Name = "mnuRichtTafelnWiederherstellen"
-        Me.mnuRichtTafelnWiederherstellen.Text = "Wiederherstellen"
-        '
-        'mnuLizenz
-        '
-        Me.mnuLizenz.Name = "mnuLizenz"
-        Me.mnuLizenz.Text = "Lizenz"
-        '
-        'mnuParameterElAkte
-        '
-        Me.mnuParameterElAkte.Name = "mnuParameterElAkte"
-        Me.mnuParameterElAkte.Text = "Parameter El Akte"
-        '
-        'mnuBenutzerverwaltung
-        '
-        Me.mnuBenutzerverwaltung.Name = "mnuBenutzerverwaltung"
-        Me.mnuBenutzerverwaltung.Text = "Benutzerverwaltung"
-        '
-        'mnuBenutzerKennwortAendern
-        '
-        Me.mnuBenutzerKennwortAendern.Name = "mnuBenutzerKennwortAendern"
-        Me.mnuBenutzerKennwortAendern.Text = "Benutzer Kennwort Aendern"
-        '
         'DataGridView1
         '
         Me.DataGridView1.Name = "DataGridView1"
@@ -8050,96 +6984,6 @@ Partial Friend Class FrmBestand
         Me.Button7.Location = New System.Drawing.Point(446, 368)
         Me.Button7.Size = New System.Drawing.Size(120, 25)
         '
-        'tlEakteScannen
-        '
-        Me.tlEakteScannen.Name = "tlEakteScannen"
-        Me.tlEakteScannen.Text = "Eakte Scannen"
-        Me.tlEakteScannen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteRotateRight
-        '
-        Me.tlEakteRotateRight.Name = "tlEakteRotateRight"
-        Me.tlEakteRotateRight.Text = "Eakte Rotate Right"
-        Me.tlEakteRotateRight.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteRotateLeft
-        '
-        Me.tlEakteRotateLeft.Name = "tlEakteRotateLeft"
-        Me.tlEakteRotateLeft.Text = "Eakte Rotate Left"
-        Me.tlEakteRotateLeft.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteFitToWidth
-        '
-        Me.tlEakteFitToWidth.Name = "tlEakteFitToWidth"
-        Me.tlEakteFitToWidth.Text = "Eakte Fit To Width"
-        Me.tlEakteFitToWidth.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteFitToHeight
-        '
-        Me.tlEakteFitToHeight.Name = "tlEakteFitToHeight"
-        Me.tlEakteFitToHeight.Text = "Eakte Fit To Height"
-        Me.tlEakteFitToHeight.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteZoomIn
-        '
-        Me.tlEakteZoomIn.Name = "tlEakteZoomIn"
-        Me.tlEakteZoomIn.Text = "Eakte Zoom In"
-        Me.tlEakteZoomIn.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteZoomOut
-        '
-        Me.tlEakteZoomOut.Name = "tlEakteZoomOut"
-        Me.tlEakteZoomOut.Text = "Eakte Zoom Out"
-        Me.tlEakteZoomOut.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteSeiteLoeschen
-        '
-        Me.tlEakteSeiteLoeschen.Name = "tlEakteSeiteLoeschen"
-        Me.tlEakteSeiteLoeschen.Text = "Eakte Seite Loeschen"
-        Me.tlEakteSeiteLoeschen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteOpenFile
-        '
-        Me.tlEakteOpenFile.Name = "tlEakteOpenFile"
-        Me.tlEakteOpenFile.Text = "Eakte Open File"
-        Me.tlEakteOpenFile.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'tlEakteSave
-        '
-        Me.tlEakteSave.Name = "tlEakteSave"
-        Me.tlEakteSave.Text = "Eakte Save"
-        Me.tlEakteSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolMandantNeu
-        '
-        Me.toolMandantNeu.Name = "toolMandantNeu"
-        Me.toolMandantNeu.Text = "Mandant Neu"
-        Me.toolMandantNeu.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolPersonNeu
-        '
-        Me.toolPersonNeu.Name = "toolPersonNeu"
-        Me.toolPersonNeu.Text = "Person Neu"
-        Me.toolPersonNeu.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolNeuePersonKopieren
-        '
-        Me.toolNeuePersonKopieren.Name = "toolNeuePersonKopieren"
-        Me.toolNeuePersonKopieren.Text = "Neue Person Kopieren"
-        Me.toolNeuePersonKopieren.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolDelete
-        '
-        Me.toolDelete.Name = "toolDelete"
-        Me.toolDelete.Text = "Delete"
-        Me.toolDelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolSave
-        '
-        Me.toolSave.Name = "toolSave"
-        Me.toolSave.Text = "Save"
-        Me.toolSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
         'StatusStripLockedIcon
         '
         Me.StatusStripLockedIcon.Name = "StatusStripLockedIcon"
@@ -8150,89 +6994,9 @@ Partial Friend Class FrmBestand
         Me.StatusStripUnlockedIcon.Name = "StatusStripUnlockedIcon"
         Me.StatusStripUnlockedIcon.Text = "Status Strip Unlocked Icon"
         '
-        'toolBerechnen
-        '
-        Me.toolBerechnen.Name = "toolBerechnen"
-        Me.toolBerechnen.Text = "Berechnen"
-        Me.toolBerechnen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'toolBarImpExp
-        '
-        Me.toolBarImpExp.Name = "toolBarImpExp"
-        Me.toolBarImpExp.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolImpExpDelete, Me.toolImpExpSave, Me.toolImpExport})
-        '
         'ToolStripProgressBar1
         '
         Me.ToolStripProgressBar1.Name = "ToolStripProgressBar1"
-        '
-        'mnuUniversalschnittstelleToolStripMenuItem
-        '
-        Me.mnuUniversalschnittstelleToolStripMenuItem.Name = "mnuUniversalschnittstelleToolStripMenuItem"
-        Me.mnuUniversalschnittstelleToolStripMenuItem.Text = "Universalschnittstelle"
-        '
-        'mnuBSS
-        '
-        Me.mnuBSS.Name = "mnuBSS"
-        Me.mnuBSS.Text = "BSS"
-        '
-        'mnuDatenAusHPR4Importieren
-        '
-        Me.mnuDatenAusHPR4Importieren.Name = "mnuDatenAusHPR4Importieren"
-        Me.mnuDatenAusHPR4Importieren.Text = "Daten Aus HPR4 Importieren"
-        '
-        'mnuRichtTafelnImport
-        '
-        Me.mnuRichtTafelnImport.Name = "mnuRichtTafelnImport"
-        Me.mnuRichtTafelnImport.Text = "Import"
-        '
-        'ctxPersonNeu
-        '
-        Me.ctxPersonNeu.Name = "ctxPersonNeu"
-        Me.ctxPersonNeu.Text = "Person Neu"
-        Me.ctxPersonNeu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxPersonNeuCopy, Me.mnuSperrungloeschen})
-        '
-        'ctxPersonNeuCopy
-        '
-        Me.ctxPersonNeuCopy.Name = "ctxPersonNeuCopy"
-        Me.ctxPersonNeuCopy.Text = "Copy"
-        '
-        'mnuSperrungloeschen
-        '
-        Me.mnuSperrungloeschen.Name = "mnuSperrungloeschen"
-        Me.mnuSperrungloeschen.Text = "Sperrungloeschen"
-        '
-        'ctxMandantGutachten
-        '
-        Me.ctxMandantGutachten.Name = "ctxMandantGutachten"
-        Me.ctxMandantGutachten.Text = "Mandant Gutachten"
-        '
-        'toolAbbrechen
-        '
-        Me.toolAbbrechen.Name = "toolAbbrechen"
-        Me.toolAbbrechen.Text = "Abbrechen"
-        Me.toolAbbrechen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        '
-        'ContextMenuEakte
-        '
-        Me.ContextMenuEakte.Name = "ContextMenuEakte"
-        Me.grdEakte.ContextMenuStrip = Me.ContextMenuEakte
-        Me.ContextMenuEakte.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxEAkteScannen, Me.ctxEAkteHinzufuegen, Me.ctxElAkte, Me.ctxEAkteAnzeigen, Me.ToolStripMenuItem1, Me.ToolStripMenuItem2})
-        '
-        'ctxEAkteAnzeigen
-        '
-        Me.ctxEAkteAnzeigen.Name = "ctxEAkteAnzeigen"
-        Me.ctxEAkteAnzeigen.Text = "EAkte Anzeigen"
-        '
-        'ToolStripMenuItem1
-        '
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Text = ""
-        Me.ToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem16, Me.ToolStripMenuItem17, Me.mnuRepair, Me.PAToolStripMenuItem, Me.SeperatorPinned, Me.mnuSQLServer, Me.ToolStripSeparator22, Me.ToolStripSeparator17, Me.ToolStripMenuItem10, Me.ToolStripMenuItem11, Me.ToolStripMenuItem12, Me.ToolStripMenuItem13, Me.ToolStripMenuItem14, Me.ToolStripMenuItem15, Me.ATZErfüllungsrückstandToolStripMenuItem, Me.ATZAufstockungToolStripMenuItem, Me.ATZEinmalaufwandToolStripMenuItem})
-        '
-        'ToolStripMenuItem2
-        '
-        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
-        Me.ToolStripMenuItem2.Text = ""
         '
         'txtArStg
         '
@@ -8287,6 +7051,1250 @@ Partial Friend Class FrmBestand
         Me.labatzswitch.Location = New System.Drawing.Point(632, 587)
         Me.labatzswitch.Size = New System.Drawing.Size(150, 17)
         Me.labatzswitch.AutoSize = False
+        '
+        'MenuStrip1
+        '
+        Me.MenuStrip1.Name = "MenuStrip1"
+        Me.MenuStrip1.Dock = System.Windows.Forms.DockStyle.Top
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuProgram, Me.mnuBestand, Me.mnuMandant, Me.mnuPerson, Me.mnuDrucken, Me.mnuAuswertung, Me.mnuExtras, Me.mnuSystem, Me.mnuSQLServer, Me.menUebertragung, Me.mnuHilfe})
+        '
+        'mnuProgram
+        '
+        Me.mnuProgram.Name = "mnuProgram"
+        Me.mnuProgram.Text = "Programm"
+        Me.mnuProgram.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuOptionen, Me.mnuOptZoom, Me.mnuInstUndEinst, Me.sepATZ, Me.mnuATZMaske, Me.PAToolStripMenuItem, Me.mnuProgrammSeparator, Me.mnuProgrammBeenden})
+        '
+        'mnuOptionen
+        '
+        Me.mnuOptionen.Name = "mnuOptionen"
+        Me.mnuOptionen.Text = "Optionen"
+        '
+        'mnuOptZoom
+        '
+        Me.mnuOptZoom.Name = "mnuOptZoom"
+        Me.mnuOptZoom.Text = "Zoom"
+        Me.mnuOptZoom.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuZoom100, Me.mnuZoom150, Me.mnuZoom200})
+        '
+        'mnuZoom100
+        '
+        Me.mnuZoom100.Name = "mnuZoom100"
+        Me.mnuZoom100.Text = "100 %"
+        '
+        'mnuZoom150
+        '
+        Me.mnuZoom150.Name = "mnuZoom150"
+        Me.mnuZoom150.Text = "150 %"
+        '
+        'mnuZoom200
+        '
+        Me.mnuZoom200.Name = "mnuZoom200"
+        Me.mnuZoom200.Text = "200 %"
+        '
+        'mnuInstUndEinst
+        '
+        Me.mnuInstUndEinst.Name = "mnuInstUndEinst"
+        Me.mnuInstUndEinst.Text = "Installation und Einstellungen"
+        Me.mnuInstUndEinst.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuEinstellungen, Me.InstallationÜberprüfenToolStripMenuItem})
+        '
+        'mnuEinstellungen
+        '
+        Me.mnuEinstellungen.Name = "mnuEinstellungen"
+        Me.mnuEinstellungen.Text = "Einstellungen"
+        '
+        'InstallationÜberprüfenToolStripMenuItem
+        '
+        Me.InstallationÜberprüfenToolStripMenuItem.Name = "InstallationÜberprüfenToolStripMenuItem"
+        Me.InstallationÜberprüfenToolStripMenuItem.Text = "Installation überprüfen"
+        '
+        'sepATZ
+        '
+        Me.sepATZ.Name = "sepATZ"
+        '
+        'mnuATZMaske
+        '
+        Me.mnuATZMaske.Name = "mnuATZMaske"
+        Me.mnuATZMaske.Text = "ATZ-Maske"
+        '
+        'PAToolStripMenuItem
+        '
+        Me.PAToolStripMenuItem.Name = "PAToolStripMenuItem"
+        Me.PAToolStripMenuItem.Text = "PA"
+        '
+        'mnuProgrammSeparator
+        '
+        Me.mnuProgrammSeparator.Name = "mnuProgrammSeparator"
+        '
+        'mnuProgrammBeenden
+        '
+        Me.mnuProgrammBeenden.Name = "mnuProgrammBeenden"
+        Me.mnuProgrammBeenden.Text = "Beenden"
+        '
+        'mnuBestand
+        '
+        Me.mnuBestand.Name = "mnuBestand"
+        Me.mnuBestand.Text = "Bestand"
+        Me.mnuBestand.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDBOpen, Me.mnuACCNeuerBestand, Me.mnuDBSichern, Me.mnuDBWiederherstellen, Me.mnuDBKomprimieren, Me.mnuRepair, Me.mnuSeparatorBestBer, Me.mnuBestandBerechnen, Me.mnuBestandBerechnenZurListe, Me.mnuVektorenBerechnen, Me.mnuBerechnungZA, Me.mnuBestandDrucken, Me.mnuGutachtenSeparator, Me.mnuGutachtenErstellen, Me.ToolStripSeparator22, Me.mnuImportExport, Me.mnuImportExportNeu, Me.menBestandMassenAenderungen, Me.mnuRentenDynamisieren, Me.mnuBestandsanalyse, Me.mnuPlanungsBaustein, Me.mnuExportbaustein, Me.sepEvtenor, Me.mnuEvtenor, Me.mnuBestandDeleteSep, Me.mnuBestandDeletePersonen, Me.mnuBestandDeleteMandanten})
+        '
+        'mnuDBOpen
+        '
+        Me.mnuDBOpen.Name = "mnuDBOpen"
+        Me.mnuDBOpen.Text = "Bestand öffnen"
+        '
+        'mnuACCNeuerBestand
+        '
+        Me.mnuACCNeuerBestand.Name = "mnuACCNeuerBestand"
+        Me.mnuACCNeuerBestand.Text = "Neuen Bestand anlegen"
+        '
+        'mnuDBSichern
+        '
+        Me.mnuDBSichern.Name = "mnuDBSichern"
+        Me.mnuDBSichern.Text = "Sichern"
+        '
+        'mnuDBWiederherstellen
+        '
+        Me.mnuDBWiederherstellen.Name = "mnuDBWiederherstellen"
+        Me.mnuDBWiederherstellen.Text = "Wiederherstellen"
+        '
+        'mnuDBKomprimieren
+        '
+        Me.mnuDBKomprimieren.Name = "mnuDBKomprimieren"
+        Me.mnuDBKomprimieren.Text = "Komprimieren"
+        '
+        'mnuRepair
+        '
+        Me.mnuRepair.Name = "mnuRepair"
+        Me.mnuRepair.Text = "Reparieren"
+        Me.mnuRepair.Visible = False
+        '
+        'mnuSeparatorBestBer
+        '
+        Me.mnuSeparatorBestBer.Name = "mnuSeparatorBestBer"
+        '
+        'mnuBestandBerechnen
+        '
+        Me.mnuBestandBerechnen.Name = "mnuBestandBerechnen"
+        Me.mnuBestandBerechnen.Text = "Bestand berechnen"
+        '
+        'mnuBestandBerechnenZurListe
+        '
+        Me.mnuBestandBerechnenZurListe.Name = "mnuBestandBerechnenZurListe"
+        Me.mnuBestandBerechnenZurListe.Text = "Berechnung: zur Liste"
+        '
+        'mnuVektorenBerechnen
+        '
+        Me.mnuVektorenBerechnen.Name = "mnuVektorenBerechnen"
+        Me.mnuVektorenBerechnen.Text = "Vektoren berechnen"
+        '
+        'mnuBerechnungZA
+        '
+        Me.mnuBerechnungZA.Name = "mnuBerechnungZA"
+        Me.mnuBerechnungZA.Text = "Ermittlung Zinsanteil Variante Vorjahr"
+        '
+        'mnuBestandDrucken
+        '
+        Me.mnuBestandDrucken.Name = "mnuBestandDrucken"
+        Me.mnuBestandDrucken.Text = "Bestand drucken"
+        '
+        'mnuGutachtenSeparator
+        '
+        Me.mnuGutachtenSeparator.Name = "mnuGutachtenSeparator"
+        '
+        'mnuGutachtenErstellen
+        '
+        Me.mnuGutachtenErstellen.Name = "mnuGutachtenErstellen"
+        Me.mnuGutachtenErstellen.Text = "Gutachten erstellen"
+        '
+        'ToolStripSeparator22
+        '
+        Me.ToolStripSeparator22.Name = "ToolStripSeparator22"
+        '
+        'mnuImportExport
+        '
+        Me.mnuImportExport.Name = "mnuImportExport"
+        Me.mnuImportExport.Text = "Import/Export"
+        Me.mnuImportExport.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuUniversalschnittstelleToolStripMenuItem, Me.mnuBSS, Me.mnuDatenAusHPR4Importieren})
+        '
+        'mnuUniversalschnittstelleToolStripMenuItem
+        '
+        Me.mnuUniversalschnittstelleToolStripMenuItem.Name = "mnuUniversalschnittstelleToolStripMenuItem"
+        Me.mnuUniversalschnittstelleToolStripMenuItem.Text = "Universalschnittstelle"
+        '
+        'mnuBSS
+        '
+        Me.mnuBSS.Name = "mnuBSS"
+        Me.mnuBSS.Text = "Beamtenschnittstelle"
+        '
+        'mnuDatenAusHPR4Importieren
+        '
+        Me.mnuDatenAusHPR4Importieren.Name = "mnuDatenAusHPR4Importieren"
+        Me.mnuDatenAusHPR4Importieren.Text = "Daten aus HPR4 importieren"
+        '
+        'mnuImportExportNeu
+        '
+        Me.mnuImportExportNeu.Name = "mnuImportExportNeu"
+        Me.mnuImportExportNeu.Text = "Import/Export"
+        '
+        'menBestandMassenAenderungen
+        '
+        Me.menBestandMassenAenderungen.Name = "menBestandMassenAenderungen"
+        Me.menBestandMassenAenderungen.Text = "Massen-Änderungen"
+        '
+        'mnuRentenDynamisieren
+        '
+        Me.mnuRentenDynamisieren.Name = "mnuRentenDynamisieren"
+        Me.mnuRentenDynamisieren.Text = "Renten dynamisieren"
+        '
+        'mnuBestandsanalyse
+        '
+        Me.mnuBestandsanalyse.Name = "mnuBestandsanalyse"
+        Me.mnuBestandsanalyse.Text = "Bestandsanalyse"
+        '
+        'mnuPlanungsBaustein
+        '
+        Me.mnuPlanungsBaustein.Name = "mnuPlanungsBaustein"
+        Me.mnuPlanungsBaustein.Text = "Planungsbaustein"
+        '
+        'mnuExportbaustein
+        '
+        Me.mnuExportbaustein.Name = "mnuExportbaustein"
+        Me.mnuExportbaustein.Text = "Exportbaustein"
+        '
+        'sepEvtenor
+        '
+        Me.sepEvtenor.Name = "sepEvtenor"
+        '
+        'mnuEvtenor
+        '
+        Me.mnuEvtenor.Name = "mnuEvtenor"
+        Me.mnuEvtenor.Text = "Evtenor-Analyse"
+        '
+        'mnuBestandDeleteSep
+        '
+        Me.mnuBestandDeleteSep.Name = "mnuBestandDeleteSep"
+        Me.mnuBestandDeleteSep.Visible = False
+        '
+        'mnuBestandDeletePersonen
+        '
+        Me.mnuBestandDeletePersonen.Name = "mnuBestandDeletePersonen"
+        Me.mnuBestandDeletePersonen.Text = "Alle Personen löschen"
+        Me.mnuBestandDeletePersonen.Visible = False
+        '
+        'mnuBestandDeleteMandanten
+        '
+        Me.mnuBestandDeleteMandanten.Name = "mnuBestandDeleteMandanten"
+        Me.mnuBestandDeleteMandanten.Text = "Alle Mandanten löschen"
+        Me.mnuBestandDeleteMandanten.Visible = False
+        '
+        'mnuMandant
+        '
+        Me.mnuMandant.Name = "mnuMandant"
+        Me.mnuMandant.Text = "Mandant"
+        Me.mnuMandant.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuMandantHinzufügen, Me.mnuMandantKopieren, Me.mnuMandantDelete, Me.mnuMandantSuchen, Me.mnuMandantPersonenInsert, Me.mnuBerechnenSepMa, Me.mnuMandantBerechnen, Me.mnuMandantBerechnZurListe, Me.mnuVekBerMandant, Me.mnuMandantDrucken, Me.mnuMandantEakteGutachtenSep, Me.mnuMandantEAkte, Me.mnuMandantGutachten})
+        '
+        'mnuMandantHinzufügen
+        '
+        Me.mnuMandantHinzufügen.Name = "mnuMandantHinzufügen"
+        Me.mnuMandantHinzufügen.Text = "Neuer Mandant"
+        '
+        'mnuMandantKopieren
+        '
+        Me.mnuMandantKopieren.Name = "mnuMandantKopieren"
+        Me.mnuMandantKopieren.Text = "Mandant kopieren"
+        '
+        'mnuMandantDelete
+        '
+        Me.mnuMandantDelete.Name = "mnuMandantDelete"
+        Me.mnuMandantDelete.Text = "Mandant löschen"
+        '
+        'mnuMandantSuchen
+        '
+        Me.mnuMandantSuchen.Name = "mnuMandantSuchen"
+        Me.mnuMandantSuchen.Text = "Mandant suchen"
+        '
+        'mnuMandantPersonenInsert
+        '
+        Me.mnuMandantPersonenInsert.Name = "mnuMandantPersonenInsert"
+        Me.mnuMandantPersonenInsert.Text = "Personen einfügen"
+        '
+        'mnuBerechnenSepMa
+        '
+        Me.mnuBerechnenSepMa.Name = "mnuBerechnenSepMa"
+        '
+        'mnuMandantBerechnen
+        '
+        Me.mnuMandantBerechnen.Name = "mnuMandantBerechnen"
+        Me.mnuMandantBerechnen.Text = "Mandant berechnen"
+        '
+        'mnuMandantBerechnZurListe
+        '
+        Me.mnuMandantBerechnZurListe.Name = "mnuMandantBerechnZurListe"
+        Me.mnuMandantBerechnZurListe.Text = "Berechnung: zur Liste"
+        '
+        'mnuVekBerMandant
+        '
+        Me.mnuVekBerMandant.Name = "mnuVekBerMandant"
+        Me.mnuVekBerMandant.Text = "Vektoren berechnen"
+        '
+        'mnuMandantDrucken
+        '
+        Me.mnuMandantDrucken.Name = "mnuMandantDrucken"
+        Me.mnuMandantDrucken.Text = "Mandant drucken"
+        '
+        'mnuMandantEakteGutachtenSep
+        '
+        Me.mnuMandantEakteGutachtenSep.Name = "mnuMandantEakteGutachtenSep"
+        '
+        'mnuMandantEAkte
+        '
+        Me.mnuMandantEAkte.Name = "mnuMandantEAkte"
+        Me.mnuMandantEAkte.Text = "E-Akte"
+        '
+        'mnuMandantGutachten
+        '
+        Me.mnuMandantGutachten.Name = "mnuMandantGutachten"
+        Me.mnuMandantGutachten.Text = "Gutachten"
+        '
+        'mnuPerson
+        '
+        Me.mnuPerson.Name = "mnuPerson"
+        Me.mnuPerson.Text = "Person"
+        Me.mnuPerson.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPersonNeu, Me.mnuPersonNeuKopie, Me.mnuPersonDelete, Me.mnuPersonSuchen, Me.mnuPersonSuchenZurListe, Me.mnuPersonBerechnen, Me.mnuPersonDrucken})
+        '
+        'mnuPersonNeu
+        '
+        Me.mnuPersonNeu.Name = "mnuPersonNeu"
+        Me.mnuPersonNeu.Text = "Neue Person"
+        '
+        'mnuPersonNeuKopie
+        '
+        Me.mnuPersonNeuKopie.Name = "mnuPersonNeuKopie"
+        Me.mnuPersonNeuKopie.Text = "Neue Person als Kopie"
+        '
+        'mnuPersonDelete
+        '
+        Me.mnuPersonDelete.Name = "mnuPersonDelete"
+        Me.mnuPersonDelete.Text = "Person löschen"
+        '
+        'mnuPersonSuchen
+        '
+        Me.mnuPersonSuchen.Name = "mnuPersonSuchen"
+        Me.mnuPersonSuchen.Text = "Person suchen"
+        '
+        'mnuPersonSuchenZurListe
+        '
+        Me.mnuPersonSuchenZurListe.Name = "mnuPersonSuchenZurListe"
+        Me.mnuPersonSuchenZurListe.Text = "Suche: zur Liste"
+        '
+        'mnuPersonBerechnen
+        '
+        Me.mnuPersonBerechnen.Name = "mnuPersonBerechnen"
+        Me.mnuPersonBerechnen.Text = "Person berechnen"
+        '
+        'mnuPersonDrucken
+        '
+        Me.mnuPersonDrucken.Name = "mnuPersonDrucken"
+        Me.mnuPersonDrucken.Text = "Person drucken"
+        '
+        'mnuDrucken
+        '
+        Me.mnuDrucken.Name = "mnuDrucken"
+        Me.mnuDrucken.Text = "Drucken"
+        Me.mnuDrucken.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDruckenBestand, Me.mnuDruckenMandant, Me.mnuDruckenPerson})
+        '
+        'mnuDruckenBestand
+        '
+        Me.mnuDruckenBestand.Name = "mnuDruckenBestand"
+        Me.mnuDruckenBestand.Text = "Bestand"
+        '
+        'mnuDruckenMandant
+        '
+        Me.mnuDruckenMandant.Name = "mnuDruckenMandant"
+        Me.mnuDruckenMandant.Text = "Mandant"
+        '
+        'mnuDruckenPerson
+        '
+        Me.mnuDruckenPerson.Name = "mnuDruckenPerson"
+        Me.mnuDruckenPerson.Text = "Person"
+        '
+        'mnuAuswertung
+        '
+        Me.mnuAuswertung.Name = "mnuAuswertung"
+        Me.mnuAuswertung.Text = "Auswertung"
+        Me.mnuAuswertung.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuAuswBestandsEntw, Me.mnuAuswProduktaufteilung})
+        '
+        'mnuAuswBestandsEntw
+        '
+        Me.mnuAuswBestandsEntw.Name = "mnuAuswBestandsEntw"
+        Me.mnuAuswBestandsEntw.Text = "Bestandsentwicklung"
+        '
+        'mnuAuswProduktaufteilung
+        '
+        Me.mnuAuswProduktaufteilung.Name = "mnuAuswProduktaufteilung"
+        Me.mnuAuswProduktaufteilung.Text = "Produktaufteilung"
+        '
+        'mnuExtras
+        '
+        Me.mnuExtras.Name = "mnuExtras"
+        Me.mnuExtras.Text = "Extras"
+        Me.mnuExtras.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuVerrentungsFaktoren, Me.mnuBausteine, Me.mnuTORLALINBausteineHochrechnung, Me.mnuTORLALINCheckIR, Me.mnuEliQaExport})
+        '
+        'mnuVerrentungsFaktoren
+        '
+        Me.mnuVerrentungsFaktoren.Name = "mnuVerrentungsFaktoren"
+        Me.mnuVerrentungsFaktoren.Text = "Verrentungsfaktoren"
+        '
+        'mnuBausteine
+        '
+        Me.mnuBausteine.Name = "mnuBausteine"
+        Me.mnuBausteine.Text = "Bausteine"
+        '
+        'mnuTORLALINBausteineHochrechnung
+        '
+        Me.mnuTORLALINBausteineHochrechnung.Name = "mnuTORLALINBausteineHochrechnung"
+        Me.mnuTORLALINBausteineHochrechnung.Text = "Bausteine Hochrechnung"
+        '
+        'mnuTORLALINCheckIR
+        '
+        Me.mnuTORLALINCheckIR.Name = "mnuTORLALINCheckIR"
+        Me.mnuTORLALINCheckIR.Text = "Prüfung IR"
+        '
+        'mnuEliQaExport
+        '
+        Me.mnuEliQaExport.Name = "mnuEliQaExport"
+        Me.mnuEliQaExport.Text = "EliQa-Export"
+        '
+        'mnuSystem
+        '
+        Me.mnuSystem.Name = "mnuSystem"
+        Me.mnuSystem.Text = "System"
+        Me.mnuSystem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuRechenGrundLagen, Me.mnuBeihilfe, Me.mnuPrognose, Me.mnuRTmod, Me.mnuRichtTafeln, Me.mnuSystemJubiDaten, Me.mnuImportRG, Me.mnuImpRG, Me.ToolStripSeparator41, Me.mnuDatenbankKennwort, Me.mnuBenutzerverwaltung, Me.mnuBenutzerKennwortAendern, Me.mnuSperrungloeschen, Me.mnuParameterElAkte, Me.mnuReports, Me.mnuLizenz})
+        '
+        'mnuRechenGrundLagen
+        '
+        Me.mnuRechenGrundLagen.Name = "mnuRechenGrundLagen"
+        Me.mnuRechenGrundLagen.Text = "Rechengrundlagen"
+        '
+        'mnuBeihilfe
+        '
+        Me.mnuBeihilfe.Name = "mnuBeihilfe"
+        Me.mnuBeihilfe.Text = "Beihilfe"
+        '
+        'mnuPrognose
+        '
+        Me.mnuPrognose.Name = "mnuPrognose"
+        Me.mnuPrognose.Text = "Prognose"
+        '
+        'mnuRTmod
+        '
+        Me.mnuRTmod.Name = "mnuRTmod"
+        Me.mnuRTmod.Text = "Richttafel-Modifikation"
+        '
+        'mnuRichtTafeln
+        '
+        Me.mnuRichtTafeln.Name = "mnuRichtTafeln"
+        Me.mnuRichtTafeln.Text = "Richttafeln"
+        Me.mnuRichtTafeln.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuRichtTafelnBearbeiten, Me.mnuRichtTafelnSichern, Me.mnuRichtTafelnWiederherstellen, Me.mnuRichtTafelnImport})
+        '
+        'mnuRichtTafelnBearbeiten
+        '
+        Me.mnuRichtTafelnBearbeiten.Name = "mnuRichtTafelnBearbeiten"
+        Me.mnuRichtTafelnBearbeiten.Text = "Bearbeiten"
+        '
+        'mnuRichtTafelnSichern
+        '
+        Me.mnuRichtTafelnSichern.Name = "mnuRichtTafelnSichern"
+        Me.mnuRichtTafelnSichern.Text = "Sichern"
+        '
+        'mnuRichtTafelnWiederherstellen
+        '
+        Me.mnuRichtTafelnWiederherstellen.Name = "mnuRichtTafelnWiederherstellen"
+        Me.mnuRichtTafelnWiederherstellen.Text = "Wiederherstellen"
+        '
+        'mnuRichtTafelnImport
+        '
+        Me.mnuRichtTafelnImport.Name = "mnuRichtTafelnImport"
+        Me.mnuRichtTafelnImport.Text = "Individuelle Richttafeln importieren"
+        '
+        'mnuSystemJubiDaten
+        '
+        Me.mnuSystemJubiDaten.Name = "mnuSystemJubiDaten"
+        Me.mnuSystemJubiDaten.Text = "Jubiläumsdaten"
+        '
+        'mnuImportRG
+        '
+        Me.mnuImportRG.Name = "mnuImportRG"
+        '
+        'mnuImpRG
+        '
+        Me.mnuImpRG.Name = "mnuImpRG"
+        Me.mnuImpRG.Text = "Rechengrundlagen importieren"
+        '
+        'ToolStripSeparator41
+        '
+        Me.ToolStripSeparator41.Name = "ToolStripSeparator41"
+        '
+        'mnuDatenbankKennwort
+        '
+        Me.mnuDatenbankKennwort.Name = "mnuDatenbankKennwort"
+        Me.mnuDatenbankKennwort.Text = "Datenbank-Kennwort"
+        '
+        'mnuBenutzerverwaltung
+        '
+        Me.mnuBenutzerverwaltung.Name = "mnuBenutzerverwaltung"
+        Me.mnuBenutzerverwaltung.Text = "Benutzerverwaltung"
+        '
+        'mnuBenutzerKennwortAendern
+        '
+        Me.mnuBenutzerKennwortAendern.Name = "mnuBenutzerKennwortAendern"
+        Me.mnuBenutzerKennwortAendern.Text = "Benutzer-Kennwort ändern"
+        '
+        'mnuSperrungloeschen
+        '
+        Me.mnuSperrungloeschen.Name = "mnuSperrungloeschen"
+        Me.mnuSperrungloeschen.Text = "Sperrung löschen"
+        '
+        'mnuParameterElAkte
+        '
+        Me.mnuParameterElAkte.Name = "mnuParameterElAkte"
+        Me.mnuParameterElAkte.Text = "Parameter E-Akte"
+        '
+        'mnuReports
+        '
+        Me.mnuReports.Name = "mnuReports"
+        Me.mnuReports.Text = "Berichte"
+        '
+        'mnuLizenz
+        '
+        Me.mnuLizenz.Name = "mnuLizenz"
+        Me.mnuLizenz.Text = "Lizenz"
+        '
+        'mnuSQLServer
+        '
+        Me.mnuSQLServer.Name = "mnuSQLServer"
+        Me.mnuSQLServer.Text = "SQL-Server"
+        Me.mnuSQLServer.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSQLServerLogin, Me.mnuSQLBestandOpen, Me.mnuSQLServerDBAnlegen, Me.mnuSQLDatenAusACC, Me.mnuSQLServerChangePWD, Me.mnuSQLKillDB})
+        '
+        'mnuSQLServerLogin
+        '
+        Me.mnuSQLServerLogin.Name = "mnuSQLServerLogin"
+        Me.mnuSQLServerLogin.Text = "Anmelden"
+        '
+        'mnuSQLBestandOpen
+        '
+        Me.mnuSQLBestandOpen.Name = "mnuSQLBestandOpen"
+        Me.mnuSQLBestandOpen.Text = "SQL-Bestand öffnen"
+        '
+        'mnuSQLServerDBAnlegen
+        '
+        Me.mnuSQLServerDBAnlegen.Name = "mnuSQLServerDBAnlegen"
+        Me.mnuSQLServerDBAnlegen.Text = "Datenbank anlegen"
+        '
+        'mnuSQLDatenAusACC
+        '
+        Me.mnuSQLDatenAusACC.Name = "mnuSQLDatenAusACC"
+        Me.mnuSQLDatenAusACC.Text = "Daten aus Access übernehmen"
+        '
+        'mnuSQLServerChangePWD
+        '
+        Me.mnuSQLServerChangePWD.Name = "mnuSQLServerChangePWD"
+        Me.mnuSQLServerChangePWD.Text = "Kennwort ändern"
+        '
+        'mnuSQLKillDB
+        '
+        Me.mnuSQLKillDB.Name = "mnuSQLKillDB"
+        Me.mnuSQLKillDB.Text = "Bestand löschen"
+        '
+        'menUebertragung
+        '
+        Me.menUebertragung.Name = "menUebertragung"
+        Me.menUebertragung.Text = "Übertragung"
+        Me.menUebertragung.Visible = False
+        Me.menUebertragung.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menSend, Me.menReceive, Me.ToolStripSeparator44, Me.menStartAutomation, Me.menParameter, Me.menBenutzerverwaltung, Me.menStatistics})
+        '
+        'menSend
+        '
+        Me.menSend.Name = "menSend"
+        Me.menSend.Text = "Senden"
+        '
+        'menReceive
+        '
+        Me.menReceive.Name = "menReceive"
+        Me.menReceive.Text = "Empfangen"
+        '
+        'ToolStripSeparator44
+        '
+        Me.ToolStripSeparator44.Name = "ToolStripSeparator44"
+        '
+        'menStartAutomation
+        '
+        Me.menStartAutomation.Name = "menStartAutomation"
+        Me.menStartAutomation.Text = "Automatisierung starten"
+        '
+        'menParameter
+        '
+        Me.menParameter.Name = "menParameter"
+        Me.menParameter.Text = "Parameter"
+        '
+        'menBenutzerverwaltung
+        '
+        Me.menBenutzerverwaltung.Name = "menBenutzerverwaltung"
+        Me.menBenutzerverwaltung.Text = "Benutzerverwaltung"
+        '
+        'menStatistics
+        '
+        Me.menStatistics.Name = "menStatistics"
+        Me.menStatistics.Text = "Statistiken"
+        '
+        'mnuHilfe
+        '
+        Me.mnuHilfe.Name = "mnuHilfe"
+        Me.mnuHilfe.Text = "Hilfe"
+        Me.mnuHilfe.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuInfo, Me.mnuHilfeSupport, Me.ToolStripSeparator45, Me.tlUpdate, Me.mnuAktOhneInt, Me.mnuUpdateRuntime})
+        '
+        'mnuInfo
+        '
+        Me.mnuInfo.Name = "mnuInfo"
+        Me.mnuInfo.Text = "Info über HPR Pensionsrückstellung"
+        '
+        'mnuHilfeSupport
+        '
+        Me.mnuHilfeSupport.Name = "mnuHilfeSupport"
+        Me.mnuHilfeSupport.Text = "Supportanfrage"
+        '
+        'ToolStripSeparator45
+        '
+        Me.ToolStripSeparator45.Name = "ToolStripSeparator45"
+        '
+        'tlUpdate
+        '
+        Me.tlUpdate.Name = "tlUpdate"
+        Me.tlUpdate.Text = "Update"
+        '
+        'mnuAktOhneInt
+        '
+        Me.mnuAktOhneInt.Name = "mnuAktOhneInt"
+        Me.mnuAktOhneInt.Text = "Aktualisieren ohne Internet"
+        '
+        'mnuUpdateRuntime
+        '
+        Me.mnuUpdateRuntime.Name = "mnuUpdateRuntime"
+        Me.mnuUpdateRuntime.Text = "Runtime-Update"
+        Me.mnuUpdateRuntime.Visible = False
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolMandantNeu, Me.toolPersonNeu, Me.toolNeuePersonKopieren, Me.toolSave, Me.toolDelete, Me.toolAbbrechen, Me.tlSeparatorDBACCESS, Me.toolDrucken, Me.toolBerechnen, Me.tlSeparatorKennwort, Me.tlRechengrundlagen, Me.cmdPersonenSuchen, Me.ToolStripSeparator38, Me.strBewertung, Me.lblUsers, Me.statusBundesland, Me.statusBesTab})
+        '
+        'toolMandantNeu
+        '
+        Me.toolMandantNeu.Name = "toolMandantNeu"
+        Me.toolMandantNeu.Text = "Neuer Mandant"
+        Me.toolMandantNeu.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolPersonNeu
+        '
+        Me.toolPersonNeu.Name = "toolPersonNeu"
+        Me.toolPersonNeu.Text = "Neue Person"
+        Me.toolPersonNeu.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolNeuePersonKopieren
+        '
+        Me.toolNeuePersonKopieren.Name = "toolNeuePersonKopieren"
+        Me.toolNeuePersonKopieren.Text = "Neue Person als Kopie"
+        Me.toolNeuePersonKopieren.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolSave
+        '
+        Me.toolSave.Name = "toolSave"
+        Me.toolSave.Text = "Speichern"
+        Me.toolSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolDelete
+        '
+        Me.toolDelete.Name = "toolDelete"
+        Me.toolDelete.Text = "Löschen"
+        Me.toolDelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolAbbrechen
+        '
+        Me.toolAbbrechen.Name = "toolAbbrechen"
+        Me.toolAbbrechen.Text = "Abbrechen"
+        Me.toolAbbrechen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlSeparatorDBACCESS
+        '
+        Me.tlSeparatorDBACCESS.Name = "tlSeparatorDBACCESS"
+        '
+        'toolDrucken
+        '
+        Me.toolDrucken.Name = "toolDrucken"
+        Me.toolDrucken.Text = "Drucken"
+        Me.toolDrucken.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolBerechnen
+        '
+        Me.toolBerechnen.Name = "toolBerechnen"
+        Me.toolBerechnen.Text = "Berechnen"
+        Me.toolBerechnen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlSeparatorKennwort
+        '
+        Me.tlSeparatorKennwort.Name = "tlSeparatorKennwort"
+        '
+        'tlRechengrundlagen
+        '
+        Me.tlRechengrundlagen.Name = "tlRechengrundlagen"
+        Me.tlRechengrundlagen.Text = "Rechengrundlagen"
+        Me.tlRechengrundlagen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'cmdPersonenSuchen
+        '
+        Me.cmdPersonenSuchen.Name = "cmdPersonenSuchen"
+        Me.cmdPersonenSuchen.Text = "Personen suchen"
+        Me.cmdPersonenSuchen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'ToolStripSeparator38
+        '
+        Me.ToolStripSeparator38.Name = "ToolStripSeparator38"
+        '
+        'strBewertung
+        '
+        Me.strBewertung.Name = "strBewertung"
+        Me.strBewertung.Text = "Verfahren:"
+        '
+        'lblUsers
+        '
+        Me.lblUsers.Name = "lblUsers"
+        Me.lblUsers.Text = "aktive Benutzer:"
+        '
+        'statusBundesland
+        '
+        Me.statusBundesland.Name = "statusBundesland"
+        Me.statusBundesland.Text = ""
+        '
+        'statusBesTab
+        '
+        Me.statusBesTab.Name = "statusBesTab"
+        Me.statusBesTab.Text = ""
+        '
+        'toolBarEakte
+        '
+        Me.toolBarEakte.Name = "toolBarEakte"
+        Me.toolBarEakte.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tlEakteSave, Me.tlEakteSaveRemove, Me.tlEakteAbbrechen, Me.tlEakteOpenFile, Me.tlEakteScannen, Me.tlEakteSeiteLoeschen, Me.tlEakteFirst, Me.tlEaktePrev, Me.tbxCurrentImageIndex, Me.ToolStripLabel1, Me.tbxTotalImageNum, Me.tlEakteNext, Me.tlEakteLast, Me.tlEakteZoomIn, Me.tlEakteZoomOut, Me.tlEakteFitToWidth, Me.tlEakteFitToHeight, Me.tlEakteRotateLeft, Me.tlEakteRotateRight})
+        '
+        'tlEakteSave
+        '
+        Me.tlEakteSave.Name = "tlEakteSave"
+        Me.tlEakteSave.Text = "Speichern"
+        Me.tlEakteSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteSaveRemove
+        '
+        Me.tlEakteSaveRemove.Name = "tlEakteSaveRemove"
+        Me.tlEakteSaveRemove.Text = "Speichern und Datei löschen"
+        Me.tlEakteSaveRemove.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteAbbrechen
+        '
+        Me.tlEakteAbbrechen.Name = "tlEakteAbbrechen"
+        Me.tlEakteAbbrechen.Text = "Abbrechen"
+        Me.tlEakteAbbrechen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteOpenFile
+        '
+        Me.tlEakteOpenFile.Name = "tlEakteOpenFile"
+        Me.tlEakteOpenFile.Text = "Datei öffnen"
+        Me.tlEakteOpenFile.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteScannen
+        '
+        Me.tlEakteScannen.Name = "tlEakteScannen"
+        Me.tlEakteScannen.Text = "Scannen"
+        Me.tlEakteScannen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteSeiteLoeschen
+        '
+        Me.tlEakteSeiteLoeschen.Name = "tlEakteSeiteLoeschen"
+        Me.tlEakteSeiteLoeschen.Text = "Seite löschen"
+        Me.tlEakteSeiteLoeschen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteFirst
+        '
+        Me.tlEakteFirst.Name = "tlEakteFirst"
+        Me.tlEakteFirst.Text = "Erste Seite"
+        Me.tlEakteFirst.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEaktePrev
+        '
+        Me.tlEaktePrev.Name = "tlEaktePrev"
+        Me.tlEaktePrev.Text = "Vorige Seite"
+        Me.tlEaktePrev.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tbxCurrentImageIndex
+        '
+        Me.tbxCurrentImageIndex.Name = "tbxCurrentImageIndex"
+        Me.tbxCurrentImageIndex.Text = ""
+        '
+        'ToolStripLabel1
+        '
+        Me.ToolStripLabel1.Name = "ToolStripLabel1"
+        Me.ToolStripLabel1.Text = "von"
+        '
+        'tbxTotalImageNum
+        '
+        Me.tbxTotalImageNum.Name = "tbxTotalImageNum"
+        Me.tbxTotalImageNum.Text = ""
+        '
+        'tlEakteNext
+        '
+        Me.tlEakteNext.Name = "tlEakteNext"
+        Me.tlEakteNext.Text = "Nächste Seite"
+        Me.tlEakteNext.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteLast
+        '
+        Me.tlEakteLast.Name = "tlEakteLast"
+        Me.tlEakteLast.Text = "Letzte Seite"
+        Me.tlEakteLast.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteZoomIn
+        '
+        Me.tlEakteZoomIn.Name = "tlEakteZoomIn"
+        Me.tlEakteZoomIn.Text = "Vergrößern"
+        Me.tlEakteZoomIn.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteZoomOut
+        '
+        Me.tlEakteZoomOut.Name = "tlEakteZoomOut"
+        Me.tlEakteZoomOut.Text = "Verkleinern"
+        Me.tlEakteZoomOut.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteFitToWidth
+        '
+        Me.tlEakteFitToWidth.Name = "tlEakteFitToWidth"
+        Me.tlEakteFitToWidth.Text = "An Breite anpassen"
+        Me.tlEakteFitToWidth.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteFitToHeight
+        '
+        Me.tlEakteFitToHeight.Name = "tlEakteFitToHeight"
+        Me.tlEakteFitToHeight.Text = "An Höhe anpassen"
+        Me.tlEakteFitToHeight.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteRotateLeft
+        '
+        Me.tlEakteRotateLeft.Name = "tlEakteRotateLeft"
+        Me.tlEakteRotateLeft.Text = "Nach links drehen"
+        Me.tlEakteRotateLeft.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlEakteRotateRight
+        '
+        Me.tlEakteRotateRight.Name = "tlEakteRotateRight"
+        Me.tlEakteRotateRight.Text = "Nach rechts drehen"
+        Me.tlEakteRotateRight.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolBarImpExp
+        '
+        Me.toolBarImpExp.Name = "toolBarImpExp"
+        Me.toolBarImpExp.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolImpImport, Me.toolImpExport, Me.toolImpExpSave, Me.toolImpExpDelete, Me.toolImpProtokoll, Me.tlUNICancel})
+        '
+        'toolImpImport
+        '
+        Me.toolImpImport.Name = "toolImpImport"
+        Me.toolImpImport.Text = "Importieren"
+        Me.toolImpImport.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolImpExport
+        '
+        Me.toolImpExport.Name = "toolImpExport"
+        Me.toolImpExport.Text = "Exportieren"
+        Me.toolImpExport.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolImpExpSave
+        '
+        Me.toolImpExpSave.Name = "toolImpExpSave"
+        Me.toolImpExpSave.Text = "Schema speichern"
+        Me.toolImpExpSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolImpExpDelete
+        '
+        Me.toolImpExpDelete.Name = "toolImpExpDelete"
+        Me.toolImpExpDelete.Text = "Schema löschen"
+        Me.toolImpExpDelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'toolImpProtokoll
+        '
+        Me.toolImpProtokoll.Name = "toolImpProtokoll"
+        Me.toolImpProtokoll.Text = "Protokoll"
+        Me.toolImpProtokoll.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'tlUNICancel
+        '
+        Me.tlUNICancel.Name = "tlUNICancel"
+        Me.tlUNICancel.Text = "Abbrechen"
+        Me.tlUNICancel.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        '
+        'ContextMenuBeihAlternativ
+        '
+        Me.ContextMenuBeihAlternativ.Name = "ContextMenuBeihAlternativ"
+        Me.ContextMenuBeihAlternativ.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NeuAufbauenToolStripMenuItem})
+        Me.grdBeihAlternativVers.ContextMenuStrip = Me.ContextMenuBeihAlternativ
+        Me.grdBeihAlternativAng.ContextMenuStrip = Me.ContextMenuBeihAlternativ
+        '
+        'NeuAufbauenToolStripMenuItem
+        '
+        Me.NeuAufbauenToolStripMenuItem.Name = "NeuAufbauenToolStripMenuItem"
+        Me.NeuAufbauenToolStripMenuItem.Text = "Neu aufbauen"
+        '
+        'ContextMenuDrucken
+        '
+        Me.ContextMenuDrucken.Name = "ContextMenuDrucken"
+        Me.tabMandant.ContextMenuStrip = Me.ContextMenuDrucken
+        Me.Panel5.ContextMenuStrip = Me.ContextMenuDrucken
+        Me.Panel22.ContextMenuStrip = Me.ContextMenuDrucken
+        Me.Panel23.ContextMenuStrip = Me.ContextMenuDrucken
+        Me.pnlAtz.ContextMenuStrip = Me.ContextMenuDrucken
+        Me.flwPnl.ContextMenuStrip = Me.ContextMenuDrucken
+        '
+        'ContextMenuEakte
+        '
+        Me.ContextMenuEakte.Name = "ContextMenuEakte"
+        Me.ContextMenuEakte.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxEAkteScannen, Me.ctxEAkteHinzufuegen, Me.ctxEAkteAnzeigen})
+        Me.grdEakte.ContextMenuStrip = Me.ContextMenuEakte
+        '
+        'ctxEAkteScannen
+        '
+        Me.ctxEAkteScannen.Name = "ctxEAkteScannen"
+        Me.ctxEAkteScannen.Text = "Scannen"
+        '
+        'ctxEAkteHinzufuegen
+        '
+        Me.ctxEAkteHinzufuegen.Name = "ctxEAkteHinzufuegen"
+        Me.ctxEAkteHinzufuegen.Text = "Datei hinzufügen"
+        '
+        'ctxEAkteAnzeigen
+        '
+        Me.ctxEAkteAnzeigen.Name = "ctxEAkteAnzeigen"
+        Me.ctxEAkteAnzeigen.Text = "Anzeigen"
+        '
+        'ContextMenuGrdErgebnis
+        '
+        Me.ContextMenuGrdErgebnis.Name = "ContextMenuGrdErgebnis"
+        Me.ContextMenuGrdErgebnis.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuGrdErgebnisKopieren, Me.ctxErgebnisClose, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4, Me.ToolStripMenuItem5, Me.ToolStripMenuItem6, Me.ToolStripMenuItem7, Me.ToolStripMenuItem8, Me.ToolStripMenuItem9, Me.ToolStripMenuItem10, Me.ToolStripMenuItem11, Me.ToolStripMenuItem12, Me.ToolStripMenuItem13, Me.ToolStripMenuItem14, Me.ToolStripMenuItem1, Me.ToolStripMenuItem15, Me.ATZErfüllungsrückstandToolStripMenuItem, Me.ATZAufstockungToolStripMenuItem, Me.ATZEinmalaufwandToolStripMenuItem, Me.ToolStripMenuItem2, Me.FaktorPrognosetabelleToolStripMenuItem, Me.RechenzinsToolStripMenuItem, Me.Rechenzins7JToolStripMenuItem, Me.ToolStripMenuItem16, Me.ToolStripMenuItem17})
+        Me.grdErgebnis.ContextMenuStrip = Me.ContextMenuGrdErgebnis
+        '
+        'ToolStripMenuGrdErgebnisKopieren
+        '
+        Me.ToolStripMenuGrdErgebnisKopieren.Name = "ToolStripMenuGrdErgebnisKopieren"
+        Me.ToolStripMenuGrdErgebnisKopieren.Text = "Kopieren"
+        '
+        'ctxErgebnisClose
+        '
+        Me.ctxErgebnisClose.Name = "ctxErgebnisClose"
+        Me.ctxErgebnisClose.Text = "Schließen"
+        '
+        'ToolStripMenuItem3
+        '
+        Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
+        Me.ToolStripMenuItem3.Text = "Stichtag"
+        '
+        'ToolStripMenuItem4
+        '
+        Me.ToolStripMenuItem4.Name = "ToolStripMenuItem4"
+        Me.ToolStripMenuItem4.Text = "Alter"
+        '
+        'ToolStripMenuItem5
+        '
+        Me.ToolStripMenuItem5.Name = "ToolStripMenuItem5"
+        Me.ToolStripMenuItem5.Text = "Teilwert"
+        '
+        'ToolStripMenuItem6
+        '
+        Me.ToolStripMenuItem6.Name = "ToolStripMenuItem6"
+        Me.ToolStripMenuItem6.Text = "Barwert"
+        '
+        'ToolStripMenuItem7
+        '
+        Me.ToolStripMenuItem7.Name = "ToolStripMenuItem7"
+        Me.ToolStripMenuItem7.Text = "BW AR"
+        '
+        'ToolStripMenuItem8
+        '
+        Me.ToolStripMenuItem8.Name = "ToolStripMenuItem8"
+        Me.ToolStripMenuItem8.Text = "BW ARh"
+        '
+        'ToolStripMenuItem9
+        '
+        Me.ToolStripMenuItem9.Name = "ToolStripMenuItem9"
+        Me.ToolStripMenuItem9.Text = "BW IR"
+        '
+        'ToolStripMenuItem10
+        '
+        Me.ToolStripMenuItem10.Name = "ToolStripMenuItem10"
+        Me.ToolStripMenuItem10.Text = "BW IRh"
+        '
+        'ToolStripMenuItem11
+        '
+        Me.ToolStripMenuItem11.Name = "ToolStripMenuItem11"
+        Me.ToolStripMenuItem11.Text = "BW HR"
+        '
+        'ToolStripMenuItem12
+        '
+        Me.ToolStripMenuItem12.Name = "ToolStripMenuItem12"
+        Me.ToolStripMenuItem12.Text = "BW Stg"
+        '
+        'ToolStripMenuItem13
+        '
+        Me.ToolStripMenuItem13.Name = "ToolStripMenuItem13"
+        Me.ToolStripMenuItem13.Text = "Teilw Beih"
+        '
+        'ToolStripMenuItem14
+        '
+        Me.ToolStripMenuItem14.Name = "ToolStripMenuItem14"
+        Me.ToolStripMenuItem14.Text = "BW BeihVers"
+        '
+        'ToolStripMenuItem1
+        '
+        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
+        Me.ToolStripMenuItem1.Text = "BW BeihEp"
+        '
+        'ToolStripMenuItem15
+        '
+        Me.ToolStripMenuItem15.Name = "ToolStripMenuItem15"
+        Me.ToolStripMenuItem15.Text = "BW ATZ"
+        '
+        'ATZErfüllungsrückstandToolStripMenuItem
+        '
+        Me.ATZErfüllungsrückstandToolStripMenuItem.Name = "ATZErfüllungsrückstandToolStripMenuItem"
+        Me.ATZErfüllungsrückstandToolStripMenuItem.Text = "ATZ ER"
+        '
+        'ATZAufstockungToolStripMenuItem
+        '
+        Me.ATZAufstockungToolStripMenuItem.Name = "ATZAufstockungToolStripMenuItem"
+        Me.ATZAufstockungToolStripMenuItem.Text = "ATZ Auf"
+        '
+        'ATZEinmalaufwandToolStripMenuItem
+        '
+        Me.ATZEinmalaufwandToolStripMenuItem.Name = "ATZEinmalaufwandToolStripMenuItem"
+        Me.ATZEinmalaufwandToolStripMenuItem.Text = "ATZ EA"
+        '
+        'ToolStripMenuItem2
+        '
+        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
+        Me.ToolStripMenuItem2.Text = "TW Jub"
+        '
+        'FaktorPrognosetabelleToolStripMenuItem
+        '
+        Me.FaktorPrognosetabelleToolStripMenuItem.Name = "FaktorPrognosetabelleToolStripMenuItem"
+        Me.FaktorPrognosetabelleToolStripMenuItem.Text = "Prognoseerhöhung ges."
+        '
+        'RechenzinsToolStripMenuItem
+        '
+        Me.RechenzinsToolStripMenuItem.Name = "RechenzinsToolStripMenuItem"
+        Me.RechenzinsToolStripMenuItem.Text = "Rechenzins"
+        '
+        'Rechenzins7JToolStripMenuItem
+        '
+        Me.Rechenzins7JToolStripMenuItem.Name = "Rechenzins7JToolStripMenuItem"
+        Me.Rechenzins7JToolStripMenuItem.Text = "Rechenzins 7J"
+        '
+        'ToolStripMenuItem16
+        '
+        Me.ToolStripMenuItem16.Name = "ToolStripMenuItem16"
+        Me.ToolStripMenuItem16.Text = "Teilwert 7J"
+        '
+        'ToolStripMenuItem17
+        '
+        Me.ToolStripMenuItem17.Name = "ToolStripMenuItem17"
+        Me.ToolStripMenuItem17.Text = "Barwert 7J"
+        '
+        'ContextMenuStripMandanten
+        '
+        Me.ContextMenuStripMandanten.Name = "ContextMenuStripMandanten"
+        Me.ContextMenuStripMandanten.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxMandantNeu, Me.ctxMandantKopieren, Me.ctxMandantenDelete, Me.ctxMandantPersonenEinfügen, Me.ctxMandantsuchen, Me.ToolStripSeparator40, Me.ctxMandantBerechnen, Me.ctxMandantVektorenBerechnen, Me.ctxMandantDrucken, Me.ctxMandantGutachten, Me.ctxElAkte, Me.EinstellungenÄndernToolStripMenuItem, Me.ctxMandantSpalten, Me.sepMandantAuto, Me.ctxMandantStatistiken, Me.ctxPersonenSenden})
+        Me.lstMandanten.ContextMenuStrip = Me.ContextMenuStripMandanten
+        '
+        'ctxMandantNeu
+        '
+        Me.ctxMandantNeu.Name = "ctxMandantNeu"
+        Me.ctxMandantNeu.Text = "Neuer Mandant"
+        '
+        'ctxMandantKopieren
+        '
+        Me.ctxMandantKopieren.Name = "ctxMandantKopieren"
+        Me.ctxMandantKopieren.Text = "Mandant kopieren"
+        '
+        'ctxMandantenDelete
+        '
+        Me.ctxMandantenDelete.Name = "ctxMandantenDelete"
+        Me.ctxMandantenDelete.Text = "Mandant löschen"
+        '
+        'ctxMandantPersonenEinfügen
+        '
+        Me.ctxMandantPersonenEinfügen.Name = "ctxMandantPersonenEinfügen"
+        Me.ctxMandantPersonenEinfügen.Text = "Personen einfügen"
+        '
+        'ctxMandantsuchen
+        '
+        Me.ctxMandantsuchen.Name = "ctxMandantsuchen"
+        Me.ctxMandantsuchen.Text = "Mandant suchen"
+        '
+        'ToolStripSeparator40
+        '
+        Me.ToolStripSeparator40.Name = "ToolStripSeparator40"
+        '
+        'ctxMandantBerechnen
+        '
+        Me.ctxMandantBerechnen.Name = "ctxMandantBerechnen"
+        Me.ctxMandantBerechnen.Text = "Mandant berechnen"
+        '
+        'ctxMandantVektorenBerechnen
+        '
+        Me.ctxMandantVektorenBerechnen.Name = "ctxMandantVektorenBerechnen"
+        Me.ctxMandantVektorenBerechnen.Text = "Vektoren berechnen"
+        '
+        'ctxMandantDrucken
+        '
+        Me.ctxMandantDrucken.Name = "ctxMandantDrucken"
+        Me.ctxMandantDrucken.Text = "Mandant drucken"
+        '
+        'ctxMandantGutachten
+        '
+        Me.ctxMandantGutachten.Name = "ctxMandantGutachten"
+        Me.ctxMandantGutachten.Text = "Gutachten"
+        '
+        'ctxElAkte
+        '
+        Me.ctxElAkte.Name = "ctxElAkte"
+        Me.ctxElAkte.Text = "E-Akte"
+        '
+        'EinstellungenÄndernToolStripMenuItem
+        '
+        Me.EinstellungenÄndernToolStripMenuItem.Name = "EinstellungenÄndernToolStripMenuItem"
+        Me.EinstellungenÄndernToolStripMenuItem.Text = "Einstellungen ändern"
+        '
+        'ctxMandantSpalten
+        '
+        Me.ctxMandantSpalten.Name = "ctxMandantSpalten"
+        Me.ctxMandantSpalten.Text = "Spalten"
+        '
+        'sepMandantAuto
+        '
+        Me.sepMandantAuto.Name = "sepMandantAuto"
+        '
+        'ctxMandantStatistiken
+        '
+        Me.ctxMandantStatistiken.Name = "ctxMandantStatistiken"
+        Me.ctxMandantStatistiken.Text = "Statistiken"
+        '
+        'ctxPersonenSenden
+        '
+        Me.ctxPersonenSenden.Name = "ctxPersonenSenden"
+        Me.ctxPersonenSenden.Text = "Personen senden"
+        '
+        'ContextMenuStripPersonen
+        '
+        Me.ContextMenuStripPersonen.Name = "ContextMenuStripPersonen"
+        Me.ContextMenuStripPersonen.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxPersonNeu, Me.ctxPersonNeuCopy, Me.ctxPersonenAusschneiden, Me.ctxPersonenKopieren, Me.ctxPersonPersonenEinfügen, Me.ctxPersonenDelete, Me.ctxPersonBerechnen, Me.ctxPersonDrucken, Me.ctxPersonHistorie, Me.ctxPersonFiltern, Me.ctxPersonSpalten, Me.sepPersonAuto, Me.ctxPersonStatistiken, Me.ctxPersonSenden})
+        Me.lstPersonen.ContextMenuStrip = Me.ContextMenuStripPersonen
+        '
+        'ctxPersonNeu
+        '
+        Me.ctxPersonNeu.Name = "ctxPersonNeu"
+        Me.ctxPersonNeu.Text = "Neue Person"
+        '
+        'ctxPersonNeuCopy
+        '
+        Me.ctxPersonNeuCopy.Name = "ctxPersonNeuCopy"
+        Me.ctxPersonNeuCopy.Text = "Neue Person als Kopie"
+        '
+        'ctxPersonenAusschneiden
+        '
+        Me.ctxPersonenAusschneiden.Name = "ctxPersonenAusschneiden"
+        Me.ctxPersonenAusschneiden.Text = "Ausschneiden"
+        '
+        'ctxPersonenKopieren
+        '
+        Me.ctxPersonenKopieren.Name = "ctxPersonenKopieren"
+        Me.ctxPersonenKopieren.Text = "Kopieren"
+        '
+        'ctxPersonPersonenEinfügen
+        '
+        Me.ctxPersonPersonenEinfügen.Name = "ctxPersonPersonenEinfügen"
+        Me.ctxPersonPersonenEinfügen.Text = "Personen einfügen"
+        '
+        'ctxPersonenDelete
+        '
+        Me.ctxPersonenDelete.Name = "ctxPersonenDelete"
+        Me.ctxPersonenDelete.Text = "Person löschen"
+        '
+        'ctxPersonBerechnen
+        '
+        Me.ctxPersonBerechnen.Name = "ctxPersonBerechnen"
+        Me.ctxPersonBerechnen.Text = "Person berechnen"
+        '
+        'ctxPersonDrucken
+        '
+        Me.ctxPersonDrucken.Name = "ctxPersonDrucken"
+        Me.ctxPersonDrucken.Text = "Person drucken"
+        '
+        'ctxPersonHistorie
+        '
+        Me.ctxPersonHistorie.Name = "ctxPersonHistorie"
+        Me.ctxPersonHistorie.Text = "Historie"
+        '
+        'ctxPersonFiltern
+        '
+        Me.ctxPersonFiltern.Name = "ctxPersonFiltern"
+        Me.ctxPersonFiltern.Text = "Filtern"
+        '
+        'ctxPersonSpalten
+        '
+        Me.ctxPersonSpalten.Name = "ctxPersonSpalten"
+        Me.ctxPersonSpalten.Text = "Spalten"
+        '
+        'sepPersonAuto
+        '
+        Me.sepPersonAuto.Name = "sepPersonAuto"
+        '
+        'ctxPersonStatistiken
+        '
+        Me.ctxPersonStatistiken.Name = "ctxPersonStatistiken"
+        Me.ctxPersonStatistiken.Text = "Statistiken"
+        '
+        'ctxPersonSenden
+        '
+        Me.ctxPersonSenden.Name = "ctxPersonSenden"
+        Me.ctxPersonSenden.Text = "Person senden"
+        '
+        'ctxPrognose
+        '
+        Me.ctxPrognose.Name = "ctxPrognose"
+        Me.ctxPrognose.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuProgDelete, Me.mnuProgAlleDelete})
+        Me.dgrPrognose.ContextMenuStrip = Me.ctxPrognose
+        '
+        'mnuProgDelete
+        '
+        Me.mnuProgDelete.Name = "mnuProgDelete"
+        Me.mnuProgDelete.Text = "Zeile löschen"
+        '
+        'mnuProgAlleDelete
+        '
+        Me.mnuProgAlleDelete.Name = "mnuProgAlleDelete"
+        Me.mnuProgAlleDelete.Text = "Alle Zeilen löschen"
+        '
+        'ctxmJubi
+        '
+        Me.ctxmJubi.Name = "ctxmJubi"
+        Me.ctxmJubi.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ctxJubiLöschen})
+        Me.grdJubi.ContextMenuStrip = Me.ctxmJubi
+        '
+        'ctxJubiLöschen
+        '
+        Me.ctxJubiLöschen.Name = "ctxJubiLöschen"
+        Me.ctxJubiLöschen.Text = "löschen"
         '
         'FrmBestand
         '
@@ -8463,5 +8471,8 @@ Partial Friend Class FrmBestand
         Me.PerformLayout()
 
     End Sub
+
+    Friend WithEvents mnuHilfe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInfo As System.Windows.Forms.ToolStripMenuItem
 
 End Class

@@ -216,6 +216,8 @@ Partial Friend Class FrmBestand
     ''' client id.
     ''' </summary>
     Private Sub ContextMenuGrdErgebnis_Closing(sender As Object, e As ToolStripDropDownClosingEventArgs) Handles ContextMenuGrdErgebnis.Closing
+        ' The Close below raises Closing again; only the first call (AutoClose still False) acts.
+        If ContextMenuGrdErgebnis.AutoClose Then Exit Sub
         Try
             Cursor = Cursors.WaitCursor
             Application.DoEvents()

@@ -624,7 +624,7 @@ Partial Friend Class FrmBestand
         kf.ShowDialog()
     End Sub
 
-    Private Sub mnuInfo_Click_1(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub mnuInfo_Click_1(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuInfo.Click
         Dim frm As New FrmHprInfo
         frm.Text = "Info über HPR Pensionsrückstellung"
         frm.ShowDialog()

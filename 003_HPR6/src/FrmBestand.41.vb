@@ -647,7 +647,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub mnuHilfe_DropDownOpening(sender As Object, e As EventArgs)
+    Private Sub mnuHilfe_DropDownOpening(sender As Object, e As EventArgs) Handles mnuHilfe.DropDownOpening
         Try
             ' The update item is hidden by default and also when the check throws. It shows only
             ' when hasCurrentCRVersion is False.
@@ -659,6 +659,14 @@ Partial Friend Class FrmBestand
         Catch ex As Exception
             mnuUpdateRuntime.Visible = False
         End Try
+    End Sub
+
+    Private Sub mnuUpdateRuntime_Click(sender As Object, e As EventArgs) Handles mnuUpdateRuntime.Click
+        ' The version is the one hasCurrentCRVersion loads: the first entry of General.CRVersions in
+        ' CrystalReportsViewer.dll ("version|publicKeyToken"). The installer file names come from the
+        ' settings.
+        Dim crVersions As String() = New LateBinding("CrystalReportsViewer.dll").GetClassType("CrystalReportsViewer.General").GetField("CRVersions", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        ReportViewer.updateCrystalReports(crVersions(0).Split("|"c)(0), My.Settings.CRLaufzeitDatei32, My.Settings.CRLaufzeitDatei64)
     End Sub
 
 End Class

@@ -1040,4 +1040,20 @@ Partial Class FrmBestand
 
     End Sub
 
+    Private Sub ToolStripMenuGrdErgebnisKopieren_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuGrdErgebnisKopieren.Click
+        ' GetClipboardContent copies only the selected cells, so everything is selected first.
+        grdErgebnis.SelectAll()
+        Clipboard.SetDataObject(grdErgebnis.GetClipboardContent())
+        ContextMenuGrdErgebnis.Close()
+    End Sub
+
+    Private Sub ctxErgebnisClose_Click(sender As Object, e As System.EventArgs) Handles ctxErgebnisClose.Click
+        Try
+            Me.Cursor = Cursors.WaitCursor
+            ContextMenuGrdErgebnis.Close()
+        Catch ex As Exception
+        End Try
+        Me.Cursor = Cursors.Default
+    End Sub
+
 End Class

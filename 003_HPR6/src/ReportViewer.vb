@@ -414,7 +414,8 @@ Public Class ReportViewer
             If dr.Item("Jub1") <> 0 Or dr.Item("Jub2") <> 0 Or ctl.Name = JUBI_PANEL22 Then jubis = True
         Next
         Dim reports As Dictionary(Of String, List(Of FastReportViewer.ReportElement)) = FastReportViewer.ReportVerwaltung.loadReports("", "")
-        ' The catalogue must contain an entry for kategorie, because it is indexed directly.
+        ' A category missing from the catalogue leaves the menu empty, as in buildMnuDrucken.
+        If Not reports.ContainsKey(kategorie) Then Exit Sub
         For Each rpt As FastReportViewer.ReportElement In reports(kategorie)
             If rpt.Visibility Then
                 Dim keywords As String = "" & rpt.Keywords

@@ -211,6 +211,30 @@ Namespace My
             End Set
         End Property
         
+        '''<summary>
+        '''Name der Installationsdatei der Crystal Reports Laufzeit (32 Bit) auf dem Download-Server des Herstellers.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public ReadOnly Property CRLaufzeitDatei32() As String
+            Get
+                Return CType(Me("CRLaufzeitDatei32"),String)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''Name der Installationsdatei der Crystal Reports Laufzeit (64 Bit) auf dem Download-Server des Herstellers.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public ReadOnly Property CRLaufzeitDatei64() As String
+            Get
+                Return CType(Me("CRLaufzeitDatei64"),String)
+            End Get
+        End Property
+        
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
