@@ -74,7 +74,7 @@ Partial Friend Class FrmBestand
                 ' Every later getSettetRG/getDrRGa call in this method reads the defaults of this
                 ' procedure. The Finally block resets it, so this must stay before the fields are
                 ' filled.
-                rechengrundlagen.setBewertungsverfahren(strBewertung.Text)
+                rechengrundlagen.setBewertungsverfahren(strBewertung.Text.Replace("Verfahren: ", ""))
             Catch ex As Exception
                 MsgBox("Fehler in Zeile 5361: " & ex.Message & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "HPR Pensionsrückstellung")
             End Try

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text
 
 Partial Class FrmBestand
 
@@ -306,6 +307,59 @@ Partial Class FrmBestand
             Cursor = System.Windows.Forms.Cursors.Default
         End Try
     End Sub
+
+	Private Sub mandantKopieren() Handles mnuMandantKopieren.Click, ctxMandantKopieren.Click
+		Dim intI As Integer
+		Dim personenMid As New StringBuilder
+
+		intI = 1
+		Try
+			ScreenWait(True, "")
+			show_msg("Kopiere Mandant", Nothing, False, MsgBoxStyle.Exclamation)
+			System.Windows.Forms.Application.DoEvents()
+			' Every listed person is collected, not only the selected ones. Tags 12 and 15 give
+			' ";12;15", and Substring(1) turns that into "12;15".
+			For intI = 0 To lstPersonen.Items.Count - 1
+				personenMid = personenMid.Append(";" & lstPersonen.Items(intI).Tag.ToString)
+			Next
+			' An empty person list yields an empty selection string.
+			If personenMid.Length = 0 Then
+				selectedPersonen = ""
+			Else
+				selectedPersonen = personenMid.ToString.Substring(1)
+			End If
+			selectedPersonen4move = False
+			txt_mp_MandantId.Text = ""
+
+			' Forty characters leave room for " (Kopie)", giving 48. A numbered suffix is at least
+			' 11 characters, so the later cut to 50 shortens it: 40 + 11 = 51, cut to 50.
+			If txt_mp_Mitglied.TextLength > 40 Then txt_mp_Mitglied.Text = txt_mp_Mitglied.Text.Substring(0, 40)
+			If frmBestandFunc.existsMandantNummer(txt_mp_Mitglied.Text & " (Kopie)", Me.lstMandanten) = True Then
+				' The counter rises until the numbered name is not taken in lstMandanten.
+				While frmBestandFunc.existsMandantNummer(txt_mp_Mitglied.Text & " (Kopie " & intI & " )", Me.lstMandanten) = True
+					intI += 1
+				End While
+				txt_mp_Mitglied.Text = txt_mp_Mitglied.Text & " (Kopie " & intI & " )"
+			Else
+				txt_mp_Mitglied.Text = txt_mp_Mitglied.Text & " (Kopie)"
+			End If
+			If txt_mp_Mitglied.TextLength > 50 Then txt_mp_Mitglied.Text = txt_mp_Mitglied.Text.Substring(0, 50)
+			If saveMandant() = True Then 'Speichert den Mandanten und verändert die Pnl_Mandant_Tag
+				show_msg("Kopiere Personen", Nothing, False, MsgBoxStyle.Exclamation)
+				System.Windows.Forms.Application.DoEvents()
+				selectedPersonen4move = False
+				' Persons are inserted only when the client was saved.
+				personenEinfügen()
+			End If
+		Catch exp As Exception
+			show_msg(exp.Message, Nothing, True, MsgBoxStyle.Exclamation)
+		Finally
+			' The wait screen is cleared even after an error, and the status message is emptied
+			' afterwards.
+			ScreenWait(False, "")
+		End Try
+		show_msg("", Nothing, True, MsgBoxStyle.Exclamation)
+	End Sub
 
 	Private Sub btnInfoFortsetzen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInfoFortsetzen.Click
 		' The button is not re-enabled in this handler, so a second click cannot start another

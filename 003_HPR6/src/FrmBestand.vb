@@ -472,7 +472,7 @@ Partial Friend Class FrmBestand
     ''' Starts at 0, the leftmost column, until set.
     ''' </summary>
     Private lstPersonenSortCol As Integer 'Spalte innerhalb der Listview für die ordering Reihenfolge
-    Private selectedPersonen As String
+    Private selectedPersonen As String = ""
     Private selectedPersonen4move As Boolean
     Private personIsDirty As Boolean
     Private kennwortEingabeOk As Boolean 'wenn true, darf auf die Datenbank zugegriffen werden.

@@ -438,7 +438,7 @@ Partial Friend Class FrmBestand
         Try
             grdVektoren.Visible = True
 
-            rechengrundlagen.setBewertungsverfahren(strBewertung.Text)
+            rechengrundlagen.setBewertungsverfahren(strBewertung.Text.Replace("Verfahren: ", ""))
             amtszeit = rechengrundlagen.getSettetRG("Amtszeitregelung", "True")
 
             'Zuordnung der Daten für die Vektorenberechnung

@@ -12,9 +12,13 @@ Namespace Global.System.Data.OleDb
         ''' <summary>
         ''' Access-Spaltentypen, die SQLite bzw. Mono.Data.Sqlite nicht kennt. COUNTER und
         ''' AUTOINCREMENT werden INTEGER, damit die Spalte mit PRIMARY KEY fortlaufend gezählt wird.
+        ''' Ja/Nein ist in Access nie Null: Vorgabe Nein, ein geschriebenes Null wird Nein.
         ''' </summary>
         Private ReadOnly columnTypes As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
-            {"SINGLE", "REAL"}, {"SMALLDATETIME", "DATETIME"}, {"COUNTER", "INTEGER"}, {"AUTOINCREMENT", "INTEGER"}}
+            {"SINGLE", "REAL"}, {"SMALLDATETIME", "DATETIME"}, {"COUNTER", "INTEGER"}, {"AUTOINCREMENT", "INTEGER"},
+            {"BIT", yesNo}, {"YESNO", yesNo}, {"LOGICAL", yesNo}}
+
+        Private Const yesNo As String = "BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0"
 
         Private ReadOnly keywords As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
             "IN", "EXISTS", "FROM", "JOIN", "AND", "OR", "NOT", "WHERE", "ON", "AS", "UNION", "ALL", "ANY", "SOME", "SELECT"}
@@ -42,6 +46,7 @@ Namespace Global.System.Data.OleDb
             Dim lastWord As String = ""
             Dim prevTok As String = ""
             Dim wrapped As New Stack(Of Boolean)
+            Dim column As String = ""
             Dim i As Integer = 0
             While i < toks.Count
                 Dim t As String = toks(i)
@@ -51,6 +56,8 @@ Namespace Global.System.Data.OleDb
                     nextIdx += 1
                 End While
                 Dim nextTok As String = If(nextIdx < toks.Count, toks(nextIdx), "")
+                ' Typ der Spalte, deren Definition gerade übersetzt wird
+                If t = "," Then column = ""
                 Select Case True
                     Case t = "("
                         depth += 1
@@ -117,6 +124,14 @@ Namespace Global.System.Data.OleDb
                         t = "jet_right"
                     Case isDDL AndAlso columnTypes.ContainsKey(t)
                         t = columnTypes(t)
+                        column = t
+                    Case column = yesNo AndAlso u = "NOT" AndAlso nextTok.ToUpperInvariant = "NULL"
+                        ' ein zweites NOT NULL nähme dem Ja/Nein-Feld das Ersetzen von Null
+                        i = nextIdx + 1
+                        Continue While
+                    Case column = "INTEGER" AndAlso u = "KEY"
+                        ' AutoNumber: der CommandBuilder lässt die Spalte aus dem INSERT wie bei OLE DB
+                        t &= " AUTOINCREMENT"
                 End Select
                 ' Access vergleicht Text ohne Rücksicht auf Groß- und Kleinschreibung
                 If (t(0) = "'"c OrElse t = "?") AndAlso comparisons.Contains(prevTok) Then t &= " COLLATE NOCASE"

@@ -8,59 +8,61 @@
 -- sie zu loeschen.
 -- Typen: INT = Access Long, REAL = Single, DOUBLE = Double, BIT = Ja/Nein, DATETIME = Datum,
 -- VARCHAR/TEXT = Text/Memo; Ja/Nein steht wie in Access als -1/0, ein Datum als 'yyyy-MM-dd HH:mm:ss'.
+-- Ja/Nein ist wie in Access nie Null (ein geschriebenes Null wird Nein). AUTOINCREMENT = AutoWert; Person und
+-- BhTarif haben Long-Schluessel aus Sequences. Die Beziehungen loeschen wie im Access-Bestand weiter.
 
-CREATE TABLE Properties (id INTEGER PRIMARY KEY, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
+CREATE TABLE Properties (id INTEGER PRIMARY KEY AUTOINCREMENT, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
 INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31 00:00:00', 'Bestandsvorlage');
 
-CREATE TABLE syspar (id INTEGER PRIMARY KEY, Code VARCHAR(255), Wert VARCHAR(255));
+CREATE TABLE syspar (id INTEGER PRIMARY KEY AUTOINCREMENT, Code VARCHAR(255), Wert VARCHAR(255));
 INSERT INTO syspar (Code, Wert) VALUES ('Release', '158'), ('aktVorlage', 'EStG Teilwertverfahren'),
  ('aktVorlage60', 'EStG Teilwertverfahren'), ('searchUpdatesOnStart', 'False');
 
 -- nur noch Kennzeichen eines Bestandes ab HPR5 (HPRDB.isHPR6ValidDB)
-CREATE TABLE vektoren (id INTEGER PRIMARY KEY, Mitglied VARCHAR(50), PersNr VARCHAR(50));
+CREATE TABLE vektoren (id INTEGER PRIMARY KEY AUTOINCREMENT, Mitglied VARCHAR(50), PersNr VARCHAR(50));
 
-CREATE TABLE Mandant (id INTEGER PRIMARY KEY, Mitglied VARCHAR(50), MandantName VARCHAR(255), MandantStrasse VARCHAR(50),
+CREATE TABLE Mandant (id INTEGER PRIMARY KEY AUTOINCREMENT, Mitglied VARCHAR(50), MandantName VARCHAR(255), MandantStrasse VARCHAR(50),
  MandantPLZ VARCHAR(10), MandantOrt VARCHAR(50), Orgeinheit VARCHAR(50), Bundesland VARCHAR(50), BilMon SMALLINT, RenteAb VARCHAR(10),
  WaisenEndAlter SMALLINT, ZinsGrundLage VARCHAR(50), RechnungsZins REAL, RechnungsZinsATZ REAL, RechnungsZinsBH REAL, AnrSVProzent REAL,
- AnzZahlungen REAL, HrWert REAL, textnr INT, Hinweis TEXT, Ansicht TEXT, isPlanungsMandant BIT, finBeg VARCHAR(20),
- bewertungsverfahren VARCHAR(100), archiviert BIT NOT NULL DEFAULT 0, versorgungsart VARCHAR(50) DEFAULT '',
+ AnzZahlungen REAL, HrWert REAL, textnr INT, Hinweis TEXT, Ansicht TEXT, isPlanungsMandant BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, finBeg VARCHAR(20),
+ bewertungsverfahren VARCHAR(100), archiviert BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, versorgungsart VARCHAR(50) DEFAULT '',
  personengruppe VARCHAR(50) DEFAULT '', SQLBestand INT DEFAULT 0);
 
-CREATE TABLE Person (id INTEGER PRIMARY KEY, MID INT, PersNr VARCHAR(50), Name VARCHAR(255), GebDat DATETIME, Geschlecht VARCHAR(10),
+CREATE TABLE Person (id INTEGER PRIMARY KEY, MID INT REFERENCES Mandant(id) ON DELETE CASCADE, PersNr VARCHAR(50), Name VARCHAR(255), GebDat DATETIME, Geschlecht VARCHAR(10),
  GebDatPartner DATETIME, Versorgungsart VARCHAR(50), Personengruppe VARCHAR(50), Status VARCHAR(50), Fehlertext TEXT, Datum DATETIME,
  AendDatum DATETIME, DatumErstZugang DATETIME, DatumZusage DATETIME, DatumAbgang DATETIME, DatumAnrBeg DATETIME, VertragsDatum DATETIME,
  RenteAb VARCHAR(10), RenteBis REAL, FinBeg VARCHAR(20), AnzZahlungen REAL, AnrSVJahre SMALLINT, AnrSVProzent REAL, Kuerzfaktor REAL,
- KuerzErrechnen BIT, RgfGehaltEingabe REAL, RgfGehaltErrechnen BIT, Laufbahn VARCHAR(50), Besoldungsgruppe VARCHAR(20),
- Familienzuschlag VARCHAR(50), Zulage VARCHAR(40), AbgangAusBv BIT, BeihilfeVJN BIT, BeihilfePJN BIT, BeihilfeVBetrag REAL,
- BeihilfePBetrag REAL, Bemerkungen TEXT, ZusatzInfo1 VARCHAR(255), ZusatzInfo2 VARCHAR(255), ATZJN BIT, BeginnArbeitsphase DATETIME,
+ KuerzErrechnen BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, RgfGehaltEingabe REAL, RgfGehaltErrechnen BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, Laufbahn VARCHAR(50), Besoldungsgruppe VARCHAR(20),
+ Familienzuschlag VARCHAR(50), Zulage VARCHAR(40), AbgangAusBv BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, BeihilfeVJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, BeihilfePJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, BeihilfeVBetrag REAL,
+ BeihilfePBetrag REAL, Bemerkungen TEXT, ZusatzInfo1 VARCHAR(255), ZusatzInfo2 VARCHAR(255), ATZJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, BeginnArbeitsphase DATETIME,
  BeginnFreistellungsPhase DATETIME, BruttoTeilzeitGehalt REAL, SVBeitraege REAL, AufstockungsBetrag REAL, ZusatzbeitragGRV REAL,
  EinmalAufwand REAL, ATZBerArt VARCHAR(5), EndeAmtszeit DATETIME, ATZRentenEintritt DATETIME, Beteiligung REAL, ZinsVorsorge REAL,
- ZinsATZ REAL, zinsVorsLeistung REAL, bruttoGehaltEinmal REAL, atzAnzZahlungen REAL, altersgeld BIT, BeamterAufZeit BIT,
- JubiStart DATETIME, Wahldatum DATETIME, GGF BIT NOT NULL DEFAULT 0, lastSent DATETIME, lastReceived DATETIME,
+ ZinsATZ REAL, zinsVorsLeistung REAL, bruttoGehaltEinmal REAL, atzAnzZahlungen REAL, altersgeld BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, BeamterAufZeit BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
+ JubiStart DATETIME, Wahldatum DATETIME, GGF BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, lastSent DATETIME, lastReceived DATETIME,
  apiStatus VARCHAR(50) DEFAULT '', apiRG TEXT DEFAULT '', CONSTRAINT conuni UNIQUE (MID, PersNr));
 
-CREATE TABLE PersDyn (id INTEGER PRIMARY KEY, PersId INT,
- ArJN BIT, ArWert REAL, ArRenDynProz REAL, ArAnwDynArt VARCHAR(30), ArAnwDynBetrag REAL, ArDynWartezeit SMALLINT, ArWartezeit SMALLINT, ArBegrArt VARCHAR(30), ArBegrWert REAL,
- ArhJN BIT, ArhWert REAL, ArhWertArt VARCHAR(3), ArhRenDynProz REAL, ArhAnwDynArt VARCHAR(30), ArhAnwDynBetrag REAL, ArhDynWartezeit SMALLINT, ArhWartezeit SMALLINT, ArhBegrArt VARCHAR(30), ArhBegrWert REAL,
- IrJN BIT, IrWert REAL, IrWertArt VARCHAR(3), IrRenDynProz REAL, IrAnwDynArt VARCHAR(30), IrAnwDynBetrag REAL, IrDynWartezeit SMALLINT, IrWartezeit SMALLINT, IrBegrArt VARCHAR(30), IrBegrWert REAL,
- IrhJN BIT, IrhWert REAL, IrhWertArt VARCHAR(3), IrhRenDynProz REAL, IrhAnwDynArt VARCHAR(30), IrhAnwDynBetrag REAL, IrhDynWartezeit SMALLINT, IrhWartezeit SMALLINT, IrhBegrArt VARCHAR(30), IrhBegrWert REAL,
- HrJN BIT, HrWert REAL, HrWertArt VARCHAR(3), HrRenDynProz REAL, HrAnwDynArt VARCHAR(30), HrAnwDynBetrag REAL, HrDynWartezeit SMALLINT, HrWartezeit SMALLINT, HrBegrArt VARCHAR(30), HrBegrWert REAL,
- StgJN BIT, StgWert REAL, StgWertArt VARCHAR(3), StgRenDynProz REAL, StgAnwDynArt VARCHAR(30), StgAnwDynBetrag REAL, StgDynWartezeit SMALLINT, StgWartezeit SMALLINT, StgBegrArt VARCHAR(30), StgBegrWert REAL,
- ArNurAktiver BIT, IrAbgekuerzt BIT, ArStartDatum DATETIME, ArhStartDatum DATETIME, IrStartDatum DATETIME, IrhStartDatum DATETIME,
- HrStartDatum DATETIME, StgStartDatum DATETIME, VwJN BIT, VwWert REAL, SockelBetragPROZ REAL,
- ArStg REAL, ArStgJN BIT, ArStgWertArt VARCHAR(3), IrStg REAL, IrStgJN BIT, IrStgWertArt VARCHAR(3),
+CREATE TABLE PersDyn (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT REFERENCES Person(id) ON DELETE CASCADE,
+ ArJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ArWert REAL, ArRenDynProz REAL, ArAnwDynArt VARCHAR(30), ArAnwDynBetrag REAL, ArDynWartezeit SMALLINT, ArWartezeit SMALLINT, ArBegrArt VARCHAR(30), ArBegrWert REAL,
+ ArhJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ArhWert REAL, ArhWertArt VARCHAR(3), ArhRenDynProz REAL, ArhAnwDynArt VARCHAR(30), ArhAnwDynBetrag REAL, ArhDynWartezeit SMALLINT, ArhWartezeit SMALLINT, ArhBegrArt VARCHAR(30), ArhBegrWert REAL,
+ IrJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, IrWert REAL, IrWertArt VARCHAR(3), IrRenDynProz REAL, IrAnwDynArt VARCHAR(30), IrAnwDynBetrag REAL, IrDynWartezeit SMALLINT, IrWartezeit SMALLINT, IrBegrArt VARCHAR(30), IrBegrWert REAL,
+ IrhJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, IrhWert REAL, IrhWertArt VARCHAR(3), IrhRenDynProz REAL, IrhAnwDynArt VARCHAR(30), IrhAnwDynBetrag REAL, IrhDynWartezeit SMALLINT, IrhWartezeit SMALLINT, IrhBegrArt VARCHAR(30), IrhBegrWert REAL,
+ HrJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, HrWert REAL, HrWertArt VARCHAR(3), HrRenDynProz REAL, HrAnwDynArt VARCHAR(30), HrAnwDynBetrag REAL, HrDynWartezeit SMALLINT, HrWartezeit SMALLINT, HrBegrArt VARCHAR(30), HrBegrWert REAL,
+ StgJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, StgWert REAL, StgWertArt VARCHAR(3), StgRenDynProz REAL, StgAnwDynArt VARCHAR(30), StgAnwDynBetrag REAL, StgDynWartezeit SMALLINT, StgWartezeit SMALLINT, StgBegrArt VARCHAR(30), StgBegrWert REAL,
+ ArNurAktiver BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, IrAbgekuerzt BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ArStartDatum DATETIME, ArhStartDatum DATETIME, IrStartDatum DATETIME, IrhStartDatum DATETIME,
+ HrStartDatum DATETIME, StgStartDatum DATETIME, VwJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, VwWert REAL, SockelBetragPROZ REAL,
+ ArStg REAL, ArStgJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ArStgWertArt VARCHAR(3), IrStg REAL, IrStgJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, IrStgWertArt VARCHAR(3),
  ArStgAnwDynArt VARCHAR(30), ArStgAnwDynBetrag REAL, ArStgBegrArt VARCHAR(30), ArStgBegrWert REAL, ArStgWartezeit SMALLINT, ArStgStartDatum DATETIME,
  IrStgAnwDynArt VARCHAR(30), IrStgAnwDynBetrag REAL, IrStgBegrArt VARCHAR(30), IrStgBegrWert REAL, IrStgWartezeit SMALLINT, IrStgStartDatum DATETIME,
  ArStgDynWartezeit SMALLINT, IrStgDynWartezeit SMALLINT);
 
-CREATE TABLE PersVek (id INTEGER PRIMARY KEY, PersId INT, VektorArt VARCHAR(10), Jahr SMALLINT, Wert REAL, Datum DATETIME);
-CREATE TABLE PersTZ (id INTEGER PRIMARY KEY, PersId INT, Jahr SMALLINT, Faktor REAL);
-CREATE TABLE PersJub (id INTEGER PRIMARY KEY, PersId INT NOT NULL, Jahr INT, Betrag REAL, Zins REAL, Urlaub INT);
-CREATE TABLE PersjubAllgemein (id INTEGER PRIMARY KEY, Jahr SMALLINT, Betrag REAL, Zins REAL, Urlaub INT);
-CREATE TABLE PersAnrGRV (id INTEGER PRIMARY KEY, PersId INT NOT NULL, EPx REAL, ZFx REAL, monGRV REAL, Gehalt REAL, Vektor REAL, bt REAL,
+CREATE TABLE PersVek (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT REFERENCES Person(id) ON DELETE CASCADE, VektorArt VARCHAR(10), Jahr SMALLINT, Wert REAL, Datum DATETIME);
+CREATE TABLE PersTZ (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT REFERENCES Person(id) ON DELETE CASCADE, Jahr SMALLINT, Faktor REAL);
+CREATE TABLE PersJub (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE, Jahr INT, Betrag REAL, Zins REAL, Urlaub INT);
+CREATE TABLE PersjubAllgemein (id INTEGER PRIMARY KEY AUTOINCREMENT, Jahr SMALLINT, Betrag REAL, Zins REAL, Urlaub INT);
+CREATE TABLE PersAnrGRV (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE, EPx REAL, ZFx REAL, monGRV REAL, Gehalt REAL, Vektor REAL, bt REAL,
  ergGRVRentenwert REAL, ergGRVBBG REAL, ergGRVGD REAL, x SMALLINT, meldung VARCHAR(250), zusagewert REAL);
 
-CREATE TABLE PersErg (id INTEGER PRIMARY KEY, PersId INT, ErgStichtag DATETIME, ErgRichttafel VARCHAR(50), ErgRenteAb VARCHAR(10),
+CREATE TABLE PersErg (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT REFERENCES Person(id) ON DELETE CASCADE, ErgStichtag DATETIME, ErgRichttafel VARCHAR(50), ErgRenteAb VARCHAR(10),
  ErgRenteBis REAL, ErgAlterStichtag REAL, ErgAlterFinBeg REAL, ErgFinBeg VARCHAR(20), ErgBilanzmonat SMALLINT, ErgZinsGrundlage VARCHAR(50),
  ErgZinsVorsorge REAL, ErgZinsBeihilfe REAL, ErgZinsATZ REAL, ErgDynZeitpunkt VARCHAR(50), ErgAnzZahlungen REAL, ErgAnrSVJahre SMALLINT,
  ErgAnrSVProzent REAL, ErgKuerzfaktor REAL, ErgRgfGehalt REAL, ErgJahresgehalt REAL, ErgVersorgungssatz REAL, ErgHrWertBeamte REAL,
@@ -70,81 +72,81 @@ CREATE TABLE PersErg (id INTEGER PRIMARY KEY, PersId INT, ErgStichtag DATETIME, 
  ErgBeihilfePHerkunft VARCHAR(50), ErgBarwertATZ REAL, ErgBarwertATZFJ REAL, ErgBundesland VARCHAR(255), ErgTeilwertJub REAL,
  ErgTeilwertJubFJ REAL, ErgATZRentenEintritt DATETIME, ErgBarwertATZErfRckStd REAL, ErgBarwertATZAufStck REAL,
  ErgBarwertATZEinmalAufw REAL, ErgJubBerArt VARCHAR(100), ErgATZBerArt VARCHAR(50), berechnungsvariante VARCHAR(40), ErgTZfaktor REAL,
- ErgZinsJub REAL, ErgArNurAktiver BIT, mitPrognose BIT, jubiMitGD BIT, ErgIsEStG BIT, ErgBilMoGRatierlich BIT, ErgDegrMntel BIT,
- ATZPrognose BIT, JubiPrognose BIT, ATZMitGD BIT, beihMitGD BIT, ergFluktuation BIT, ergFluktAbweichung REAL, mntelBH BIT,
- trendMitDynamik BIT, jubiRatierlich BIT, ErgAnrGRVVerfahren CHAR(36), mitPrognoseAbFJ DATETIME, ATZPrognoseAbFJ DATETIME,
- JubiPrognoseAbFJ DATETIME, ATZAbfindungInRente BIT, ghTrendKap BIT, ergFlukBegAlter INT, ergFlukEndAlter INT,
- ErgAnspGewErstJ VARCHAR(10), modifiziert BIT, ergPrognoseText TEXT);
+ ErgZinsJub REAL, ErgArNurAktiver BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, mitPrognose BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, jubiMitGD BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ErgIsEStG BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ErgBilMoGRatierlich BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ErgDegrMntel BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
+ ATZPrognose BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, JubiPrognose BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ATZMitGD BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, beihMitGD BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ergFluktuation BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ergFluktAbweichung REAL, mntelBH BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
+ trendMitDynamik BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, jubiRatierlich BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ErgAnrGRVVerfahren CHAR(36), mitPrognoseAbFJ DATETIME, ATZPrognoseAbFJ DATETIME,
+ JubiPrognoseAbFJ DATETIME, ATZAbfindungInRente BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ghTrendKap BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ergFlukBegAlter INT, ergFlukEndAlter INT,
+ ErgAnspGewErstJ VARCHAR(10), modifiziert BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ergPrognoseText TEXT);
 CREATE UNIQUE INDEX IX_PersErg ON PersErg (PersId);
 
-CREATE TABLE PersErg2 (id INTEGER PRIMARY KEY, persid INT, ergProjektHead VARCHAR(255), ergProjektText VARCHAR(255), ergFlukPension BIT,
- ergFlukBeih BIT, ergFlukJubi BIT, altersVerschiebung INT, VersionGerechnet VARCHAR(30), ergMNTELText VARCHAR(100), ergGRVBBG REAL,
+CREATE TABLE PersErg2 (id INTEGER PRIMARY KEY AUTOINCREMENT, persid INT REFERENCES Person(id) ON DELETE CASCADE, ergProjektHead VARCHAR(255), ergProjektText VARCHAR(255), ergFlukPension BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
+ ergFlukBeih BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ergFlukJubi BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, altersVerschiebung INT, VersionGerechnet VARCHAR(30), ergMNTELText VARCHAR(100), ergGRVBBG REAL,
  ergGRVGD REAL, ergGRVRentenwert REAL, mindesVersorgung VARCHAR(250), ergAtzBwf_L TINYINT, ergAtzBwf_E TINYINT, ergAtzAnzZahlungen REAL,
- ergVwJN BIT, ergVwWert REAL, ehemAktSchonRatierlich VARCHAR(120), ehemAktKZ REAL, RTmodqxaa REAL, RTmodIX REAL, RTmodqxi REAL,
+ ergVwJN BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ergVwWert REAL, ehemAktSchonRatierlich VARCHAR(120), ehemAktKZ REAL, RTmodqxaa REAL, RTmodIX REAL, RTmodqxi REAL,
  RTmodqxr REAL, RTmodqxw REAL, RTmodsx REAL, RTmodhx REAL, RTmodyx REAL, RTanzJahrTrend SMALLINT, RTProjektionsEnde SMALLINT,
- RTisModified BIT, ProjektionsEnde BIT, rente45DJ BIT, ergPrognoseVorStichtag BIT, ErgZins2 VARCHAR(5), twg2 INT, bwg2 INT,
- beihPrognose BIT, ergPrognoseTextBeih TEXT, GehaltsTrendFaktor REAL, GehaltsTrendStart SMALLINT, PrognoseFaktor65 REAL, ergAlterVT BIT,
+ RTisModified BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ProjektionsEnde BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, rente45DJ BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ergPrognoseVorStichtag BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ErgZins2 VARCHAR(5), twg2 INT, bwg2 INT,
+ beihPrognose BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ergPrognoseTextBeih TEXT, GehaltsTrendFaktor REAL, GehaltsTrendStart SMALLINT, PrognoseFaktor65 REAL, ergAlterVT BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
  ergJubiStart DATETIME, ergWahldatum DATETIME, Rententrend DOUBLE DEFAULT 0, Gehaltstrend DOUBLE DEFAULT 0, erg2005 INT, erg2018 INT,
  ergStichtag18 DATETIME, ergJUB2005 INT, ergJUB2018 INT, ergBH2005 INT, ergBH2018 INT, ergATZ2005 INT, ergATZ2018 INT);
 CREATE UNIQUE INDEX IX_PersErg2 ON PersErg2 (persid);
 
-CREATE TABLE PersTW (id INTEGER PRIMARY KEY, persid INT, stichtag DATETIME, alteramst REAL, dezalter REAL, twg REAL, bwg REAL, bwa REAL,
+CREATE TABLE PersTW (id INTEGER PRIMARY KEY AUTOINCREMENT, persid INT REFERENCES Person(id) ON DELETE CASCADE, stichtag DATETIME, alteramst REAL, dezalter REAL, twg REAL, bwg REAL, bwa REAL,
  bwah REAL, bwi REAL, bwih REAL, bwh REAL, bwsg REAL, bht REAL, bhv REAL, bhh REAL, atz REAL, twj REAL, atzerfrckstd REAL, atzaufstck REAL,
- atzeinmalaufw REAL, pfaktor REAL, zufTw INT, zufBw INT, isANW BIT, Rechenzins REAL, twg2 INT, bwg2 INT, zufATZ INT, zufJub INT,
+ atzeinmalaufw REAL, pfaktor REAL, zufTw INT, zufBw INT, isANW BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, Rechenzins REAL, twg2 INT, bwg2 INT, zufATZ INT, zufJub INT,
  zufBeih INT, Rechenzins2 REAL);
 CREATE INDEX IX_PersTW ON PersTW (persid);
-CREATE TABLE persErgZinsen (id INTEGER PRIMARY KEY, persId INT, restlaufzeit INT, zins DOUBLE, jahr INT, twJub DOUBLE, zusage DOUBLE,
+CREATE TABLE persErgZinsen (id INTEGER PRIMARY KEY AUTOINCREMENT, persId INT REFERENCES Person(id) ON DELETE CASCADE, restlaufzeit INT, zins DOUBLE, jahr INT, twJub DOUBLE, zusage DOUBLE,
  tw92 REAL, faktor INT, dienstJahr TINYINT, Urlaub INT, UrlaubBetrag REAL);
 CREATE INDEX IX_persErgZinsen ON persErgZinsen (persId);
-CREATE TABLE PersLiq (ID INTEGER PRIMARY KEY, PersId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE ON UPDATE CASCADE,
+CREATE TABLE PersLiq (ID INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE ON UPDATE CASCADE,
  Stichtag DATETIME NOT NULL, AlterAmSt DOUBLE NOT NULL, LiqAR DOUBLE DEFAULT 0, LiqIR DOUBLE DEFAULT 0, LiqHR DOUBLE DEFAULT 0,
  LiqJub DOUBLE DEFAULT 0, LiqATZ DOUBLE DEFAULT 0);
-CREATE TABLE PersErgLiq (ID INTEGER PRIMARY KEY, PersId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE ON UPDATE CASCADE,
+CREATE TABLE PersErgLiq (ID INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE ON UPDATE CASCADE,
  Stichtag DATETIME NOT NULL, AlterAmSt DOUBLE NOT NULL, LiqAR DOUBLE DEFAULT 0, LiqIR DOUBLE DEFAULT 0, LiqHR DOUBLE DEFAULT 0,
  LiqJub DOUBLE DEFAULT 0, LiqATZ DOUBLE DEFAULT 0);
 
-CREATE TABLE Prognose (id INTEGER PRIMARY KEY, Stichtag DATETIME NOT NULL, Wert DOUBLE, betrag REAL, aktive TINYINT, la TINYINT,
- beihilfe BIT, gueltig DATETIME, abStichtag BIT, versorgungsart VARCHAR(50) DEFAULT '', art VARCHAR(3) DEFAULT '%');
+CREATE TABLE Prognose (id INTEGER PRIMARY KEY AUTOINCREMENT, Stichtag DATETIME NOT NULL, Wert DOUBLE, betrag REAL, aktive TINYINT, la TINYINT,
+ beihilfe BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, gueltig DATETIME, abStichtag BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, versorgungsart VARCHAR(50) DEFAULT '', art VARCHAR(3) DEFAULT '%');
 
 -- Rechengrundlagen: eine Zeile je Bewertungsverfahren (convertToHPR6.createRechengrundlagenAccess);
 -- leere Felder nehmen die Vorgaben des Codes
-CREATE TABLE Rechengrundlagen (id INTEGER PRIMARY KEY, Bewertungsverfahren VARCHAR(255), ATZVariante VARCHAR(255), VarianteJubi VARCHAR(255),
+CREATE TABLE Rechengrundlagen (id INTEGER PRIMARY KEY AUTOINCREMENT, Bewertungsverfahren VARCHAR(255), ATZVariante VARCHAR(255), VarianteJubi VARCHAR(255),
  ZinsGrundlage VARCHAR(255), RechnungsZinsVers DOUBLE, RechnungsZins2 VARCHAR(10), RechnungsZinsBH DOUBLE, RechnungsZinsATZ DOUBLE,
- FBegGrundlage VARCHAR(255), FBeginn SMALLINT, JubiRatierlich BIT, RechnungsZinsJubi DOUBLE, Rententrend DOUBLE, Gehaltstrend DOUBLE,
- ghTrendJubi BIT, ghTrendATZ BIT, flEndAlter SMALLINT, flukBeih BIT, flukJubi BIT, FluktuationVariante VARCHAR(255), flWert DOUBLE,
- mntelBeih BIT, mntelVerfahren VARCHAR(255), ratierlich BIT, degressivesmntel BIT, bilmogRatierlich BIT);
+ FBegGrundlage VARCHAR(255), FBeginn SMALLINT, JubiRatierlich BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, RechnungsZinsJubi DOUBLE, Rententrend DOUBLE, Gehaltstrend DOUBLE,
+ ghTrendJubi BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ghTrendATZ BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, flEndAlter SMALLINT, flukBeih BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, flukJubi BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, FluktuationVariante VARCHAR(255), flWert DOUBLE,
+ mntelBeih BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, mntelVerfahren VARCHAR(255), ratierlich BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, degressivesmntel BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, bilmogRatierlich BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
 INSERT INTO Rechengrundlagen (Bewertungsverfahren, RechnungsZinsVers, RechnungsZinsBH, RechnungsZinsATZ, RechnungsZinsJubi, Rententrend, Gehaltstrend)
  VALUES ('EStG Teilwertverfahren', 6, 6, 5.5, 5.5, 0, 0), ('HGB Teilwertverfahren', 1.9, 1.9, 1.9, 1.9, 2, 2.5),
  ('HGB Anwartschaftsbarwertverfahren', 1.9, 1.9, 1.9, 1.9, 2, 2.5), ('HGB Anwartschaftsbarwertverfahren (PUC)', 1.9, 1.9, 1.9, 1.9, 2, 2.5),
  ('HGB modifiziertes Teilwertverfahren nach Engbroks', 1.9, 1.9, 1.9, 1.9, 2, 2.5),
  ('IFRS (IAS 19) Anwartschaftsbarwertverfahren', 3.4, 3.4, 3.4, 3.4, 2, 2.5);
-CREATE TABLE RechengrundlagenAllgemein (id INTEGER PRIMARY KEY, Altersgenauigkeit VARCHAR(5), AnrSVProzent DOUBLE, AnspGewErstJ VARCHAR(255),
- AnzZahlungen DOUBLE, ATZAbfindung BIT, BeihTarif VARCHAR(255), besTab VARCHAR(255), BilMon SMALLINT, BundesLand VARCHAR(255), DomiAnr BIT,
- DomiZus BIT, ErmittlungGRV VARCHAR(255), ghTrendBeih BIT, ghTrendEhAktive BIT, HrWert DOUBLE, MindestVersbeachten BIT,
- RDynZeitpunkt VARCHAR(255), RenteAb VARCHAR(3), RenteAbFWB VARCHAR(3), RentenEinIR BIT, Richttafel VARCHAR(255), RUFaktor DOUBLE,
- Stichtag DATETIME, SVAnrechEUR DOUBLE, WaisenEndAlter SMALLINT, rente45DJ BIT, Amtszeitregelung BIT, Verteilung BIT, ghTrendKap BIT,
- ghTrendTechnRentner BIT DEFAULT 0, rente45DJneu VARCHAR(1));
+CREATE TABLE RechengrundlagenAllgemein (id INTEGER PRIMARY KEY AUTOINCREMENT, Altersgenauigkeit VARCHAR(5), AnrSVProzent DOUBLE, AnspGewErstJ VARCHAR(255),
+ AnzZahlungen DOUBLE, ATZAbfindung BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, BeihTarif VARCHAR(255), besTab VARCHAR(255), BilMon SMALLINT, BundesLand VARCHAR(255), DomiAnr BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
+ DomiZus BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ErmittlungGRV VARCHAR(255), ghTrendBeih BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ghTrendEhAktive BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, HrWert DOUBLE, MindestVersbeachten BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
+ RDynZeitpunkt VARCHAR(255), RenteAb VARCHAR(3), RenteAbFWB VARCHAR(3), RentenEinIR BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, Richttafel VARCHAR(255), RUFaktor DOUBLE,
+ Stichtag DATETIME, SVAnrechEUR DOUBLE, WaisenEndAlter SMALLINT, rente45DJ BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, Amtszeitregelung BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, Verteilung BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, ghTrendKap BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
+ ghTrendTechnRentner BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, rente45DJneu VARCHAR(1));
 INSERT INTO RechengrundlagenAllgemein (Altersgenauigkeit, AnzZahlungen, BilMon, HrWert, RenteAb, Richttafel, Stichtag, rente45DJ, rente45DJneu)
  VALUES ('vt', 12, 12, 60, '65', 'Demorichttafel', '2024-12-31 00:00:00', 0, 'N');
 -- Vorlagen aus HPR5 (nur noch fuer die Umstellung gelesen), leer
-CREATE TABLE RGVorlagen (id INTEGER PRIMARY KEY, Code VARCHAR(50) NOT NULL, Wert VARCHAR(100), Vorlage VARCHAR(50));
+CREATE TABLE RGVorlagen (id INTEGER PRIMARY KEY AUTOINCREMENT, Code VARCHAR(50) NOT NULL, Wert VARCHAR(100), Vorlage VARCHAR(50));
 
-CREATE TABLE zinsVektor (id INTEGER PRIMARY KEY, jahr SMALLINT NOT NULL UNIQUE, wert REAL, wert2 REAL);
-CREATE TABLE zinsen (id INTEGER PRIMARY KEY, restlaufzeit INT, zins DOUBLE);
+CREATE TABLE zinsVektor (id INTEGER PRIMARY KEY AUTOINCREMENT, jahr SMALLINT NOT NULL UNIQUE, wert REAL, wert2 REAL);
+CREATE TABLE zinsen (id INTEGER PRIMARY KEY AUTOINCREMENT, restlaufzeit INT, zins DOUBLE);
 
 CREATE TABLE BhTarif (id INTEGER PRIMARY KEY, Name VARCHAR(255), WaM REAL, WaW REAL, IrM REAL, IrW REAL);
-CREATE TABLE BhtWerte (id INTEGER PRIMARY KEY, BhtId INT, RentenEintrittsAlter SMALLINT, tarif_m REAL, tarif_w REAL);
-CREATE TABLE BhtAlternativ (ID INTEGER PRIMARY KEY, Jahr INT, Anzahl INT, Zahlungen DOUBLE, Typ VARCHAR(50) DEFAULT 'Versicherter');
+CREATE TABLE BhtWerte (id INTEGER PRIMARY KEY AUTOINCREMENT, BhtId INT, RentenEintrittsAlter SMALLINT, tarif_m REAL, tarif_w REAL);
+CREATE TABLE BhtAlternativ (ID INTEGER PRIMARY KEY AUTOINCREMENT, Jahr INT, Anzahl INT, Zahlungen DOUBLE, Typ VARCHAR(50) DEFAULT 'Versicherter');
 
-CREATE TABLE ElAkte (id INTEGER PRIMARY KEY, mid INT, Pfad VARCHAR(200), Datei VARCHAR(200), Inhalt VARCHAR(200), Datum DATETIME, Ersteller VARCHAR(50));
-CREATE TABLE EakteReports (id INTEGER PRIMARY KEY, ReportTitle VARCHAR(255), Beschreibung VARCHAR(255), Individuell BIT);
-CREATE TABLE PersonAttachments (id INTEGER PRIMARY KEY, persId INT, "key" VARCHAR(255), data TEXT);
-CREATE TABLE felder (ID INTEGER PRIMARY KEY, name VARCHAR(255) NOT NULL, typ VARCHAR(50) NOT NULL, moeglicheWerte TEXT, nullWert BIT);
-CREATE TABLE felder_person (ID INTEGER PRIMARY KEY, persId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE,
+CREATE TABLE ElAkte (id INTEGER PRIMARY KEY AUTOINCREMENT, mid INT, Pfad VARCHAR(200), Datei VARCHAR(200), Inhalt VARCHAR(200), Datum DATETIME, Ersteller VARCHAR(50));
+CREATE TABLE EakteReports (id INTEGER PRIMARY KEY AUTOINCREMENT, ReportTitle VARCHAR(255), Beschreibung VARCHAR(255), Individuell BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
+CREATE TABLE PersonAttachments (id INTEGER PRIMARY KEY AUTOINCREMENT, persId INT REFERENCES Person(id) ON DELETE CASCADE, "key" VARCHAR(255), data TEXT);
+CREATE TABLE felder (ID INTEGER PRIMARY KEY AUTOINCREMENT, name VARCHAR(255) NOT NULL, typ VARCHAR(50) NOT NULL, moeglicheWerte TEXT, nullWert BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
+CREATE TABLE felder_person (ID INTEGER PRIMARY KEY AUTOINCREMENT, persId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE,
  feldId INT NOT NULL REFERENCES felder(ID), wert TEXT);
-CREATE TABLE historie (ID INTEGER PRIMARY KEY, persId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE, pos INT NOT NULL, inhalt TEXT);
+CREATE TABLE historie (ID INTEGER PRIMARY KEY AUTOINCREMENT, persId INT NOT NULL REFERENCES Person(id) ON DELETE CASCADE, pos INT NOT NULL, inhalt TEXT);
 
-CREATE TABLE ListViewProperties (id INTEGER PRIMARY KEY, Tabelle VARCHAR(50), Feld VARCHAR(50), Beschriftung VARCHAR(50),
+CREATE TABLE ListViewProperties (id INTEGER PRIMARY KEY AUTOINCREMENT, Tabelle VARCHAR(50), Feld VARCHAR(50), Beschriftung VARCHAR(50),
  Ausrichtung VARCHAR(10), Breite INT, Datentyp VARCHAR(20));
 INSERT INTO ListViewProperties (Tabelle, Feld, Beschriftung, Breite) VALUES ('Mandant', 'Mitglied', 'Mitglied', 134),
  ('Mandant', 'MandantName', 'Name', 138), ('Mandant', 'MandantStraße', 'Straße', 141), ('Mandant', 'MandantPLZ', 'PLZ', 135),
@@ -155,20 +157,20 @@ INSERT INTO ListViewProperties (Tabelle, Feld, Beschriftung, Breite) VALUES ('Ma
 UPDATE ListViewProperties SET Ausrichtung = 'rechts' WHERE Feld IN ('PersNr', 'Datum');
 
 -- letzte vergebene id je Tabelle (ImportExport.updateSequence)
-CREATE TABLE Sequences (id INTEGER PRIMARY KEY, tabelle VARCHAR(50), lastid INT);
+CREATE TABLE Sequences (id INTEGER PRIMARY KEY AUTOINCREMENT, tabelle VARCHAR(50), lastid INT);
 INSERT INTO Sequences (tabelle, lastid) VALUES ('Person', 2);
-CREATE TABLE Sperren (id INTEGER PRIMARY KEY, Mitglied VARCHAR(50), PersNr VARCHAR(50), Datum DATETIME, Anwender VARCHAR(50));
-CREATE TABLE Benutzer (id INTEGER PRIMARY KEY, Datum DATETIME, Lizenz VARCHAR(200));
+CREATE TABLE Sperren (id INTEGER PRIMARY KEY AUTOINCREMENT, Mitglied VARCHAR(50), PersNr VARCHAR(50), Datum DATETIME, Anwender VARCHAR(50));
+CREATE TABLE Benutzer (id INTEGER PRIMARY KEY AUTOINCREMENT, Datum DATETIME, Lizenz VARCHAR(200));
 -- Kennwoerter und Rechte der Benutzerverwaltung (kn = Name, kk = Kennwort; 'hpruniv' ist das Datenbankkennwort)
-CREATE TABLE ktab (id INTEGER PRIMARY KEY, kn VARCHAR(50), kk VARCHAR(50), admin BIT, rechnen BIT, verwaltung BIT);
+CREATE TABLE ktab (id INTEGER PRIMARY KEY AUTOINCREMENT, kn VARCHAR(50), kk VARCHAR(50), admin BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, rechnen BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, verwaltung BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
 
-CREATE TABLE IESchemas (id INTEGER PRIMARY KEY, schName VARCHAR(255), schSQL TEXT, schTextdatei TEXT, schTrenn VARCHAR(5), schFields TEXT,
- schPersAnlegen BIT);
-CREATE TABLE schema_conv (ID INTEGER PRIMARY KEY, name TEXT, nummer INT NOT NULL, import_field TEXT);
+CREATE TABLE IESchemas (id INTEGER PRIMARY KEY AUTOINCREMENT, schName VARCHAR(255), schSQL TEXT, schTextdatei TEXT, schTrenn VARCHAR(5), schFields TEXT,
+ schPersAnlegen BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
+CREATE TABLE schema_conv (ID INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, nummer INT NOT NULL, import_field TEXT);
 
 -- Felder fuer Import/Export und Massenaenderungen; dieselbe Liste steht in hpr5system.mdb
-CREATE TABLE FldInfo (id INTEGER PRIMARY KEY, lfdnr INT, FldName VARCHAR(50), FldDescription VARCHAR(255), TableName VARCHAR(50),
- FldExcluded BIT, DatenTyp VARCHAR(20));
+CREATE TABLE FldInfo (id INTEGER PRIMARY KEY AUTOINCREMENT, lfdnr INT, FldName VARCHAR(50), FldDescription VARCHAR(255), TableName VARCHAR(50),
+ FldExcluded BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, DatenTyp VARCHAR(20));
 INSERT INTO FldInfo (FldName, FldDescription, TableName, FldExcluded, DatenTyp)
  SELECT c.name, c.name, t.name, -(c.name IN ('id', 'MID', 'PersId', 'persid', 'AendDatum', 'SQLBestand')),
   CASE WHEN c.type = 'BIT' THEN 'Boolean' WHEN c.type IN ('INT', 'SMALLINT', 'TINYINT') THEN 'Integer'
@@ -192,9 +194,9 @@ UPDATE FldInfo SET FldDescription = CASE FldName WHEN 'RenteBis' THEN 'Rente bis
  WHERE FldName IN ('RenteBis', 'ATZBerArt', 'JubiStart', 'Wahldatum', 'BeamterAufZeit', 'altersgeld', 'SockelBetragPROZ');
 
 -- eingebaute Import/Export-Schemata (ImportExport.updateDatabase/updateSchemas1)
-CREATE TABLE impExpSchema (ID INTEGER PRIMARY KEY, name VARCHAR(255) NOT NULL, separator VARCHAR(5) NOT NULL, pfad TEXT, logDatei TEXT,
+CREATE TABLE impExpSchema (ID INTEGER PRIMARY KEY AUTOINCREMENT, name VARCHAR(255) NOT NULL, separator VARCHAR(5) NOT NULL, pfad TEXT, logDatei TEXT,
  sqlAbfrage TEXT, personenAnlegen INT, loeschlogik VARCHAR(50), versorgungsart TEXT, personengruppe TEXT, eingebaut INT);
-CREATE TABLE schema_field (ID INTEGER PRIMARY KEY, schema INT NOT NULL REFERENCES impExpSchema(ID), defaultValue TEXT,
+CREATE TABLE schema_field (ID INTEGER PRIMARY KEY AUTOINCREMENT, schema INT NOT NULL REFERENCES impExpSchema(ID), defaultValue TEXT,
  feldWerteIgnorieren INT, field INT NOT NULL REFERENCES FldInfo(id), Alias VARCHAR(255) DEFAULT '');
 INSERT INTO impExpSchema (name, separator, pfad, logDatei, personenAnlegen, versorgungsart, eingebaut) VALUES
  ('Mandant', ';', '', '', -1, '', -1), ('ATZ Angestellte', ';', '', '', -1, '', -1), ('Kapitalzusage', ';', '', '', -1, 'Kapitalzusage', -1),
