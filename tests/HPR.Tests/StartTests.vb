@@ -10,8 +10,26 @@ Public Class StartTests
 
     <Fact>
     Public Sub Start_zeigt_Mandanten_und_Personen_des_Beispielbestands()
+        Dim mandanten, personen As List(Of String)
+        imHauptfenster(
+            Sub(frm)
+                mandanten = frm.lstMandanten.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToList
+                personen = frm.lstPersonen.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToList
+            End Sub)
+
+        Assert.Equal({"Beispiel GmbH"}, mandanten)
+        Assert.Equal({"Muster, Max", "Beispiel, Erika"}, personen)
+    End Sub
+
+    ''' <summary>
+    ''' Startet FrmBestand wie beim ersten Start und führt aktion aus, sobald die Listen gefüllt sind.
+    ''' Mit meldungenBestaetigen schließt ein Zeitgeber jedes Meldungsfenster, sonst hielte es an.
+    ''' </summary>
+    Friend Shared Sub imHauptfenster(ByVal aktion As Action(Of FrmBestand), Optional ByVal meldungenBestaetigen As Boolean = False)
         Dim ausgabe As String = DatenbankTests.hpr6Ausgabe()
-        ' Der Programmdatenordner wird beim ersten Start aus dem Ausgabeordner angelegt; ein Rest früherer Läufe fällt weg.
+        ' Der Programmdatenordner wird beim ersten Start aus dem Ausgabeordner angelegt; ein Rest früherer Läufe fällt weg,
+        ' auch die Verbindungen im Pool, die die alte Datei noch offen halten.
+        Mono.Data.Sqlite.SqliteConnection.ClearAllPools()
         Dim programmDaten As String = Path.Combine(New DirectoryInfo(FileIO.SpecialDirectories.AllUsersApplicationData).Parent.FullName, "6.5")
         If Directory.Exists(programmDaten) Then Directory.Delete(programmDaten, True)
         ' Einstellungen und Verbindungen wie beim ersten Start (andere Tests öffnen Kopien der Datenbanken).
@@ -23,7 +41,6 @@ Public Class StartTests
         systemTabellen.hpr5SystemConn = Nothing
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Qualelio Information GmbH\Pensionsrückstellung\Application").Close()
 
-        Dim mandanten, personen As List(Of String)
         Dim fehler As Exception = Nothing
         ' Ein Meldungsfenster hielte den Start an: er läuft deshalb in einem eigenen Thread mit Zeitgrenze.
         Dim start As New Thread(
@@ -31,6 +48,8 @@ Public Class StartTests
                 Try
                     Environment.CurrentDirectory = ausgabe
                     Dim frm As FrmBestand = HPR6.My.MyProject.Forms.FrmBestand
+                    Dim meldungen As New Windows.Forms.Timer With {.Interval = 200, .Enabled = meldungenBestaetigen}
+                    AddHandler meldungen.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList.ForEach(Sub(f) f.Close())
                     frm.Show()
                     ' Die Listen füllt der Start nach dem Laden, über die Nachrichtenschleife.
                     Dim bis As Date = Now.AddMinutes(1)
@@ -38,8 +57,8 @@ Public Class StartTests
                         Application.DoEvents()
                         Thread.Sleep(50)
                     Loop Until frm.lstPersonen.Items.Count > 0 OrElse Now > bis
-                    mandanten = frm.lstMandanten.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToList
-                    personen = frm.lstPersonen.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToList
+                    aktion(frm)
+                    meldungen.Dispose()
                     frm.Dispose()
                 Catch ex As Exception
                     fehler = ex
@@ -50,9 +69,8 @@ Public Class StartTests
         start.Start()
 
         Assert.True(start.Join(TimeSpan.FromMinutes(3)), "Der Start bleibt stehen (Meldungsfenster?)")
+        Mono.Data.Sqlite.SqliteConnection.ClearAllPools()
         Assert.Null(fehler)
-        Assert.Equal({"Beispiel GmbH"}, mandanten)
-        Assert.Equal({"Muster, Max", "Beispiel, Erika"}, personen)
     End Sub
 
 End Class

@@ -1,0 +1,105 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports HPR6
+
+''' <summary>
+''' Mandanten und Personen bearbeiten: im Hauptfenster (Start wie StartTests, Meldungsfenster werden
+''' bestätigt) und auf einer Kopie des Beispielbestands, so wie der Bestand nach Kopieren, Speichern,
+''' Aktualisieren und Übernahme aussieht.
+''' </summary>
+Public Class BestandBearbeitenTests
+    Implements IDisposable
+
+    Private ReadOnly ordner As String = Path.Combine(Path.GetTempPath(), "hpr6bb_" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly bestand As String = Path.Combine(ordner, "bestand.hpr")
+
+    Public Sub New()
+        Directory.CreateDirectory(ordner)
+        File.Copy(Path.Combine(DatenbankTests.hpr6Ausgabe(), "Daten", "bestand.hpr"), bestand)
+        PrConst.init()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(ordner, True)
+    End Sub
+
+    Private Shared Function anzahl(ByVal conn As clsConn, ByVal sql As String) As Integer
+        Return CInt(conn.CallSQL(sql, True))
+    End Function
+
+    ''' <summary>
+    ''' Rechtsklick auf die Personenliste, bevor Personen ausgeschnitten oder kopiert wurden; das
+    ''' Verfahren des Mandanten wählt seine Rechengrundlagen, ohne eine Zeile nach der Beschriftung
+    ''' anzulegen.
+    ''' </summary>
+    <Fact>
+    Public Sub Personenliste_Kontextmenue_und_Rechengrundlagen_des_Mandanten()
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim menue As ContextMenuStrip = frm.lstPersonen.ContextMenuStrip
+                menue.Show(frm.lstPersonen, New Point(5, 5))
+                Assert.False(menue.Items("ctxPersonPersonenEinfügen").Enabled)
+                menue.Close()
+
+                Assert.Empty(rechengrundlagen.dtRG.Select("Bewertungsverfahren LIKE 'Verfahren:%'"))
+                Assert.Equal(6, rechengrundlagen.dtRG.Rows.Count)
+            End Sub, True)
+    End Sub
+
+    <Fact>
+    Public Sub Mandant_kopieren_nimmt_Personen_mit_ihren_Leistungen_mit()
+        StartTests.imHauptfenster(
+            Sub(frm)
+                DirectCast(frm.MainMenuStrip.Items("mnuMandant"), ToolStripMenuItem).DropDownItems("mnuMandantKopieren").PerformClick()
+
+                Dim conn As clsConn = GlobalVars.hpr5Conn
+                Dim kopie As Integer = anzahl(conn, "SELECT id FROM Mandant WHERE Mitglied='1 (Kopie)'")
+                Assert.Equal(2, anzahl(conn, "SELECT count(*) FROM Person WHERE MID=" & kopie))
+                Assert.Equal(2, anzahl(conn, "SELECT count(*) FROM PersDyn WHERE PersId IN (SELECT id FROM Person WHERE MID=" & kopie & ") AND ArJN<>0"))
+                Assert.Equal(4, anzahl(conn, "SELECT count(*) FROM PersDyn"))
+            End Sub, True)
+    End Sub
+
+    ''' <summary>
+    ''' Eine neu gespeicherte Person, deren Ja/Nein-Felder die Maske nicht setzt, und eine Spalte,
+    ''' die die Aktualisierung einem alten Bestand hinzufügt, lesen sich als Nein.
+    ''' </summary>
+    <Fact>
+    Public Sub JaNein_Felder_sind_nach_Speichern_und_Aktualisieren_Nein()
+        Dim conn As clsConn = HPRDB.getAccessConn(bestand)
+        Dim ds As New clsMultiDS("SELECT * FROM Person WHERE id=3", "Person", conn, False, Nothing, True)
+        Dim neu As DataRow = ds.DataTable("Person").NewRow
+        neu("id") = 3
+        neu("MID") = 1
+        neu("PersNr") = "1003"
+        neu("Name") = "Neu, Anna"
+        ds.DataTable("Person").Rows.Add(neu)
+        ds.Update("Person")
+
+        conn.CallSQL("ALTER TABLE Person DROP COLUMN altersgeld", True)
+        Dim alt As New clsMultiDS("SELECT * FROM Person WHERE 1=2", "Person", conn, False, Nothing, True)
+        StartModul.convertDBto129(conn, alt.DataTable("Person"))
+
+        ds.Add("SELECT * FROM Person WHERE id=3", "Person", False, Nothing, True)
+        Dim person As DataRow = ds.DataTable("Person").Rows(0)
+        Assert.False(CBool(person("AbgangAusBv")))
+        Assert.False(CBool(person("BeihilfeVJN")))
+        Assert.False(CBool(person("altersgeld")))
+        Assert.Equal(0, anzahl(conn, "SELECT count(*) FROM Person WHERE altersgeld IS NULL"))
+    End Sub
+
+    ''' <summary>
+    ''' Die Übernahme eines anderen Bestands (impRG.importBestand) löscht nur die Mandanten; ihre
+    ''' Personen und deren Daten gehen mit.
+    ''' </summary>
+    <Fact>
+    Public Sub Mandant_loeschen_loescht_Personen_und_ihre_Daten()
+        Dim conn As clsConn = HPRDB.getAccessConn(bestand)
+
+        conn.CallSQL("DELETE FROM Mandant ", True)
+
+        Assert.Equal(0, anzahl(conn, "SELECT count(*) FROM Person"))
+        Assert.Equal(0, anzahl(conn, "SELECT count(*) FROM PersDyn"))
+    End Sub
+
+End Class
