@@ -15,7 +15,7 @@ CREATE TABLE Abos (id INTEGER PRIMARY KEY, Lizenz VARCHAR(255), Typ VARCHAR(255)
 
 ATTACH 'bestand.hpr' AS b;
 CREATE TABLE FldInfo (id INTEGER PRIMARY KEY, lfdnr INT, FldName VARCHAR(50), FldDescription VARCHAR(255), TableName VARCHAR(50),
- FldExcluded BIT, DatenTyp VARCHAR(20));
+ FldExcluded BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, DatenTyp VARCHAR(20));
 INSERT INTO FldInfo SELECT * FROM b.FldInfo;
 DETACH b;
 
@@ -29,10 +29,10 @@ INSERT INTO Durchschnittsentgelt (Jahr, West, Ost) VALUES (2002, 28626, 28626), 
  (2025, 50493, 50493);
 CREATE TABLE SV (id INTEGER PRIMARY KEY, Ab DATETIME, Bemessungsgrundlage REAL, Kuerzungsfaktor REAL, Waehrung VARCHAR(3));
 
-CREATE TABLE AnpassungenBund (id INTEGER PRIMARY KEY, ab DATETIME, zum DATETIME, Kommentar VARCHAR(255), vorhanden BIT);
+CREATE TABLE AnpassungenBund (id INTEGER PRIMARY KEY, ab DATETIME, zum DATETIME, Kommentar VARCHAR(255), vorhanden BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
 -- Der Start liest den gültigen Anpassungsstand des Bundes; die Tabellen selbst sind Abo-Inhalt (leer).
 INSERT INTO AnpassungenBund (id, ab, zum, Kommentar, vorhanden) VALUES (1, '2002-01-01 00:00:00', '2002-01-01 00:00:00', 'ohne Abo', -1);
-CREATE TABLE AnpassungenLand (id INTEGER PRIMARY KEY, Bundesland VARCHAR(50), ab DATETIME, zum DATETIME, Kommentar VARCHAR(255), vorhanden BIT);
+CREATE TABLE AnpassungenLand (id INTEGER PRIMARY KEY, Bundesland VARCHAR(50), ab DATETIME, zum DATETIME, Kommentar VARCHAR(255), vorhanden BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
 CREATE TABLE BsgA (id INTEGER PRIMARY KEY, secid INT, ab DATETIME, zum DATETIME, Waehrung VARCHAR(3), mindestversorgung REAL,
  A01 REAL, A02 REAL, A03 REAL, A04 REAL, A05 REAL, A06 REAL, A07 REAL, A08 REAL, A09 REAL, A10 REAL, A11 REAL, A12 REAL, A13 REAL, A14 REAL, A15 REAL, A16 REAL, A09m REAL, A13g REAL);
 CREATE TABLE BsgABundesland (id INTEGER PRIMARY KEY, secid INT, Bundesland VARCHAR(50), ab DATETIME, zum DATETIME, mindestversorgung REAL,
