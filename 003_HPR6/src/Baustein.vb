@@ -23,8 +23,14 @@ Module Produkt
        "Software\Qualelio Information GmbH\HPR5Export\Application"
     Friend Const updateInfoFile As String = "update.xml"
     Friend Const updatePackageFile As String = "update65.exe"
-    Friend Const updateRootPath As String =
-    "https://updates.example/download/updates/"
+    ''' <summary>
+    ''' Aktualisierungsordner des Herstellers: Einstellung updateRootPath (HPR6.exe.config).
+    ''' </summary>
+    Friend ReadOnly Property updateRootPath As String
+        Get
+            Return My.Settings.updateRootPath
+        End Get
+    End Property
 
     'Globale Variablen
 

@@ -425,7 +425,7 @@ Partial Friend Class FrmBestand
         updateBeamtenVektorOnScreen()
     End Sub
 
-    Private Sub mnuPlanung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPlanung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPlanungsBaustein.Click
         Try
             If System.IO.File.Exists(System.IO.Path.Combine(GlobalVars.applicationPath, "Planungsbaustein.exe")) Then
                 ' The calculation bases are saved before the tool starts, because the tool is only

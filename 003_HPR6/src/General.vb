@@ -7,7 +7,11 @@ Friend Module General
     ''' <summary>
     ''' The trailing "/" lets Path.Combine append file names without adding a backslash.
     ''' </summary>
-    Public Const OnlineUpdateFolder = "http://updates.example/download/updates/"
+    Public ReadOnly Property OnlineUpdateFolder As String
+        Get
+            Return updateRootPath
+        End Get
+    End Property
     ''' <summary>
     ''' Splits on ";" and takes the first segment that starts with key, ignoring case. Because this
     ''' is a prefix match, key "Pfad" also matches "Pfad2=x". With "=" the text between the first

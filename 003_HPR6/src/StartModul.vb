@@ -3710,7 +3710,7 @@ L0:
                 Dim onlineUpdater As String = My.Computer.FileSystem.GetTempFileName()
                 My.Computer.FileSystem.DeleteFile(onlineUpdater)
 
-                My.Computer.Network.DownloadFile("https://updates.example/download/updates/HPRUpdate.exe", onlineUpdater)
+                My.Computer.Network.DownloadFile(updateRootPath & "HPRUpdate.exe", onlineUpdater)
 
                 Dim onlineUpdaterFileInfo As New FileInfo(onlineUpdater)
 

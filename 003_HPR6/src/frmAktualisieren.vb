@@ -50,13 +50,13 @@ Friend Class frmAktualisieren
 
         Select Case version
             Case General.Produktversion.HPR_60
-                Return IO.Path.Combine("http://updates.example/download/updates/", "update60.exe")
+                Return IO.Path.Combine(OnlineUpdateFolder, "update60.exe")
 
             Case General.Produktversion.HPR_65
-                Return IO.Path.Combine("http://updates.example/download/updates/", "Update65.zip")
+                Return IO.Path.Combine(OnlineUpdateFolder, "Update65.zip")
 
             Case General.Produktversion.HPR_BW
-                Return IO.Path.Combine("http://updates.example/download/updates/", "updateBW.exe")
+                Return IO.Path.Combine(OnlineUpdateFolder, "updateBW.exe")
 
             Case Else
                 ' If no URL matches the version, the link text is empty and the link has zero

@@ -447,19 +447,20 @@ Partial Friend Class FrmBestand
             ' The update kinds are checked in a fixed order: program, system DB, mortality-table
             ' DB, DB2, reports, message. Each branch exits, so one click handles at most one kind.
             If result.result("Version") = True Then
-                Dim versionFR As Version = modUpdate.getVersion(UpdateName.fr, "https://updates.example/download/updates/update.xml")
+                Dim versionFR As Version = modUpdate.getVersion(UpdateName.fr, updateRootPath & updateInfoFile)
                 If versionFR Is Nothing Then GoTo noVersion
                 If MsgBox("Es ist eine neuere Version verfügbar. Diese beinhaltet folgende Erneuerungen: " & vbCrLf & versionFR.description & vbCrLf & " Soll die Aktualisierung jetzt geladen werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "HPR Pensionsrückstellung") = MsgBoxResult.No Then
                     Exit Sub
                 Else
                     newVersionText = startUpdater()
-                    GoTo normalExit
+                    ' Der Updater läuft und das Fenster ist geschlossen; "Keine höhere Version" gilt hier nicht.
+                    Exit Sub
                 End If
 
             End If
 
             If result.result("SystemDB") = True Then
-                Dim neueVersion As Version = modUpdate.getVersion(UpdateName.systemDB, "https://updates.example/download/updates/update.xml")
+                Dim neueVersion As Version = modUpdate.getVersion(UpdateName.systemDB, updateRootPath & updateInfoFile)
                 If neueVersion Is Nothing Then Exit Sub
                 Dim msg1 As String = "Es ist eine neuere System-Datenbank verfügbar. Diese beinhaltet folgende Erneuerungen: " & vbCrLf & neueVersion.description & vbCrLf & " Soll sie heruntergeladen werden?"
                 Dim response As MsgBoxResult
@@ -476,7 +477,7 @@ Partial Friend Class FrmBestand
             End If
 
             If result.result("hnDB") = True Then
-                Dim neueVersion As Version = modUpdate.getVersion(UpdateName.hnDB, "https://updates.example/download/updates/update.xml")
+                Dim neueVersion As Version = modUpdate.getVersion(UpdateName.hnDB, updateRootPath & updateInfoFile)
                 If neueVersion Is Nothing Then Exit Sub
                 Dim msg1 As String = "Es ist eine neuere Sterbetafal-Datenbank verfügbar. Diese beinhaltet folgende Erneuerungen: " & vbCrLf & neueVersion.description & vbCrLf & " Soll sie heruntergeladen werden?"
                 Dim response As MsgBoxResult
@@ -491,7 +492,7 @@ Partial Friend Class FrmBestand
             End If
 
             If result.result("DB2") = True Then
-                Dim neueVersion As Version = modUpdate.getVersion(UpdateName.db2, "https://updates.example/download/updates/update.xml")
+                Dim neueVersion As Version = modUpdate.getVersion(UpdateName.db2, updateRootPath & updateInfoFile)
                 If neueVersion Is Nothing Then Exit Sub
                 Dim msg1 As String = "Es ist eine neuere DB2-Datenbank verfügbar. Diese beinhaltet folgende Erneuerungen: " & vbCrLf & neueVersion.description & vbCrLf & " Soll sie heruntergeladen werden?"
                 Dim response As MsgBoxResult
@@ -506,7 +507,7 @@ Partial Friend Class FrmBestand
             End If
 
             If result.result("Reports") = True Then
-                Dim neueVersion As Version = modUpdate.getVersion(UpdateName.reports, "https://updates.example/download/updates/update.xml")
+                Dim neueVersion As Version = modUpdate.getVersion(UpdateName.reports, updateRootPath & updateInfoFile)
                 If neueVersion Is Nothing Then Exit Sub
                 Dim msg1 As String = "Es sind neue oder aktualisierte Reports verfügbar. Diese beinhalten folgende Erneuerungen: " & vbCrLf & neueVersion.description & vbCrLf & " Soll sie heruntergeladen werden?"
                 Dim response As MsgBoxResult
@@ -521,7 +522,7 @@ Partial Friend Class FrmBestand
             End If
 
             If result.result("Message") = True Then
-                Dim nachricht As Message = modUpdate.getMessage(UpdateName.fr, "https://updates.example/download/updates/update.xml")
+                Dim nachricht As Message = modUpdate.getMessage(UpdateName.fr, updateRootPath & updateInfoFile)
                 If nachricht Is Nothing Then Exit Sub
                 Dim buttons As MsgBoxStyle
                 ' A message with a link gets Yes/No buttons, and Yes opens the link with

@@ -361,7 +361,7 @@ Partial Friend Class FrmBestand
         Try
             Dim url = getProgramData() & "\Reports\Reports.zip"
             Dim WC = New WebClient
-            WC.DownloadFile("https://www.vendor.example/download/updates/ReportsFR.zip", url)
+            WC.DownloadFile(updateRootPath & "ReportsFR.zip", url)
             WC = Nothing
             ' GetTempPath ends with a separator, so this is a new subfolder with a unique name;
             ' ExtractToDirectory throws if a target file already exists, which a fresh folder

@@ -378,7 +378,7 @@ Public Class frmImpExp
     Private Function CheckMD5SumFromInternet(info As FileInfo) As Boolean
         Try
             If checkSums Is Nothing Then
-                Dim xmlUrl As String = IO.Path.Combine("https://updates.example/download/updates/", "Schemen.xml")
+                Dim xmlUrl As String = IO.Path.Combine(updateRootPath, "Schemen.xml")
                 Dim webClient As New WebClient()
                 Dim serializer As New XmlSerializer(GetType(Schemen))
                 Dim sr = New StreamReader(webClient.OpenRead(xmlUrl))

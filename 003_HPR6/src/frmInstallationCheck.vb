@@ -71,9 +71,15 @@ Public Class frmInstallationCheck
         Try
             Dim url As String = "" & Me.cmdDownloadFile.Tag
             If url.StartsWith("http") = True Or url.StartsWith("https") = True Then
-                Dim oWeb As New WebBrowser()
-                oWeb.Url = New Uri(url)
-                oWeb.Show()
+                ' Das WebBrowser-Steuerelement hat unter Mono keinen Browser, der den Download anbietet: die
+                ' Datei wird geladen und dort gespeichert, wo der Benutzer es wählt.
+                Using dlg As New SaveFileDialog With {.FileName = IO.Path.GetFileName(New Uri(url).LocalPath)}
+                    If dlg.ShowDialog(Me) = DialogResult.OK Then
+                        Using wc As New Net.WebClient
+                            wc.DownloadFile(url, dlg.FileName)
+                        End Using
+                    End If
+                End Using
             Else
                 ' Any Tag not starting with "http" is passed to the shell as a path.
                 Process.Start(url)
@@ -108,12 +114,12 @@ Public Class frmInstallationCheck
         printLine(AddressOf checkFolders, "Verzeichnis-Check")
         printLine(AddressOf checkReportDirs, "Berichte-Check")
         printLine(AddressOf checkDataDir, "Datenbanken-Check")
-        printLine(AddressOf checkContextHelp, "F1-Hilfe-Check", "https://downloads.example/download/updates/files/HPR_6.chm")
+        printLine(AddressOf checkContextHelp, "F1-Hilfe-Check", My.Settings.downloadRootPath & "HPR_6.chm")
         If GlobalVars.glob_SQLSERVER Then
             printLine(AddressOf checkSQLServerScript, "SQL-Server-Check")
         End If
-        printLine(AddressOf checkInterop, "Interop-Check", "https://downloads.example/download/updates/files/Interop.JRO.dll")
-        printLine(AddressOf checkFastReportViewer, "FastReports-Check", "https://downloads.example/download/updates/files/FastReportViewer.dll")
+        printLine(AddressOf checkInterop, "Interop-Check", My.Settings.downloadRootPath & "Interop.JRO.dll")
+        printLine(AddressOf checkFastReportViewer, "FastReports-Check", My.Settings.downloadRootPath & "FastReportViewer.dll")
         ' This target is a folder path, not an http address, so a failed row offers to open the
         ' folder instead of downloading.
         printLine(AddressOf checkVirtualStore, "Virtualstore-Check", IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "VirtualStore"))

@@ -39,7 +39,7 @@ Module modUpdate
         Try
 
             Dim wc As New WebClient
-            Dim url = "https://updates.example/download/updates/update.xml"
+            Dim url = updateRootPath & updateInfoFile
 
 
             Try

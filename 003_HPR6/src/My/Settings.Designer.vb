@@ -42,6 +42,17 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        ''' <summary>
+        ''' Mono schreibt einen Wert, der nie gesetzt wurde (die Vorgabe), leer in die user.config und liest ihn
+        ''' danach als '' (Text) zurück; neu zugewiesen schreibt es ihn aus, so liest er sich als er selbst.
+        ''' </summary>
+        Protected Overrides Sub OnSettingsSaving(ByVal sender As Object, ByVal e As Global.System.ComponentModel.CancelEventArgs)
+            For Each wert As Global.System.Configuration.SettingsPropertyValue In Me.PropertyValues
+                If Not wert.IsDirty Then wert.PropertyValue = wert.PropertyValue
+            Next
+            MyBase.OnSettingsSaving(sender, e)
+        End Sub
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
@@ -941,6 +952,24 @@ Namespace My
             Set
                 Me("windowState") = value
             End Set
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://updates.example/download/updates/")>  _
+        Public ReadOnly Property updateRootPath() As String
+            Get
+                Return CType(Me("updateRootPath"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://downloads.example/download/updates/files/")>  _
+        Public ReadOnly Property downloadRootPath() As String
+            Get
+                Return CType(Me("downloadRootPath"),String)
+            End Get
         End Property
     End Class
 End Namespace
