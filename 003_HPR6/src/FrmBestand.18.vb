@@ -455,6 +455,8 @@ Partial Friend Class FrmBestand
         delete()
     End Sub
     Private Sub FrmBestand_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        ' Der Fernlauf (BERECHNE|…) schließt das Fenster schon im Load; es hat dann keine Seiten mehr.
+        If IsDisposed Then Exit Sub
         If tabControl1.SelectedTab.Name = tabPageLizenz.Name Then txtLicence.Focus()
 
     End Sub

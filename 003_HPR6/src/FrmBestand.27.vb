@@ -326,7 +326,8 @@ Partial Friend Class FrmBestand
     ''' </summary>
     Private Sub fill_grdErgebnisKompakt(Optional ByVal reset As Boolean = False)
 
-        If reset Then
+        ' Eine noch nie berechnete Person hat keine Ergebniszeile: die Zeile bleibt leer.
+        If reset OrElse mdsPersonen.DataTable("PersErg").Rows.Count = 0 Then
             lblRechenergebnis.Text = ""
             txtRechengrundlagen.Text = ""
             Exit Sub
@@ -341,7 +342,7 @@ Partial Friend Class FrmBestand
         Dim myATZBarwert As String
         Dim myTeilwert As String
 
-        ' PersErg and Person must each hold at least one row; Rows(0) throws otherwise.
+        ' Person must hold a row; Rows(0) throws otherwise.
         dR = mdsPersonen.DataTable("PersErg").Rows(0)
         isATZ = CBool(mdsPersonen.DataTable("Person").Rows(0).Item("ATZJN"))
         ' A null date becomes "" and CDate("") throws, so ErgStichtag must be filled.

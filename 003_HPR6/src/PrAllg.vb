@@ -47,8 +47,9 @@ Public Module PrAllg
     ''' </summary>
     Friend Function show_msg(ByVal msg As String, Optional ByVal ctl As Object = Nothing, Optional ByVal fokus As Boolean = True,
                              Optional ByVal style As MsgBoxStyle = MsgBoxStyle.Exclamation) As Boolean
-        ' Ein leerer Text leert nur das Meldungsfeld (so rufen BSS und FrmBestand es auf): kein Fenster.
-        If msg <> "" Then MsgBox(msg, style, PrConst.msgHead)
+        ' Ein leerer Text leert nur das Meldungsfeld (so rufen BSS und FrmBestand es auf): kein Fenster; ebenso im
+        ' Fernlauf (BERECHNE|…), der ohne Benutzer rechnet.
+        If msg <> "" AndAlso Not isRemote Then MsgBox(msg, style, PrConst.msgHead)
         Dim feld As Control = TryCast(ctl, Control)
         If fokus AndAlso feld IsNot Nothing Then
             Try

@@ -1,7 +1,12 @@
 Imports HPR6.PrAllg
 
 Partial Module vmb
-    Friend Dt As DD
+    ' Die Kommutationswerte, die getKommBW in d ablegt.
+    Friend ReadOnly Property Dt As DD
+        Get
+            Return d
+        End Get
+    End Property
 #Region "Versorgungsbezeichnungen"
 #End Region
 

@@ -28,6 +28,12 @@ Namespace Global.System.Data.OleDb
         ''' prüft keine Spaltenlängen und Typen).
         ''' </summary>
         Friend Function translate(ByVal sql As String) As String
+            ' UPDATE t a INNER JOIN t2 b ON … SET a.x = … (Access) heißt in SQLite UPDATE t AS a SET x = … FROM t2 AS b WHERE …
+            Dim upd As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(sql, "^\s*UPDATE\s+(\w+)\s+(\w+)\s+INNER\s+JOIN\s+(\w+)\s+(\w+)\s+ON\s+(.+?)\s+SET\s+(.+)$",
+                Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline)
+            If upd.Success Then sql = "UPDATE " & upd.Groups(1).Value & " AS " & upd.Groups(2).Value & " SET " &
+                Text.RegularExpressions.Regex.Replace(upd.Groups(6).Value, "(^|,)\s*" & upd.Groups(2).Value & "\.", "$1") &
+                " FROM " & upd.Groups(3).Value & " AS " & upd.Groups(4).Value & " WHERE " & upd.Groups(5).Value
             Dim toks As List(Of String) = tokenize(sql)
             Dim words As List(Of String) = toks.Where(Function(t) Char.IsLetter(t(0))).Select(Function(t) t.ToUpperInvariant).ToList
             If words.Count = 0 Then Return sql

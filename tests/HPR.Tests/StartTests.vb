@@ -8,11 +8,11 @@ Imports HPR6
 ''' </summary>
 Public Class StartTests
 
-    <Fact>
-    Public Sub Start_zeigt_Mandanten_und_Personen_des_Beispielbestands()
-        Dim ausgabe As String = DatenbankTests.hpr6Ausgabe()
+    Friend Shared Sub wieBeimErstenStart()
         ' Der Programmdatenordner wird beim ersten Start aus dem Ausgabeordner angelegt; ein Rest früherer Läufe fällt weg.
         Dim programmDaten As String = Path.Combine(New DirectoryInfo(FileIO.SpecialDirectories.AllUsersApplicationData).Parent.FullName, "6.5")
+        ' Verbindungen eines früheren Starts im Pool hielten die gelöschten Dateien.
+        Mono.Data.Sqlite.SqliteConnection.ClearAllPools()
         If Directory.Exists(programmDaten) Then Directory.Delete(programmDaten, True)
         ' Einstellungen und Verbindungen wie beim ersten Start (andere Tests öffnen Kopien der Datenbanken).
         HPR6.My.Settings.Reset()
@@ -22,6 +22,12 @@ Public Class StartTests
         GlobalVars.hpr5db2Conn = Nothing
         systemTabellen.hpr5SystemConn = Nothing
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Qualelio Information GmbH\Pensionsrückstellung\Application").Close()
+    End Sub
+
+    <Fact>
+    Public Sub Start_zeigt_Mandanten_und_Personen_des_Beispielbestands()
+        Dim ausgabe As String = DatenbankTests.hpr6Ausgabe()
+        wieBeimErstenStart()
 
         Dim mandanten, personen As List(Of String)
         Dim fehler As Exception = Nothing

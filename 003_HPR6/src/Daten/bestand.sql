@@ -60,11 +60,11 @@ CREATE TABLE PersjubAllgemein (id INTEGER PRIMARY KEY, Jahr SMALLINT, Betrag REA
 CREATE TABLE PersAnrGRV (id INTEGER PRIMARY KEY, PersId INT NOT NULL, EPx REAL, ZFx REAL, monGRV REAL, Gehalt REAL, Vektor REAL, bt REAL,
  ergGRVRentenwert REAL, ergGRVBBG REAL, ergGRVGD REAL, x SMALLINT, meldung VARCHAR(250), zusagewert REAL);
 
-CREATE TABLE PersErg (id INTEGER PRIMARY KEY, PersId INT, ErgStichtag DATETIME, ErgRichttafel VARCHAR(50), ErgRenteAb VARCHAR(10),
- ErgRenteBis REAL, ErgAlterStichtag REAL, ErgAlterFinBeg REAL, ErgFinBeg VARCHAR(20), ErgBilanzmonat SMALLINT, ErgZinsGrundlage VARCHAR(50),
+CREATE TABLE PersErg (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT REFERENCES Person(id) ON DELETE CASCADE, ErgStichtag DATETIME, ErgRichttafel VARCHAR(50), ErgRenteAb VARCHAR(10),
+ ErgRenteBis REAL, ErgAlterStichtag REAL, ErgAlterFinBeg REAL, ErgFinBeg VARCHAR(20), ErgBilanzmonat VARCHAR(20), ErgZinsGrundlage VARCHAR(50),
  ErgZinsVorsorge REAL, ErgZinsBeihilfe REAL, ErgZinsATZ REAL, ErgDynZeitpunkt VARCHAR(50), ErgAnzZahlungen REAL, ErgAnrSVJahre SMALLINT,
  ErgAnrSVProzent REAL, ErgKuerzfaktor REAL, ErgRgfGehalt REAL, ErgJahresgehalt REAL, ErgVersorgungssatz REAL, ErgHrWertBeamte REAL,
- ErgTeilwertVorsorge REAL, ErgTeilwertVorsorgeFJ REAL, ErgBarwertVorsorge REAL, ErgKoPraemieVorsorge REAL, ErgUnverfallbar REAL,
+ ErgTeilwertVorsorge REAL, ErgTeilwertVorsorgeFJ REAL, ErgBarwertVorsorge REAL, ErgKoPraemieVorsorge REAL, ErgUnverfallbar VARCHAR(10),
  ErgUnverfallbarGrund VARCHAR(255), ErgTeilwertBeihilfe REAL, ErgTeilwertBeihilfeFJ REAL, ErgBarwertBeihilfe REAL,
  ErgKoPraemieBeihilfe REAL, ErgBeihilfeVBetrag REAL, ErgBeihilfePBetrag REAL, ErgBeihilfeVHerkunft VARCHAR(50),
  ErgBeihilfePHerkunft VARCHAR(50), ErgBarwertATZ REAL, ErgBarwertATZFJ REAL, ErgBundesland VARCHAR(255), ErgTeilwertJub REAL,
@@ -77,7 +77,7 @@ CREATE TABLE PersErg (id INTEGER PRIMARY KEY, PersId INT, ErgStichtag DATETIME, 
  ErgAnspGewErstJ VARCHAR(10), modifiziert BIT, ergPrognoseText TEXT);
 CREATE UNIQUE INDEX IX_PersErg ON PersErg (PersId);
 
-CREATE TABLE PersErg2 (id INTEGER PRIMARY KEY, persid INT, ergProjektHead VARCHAR(255), ergProjektText VARCHAR(255), ergFlukPension BIT,
+CREATE TABLE PersErg2 (id INTEGER PRIMARY KEY AUTOINCREMENT, persid INT REFERENCES Person(id) ON DELETE CASCADE, ergProjektHead VARCHAR(255), ergProjektText VARCHAR(255), ergFlukPension BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0,
  ergFlukBeih BIT, ergFlukJubi BIT, altersVerschiebung INT, VersionGerechnet VARCHAR(30), ergMNTELText VARCHAR(100), ergGRVBBG REAL,
  ergGRVGD REAL, ergGRVRentenwert REAL, mindesVersorgung VARCHAR(250), ergAtzBwf_L TINYINT, ergAtzBwf_E TINYINT, ergAtzAnzZahlungen REAL,
  ergVwJN BIT, ergVwWert REAL, ehemAktSchonRatierlich VARCHAR(120), ehemAktKZ REAL, RTmodqxaa REAL, RTmodIX REAL, RTmodqxi REAL,

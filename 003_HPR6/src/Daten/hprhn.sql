@@ -4,12 +4,14 @@
 -- PLATZHALTER: Keine der Tafeln hier ist eine veroeffentlichte Tafel. Die Demorichttafel und ebenso
 -- Heubeck1998, Heubeck 2005 G, Heubeck 2018 G und DAV 2004 R tragen nur das Schema, das der Code
 -- liest, gefuellt mit denselben schlichten Werten aus diesem Gesetz (Gompertz-Makeham):
---   Maenner  qx = min(1; 0,0005 + 0,00003 * 1,1^x)
---   Frauen   qy = min(1; 0,0003 + 0,00002 * 1,1^y)
---   Gesamt-, Rentner- und Aktivensterblichkeit = q; Invalidensterblichkeit = min(1; 2q);
+--   Maenner  qx = min(0,99; 0,0005 + 0,00003 * 1,1^x)
+--   Frauen   qy = min(0,99; 0,0003 + 0,00002 * 1,1^y)
+--   (unter 1, damit bis zum Endalter der Berechnung, 115, noch Lebende bleiben)
+--   Gesamt-, Rentner- und Aktivensterblichkeit = q; Invalidensterblichkeit = min(0,99; 2q);
 --   Invalidisierung 0,002 unter 65, ab 65 0; Verheiratetenwahrscheinlichkeit 0,8 (Mann) / 0,6 (Frau);
 --   Alter des Partners: Frau 3 Jahre juenger als der Mann; Witwen-/Witwersterblichkeit = q des anderen
 --   Geschlechts im selben Alter; Fluktuation 0,08 * 0,9^Dienstjahre; Altersverschiebung DAV 0.
+--   Das Partneralter der 1998er Tafeln bleibt unter 115 (die Witwerrente liest ein Jahr darueber).
 -- Kein Geburtsjahrestrend: alle Generationentafeln (M<Jahr>, W<Jahr>, 2018M<Jahr>, 2018W<Jahr>) sind
 -- Sichten auf dieselbe Tafel.
 
@@ -23,8 +25,8 @@ INSERT INTO SysPar (Code, Wert) VALUES ('Projektion', '2015'), ('Projektion2018'
 
 -- Das Gesetz je Alter 0..121 (nur fuer den Aufbau, wird nicht gespeichert)
 CREATE TEMP VIEW q AS WITH RECURSIVE a(x, gm, gw) AS (SELECT 0, 0.00003, 0.00002 UNION ALL SELECT x + 1, gm * 1.1, gw * 1.1 FROM a WHERE x < 121)
- SELECT x, round(min(1, 0.0005 + gm), 6) AS qm, round(min(1, 0.0003 + gw), 6) AS qw,
-  round(min(1, 2 * (0.0005 + gm)), 6) AS qim, round(min(1, 2 * (0.0003 + gw)), 6) AS qiw,
+ SELECT x, round(min(0.99, 0.0005 + gm), 6) AS qm, round(min(0.99, 0.0003 + gw), 6) AS qw,
+  round(min(0.99, 2 * (0.0005 + gm)), 6) AS qim, round(min(0.99, 2 * (0.0003 + gw)), 6) AS qiw,
   CASE WHEN x < 65 THEN 0.002 ELSE 0 END AS i FROM a;
 
 -- Tafeln im Format der Heubeck-Richttafel 1998 (x = Mann, y = Frau; Jahr = Alter). Dieselben Spalten
@@ -32,7 +34,7 @@ CREATE TEMP VIEW q AS WITH RECURSIVE a(x, gm, gw) AS (SELECT 0, 0.00003, 0.00002
 CREATE TABLE Demorichttafel (Jahr INT, qxaa DOUBLE, ix DOUBLE, qxi DOUBLE, qxg DOUBLE, qxr DOUBLE, yx DOUBLE, hx DOUBLE, qxw DOUBLE,
  qyaa DOUBLE, iy DOUBLE, qyi DOUBLE, qyg DOUBLE, qyr DOUBLE, xy DOUBLE, hy DOUBLE, qyw DOUBLE, qz DOUBLE, id INTEGER PRIMARY KEY);
 INSERT INTO Demorichttafel (Jahr, qxaa, ix, qxi, qxg, qxr, yx, hx, qxw, qyaa, iy, qyi, qyg, qyr, xy, hy, qyw, qz)
- SELECT x, qm, i, qim, qm, qm, max(0, x - 3), 0.8, qw, qw, i, qiw, qw, qw, min(120, x + 3), 0.6, qm, 0 FROM q WHERE x <= 120;
+ SELECT x, qm, i, qim, qm, qm, max(0, x - 3), 0.8, qw, qw, i, qiw, qw, qw, min(114, x + 3), 0.6, qm, 0 FROM q WHERE x <= 120;
 CREATE VIEW Heubeck1998 AS SELECT * FROM Demorichttafel;
 
 -- Heubeck 2005 G: Generationentafeln M<Geburtsjahr>/W<Geburtsjahr> (Alter flds 20..115, heub2005G),

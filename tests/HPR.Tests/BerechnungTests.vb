@@ -1,0 +1,225 @@
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports HPR6
+
+''' <summary>
+''' Die Berechnung, wie ein Anwender sie im Hauptfenster auslöst: Person, Bestand mit Infoliste und der Fernlauf
+''' (BERECHNE|Bestand), auf dem Beispielbestand eines ersten Starts (Demolizenz). Bestand und Fernlauf stehen hinter der
+''' Editionsprüfung; die Tests setzen glob_standard, wie es eine Lizenz über der Standardedition tut.
+''' </summary>
+Public Class BerechnungTests
+
+    Private Const alle As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    ''' <summary>Ein Steuerelement oder Feld des Hauptfensters, auch ein privates.</summary>
+    Private Shared Function teil(frm As FrmBestand, name As String) As Object
+        Dim p As PropertyInfo = GetType(FrmBestand).GetProperty(name, alle)
+        Return If(p IsNot Nothing, p.GetValue(frm), GetType(FrmBestand).GetField(name, alle).GetValue(frm))
+    End Function
+
+    Private Shared Sub klicke(frm As FrmBestand, name As String)
+        Dim ctl As Object = teil(frm, name)
+        ' wie ein Klick, auch wenn die Seite mit dem Knopf gerade nicht sichtbar ist
+        ctl.GetType.GetMethod("OnClick", alle).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Wählt die Person in der Personenliste, wie ein Klick darauf.</summary>
+    Private Shared Sub waehle(frm As FrmBestand, name As String)
+        frm.lstPersonen.SelectedItems.Clear()
+        frm.lstPersonen.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = name).Selected = True
+        GetType(FrmBestand).GetMethod("showPerson", alle).Invoke(frm, Nothing)
+    End Sub
+
+    Private Shared Function lies(sql As String) As DataTable
+        Return New clsMultiDS(sql, "t", GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t")
+    End Function
+
+    ''' <summary>SQL auf dem Bestand, den das Programm geöffnet hat, an ihm vorbei (SQLite).</summary>
+    Private Shared Sub aendere(sql As String)
+        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & GlobalVars.DATA_MDB), cmd As Mono.Data.Sqlite.SqliteCommand = cn.CreateCommand
+            cn.Open()
+            cmd.CommandText = sql
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Startet FrmBestand wie beim ersten Start (StartTests) und führt die Schritte auf seinem Thread aus. Meldungsfenster
+    ''' schließt ein Zeitgeber, wie ein Anwender mit OK; ihre Texte sind das Ergebnis.
+    ''' </summary>
+    Private Shared Function imHauptfenster(schritte As Action(Of FrmBestand)) As List(Of String)
+        Dim ausgabe As String = DatenbankTests.hpr6Ausgabe()
+        StartTests.wieBeimErstenStart()
+
+        Dim meldungen As New List(Of String)
+        Dim fehler As Exception = Nothing
+        Dim lauf As New Thread(
+            Sub()
+                Dim ok As New Windows.Forms.Timer With {.Interval = 200}
+                AddHandler ok.Tick,
+                    Sub()
+                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                            meldungen.Add(CStr(f.GetType.GetField("msgbox_text", alle).GetValue(f)))
+                            f.Close()
+                        Next
+                    End Sub
+                Try
+                    Environment.CurrentDirectory = ausgabe
+                    ok.Start()
+                    Dim frm As FrmBestand = HPR6.My.MyProject.Forms.FrmBestand
+                    frm.Show()
+                    Dim bis As Date = Now.AddMinutes(1)
+                    Do
+                        Application.DoEvents()
+                        Thread.Sleep(50)
+                    Loop Until frm.lstPersonen.Items.Count > 0 OrElse Now > bis
+                    schritte(frm)
+                    frm.Dispose()
+                Catch ex As Exception
+                    fehler = ex
+                Finally
+                    ok.Dispose()
+                    GlobalVars.glob_standard = True
+                End Try
+            End Sub)
+        lauf.IsBackground = True
+        lauf.SetApartmentState(ApartmentState.STA)
+        lauf.Start()
+        Assert.True(lauf.Join(TimeSpan.FromMinutes(5)), "Die Berechnung bleibt stehen")
+        If fehler IsNot Nothing Then Throw New Exception("Fehler im Hauptfenster", fehler)
+        Return meldungen
+    End Function
+
+    <Fact>
+    Public Sub Person_berechnen_zeigt_Teilwert_und_Barwert()
+        Dim aktiv, rentner As DataRow
+        Dim twg As List(Of Double) = Nothing
+        Dim zeilen As Integer
+        Dim kompakt As String = ""
+        Dim teilwert As String = ""
+        Dim meldungen As List(Of String) = imHauptfenster(
+            Sub(frm)
+                waehle(frm, "Muster, Max")
+                klicke(frm, "mnuPersonBerechnen")
+                aktiv = frm.mdsPersonen.DataTable("PersErg").Rows(0)
+                twg = frm.mdsPersonen.DataTable("PersTW").Rows.Cast(Of DataRow).Where(Function(r) Not IsDBNull(r("twg"))).Select(Function(r) CDbl(r("twg"))).ToList
+                zeilen = CType(teil(frm, "grdErgebnis"), DataGridView).RowCount
+                kompakt = CType(teil(frm, "lblRechenergebnis"), Label).Text
+                teilwert = "Teilwert: " & Format(CDbl(aktiv("ErgTeilwertVorsorge")), "#,###.##")
+                waehle(frm, "Beispiel, Erika")
+                klicke(frm, "mnuPersonBerechnen")
+                rentner = frm.mdsPersonen.DataTable("PersErg").Rows(0)
+            End Sub)
+
+        Assert.Empty(meldungen)
+        Assert.True(CDbl(aktiv("ErgTeilwertVorsorge")) > 0)
+        Assert.True(CDbl(aktiv("ErgBarwertVorsorge")) > CDbl(aktiv("ErgTeilwertVorsorge")))
+        ' Der Teilwert steigt Jahr um Jahr bis zur Altersrente mit 65 (Geburtsjahr 1970).
+        Dim bis65 As List(Of Double) = twg.Take(twg.IndexOf(twg.Max) + 1).SkipWhile(Function(w) w = 0).ToList
+        Assert.True(bis65.Count > 20 AndAlso bis65.Zip(bis65.Skip(1), Function(a, b) b > a).All(Function(x) x))
+        Assert.Equal(116, zeilen)
+        Assert.Contains(teilwert, kompakt)
+        ' Wer die Rente schon bezieht, hat den Barwert als Teilwert.
+        Assert.True(CDbl(rentner("ErgBarwertVorsorge")) > 0)
+        Assert.Equal(CDbl(rentner("ErgBarwertVorsorge")), CDbl(rentner("ErgTeilwertVorsorge")))
+    End Sub
+
+    ''' <summary>
+    ''' Bestand berechnen über die Infoliste: eine Person ohne Geburtsdatum bekommt den Fehlertext, die anderen werden
+    ''' berechnet; ein Abbruch lässt sich fortsetzen, „Nächster Fehler“ springt auf sie. Die doppelte Rente gibt den
+    ''' doppelten Barwert.
+    ''' </summary>
+    <Fact>
+    Public Sub Bestand_berechnen_mit_Fehler_Abbruch_und_doppelter_Rente()
+        Dim erst, dann As DataTable
+        Dim status As List(Of String) = Nothing
+        Dim fortsetzbar As Boolean
+        Dim gewaehlt As String = ""
+        Dim meldungen As List(Of String) = imHauptfenster(
+            Sub(frm)
+                aendere("CREATE TEMP TABLE p AS SELECT * FROM Person WHERE PersNr='1001';" &
+                        "UPDATE p SET id=NULL, PersNr='999', Name='Ohne, Geburtsdatum', GebDat=NULL; INSERT INTO Person SELECT * FROM p;" &
+                        "CREATE TEMP TABLE d AS SELECT * FROM PersDyn WHERE PersId=(SELECT id FROM Person WHERE PersNr='1001');" &
+                        "UPDATE d SET id=NULL, PersId=(SELECT id FROM Person WHERE PersNr='999'); INSERT INTO PersDyn SELECT * FROM d")
+                GlobalVars.glob_standard = False
+                ' Abbrechen, sobald die erste Person läuft: der Lauf endet vor der zweiten.
+                Dim abbruch As New Windows.Forms.Timer With {.Interval = 1}
+                AddHandler abbruch.Tick,
+                    Sub()
+                        If frm.lstInfo.Items.Count = 0 OrElse GlobalVars.glob_break Then Exit Sub
+                        abbruch.Stop()
+                        klicke(frm, "btnInfoAbbrechen")
+                    End Sub
+                abbruch.Start()
+                frm.mnuBestandBerechnen.PerformClick()
+                fortsetzbar = CType(teil(frm, "btnInfoFortsetzen"), Button).Enabled
+                klicke(frm, "btnInfoFortsetzen")
+                status = frm.lstInfo.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems("Status").Text).ToList
+                frm.btnInfoNaechsterFehler.PerformClick()
+                gewaehlt = frm.lstInfo.Items.Cast(Of ListViewItem).First(Function(i) i.Selected).SubItems("Nummer").Text
+                erst = lies("SELECT p.PersNr, p.Status, p.Fehlertext, e.ErgTeilwertVorsorge, e.ErgBarwertVorsorge FROM Person p LEFT JOIN PersErg e ON e.PersId=p.id ORDER BY p.PersNr")
+                aendere("UPDATE PersDyn SET ArWert=2*ArWert, IrWert=2*IrWert")
+                frm.mnuBestandBerechnen.PerformClick()
+                dann = lies("SELECT p.PersNr, e.ErgBarwertVorsorge FROM Person p LEFT JOIN PersErg e ON e.PersId=p.id ORDER BY p.PersNr")
+            End Sub)
+
+        Assert.DoesNotContain(meldungen, Function(m) m.Contains("Fehler"))
+        Assert.True(fortsetzbar)
+        Assert.Equal(3, status.Count)
+        Assert.StartsWith("Fehler", status(0))
+        Assert.Equal("999", gewaehlt)
+        Dim zeile = Function(t As DataTable, nr As String) t.Rows.Cast(Of DataRow).First(Function(r) CStr(r("PersNr")) = nr)
+        Assert.Equal("Fehler", CStr(zeile(erst, "999")("Status")))
+        Assert.Contains("Geburtsdatum", CStr(zeile(erst, "999")("Fehlertext")))
+        For Each nr As String In {"1001", "1002"}
+            Assert.True(CDbl(zeile(erst, nr)("ErgTeilwertVorsorge")) > 0, nr)
+            Assert.InRange(CDbl(zeile(dann, nr)("ErgBarwertVorsorge")) - 2 * CDbl(zeile(erst, nr)("ErgBarwertVorsorge")), -2.0, 2.0)
+        Next
+        Assert.Equal(CDbl(zeile(erst, "1002")("ErgBarwertVorsorge")), CDbl(zeile(erst, "1002")("ErgTeilwertVorsorge")))
+    End Sub
+
+    ''' <summary>
+    ''' Der Fernlauf HPR6.exe "BERECHNE|Bestand" (FrmBestand_Load, remoteBerechnen): hinter der Editionsprüfung berechnet er den
+    ''' Bestand ohne Meldungsfenster samt Zuführungen; als eigener Prozess mit der Demolizenz endet er ohne Ausnahme.
+    ''' </summary>
+    <Fact>
+    Public Sub Fernlauf_berechnet_den_Bestand_und_endet_sauber()
+        Dim erg As DataTable = Nothing
+        Dim meldungen As List(Of String) = imHauptfenster(
+            Sub(frm)
+                GlobalVars.glob_standard = False
+                PrAllg.isRemote = True
+                Try
+                    GetType(FrmBestand).GetMethod("remoteBerechnen", alle).Invoke(frm, Nothing)
+                Finally
+                    PrAllg.isRemote = False
+                End Try
+                erg = lies("SELECT p.Status, e.ErgTeilwertVorsorge, (SELECT count(*) FROM PersTW t WHERE t.persid=p.id AND t.zufTw<>0) AS zuf " &
+                           "FROM Person p JOIN PersErg e ON e.PersId=p.id")
+            End Sub)
+        Assert.Empty(meldungen)
+        Assert.Equal(2, erg.Rows.Count)
+        For Each r As DataRow In erg.Rows
+            Assert.Equal("OK", CStr(r("Status")))
+            Assert.True(CDbl(r("ErgTeilwertVorsorge")) > 0 AndAlso CInt(r("zuf")) > 0)
+        Next
+
+        Dim bestand As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".hpr")
+        File.Copy(Path.Combine(DatenbankTests.hpr6Ausgabe(), "Daten", "bestand.hpr"), bestand)
+        Try
+            Dim start As New ProcessStartInfo("mono", "HPR6.exe ""BERECHNE|" & bestand & """") With {
+                .WorkingDirectory = DatenbankTests.hpr6Ausgabe(), .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+            Using p As Process = Process.Start(start)
+                Dim ausgabe As Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
+                p.StandardOutput.ReadToEndAsync()
+                Assert.True(p.WaitForExit(120000), "Der Fernlauf endet nicht")
+                Assert.Equal(0, p.ExitCode)
+                Assert.DoesNotContain("Unhandled", ausgabe.Result)
+            End Using
+        Finally
+            File.Delete(bestand)
+        End Try
+    End Sub
+
+End Class
