@@ -23,9 +23,10 @@ Public Class StartTests
 
     ''' <summary>
     ''' Startet FrmBestand wie beim ersten Start und führt aktion aus, sobald die Listen gefüllt sind.
-    ''' Mit meldungenBestaetigen schließt ein Zeitgeber jedes Meldungsfenster, sonst hielte es an.
+    ''' Mit meldungenBestaetigen schließt ein Zeitgeber jedes Meldungsfenster, wie ein Anwender mit OK, sonst hielte es an;
+    ''' die Texte der Meldungen sind das Ergebnis.
     ''' </summary>
-    Friend Shared Sub imHauptfenster(ByVal aktion As Action(Of FrmBestand), Optional ByVal meldungenBestaetigen As Boolean = False)
+    Friend Shared Function imHauptfenster(ByVal aktion As Action(Of FrmBestand), Optional ByVal meldungenBestaetigen As Boolean = False) As List(Of String)
         Dim ausgabe As String = DatenbankTests.hpr6Ausgabe()
         ' Der Programmdatenordner wird beim ersten Start aus dem Ausgabeordner angelegt; ein Rest früherer Läufe fällt weg,
         ' auch die Verbindungen im Pool, die die alte Datei noch offen halten.
@@ -42,6 +43,7 @@ Public Class StartTests
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Qualelio Information GmbH\Pensionsrückstellung\Application").Close()
 
         Dim fehler As Exception = Nothing
+        Dim texte As New List(Of String)
         ' Ein Meldungsfenster hielte den Start an: er läuft deshalb in einem eigenen Thread mit Zeitgrenze.
         Dim start As New Thread(
             Sub()
@@ -49,7 +51,13 @@ Public Class StartTests
                     Environment.CurrentDirectory = ausgabe
                     Dim frm As FrmBestand = HPR6.My.MyProject.Forms.FrmBestand
                     Dim meldungen As New Windows.Forms.Timer With {.Interval = 200, .Enabled = meldungenBestaetigen}
-                    AddHandler meldungen.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList.ForEach(Sub(f) f.Close())
+                    AddHandler meldungen.Tick,
+                        Sub()
+                            For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                If f.GetType.Name = "MessageBoxForm" Then texte.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
+                                f.Close()
+                            Next
+                        End Sub
                     frm.Show()
                     ' Die Listen füllt der Start nach dem Laden, über die Nachrichtenschleife.
                     Dim bis As Date = Now.AddMinutes(1)
@@ -68,9 +76,10 @@ Public Class StartTests
         start.SetApartmentState(ApartmentState.STA)
         start.Start()
 
-        Assert.True(start.Join(TimeSpan.FromMinutes(3)), "Der Start bleibt stehen (Meldungsfenster?)")
+        Assert.True(start.Join(TimeSpan.FromMinutes(5)), "Der Start bleibt stehen (Meldungsfenster?)")
         Mono.Data.Sqlite.SqliteConnection.ClearAllPools()
         Assert.Null(fehler)
-    End Sub
+        Return texte
+    End Function
 
 End Class

@@ -63,10 +63,10 @@ CREATE TABLE PersAnrGRV (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT NOT NU
  ergGRVRentenwert REAL, ergGRVBBG REAL, ergGRVGD REAL, x SMALLINT, meldung VARCHAR(250), zusagewert REAL);
 
 CREATE TABLE PersErg (id INTEGER PRIMARY KEY AUTOINCREMENT, PersId INT REFERENCES Person(id) ON DELETE CASCADE, ErgStichtag DATETIME, ErgRichttafel VARCHAR(50), ErgRenteAb VARCHAR(10),
- ErgRenteBis REAL, ErgAlterStichtag REAL, ErgAlterFinBeg REAL, ErgFinBeg VARCHAR(20), ErgBilanzmonat SMALLINT, ErgZinsGrundlage VARCHAR(50),
+ ErgRenteBis REAL, ErgAlterStichtag REAL, ErgAlterFinBeg REAL, ErgFinBeg VARCHAR(20), ErgBilanzmonat VARCHAR(20), ErgZinsGrundlage VARCHAR(50),
  ErgZinsVorsorge REAL, ErgZinsBeihilfe REAL, ErgZinsATZ REAL, ErgDynZeitpunkt VARCHAR(50), ErgAnzZahlungen REAL, ErgAnrSVJahre SMALLINT,
  ErgAnrSVProzent REAL, ErgKuerzfaktor REAL, ErgRgfGehalt REAL, ErgJahresgehalt REAL, ErgVersorgungssatz REAL, ErgHrWertBeamte REAL,
- ErgTeilwertVorsorge REAL, ErgTeilwertVorsorgeFJ REAL, ErgBarwertVorsorge REAL, ErgKoPraemieVorsorge REAL, ErgUnverfallbar REAL,
+ ErgTeilwertVorsorge REAL, ErgTeilwertVorsorgeFJ REAL, ErgBarwertVorsorge REAL, ErgKoPraemieVorsorge REAL, ErgUnverfallbar VARCHAR(10),
  ErgUnverfallbarGrund VARCHAR(255), ErgTeilwertBeihilfe REAL, ErgTeilwertBeihilfeFJ REAL, ErgBarwertBeihilfe REAL,
  ErgKoPraemieBeihilfe REAL, ErgBeihilfeVBetrag REAL, ErgBeihilfePBetrag REAL, ErgBeihilfeVHerkunft VARCHAR(50),
  ErgBeihilfePHerkunft VARCHAR(50), ErgBarwertATZ REAL, ErgBarwertATZFJ REAL, ErgBundesland VARCHAR(255), ErgTeilwertJub REAL,
