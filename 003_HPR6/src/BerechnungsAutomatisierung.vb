@@ -275,9 +275,9 @@ Module BerechnungsAutomatisierung
                     output.person_number = rowPerson("PersNr")
                     output.member = member
                     output.token = uToken
-                    output.person_state = rowPerson("Status")
-                    output.person_error = rowPerson("Fehlertext")
-                    output.person_change_date = rowPerson("datum")
+                    output.person_state = "" & rowPerson("Status")
+                    output.person_error = "" & rowPerson("Fehlertext")
+                    output.person_change_date = "" & rowPerson("datum")
                     output.person_erg = DataViewToJsonString(dvPersErg, loadLib)
                     output.person_erg2 = DataViewToJsonString(dvPersErg2, loadLib)
                     output.person_tw = DataViewToJsonString(dvPersTW, loadLib)

@@ -1,5 +1,6 @@
 Public Class StatisticsApi
     Inherits BaseAPI
+    Private Const KEY As String = "YOUR-32-CHARACTER-STATISTICS-KEY"
     ''' <summary>
     ''' One record of the statistics reply. Date fields that the reply leaves empty hold
     ''' Date.MinValue.
@@ -35,7 +36,7 @@ Public Class StatisticsApi
             Dim result As Object = executeGetRequest("list", headers)
             ' The reply's second element is decrypted with a key made by encrypting the same token
             ' sent in the header, so the header and the key must use one token value.
-            hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(hpr6ApiToken, "YOUR_ENCRYPTION_KEY"))
+            hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(hpr6ApiToken, KEY))
 
             Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", hpr6ApiTokenCrypt)
 
@@ -48,10 +49,10 @@ Public Class StatisticsApi
                     Dim myNewStatistics As New Statistics
                     myNewStatistics.username = "" & vItem("username").ToString
                     myNewStatistics.email = "" & vItem("email").ToString
-                    myNewStatistics.person_number = Encryption.DecryptString("" & vItem("person_number").ToString, "YOUR_ENCRYPTION_KEY")
-                    myNewStatistics.member = Encryption.DecryptString("" & vItem("member").ToString, "YOUR_ENCRYPTION_KEY")
-                    myNewStatistics.person_state = Encryption.DecryptString("" & vItem("person_state").ToString, "YOUR_ENCRYPTION_KEY")
-                    myNewStatistics.person_error = Encryption.DecryptString("" & vItem("person_error").ToString, "YOUR_ENCRYPTION_KEY")
+                    myNewStatistics.person_number = Encryption.DecryptString("" & vItem("person_number").ToString, KEY)
+                    myNewStatistics.member = Encryption.DecryptString("" & vItem("member").ToString, KEY)
+                    myNewStatistics.person_state = Encryption.DecryptString("" & vItem("person_state").ToString, KEY)
+                    myNewStatistics.person_error = Encryption.DecryptString("" & vItem("person_error").ToString, KEY)
                     ' The text is converted to a Date implicitly, so an empty or unreadable
                     ' input_date throws and that whole record is dropped.
                     myNewStatistics.input_date = "" & vItem("input_date").ToString
@@ -92,7 +93,7 @@ Public Class StatisticsApi
             Dim headers As New Dictionary(Of String, String)
             headers.Add("token", hpr6ApiToken)
             Dim result As Object = executeGetRequest("get", headers)
-            hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(hpr6ApiToken, "YOUR_ENCRYPTION_KEY"))
+            hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(hpr6ApiToken, KEY))
 
             Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", hpr6ApiTokenCrypt)
 
@@ -103,8 +104,8 @@ Public Class StatisticsApi
                     Dim myNewStatistics As New Statistics
                     myNewStatistics.username = "" & vItem("username").ToString
                     myNewStatistics.email = "" & vItem("email").ToString
-                    myNewStatistics.person_number = Encryption.DecryptString("" & vItem("person_number").ToString, "YOUR_ENCRYPTION_KEY")
-                    myNewStatistics.member = Encryption.DecryptString("" & vItem("member").ToString, "YOUR_ENCRYPTION_KEY")
+                    myNewStatistics.person_number = Encryption.DecryptString("" & vItem("person_number").ToString, KEY)
+                    myNewStatistics.member = Encryption.DecryptString("" & vItem("member").ToString, KEY)
                     ' Empty state and error fields stay "" here without calling DecryptString. The
                     ' other two methods decrypt these fields whatever their content.
                     myNewStatistics.person_state = decryptIfNotEmpty("" & vItem("person_state").ToString)
@@ -137,7 +138,7 @@ Public Class StatisticsApi
         If decrypt = "" Then
             Return ""
         Else
-            Return Encryption.DecryptString(decrypt, "YOUR_ENCRYPTION_KEY")
+            Return Encryption.DecryptString(decrypt, KEY)
 
         End If
 
@@ -155,7 +156,7 @@ Public Class StatisticsApi
             Dim headers As New Dictionary(Of String, String)
             headers.Add("token", token)
             Dim result As Object = executeGetRequest("get", headers)
-            hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(token, "YOUR_ENCRYPTION_KEY"))
+            hpr6ApiTokenCrypt = Encryption.DecryptString(result(1), Encryption.EncryptString(token, KEY))
 
             Dim responseObject As Object = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", hpr6ApiTokenCrypt)
 
@@ -166,10 +167,10 @@ Public Class StatisticsApi
                     Dim myNewStatistics As New Statistics
                     myNewStatistics.username = "" & vItem("username").ToString
                     myNewStatistics.email = "" & vItem("email").ToString
-                    myNewStatistics.person_number = Encryption.DecryptString("" & vItem("person_number").ToString, "YOUR_ENCRYPTION_KEY")
-                    myNewStatistics.member = Encryption.DecryptString("" & vItem("member").ToString, "YOUR_ENCRYPTION_KEY")
-                    myNewStatistics.person_state = Encryption.DecryptString("" & vItem("person_state").ToString, "YOUR_ENCRYPTION_KEY")
-                    myNewStatistics.person_error = Encryption.DecryptString("" & vItem("person_error").ToString, "YOUR_ENCRYPTION_KEY")
+                    myNewStatistics.person_number = Encryption.DecryptString("" & vItem("person_number").ToString, KEY)
+                    myNewStatistics.member = Encryption.DecryptString("" & vItem("member").ToString, KEY)
+                    myNewStatistics.person_state = Encryption.DecryptString("" & vItem("person_state").ToString, KEY)
+                    myNewStatistics.person_error = Encryption.DecryptString("" & vItem("person_error").ToString, KEY)
                     myNewStatistics.input_date = "" & vItem("input_date").ToString
                     Dim output_date As String = "" & vItem("output_date").ToString
                     If output_date <> "" Then myNewStatistics.output_date = output_date

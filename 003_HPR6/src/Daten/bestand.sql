@@ -12,9 +12,11 @@
 CREATE TABLE Properties (id INTEGER PRIMARY KEY, Release INT, Datum DATETIME, Bemerkung VARCHAR(255));
 INSERT INTO Properties (Release, Datum, Bemerkung) VALUES (158, '2024-12-31 00:00:00', 'Bestandsvorlage');
 
-CREATE TABLE syspar (id INTEGER PRIMARY KEY, Code VARCHAR(255), Wert VARCHAR(255));
+-- Wert ist die zweite Spalte (BerechnungsAutomatisierung.loadPersonData liest sie über den Index); url_to_api: der
+-- Webdienst-Stand-in (stubs/Webdienst) auf diesem Rechner
+CREATE TABLE syspar (Code VARCHAR(255), Wert VARCHAR(255), id INTEGER PRIMARY KEY);
 INSERT INTO syspar (Code, Wert) VALUES ('Release', '158'), ('aktVorlage', 'EStG Teilwertverfahren'),
- ('aktVorlage60', 'EStG Teilwertverfahren'), ('searchUpdatesOnStart', 'False');
+ ('aktVorlage60', 'EStG Teilwertverfahren'), ('searchUpdatesOnStart', 'False'), ('url_to_api', 'http://localhost:8080');
 
 -- nur noch Kennzeichen eines Bestandes ab HPR5 (HPRDB.isHPR6ValidDB)
 CREATE TABLE vektoren (id INTEGER PRIMARY KEY, Mitglied VARCHAR(50), PersNr VARCHAR(50));

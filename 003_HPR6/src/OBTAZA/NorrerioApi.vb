@@ -2,6 +2,7 @@ Imports HPR6
 Public Class HprApi
     Inherits BaseAPI
     Public Const KEY = "<api-key-placeholder>"
+    Private Const ENCRYPTION_KEY As String = "YOUR-32-CHARACTER-API-FIELDS-KEY"
     Sub New(baseUrl As String)
         MyBase.New(baseUrl)
         part = "norrerio"
@@ -21,7 +22,7 @@ Public Class HprApi
             Dim ds = executeGetRequest("list", dic)
             ' The response body is decrypted with the access token encrypted under the field key,
             ' so it can only be read with the same token that was sent in the request.
-            Dim strRet As String = Encryption.DecryptString(ds(1), Encryption.EncryptString(TOKEN, "<encryption-key-placeholder>"))
+            Dim strRet As String = Encryption.DecryptString(ds(1), Encryption.EncryptString(TOKEN, ENCRYPTION_KEY))
             Dim ret = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {strRet})
             ' The result is read late-bound, so the body must be a JSON array of objects. A
             ' missing field makes the ToString call throw.
@@ -32,15 +33,15 @@ Public Class HprApi
                 ' The record id, the token and the change date are sent as plain text. All other
                 ' fields are encrypted with the field key.
                 NorrerioDetail.input_id = "" & obj("input_id").ToString
-                NorrerioDetail.person_number = Encryption.DecryptString("" & obj("person_number").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.member = Encryption.DecryptString("" & obj("member").ToString, "<encryption-key-placeholder>")
+                NorrerioDetail.person_number = Encryption.DecryptString("" & obj("person_number").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.member = Encryption.DecryptString("" & obj("member").ToString, ENCRYPTION_KEY)
                 NorrerioDetail.token = "" & obj("token").ToString
-                NorrerioDetail.person = Encryption.DecryptString("" & obj("person").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.person_rg = Encryption.DecryptString("" & obj("person_rg").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.person_dyn = Encryption.DecryptString("" & obj("person_dyn").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.person_jub = Encryption.DecryptString("" & obj("person_jub").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.person_tz = Encryption.DecryptString("" & obj("person_tz").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.person_vectors = Encryption.DecryptString("" & obj("person_vectors").ToString, "<encryption-key-placeholder>")
+                NorrerioDetail.person = Encryption.DecryptString("" & obj("person").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.person_rg = Encryption.DecryptString("" & obj("person_rg").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.person_dyn = Encryption.DecryptString("" & obj("person_dyn").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.person_jub = Encryption.DecryptString("" & obj("person_jub").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.person_tz = Encryption.DecryptString("" & obj("person_tz").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.person_vectors = Encryption.DecryptString("" & obj("person_vectors").ToString, ENCRYPTION_KEY)
                 lst.Add(NorrerioDetail)
             Next
         Catch ex As Exception
@@ -66,17 +67,17 @@ Public Class HprApi
             For Each o In lst
                 Dim jo = lb.LoadClass("Newtonsoft.Json.Linq.JObject", Nothing)
                 jo("input_id") = "" & o.input_id
-                jo("person_number") = Encryption.EncryptString("" & o.person_number, "<encryption-key-placeholder>")
-                jo("member") = Encryption.EncryptString("" & o.member, "<encryption-key-placeholder>")
+                jo("person_number") = Encryption.EncryptString("" & o.person_number, ENCRYPTION_KEY)
+                jo("member") = Encryption.EncryptString("" & o.member, ENCRYPTION_KEY)
                 ' Each uploaded input is stamped with the current access token, not the token it
                 ' was read with.
                 jo("token") = TOKEN
-                jo("person") = Encryption.EncryptString("" & o.person, "<encryption-key-placeholder>")
-                jo("person_rg") = Encryption.EncryptString("" & o.person_rg, "<encryption-key-placeholder>")
-                jo("person_dyn") = Encryption.EncryptString("" & o.person_dyn, "<encryption-key-placeholder>")
-                jo("person_jub") = Encryption.EncryptString("" & o.person_jub, "<encryption-key-placeholder>")
-                jo("person_tz") = Encryption.EncryptString("" & o.person_tz, "<encryption-key-placeholder>")
-                jo("person_vectors") = Encryption.EncryptString("" & o.person_vectors, "<encryption-key-placeholder>")
+                jo("person") = Encryption.EncryptString("" & o.person, ENCRYPTION_KEY)
+                jo("person_rg") = Encryption.EncryptString("" & o.person_rg, ENCRYPTION_KEY)
+                jo("person_dyn") = Encryption.EncryptString("" & o.person_dyn, ENCRYPTION_KEY)
+                jo("person_jub") = Encryption.EncryptString("" & o.person_jub, ENCRYPTION_KEY)
+                jo("person_tz") = Encryption.EncryptString("" & o.person_tz, ENCRYPTION_KEY)
+                jo("person_vectors") = Encryption.EncryptString("" & o.person_vectors, ENCRYPTION_KEY)
                 jdata.Add(jo)
             Next
             strSerial = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", New Object() {jdata})
@@ -102,23 +103,23 @@ Public Class HprApi
             ' Outputs come from the same "list" call as inputs, with no tokens filter. The
             ' returned objects must carry the output fields.
             Dim ds = executeGetRequest("list", dic)
-            Dim strRet As String = Encryption.DecryptString(ds(1), Encryption.EncryptString(TOKEN, "<encryption-key-placeholder>"))
+            Dim strRet As String = Encryption.DecryptString(ds(1), Encryption.EncryptString(TOKEN, ENCRYPTION_KEY))
             Dim ret = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "DeserializeObject", New Object() {strRet})
             For i As Integer = 0 To ret.Count - 1
 
                 Dim obj = ret(i)
                 Dim NorrerioDetail As New Output
-                NorrerioDetail.person_number = Encryption.DecryptString("" & obj("person_number").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.member = Encryption.DecryptString("" & obj("member").ToString, "<encryption-key-placeholder>")
+                NorrerioDetail.person_number = Encryption.DecryptString("" & obj("person_number").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.member = Encryption.DecryptString("" & obj("member").ToString, ENCRYPTION_KEY)
                 NorrerioDetail.token = "" & obj("token").ToString
-                NorrerioDetail.person_state = Encryption.DecryptString("" & obj("person_state").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.person_error = Encryption.DecryptString("" & obj("person_error").ToString, "<encryption-key-placeholder>")
+                NorrerioDetail.person_state = Encryption.DecryptString("" & obj("person_state").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.person_error = Encryption.DecryptString("" & obj("person_error").ToString, ENCRYPTION_KEY)
                 ' The change date is copied as text with no parsing, so its format is whatever the
                 ' server sends.
                 NorrerioDetail.person_change_date = "" & obj("person_change_date").ToString
-                NorrerioDetail.person_erg = Encryption.DecryptString("" & obj("person_erg").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.person_erg2 = Encryption.DecryptString("" & obj("person_erg2").ToString, "<encryption-key-placeholder>")
-                NorrerioDetail.person_tw = Encryption.DecryptString("" & obj("person_tw").ToString, "<encryption-key-placeholder>")
+                NorrerioDetail.person_erg = Encryption.DecryptString("" & obj("person_erg").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.person_erg2 = Encryption.DecryptString("" & obj("person_erg2").ToString, ENCRYPTION_KEY)
+                NorrerioDetail.person_tw = Encryption.DecryptString("" & obj("person_tw").ToString, ENCRYPTION_KEY)
                 lst.Add(NorrerioDetail)
             Next
         Catch ex As Exception
@@ -140,16 +141,16 @@ Public Class HprApi
             Dim jdata = lb.LoadClass("Newtonsoft.Json.Linq.JArray", Nothing)
             For Each o In lst
                 Dim jo = lb.LoadClass("Newtonsoft.Json.Linq.JObject", Nothing)
-                jo("person_number") = Encryption.EncryptString("" & o.person_number, "<encryption-key-placeholder>")
-                jo("member") = Encryption.EncryptString("" & o.member, "<encryption-key-placeholder>")
+                jo("person_number") = Encryption.EncryptString("" & o.person_number, ENCRYPTION_KEY)
+                jo("member") = Encryption.EncryptString("" & o.member, ENCRYPTION_KEY)
                 ' Unlike inputs, each output keeps the token it already carries.
                 jo("token") = o.token
-                jo("person_state") = Encryption.EncryptString("" & o.person_state, "<encryption-key-placeholder>")
-                jo("person_error") = Encryption.EncryptString("" & o.person_error, "<encryption-key-placeholder>")
+                jo("person_state") = Encryption.EncryptString("" & o.person_state, ENCRYPTION_KEY)
+                jo("person_error") = Encryption.EncryptString("" & o.person_error, ENCRYPTION_KEY)
                 jo("person_change_date") = "" & o.person_change_date
-                jo("person_erg") = Encryption.EncryptString("" & o.person_erg, "<encryption-key-placeholder>")
-                jo("person_erg2") = Encryption.EncryptString("" & o.person_erg2, "<encryption-key-placeholder>")
-                jo("person_tw") = Encryption.EncryptString("" & o.person_tw, "<encryption-key-placeholder>")
+                jo("person_erg") = Encryption.EncryptString("" & o.person_erg, ENCRYPTION_KEY)
+                jo("person_erg2") = Encryption.EncryptString("" & o.person_erg2, ENCRYPTION_KEY)
+                jo("person_tw") = Encryption.EncryptString("" & o.person_tw, ENCRYPTION_KEY)
                 jdata.Add(jo)
             Next
             strSerial = lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", New Object() {jdata})
