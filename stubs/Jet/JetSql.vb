@@ -42,6 +42,8 @@ Namespace Global.System.Data.OleDb
             Dim lastWord As String = ""
             Dim prevTok As String = ""
             Dim wrapped As New Stack(Of Boolean)
+            Dim outerNames As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+            Dim orderBy As Boolean = False
             Dim i As Integer = 0
             While i < toks.Count
                 Dim t As String = toks(i)
@@ -51,7 +53,15 @@ Namespace Global.System.Data.OleDb
                     nextIdx += 1
                 End While
                 Dim nextTok As String = If(nextIdx < toks.Count, toks(nextIdx), "")
+                If depth = 0 AndAlso Char.IsLetter(t(0)) AndAlso Not orderBy Then outerNames.Add(t)
+                If depth = 0 AndAlso u = "BY" AndAlso lastWord = "ORDER" Then orderBy = True
                 Select Case True
+                    Case orderBy AndAlso depth = 0 AndAlso nextTok = "." AndAlso nextIdx = i + 1 AndAlso Char.IsLetter(t(0)) AndAlso Not outerNames.Contains(t)
+                        ' ORDER BY l.persid mit l aus einer abgeleiteten Tabelle: Access findet die
+                        ' Spalte, SQLite kennt außen nur die Namen der äußeren Abfrage; die Spalte
+                        ' steht dort in der Ergebnisliste.
+                        i = nextIdx + 1
+                        Continue While
                     Case t = "("
                         depth += 1
                         concat(depth) = False
