@@ -26,6 +26,8 @@ Namespace Data
 
     Public Class CommandParameter
         Inherits Base
+        Friend Expression As String = ""
+        Friend DefaultValue As String = ""
     End Class
 
     ''' <summary>

@@ -1,6 +1,7 @@
 ' Stand-in für FastReport .NET (Berichts-Engine, von keiner Registry geliefert): nur die Typen und
 ' Member, die FastReportViewer und HPR6 aufrufen. Liest die .frx-Vorlage (XML), setzt Parameter und
-' registrierte Daten ein und bereitet die Seiten als schlichte Textzeilen auf.
+' registrierte Daten ein, liest Tabellen ohne solche über die Verbindung der Vorlage und bereitet
+' die Seiten als schlichte Textzeilen auf.
 Imports System.Drawing.Printing
 Imports System.Text.RegularExpressions
 Imports FastReport.Data
@@ -90,6 +91,11 @@ Public Class Report
     Friend ReadOnly PreparedPages As New List(Of PreparedPage)
     Private ReadOnly pages As New List(Of BandBase)
     Private ReadOnly data As New List(Of DataSet)
+    Private ReadOnly queried As New DataSet
+    ''' <summary>
+    ''' Relationen der Vorlage zwischen registrierten Tabellen: Eltern, Kind, Elternspalte, Kindspalte.
+    ''' </summary>
+    Private ReadOnly relations As New List(Of String())
     Private ReadOnly current As New Global.System.Collections.Generic.Dictionary(Of DataTable, DataRow)
 
     Public Sub Load(fileName As String)
@@ -111,7 +117,9 @@ Public Class Report
 
     Private Sub LoadDictionary(el As XmlElement)
         For Each item In el.ChildNodes.OfType(Of XmlElement)()
-            If item.Name = "Parameter" Then
+            If item.Name = "Relation" Then
+                relations.Add({item.GetAttribute("ParentDataSource"), item.GetAttribute("ChildDataSource"), item.GetAttribute("ParentColumns"), item.GetAttribute("ChildColumns")})
+            ElseIf item.Name = "Parameter" Then
                 Parameters.Add(New Parameter With {.Name = item.GetAttribute("Name"), .Description = item.GetAttribute("Description"), .Parent = Dictionary})
             ElseIf item.Name.EndsWith("DataConnection") Then
                 Dim conn As DataConnectionBase
@@ -127,7 +135,8 @@ Public Class Report
                 For Each tbl In item.GetElementsByTagName("TableDataSource").OfType(Of XmlElement)()
                     Dim source As New TableDataSource With {.Name = tbl.GetAttribute("Name"), .Alias = tbl.GetAttribute("Alias"), .SelectCommand = tbl.GetAttribute("SelectCommand"), .Parent = conn}
                     For Each par In tbl.GetElementsByTagName("CommandParameter").OfType(Of XmlElement)()
-                        source.Parameters.Add(New CommandParameter With {.Name = par.GetAttribute("Name"), .Parent = source})
+                        source.Parameters.Add(New CommandParameter With {.Name = par.GetAttribute("Name"), .Expression = par.GetAttribute("Expression"),
+                                              .DefaultValue = par.GetAttribute("DefaultValue"), .Parent = source})
                     Next
                     conn.Tables.Add(source)
                 Next
@@ -175,6 +184,7 @@ Public Class Report
     ''' </summary>
     Public Sub Prepare()
         PreparedPages.Clear()
+        queried.Tables.Clear()
         For Each page In pages
             Dim header As New List(Of List(Of PreparedCell))
             Dim footer As New List(Of List(Of PreparedCell))
@@ -213,8 +223,8 @@ Public Class Report
 
     ''' <summary>
     ''' Ein DataBand wiederholt sich für jede Zeile seiner Datenquelle (unter einem Master nur für
-    ''' dessen Kindzeilen, wenn das DataSet die Relation kennt); Kopf und Fuß der Daten stehen
-    ''' einmal davor und danach. Eine Datenquelle ohne registrierte Daten druckt nichts.
+    ''' dessen Kindzeilen, wenn das DataSet oder die Vorlage die Relation kennt); Kopf und Fuß der
+    ''' Daten stehen einmal davor und danach. Eine Datenquelle ohne Daten druckt nichts.
     ''' </summary>
     Private Sub PrintBand(band As BandBase, lines As List(Of List(Of PreparedCell)), Optional master As DataRow = Nothing)
         If band.Art <> "DataBand" OrElse band.DataSource = "" Then
@@ -230,6 +240,10 @@ Public Class Report
         If master IsNot Nothing Then
             Dim rel = table.ParentRelations.Cast(Of DataRelation)().FirstOrDefault(Function(r) r.ParentTable Is master.Table)
             If rel IsNot Nothing Then rows = master.GetChildRows(rel)
+            Dim frxRel = relations.FirstOrDefault(Function(r) FindTable(r(0)) Is master.Table AndAlso FindTable(r(1)) Is table)
+            If rel Is Nothing AndAlso frxRel IsNot Nothing Then
+                rows = rows.Where(Function(r) r(frxRel(3)).ToString = master(frxRel(2)).ToString).ToList
+            End If
         End If
         For Each child In band.Bands.Where(Function(b) b.Art = "DataHeaderBand")
             PrintBand(child, lines, master)
@@ -283,7 +297,10 @@ Public Class Report
                     If table IsNot Nothing AndAlso table.Columns.Contains(col) Then
                         Dim row As DataRow = Nothing
                         If Not current.TryGetValue(table, row) AndAlso table.Rows.Count > 0 Then row = table.Rows(0)
-                        Return If(row Is Nothing, "", row(col).ToString)
+                        If row Is Nothing Then Return ""
+                        ' ein Datum ohne Uhrzeit als Datum (Format Datum eines Textobjekts)
+                        If TypeOf row(col) Is Date AndAlso CDate(row(col)).TimeOfDay.Ticks = 0 Then Return CDate(row(col)).ToShortDateString
+                        Return row(col).ToString
                     End If
                 End If
                 Return m.Value
@@ -304,6 +321,32 @@ Public Class Report
                     If String.Equals(table.TableName, n, StringComparison.OrdinalIgnoreCase) Then Return table
                 Next
             Next
+        Next
+        Return Query(name)
+    End Function
+
+    ''' <summary>
+    ''' Eine Tabelle der Vorlage ohne registrierte Daten liest sich einmal je Aufbereitung über ihre
+    ''' Verbindung (Jet-Ersatz): SelectCommand mit den CommandParameter in ihrer Reihenfolge, Wert aus
+    ''' der Expression ([Parameter]) oder sonst DefaultValue.
+    ''' </summary>
+    Private Function Query(name As String) As DataTable
+        If queried.Tables.Contains(name) Then Return queried.Tables(name)
+        For Each conn In Dictionary.Connections
+            Dim source = conn.Tables.FirstOrDefault(Function(t) t IsNot Nothing AndAlso (t.Name = name OrElse t.Alias = name) AndAlso t.SelectCommand <> "")
+            If source Is Nothing OrElse conn.ConnectionString = "" Then Continue For
+            Dim table As New DataTable(name)
+            Using con As New Global.System.Data.OleDb.OleDbConnection(conn.ConnectionString),
+                  da As New Global.System.Data.OleDb.OleDbDataAdapter(source.SelectCommand, con)
+                For Each par In source.Parameters
+                    Dim p = Parameters.FindByName(par.Expression.Trim("["c, "]"c))
+                    Dim value As Object = If(p Is Nothing OrElse p.Value Is Nothing, CObj(par.DefaultValue), p.Value)
+                    da.SelectCommand.Parameters.Add(New Global.System.Data.OleDb.OleDbParameter(par.Name, value))
+                Next
+                da.Fill(table)
+            End Using
+            queried.Tables.Add(table)
+            Return table
         Next
         Return Nothing
     End Function
@@ -382,6 +425,7 @@ Public Class Report
         PreparedPages.Clear()
         pages.Clear()
         data.Clear()
+        relations.Clear()
         current.Clear()
     End Sub
 

@@ -148,12 +148,30 @@ Namespace CrystalDecisions.CrystalReports.Engine
                     Dim tab As String = n.Substring(0, i), fld As String = n.Substring(i + 1)
                     Dim r As DataRow = row
                     If r Is Nothing OrElse Not tab.Equals(rowTable, StringComparison.OrdinalIgnoreCase) Then
-                        Dim rows As DataRow() = datensaetze(doc, tab)
-                        r = If(rows.Length > 0, rows(0), Nothing)
+                        r = verknuepft(doc, datensaetze(doc, tab), row, rowTable, tab).FirstOrDefault
                     End If
                     If r Is Nothing OrElse Not r.Table.Columns.Contains(fld) Then Return ""
                     Return wertText(r(fld))
                 End Function)
+        End Function
+
+        ''' <summary>
+        ''' Die Datensätze der Tabelle tab, die über eine Verknüpfung der Vorlage zum aktuellen
+        ''' Datensatz gehören; ohne aktuellen Datensatz oder Verknüpfung alle.
+        ''' </summary>
+        Private Function verknuepft(doc As ReportDocument, rows As DataRow(), row As DataRow, rowTable As String, tab As String) As IEnumerable(Of DataRow)
+            If row Is Nothing Then Return rows
+            For Each l As TableLink In doc.Database.Links
+                Dim a As FieldDefinition = l.SourceFields(0), b As FieldDefinition = l.DestinationFields(0)
+                If b.TableName.Equals(rowTable, StringComparison.OrdinalIgnoreCase) Then
+                    Dim c As FieldDefinition = a : a = b : b = c
+                End If
+                If a.TableName.Equals(rowTable, StringComparison.OrdinalIgnoreCase) AndAlso b.TableName.Equals(tab, StringComparison.OrdinalIgnoreCase) AndAlso row.Table.Columns.Contains(a.Name) Then
+                    Dim wert As String = Convert.ToString(row(a.Name))
+                    Return rows.Where(Function(x) x.Table.Columns.Contains(b.Name) AndAlso Convert.ToString(x(b.Name)) = wert)
+                End If
+            Next
+            Return rows
         End Function
 
         Private Function wertText(v As Object) As String

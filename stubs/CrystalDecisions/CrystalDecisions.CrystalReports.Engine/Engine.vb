@@ -167,6 +167,15 @@ Namespace CrystalDecisions.CrystalReports.Engine
     Public Class ReportClass
         Inherits ReportDocument
 
+        ''' <summary>
+        ''' Lädt die Vorlage aus der Ressource FullResourceName der Assembly, die den Bericht ableitet.
+        ''' </summary>
+        Public Sub New()
+            Using s As IO.Stream = [GetType]().Assembly.GetManifestResourceStream(FullResourceName)
+                If s IsNot Nothing Then Vorlage.lesen(Me, Xml.Linq.XElement.Load(s))
+            End Using
+        End Sub
+
         Public Overridable Property ResourceName As String = ""
         Public Overridable Property NewGenerator As Boolean
         Public Overridable Property FullResourceName As String = ""
@@ -370,6 +379,14 @@ Namespace CrystalDecisions.CrystalReports.Engine
     Public Class PrintOptions
         Public Property PrinterName As String = ""
         Public Property PrinterDuplex As PrinterDuplex = PrinterDuplex.Default
+    End Class
+
+    ''' <summary>
+    ''' Die Klasse, an deren ProgId HPR6 die installierte Laufzeit erkennt
+    ''' (CreateObject("CrystalReports13.CellModeller.1"), Optionen).
+    ''' </summary>
+    <Runtime.InteropServices.ProgId("CrystalReports13.CellModeller.1")>
+    Public Class CellModeller
     End Class
 
 End Namespace
