@@ -252,27 +252,27 @@ Module deckblatt
 
         Select Case repname
             Case crxFormel
-                buf = getProgramData() + "\reportsDB\Formelwerk.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "Formelwerk.rpt")
             Case crxHPRDyn
-                buf = getProgramData() + "\reportsDB\HPRRGPR.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "HPRRGPR.rpt")
             Case crxHPRBeamt
-                buf = getProgramData() + "\reportsDB\HPRRGPRBeamt.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "HPRRGPRBeamt.rpt")
             Case crxHPRMandant
-                buf = getProgramData() + "\reportsDB\PRAbwMandant.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "PRAbwMandant.rpt")
             Case crxATZVers
-                buf = getProgramData() + "\reportsDB\ATZVM.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "ATZVM.rpt")
             Case crxATZIDWA
-                buf = getProgramData() + "\reportsDB\ATZIDWA.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "ATZIDWA.rpt")
             Case crxATZIDWE
-                buf = getProgramData() + "\reportsDB\ATZIDWE.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "ATZIDWE.rpt")
             Case crxFormelTWV
-                buf = getProgramData() + "\reportsDB\FormelwerkTWV.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "FormelwerkTWV.rpt")
             Case crxFormelMTV
-                buf = getProgramData() + "\reportsDB\FormelwerkMTW.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "FormelwerkMTW.rpt")
             Case crxFormelJUB
-                buf = getProgramData() + "\reportsDB\FormelJUBi.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "FormelJUBi.rpt")
             Case crxFormelVMW
-                buf = getProgramData() + "\reportsDB\FormelwerkVMW.rpt"
+                buf = IO.Path.Combine(getProgramData(), "ReportsDB", "FormelwerkVMW.rpt")
             Case Else
                 ' buf is reused for the message text. The branch returns at once so that text
                 ' never reaches the file check below.

@@ -22,7 +22,7 @@ Public Module General
     ''' This is evaluated on first use of the module. It triggers getProgramData's folder creation
     ''' and copying before init has run.
     ''' </summary>
-    Friend crx_lib As String = getProgramData() & "\Reports"
+    Friend crx_lib As String = Path.Combine(getProgramData(), "Reports")
 
     Friend isDemoLizenz As Boolean = False
     Friend stufe As String = ""

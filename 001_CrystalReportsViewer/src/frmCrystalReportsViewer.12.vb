@@ -165,16 +165,16 @@ Partial Public Class frmCrystalReportsViewer
 
         Select Case reportTitle
             Case "Ergebnis reduziert"
-                cf = Path.Combine(General.crx_lib, "hpr603.rpt")
+                cf = Path.Combine(General.crx_lib, "HPR603.rpt")
 
             Case "Erweiterte Übersicht"
-                cf = Path.Combine(General.crx_lib, "hpr602E.RPT")
+                cf = Path.Combine(General.crx_lib, "HPR602E.rpt")
 
             Case "Teilwertentwicklung je Mandant getrennt"
-                cf = Path.Combine(General.crx_lib, "hpr608.RPT")
+                cf = Path.Combine(General.crx_lib, "HPR608.rpt")
 
             Case "Teilwertentwicklung getrennt"
-                cf = Path.Combine(General.crx_lib, "hpr609.RPT")
+                cf = Path.Combine(General.crx_lib, "HPR609.rpt")
 
             Case "Gutachten"
                 cf = gutachten

@@ -337,7 +337,7 @@ Module ReportDesc
                     For Each rptInDefName As String In allDefFiles
                         ' Saved entries whose file no longer exists in crx_lib are dropped, so
                         ' deleted layouts disappear from the list on the next save.
-                        Dim resultComp As Integer = String.Compare(crx_lib + "\" + desc.fileName, rptInDefName, ignoreCase:=True)
+                        Dim resultComp As Integer = String.Compare(IO.Path.Combine(crx_lib, desc.fileName), rptInDefName, ignoreCase:=True)
                         If resultComp = 0 Then
                             verifyFileFoundInDefreports = True
                             Exit For
@@ -453,7 +453,7 @@ Module ReportDesc
                             Case "hpr626.RPT", "hpr627.RPT"
                                 desc.visible = False
                             Case "hpr6K11.RPT"
-                                If Dir(crx_lib & "\hpr614.rpt") = "" Then
+                                If Dir(IO.Path.Combine(crx_lib, "HPR614.rpt")) = "" Then
                                     desc.visible = option_gutachten
                                 Else
                                     desc.visible = False
@@ -532,7 +532,7 @@ Label_NextReportFromSettings:
                     If justFileName.ToUpper.IndexOf("HPRSUB") <= -1 Then
                         If vorgabe.IndexOf(justFileName.ToLower + ";") = -1 Then
                             globFrmBestand.StatusStripInfo.Text = "Prüfe " + justFileName
-                            rpt.Load(crx_lib + "\" + justFileName)
+                            rpt.Load(IO.Path.Combine(crx_lib, justFileName))
                             Dim summaryInfo As CrystalDecisions.CrystalReports.Engine.SummaryInfo
                             summaryInfo = rpt.SummaryInfo
                             If Not summaryInfo.ReportTitle Is Nothing Then
@@ -612,19 +612,19 @@ Label_NextReportFromSettings:
             For i = 1 To colReports.Count
                 desc = colReports(i)
                 If desc.fileName.ToLower = "hpr514.rpt" Then
-                    Return crx_lib & "\" & desc.fileName
+                    Return IO.Path.Combine(crx_lib, desc.fileName)
                 End If
             Next
             For i = 1 To colReports.Count
                 desc = colReports(i)
                 If desc.Beschreibung.ToLower = title.ToLower Then
-                    Return crx_lib & "\" & desc.fileName
+                    Return IO.Path.Combine(crx_lib, desc.fileName)
                 End If
             Next
         Else
             For Each desc In colReports
                 If desc.visible AndAlso String.Compare(desc.Beschreibung, title, ignoreCase:=True) = 0 Then
-                    Return crx_lib & "\" & desc.fileName
+                    Return IO.Path.Combine(crx_lib, desc.fileName)
                 End If
             Next
         End If
@@ -632,15 +632,15 @@ Label_NextReportFromSettings:
         ' nothing fits.
         Select Case title
             Case "Ergebnis"
-                Return crx_lib & "\" & "HPR603.rpt"
+                Return IO.Path.Combine(crx_lib, "HPR603.rpt")
             Case "Ergebnis reduziert"
-                Return crx_lib & "\" & "HPR603.rpt"
+                Return IO.Path.Combine(crx_lib, "HPR603.rpt")
             Case "Erweiterte Übersicht"
-                Return crx_lib & "\" & "HPR602E.RPT"
+                Return IO.Path.Combine(crx_lib, "HPR602E.rpt")
             Case "Teilwertentwicklung je Mandant getrennt"
-                Return crx_lib & "\" & "HPR608.RPT"
+                Return IO.Path.Combine(crx_lib, "HPR608.rpt")
             Case "Teilwertentwicklung getrennt"
-                Return crx_lib & "\" & "HPR609.RPT"
+                Return IO.Path.Combine(crx_lib, "HPR609.rpt")
         End Select
         Return ""
     End Function

@@ -1439,7 +1439,7 @@ L3:
                 crx_lib = appPath
             End If
         Else
-            crx_lib = getProgramData() & "\Reports"
+            crx_lib = Path.Combine(getProgramData(), "Reports")
         End If
 
         If dBpath.Length > 0 Then

@@ -311,27 +311,27 @@ Module deckblatt
         ' included.
         Select Case repname
             Case crxFormel
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\Formelwerk.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "Formelwerk.rpt")
             Case crxHPRDyn
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\HPRRGPR.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "HPRRGPR.rpt")
             Case crxHPRBeamt
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\HPRRGPRBeamt.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "HPRRGPRBeamt.rpt")
             Case crxHPRMandant
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\PRAbwMandant.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "PRAbwMandant.rpt")
             Case crxATZVers
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\ATZVM.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "ATZVM.rpt")
             Case crxATZIDWA
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\ATZIDWA.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "ATZIDWA.rpt")
             Case crxATZIDWE
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\ATZIDWE.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "ATZIDWE.rpt")
             Case crxFormelTWV
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\FormelwerkTWV.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "FormelwerkTWV.rpt")
             Case crxFormelMTV
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\FormelwerkMTW.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "FormelwerkMTW.rpt")
             Case crxFormelJUB
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\FormelJUBi.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "FormelJUBi.rpt")
             Case crxFormelVMW
-                getReportFileNameDB = General.getProgramData() & "\reportsDB\FormelwerkVMW.rpt"
+                getReportFileNameDB = IO.Path.Combine(General.getProgramData(), "ReportsDB", "FormelwerkVMW.rpt")
 
             ' An unknown name shows a message and returns "". Callers must check for "" before
             ' loading a file.

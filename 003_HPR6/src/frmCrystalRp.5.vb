@@ -33,9 +33,8 @@ Partial Friend Class frmCrystalRp
             show_msg("Reportdatei '" & repPath & "' ist nicht vorhanden.", Nothing, True, MsgBoxStyle.Exclamation)
             Return Nothing
         End If
-        ' The path must contain "\reports\", and the 9 skips that marker. For example,
-        ' "C:\App\reports\hpr605.rpt" gives "hpr605.rpt".
-        Dim repName As String = repPath.Substring(repPath.IndexOf("\reports\", StringComparison.CurrentCultureIgnoreCase) + 9)
+        ' For example, "C:\App\reports\hpr605.rpt" gives "hpr605.rpt".
+        Dim repName As String = Path.GetFileName(repPath)
         Try
             reportDoc.FileName = repPath
             If GlobalVars.isDebugMode Then lblStatus.Text = repName

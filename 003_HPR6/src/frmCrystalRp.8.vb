@@ -202,15 +202,15 @@ Partial Friend Class frmCrystalRp
         Select Case reportTitle
             Case "Ergebnis"
                 ' "Ergebnis" and "Ergebnis reduziert" share the same report file.
-                filename = crx_lib & "\hpr603.rpt"
+                filename = Path.Combine(crx_lib, "HPR603.rpt")
             Case "Ergebnis reduziert"
-                filename = crx_lib & "\hpr603.rpt"
+                filename = Path.Combine(crx_lib, "HPR603.rpt")
             Case "Erweiterte Übersicht"
-                filename = crx_lib & "\hpr602E.RPT"
+                filename = Path.Combine(crx_lib, "HPR602E.rpt")
             Case "Teilwertentwicklung je Mandant getrennt"
-                filename = crx_lib & "\hpr608.RPT"
+                filename = Path.Combine(crx_lib, "HPR608.rpt")
             Case "Teilwertentwicklung getrennt"
-                filename = crx_lib & "\hpr609.RPT"
+                filename = Path.Combine(crx_lib, "HPR609.rpt")
             Case "Gutachten"
                 ' A non-empty GutaReport system parameter replaces the file lookup by title.
                 Dim sysCrx As String = sysparFNC.getSysPar("GutaReport", "")
