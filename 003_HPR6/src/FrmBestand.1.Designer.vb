@@ -15,6 +15,155 @@ Partial Friend Class FrmBestand
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
+        Dim btnIEAbbrechen As System.Windows.Forms.Button
+        Dim btnTextDatei As System.Windows.Forms.Button
+        Dim btnBSSAbbrechen As System.Windows.Forms.Button
+        Dim lblBSSINFO As System.Windows.Forms.Label
+        Dim btnBSSImportDatei As System.Windows.Forms.Button
+        Dim cmdBssVorlage As System.Windows.Forms.Button
+        Dim pnlATZArt As System.Windows.Forms.Panel
+        Dim lbl_txtKennWortName As System.Windows.Forms.Label
+        Dim lbl_txtKennWort As System.Windows.Forms.Label
+        Dim lbl_cmbEinstellungenScanner As System.Windows.Forms.Label
+        Dim lbl_txtEinstellungenDefSqlServer As System.Windows.Forms.Label
+        Dim lbl_cmbMode As System.Windows.Forms.Label
+        Dim lbl_txtLicence As System.Windows.Forms.Label
+        Dim lbl_txtBenutzerName As System.Windows.Forms.Label
+        Dim lbl_txtBenutzerFirma As System.Windows.Forms.Label
+        Dim lbl_txt_mp_Mitglied As System.Windows.Forms.Label
+        Dim lbl_txt_mp_OrgEinh As System.Windows.Forms.Label
+        Dim lbl_txt_mp_Name As System.Windows.Forms.Label
+        Dim lbl_cmbMandantBewertungsverfahren As System.Windows.Forms.Label
+        Dim lbl_cmb_mp_BilMon As System.Windows.Forms.Label
+        Dim lbl_cmbMandantFinBeg As System.Windows.Forms.Label
+        Dim lbl_cmbMandantZins As System.Windows.Forms.Label
+        Dim lbl_txtMandantZinsVers As System.Windows.Forms.Label
+        Dim lbl_txtMandantZinsBH As System.Windows.Forms.Label
+        Dim lbl_txtMandantZinsATZ As System.Windows.Forms.Label
+        Dim lbl_txtMandantRenteAb As System.Windows.Forms.Label
+        Dim lbl_txtMandantWaisenEA As System.Windows.Forms.Label
+        Dim lbl_txtMandantAnzRen As System.Windows.Forms.Label
+        Dim lbl_cmbMnuPrint As System.Windows.Forms.Label
+        Dim lbl_txtOptionenAnzJahre As System.Windows.Forms.Label
+        Dim lbl_txtOptBeschriftungMandant As System.Windows.Forms.Label
+        Dim lbl_txtOptionenZusatz1 As System.Windows.Forms.Label
+        Dim lbl_txtOptionenZusatz2 As System.Windows.Forms.Label
+        Dim lbl_txtRgReportGuta As System.Windows.Forms.Label
+        Dim lbl_cmbGutaPrinter As System.Windows.Forms.Label
+        Dim lbl_txtEmailAdresse As System.Windows.Forms.Label
+        Dim lbl_cmbBewertungsVerfahren As System.Windows.Forms.Label
+        Dim lbl_txtRgBerech_STG As System.Windows.Forms.Label
+        Dim lbl_Combo_RT As System.Windows.Forms.Label
+        Dim lbl_cmbRgBilmon As System.Windows.Forms.Label
+        Dim lbl_Berech_AktEnd As System.Windows.Forms.Label
+        Dim lbl_Berech_RentEnd As System.Windows.Forms.Label
+        Dim lbl_Berech_WaiEnd As System.Windows.Forms.Label
+        Dim lbl_berech_anzren As System.Windows.Forms.Label
+        Dim lbl_cmbdynart As System.Windows.Forms.Label
+        Dim lbl_cmbanspgew As System.Windows.Forms.Label
+        Dim lbl_txtZinsVers As System.Windows.Forms.Label
+        Dim lbl_txtZinsBH As System.Windows.Forms.Label
+        Dim lbl_txtZinsATZ As System.Windows.Forms.Label
+        Dim lbl_cmbRgATZBerech As System.Windows.Forms.Label
+        Dim lbl_cmbRgBeihilfetarif As System.Windows.Forms.Label
+        Dim lbl_cmbFluktuation As System.Windows.Forms.Label
+        Dim lbl_txtRgFlukWahrscheinlichkeit As System.Windows.Forms.Label
+        Dim lbl_txtRgFLukEndAlter As System.Windows.Forms.Label
+        Dim lbl_txtRGBilmogGehaltstrend As System.Windows.Forms.Label
+        Dim lbl_cmbMntelVersorgung As System.Windows.Forms.Label
+        Dim lbl_cmbRGBundesLand As System.Windows.Forms.Label
+        Dim lbl_cmbBesTabelle As System.Windows.Forms.Label
+        Dim lbl_Berech_MaxAnrRente_EUR As System.Windows.Forms.Label
+        Dim lbl_Berech_AnrSV As System.Windows.Forms.Label
+        Dim lbl_berech_hblproz As System.Windows.Forms.Label
+        Dim lbl_txtRgEndalterFWB As System.Windows.Forms.Label
+        Dim lbl_cmbErmittlungGRV As System.Windows.Forms.Label
+        Dim lbl_txtpfad As System.Windows.Forms.Label
+        Dim lbl_txtstellen As System.Windows.Forms.Label
+        Dim lbl_txtElAkteDatum As System.Windows.Forms.Label
+        Dim lbl_txtEakteInhalt As System.Windows.Forms.Label
+        Dim lbl_txtEakteDatei As System.Windows.Forms.Label
+        Dim lbl_cmbSchemaName As System.Windows.Forms.Label
+        Dim lbl_txtTextDatei As System.Windows.Forms.Label
+        Dim lbl_txtLogDatei As System.Windows.Forms.Label
+        Dim lbl_txtSql As System.Windows.Forms.Label
+        Dim lbl_chklbIEVersorgungsart As System.Windows.Forms.Label
+        Dim lbl_chklbIEGruppen As System.Windows.Forms.Label
+        Dim lbl_txtBSSImportDatei As System.Windows.Forms.Label
+        Dim lbl_cmbUmsetzungslogik As System.Windows.Forms.Label
+        Dim lbl_cmbBSSDatenBankLoeschen As System.Windows.Forms.Label
+        Dim lbl_cmbBSSFehlendeMandanten As System.Windows.Forms.Label
+        Dim lbl_cmbSonstArab As System.Windows.Forms.Label
+        Dim lbl_txtMindestalterEintritt As System.Windows.Forms.Label
+        Dim lbl_txtMindestalterAnr As System.Windows.Forms.Label
+        Dim lbl_txtfeu_arab As System.Windows.Forms.Label
+        Dim lbl_txtfeu_svanr As System.Windows.Forms.Label
+        Dim lbl_txtfeu_zurech As System.Windows.Forms.Label
+        Dim lbl_txtBSSAGEAbschlaege As System.Windows.Forms.Label
+        Dim lbl_txtBSSAGEIR As System.Windows.Forms.Label
+        Dim lbl_txtBSSAGEHR As System.Windows.Forms.Label
+        Dim lbl_txtBSSAGEStg As System.Windows.Forms.Label
+        Dim lbl_txtBSSErgDSGelesen As System.Windows.Forms.Label
+        Dim lbl_txtBSSErgSaetzeOK As System.Windows.Forms.Label
+        Dim lbl_txtBSSErgFehlerhaft As System.Windows.Forms.Label
+        Dim lbl_txtBSSErgNeu As System.Windows.Forms.Label
+        Dim lbl_txtBSSErgAktualisiert As System.Windows.Forms.Label
+        Dim lbl_txtBSSErgNichtZuUebernehmen As System.Windows.Forms.Label
+        Dim lbl_cmbSuchenPerson As System.Windows.Forms.Label
+        Dim lbl_cmbSuchenStatus As System.Windows.Forms.Label
+        Dim lbl_chkLBFilterVersorgungsart As System.Windows.Forms.Label
+        Dim lbl_chkLBFilterPersonengruppe As System.Windows.Forms.Label
+        Dim lbl_cmbSuchenMandant As System.Windows.Forms.Label
+        Dim lbl_txtBeihlfeTarif As System.Windows.Forms.Label
+        Dim lbl_cmbBhtTabellen As System.Windows.Forms.Label
+        Dim lbl_txtRGTarifWABeihM As System.Windows.Forms.Label
+        Dim lbl_txtRGTarifWABeihW As System.Windows.Forms.Label
+        Dim lbl_txtRGTarifIrBeihM As System.Windows.Forms.Label
+        Dim lbl_txtRGTarifIrBeihW As System.Windows.Forms.Label
+        Dim lbl_grdBeihAlternativVers As System.Windows.Forms.Label
+        Dim lbl_grdBeihAlternativAng As System.Windows.Forms.Label
+        Dim lbl_txtHinweisPrognose As System.Windows.Forms.Label
+        Dim lbl_txtRTmodqxaa As System.Windows.Forms.Label
+        Dim lbl_txtRTmodix As System.Windows.Forms.Label
+        Dim lbl_txtRTmodqxi As System.Windows.Forms.Label
+        Dim lbl_txtRtModqxr As System.Windows.Forms.Label
+        Dim lbl_txtRtModqxw As System.Windows.Forms.Label
+        Dim lbl_txtRtModhx As System.Windows.Forms.Label
+        Dim lbl_txtRTmodsx As System.Windows.Forms.Label
+        Dim lbl_txtRtModyx As System.Windows.Forms.Label
+        Dim lbl_txtRTAltersverschiebung As System.Windows.Forms.Label
+        Dim lbl_txtModRtProjektionEnde As System.Windows.Forms.Label
+        Dim lbl_txtRTmodTrendJahre As System.Windows.Forms.Label
+        Dim lbl_txtPersonNummer As System.Windows.Forms.Label
+        Dim lbl_txtPersonName As System.Windows.Forms.Label
+        Dim lbl_txtGebDat As System.Windows.Forms.Label
+        Dim lbl_lblAendDatum As System.Windows.Forms.Label
+        Dim lbl_cmbVersorgungsart As System.Windows.Forms.Label
+        Dim lbl_cmbPersonenGruppe As System.Windows.Forms.Label
+        Dim lbl_cmbLaufbahn As System.Windows.Forms.Label
+        Dim lbl_cmbATZArt As System.Windows.Forms.Label
+        Dim lbl_txtVertragsDatum As System.Windows.Forms.Label
+        Dim lbl_txtBeginnArbeitsPhase As System.Windows.Forms.Label
+        Dim lbl_txtRentenEintritt As System.Windows.Forms.Label
+        Dim lbl_txtZinsFuss As System.Windows.Forms.Label
+        Dim lbl_txtSVBeitraege As System.Windows.Forms.Label
+        Dim lbl_txtAufstockungsBetrag As System.Windows.Forms.Label
+        Dim lbl_txtZusatzBeitragGRV As System.Windows.Forms.Label
+        Dim lbl_txtEinmalAufwand As System.Windows.Forms.Label
+        Dim lbl_txtATZAnzZahlungen As System.Windows.Forms.Label
+        Dim lbl_txtUbergangsJahr As System.Windows.Forms.Label
+        Dim lbl_txtTWUbergang As System.Windows.Forms.Label
+        Dim lbl_txtTWFolgejahr As System.Windows.Forms.Label
+        Dim lbl_txtVDWDatVO As System.Windows.Forms.Label
+        Dim lbl_txtVDWDatBeginnRente As System.Windows.Forms.Label
+        Dim lbl_txtVDWNach1 As System.Windows.Forms.Label
+        Dim lbl_txtVDWUnverfallbar As System.Windows.Forms.Label
+        Dim lbl_txtVDWNach2 As System.Windows.Forms.Label
+        Dim lbl_txtVDWWRente As System.Windows.Forms.Label
+        Dim lbl_txtVDWNach3 As System.Windows.Forms.Label
+        Dim lbl_txtVDWWZinsaufwand As System.Windows.Forms.Label
+        Dim lbl_txtImpRGDatei As System.Windows.Forms.Label
+        Dim lbl_cmbJubiAllgemein As System.Windows.Forms.Label
         Me.ctxMandantBerechnen = New System.Windows.Forms.ToolStripMenuItem()
         Me.ctxMandantDrucken = New System.Windows.Forms.ToolStripMenuItem()
         Me.ctxPersonenDelete = New System.Windows.Forms.ToolStripMenuItem()
@@ -1039,62 +1188,219 @@ Partial Friend Class FrmBestand
         Me.cmbIrStgWertArt = New System.Windows.Forms.ComboBox()
         Me.cmbArStgWertArt = New System.Windows.Forms.ComboBox()
         Me.labatzswitch = New System.Windows.Forms.Label()
-        CType(Me.SplitContainer2, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.SplitContainer2.Panel1.SuspendLayout()
-        Me.SplitContainer2.Panel2.SuspendLayout()
-        Me.SplitContainer2.SuspendLayout()
+        Me.btnMandantBearbeitenOk = New System.Windows.Forms.Button()
+        Me.btnDatabasesSearch = New System.Windows.Forms.Button()
+        Me.btnDatabasesResume = New System.Windows.Forms.Button()
+        Me.btnDatabasesCancel = New System.Windows.Forms.Button()
+        Me.btnBhtSave = New System.Windows.Forms.Button()
+        Me.cmdImpRG = New System.Windows.Forms.Button()
+        Me.cmdImport = New System.Windows.Forms.Button()
+        Me.cmdEinstellungenDefSQLServer = New System.Windows.Forms.Button()
+        Me.btnEakteParamPfad = New System.Windows.Forms.Button()
+        Me.btnAltersRente = New System.Windows.Forms.Button()
+        Me.Button12 = New System.Windows.Forms.Button()
+        Me.mnuNeuerSQLServerBestand = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SuchenInDerHilfeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ToolStripMenuGrdErgebnisReset = New System.Windows.Forms.ToolStripMenuItem()
+        btnIEAbbrechen = New System.Windows.Forms.Button()
+        btnTextDatei = New System.Windows.Forms.Button()
+        btnBSSAbbrechen = New System.Windows.Forms.Button()
+        lblBSSINFO = New System.Windows.Forms.Label()
+        btnBSSImportDatei = New System.Windows.Forms.Button()
+        cmdBssVorlage = New System.Windows.Forms.Button()
+        pnlATZArt = New System.Windows.Forms.Panel()
+        lbl_txtKennWortName = New System.Windows.Forms.Label()
+        lbl_txtKennWort = New System.Windows.Forms.Label()
+        lbl_cmbEinstellungenScanner = New System.Windows.Forms.Label()
+        lbl_txtEinstellungenDefSqlServer = New System.Windows.Forms.Label()
+        lbl_cmbMode = New System.Windows.Forms.Label()
+        lbl_txtLicence = New System.Windows.Forms.Label()
+        lbl_txtBenutzerName = New System.Windows.Forms.Label()
+        lbl_txtBenutzerFirma = New System.Windows.Forms.Label()
+        lbl_txt_mp_Mitglied = New System.Windows.Forms.Label()
+        lbl_txt_mp_OrgEinh = New System.Windows.Forms.Label()
+        lbl_txt_mp_Name = New System.Windows.Forms.Label()
+        lbl_cmbMandantBewertungsverfahren = New System.Windows.Forms.Label()
+        lbl_cmb_mp_BilMon = New System.Windows.Forms.Label()
+        lbl_cmbMandantFinBeg = New System.Windows.Forms.Label()
+        lbl_cmbMandantZins = New System.Windows.Forms.Label()
+        lbl_txtMandantZinsVers = New System.Windows.Forms.Label()
+        lbl_txtMandantZinsBH = New System.Windows.Forms.Label()
+        lbl_txtMandantZinsATZ = New System.Windows.Forms.Label()
+        lbl_txtMandantRenteAb = New System.Windows.Forms.Label()
+        lbl_txtMandantWaisenEA = New System.Windows.Forms.Label()
+        lbl_txtMandantAnzRen = New System.Windows.Forms.Label()
+        lbl_cmbMnuPrint = New System.Windows.Forms.Label()
+        lbl_txtOptionenAnzJahre = New System.Windows.Forms.Label()
+        lbl_txtOptBeschriftungMandant = New System.Windows.Forms.Label()
+        lbl_txtOptionenZusatz1 = New System.Windows.Forms.Label()
+        lbl_txtOptionenZusatz2 = New System.Windows.Forms.Label()
+        lbl_txtRgReportGuta = New System.Windows.Forms.Label()
+        lbl_cmbGutaPrinter = New System.Windows.Forms.Label()
+        lbl_txtEmailAdresse = New System.Windows.Forms.Label()
+        lbl_cmbBewertungsVerfahren = New System.Windows.Forms.Label()
+        lbl_txtRgBerech_STG = New System.Windows.Forms.Label()
+        lbl_Combo_RT = New System.Windows.Forms.Label()
+        lbl_cmbRgBilmon = New System.Windows.Forms.Label()
+        lbl_Berech_AktEnd = New System.Windows.Forms.Label()
+        lbl_Berech_RentEnd = New System.Windows.Forms.Label()
+        lbl_Berech_WaiEnd = New System.Windows.Forms.Label()
+        lbl_berech_anzren = New System.Windows.Forms.Label()
+        lbl_cmbdynart = New System.Windows.Forms.Label()
+        lbl_cmbanspgew = New System.Windows.Forms.Label()
+        lbl_txtZinsVers = New System.Windows.Forms.Label()
+        lbl_txtZinsBH = New System.Windows.Forms.Label()
+        lbl_txtZinsATZ = New System.Windows.Forms.Label()
+        lbl_cmbRgATZBerech = New System.Windows.Forms.Label()
+        lbl_cmbRgBeihilfetarif = New System.Windows.Forms.Label()
+        lbl_cmbFluktuation = New System.Windows.Forms.Label()
+        lbl_txtRgFlukWahrscheinlichkeit = New System.Windows.Forms.Label()
+        lbl_txtRgFLukEndAlter = New System.Windows.Forms.Label()
+        lbl_txtRGBilmogGehaltstrend = New System.Windows.Forms.Label()
+        lbl_cmbMntelVersorgung = New System.Windows.Forms.Label()
+        lbl_cmbRGBundesLand = New System.Windows.Forms.Label()
+        lbl_cmbBesTabelle = New System.Windows.Forms.Label()
+        lbl_Berech_MaxAnrRente_EUR = New System.Windows.Forms.Label()
+        lbl_Berech_AnrSV = New System.Windows.Forms.Label()
+        lbl_berech_hblproz = New System.Windows.Forms.Label()
+        lbl_txtRgEndalterFWB = New System.Windows.Forms.Label()
+        lbl_cmbErmittlungGRV = New System.Windows.Forms.Label()
+        lbl_txtpfad = New System.Windows.Forms.Label()
+        lbl_txtstellen = New System.Windows.Forms.Label()
+        lbl_txtElAkteDatum = New System.Windows.Forms.Label()
+        lbl_txtEakteInhalt = New System.Windows.Forms.Label()
+        lbl_txtEakteDatei = New System.Windows.Forms.Label()
+        lbl_cmbSchemaName = New System.Windows.Forms.Label()
+        lbl_txtTextDatei = New System.Windows.Forms.Label()
+        lbl_txtLogDatei = New System.Windows.Forms.Label()
+        lbl_txtSql = New System.Windows.Forms.Label()
+        lbl_chklbIEVersorgungsart = New System.Windows.Forms.Label()
+        lbl_chklbIEGruppen = New System.Windows.Forms.Label()
+        lbl_txtBSSImportDatei = New System.Windows.Forms.Label()
+        lbl_cmbUmsetzungslogik = New System.Windows.Forms.Label()
+        lbl_cmbBSSDatenBankLoeschen = New System.Windows.Forms.Label()
+        lbl_cmbBSSFehlendeMandanten = New System.Windows.Forms.Label()
+        lbl_cmbSonstArab = New System.Windows.Forms.Label()
+        lbl_txtMindestalterEintritt = New System.Windows.Forms.Label()
+        lbl_txtMindestalterAnr = New System.Windows.Forms.Label()
+        lbl_txtfeu_arab = New System.Windows.Forms.Label()
+        lbl_txtfeu_svanr = New System.Windows.Forms.Label()
+        lbl_txtfeu_zurech = New System.Windows.Forms.Label()
+        lbl_txtBSSAGEAbschlaege = New System.Windows.Forms.Label()
+        lbl_txtBSSAGEIR = New System.Windows.Forms.Label()
+        lbl_txtBSSAGEHR = New System.Windows.Forms.Label()
+        lbl_txtBSSAGEStg = New System.Windows.Forms.Label()
+        lbl_txtBSSErgDSGelesen = New System.Windows.Forms.Label()
+        lbl_txtBSSErgSaetzeOK = New System.Windows.Forms.Label()
+        lbl_txtBSSErgFehlerhaft = New System.Windows.Forms.Label()
+        lbl_txtBSSErgNeu = New System.Windows.Forms.Label()
+        lbl_txtBSSErgAktualisiert = New System.Windows.Forms.Label()
+        lbl_txtBSSErgNichtZuUebernehmen = New System.Windows.Forms.Label()
+        lbl_cmbSuchenPerson = New System.Windows.Forms.Label()
+        lbl_cmbSuchenStatus = New System.Windows.Forms.Label()
+        lbl_chkLBFilterVersorgungsart = New System.Windows.Forms.Label()
+        lbl_chkLBFilterPersonengruppe = New System.Windows.Forms.Label()
+        lbl_cmbSuchenMandant = New System.Windows.Forms.Label()
+        lbl_txtBeihlfeTarif = New System.Windows.Forms.Label()
+        lbl_cmbBhtTabellen = New System.Windows.Forms.Label()
+        lbl_txtRGTarifWABeihM = New System.Windows.Forms.Label()
+        lbl_txtRGTarifWABeihW = New System.Windows.Forms.Label()
+        lbl_txtRGTarifIrBeihM = New System.Windows.Forms.Label()
+        lbl_txtRGTarifIrBeihW = New System.Windows.Forms.Label()
+        lbl_grdBeihAlternativVers = New System.Windows.Forms.Label()
+        lbl_grdBeihAlternativAng = New System.Windows.Forms.Label()
+        lbl_txtHinweisPrognose = New System.Windows.Forms.Label()
+        lbl_txtRTmodqxaa = New System.Windows.Forms.Label()
+        lbl_txtRTmodix = New System.Windows.Forms.Label()
+        lbl_txtRTmodqxi = New System.Windows.Forms.Label()
+        lbl_txtRtModqxr = New System.Windows.Forms.Label()
+        lbl_txtRtModqxw = New System.Windows.Forms.Label()
+        lbl_txtRtModhx = New System.Windows.Forms.Label()
+        lbl_txtRTmodsx = New System.Windows.Forms.Label()
+        lbl_txtRtModyx = New System.Windows.Forms.Label()
+        lbl_txtRTAltersverschiebung = New System.Windows.Forms.Label()
+        lbl_txtModRtProjektionEnde = New System.Windows.Forms.Label()
+        lbl_txtRTmodTrendJahre = New System.Windows.Forms.Label()
+        lbl_txtPersonNummer = New System.Windows.Forms.Label()
+        lbl_txtPersonName = New System.Windows.Forms.Label()
+        lbl_txtGebDat = New System.Windows.Forms.Label()
+        lbl_lblAendDatum = New System.Windows.Forms.Label()
+        lbl_cmbVersorgungsart = New System.Windows.Forms.Label()
+        lbl_cmbPersonenGruppe = New System.Windows.Forms.Label()
+        lbl_cmbLaufbahn = New System.Windows.Forms.Label()
+        lbl_cmbATZArt = New System.Windows.Forms.Label()
+        lbl_txtVertragsDatum = New System.Windows.Forms.Label()
+        lbl_txtBeginnArbeitsPhase = New System.Windows.Forms.Label()
+        lbl_txtRentenEintritt = New System.Windows.Forms.Label()
+        lbl_txtZinsFuss = New System.Windows.Forms.Label()
+        lbl_txtSVBeitraege = New System.Windows.Forms.Label()
+        lbl_txtAufstockungsBetrag = New System.Windows.Forms.Label()
+        lbl_txtZusatzBeitragGRV = New System.Windows.Forms.Label()
+        lbl_txtEinmalAufwand = New System.Windows.Forms.Label()
+        lbl_txtATZAnzZahlungen = New System.Windows.Forms.Label()
+        lbl_txtUbergangsJahr = New System.Windows.Forms.Label()
+        lbl_txtTWUbergang = New System.Windows.Forms.Label()
+        lbl_txtTWFolgejahr = New System.Windows.Forms.Label()
+        lbl_txtVDWDatVO = New System.Windows.Forms.Label()
+        lbl_txtVDWDatBeginnRente = New System.Windows.Forms.Label()
+        lbl_txtVDWNach1 = New System.Windows.Forms.Label()
+        lbl_txtVDWUnverfallbar = New System.Windows.Forms.Label()
+        lbl_txtVDWNach2 = New System.Windows.Forms.Label()
+        lbl_txtVDWWRente = New System.Windows.Forms.Label()
+        lbl_txtVDWNach3 = New System.Windows.Forms.Label()
+        lbl_txtVDWWZinsaufwand = New System.Windows.Forms.Label()
+        lbl_txtImpRGDatei = New System.Windows.Forms.Label()
+        lbl_cmbJubiAllgemein = New System.Windows.Forms.Label()
         CType(Me.SplitContainer1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SplitContainer1.Panel1.SuspendLayout()
         Me.SplitContainer1.Panel2.SuspendLayout()
         Me.SplitContainer1.SuspendLayout()
-        CType(Me.splData, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.splData.Panel1.SuspendLayout()
-        Me.splData.Panel2.SuspendLayout()
-        Me.splData.SuspendLayout()
+        CType(Me.SplitContainer2, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SplitContainer2.Panel1.SuspendLayout()
+        Me.SplitContainer2.Panel2.SuspendLayout()
+        Me.SplitContainer2.SuspendLayout()
+        Me.tabControl1.SuspendLayout()
         Me.tabDatenbank.SuspendLayout()
-        Me.pnlATZDatum.SuspendLayout()
-        Me.pnlATZBetrag.SuspendLayout()
-        Me.toolBarEakte.SuspendLayout()
-        Me.ContextMenuBeihAlternativ.SuspendLayout()
-        Me.tabStart.SuspendLayout()
+        Me.pnlDatenBankFehler.SuspendLayout()
         Me.tabPageKennwortEingabe.SuspendLayout()
+        Me.pnlKennwortEingabe.SuspendLayout()
         Me.tabPageKennwortVerwaltung.SuspendLayout()
-        Me.tabJubi.SuspendLayout()
+        Me.pnlKennwortVerwaltung.SuspendLayout()
         Me.tabEinstellungen.SuspendLayout()
-        Me.Panel3.SuspendLayout()
-        Me.Panel2.SuspendLayout()
-        Me.Panel20.SuspendLayout()
-        Me.ContextMenuGrdErgebnis.SuspendLayout()
-        Me.Panel7.SuspendLayout()
-        Me.pnlRgBilmog.SuspendLayout()
-        Me.pnlRechenGrundLageBeamten.SuspendLayout()
-        Me.pnlRGBerVariante.SuspendLayout()
-        Me.pnlRGAltersVerschiebung.SuspendLayout()
-        Me.pnlRechenGrundLageAllg.SuspendLayout()
+        Me.pnlEinstellungenEakte.SuspendLayout()
+        Me.pnlEinstellungenMSSQL.SuspendLayout()
+        Me.pnlAuto.SuspendLayout()
         Me.tabPageLizenz.SuspendLayout()
+        Me.pnlLicence.SuspendLayout()
         Me.tabMandant.SuspendLayout()
+        Me.pnlMandantInfo.SuspendLayout()
         Me.pnlMandantEdit.SuspendLayout()
+        Me.Panel5.SuspendLayout()
         Me.tabOptionen.SuspendLayout()
+        Me.pnlOptionen.SuspendLayout()
+        Me.pnlOptionenAnsicht.SuspendLayout()
         Me.pnlAnsichtErgebnis.SuspendLayout()
-        Me.pnlOptionenGutachten.SuspendLayout()
-        Me.pnlOptionenEMailAdresse.SuspendLayout()
-        Me.pnlOptionenBeschrZusatzinfo.SuspendLayout()
         Me.pnlOptionenDrucken.SuspendLayout()
         Me.pnlOptionenFarben.SuspendLayout()
-        Me.pnlOptionenAnsicht.SuspendLayout()
+        Me.pnlOptionenBeschrZusatzinfo.SuspendLayout()
+        Me.pnlOptionenGutachten.SuspendLayout()
+        Me.pnlOptionenEMailAdresse.SuspendLayout()
+        Me.Panel14.SuspendLayout()
+        Me.Panel16.SuspendLayout()
         Me.tabRechenGrundLage.SuspendLayout()
         Me.pnlRG.SuspendLayout()
-        Me.pnlEinstellungenEakte.SuspendLayout()
-        CType(Me.grdErgebnis, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.grdKuerzungsFaktor, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.grpDienstverhältnis.SuspendLayout()
-        Me.grpVersorgungsart.SuspendLayout()
-        Me.pnlBAZ.SuspendLayout()
+        Me.pnlRGBerVariante.SuspendLayout()
+        Me.pnlRechenGrundLageAllg.SuspendLayout()
+        Me.pnlRgFluktuation.SuspendLayout()
+        Me.pnlRgBilmog.SuspendLayout()
+        Me.Panel7.SuspendLayout()
+        Me.pnlRechenGrundLageBeamten.SuspendLayout()
+        Me.pnlRGAltersVerschiebung.SuspendLayout()
         Me.TabBenutzerVerwaltung.SuspendLayout()
-        Me.pnlBVSqlServer.SuspendLayout()
-        CType(Me.grdBVSqlServer, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.pnlBVAccess.SuspendLayout()
         CType(Me.grdBVAccess, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.pnlBVSqlServer.SuspendLayout()
+        CType(Me.grdBVSqlServer, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TabPageEAP.SuspendLayout()
         Me.pnlEAkteParam.SuspendLayout()
         CType(Me.grdEAkteParam, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -1102,22 +1408,19 @@ Partial Friend Class FrmBestand
         Me.pnlEakte.SuspendLayout()
         Me.TabPageImpExp.SuspendLayout()
         Me.pnlImpExp.SuspendLayout()
-        CType(Me.grdIEFelder, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.pnlDebug.SuspendLayout()
-        CType(Me.grdJubi, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.pnlImpExpKopf.SuspendLayout()
+        CType(Me.grdIEFelder, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TabPageBeamtenSchnittstelle.SuspendLayout()
         Me.pnlBSS.SuspendLayout()
-        Me.pnlBSSAltersgeld.SuspendLayout()
         Me.pnlBssKopf.SuspendLayout()
-        Me.pnlBSSErgebnis.SuspendLayout()
+        CType(Me.txtBSSDatenAusJahr, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.pnlBSSSontiges.SuspendLayout()
         Me.pnlBSSFeuerwehr.SuspendLayout()
-        Me.pnlInfo.SuspendLayout()
+        Me.pnlBSSAltersgeld.SuspendLayout()
+        Me.pnlBSSErgebnis.SuspendLayout()
         Me.tabPageKonvert.SuspendLayout()
         Me.pnlKonvert.SuspendLayout()
         Me.TabPageSuchen.SuspendLayout()
-        Me.Panel6.SuspendLayout()
         Me.pnlSuchenPerson.SuspendLayout()
         Me.pnlSuchenMandant.SuspendLayout()
         Me.TabPageReports.SuspendLayout()
@@ -1125,3786 +1428,138 @@ Partial Friend Class FrmBestand
         CType(Me.grdReports, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabBeihilfe.SuspendLayout()
         Me.pnlRgBhT.SuspendLayout()
-        Me.Panel13.SuspendLayout()
-        CType(Me.grdBeihAlternativAng, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.grdBeihAlternativVers, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.pnlBeihilfeGetrennt.SuspendLayout()
         CType(Me.grdBht, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.Panel13.SuspendLayout()
+        CType(Me.grdBeihAlternativVers, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.grdBeihAlternativAng, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabPrognose.SuspendLayout()
         Me.pnlPrognose.SuspendLayout()
         CType(Me.dgrPrognose, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabRTMod.SuspendLayout()
         Me.pnlRT.SuspendLayout()
-        Me.pnlMandantInfo.SuspendLayout()
-        Me.ToolStrip1.SuspendLayout()
-        Me.pnlRgFluktuation.SuspendLayout()
-        Me.pnlEinstellungenMSSQL.SuspendLayout()
-        Me.ContextMenuStripMandanten.SuspendLayout()
-        Me.ContextMenuStripPersonen.SuspendLayout()
-        Me.MenuStrip1.SuspendLayout()
-        Me.ctxmJubi.SuspendLayout()
-        Me.ctxPrognose.SuspendLayout()
-        Me.pnlContent.SuspendLayout()
-        Me.tabControl1.SuspendLayout()
-        Me.pnlLicence.SuspendLayout()
-        Me.pnlKennwortEingabe.SuspendLayout()
-        Me.pnlDatenBankFehler.SuspendLayout()
-        Me.Panel5.SuspendLayout()
-        Me.pnlKennwortVerwaltung.SuspendLayout()
-        Me.pnlOptionen.SuspendLayout()
-        Me.Panel16.SuspendLayout()
-        Me.Panel15.SuspendLayout()
-        Me.Panel14.SuspendLayout()
         Me.tabPerson.SuspendLayout()
+        Me.grpPersonenDaten.SuspendLayout()
+        Me.grpVersorgungsart.SuspendLayout()
+        Me.pnlBAZ.SuspendLayout()
+        Me.grpDienstverhältnis.SuspendLayout()
         Me.flwPnl.SuspendLayout()
         Me.grpBezuege.SuspendLayout()
         Me.grpBezuegeBeamte.SuspendLayout()
         Me.grpVersorgungsLeistungen.SuspendLayout()
-        Me.grpErgebnis.SuspendLayout()
-        Me.tabImpACC.SuspendLayout()
-        Me.pnlImpACCSelect.SuspendLayout()
-        Me.tabRG2.SuspendLayout()
-        Me.Panel10.SuspendLayout()
-        Me.Panel11.SuspendLayout()
-        Me.Panel17.SuspendLayout()
-        Me.Panel19.SuspendLayout()
-        Me.Panel1.SuspendLayout()
-        Me.grpPersonenDaten.SuspendLayout()
         Me.grpDynVektoren.SuspendLayout()
         CType(Me.grdVektoren, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.splData, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.splData.Panel1.SuspendLayout()
+        Me.splData.Panel2.SuspendLayout()
+        Me.splData.SuspendLayout()
         Me.tbcErweiterungen.SuspendLayout()
         Me.tabTeilwerte.SuspendLayout()
+        CType(Me.grdErgebnis, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabHinweis.SuspendLayout()
         Me.tabTeilzeit.SuspendLayout()
+        CType(Me.grdKuerzungsFaktor, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabJubilaeum.SuspendLayout()
+        Me.Panel22.SuspendLayout()
+        CType(Me.grdJubi, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabBeihilfePerson.SuspendLayout()
+        Me.Panel23.SuspendLayout()
         Me.tabATZ.SuspendLayout()
         Me.pnlAtz.SuspendLayout()
+        pnlATZArt.SuspendLayout()
+        Me.pnlATZDatum.SuspendLayout()
+        Me.pnlATZBetrag.SuspendLayout()
         Me.tabVerteilung.SuspendLayout()
         Me.tabVDW.SuspendLayout()
         Me.tabAbweichungen.SuspendLayout()
         Me.tabVW.SuspendLayout()
         Me.tabAbwZusagen.SuspendLayout()
-        Me.tabDebug.SuspendLayout()
-        Me.Panel18.SuspendLayout()
-        Me.Panel21.SuspendLayout()
-        Me.Panel22.SuspendLayout()
-        Me.Panel23.SuspendLayout()
         Me.tabLiquiditaet.SuspendLayout()
         CType(Me.grdLiquiditaet, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.tabDebug.SuspendLayout()
+        Me.pnlDebug.SuspendLayout()
+        Me.grpErgebnis.SuspendLayout()
+        Me.tabImpACC.SuspendLayout()
+        Me.pnlImpACCSelect.SuspendLayout()
+        Me.tabJubi.SuspendLayout()
+        CType(Me.grdSystemJubi, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabPageInfo.SuspendLayout()
-        Me.pnlAuto.SuspendLayout()
+        Me.pnlInfo.SuspendLayout()
+        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.toolBarEakte.SuspendLayout()
+        Me.ContextMenuBeihAlternativ.SuspendLayout()
+        Me.ContextMenuGrdErgebnis.SuspendLayout()
+        Me.ToolStrip1.SuspendLayout()
+        Me.ContextMenuStripMandanten.SuspendLayout()
+        Me.ContextMenuStripPersonen.SuspendLayout()
+        Me.MenuStrip1.SuspendLayout()
+        Me.ctxmJubi.SuspendLayout()
+        Me.ctxPrognose.SuspendLayout()
         Me.ContextMenuDrucken.SuspendLayout()
         Me.StatusStrip1.SuspendLayout()
-        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.toolBarImpExp.SuspendLayout()
         Me.ContextMenuEakte.SuspendLayout()
-        CType(Me.grdSystemJubi, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
-        '
-        'tabDatenbank
-        '
-        Me.tabDatenbank.Name = "tabDatenbank"
-        Me.tabDatenbank.Text = "Datenbank"
-        Me.tabDatenbank.AutoScroll = True
-        Me.tabDatenbank.Controls.Add(Me.pnlDatenBankFehler)
-        '
-        'txtBezIrWert
-        '
-        Me.txtBezIrWert.Name = "txtBezIrWert"
-        Me.txtBezIrWert.Location = New System.Drawing.Point(8, 8)
-        Me.txtBezIrWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBezRenteAb
-        '
-        Me.txtBezRenteAb.Name = "txtBezRenteAb"
-        Me.txtBezRenteAb.Location = New System.Drawing.Point(8, 8)
-        Me.txtBezRenteAb.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRgfGehaltEingabe
-        '
-        Me.txtRgfGehaltEingabe.Name = "txtRgfGehaltEingabe"
-        Me.txtRgfGehaltEingabe.Location = New System.Drawing.Point(134, 8)
-        Me.txtRgfGehaltEingabe.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbStgWertArt
-        '
-        Me.cmbStgWertArt.Name = "cmbStgWertArt"
-        Me.cmbStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbStgWertArt.Location = New System.Drawing.Point(8, 8)
-        Me.cmbStgWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtStgWert
-        '
-        Me.txtStgWert.Name = "txtStgWert"
-        Me.txtStgWert.Location = New System.Drawing.Point(164, 8)
-        Me.txtStgWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtHrWert
-        '
-        Me.txtHrWert.Name = "txtHrWert"
-        Me.txtHrWert.Location = New System.Drawing.Point(260, 8)
-        Me.txtHrWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbHrWertArt
-        '
-        Me.cmbHrWertArt.Name = "cmbHrWertArt"
-        Me.cmbHrWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbHrWertArt.Location = New System.Drawing.Point(386, 8)
-        Me.cmbHrWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbIrWertArt
-        '
-        Me.cmbIrWertArt.Name = "cmbIrWertArt"
-        Me.cmbIrWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbIrWertArt.Location = New System.Drawing.Point(542, 8)
-        Me.cmbIrWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtIrWert
-        '
-        Me.txtIrWert.Name = "txtIrWert"
-        Me.txtIrWert.Location = New System.Drawing.Point(698, 8)
-        Me.txtIrWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtArWert
-        '
-        Me.txtArWert.Name = "txtArWert"
-        Me.txtArWert.Location = New System.Drawing.Point(8, 35)
-        Me.txtArWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbArWertArt
-        '
-        Me.cmbArWertArt.Name = "cmbArWertArt"
-        Me.cmbArWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbArWertArt.Location = New System.Drawing.Point(134, 35)
-        Me.cmbArWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtGebDat
-        '
-        Me.txtGebDat.Name = "txtGebDat"
-        Me.txtGebDat.Location = New System.Drawing.Point(134, 8)
-        Me.txtGebDat.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbGeschlecht
-        '
-        Me.cmbGeschlecht.Name = "cmbGeschlecht"
-        Me.cmbGeschlecht.Location = New System.Drawing.Point(260, 8)
-        Me.cmbGeschlecht.Size = New System.Drawing.Size(150, 21)
-        '
-        'pnlATZDatum
-        '
-        Me.pnlATZDatum.Name = "pnlATZDatum"
-        Me.pnlATZDatum.Location = New System.Drawing.Point(8, 8)
-        Me.pnlATZDatum.Size = New System.Drawing.Size(108, 30)
-        Me.pnlATZDatum.AutoScroll = True
-        '
-        'pnlATZBetrag
-        '
-        Me.pnlATZBetrag.Name = "pnlATZBetrag"
-        Me.pnlATZBetrag.Location = New System.Drawing.Point(8, 44)
-        Me.pnlATZBetrag.Size = New System.Drawing.Size(892, 144)
-        Me.pnlATZBetrag.AutoScroll = True
-        Me.pnlATZBetrag.Controls.Add(Me.txtATZHerkunft)
-        Me.pnlATZBetrag.Controls.Add(Me.txtZinsFuss)
-        Me.pnlATZBetrag.Controls.Add(Me.txtRentenEintritt)
-        Me.pnlATZBetrag.Controls.Add(Me.txtBeginnFreistellungsPhase)
-        Me.pnlATZBetrag.Controls.Add(Me.txtBeginnArbeitsPhase)
-        Me.pnlATZBetrag.Controls.Add(Me.txtVertragsDatum)
-        Me.pnlATZBetrag.Controls.Add(Me.txtATZAnzZahlungen)
-        Me.pnlATZBetrag.Controls.Add(Me.txtAufstockungsBetrag)
-        Me.pnlATZBetrag.Controls.Add(Me.txtEinmalAufwand)
-        Me.pnlATZBetrag.Controls.Add(Me.txtZusatzBeitragGRV)
-        Me.pnlATZBetrag.Controls.Add(Me.txtSVBeitraege)
-        Me.pnlATZBetrag.Controls.Add(Me.txtBruttoTz)
-        Me.pnlATZBetrag.Controls.Add(Me.cmbATZArt)
-        Me.pnlATZBetrag.Controls.Add(Me.Label149)
-        Me.pnlATZBetrag.Controls.Add(Me.Label182)
-        Me.pnlATZBetrag.Controls.Add(Me.lblBeginnFrei)
-        Me.pnlATZBetrag.Controls.Add(Me.Label185)
-        Me.pnlATZBetrag.Controls.Add(Me.Label192)
-        Me.pnlATZBetrag.Controls.Add(Me.Label193)
-        Me.pnlATZBetrag.Controls.Add(Me.Label194)
-        Me.pnlATZBetrag.Controls.Add(Me.Label195)
-        Me.pnlATZBetrag.Controls.Add(Me.Label200)
-        Me.pnlATZBetrag.Controls.Add(Me.Label202)
-        Me.pnlATZBetrag.Controls.Add(Me.Label179)
-        Me.pnlATZBetrag.Controls.Add(Me.Label178)
-        '
-        'txtIrhWert
-        '
-        Me.txtIrhWert.Name = "txtIrhWert"
-        Me.txtIrhWert.Location = New System.Drawing.Point(290, 35)
-        Me.txtIrhWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtArhWert
-        '
-        Me.txtArhWert.Name = "txtArhWert"
-        Me.txtArhWert.Location = New System.Drawing.Point(416, 35)
-        Me.txtArhWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbIrhWertArt
-        '
-        Me.cmbIrhWertArt.Name = "cmbIrhWertArt"
-        Me.cmbIrhWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbIrhWertArt.Location = New System.Drawing.Point(542, 35)
-        Me.cmbIrhWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbArhWertArt
-        '
-        Me.cmbArhWertArt.Name = "cmbArhWertArt"
-        Me.cmbArhWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbArhWertArt.Location = New System.Drawing.Point(698, 35)
-        Me.cmbArhWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtATZHerkunft
-        '
-        Me.txtATZHerkunft.Name = "txtATZHerkunft"
-        Me.txtATZHerkunft.Location = New System.Drawing.Point(8, 8)
-        Me.txtATZHerkunft.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtZinsFuss
-        '
-        Me.txtZinsFuss.Name = "txtZinsFuss"
-        Me.txtZinsFuss.Location = New System.Drawing.Point(134, 8)
-        Me.txtZinsFuss.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRentenEintritt
-        '
-        Me.txtRentenEintritt.Name = "txtRentenEintritt"
-        Me.txtRentenEintritt.Location = New System.Drawing.Point(260, 8)
-        Me.txtRentenEintritt.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBeginnFreistellungsPhase
-        '
-        Me.txtBeginnFreistellungsPhase.Name = "txtBeginnFreistellungsPhase"
-        Me.txtBeginnFreistellungsPhase.Location = New System.Drawing.Point(386, 8)
-        Me.txtBeginnFreistellungsPhase.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBeginnArbeitsPhase
-        '
-        Me.txtBeginnArbeitsPhase.Name = "txtBeginnArbeitsPhase"
-        Me.txtBeginnArbeitsPhase.Location = New System.Drawing.Point(512, 8)
-        Me.txtBeginnArbeitsPhase.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtVertragsDatum
-        '
-        Me.txtVertragsDatum.Name = "txtVertragsDatum"
-        Me.txtVertragsDatum.Location = New System.Drawing.Point(638, 8)
-        Me.txtVertragsDatum.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtATZAnzZahlungen
-        '
-        Me.txtATZAnzZahlungen.Name = "txtATZAnzZahlungen"
-        Me.txtATZAnzZahlungen.Location = New System.Drawing.Point(764, 8)
-        Me.txtATZAnzZahlungen.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtAufstockungsBetrag
-        '
-        Me.txtAufstockungsBetrag.Name = "txtAufstockungsBetrag"
-        Me.txtAufstockungsBetrag.Location = New System.Drawing.Point(8, 34)
-        Me.txtAufstockungsBetrag.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtEinmalAufwand
-        '
-        Me.txtEinmalAufwand.Name = "txtEinmalAufwand"
-        Me.txtEinmalAufwand.Location = New System.Drawing.Point(134, 34)
-        Me.txtEinmalAufwand.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtZusatzBeitragGRV
-        '
-        Me.txtZusatzBeitragGRV.Name = "txtZusatzBeitragGRV"
-        Me.txtZusatzBeitragGRV.Location = New System.Drawing.Point(260, 34)
-        Me.txtZusatzBeitragGRV.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtSVBeitraege
-        '
-        Me.txtSVBeitraege.Name = "txtSVBeitraege"
-        Me.txtSVBeitraege.Location = New System.Drawing.Point(386, 34)
-        Me.txtSVBeitraege.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBruttoTz
-        '
-        Me.txtBruttoTz.Name = "txtBruttoTz"
-        Me.txtBruttoTz.Location = New System.Drawing.Point(512, 34)
-        Me.txtBruttoTz.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbMandantBewertungsverfahren
-        '
-        Me.cmbMandantBewertungsverfahren.Name = "cmbMandantBewertungsverfahren"
-        Me.cmbMandantBewertungsverfahren.Location = New System.Drawing.Point(8, 8)
-        Me.cmbMandantBewertungsverfahren.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbMandantFinBeg
-        '
-        Me.cmbMandantFinBeg.Name = "cmbMandantFinBeg"
-        Me.cmbMandantFinBeg.Location = New System.Drawing.Point(164, 8)
-        Me.cmbMandantFinBeg.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbMandantZins
-        '
-        Me.cmbMandantZins.Name = "cmbMandantZins"
-        Me.cmbMandantZins.Location = New System.Drawing.Point(320, 8)
-        Me.cmbMandantZins.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtMandantRenteAb
-        '
-        Me.txtMandantRenteAb.Name = "txtMandantRenteAb"
-        Me.txtMandantRenteAb.Location = New System.Drawing.Point(476, 8)
-        Me.txtMandantRenteAb.Size = New System.Drawing.Size(120, 20)
-        '
-        'txt_mp_OrgEinh
-        '
-        Me.txt_mp_OrgEinh.Name = "txt_mp_OrgEinh"
-        Me.txt_mp_OrgEinh.Location = New System.Drawing.Point(602, 8)
-        Me.txt_mp_OrgEinh.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblMandantBearbeitenHeader
-        '
-        Me.lblMandantBearbeitenHeader.Name = "lblMandantBearbeitenHeader"
-        Me.lblMandantBearbeitenHeader.Text = "Mandant Bearbeiten Header"
-        Me.lblMandantBearbeitenHeader.Location = New System.Drawing.Point(728, 8)
-        Me.lblMandantBearbeitenHeader.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantBearbeitenHeader.AutoSize = False
-        '
-        'txtMandantHinweis
-        '
-        Me.txtMandantHinweis.Name = "txtMandantHinweis"
-        Me.txtMandantHinweis.Location = New System.Drawing.Point(8, 35)
-        Me.txtMandantHinweis.Size = New System.Drawing.Size(120, 20)
-        '
-        'txt_mp_Strasse
-        '
-        Me.txt_mp_Strasse.Name = "txt_mp_Strasse"
-        Me.txt_mp_Strasse.Location = New System.Drawing.Point(134, 35)
-        Me.txt_mp_Strasse.Size = New System.Drawing.Size(120, 20)
-        '
-        'txt_mp_Ort
-        '
-        Me.txt_mp_Ort.Name = "txt_mp_Ort"
-        Me.txt_mp_Ort.Location = New System.Drawing.Point(260, 35)
-        Me.txt_mp_Ort.Size = New System.Drawing.Size(120, 20)
-        '
-        'txt_mp_Plz
-        '
-        Me.txt_mp_Plz.Name = "txt_mp_Plz"
-        Me.txt_mp_Plz.Location = New System.Drawing.Point(386, 35)
-        Me.txt_mp_Plz.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblMandantHinweis
-        '
-        Me.lblMandantHinweis.Name = "lblMandantHinweis"
-        Me.lblMandantHinweis.Text = "Mandant Hinweis"
-        Me.lblMandantHinweis.Location = New System.Drawing.Point(512, 35)
-        Me.lblMandantHinweis.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantHinweis.AutoSize = False
-        '
-        'txtLicence
-        '
-        Me.txtLicence.Name = "txtLicence"
-        Me.txtLicence.Location = New System.Drawing.Point(122, 8)
-        Me.txtLicence.Size = New System.Drawing.Size(120, 20)
-        '
-        'btnSterbeGeld
-        '
-        Me.btnSterbeGeld.Name = "btnSterbeGeld"
-        Me.btnSterbeGeld.Text = "Sterbe Geld"
-        Me.btnSterbeGeld.Location = New System.Drawing.Point(290, 8)
-        Me.btnSterbeGeld.Size = New System.Drawing.Size(120, 25)
-        '
-        'chkStgJN
-        '
-        Me.chkStgJN.Name = "chkStgJN"
-        Me.chkStgJN.Text = "Stg JN"
-        Me.chkStgJN.Location = New System.Drawing.Point(416, 8)
-        Me.chkStgJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkHrJN
-        '
-        Me.chkHrJN.Name = "chkHrJN"
-        Me.chkHrJN.Text = "Hr JN"
-        Me.chkHrJN.Location = New System.Drawing.Point(622, 8)
-        Me.chkHrJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkIrAbgekuerzt
-        '
-        Me.chkIrAbgekuerzt.Name = "chkIrAbgekuerzt"
-        Me.chkIrAbgekuerzt.Text = "Ir Abgekuerzt"
-        Me.chkIrAbgekuerzt.Location = New System.Drawing.Point(8, 39)
-        Me.chkIrAbgekuerzt.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkIrJN
-        '
-        Me.chkIrJN.Name = "chkIrJN"
-        Me.chkIrJN.Text = "Ir JN"
-        Me.chkIrJN.Location = New System.Drawing.Point(214, 39)
-        Me.chkIrJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkArJN
-        '
-        Me.chkArJN.Name = "chkArJN"
-        Me.chkArJN.Text = "Ar JN"
-        Me.chkArJN.Location = New System.Drawing.Point(420, 39)
-        Me.chkArJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'lblRenteAb
-        '
-        Me.lblRenteAb.Name = "lblRenteAb"
-        Me.lblRenteAb.Text = "Rente Ab"
-        Me.lblRenteAb.Location = New System.Drawing.Point(8, 8)
-        Me.lblRenteAb.Size = New System.Drawing.Size(150, 17)
-        Me.lblRenteAb.AutoSize = False
-        '
-        'txtVwWert
-        '
-        Me.txtVwWert.Name = "txtVwWert"
-        Me.txtVwWert.Location = New System.Drawing.Point(626, 39)
-        Me.txtVwWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbVermoegensWert
-        '
-        Me.cmbVermoegensWert.Name = "cmbVermoegensWert"
-        Me.cmbVermoegensWert.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbVermoegensWert.Location = New System.Drawing.Point(8, 65)
-        Me.cmbVermoegensWert.Size = New System.Drawing.Size(150, 21)
-        '
-        'chkVwJN
-        '
-        Me.chkVwJN.Name = "chkVwJN"
-        Me.chkVwJN.Text = "Vw JN"
-        Me.chkVwJN.Location = New System.Drawing.Point(164, 65)
-        Me.chkVwJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkIEMandantenAnlegen
-        '
-        Me.chkIEMandantenAnlegen.Name = "chkIEMandantenAnlegen"
-        Me.chkIEMandantenAnlegen.Text = "IEMandanten Anlegen"
-        Me.chkIEMandantenAnlegen.Location = New System.Drawing.Point(8, 8)
-        Me.chkIEMandantenAnlegen.Size = New System.Drawing.Size(200, 20)
-        '
-        'opt_genauesalter
-        '
-        Me.opt_genauesalter.Name = "opt_genauesalter"
-        Me.opt_genauesalter.Text = "genauesalter"
-        Me.opt_genauesalter.Location = New System.Drawing.Point(8, 8)
-        Me.opt_genauesalter.Size = New System.Drawing.Size(200, 20)
-        '
-        'opt_vtalter
-        '
-        Me.opt_vtalter.Name = "opt_vtalter"
-        Me.opt_vtalter.Text = "vtalter"
-        Me.opt_vtalter.Location = New System.Drawing.Point(214, 8)
-        Me.opt_vtalter.Size = New System.Drawing.Size(200, 20)
-        '
-        'tabStart
-        '
-        Me.tabStart.Name = "tabStart"
-        Me.tabStart.Text = "Start"
-        Me.tabStart.AutoScroll = True
-        Me.tabStart.Controls.Add(Me.lstInfo)
-        '
-        'tabPageKennwortEingabe
-        '
-        Me.tabPageKennwortEingabe.Name = "tabPageKennwortEingabe"
-        Me.tabPageKennwortEingabe.Text = "Page Kennwort Eingabe"
-        Me.tabPageKennwortEingabe.AutoScroll = True
-        Me.tabPageKennwortEingabe.Controls.Add(Me.pnlKennwortEingabe)
-        Me.tabPageKennwortEingabe.Controls.Add(Me.txtKennWortName)
-        Me.tabPageKennwortEingabe.Controls.Add(Me.lblKennwortEingabeUserKennwortDesc)
-        Me.tabPageKennwortEingabe.Controls.Add(Me.txtKennWort)
-        Me.tabPageKennwortEingabe.Controls.Add(Me.btnKennwortEingabeAbbruch)
-        Me.tabPageKennwortEingabe.Controls.Add(Me.btnKennwortEingabeOk)
-        Me.tabPageKennwortEingabe.Controls.Add(Me.lblKennwortEingabeDBKennwortDesc)
-        '
-        'tabPageKennwortVerwaltung
-        '
-        Me.tabPageKennwortVerwaltung.Name = "tabPageKennwortVerwaltung"
-        Me.tabPageKennwortVerwaltung.Text = "Page Kennwort Verwaltung"
-        Me.tabPageKennwortVerwaltung.AutoScroll = True
-        Me.tabPageKennwortVerwaltung.Controls.Add(Me.pnlKennwortVerwaltung)
-        Me.tabPageKennwortVerwaltung.Controls.Add(Me.lblUserKennWtVerwaltung)
-        Me.tabPageKennwortVerwaltung.Controls.Add(Me.lblDBKennwortVerwaltungDescription)
-        Me.tabPageKennwortVerwaltung.Controls.Add(Me.lblKwBisher)
-        Me.tabPageKennwortVerwaltung.Controls.Add(Me.lblNeuesKennwortBest)
-        '
-        'txtOptBeschriftungMandant
-        '
-        Me.txtOptBeschriftungMandant.Name = "txtOptBeschriftungMandant"
-        Me.txtOptBeschriftungMandant.Location = New System.Drawing.Point(8, 8)
-        Me.txtOptBeschriftungMandant.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtOptionenZusatz2
-        '
-        Me.txtOptionenZusatz2.Name = "txtOptionenZusatz2"
-        Me.txtOptionenZusatz2.Location = New System.Drawing.Point(134, 8)
-        Me.txtOptionenZusatz2.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtOptionenZusatz1
-        '
-        Me.txtOptionenZusatz1.Name = "txtOptionenZusatz1"
-        Me.txtOptionenZusatz1.Location = New System.Drawing.Point(260, 8)
-        Me.txtOptionenZusatz1.Size = New System.Drawing.Size(120, 20)
-        '
-        'tabJubi
-        '
-        Me.tabJubi.Name = "tabJubi"
-        Me.tabJubi.Text = "Jubi"
-        Me.tabJubi.AutoScroll = True
-        '
-        'tabEinstellungen
-        '
-        Me.tabEinstellungen.Name = "tabEinstellungen"
-        Me.tabEinstellungen.Text = "Einstellungen"
-        Me.tabEinstellungen.AutoScroll = True
-        Me.tabEinstellungen.Controls.Add(Me.pnlEinstellungenEakte)
-        Me.tabEinstellungen.Controls.Add(Me.pnlEinstellungenMSSQL)
-        '
-        'chkGutaDruck
-        '
-        Me.chkGutaDruck.Name = "chkGutaDruck"
-        Me.chkGutaDruck.Text = "Guta Druck"
-        Me.chkGutaDruck.Location = New System.Drawing.Point(386, 8)
-        Me.chkGutaDruck.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbGutaPrinter
-        '
-        Me.cmbGutaPrinter.Name = "cmbGutaPrinter"
-        Me.cmbGutaPrinter.Location = New System.Drawing.Point(592, 8)
-        Me.cmbGutaPrinter.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtRgReportGuta
-        '
-        Me.txtRgReportGuta.Name = "txtRgReportGuta"
-        Me.txtRgReportGuta.Location = New System.Drawing.Point(748, 8)
-        Me.txtRgReportGuta.Size = New System.Drawing.Size(120, 20)
-        '
-        'chkOptDuplex
-        '
-        Me.chkOptDuplex.Name = "chkOptDuplex"
-        Me.chkOptDuplex.Text = "Opt Duplex"
-        Me.chkOptDuplex.Location = New System.Drawing.Point(8, 35)
-        Me.chkOptDuplex.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbMnuPrint
-        '
-        Me.cmbMnuPrint.Name = "cmbMnuPrint"
-        Me.cmbMnuPrint.Location = New System.Drawing.Point(214, 35)
-        Me.cmbMnuPrint.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtOptionenAnzJahre
-        '
-        Me.txtOptionenAnzJahre.Name = "txtOptionenAnzJahre"
-        Me.txtOptionenAnzJahre.Location = New System.Drawing.Point(370, 35)
-        Me.txtOptionenAnzJahre.Size = New System.Drawing.Size(120, 20)
-        '
-        'optSortierungPersonNummer
-        '
-        Me.optSortierungPersonNummer.Name = "optSortierungPersonNummer"
-        Me.optSortierungPersonNummer.Text = "Sortierung Person Nummer"
-        Me.optSortierungPersonNummer.Location = New System.Drawing.Point(496, 35)
-        Me.optSortierungPersonNummer.Size = New System.Drawing.Size(200, 20)
-        '
-        'optSortierungPersonName
-        '
-        Me.optSortierungPersonName.Name = "optSortierungPersonName"
-        Me.optSortierungPersonName.Text = "Sortierung Person Name"
-        Me.optSortierungPersonName.Location = New System.Drawing.Point(8, 62)
-        Me.optSortierungPersonName.Size = New System.Drawing.Size(200, 20)
-        '
-        'Panel3
-        '
-        Me.Panel3.Name = "Panel3"
-        Me.Panel3.Location = New System.Drawing.Point(214, 8)
-        Me.Panel3.Size = New System.Drawing.Size(166, 45)
-        Me.Panel3.AutoScroll = True
-        Me.Panel3.Controls.Add(Me.Label12)
-        '
-        'Label12
-        '
-        Me.Label12.Name = "Label12"
-        Me.Label12.Text = ""
-        Me.Label12.Location = New System.Drawing.Point(8, 8)
-        Me.Label12.Size = New System.Drawing.Size(150, 17)
-        Me.Label12.AutoSize = False
-        '
-        'optAnsicht4
-        '
-        Me.optAnsicht4.Name = "optAnsicht4"
-        Me.optAnsicht4.Text = "Ansicht4"
-        Me.optAnsicht4.Location = New System.Drawing.Point(214, 62)
-        Me.optAnsicht4.Size = New System.Drawing.Size(200, 20)
-        '
-        'optAnsicht1
-        '
-        Me.optAnsicht1.Name = "optAnsicht1"
-        Me.optAnsicht1.Text = "Ansicht1"
-        Me.optAnsicht1.Location = New System.Drawing.Point(420, 62)
-        Me.optAnsicht1.Size = New System.Drawing.Size(200, 20)
-        '
-        'optAnsicht3
-        '
-        Me.optAnsicht3.Name = "optAnsicht3"
-        Me.optAnsicht3.Text = "Ansicht3"
-        Me.optAnsicht3.Location = New System.Drawing.Point(626, 62)
-        Me.optAnsicht3.Size = New System.Drawing.Size(200, 20)
-        '
-        'optAnsicht2
-        '
-        Me.optAnsicht2.Name = "optAnsicht2"
-        Me.optAnsicht2.Text = "Ansicht2"
-        Me.optAnsicht2.Location = New System.Drawing.Point(8, 88)
-        Me.optAnsicht2.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbRgFluktESTG
-        '
-        Me.cmbRgFluktESTG.Name = "cmbRgFluktESTG"
-        Me.cmbRgFluktESTG.Location = New System.Drawing.Point(8, 8)
-        Me.cmbRgFluktESTG.Size = New System.Drawing.Size(150, 21)
-        '
-        'lblBesTab
-        '
-        Me.lblBesTab.Name = "lblBesTab"
-        Me.lblBesTab.Text = "Bes Tab"
-        Me.lblBesTab.Location = New System.Drawing.Point(8, 993)
-        Me.lblBesTab.Size = New System.Drawing.Size(150, 17)
-        Me.lblBesTab.AutoSize = False
-        '
-        'txtRechnerisch
-        '
-        Me.txtRechnerisch.Name = "txtRechnerisch"
-        Me.txtRechnerisch.Location = New System.Drawing.Point(8, 62)
-        Me.txtRechnerisch.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblStatus
-        '
-        Me.lblStatus.Name = "lblStatus"
-        Me.lblStatus.Text = "Status"
-        Me.lblStatus.Location = New System.Drawing.Point(8, 8)
-        Me.lblStatus.Size = New System.Drawing.Size(150, 17)
-        Me.lblStatus.AutoSize = False
-        '
-        'cmbJubiAllgemein
-        '
-        Me.cmbJubiAllgemein.Name = "cmbJubiAllgemein"
-        Me.cmbJubiAllgemein.Location = New System.Drawing.Point(164, 8)
-        Me.cmbJubiAllgemein.Size = New System.Drawing.Size(150, 21)
-        '
-        'chkEinstellungenUpdatesOnStart
-        '
-        Me.chkEinstellungenUpdatesOnStart.Name = "chkEinstellungenUpdatesOnStart"
-        Me.chkEinstellungenUpdatesOnStart.Text = "Einstellungen Updates On Start"
-        Me.chkEinstellungenUpdatesOnStart.Location = New System.Drawing.Point(8, 8)
-        Me.chkEinstellungenUpdatesOnStart.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkEinstellungenShowScannerDialog
-        '
-        Me.chkEinstellungenShowScannerDialog.Name = "chkEinstellungenShowScannerDialog"
-        Me.chkEinstellungenShowScannerDialog.Text = "Einstellungen Show Scanner Dialog"
-        Me.chkEinstellungenShowScannerDialog.Location = New System.Drawing.Point(214, 8)
-        Me.chkEinstellungenShowScannerDialog.Size = New System.Drawing.Size(200, 20)
-        '
-        'txtEinstellungenDefSqlServer
-        '
-        Me.txtEinstellungenDefSqlServer.Name = "txtEinstellungenDefSqlServer"
-        Me.txtEinstellungenDefSqlServer.Location = New System.Drawing.Point(420, 8)
-        Me.txtEinstellungenDefSqlServer.Size = New System.Drawing.Size(120, 20)
-        '
-        'Panel2
-        '
-        Me.Panel2.Name = "Panel2"
-        Me.Panel2.Location = New System.Drawing.Point(8, 8)
-        Me.Panel2.Size = New System.Drawing.Size(900, 515)
-        Me.Panel2.AutoScroll = True
-        Me.Panel2.Controls.Add(Me.chkIEMandantenAnlegen)
-        Me.Panel2.Controls.Add(Me.Panel3)
-        Me.Panel2.Controls.Add(Me.Panel20)
-        Me.Panel2.Controls.Add(Me.lblDatabaseErrorMessage)
-        '
-        'Panel20
-        '
-        Me.Panel20.Name = "Panel20"
-        Me.Panel20.Location = New System.Drawing.Point(8, 59)
-        Me.Panel20.Size = New System.Drawing.Size(888, 413)
-        Me.Panel20.AutoScroll = True
-        Me.Panel20.Controls.Add(Me.txtOptBeschriftungMandant)
-        Me.Panel20.Controls.Add(Me.txtOptionenZusatz2)
-        Me.Panel20.Controls.Add(Me.txtOptionenZusatz1)
-        Me.Panel20.Controls.Add(Me.chkGutaDruck)
-        Me.Panel20.Controls.Add(Me.cmbGutaPrinter)
-        Me.Panel20.Controls.Add(Me.txtRgReportGuta)
-        Me.Panel20.Controls.Add(Me.chkOptDuplex)
-        Me.Panel20.Controls.Add(Me.cmbMnuPrint)
-        Me.Panel20.Controls.Add(Me.txtOptionenAnzJahre)
-        Me.Panel20.Controls.Add(Me.optSortierungPersonNummer)
-        Me.Panel20.Controls.Add(Me.optSortierungPersonName)
-        Me.Panel20.Controls.Add(Me.optAnsicht4)
-        Me.Panel20.Controls.Add(Me.optAnsicht1)
-        Me.Panel20.Controls.Add(Me.optAnsicht3)
-        Me.Panel20.Controls.Add(Me.optAnsicht2)
-        Me.Panel20.Controls.Add(Me.rbNeuerImportExport)
-        Me.Panel20.Controls.Add(Me.optDefDB)
-        Me.Panel20.Controls.Add(Me.optDefMandant)
-        Me.Panel20.Controls.Add(Me.cmdRgReportGuta)
-        Me.Panel20.Controls.Add(Me.txtEmailAdresse)
-        Me.Panel20.Controls.Add(Me.chkNurRelevanteBerichte)
-        Me.Panel20.Controls.Add(Me.lblPersonZusatz2)
-        Me.Panel20.Controls.Add(Me.lblPersonZusatz1)
-        Me.Panel20.Controls.Add(Me.chkAnoZusatz)
-        Me.Panel20.Controls.Add(Me.chkAnoName)
-        Me.Panel20.Controls.Add(Me.chkAnoPersNr)
-        Me.Panel20.Controls.Add(Me.Button3)
-        Me.Panel20.Controls.Add(Me.Button4)
-        Me.Panel20.Controls.Add(Me.TextBox2)
-        Me.Panel20.Controls.Add(Me.Label1)
-        Me.Panel20.Controls.Add(Me.TextBox3)
-        Me.Panel20.Controls.Add(Me.TextBox4)
-        Me.Panel20.Controls.Add(Me.Label2)
-        Me.Panel20.Controls.Add(Me.Label3)
-        Me.Panel20.Controls.Add(Me.Label4)
-        Me.Panel20.Controls.Add(Me.Label5)
-        Me.Panel20.Controls.Add(Me.DataGridView1)
-        Me.Panel20.Controls.Add(Me.Label35)
-        Me.Panel20.Controls.Add(Me.Label36)
-        Me.Panel20.Controls.Add(Me.Button6)
-        Me.Panel20.Controls.Add(Me.Button7)
-        '
-        'optKuerzErrechnen
-        '
-        Me.optKuerzErrechnen.Name = "optKuerzErrechnen"
-        Me.optKuerzErrechnen.Text = "Kuerz Errechnen"
-        Me.optKuerzErrechnen.Location = New System.Drawing.Point(164, 993)
-        Me.optKuerzErrechnen.Size = New System.Drawing.Size(200, 20)
-        '
-        'lblDatabaseErrorMessage
-        '
-        Me.lblDatabaseErrorMessage.Name = "lblDatabaseErrorMessage"
-        Me.lblDatabaseErrorMessage.Text = "Database Error Message"
-        Me.lblDatabaseErrorMessage.Location = New System.Drawing.Point(8, 478)
-        Me.lblDatabaseErrorMessage.Size = New System.Drawing.Size(150, 17)
-        Me.lblDatabaseErrorMessage.AutoSize = False
-        '
-        'txtRechengrundlagen
-        '
-        Me.txtRechengrundlagen.Name = "txtRechengrundlagen"
-        Me.txtRechengrundlagen.Text = "Rechengrundlagen"
-        Me.txtRechengrundlagen.Location = New System.Drawing.Point(320, 8)
-        Me.txtRechengrundlagen.Size = New System.Drawing.Size(150, 17)
-        Me.txtRechengrundlagen.AutoSize = False
-        '
-        'lblRechenergebnis
-        '
-        Me.lblRechenergebnis.Name = "lblRechenergebnis"
-        Me.lblRechenergebnis.Text = "Rechenergebnis"
-        Me.lblRechenergebnis.Location = New System.Drawing.Point(476, 8)
-        Me.lblRechenergebnis.Size = New System.Drawing.Size(150, 17)
-        Me.lblRechenergebnis.AutoSize = False
-        '
-        'chkPrognoseZumStichtag
-        '
-        Me.chkPrognoseZumStichtag.Name = "chkPrognoseZumStichtag"
-        Me.chkPrognoseZumStichtag.Text = "Prognose Zum Stichtag"
-        Me.chkPrognoseZumStichtag.Location = New System.Drawing.Point(632, 8)
-        Me.chkPrognoseZumStichtag.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbFluktuation
-        '
-        Me.cmbFluktuation.Name = "cmbFluktuation"
-        Me.cmbFluktuation.Location = New System.Drawing.Point(8, 8)
-        Me.cmbFluktuation.Size = New System.Drawing.Size(150, 21)
-        '
-        'Label121
-        '
-        Me.Label121.Name = "Label121"
-        Me.Label121.Text = ""
-        Me.Label121.Location = New System.Drawing.Point(164, 8)
-        Me.Label121.Size = New System.Drawing.Size(150, 17)
-        Me.Label121.AutoSize = False
-        '
-        'txtRgFlukWahrscheinlichkeit
-        '
-        Me.txtRgFlukWahrscheinlichkeit.Name = "txtRgFlukWahrscheinlichkeit"
-        Me.txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(420, 8)
-        Me.txtRgFlukWahrscheinlichkeit.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRgFLukEndAlter
-        '
-        Me.txtRgFLukEndAlter.Name = "txtRgFLukEndAlter"
-        Me.txtRgFLukEndAlter.Location = New System.Drawing.Point(546, 8)
-        Me.txtRgFLukEndAlter.Size = New System.Drawing.Size(120, 20)
-        '
-        'Panel7
-        '
-        Me.Panel7.Name = "Panel7"
-        Me.Panel7.Location = New System.Drawing.Point(320, 8)
-        Me.Panel7.Size = New System.Drawing.Size(166, 49)
-        Me.Panel7.AutoScroll = True
-        Me.Panel7.Controls.Add(Me.cmbRgFluktESTG)
-        '
-        'chkRgmntelBeih
-        '
-        Me.chkRgmntelBeih.Name = "chkRgmntelBeih"
-        Me.chkRgmntelBeih.Text = "Rgmntel Beih"
-        Me.chkRgmntelBeih.Location = New System.Drawing.Point(492, 8)
-        Me.chkRgmntelBeih.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbMntelVersorgung
-        '
-        Me.cmbMntelVersorgung.Name = "cmbMntelVersorgung"
-        Me.cmbMntelVersorgung.Location = New System.Drawing.Point(698, 8)
-        Me.cmbMntelVersorgung.Size = New System.Drawing.Size(150, 21)
-        '
-        'pnlRgBilmog
-        '
-        Me.pnlRgBilmog.Name = "pnlRgBilmog"
-        Me.pnlRgBilmog.Location = New System.Drawing.Point(8, 8)
-        Me.pnlRgBilmog.Size = New System.Drawing.Size(886, 240)
-        Me.pnlRgBilmog.AutoScroll = True
-        Me.pnlRgBilmog.Controls.Add(Me.cmbFluktuation)
-        Me.pnlRgBilmog.Controls.Add(Me.Label121)
-        Me.pnlRgBilmog.Controls.Add(Me.Panel7)
-        Me.pnlRgBilmog.Controls.Add(Me.chkRgmntelBeih)
-        Me.pnlRgBilmog.Controls.Add(Me.cmbMntelVersorgung)
-        Me.pnlRgBilmog.Controls.Add(Me.chkRgGhEhAktive)
-        Me.pnlRgBilmog.Controls.Add(Me.chkGehaltstrendATZ)
-        Me.pnlRgBilmog.Controls.Add(Me.chkGehaltsTrendJubi)
-        Me.pnlRgBilmog.Controls.Add(Me.lblRGRentenTrend)
-        Me.pnlRgBilmog.Controls.Add(Me.txtRGBilmogGehaltstrend)
-        Me.pnlRgBilmog.Controls.Add(Me.optDominanzAnrechnung)
-        Me.pnlRgBilmog.Controls.Add(Me.optDominanzEintritt)
-        Me.pnlRgBilmog.Controls.Add(Me.cmbBewertungsVerfahren)
-        Me.pnlRgBilmog.Controls.Add(Me.txtRGZinsVers2)
-        Me.pnlRgBilmog.Controls.Add(Me.cmdZinsKurve)
-        Me.pnlRgBilmog.Controls.Add(Me.cmbRgBilmon)
-        Me.pnlRgBilmog.Controls.Add(Me.Label107)
-        Me.pnlRgBilmog.Controls.Add(Me.Label106)
-        Me.pnlRgBilmog.Controls.Add(Me.Label105)
-        Me.pnlRgBilmog.Controls.Add(Me.Label104)
-        Me.pnlRgBilmog.Controls.Add(Me.Label96)
-        Me.pnlRgBilmog.Controls.Add(Me.txtZinsJubi)
-        Me.pnlRgBilmog.Controls.Add(Me.lblZinsJubi)
-        Me.pnlRgBilmog.Controls.Add(Me.txtZinsVers)
-        Me.pnlRgBilmog.Controls.Add(Me.txtZinsBH)
-        Me.pnlRgBilmog.Controls.Add(Me.txtZinsATZ)
-        Me.pnlRgBilmog.Controls.Add(Me.Label34)
-        Me.pnlRgBilmog.Controls.Add(Me.Label33)
-        Me.pnlRgBilmog.Controls.Add(Me.fbeginn)
-        Me.pnlRgBilmog.Controls.Add(Me.cmbfbeg)
-        Me.pnlRgBilmog.Controls.Add(Me.lblFbeg)
-        Me.pnlRgBilmog.Controls.Add(Me.Berech_WaiEnd)
-        Me.pnlRgBilmog.Controls.Add(Me.Label16)
-        Me.pnlRgBilmog.Controls.Add(Me.lblRGZins7Jahre)
-        Me.pnlRgBilmog.Controls.Add(Me.chkEhemAktiveBereitsRatierlich)
-        '
-        'chkRgGhTechRentner
-        '
-        Me.chkRgGhTechRentner.Name = "chkRgGhTechRentner"
-        Me.chkRgGhTechRentner.Text = "Rg Gh Tech Rentner"
-        Me.chkRgGhTechRentner.Location = New System.Drawing.Point(672, 8)
-        Me.chkRgGhTechRentner.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkRgGHKapital
-        '
-        Me.chkRgGHKapital.Name = "chkRgGHKapital"
-        Me.chkRgGHKapital.Text = "Rg GHKapital"
-        Me.chkRgGHKapital.Location = New System.Drawing.Point(8, 34)
-        Me.chkRgGHKapital.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkTrendBeih
-        '
-        Me.chkTrendBeih.Name = "chkTrendBeih"
-        Me.chkTrendBeih.Text = "Trend Beih"
-        Me.chkTrendBeih.Location = New System.Drawing.Point(214, 34)
-        Me.chkTrendBeih.Size = New System.Drawing.Size(200, 20)
-        '
-        'txtRGBilmogRententrend
-        '
-        Me.txtRGBilmogRententrend.Name = "txtRGBilmogRententrend"
-        Me.txtRGBilmogRententrend.Location = New System.Drawing.Point(420, 34)
-        Me.txtRGBilmogRententrend.Size = New System.Drawing.Size(120, 20)
-        '
-        'chkRgGhEhAktive
-        '
-        Me.chkRgGhEhAktive.Name = "chkRgGhEhAktive"
-        Me.chkRgGhEhAktive.Text = "Rg Gh Eh Aktive"
-        Me.chkRgGhEhAktive.Location = New System.Drawing.Point(8, 63)
-        Me.chkRgGhEhAktive.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkGehaltstrendATZ
-        '
-        Me.chkGehaltstrendATZ.Name = "chkGehaltstrendATZ"
-        Me.chkGehaltstrendATZ.Text = "Gehaltstrend ATZ"
-        Me.chkGehaltstrendATZ.Location = New System.Drawing.Point(214, 63)
-        Me.chkGehaltstrendATZ.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkGehaltsTrendJubi
-        '
-        Me.chkGehaltsTrendJubi.Name = "chkGehaltsTrendJubi"
-        Me.chkGehaltsTrendJubi.Text = "Gehalts Trend Jubi"
-        Me.chkGehaltsTrendJubi.Location = New System.Drawing.Point(420, 63)
-        Me.chkGehaltsTrendJubi.Size = New System.Drawing.Size(200, 20)
-        '
-        'lblRGRentenTrend
-        '
-        Me.lblRGRentenTrend.Name = "lblRGRentenTrend"
-        Me.lblRGRentenTrend.Text = "RGRenten Trend"
-        Me.lblRGRentenTrend.Location = New System.Drawing.Point(626, 63)
-        Me.lblRGRentenTrend.Size = New System.Drawing.Size(150, 17)
-        Me.lblRGRentenTrend.AutoSize = False
-        '
-        'txtRGBilmogGehaltstrend
-        '
-        Me.txtRGBilmogGehaltstrend.Name = "txtRGBilmogGehaltstrend"
-        Me.txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(8, 89)
-        Me.txtRGBilmogGehaltstrend.Size = New System.Drawing.Size(120, 20)
-        '
-        'pnlRechenGrundLageBeamten
-        '
-        Me.pnlRechenGrundLageBeamten.Name = "pnlRechenGrundLageBeamten"
-        Me.pnlRechenGrundLageBeamten.Location = New System.Drawing.Point(8, 8)
-        Me.pnlRechenGrundLageBeamten.Size = New System.Drawing.Size(108, 30)
-        Me.pnlRechenGrundLageBeamten.AutoScroll = True
-        '
-        'chkRGAmtszeitBeachten
-        '
-        Me.chkRGAmtszeitBeachten.Name = "chkRGAmtszeitBeachten"
-        Me.chkRGAmtszeitBeachten.Text = "RGAmtszeit Beachten"
-        Me.chkRGAmtszeitBeachten.Location = New System.Drawing.Point(546, 34)
-        Me.chkRGAmtszeitBeachten.Size = New System.Drawing.Size(200, 20)
-        '
-        'optDominanzAnrechnung
-        '
-        Me.optDominanzAnrechnung.Name = "optDominanzAnrechnung"
-        Me.optDominanzAnrechnung.Text = "Dominanz Anrechnung"
-        Me.optDominanzAnrechnung.Location = New System.Drawing.Point(134, 89)
-        Me.optDominanzAnrechnung.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkRG45Dienstjahre
-        '
-        Me.chkRG45Dienstjahre.Name = "chkRG45Dienstjahre"
-        Me.chkRG45Dienstjahre.Text = "RG45 Dienstjahre"
-        Me.chkRG45Dienstjahre.Location = New System.Drawing.Point(8, 60)
-        Me.chkRG45Dienstjahre.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkRentenEinIR
-        '
-        Me.chkRentenEinIR.Name = "chkRentenEinIR"
-        Me.chkRentenEinIR.Text = "Renten Ein IR"
-        Me.chkRentenEinIR.Location = New System.Drawing.Point(214, 60)
-        Me.chkRentenEinIR.Size = New System.Drawing.Size(200, 20)
-        '
-        'optDominanzEintritt
-        '
-        Me.optDominanzEintritt.Name = "optDominanzEintritt"
-        Me.optDominanzEintritt.Text = "Dominanz Eintritt"
-        Me.optDominanzEintritt.Location = New System.Drawing.Point(340, 89)
-        Me.optDominanzEintritt.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbRGBundesLand
-        '
-        Me.cmbRGBundesLand.Name = "cmbRGBundesLand"
-        Me.cmbRGBundesLand.Location = New System.Drawing.Point(420, 60)
-        Me.cmbRGBundesLand.Size = New System.Drawing.Size(150, 21)
-        '
-        'berech_hblproz
-        '
-        Me.berech_hblproz.Name = "berech_hblproz"
-        Me.berech_hblproz.Location = New System.Drawing.Point(576, 60)
-        Me.berech_hblproz.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRgEndalterFWB
-        '
-        Me.txtRgEndalterFWB.Name = "txtRgEndalterFWB"
-        Me.txtRgEndalterFWB.Location = New System.Drawing.Point(702, 60)
-        Me.txtRgEndalterFWB.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbBesTabelle
-        '
-        Me.cmbBesTabelle.Name = "cmbBesTabelle"
-        Me.cmbBesTabelle.Location = New System.Drawing.Point(8, 87)
-        Me.cmbBesTabelle.Size = New System.Drawing.Size(150, 21)
-        '
-        'chkMindestversorgung
-        '
-        Me.chkMindestversorgung.Name = "chkMindestversorgung"
-        Me.chkMindestversorgung.Text = "Mindestversorgung"
-        Me.chkMindestversorgung.Location = New System.Drawing.Point(164, 87)
-        Me.chkMindestversorgung.Size = New System.Drawing.Size(200, 20)
-        '
-        'Berech_MaxAnrRente_EUR
-        '
-        Me.Berech_MaxAnrRente_EUR.Name = "Berech_MaxAnrRente_EUR"
-        Me.Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(370, 87)
-        Me.Berech_MaxAnrRente_EUR.Size = New System.Drawing.Size(120, 20)
-        '
-        'Berech_AnrSV
-        '
-        Me.Berech_AnrSV.Name = "Berech_AnrSV"
-        Me.Berech_AnrSV.Location = New System.Drawing.Point(496, 87)
-        Me.Berech_AnrSV.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbErmittlungGRV
-        '
-        Me.cmbErmittlungGRV.Name = "cmbErmittlungGRV"
-        Me.cmbErmittlungGRV.Location = New System.Drawing.Point(622, 87)
-        Me.cmbErmittlungGRV.Size = New System.Drawing.Size(150, 21)
-        '
-        'pnlRGBerVariante
-        '
-        Me.pnlRGBerVariante.Name = "pnlRGBerVariante"
-        Me.pnlRGBerVariante.Location = New System.Drawing.Point(8, 254)
-        Me.pnlRGBerVariante.Size = New System.Drawing.Size(108, 30)
-        Me.pnlRGBerVariante.AutoScroll = True
-        '
-        'cmbBewertungsVerfahren
-        '
-        Me.cmbBewertungsVerfahren.Name = "cmbBewertungsVerfahren"
-        Me.cmbBewertungsVerfahren.Location = New System.Drawing.Point(546, 89)
-        Me.cmbBewertungsVerfahren.Size = New System.Drawing.Size(150, 21)
-        '
-        'chkJubiRatierlich
-        '
-        Me.chkJubiRatierlich.Name = "chkJubiRatierlich"
-        Me.chkJubiRatierlich.Text = "Jubi Ratierlich"
-        Me.chkJubiRatierlich.Location = New System.Drawing.Point(8, 114)
-        Me.chkJubiRatierlich.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbRgATZBerech
-        '
-        Me.cmbRgATZBerech.Name = "cmbRgATZBerech"
-        Me.cmbRgATZBerech.Location = New System.Drawing.Point(214, 114)
-        Me.cmbRgATZBerech.Size = New System.Drawing.Size(150, 21)
-        '
-        'pnlRGAltersVerschiebung
-        '
-        Me.pnlRGAltersVerschiebung.Name = "pnlRGAltersVerschiebung"
-        Me.pnlRGAltersVerschiebung.Location = New System.Drawing.Point(248, 8)
-        Me.pnlRGAltersVerschiebung.Size = New System.Drawing.Size(604, 53)
-        Me.pnlRGAltersVerschiebung.AutoScroll = True
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblProjektSpez)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblProjektSpezDimension)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.cmdRGZinsVektor)
-        Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblZins2)
-        '
-        'txtRgAltersVerschiebung
-        '
-        Me.txtRgAltersVerschiebung.Name = "txtRgAltersVerschiebung"
-        Me.txtRgAltersVerschiebung.Location = New System.Drawing.Point(370, 114)
-        Me.txtRgAltersVerschiebung.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblRgRisiko
-        '
-        Me.lblRgRisiko.Name = "lblRgRisiko"
-        Me.lblRgRisiko.Text = "Rg Risiko"
-        Me.lblRgRisiko.Location = New System.Drawing.Point(496, 114)
-        Me.lblRgRisiko.Size = New System.Drawing.Size(150, 17)
-        Me.lblRgRisiko.AutoSize = False
-        '
-        'lblRgRisiko2
-        '
-        Me.lblRgRisiko2.Name = "lblRgRisiko2"
-        Me.lblRgRisiko2.Text = "Rg Risiko2"
-        Me.lblRgRisiko2.Location = New System.Drawing.Point(652, 114)
-        Me.lblRgRisiko2.Size = New System.Drawing.Size(150, 17)
-        Me.lblRgRisiko2.AutoSize = False
-        '
-        'cmbRgBeihilfetarif
-        '
-        Me.cmbRgBeihilfetarif.Name = "cmbRgBeihilfetarif"
-        Me.cmbRgBeihilfetarif.Location = New System.Drawing.Point(8, 141)
-        Me.cmbRgBeihilfetarif.Size = New System.Drawing.Size(150, 21)
-        '
-        'chkRgATZAbfindung
-        '
-        Me.chkRgATZAbfindung.Name = "chkRgATZAbfindung"
-        Me.chkRgATZAbfindung.Text = "Rg ATZAbfindung"
-        Me.chkRgATZAbfindung.Location = New System.Drawing.Point(164, 141)
-        Me.chkRgATZAbfindung.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbRGJubi
-        '
-        Me.cmbRGJubi.Name = "cmbRGJubi"
-        Me.cmbRGJubi.Location = New System.Drawing.Point(370, 141)
-        Me.cmbRGJubi.Size = New System.Drawing.Size(150, 21)
-        '
-        'lblJubiVariante
-        '
-        Me.lblJubiVariante.Name = "lblJubiVariante"
-        Me.lblJubiVariante.Text = "Jubi Variante"
-        Me.lblJubiVariante.Location = New System.Drawing.Point(526, 141)
-        Me.lblJubiVariante.Size = New System.Drawing.Size(150, 17)
-        Me.lblJubiVariante.AutoSize = False
-        '
-        'txtProjektSpez
-        '
-        Me.txtProjektSpez.Name = "txtProjektSpez"
-        Me.txtProjektSpez.Location = New System.Drawing.Point(682, 141)
-        Me.txtProjektSpez.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblProjektSpez
-        '
-        Me.lblProjektSpez.Name = "lblProjektSpez"
-        Me.lblProjektSpez.Text = "Projekt Spez"
-        Me.lblProjektSpez.Location = New System.Drawing.Point(8, 8)
-        Me.lblProjektSpez.Size = New System.Drawing.Size(150, 17)
-        Me.lblProjektSpez.AutoSize = False
-        '
-        'lblProjektSpezDimension
-        '
-        Me.lblProjektSpezDimension.Name = "lblProjektSpezDimension"
-        Me.lblProjektSpezDimension.Text = "Projekt Spez Dimension"
-        Me.lblProjektSpezDimension.Location = New System.Drawing.Point(164, 8)
-        Me.lblProjektSpezDimension.Size = New System.Drawing.Size(150, 17)
-        Me.lblProjektSpezDimension.AutoSize = False
-        '
-        'pnlRechenGrundLageAllg
-        '
-        Me.pnlRechenGrundLageAllg.Name = "pnlRechenGrundLageAllg"
-        Me.pnlRechenGrundLageAllg.Location = New System.Drawing.Point(122, 8)
-        Me.pnlRechenGrundLageAllg.Size = New System.Drawing.Size(108, 30)
-        Me.pnlRechenGrundLageAllg.AutoScroll = True
-        '
-        'chkRGVerteilung
-        '
-        Me.chkRGVerteilung.Name = "chkRGVerteilung"
-        Me.chkRGVerteilung.Text = "RGVerteilung"
-        Me.chkRGVerteilung.Location = New System.Drawing.Point(8, 168)
-        Me.chkRGVerteilung.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmdRGZinsVektor
-        '
-        Me.cmdRGZinsVektor.Name = "cmdRGZinsVektor"
-        Me.cmdRGZinsVektor.Text = "RGZins Vektor"
-        Me.cmdRGZinsVektor.Location = New System.Drawing.Point(320, 8)
-        Me.cmdRGZinsVektor.Size = New System.Drawing.Size(120, 25)
-        '
-        'lblZins2
-        '
-        Me.lblZins2.Name = "lblZins2"
-        Me.lblZins2.Text = "Zins2"
-        Me.lblZins2.Location = New System.Drawing.Point(446, 8)
-        Me.lblZins2.Size = New System.Drawing.Size(150, 17)
-        Me.lblZins2.AutoSize = False
-        '
-        'txtRGZinsVers2
-        '
-        Me.txtRGZinsVers2.Name = "txtRGZinsVers2"
-        Me.txtRGZinsVers2.Location = New System.Drawing.Point(702, 89)
-        Me.txtRGZinsVers2.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmdZinsKurve
-        '
-        Me.cmdZinsKurve.Name = "cmdZinsKurve"
-        Me.cmdZinsKurve.Text = "Zins Kurve"
-        Me.cmdZinsKurve.Location = New System.Drawing.Point(8, 116)
-        Me.cmdZinsKurve.Size = New System.Drawing.Size(120, 25)
-        '
-        'Berech_RentEnd
-        '
-        Me.Berech_RentEnd.Name = "Berech_RentEnd"
-        Me.Berech_RentEnd.Location = New System.Drawing.Point(214, 168)
-        Me.Berech_RentEnd.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbRgBilmon
-        '
-        Me.cmbRgBilmon.Name = "cmbRgBilmon"
-        Me.cmbRgBilmon.Location = New System.Drawing.Point(134, 116)
-        Me.cmbRgBilmon.Size = New System.Drawing.Size(150, 21)
-        '
-        'Label107
-        '
-        Me.Label107.Name = "Label107"
-        Me.Label107.Text = ""
-        Me.Label107.Location = New System.Drawing.Point(290, 116)
-        Me.Label107.Size = New System.Drawing.Size(150, 17)
-        Me.Label107.AutoSize = False
-        '
-        'Label106
-        '
-        Me.Label106.Name = "Label106"
-        Me.Label106.Text = ""
-        Me.Label106.Location = New System.Drawing.Point(446, 116)
-        Me.Label106.Size = New System.Drawing.Size(150, 17)
-        Me.Label106.AutoSize = False
-        '
-        'Label105
-        '
-        Me.Label105.Name = "Label105"
-        Me.Label105.Text = ""
-        Me.Label105.Location = New System.Drawing.Point(602, 116)
-        Me.Label105.Size = New System.Drawing.Size(150, 17)
-        Me.Label105.AutoSize = False
-        '
-        'Label104
-        '
-        Me.Label104.Name = "Label104"
-        Me.Label104.Text = ""
-        Me.Label104.Location = New System.Drawing.Point(8, 147)
-        Me.Label104.Size = New System.Drawing.Size(150, 17)
-        Me.Label104.AutoSize = False
-        '
-        'Label96
-        '
-        Me.Label96.Name = "Label96"
-        Me.Label96.Text = ""
-        Me.Label96.Location = New System.Drawing.Point(164, 147)
-        Me.Label96.Size = New System.Drawing.Size(150, 17)
-        Me.Label96.AutoSize = False
-        '
-        'txtZinsJubi
-        '
-        Me.txtZinsJubi.Name = "txtZinsJubi"
-        Me.txtZinsJubi.Location = New System.Drawing.Point(320, 147)
-        Me.txtZinsJubi.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblZinsJubi
-        '
-        Me.lblZinsJubi.Name = "lblZinsJubi"
-        Me.lblZinsJubi.Text = "Zins Jubi"
-        Me.lblZinsJubi.Location = New System.Drawing.Point(446, 147)
-        Me.lblZinsJubi.Size = New System.Drawing.Size(150, 17)
-        Me.lblZinsJubi.AutoSize = False
-        '
-        'txtZinsVers
-        '
-        Me.txtZinsVers.Name = "txtZinsVers"
-        Me.txtZinsVers.Location = New System.Drawing.Point(602, 147)
-        Me.txtZinsVers.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtZinsBH
-        '
-        Me.txtZinsBH.Name = "txtZinsBH"
-        Me.txtZinsBH.Location = New System.Drawing.Point(728, 147)
-        Me.txtZinsBH.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtZinsATZ
-        '
-        Me.txtZinsATZ.Name = "txtZinsATZ"
-        Me.txtZinsATZ.Location = New System.Drawing.Point(8, 173)
-        Me.txtZinsATZ.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label34
-        '
-        Me.Label34.Name = "Label34"
-        Me.Label34.Text = ""
-        Me.Label34.Location = New System.Drawing.Point(134, 173)
-        Me.Label34.Size = New System.Drawing.Size(150, 17)
-        Me.Label34.AutoSize = False
-        '
-        'Label33
-        '
-        Me.Label33.Name = "Label33"
-        Me.Label33.Text = ""
-        Me.Label33.Location = New System.Drawing.Point(290, 173)
-        Me.Label33.Size = New System.Drawing.Size(150, 17)
-        Me.Label33.AutoSize = False
-        '
-        'berech_anzren
-        '
-        Me.berech_anzren.Name = "berech_anzren"
-        Me.berech_anzren.Location = New System.Drawing.Point(340, 168)
-        Me.berech_anzren.Size = New System.Drawing.Size(120, 20)
-        '
-        'fbeginn
-        '
-        Me.fbeginn.Name = "fbeginn"
-        Me.fbeginn.Location = New System.Drawing.Point(446, 173)
-        Me.fbeginn.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbdynart
-        '
-        Me.cmbdynart.Name = "cmbdynart"
-        Me.cmbdynart.Location = New System.Drawing.Point(466, 168)
-        Me.cmbdynart.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbanspgew
-        '
-        Me.cmbanspgew.Name = "cmbanspgew"
-        Me.cmbanspgew.Location = New System.Drawing.Point(622, 168)
-        Me.cmbanspgew.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbfbeg
-        '
-        Me.cmbfbeg.Name = "cmbfbeg"
-        Me.cmbfbeg.Location = New System.Drawing.Point(572, 173)
-        Me.cmbfbeg.Size = New System.Drawing.Size(150, 21)
-        '
-        'lblFbeg
-        '
-        Me.lblFbeg.Name = "lblFbeg"
-        Me.lblFbeg.Text = "Fbeg"
-        Me.lblFbeg.Location = New System.Drawing.Point(728, 173)
-        Me.lblFbeg.Size = New System.Drawing.Size(150, 17)
-        Me.lblFbeg.AutoSize = False
-        '
-        'Berech_AktEnd
-        '
-        Me.Berech_AktEnd.Name = "Berech_AktEnd"
-        Me.Berech_AktEnd.Location = New System.Drawing.Point(778, 168)
-        Me.Berech_AktEnd.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label17
-        '
-        Me.Label17.Name = "Label17"
-        Me.Label17.Text = ""
-        Me.Label17.Location = New System.Drawing.Point(8, 195)
-        Me.Label17.Size = New System.Drawing.Size(150, 17)
-        Me.Label17.AutoSize = False
-        '
-        'tabPageLizenz
-        '
-        Me.tabPageLizenz.Name = "tabPageLizenz"
-        Me.tabPageLizenz.Text = "Page Lizenz"
-        Me.tabPageLizenz.AutoScroll = True
-        Me.tabPageLizenz.Controls.Add(Me.txtLicence)
-        Me.tabPageLizenz.Controls.Add(Me.pnlRGAltersVerschiebung)
-        Me.tabPageLizenz.Controls.Add(Me.pnlLicence)
-        Me.tabPageLizenz.Controls.Add(Me.txtBenutzerFirma)
-        Me.tabPageLizenz.Controls.Add(Me.txtBenutzerName)
-        Me.tabPageLizenz.Controls.Add(Me.btnLicenceCancel)
-        Me.tabPageLizenz.Controls.Add(Me.btnLicenceOk)
-        Me.tabPageLizenz.Controls.Add(Me.lblLicenceDescription)
-        '
-        'tabMandant
-        '
-        Me.tabMandant.Name = "tabMandant"
-        Me.tabMandant.Text = "Mandant"
-        Me.tabMandant.AutoScroll = True
-        Me.tabMandant.Controls.Add(Me.pnlMandantEdit)
-        Me.tabMandant.Controls.Add(Me.txtNeuesKennwortBest)
-        Me.tabMandant.Controls.Add(Me.txtKennwortBisher)
-        Me.tabMandant.Controls.Add(Me.txtNeuesKennwort)
-        Me.tabMandant.Controls.Add(Me.txtRTmodsx)
-        Me.tabMandant.Controls.Add(Me.txtRTmodqxi)
-        Me.tabMandant.Controls.Add(Me.txtRTmodix)
-        Me.tabMandant.Controls.Add(Me.txtRTmodqxaa)
-        Me.tabMandant.Controls.Add(Me.lblDauer)
-        Me.tabMandant.Controls.Add(Me.btnInfoFortsetzen)
-        Me.tabMandant.Controls.Add(Me.pnlMandantInfo)
-        Me.tabMandant.Controls.Add(Me.Panel5)
-        Me.tabMandant.Controls.Add(Me.cmdMandantInfoAlleAnz)
-        Me.tabMandant.Controls.Add(Me.Label76)
-        '
-        'pnlMandantEdit
-        '
-        Me.pnlMandantEdit.Name = "pnlMandantEdit"
-        Me.pnlMandantEdit.Location = New System.Drawing.Point(8, 8)
-        Me.pnlMandantEdit.Size = New System.Drawing.Size(886, 241)
-        Me.pnlMandantEdit.AutoScroll = True
-        Me.pnlMandantEdit.Controls.Add(Me.cmbMandantBewertungsverfahren)
-        Me.pnlMandantEdit.Controls.Add(Me.cmbMandantFinBeg)
-        Me.pnlMandantEdit.Controls.Add(Me.cmbMandantZins)
-        Me.pnlMandantEdit.Controls.Add(Me.txtMandantRenteAb)
-        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_OrgEinh)
-        Me.pnlMandantEdit.Controls.Add(Me.lblMandantBearbeitenHeader)
-        Me.pnlMandantEdit.Controls.Add(Me.txtMandantHinweis)
-        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Strasse)
-        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Ort)
-        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Plz)
-        Me.pnlMandantEdit.Controls.Add(Me.lblMandantHinweis)
-        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Mitglied)
-        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Name)
-        Me.pnlMandantEdit.Controls.Add(Me.grdErgebnis)
-        '
-        'txt_mp_Mitglied
-        '
-        Me.txt_mp_Mitglied.Name = "txt_mp_Mitglied"
-        Me.txt_mp_Mitglied.Location = New System.Drawing.Point(668, 35)
-        Me.txt_mp_Mitglied.Size = New System.Drawing.Size(120, 20)
-        '
-        'txt_mp_Name
-        '
-        Me.txt_mp_Name.Name = "txt_mp_Name"
-        Me.txt_mp_Name.Location = New System.Drawing.Point(8, 61)
-        Me.txt_mp_Name.Size = New System.Drawing.Size(120, 20)
-        '
-        'tabOptionen
-        '
-        Me.tabOptionen.Name = "tabOptionen"
-        Me.tabOptionen.Text = "Optionen"
-        Me.tabOptionen.AutoScroll = True
-        Me.tabOptionen.Controls.Add(Me.pnlAnsichtErgebnis)
-        Me.tabOptionen.Controls.Add(Me.pnlOptionenGutachten)
-        Me.tabOptionen.Controls.Add(Me.pnlOptionenEMailAdresse)
-        Me.tabOptionen.Controls.Add(Me.pnlOptionenBeschrZusatzinfo)
-        Me.tabOptionen.Controls.Add(Me.pnlOptionenDrucken)
-        Me.tabOptionen.Controls.Add(Me.pnlOptionenFarben)
-        Me.tabOptionen.Controls.Add(Me.pnlOptionenAnsicht)
-        Me.tabOptionen.Controls.Add(Me.pnlOptionen)
-        '
-        'pnlAnsichtErgebnis
-        '
-        Me.pnlAnsichtErgebnis.Name = "pnlAnsichtErgebnis"
-        Me.pnlAnsichtErgebnis.Location = New System.Drawing.Point(8, 44)
-        Me.pnlAnsichtErgebnis.Size = New System.Drawing.Size(108, 30)
-        Me.pnlAnsichtErgebnis.AutoScroll = True
-        '
-        'pnlOptionenGutachten
-        '
-        Me.pnlOptionenGutachten.Name = "pnlOptionenGutachten"
-        Me.pnlOptionenGutachten.Location = New System.Drawing.Point(8, 8)
-        Me.pnlOptionenGutachten.Size = New System.Drawing.Size(108, 30)
-        Me.pnlOptionenGutachten.AutoScroll = True
-        '
-        'pnlOptionenEMailAdresse
-        '
-        Me.pnlOptionenEMailAdresse.Name = "pnlOptionenEMailAdresse"
-        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(122, 8)
-        Me.pnlOptionenEMailAdresse.Size = New System.Drawing.Size(108, 30)
-        Me.pnlOptionenEMailAdresse.AutoScroll = True
-        '
-        'pnlOptionenBeschrZusatzinfo
-        '
-        Me.pnlOptionenBeschrZusatzinfo.Name = "pnlOptionenBeschrZusatzinfo"
-        Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(236, 8)
-        Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(108, 30)
-        Me.pnlOptionenBeschrZusatzinfo.AutoScroll = True
-        '
-        'pnlOptionenDrucken
-        '
-        Me.pnlOptionenDrucken.Name = "pnlOptionenDrucken"
-        Me.pnlOptionenDrucken.Location = New System.Drawing.Point(350, 8)
-        Me.pnlOptionenDrucken.Size = New System.Drawing.Size(108, 30)
-        Me.pnlOptionenDrucken.AutoScroll = True
-        '
-        'pnlOptionenFarben
-        '
-        Me.pnlOptionenFarben.Name = "pnlOptionenFarben"
-        Me.pnlOptionenFarben.Location = New System.Drawing.Point(464, 8)
-        Me.pnlOptionenFarben.Size = New System.Drawing.Size(108, 30)
-        Me.pnlOptionenFarben.AutoScroll = True
-        '
-        'pnlOptionenAnsicht
-        '
-        Me.pnlOptionenAnsicht.Name = "pnlOptionenAnsicht"
-        Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(578, 8)
-        Me.pnlOptionenAnsicht.Size = New System.Drawing.Size(108, 30)
-        Me.pnlOptionenAnsicht.AutoScroll = True
-        '
-        'tabRechenGrundLage
-        '
-        Me.tabRechenGrundLage.Name = "tabRechenGrundLage"
-        Me.tabRechenGrundLage.Text = "Rechen Grund Lage"
-        Me.tabRechenGrundLage.AutoScroll = True
-        Me.tabRechenGrundLage.Controls.Add(Me.pnlRechenGrundLageBeamten)
-        Me.tabRechenGrundLage.Controls.Add(Me.pnlRechenGrundLageAllg)
-        Me.tabRechenGrundLage.Controls.Add(Me.pnlRG)
-        '
-        'pnlRG
-        '
-        Me.pnlRG.Name = "pnlRG"
-        Me.pnlRG.Location = New System.Drawing.Point(236, 8)
-        Me.pnlRG.Size = New System.Drawing.Size(108, 30)
-        Me.pnlRG.AutoScroll = True
-        '
-        'pnlEinstellungenEakte
-        '
-        Me.pnlEinstellungenEakte.Name = "pnlEinstellungenEakte"
-        Me.pnlEinstellungenEakte.Location = New System.Drawing.Point(8, 8)
-        Me.pnlEinstellungenEakte.Size = New System.Drawing.Size(278, 81)
-        Me.pnlEinstellungenEakte.AutoScroll = True
-        Me.pnlEinstellungenEakte.Controls.Add(Me.cmdReportsSpeichern)
-        Me.pnlEinstellungenEakte.Controls.Add(Me.pnlRgBhT)
-        '
-        'txtPersonNummer
-        '
-        Me.txtPersonNummer.Name = "txtPersonNummer"
-        Me.txtPersonNummer.Location = New System.Drawing.Point(416, 8)
-        Me.txtPersonNummer.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtPersonName
-        '
-        Me.txtPersonName.Name = "txtPersonName"
-        Me.txtPersonName.Location = New System.Drawing.Point(542, 8)
-        Me.txtPersonName.Size = New System.Drawing.Size(120, 20)
-        '
-        'grdErgebnis
-        '
-        Me.grdErgebnis.Name = "grdErgebnis"
-        Me.grdErgebnis.AllowUserToAddRows = False
-        Me.grdErgebnis.Location = New System.Drawing.Point(134, 61)
-        Me.grdErgebnis.Size = New System.Drawing.Size(560, 160)
-        Me.grdErgebnis.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Version, Me.Alter})
-        '
-        'grdKuerzungsFaktor
-        '
-        Me.grdKuerzungsFaktor.Name = "grdKuerzungsFaktor"
-        Me.grdKuerzungsFaktor.Location = New System.Drawing.Point(8, 8)
-        Me.grdKuerzungsFaktor.Size = New System.Drawing.Size(560, 160)
-        Me.grdKuerzungsFaktor.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Jahr})
-        '
-        'txtNeuesKennwortBest
-        '
-        Me.txtNeuesKennwortBest.Name = "txtNeuesKennwortBest"
-        Me.txtNeuesKennwortBest.Location = New System.Drawing.Point(180, 255)
-        Me.txtNeuesKennwortBest.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtKennwortBisher
-        '
-        Me.txtKennwortBisher.Name = "txtKennwortBisher"
-        Me.txtKennwortBisher.Location = New System.Drawing.Point(306, 255)
-        Me.txtKennwortBisher.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtNeuesKennwort
-        '
-        Me.txtNeuesKennwort.Name = "txtNeuesKennwort"
-        Me.txtNeuesKennwort.Location = New System.Drawing.Point(432, 255)
-        Me.txtNeuesKennwort.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRTmodsx
-        '
-        Me.txtRTmodsx.Name = "txtRTmodsx"
-        Me.txtRTmodsx.Location = New System.Drawing.Point(558, 255)
-        Me.txtRTmodsx.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRTmodqxi
-        '
-        Me.txtRTmodqxi.Name = "txtRTmodqxi"
-        Me.txtRTmodqxi.Location = New System.Drawing.Point(684, 255)
-        Me.txtRTmodqxi.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRTmodix
-        '
-        Me.txtRTmodix.Name = "txtRTmodix"
-        Me.txtRTmodix.Location = New System.Drawing.Point(8, 306)
-        Me.txtRTmodix.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRTmodqxaa
-        '
-        Me.txtRTmodqxaa.Name = "txtRTmodqxaa"
-        Me.txtRTmodqxaa.Location = New System.Drawing.Point(134, 306)
-        Me.txtRTmodqxaa.Size = New System.Drawing.Size(120, 20)
-        '
-        'grpDienstverhältnis
-        '
-        Me.grpDienstverhältnis.Name = "grpDienstverhältnis"
-        Me.grpDienstverhältnis.Text = "Dienstverhältnis"
-        Me.grpDienstverhältnis.Location = New System.Drawing.Point(370, 993)
-        Me.grpDienstverhältnis.Size = New System.Drawing.Size(166, 45)
-        Me.grpDienstverhältnis.Controls.Add(Me.lblRenteAb)
-        '
-        'txtJubiStart
-        '
-        Me.txtJubiStart.Name = "txtJubiStart"
-        Me.txtJubiStart.Location = New System.Drawing.Point(370, 65)
-        Me.txtJubiStart.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblJubiAb
-        '
-        Me.lblJubiAb.Name = "lblJubiAb"
-        Me.lblJubiAb.Text = "Jubi Ab"
-        Me.lblJubiAb.Location = New System.Drawing.Point(496, 65)
-        Me.lblJubiAb.Size = New System.Drawing.Size(150, 17)
-        Me.lblJubiAb.AutoSize = False
-        '
-        'txtDatumAbgang
-        '
-        Me.txtDatumAbgang.Name = "txtDatumAbgang"
-        Me.txtDatumAbgang.Location = New System.Drawing.Point(134, 62)
-        Me.txtDatumAbgang.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtEndeAmtszeit
-        '
-        Me.txtEndeAmtszeit.Name = "txtEndeAmtszeit"
-        Me.txtEndeAmtszeit.Location = New System.Drawing.Point(260, 62)
-        Me.txtEndeAmtszeit.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblEndeAmtszeit
-        '
-        Me.lblEndeAmtszeit.Name = "lblEndeAmtszeit"
-        Me.lblEndeAmtszeit.Text = "Ende Amtszeit"
-        Me.lblEndeAmtszeit.Location = New System.Drawing.Point(386, 62)
-        Me.lblEndeAmtszeit.Size = New System.Drawing.Size(150, 17)
-        Me.lblEndeAmtszeit.AutoSize = False
-        '
-        'lblDatumAbgang
-        '
-        Me.lblDatumAbgang.Name = "lblDatumAbgang"
-        Me.lblDatumAbgang.Text = "Datum Abgang"
-        Me.lblDatumAbgang.Location = New System.Drawing.Point(542, 62)
-        Me.lblDatumAbgang.Size = New System.Drawing.Size(150, 17)
-        Me.lblDatumAbgang.AutoSize = False
-        '
-        'txtDatumAnrBeg
-        '
-        Me.txtDatumAnrBeg.Name = "txtDatumAnrBeg"
-        Me.txtDatumAnrBeg.Location = New System.Drawing.Point(698, 62)
-        Me.txtDatumAnrBeg.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblDatumAnrBeg
-        '
-        Me.lblDatumAnrBeg.Name = "lblDatumAnrBeg"
-        Me.lblDatumAnrBeg.Text = "Datum Anr Beg"
-        Me.lblDatumAnrBeg.Location = New System.Drawing.Point(8, 88)
-        Me.lblDatumAnrBeg.Size = New System.Drawing.Size(150, 17)
-        Me.lblDatumAnrBeg.AutoSize = False
-        '
-        'lblDatumZusage
-        '
-        Me.lblDatumZusage.Name = "lblDatumZusage"
-        Me.lblDatumZusage.Text = "Datum Zusage"
-        Me.lblDatumZusage.Location = New System.Drawing.Point(8, 8)
-        Me.lblDatumZusage.Size = New System.Drawing.Size(150, 17)
-        Me.lblDatumZusage.AutoSize = False
-        '
-        'txtDatumZusage
-        '
-        Me.txtDatumZusage.Name = "txtDatumZusage"
-        Me.txtDatumZusage.Location = New System.Drawing.Point(164, 88)
-        Me.txtDatumZusage.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtDatumErstZugang
-        '
-        Me.txtDatumErstZugang.Name = "txtDatumErstZugang"
-        Me.txtDatumErstZugang.Location = New System.Drawing.Point(8, 8)
-        Me.txtDatumErstZugang.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblDatumErstZugang
-        '
-        Me.lblDatumErstZugang.Name = "lblDatumErstZugang"
-        Me.lblDatumErstZugang.Text = "Datum Erst Zugang"
-        Me.lblDatumErstZugang.Location = New System.Drawing.Point(164, 8)
-        Me.lblDatumErstZugang.Size = New System.Drawing.Size(150, 17)
-        Me.lblDatumErstZugang.AutoSize = False
-        '
-        'grpVersorgungsart
-        '
-        Me.grpVersorgungsart.Name = "grpVersorgungsart"
-        Me.grpVersorgungsart.Text = "Versorgungsart"
-        Me.grpVersorgungsart.Location = New System.Drawing.Point(8, 290)
-        Me.grpVersorgungsart.Size = New System.Drawing.Size(826, 75)
-        Me.grpVersorgungsart.Controls.Add(Me.lblDatumZusage)
-        Me.grpVersorgungsart.Controls.Add(Me.lblDatumErstZugang)
-        Me.grpVersorgungsart.Controls.Add(Me.txtBemerkungen)
-        Me.grpVersorgungsart.Controls.Add(Me.txtMandantZinsATZ)
-        Me.grpVersorgungsart.Controls.Add(Me.txtMandantZinsBH)
-        Me.grpVersorgungsart.Controls.Add(Me.txtMandantZinsVers)
-        Me.grpVersorgungsart.Controls.Add(Me.txtMandantHRWert)
-        Me.grpVersorgungsart.Controls.Add(Me.txtMandantAnzRen)
-        Me.grpVersorgungsart.Controls.Add(Me.txtMandantAnrechGesRenteProz)
-        Me.grpVersorgungsart.Controls.Add(Me.cmb_mp_BundesLand)
-        Me.grpVersorgungsart.Controls.Add(Me.txtMandantWaisenEA)
-        '
-        'chkisAltersgeld
-        '
-        Me.chkisAltersgeld.Name = "chkisAltersgeld"
-        Me.chkisAltersgeld.Text = "is Altersgeld"
-        Me.chkisAltersgeld.Location = New System.Drawing.Point(542, 993)
-        Me.chkisAltersgeld.Size = New System.Drawing.Size(200, 20)
-        '
-        'pnlBAZ
-        '
-        Me.pnlBAZ.Name = "pnlBAZ"
-        Me.pnlBAZ.Location = New System.Drawing.Point(8, 8)
-        Me.pnlBAZ.Size = New System.Drawing.Size(322, 49)
-        Me.pnlBAZ.AutoScroll = True
-        Me.pnlBAZ.Controls.Add(Me.cmbPersonenGruppe)
-        Me.pnlBAZ.Controls.Add(Me.cmbVersorgungsart)
-        '
-        'txtBAZWahl
-        '
-        Me.txtBAZWahl.Name = "txtBAZWahl"
-        Me.txtBAZWahl.Location = New System.Drawing.Point(748, 993)
-        Me.txtBAZWahl.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblBAZWahl
-        '
-        Me.lblBAZWahl.Name = "lblBAZWahl"
-        Me.lblBAZWahl.Text = "BAZWahl"
-        Me.lblBAZWahl.Location = New System.Drawing.Point(8, 1044)
-        Me.lblBAZWahl.Size = New System.Drawing.Size(150, 17)
-        Me.lblBAZWahl.AutoSize = False
-        '
-        'chkIsBeamterAufZeit
-        '
-        Me.chkIsBeamterAufZeit.Name = "chkIsBeamterAufZeit"
-        Me.chkIsBeamterAufZeit.Text = "Is Beamter Auf Zeit"
-        Me.chkIsBeamterAufZeit.Location = New System.Drawing.Point(164, 1044)
-        Me.chkIsBeamterAufZeit.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkAbgangAusBv
-        '
-        Me.chkAbgangAusBv.Name = "chkAbgangAusBv"
-        Me.chkAbgangAusBv.Text = "Abgang Aus Bv"
-        Me.chkAbgangAusBv.Location = New System.Drawing.Point(370, 1044)
-        Me.chkAbgangAusBv.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbPersonenGruppe
-        '
-        Me.cmbPersonenGruppe.Name = "cmbPersonenGruppe"
-        Me.cmbPersonenGruppe.Location = New System.Drawing.Point(8, 8)
-        Me.cmbPersonenGruppe.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbVersorgungsart
-        '
-        Me.cmbVersorgungsart.Name = "cmbVersorgungsart"
-        Me.cmbVersorgungsart.Location = New System.Drawing.Point(164, 8)
-        Me.cmbVersorgungsart.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmdReportsVersioning
-        '
-        Me.cmdReportsVersioning.Name = "cmdReportsVersioning"
-        Me.cmdReportsVersioning.Text = "Reports Versioning"
-        Me.cmdReportsVersioning.Location = New System.Drawing.Point(8, 8)
-        Me.cmdReportsVersioning.Size = New System.Drawing.Size(120, 25)
-        '
-        'cmdSupport
-        '
-        Me.cmdSupport.Name = "cmdSupport"
-        Me.cmdSupport.Text = "Support"
-        Me.cmdSupport.Location = New System.Drawing.Point(134, 8)
-        Me.cmdSupport.Size = New System.Drawing.Size(120, 25)
-        '
-        'TabBenutzerVerwaltung
-        '
-        Me.TabBenutzerVerwaltung.Name = "TabBenutzerVerwaltung"
-        Me.TabBenutzerVerwaltung.Text = "Tab Benutzer Verwaltung"
-        Me.TabBenutzerVerwaltung.AutoScroll = True
-        Me.TabBenutzerVerwaltung.Controls.Add(Me.pnlBAZ)
-        Me.TabBenutzerVerwaltung.Controls.Add(Me.pnlBVSqlServer)
-        Me.TabBenutzerVerwaltung.Controls.Add(Me.cmdBVSqlServerAddUser)
-        Me.TabBenutzerVerwaltung.Controls.Add(Me.grdBVSqlServer)
-        '
-        'pnlBVSqlServer
-        '
-        Me.pnlBVSqlServer.Name = "pnlBVSqlServer"
-        Me.pnlBVSqlServer.Location = New System.Drawing.Point(336, 8)
-        Me.pnlBVSqlServer.Size = New System.Drawing.Size(108, 30)
-        Me.pnlBVSqlServer.AutoScroll = True
-        '
-        'cmdBVSqlServerAddUser
-        '
-        Me.cmdBVSqlServerAddUser.Name = "cmdBVSqlServerAddUser"
-        Me.cmdBVSqlServerAddUser.Text = "BVSql Server Add User"
-        Me.cmdBVSqlServerAddUser.Location = New System.Drawing.Point(450, 8)
-        Me.cmdBVSqlServerAddUser.Size = New System.Drawing.Size(120, 25)
-        '
-        'grdBVSqlServer
-        '
-        Me.grdBVSqlServer.Name = "grdBVSqlServer"
-        Me.grdBVSqlServer.Location = New System.Drawing.Point(8, 63)
-        Me.grdBVSqlServer.Size = New System.Drawing.Size(560, 160)
-        Me.grdBVSqlServer.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn6, Me.DataGridViewTextBoxColumn7, Me.dbCreator, Me.sysAdmin, Me.db_reader, Me.db_writer, Me.db_owner})
-        '
-        'DataGridViewTextBoxColumn6
-        '
-        Me.DataGridViewTextBoxColumn6.Name = "DataGridViewTextBoxColumn6"
-        Me.DataGridViewTextBoxColumn6.HeaderText = "Data Grid View Text Box Column6"
-        '
-        'DataGridViewTextBoxColumn7
-        '
-        Me.DataGridViewTextBoxColumn7.Name = "DataGridViewTextBoxColumn7"
-        Me.DataGridViewTextBoxColumn7.HeaderText = "Data Grid View Text Box Column7"
-        '
-        'dbCreator
-        '
-        Me.dbCreator.Name = "dbCreator"
-        Me.dbCreator.HeaderText = "db Creator"
-        '
-        'sysAdmin
-        '
-        Me.sysAdmin.Name = "sysAdmin"
-        Me.sysAdmin.HeaderText = "sys Admin"
-        '
-        'db_reader
-        '
-        Me.db_reader.Name = "db_reader"
-        Me.db_reader.HeaderText = "db reader"
-        '
-        'db_writer
-        '
-        Me.db_writer.Name = "db_writer"
-        Me.db_writer.HeaderText = "db writer"
-        '
-        'db_owner
-        '
-        Me.db_owner.Name = "db_owner"
-        Me.db_owner.HeaderText = "db owner"
-        '
-        'cmdBVSqlServerCancel
-        '
-        Me.cmdBVSqlServerCancel.Name = "cmdBVSqlServerCancel"
-        Me.cmdBVSqlServerCancel.Text = "BVSql Server Cancel"
-        Me.cmdBVSqlServerCancel.Location = New System.Drawing.Point(8, 371)
-        Me.cmdBVSqlServerCancel.Size = New System.Drawing.Size(120, 25)
-        '
-        'cmdBVSqlServerOK
-        '
-        Me.cmdBVSqlServerOK.Name = "cmdBVSqlServerOK"
-        Me.cmdBVSqlServerOK.Text = "BVSql Server OK"
-        Me.cmdBVSqlServerOK.Location = New System.Drawing.Point(134, 371)
-        Me.cmdBVSqlServerOK.Size = New System.Drawing.Size(120, 25)
-        '
-        'pnlBVAccess
-        '
-        Me.pnlBVAccess.Name = "pnlBVAccess"
-        Me.pnlBVAccess.Location = New System.Drawing.Point(260, 371)
-        Me.pnlBVAccess.Size = New System.Drawing.Size(108, 30)
-        Me.pnlBVAccess.AutoScroll = True
-        '
-        'btnBVAccessCancel
-        '
-        Me.btnBVAccessCancel.Name = "btnBVAccessCancel"
-        Me.btnBVAccessCancel.Text = "BVAccess Cancel"
-        Me.btnBVAccessCancel.Location = New System.Drawing.Point(8, 8)
-        Me.btnBVAccessCancel.Size = New System.Drawing.Size(120, 25)
-        '
-        'btnBVAccessOK
-        '
-        Me.btnBVAccessOK.Name = "btnBVAccessOK"
-        Me.btnBVAccessOK.Text = "BVAccess OK"
-        Me.btnBVAccessOK.Location = New System.Drawing.Point(134, 8)
-        Me.btnBVAccessOK.Size = New System.Drawing.Size(120, 25)
-        '
-        'grdBVAccess
-        '
-        Me.grdBVAccess.Name = "grdBVAccess"
-        Me.grdBVAccess.Location = New System.Drawing.Point(260, 8)
-        Me.grdBVAccess.Size = New System.Drawing.Size(560, 160)
-        Me.grdBVAccess.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Benutzername, Me.Kennwort, Me.Verwalten})
-        '
-        'ID
-        '
-        Me.ID.Name = "ID"
-        Me.ID.HeaderText = "ID"
-        '
-        'Benutzername
-        '
-        Me.Benutzername.Name = "Benutzername"
-        Me.Benutzername.HeaderText = "Benutzername"
-        '
-        'Kennwort
-        '
-        Me.Kennwort.Name = "Kennwort"
-        Me.Kennwort.HeaderText = "Kennwort"
-        '
-        'Verwalten
-        '
-        Me.Verwalten.Name = "Verwalten"
-        Me.Verwalten.HeaderText = "Verwalten"
-        '
-        'Rechnen
-        '
-        Me.Rechnen.Name = "Rechnen"
-        Me.Rechnen.HeaderText = "Rechnen"
-        '
-        'Admin
-        '
-        Me.Admin.Name = "Admin"
-        Me.Admin.HeaderText = "Admin"
-        '
-        'TabPageEAP
-        '
-        Me.TabPageEAP.Name = "TabPageEAP"
-        Me.TabPageEAP.Text = "Tab Page EAP"
-        Me.TabPageEAP.AutoScroll = True
-        Me.TabPageEAP.Controls.Add(Me.btnBVAccessCancel)
-        Me.TabPageEAP.Controls.Add(Me.btnBVAccessOK)
-        Me.TabPageEAP.Controls.Add(Me.grdBVAccess)
-        '
-        'pnlEAkteParam
-        '
-        Me.pnlEAkteParam.Name = "pnlEAkteParam"
-        Me.pnlEAkteParam.Location = New System.Drawing.Point(8, 8)
-        Me.pnlEAkteParam.Size = New System.Drawing.Size(108, 30)
-        Me.pnlEAkteParam.AutoScroll = True
-        '
-        'grdEAkteParam
-        '
-        Me.grdEAkteParam.Name = "grdEAkteParam"
-        Me.grdEAkteParam.Location = New System.Drawing.Point(8, 98)
-        Me.grdEAkteParam.Size = New System.Drawing.Size(560, 160)
-        Me.grdEAkteParam.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Rechnen, Me.Admin, Me.grdEakteColListe, Me.grdEakteColBeschreibung, Me.grdEAkteColIndividuell, Me.ReportName})
-        '
-        'grdEakteColListe
-        '
-        Me.grdEakteColListe.Name = "grdEakteColListe"
-        Me.grdEakteColListe.HeaderText = "Eakte Col Liste"
-        '
-        'grdEakteColBeschreibung
-        '
-        Me.grdEakteColBeschreibung.Name = "grdEakteColBeschreibung"
-        Me.grdEakteColBeschreibung.HeaderText = "Eakte Col Beschreibung"
-        '
-        'grdEAkteColIndividuell
-        '
-        Me.grdEAkteColIndividuell.Name = "grdEAkteColIndividuell"
-        Me.grdEAkteColIndividuell.HeaderText = "EAkte Col Individuell"
-        '
-        'ReportName
-        '
-        Me.ReportName.Name = "ReportName"
-        Me.ReportName.HeaderText = "Report Name"
-        '
-        'txtstellen
-        '
-        Me.txtstellen.Name = "txtstellen"
-        Me.txtstellen.Location = New System.Drawing.Point(574, 98)
-        Me.txtstellen.Size = New System.Drawing.Size(120, 20)
-        '
-        'chkgruppierung
-        '
-        Me.chkgruppierung.Name = "chkgruppierung"
-        Me.chkgruppierung.Text = "gruppierung"
-        Me.chkgruppierung.Location = New System.Drawing.Point(700, 98)
-        Me.chkgruppierung.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkunterordner
-        '
-        Me.chkunterordner.Name = "chkunterordner"
-        Me.chkunterordner.Text = "unterordner"
-        Me.chkunterordner.Location = New System.Drawing.Point(8, 264)
-        Me.chkunterordner.Size = New System.Drawing.Size(200, 20)
-        '
-        'txtpfad
-        '
-        Me.txtpfad.Name = "txtpfad"
-        Me.txtpfad.Location = New System.Drawing.Point(214, 264)
-        Me.txtpfad.Size = New System.Drawing.Size(120, 20)
-        '
-        'TabPageEAkte
-        '
-        Me.TabPageEAkte.Name = "TabPageEAkte"
-        Me.TabPageEAkte.Text = "Tab Page EAkte"
-        Me.TabPageEAkte.AutoScroll = True
-        Me.TabPageEAkte.Controls.Add(Me.toolBarEakte)
-        Me.TabPageEAkte.Controls.Add(Me.pnlEAkteParam)
-        Me.TabPageEAkte.Controls.Add(Me.grdEAkteParam)
-        Me.TabPageEAkte.Controls.Add(Me.txtstellen)
-        Me.TabPageEAkte.Controls.Add(Me.chkgruppierung)
-        Me.TabPageEAkte.Controls.Add(Me.chkunterordner)
-        Me.TabPageEAkte.Controls.Add(Me.txtpfad)
-        Me.TabPageEAkte.Controls.Add(Me.pnlEakte)
-        Me.TabPageEAkte.Controls.Add(Me.WebBrowser1)
-        '
-        'pnlEakte
-        '
-        Me.pnlEakte.Name = "pnlEakte"
-        Me.pnlEakte.Location = New System.Drawing.Point(8, 44)
-        Me.pnlEakte.Size = New System.Drawing.Size(826, 48)
-        Me.pnlEakte.AutoScroll = True
-        Me.pnlEakte.Controls.Add(Me.txtElAkteDatum)
-        Me.pnlEakte.Controls.Add(Me.lblSeiten)
-        Me.pnlEakte.Controls.Add(Me.txtEakteInhalt)
-        Me.pnlEakte.Controls.Add(Me.lblImageControl)
-        Me.pnlEakte.Controls.Add(Me.txtEakteDatei)
-        Me.pnlEakte.Controls.Add(Me.txt_mp_MandantId)
-        '
-        'txtElAkteDatum
-        '
-        Me.txtElAkteDatum.Name = "txtElAkteDatum"
-        Me.txtElAkteDatum.Location = New System.Drawing.Point(8, 8)
-        Me.txtElAkteDatum.Size = New System.Drawing.Size(120, 20)
-        '
-        'Datum
-        '
-        Me.Datum.Text = "Datum"
-        Me.Datum.Width = 150
-        '
-        'Inhalt
-        '
-        Me.Inhalt.Text = "Inhalt"
-        Me.Inhalt.Width = 150
-        '
-        'Ersteller
-        '
-        Me.Ersteller.Text = "Ersteller"
-        Me.Ersteller.Width = 150
-        '
-        'WebBrowser1
-        '
-        Me.WebBrowser1.Name = "WebBrowser1"
-        Me.WebBrowser1.Location = New System.Drawing.Point(340, 264)
-        Me.WebBrowser1.Size = New System.Drawing.Size(560, 300)
-        '
-        'lblSeiten
-        '
-        Me.lblSeiten.Name = "lblSeiten"
-        Me.lblSeiten.Text = "Seiten"
-        Me.lblSeiten.Location = New System.Drawing.Point(134, 8)
-        Me.lblSeiten.Size = New System.Drawing.Size(150, 17)
-        Me.lblSeiten.AutoSize = False
-        '
-        'txtEakteInhalt
-        '
-        Me.txtEakteInhalt.Name = "txtEakteInhalt"
-        Me.txtEakteInhalt.Location = New System.Drawing.Point(290, 8)
-        Me.txtEakteInhalt.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblImageControl
-        '
-        Me.lblImageControl.Name = "lblImageControl"
-        Me.lblImageControl.Text = "Image Control"
-        Me.lblImageControl.Location = New System.Drawing.Point(416, 8)
-        Me.lblImageControl.Size = New System.Drawing.Size(150, 17)
-        Me.lblImageControl.AutoSize = False
-        '
-        'txtEakteDatei
-        '
-        Me.txtEakteDatei.Name = "txtEakteDatei"
-        Me.txtEakteDatei.Location = New System.Drawing.Point(572, 8)
-        Me.txtEakteDatei.Size = New System.Drawing.Size(120, 20)
-        '
-        'TabPageImpExp
-        '
-        Me.TabPageImpExp.Name = "TabPageImpExp"
-        Me.TabPageImpExp.Text = "Tab Page Imp Exp"
-        Me.TabPageImpExp.AutoScroll = True
-        Me.TabPageImpExp.Controls.Add(Me.pnlImpExp)
-        Me.TabPageImpExp.Controls.Add(Me.btnIEExport)
-        Me.TabPageImpExp.Controls.Add(Me.Label186)
-        Me.TabPageImpExp.Controls.Add(Me.btnIEImport)
-        Me.TabPageImpExp.Controls.Add(Me.chkIEAlle)
-        Me.TabPageImpExp.Controls.Add(Me.grdIEFelder)
-        Me.TabPageImpExp.Controls.Add(Me.pnlImpExpKopf)
-        Me.TabPageImpExp.Controls.Add(Me.btnLogDatei)
-        Me.TabPageImpExp.Controls.Add(Me.txtLogDatei)
-        Me.TabPageImpExp.Controls.Add(Me.toolBarImpExp)
-        '
-        'pnlImpExp
-        '
-        Me.pnlImpExp.Name = "pnlImpExp"
-        Me.pnlImpExp.Location = New System.Drawing.Point(8, 8)
-        Me.pnlImpExp.Size = New System.Drawing.Size(216, 48)
-        Me.pnlImpExp.AutoScroll = True
-        Me.pnlImpExp.Controls.Add(Me.chkATZ)
-        '
-        'btnIEExport
-        '
-        Me.btnIEExport.Name = "btnIEExport"
-        Me.btnIEExport.Text = "IEExport"
-        Me.btnIEExport.Location = New System.Drawing.Point(344, 8)
-        Me.btnIEExport.Size = New System.Drawing.Size(120, 25)
-        '
-        'Label186
-        '
-        Me.Label186.Name = "Label186"
-        Me.Label186.Text = ""
-        Me.Label186.Location = New System.Drawing.Point(470, 8)
-        Me.Label186.Size = New System.Drawing.Size(150, 17)
-        Me.Label186.AutoSize = False
-        '
-        'btnIEImport
-        '
-        Me.btnIEImport.Name = "btnIEImport"
-        Me.btnIEImport.Text = "IEImport"
-        Me.btnIEImport.Location = New System.Drawing.Point(626, 8)
-        Me.btnIEImport.Size = New System.Drawing.Size(120, 25)
-        '
-        'chkIEAlle
-        '
-        Me.chkIEAlle.Name = "chkIEAlle"
-        Me.chkIEAlle.Text = "IEAlle"
-        Me.chkIEAlle.Location = New System.Drawing.Point(8, 62)
-        Me.chkIEAlle.Size = New System.Drawing.Size(200, 20)
-        '
-        'grdIEFelder
-        '
-        Me.grdIEFelder.Name = "grdIEFelder"
-        Me.grdIEFelder.Location = New System.Drawing.Point(214, 62)
-        Me.grdIEFelder.Size = New System.Drawing.Size(560, 160)
-        Me.grdIEFelder.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.IEExportieren})
-        '
-        'IEExportieren
-        '
-        Me.IEExportieren.Name = "IEExportieren"
-        Me.IEExportieren.HeaderText = "IEExportieren"
-        '
-        'HelpProvider1
-        '
-        '
-        'lblMandantId
-        '
-        Me.lblMandantId.Name = "lblMandantId"
-        Me.lblMandantId.Text = "Mandant Id"
-        Me.lblMandantId.Location = New System.Drawing.Point(260, 8)
-        Me.lblMandantId.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantId.AutoSize = False
-        '
-        'txt_mp_MandantId
-        '
-        Me.txt_mp_MandantId.Name = "txt_mp_MandantId"
-        Me.txt_mp_MandantId.Location = New System.Drawing.Point(698, 8)
-        Me.txt_mp_MandantId.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblPersonId
-        '
-        Me.lblPersonId.Name = "lblPersonId"
-        Me.lblPersonId.Text = "Person Id"
-        Me.lblPersonId.Location = New System.Drawing.Point(416, 8)
-        Me.lblPersonId.Size = New System.Drawing.Size(150, 17)
-        Me.lblPersonId.AutoSize = False
-        '
-        'txtPersonMID
-        '
-        Me.txtPersonMID.Name = "txtPersonMID"
-        Me.txtPersonMID.Location = New System.Drawing.Point(572, 8)
-        Me.txtPersonMID.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblPersonMID
-        '
-        Me.lblPersonMID.Name = "lblPersonMID"
-        Me.lblPersonMID.Text = "Person MID"
-        Me.lblPersonMID.Location = New System.Drawing.Point(698, 8)
-        Me.lblPersonMID.Size = New System.Drawing.Size(150, 17)
-        Me.lblPersonMID.AutoSize = False
-        '
-        'pnlDebug
-        '
-        Me.pnlDebug.Name = "pnlDebug"
-        Me.pnlDebug.Location = New System.Drawing.Point(8, 8)
-        Me.pnlDebug.Size = New System.Drawing.Size(856, 84)
-        Me.pnlDebug.AutoScroll = True
-        Me.pnlDebug.Controls.Add(Me.cmdReportsVersioning)
-        Me.pnlDebug.Controls.Add(Me.cmdSupport)
-        Me.pnlDebug.Controls.Add(Me.lblMandantId)
-        Me.pnlDebug.Controls.Add(Me.lblPersonId)
-        Me.pnlDebug.Controls.Add(Me.txtPersonMID)
-        Me.pnlDebug.Controls.Add(Me.lblPersonMID)
-        Me.pnlDebug.Controls.Add(Me.cmdZusageEntw)
-        Me.pnlDebug.Controls.Add(Me.txtPersonId)
-        '
-        'txtBemerkungen
-        '
-        Me.txtBemerkungen.Name = "txtBemerkungen"
-        Me.txtBemerkungen.Location = New System.Drawing.Point(320, 8)
-        Me.txtBemerkungen.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtKuerzfaktor
-        '
-        Me.txtKuerzfaktor.Name = "txtKuerzfaktor"
-        Me.txtKuerzfaktor.Location = New System.Drawing.Point(574, 8)
-        Me.txtKuerzfaktor.Size = New System.Drawing.Size(120, 20)
-        '
-        'optKuerzNichtErrechnen
-        '
-        Me.optKuerzNichtErrechnen.Name = "optKuerzNichtErrechnen"
-        Me.optKuerzNichtErrechnen.Text = "Kuerz Nicht Errechnen"
-        Me.optKuerzNichtErrechnen.Location = New System.Drawing.Point(700, 8)
-        Me.optKuerzNichtErrechnen.Size = New System.Drawing.Size(200, 20)
-        '
-        'grdJubi
-        '
-        Me.grdJubi.Name = "grdJubi"
-        Me.grdJubi.Location = New System.Drawing.Point(290, 88)
-        Me.grdJubi.Size = New System.Drawing.Size(560, 160)
-        Me.grdJubi.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.IEFeldname, Me.DBFeldName, Me.TableName, Me.FeldTyp, Me.Nr})
-        '
-        'chkBeihilfePBetrag
-        '
-        Me.chkBeihilfePBetrag.Name = "chkBeihilfePBetrag"
-        Me.chkBeihilfePBetrag.Text = "Beihilfe PBetrag"
-        Me.chkBeihilfePBetrag.Location = New System.Drawing.Point(8, 254)
-        Me.chkBeihilfePBetrag.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkBeihilfeVBetrag
-        '
-        Me.chkBeihilfeVBetrag.Name = "chkBeihilfeVBetrag"
-        Me.chkBeihilfeVBetrag.Text = "Beihilfe VBetrag"
-        Me.chkBeihilfeVBetrag.Location = New System.Drawing.Point(214, 254)
-        Me.chkBeihilfeVBetrag.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkATZ
-        '
-        Me.chkATZ.Name = "chkATZ"
-        Me.chkATZ.Text = "ATZ"
-        Me.chkATZ.Location = New System.Drawing.Point(8, 8)
-        Me.chkATZ.Size = New System.Drawing.Size(200, 20)
-        '
-        'txtBeteiligungsfaktor
-        '
-        Me.txtBeteiligungsfaktor.Name = "txtBeteiligungsfaktor"
-        Me.txtBeteiligungsfaktor.Location = New System.Drawing.Point(420, 254)
-        Me.txtBeteiligungsfaktor.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtGebDatPartner
-        '
-        Me.txtGebDatPartner.Name = "txtGebDatPartner"
-        Me.txtGebDatPartner.Location = New System.Drawing.Point(546, 254)
-        Me.txtGebDatPartner.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRenteBis
-        '
-        Me.txtRenteBis.Name = "txtRenteBis"
-        Me.txtRenteBis.Location = New System.Drawing.Point(668, 8)
-        Me.txtRenteBis.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtArRenDynProz
-        '
-        Me.txtArRenDynProz.Name = "txtArRenDynProz"
-        Me.txtArRenDynProz.Location = New System.Drawing.Point(8, 35)
-        Me.txtArRenDynProz.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtAnrSVProzent
-        '
-        Me.txtAnrSVProzent.Name = "txtAnrSVProzent"
-        Me.txtAnrSVProzent.Location = New System.Drawing.Point(134, 35)
-        Me.txtAnrSVProzent.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtAnrSVJahre
-        '
-        Me.txtAnrSVJahre.Name = "txtAnrSVJahre"
-        Me.txtAnrSVJahre.Location = New System.Drawing.Point(672, 254)
-        Me.txtAnrSVJahre.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtPersonZinsFuss
-        '
-        Me.txtPersonZinsFuss.Name = "txtPersonZinsFuss"
-        Me.txtPersonZinsFuss.Location = New System.Drawing.Point(8, 280)
-        Me.txtPersonZinsFuss.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRenteAb
-        '
-        Me.txtRenteAb.Name = "txtRenteAb"
-        Me.txtRenteAb.Location = New System.Drawing.Point(260, 35)
-        Me.txtRenteAb.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtAnzZahlungen
-        '
-        Me.txtAnzZahlungen.Name = "txtAnzZahlungen"
-        Me.txtAnzZahlungen.Location = New System.Drawing.Point(386, 35)
-        Me.txtAnzZahlungen.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtHrWertBeamte
-        '
-        Me.txtHrWertBeamte.Name = "txtHrWertBeamte"
-        Me.txtHrWertBeamte.Location = New System.Drawing.Point(512, 35)
-        Me.txtHrWertBeamte.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbFinanzierungsBeginn
-        '
-        Me.cmbFinanzierungsBeginn.Name = "cmbFinanzierungsBeginn"
-        Me.cmbFinanzierungsBeginn.Location = New System.Drawing.Point(638, 35)
-        Me.cmbFinanzierungsBeginn.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmdZusageEntw
-        '
-        Me.cmdZusageEntw.Name = "cmdZusageEntw"
-        Me.cmdZusageEntw.Text = "Zusage Entw"
-        Me.cmdZusageEntw.Location = New System.Drawing.Point(8, 39)
-        Me.cmdZusageEntw.Size = New System.Drawing.Size(120, 25)
-        '
-        'chkAbwStg
-        '
-        Me.chkAbwStg.Name = "chkAbwStg"
-        Me.chkAbwStg.Text = "Abw Stg"
-        Me.chkAbwStg.Location = New System.Drawing.Point(652, 65)
-        Me.chkAbwStg.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkAbwHBL
-        '
-        Me.chkAbwHBL.Name = "chkAbwHBL"
-        Me.chkAbwHBL.Text = "Abw HBL"
-        Me.chkAbwHBL.Location = New System.Drawing.Point(8, 92)
-        Me.chkAbwHBL.Size = New System.Drawing.Size(200, 20)
-        '
-        'IEFeldname
-        '
-        Me.IEFeldname.Name = "IEFeldname"
-        Me.IEFeldname.HeaderText = "IEFeldname"
-        '
-        'DBFeldName
-        '
-        Me.DBFeldName.Name = "DBFeldName"
-        Me.DBFeldName.HeaderText = "DBFeld Name"
-        '
-        'TableName
-        '
-        Me.TableName.Name = "TableName"
-        Me.TableName.HeaderText = "Table Name"
-        '
-        'FeldTyp
-        '
-        Me.FeldTyp.Name = "FeldTyp"
-        Me.FeldTyp.HeaderText = "Feld Typ"
-        '
-        'Nr
-        '
-        Me.Nr.Name = "Nr"
-        Me.Nr.HeaderText = "Nr"
-        '
-        'pnlImpExpKopf
-        '
-        Me.pnlImpExpKopf.Name = "pnlImpExpKopf"
-        Me.pnlImpExpKopf.Location = New System.Drawing.Point(230, 8)
-        Me.pnlImpExpKopf.Size = New System.Drawing.Size(108, 30)
-        Me.pnlImpExpKopf.AutoScroll = True
-        '
-        'btnLogDatei
-        '
-        Me.btnLogDatei.Name = "btnLogDatei"
-        Me.btnLogDatei.Text = "Log Datei"
-        Me.btnLogDatei.Location = New System.Drawing.Point(780, 62)
-        Me.btnLogDatei.Size = New System.Drawing.Size(120, 25)
-        '
-        'txtLogDatei
-        '
-        Me.txtLogDatei.Name = "txtLogDatei"
-        Me.txtLogDatei.Location = New System.Drawing.Point(8, 228)
-        Me.txtLogDatei.Size = New System.Drawing.Size(120, 20)
-        '
-        'chklbIEVersorgungsart
-        '
-        Me.chklbIEVersorgungsart.Name = "chklbIEVersorgungsart"
-        Me.chklbIEVersorgungsart.Location = New System.Drawing.Point(8, 8)
-        Me.chklbIEVersorgungsart.Size = New System.Drawing.Size(200, 94)
-        '
-        'chklbIEGruppen
-        '
-        Me.chklbIEGruppen.Name = "chklbIEGruppen"
-        Me.chklbIEGruppen.Location = New System.Drawing.Point(214, 8)
-        Me.chklbIEGruppen.Size = New System.Drawing.Size(200, 94)
-        '
-        'Label183
-        '
-        Me.Label183.Name = "Label183"
-        Me.Label183.Text = ""
-        Me.Label183.Location = New System.Drawing.Point(420, 8)
-        Me.Label183.Size = New System.Drawing.Size(150, 17)
-        Me.Label183.AutoSize = False
-        '
-        'txtIEKVBWGebJahr
-        '
-        Me.txtIEKVBWGebJahr.Name = "txtIEKVBWGebJahr"
-        Me.txtIEKVBWGebJahr.Location = New System.Drawing.Point(8, 8)
-        Me.txtIEKVBWGebJahr.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblIEKVBWGebJahr
-        '
-        Me.lblIEKVBWGebJahr.Name = "lblIEKVBWGebJahr"
-        Me.lblIEKVBWGebJahr.Text = "IEKVBWGeb Jahr"
-        Me.lblIEKVBWGebJahr.Location = New System.Drawing.Point(134, 8)
-        Me.lblIEKVBWGebJahr.Size = New System.Drawing.Size(150, 17)
-        Me.lblIEKVBWGebJahr.AutoSize = False
-        '
-        'lblIEKVBWLogik
-        '
-        Me.lblIEKVBWLogik.Name = "lblIEKVBWLogik"
-        Me.lblIEKVBWLogik.Text = "IEKVBWLogik"
-        Me.lblIEKVBWLogik.Location = New System.Drawing.Point(290, 8)
-        Me.lblIEKVBWLogik.Size = New System.Drawing.Size(150, 17)
-        Me.lblIEKVBWLogik.AutoSize = False
-        '
-        'cmbIEKVBWUmsetzung
-        '
-        Me.cmbIEKVBWUmsetzung.Name = "cmbIEKVBWUmsetzung"
-        Me.cmbIEKVBWUmsetzung.Location = New System.Drawing.Point(446, 8)
-        Me.cmbIEKVBWUmsetzung.Size = New System.Drawing.Size(150, 21)
-        '
-        'chkIEPersonenAnlegen
-        '
-        Me.chkIEPersonenAnlegen.Name = "chkIEPersonenAnlegen"
-        Me.chkIEPersonenAnlegen.Text = "IEPersonen Anlegen"
-        Me.chkIEPersonenAnlegen.Location = New System.Drawing.Point(602, 8)
-        Me.chkIEPersonenAnlegen.Size = New System.Drawing.Size(200, 20)
-        '
-        'txtSql
-        '
-        Me.txtSql.Name = "txtSql"
-        Me.txtSql.Location = New System.Drawing.Point(8, 35)
-        Me.txtSql.Size = New System.Drawing.Size(120, 20)
-        '
-        'optTAB
-        '
-        Me.optTAB.Name = "optTAB"
-        Me.optTAB.Text = "TAB"
-        Me.optTAB.Location = New System.Drawing.Point(134, 35)
-        Me.optTAB.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmbSchemaName
-        '
-        Me.cmbSchemaName.Name = "cmbSchemaName"
-        Me.cmbSchemaName.Location = New System.Drawing.Point(340, 35)
-        Me.cmbSchemaName.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtTextDatei
-        '
-        Me.txtTextDatei.Name = "txtTextDatei"
-        Me.txtTextDatei.Location = New System.Drawing.Point(496, 35)
-        Me.txtTextDatei.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtTrennzeichen
-        '
-        Me.txtTrennzeichen.Name = "txtTrennzeichen"
-        Me.txtTrennzeichen.Location = New System.Drawing.Point(622, 35)
-        Me.txtTrennzeichen.Size = New System.Drawing.Size(120, 20)
-        '
-        'optTrennzeichen
-        '
-        Me.optTrennzeichen.Name = "optTrennzeichen"
-        Me.optTrennzeichen.Text = "Trennzeichen"
-        Me.optTrennzeichen.Location = New System.Drawing.Point(8, 62)
-        Me.optTrennzeichen.Size = New System.Drawing.Size(200, 20)
-        '
-        'TabPageBeamtenSchnittstelle
-        '
-        Me.TabPageBeamtenSchnittstelle.Name = "TabPageBeamtenSchnittstelle"
-        Me.TabPageBeamtenSchnittstelle.Text = "Tab Page Beamten Schnittstelle"
-        Me.TabPageBeamtenSchnittstelle.AutoScroll = True
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlBSSAltersgeld)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSAGEStg)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSAGEAbschlaege)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSAGEHR)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSAGEIR)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlBssKopf)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSDatenAusJahr)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.cmbBSSFehlendeMandanten)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.cmbUmsetzungslogik)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSImportDatei)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.cmbBSSDatenBankLoeschen)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.lblBSSDatenAusJahr)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.btnBssSpeichernUnter)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.lblBSSDescription)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.lblBssFehlertext)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.btnBSSOK)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlBSSErgebnis)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSErgFehlerhaft)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSErgDSGelesen)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSErgAktualisiert)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSErgNeu)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSErgNichtZuUebernehmen)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBSSErgSaetzeOK)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlBSSSontiges)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.cmbBSSHBLFaktor)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.cmbBSSAnzZahlungenPA)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.cmbSonstArab)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtMindestalterEintritt)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtMindestalterAnr)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtBssDummy)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.lblBssDummy)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.lblBssHBLFaktor)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.Label59)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.lblBssAnzZahlungen)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlBSSFeuerwehr)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtfeu_svanr)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtfeu_zurech)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.txtfeu_arab)
-        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.Panel6)
-        '
-        'pnlBSS
-        '
-        Me.pnlBSS.Name = "pnlBSS"
-        Me.pnlBSS.Location = New System.Drawing.Point(8, 407)
-        Me.pnlBSS.Size = New System.Drawing.Size(810, 102)
-        Me.pnlBSS.AutoScroll = True
-        Me.pnlBSS.Controls.Add(Me.txtIEKVBWGebJahr)
-        Me.pnlBSS.Controls.Add(Me.lblIEKVBWGebJahr)
-        Me.pnlBSS.Controls.Add(Me.lblIEKVBWLogik)
-        Me.pnlBSS.Controls.Add(Me.cmbIEKVBWUmsetzung)
-        Me.pnlBSS.Controls.Add(Me.chkIEPersonenAnlegen)
-        Me.pnlBSS.Controls.Add(Me.txtSql)
-        Me.pnlBSS.Controls.Add(Me.optTAB)
-        Me.pnlBSS.Controls.Add(Me.cmbSchemaName)
-        Me.pnlBSS.Controls.Add(Me.txtTextDatei)
-        Me.pnlBSS.Controls.Add(Me.txtTrennzeichen)
-        Me.pnlBSS.Controls.Add(Me.optTrennzeichen)
-        '
-        'pnlBSSAltersgeld
-        '
-        Me.pnlBSSAltersgeld.Name = "pnlBSSAltersgeld"
-        Me.pnlBSSAltersgeld.Location = New System.Drawing.Point(8, 8)
-        Me.pnlBSSAltersgeld.Size = New System.Drawing.Size(108, 30)
-        Me.pnlBSSAltersgeld.AutoScroll = True
-        '
-        'txtBSSAGEStg
-        '
-        Me.txtBSSAGEStg.Name = "txtBSSAGEStg"
-        Me.txtBSSAGEStg.Location = New System.Drawing.Point(122, 8)
-        Me.txtBSSAGEStg.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBSSAGEAbschlaege
-        '
-        Me.txtBSSAGEAbschlaege.Name = "txtBSSAGEAbschlaege"
-        Me.txtBSSAGEAbschlaege.Location = New System.Drawing.Point(248, 8)
-        Me.txtBSSAGEAbschlaege.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBSSAGEHR
-        '
-        Me.txtBSSAGEHR.Name = "txtBSSAGEHR"
-        Me.txtBSSAGEHR.Location = New System.Drawing.Point(374, 8)
-        Me.txtBSSAGEHR.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBSSAGEIR
-        '
-        Me.txtBSSAGEIR.Name = "txtBSSAGEIR"
-        Me.txtBSSAGEIR.Location = New System.Drawing.Point(500, 8)
-        Me.txtBSSAGEIR.Size = New System.Drawing.Size(120, 20)
-        '
-        'pnlBssKopf
-        '
-        Me.pnlBssKopf.Name = "pnlBssKopf"
-        Me.pnlBssKopf.Location = New System.Drawing.Point(626, 8)
-        Me.pnlBssKopf.Size = New System.Drawing.Size(108, 30)
-        Me.pnlBssKopf.AutoScroll = True
-        '
-        'txtBSSDatenAusJahr
-        '
-        Me.txtBSSDatenAusJahr.Name = "txtBSSDatenAusJahr"
-        Me.txtBSSDatenAusJahr.Location = New System.Drawing.Point(740, 8)
-        Me.txtBSSDatenAusJahr.Size = New System.Drawing.Size(80, 20)
-        '
-        'cmbBSSFehlendeMandanten
-        '
-        Me.cmbBSSFehlendeMandanten.Name = "cmbBSSFehlendeMandanten"
-        Me.cmbBSSFehlendeMandanten.Location = New System.Drawing.Point(8, 44)
-        Me.cmbBSSFehlendeMandanten.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbUmsetzungslogik
-        '
-        Me.cmbUmsetzungslogik.Name = "cmbUmsetzungslogik"
-        Me.cmbUmsetzungslogik.Location = New System.Drawing.Point(164, 44)
-        Me.cmbUmsetzungslogik.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtBSSImportDatei
-        '
-        Me.txtBSSImportDatei.Name = "txtBSSImportDatei"
-        Me.txtBSSImportDatei.Location = New System.Drawing.Point(320, 44)
-        Me.txtBSSImportDatei.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbBSSDatenBankLoeschen
-        '
-        Me.cmbBSSDatenBankLoeschen.Name = "cmbBSSDatenBankLoeschen"
-        Me.cmbBSSDatenBankLoeschen.Location = New System.Drawing.Point(446, 44)
-        Me.cmbBSSDatenBankLoeschen.Size = New System.Drawing.Size(150, 21)
-        '
-        'lblBSSDatenAusJahr
-        '
-        Me.lblBSSDatenAusJahr.Name = "lblBSSDatenAusJahr"
-        Me.lblBSSDatenAusJahr.Text = "BSSDaten Aus Jahr"
-        Me.lblBSSDatenAusJahr.Location = New System.Drawing.Point(602, 44)
-        Me.lblBSSDatenAusJahr.Size = New System.Drawing.Size(150, 17)
-        Me.lblBSSDatenAusJahr.AutoSize = False
-        '
-        'btnBssSpeichernUnter
-        '
-        Me.btnBssSpeichernUnter.Name = "btnBssSpeichernUnter"
-        Me.btnBssSpeichernUnter.Text = "Bss Speichern Unter"
-        Me.btnBssSpeichernUnter.Location = New System.Drawing.Point(758, 44)
-        Me.btnBssSpeichernUnter.Size = New System.Drawing.Size(120, 25)
-        '
-        'lblBSSDescription
-        '
-        Me.lblBSSDescription.Name = "lblBSSDescription"
-        Me.lblBSSDescription.Text = "BSSDescription"
-        Me.lblBSSDescription.Location = New System.Drawing.Point(8, 75)
-        Me.lblBSSDescription.Size = New System.Drawing.Size(150, 17)
-        Me.lblBSSDescription.AutoSize = False
-        '
-        'lblBssFehlertext
-        '
-        Me.lblBssFehlertext.Name = "lblBssFehlertext"
-        Me.lblBssFehlertext.Location = New System.Drawing.Point(164, 75)
-        Me.lblBssFehlertext.Size = New System.Drawing.Size(120, 20)
-        '
-        'btnBSSOK
-        '
-        Me.btnBSSOK.Name = "btnBSSOK"
-        Me.btnBSSOK.Text = "BSSOK"
-        Me.btnBSSOK.Location = New System.Drawing.Point(290, 75)
-        Me.btnBSSOK.Size = New System.Drawing.Size(120, 25)
-        '
-        'pnlBSSErgebnis
-        '
-        Me.pnlBSSErgebnis.Name = "pnlBSSErgebnis"
-        Me.pnlBSSErgebnis.Location = New System.Drawing.Point(416, 75)
-        Me.pnlBSSErgebnis.Size = New System.Drawing.Size(108, 30)
-        Me.pnlBSSErgebnis.AutoScroll = True
-        '
-        'txtBSSErgFehlerhaft
-        '
-        Me.txtBSSErgFehlerhaft.Name = "txtBSSErgFehlerhaft"
-        Me.txtBSSErgFehlerhaft.Location = New System.Drawing.Point(530, 75)
-        Me.txtBSSErgFehlerhaft.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBSSErgDSGelesen
-        '
-        Me.txtBSSErgDSGelesen.Name = "txtBSSErgDSGelesen"
-        Me.txtBSSErgDSGelesen.Location = New System.Drawing.Point(656, 75)
-        Me.txtBSSErgDSGelesen.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBSSErgAktualisiert
-        '
-        Me.txtBSSErgAktualisiert.Name = "txtBSSErgAktualisiert"
-        Me.txtBSSErgAktualisiert.Location = New System.Drawing.Point(8, 111)
-        Me.txtBSSErgAktualisiert.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBSSErgNeu
-        '
-        Me.txtBSSErgNeu.Name = "txtBSSErgNeu"
-        Me.txtBSSErgNeu.Location = New System.Drawing.Point(134, 111)
-        Me.txtBSSErgNeu.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBSSErgNichtZuUebernehmen
-        '
-        Me.txtBSSErgNichtZuUebernehmen.Name = "txtBSSErgNichtZuUebernehmen"
-        Me.txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(260, 111)
-        Me.txtBSSErgNichtZuUebernehmen.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBSSErgSaetzeOK
-        '
-        Me.txtBSSErgSaetzeOK.Name = "txtBSSErgSaetzeOK"
-        Me.txtBSSErgSaetzeOK.Location = New System.Drawing.Point(386, 111)
-        Me.txtBSSErgSaetzeOK.Size = New System.Drawing.Size(120, 20)
-        '
-        'pnlBSSSontiges
-        '
-        Me.pnlBSSSontiges.Name = "pnlBSSSontiges"
-        Me.pnlBSSSontiges.Location = New System.Drawing.Point(512, 111)
-        Me.pnlBSSSontiges.Size = New System.Drawing.Size(108, 30)
-        Me.pnlBSSSontiges.AutoScroll = True
-        '
-        'cmbBSSHBLFaktor
-        '
-        Me.cmbBSSHBLFaktor.Name = "cmbBSSHBLFaktor"
-        Me.cmbBSSHBLFaktor.Location = New System.Drawing.Point(626, 111)
-        Me.cmbBSSHBLFaktor.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbBSSAnzZahlungenPA
-        '
-        Me.cmbBSSAnzZahlungenPA.Name = "cmbBSSAnzZahlungenPA"
-        Me.cmbBSSAnzZahlungenPA.Location = New System.Drawing.Point(8, 147)
-        Me.cmbBSSAnzZahlungenPA.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbSonstArab
-        '
-        Me.cmbSonstArab.Name = "cmbSonstArab"
-        Me.cmbSonstArab.Location = New System.Drawing.Point(164, 147)
-        Me.cmbSonstArab.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtMindestalterEintritt
-        '
-        Me.txtMindestalterEintritt.Name = "txtMindestalterEintritt"
-        Me.txtMindestalterEintritt.Location = New System.Drawing.Point(320, 147)
-        Me.txtMindestalterEintritt.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtMindestalterAnr
-        '
-        Me.txtMindestalterAnr.Name = "txtMindestalterAnr"
-        Me.txtMindestalterAnr.Location = New System.Drawing.Point(446, 147)
-        Me.txtMindestalterAnr.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBssDummy
-        '
-        Me.txtBssDummy.Name = "txtBssDummy"
-        Me.txtBssDummy.Location = New System.Drawing.Point(572, 147)
-        Me.txtBssDummy.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblBssDummy
-        '
-        Me.lblBssDummy.Name = "lblBssDummy"
-        Me.lblBssDummy.Text = "Bss Dummy"
-        Me.lblBssDummy.Location = New System.Drawing.Point(698, 147)
-        Me.lblBssDummy.Size = New System.Drawing.Size(150, 17)
-        Me.lblBssDummy.AutoSize = False
-        '
-        'lblBssHBLFaktor
-        '
-        Me.lblBssHBLFaktor.Name = "lblBssHBLFaktor"
-        Me.lblBssHBLFaktor.Text = "Bss HBLFaktor"
-        Me.lblBssHBLFaktor.Location = New System.Drawing.Point(8, 174)
-        Me.lblBssHBLFaktor.Size = New System.Drawing.Size(150, 17)
-        Me.lblBssHBLFaktor.AutoSize = False
-        '
-        'Label59
-        '
-        Me.Label59.Name = "Label59"
-        Me.Label59.Text = ""
-        Me.Label59.Location = New System.Drawing.Point(164, 174)
-        Me.Label59.Size = New System.Drawing.Size(150, 17)
-        Me.Label59.AutoSize = False
-        '
-        'lblBssAnzZahlungen
-        '
-        Me.lblBssAnzZahlungen.Name = "lblBssAnzZahlungen"
-        Me.lblBssAnzZahlungen.Text = "Bss Anz Zahlungen"
-        Me.lblBssAnzZahlungen.Location = New System.Drawing.Point(320, 174)
-        Me.lblBssAnzZahlungen.Size = New System.Drawing.Size(150, 17)
-        Me.lblBssAnzZahlungen.AutoSize = False
-        '
-        'pnlBSSFeuerwehr
-        '
-        Me.pnlBSSFeuerwehr.Name = "pnlBSSFeuerwehr"
-        Me.pnlBSSFeuerwehr.Location = New System.Drawing.Point(476, 174)
-        Me.pnlBSSFeuerwehr.Size = New System.Drawing.Size(108, 30)
-        Me.pnlBSSFeuerwehr.AutoScroll = True
-        '
-        'txtfeu_svanr
-        '
-        Me.txtfeu_svanr.Name = "txtfeu_svanr"
-        Me.txtfeu_svanr.Location = New System.Drawing.Point(590, 174)
-        Me.txtfeu_svanr.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtfeu_zurech
-        '
-        Me.txtfeu_zurech.Name = "txtfeu_zurech"
-        Me.txtfeu_zurech.Location = New System.Drawing.Point(716, 174)
-        Me.txtfeu_zurech.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtfeu_arab
-        '
-        Me.txtfeu_arab.Name = "txtfeu_arab"
-        Me.txtfeu_arab.Location = New System.Drawing.Point(8, 210)
-        Me.txtfeu_arab.Size = New System.Drawing.Size(120, 20)
-        '
-        'pnlInfo
-        '
-        Me.pnlInfo.Name = "pnlInfo"
-        Me.pnlInfo.Location = New System.Drawing.Point(8, 8)
-        Me.pnlInfo.Size = New System.Drawing.Size(108, 30)
-        Me.pnlInfo.AutoScroll = True
-        '
-        'btnInfoNaechsterFehler
-        '
-        Me.btnInfoNaechsterFehler.Name = "btnInfoNaechsterFehler"
-        Me.btnInfoNaechsterFehler.Text = "Info Naechster Fehler"
-        Me.btnInfoNaechsterFehler.Location = New System.Drawing.Point(122, 8)
-        Me.btnInfoNaechsterFehler.Size = New System.Drawing.Size(120, 25)
-        '
-        'lblDauer
-        '
-        Me.lblDauer.Name = "lblDauer"
-        Me.lblDauer.Text = "Dauer"
-        Me.lblDauer.Location = New System.Drawing.Point(260, 306)
-        Me.lblDauer.Size = New System.Drawing.Size(150, 17)
-        Me.lblDauer.AutoSize = False
-        '
-        'btnInfoFortsetzen
-        '
-        Me.btnInfoFortsetzen.Name = "btnInfoFortsetzen"
-        Me.btnInfoFortsetzen.Text = "Info Fortsetzen"
-        Me.btnInfoFortsetzen.Location = New System.Drawing.Point(416, 306)
-        Me.btnInfoFortsetzen.Size = New System.Drawing.Size(120, 25)
-        '
-        'lstInfo
-        '
-        Me.lstInfo.Name = "lstInfo"
-        Me.lstInfo.Location = New System.Drawing.Point(8, 8)
-        Me.lstInfo.Size = New System.Drawing.Size(560, 200)
-        Me.lstInfo.View = System.Windows.Forms.View.Details
-        Me.lstInfo.FullRowSelect = True
-        Me.lstInfo.HideSelection = False
-        Me.lstInfo.UseCompatibleStateImageBehavior = False
-        Me.lstInfo.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.Inhalt, Me.Ersteller})
-        '
-        'btnInfoOk
-        '
-        Me.btnInfoOk.Name = "btnInfoOk"
-        Me.btnInfoOk.Text = "Info Ok"
-        Me.btnInfoOk.Location = New System.Drawing.Point(8, 8)
-        Me.btnInfoOk.Size = New System.Drawing.Size(120, 25)
-        '
-        'btnInfoAbbrechen
-        '
-        Me.btnInfoAbbrechen.Name = "btnInfoAbbrechen"
-        Me.btnInfoAbbrechen.Text = "Info Abbrechen"
-        Me.btnInfoAbbrechen.Location = New System.Drawing.Point(122, 8)
-        Me.btnInfoAbbrechen.Size = New System.Drawing.Size(120, 25)
-        '
-        'tabPageKonvert
-        '
-        Me.tabPageKonvert.Name = "tabPageKonvert"
-        Me.tabPageKonvert.Text = "Page Konvert"
-        Me.tabPageKonvert.AutoScroll = True
-        Me.tabPageKonvert.Controls.Add(Me.btnInfoAbbrechen)
-        Me.tabPageKonvert.Controls.Add(Me.pnlKonvert)
-        Me.tabPageKonvert.Controls.Add(Me.lstKonvert)
-        Me.tabPageKonvert.Controls.Add(Me.btnKonvertAbbrechen)
-        '
-        'pnlKonvert
-        '
-        Me.pnlKonvert.Name = "pnlKonvert"
-        Me.pnlKonvert.Location = New System.Drawing.Point(8, 8)
-        Me.pnlKonvert.Size = New System.Drawing.Size(108, 30)
-        Me.pnlKonvert.AutoScroll = True
-        '
-        'lstKonvert
-        '
-        Me.lstKonvert.Name = "lstKonvert"
-        Me.lstKonvert.Location = New System.Drawing.Point(248, 8)
-        Me.lstKonvert.Size = New System.Drawing.Size(300, 120)
-        '
-        'btnKonvertAbbrechen
-        '
-        Me.btnKonvertAbbrechen.Name = "btnKonvertAbbrechen"
-        Me.btnKonvertAbbrechen.Text = "Konvert Abbrechen"
-        Me.btnKonvertAbbrechen.Location = New System.Drawing.Point(554, 8)
-        Me.btnKonvertAbbrechen.Size = New System.Drawing.Size(120, 25)
-        '
-        'TabPageSuchen
-        '
-        Me.TabPageSuchen.Name = "TabPageSuchen"
-        Me.TabPageSuchen.Text = "Tab Page Suchen"
-        Me.TabPageSuchen.AutoScroll = True
-        Me.TabPageSuchen.Controls.Add(Me.pnlSuchenPerson)
-        Me.TabPageSuchen.Controls.Add(Me.cmdSuchenPerson)
-        Me.TabPageSuchen.Controls.Add(Me.cmbSuchenPerson)
-        Me.TabPageSuchen.Controls.Add(Me.pnlSuchenMandant)
-        Me.TabPageSuchen.Controls.Add(Me.txtSuchenMandant)
-        Me.TabPageSuchen.Controls.Add(Me.cmdSuchenMandant)
-        Me.TabPageSuchen.Controls.Add(Me.cmbSuchenMandant)
-        '
-        'Panel6
-        '
-        Me.Panel6.Name = "Panel6"
-        Me.Panel6.Location = New System.Drawing.Point(134, 210)
-        Me.Panel6.Size = New System.Drawing.Size(108, 30)
-        Me.Panel6.AutoScroll = True
-        '
-        'pnlSuchenPerson
-        '
-        Me.pnlSuchenPerson.Name = "pnlSuchenPerson"
-        Me.pnlSuchenPerson.Location = New System.Drawing.Point(8, 8)
-        Me.pnlSuchenPerson.Size = New System.Drawing.Size(108, 30)
-        Me.pnlSuchenPerson.AutoScroll = True
-        '
-        'chkLBFilterVersorgungsart
-        '
-        Me.chkLBFilterVersorgungsart.Name = "chkLBFilterVersorgungsart"
-        Me.chkLBFilterVersorgungsart.Location = New System.Drawing.Point(576, 8)
-        Me.chkLBFilterVersorgungsart.Size = New System.Drawing.Size(200, 94)
-        '
-        'chkSuchenGanzerBestand
-        '
-        Me.chkSuchenGanzerBestand.Name = "chkSuchenGanzerBestand"
-        Me.chkSuchenGanzerBestand.Text = "Suchen Ganzer Bestand"
-        Me.chkSuchenGanzerBestand.Location = New System.Drawing.Point(8, 108)
-        Me.chkSuchenGanzerBestand.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkLBFilterPersonengruppe
-        '
-        Me.chkLBFilterPersonengruppe.Name = "chkLBFilterPersonengruppe"
-        Me.chkLBFilterPersonengruppe.Location = New System.Drawing.Point(214, 108)
-        Me.chkLBFilterPersonengruppe.Size = New System.Drawing.Size(200, 94)
-        '
-        'cmbSuchenStatus
-        '
-        Me.cmbSuchenStatus.Name = "cmbSuchenStatus"
-        Me.cmbSuchenStatus.Location = New System.Drawing.Point(420, 108)
-        Me.cmbSuchenStatus.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtSuchenPerson
-        '
-        Me.txtSuchenPerson.Name = "txtSuchenPerson"
-        Me.txtSuchenPerson.Location = New System.Drawing.Point(576, 108)
-        Me.txtSuchenPerson.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmdSuchenPerson
-        '
-        Me.cmdSuchenPerson.Name = "cmdSuchenPerson"
-        Me.cmdSuchenPerson.Text = "Suchen Person"
-        Me.cmdSuchenPerson.Location = New System.Drawing.Point(236, 8)
-        Me.cmdSuchenPerson.Size = New System.Drawing.Size(120, 25)
-        '
-        'cmbSuchenPerson
-        '
-        Me.cmbSuchenPerson.Name = "cmbSuchenPerson"
-        Me.cmbSuchenPerson.Location = New System.Drawing.Point(362, 8)
-        Me.cmbSuchenPerson.Size = New System.Drawing.Size(150, 21)
-        '
-        'pnlSuchenMandant
-        '
-        Me.pnlSuchenMandant.Name = "pnlSuchenMandant"
-        Me.pnlSuchenMandant.Location = New System.Drawing.Point(122, 8)
-        Me.pnlSuchenMandant.Size = New System.Drawing.Size(108, 30)
-        Me.pnlSuchenMandant.AutoScroll = True
-        '
-        'txtSuchenMandant
-        '
-        Me.txtSuchenMandant.Name = "txtSuchenMandant"
-        Me.txtSuchenMandant.Location = New System.Drawing.Point(518, 8)
-        Me.txtSuchenMandant.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmdSuchenMandant
-        '
-        Me.cmdSuchenMandant.Name = "cmdSuchenMandant"
-        Me.cmdSuchenMandant.Text = "Suchen Mandant"
-        Me.cmdSuchenMandant.Location = New System.Drawing.Point(644, 8)
-        Me.cmdSuchenMandant.Size = New System.Drawing.Size(120, 25)
-        '
-        'cmbSuchenMandant
-        '
-        Me.cmbSuchenMandant.Name = "cmbSuchenMandant"
-        Me.cmbSuchenMandant.Location = New System.Drawing.Point(8, 44)
-        Me.cmbSuchenMandant.Size = New System.Drawing.Size(150, 21)
-        '
-        'TabPageReports
-        '
-        Me.TabPageReports.Name = "TabPageReports"
-        Me.TabPageReports.Text = "Tab Page Reports"
-        Me.TabPageReports.AutoScroll = True
-        Me.TabPageReports.Controls.Add(Me.pnlReports)
-        Me.TabPageReports.Controls.Add(Me.pnlRT)
-        Me.TabPageReports.Controls.Add(Me.Label159)
-        Me.TabPageReports.Controls.Add(Me.txtModRtProjektionEnde)
-        Me.TabPageReports.Controls.Add(Me.Label77)
-        Me.TabPageReports.Controls.Add(Me.cmdSaveModRT)
-        Me.TabPageReports.Controls.Add(Me.txtRTmodTrendJahre)
-        Me.TabPageReports.Controls.Add(Me.Label123)
-        Me.TabPageReports.Controls.Add(Me.cmdRTmodAbbruch)
-        Me.TabPageReports.Controls.Add(Me.txtRTAltersverschiebung)
-        Me.TabPageReports.Controls.Add(Me.Label111)
-        Me.TabPageReports.Controls.Add(Me.Label115)
-        Me.TabPageReports.Controls.Add(Me.cmdRTModStandardWerte)
-        Me.TabPageReports.Controls.Add(Me.txtRtModyx)
-        Me.TabPageReports.Controls.Add(Me.Label109)
-        Me.TabPageReports.Controls.Add(Me.Label148)
-        Me.TabPageReports.Controls.Add(Me.txtRtModhx)
-        Me.TabPageReports.Controls.Add(Me.Label135)
-        Me.TabPageReports.Controls.Add(Me.txtRtModqxw)
-        Me.TabPageReports.Controls.Add(Me.Label128)
-        Me.TabPageReports.Controls.Add(Me.txtRtModqxr)
-        Me.TabPageReports.Controls.Add(Me.Label124)
-        Me.TabPageReports.Controls.Add(Me.Label116)
-        '
-        'pnlReports
-        '
-        Me.pnlReports.Name = "pnlReports"
-        Me.pnlReports.Location = New System.Drawing.Point(8, 8)
-        Me.pnlReports.Size = New System.Drawing.Size(858, 188)
-        Me.pnlReports.AutoScroll = True
-        Me.pnlReports.Controls.Add(Me.cmdReportsReset)
-        Me.pnlReports.Controls.Add(Me.Label84)
-        Me.pnlReports.Controls.Add(Me.grdReports)
-        '
-        'cmdReportsReset
-        '
-        Me.cmdReportsReset.Name = "cmdReportsReset"
-        Me.cmdReportsReset.Text = "Reports Reset"
-        Me.cmdReportsReset.Location = New System.Drawing.Point(8, 8)
-        Me.cmdReportsReset.Size = New System.Drawing.Size(120, 25)
-        '
-        'Label84
-        '
-        Me.Label84.Name = "Label84"
-        Me.Label84.Text = ""
-        Me.Label84.Location = New System.Drawing.Point(134, 8)
-        Me.Label84.Size = New System.Drawing.Size(150, 17)
-        Me.Label84.AutoSize = False
-        '
-        'grdReports
-        '
-        Me.grdReports.Name = "grdReports"
-        Me.grdReports.Location = New System.Drawing.Point(290, 8)
-        Me.grdReports.Size = New System.Drawing.Size(560, 160)
-        Me.grdReports.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Aktiv, Me.Beschreibung, Me.Datei, Me.Headline})
-        '
-        'Aktiv
-        '
-        Me.Aktiv.Name = "Aktiv"
-        Me.Aktiv.HeaderText = "Aktiv"
-        '
-        'Beschreibung
-        '
-        Me.Beschreibung.Name = "Beschreibung"
-        Me.Beschreibung.HeaderText = "Beschreibung"
-        '
-        'Datei
-        '
-        Me.Datei.Name = "Datei"
-        Me.Datei.HeaderText = "Datei"
-        '
-        'Headline
-        '
-        Me.Headline.Name = "Headline"
-        Me.Headline.HeaderText = "Headline"
-        '
-        'Version
-        '
-        Me.Version.Name = "Version"
-        Me.Version.HeaderText = "Version"
-        '
-        'cmdReportsSpeichern
-        '
-        Me.cmdReportsSpeichern.Name = "cmdReportsSpeichern"
-        Me.cmdReportsSpeichern.Text = "Reports Speichern"
-        Me.cmdReportsSpeichern.Location = New System.Drawing.Point(8, 8)
-        Me.cmdReportsSpeichern.Size = New System.Drawing.Size(120, 25)
-        '
-        'tabBeihilfe
-        '
-        Me.tabBeihilfe.Name = "tabBeihilfe"
-        Me.tabBeihilfe.Text = "Beihilfe"
-        Me.tabBeihilfe.AutoScroll = True
-        Me.tabBeihilfe.Controls.Add(Me.pnlBeihilfeGetrennt)
-        Me.tabBeihilfe.Controls.Add(Me.txtRGTarifWABeihM)
-        Me.tabBeihilfe.Controls.Add(Me.grdBht)
-        Me.tabBeihilfe.Controls.Add(Me.cmbBhtTabellen)
-        Me.tabBeihilfe.Controls.Add(Me.txtBeihlfeTarif)
-        Me.tabBeihilfe.Controls.Add(Me.txtRGTarifWABeihW)
-        Me.tabBeihilfe.Controls.Add(Me.txtRGTarifIrBeihW)
-        Me.tabBeihilfe.Controls.Add(Me.txtRGTarifIrBeihM)
-        '
-        'pnlRgBhT
-        '
-        Me.pnlRgBhT.Name = "pnlRgBhT"
-        Me.pnlRgBhT.Location = New System.Drawing.Point(134, 8)
-        Me.pnlRgBhT.Size = New System.Drawing.Size(136, 53)
-        Me.pnlRgBhT.AutoScroll = True
-        Me.pnlRgBhT.Controls.Add(Me.btnInfoOk)
-        '
-        'Panel13
-        '
-        Me.Panel13.Name = "Panel13"
-        Me.Panel13.Location = New System.Drawing.Point(8, 8)
-        Me.Panel13.Size = New System.Drawing.Size(108, 30)
-        Me.Panel13.AutoScroll = True
-        '
-        'Label189
-        '
-        Me.Label189.Name = "Label189"
-        Me.Label189.Text = ""
-        Me.Label189.Location = New System.Drawing.Point(122, 8)
-        Me.Label189.Size = New System.Drawing.Size(150, 17)
-        Me.Label189.AutoSize = False
-        '
-        'Label188
-        '
-        Me.Label188.Name = "Label188"
-        Me.Label188.Text = ""
-        Me.Label188.Location = New System.Drawing.Point(278, 8)
-        Me.Label188.Size = New System.Drawing.Size(150, 17)
-        Me.Label188.AutoSize = False
-        '
-        'grdBeihAlternativAng
-        '
-        Me.grdBeihAlternativAng.Name = "grdBeihAlternativAng"
-        Me.grdBeihAlternativAng.Location = New System.Drawing.Point(8, 44)
-        Me.grdBeihAlternativAng.Size = New System.Drawing.Size(560, 160)
-        Me.grdBeihAlternativAng.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ID, Me.DataGridViewTextBoxColumn11, Me.DataGridViewTextBoxColumn12})
-        '
-        'DataGridViewTextBoxColumn11
-        '
-        Me.DataGridViewTextBoxColumn11.Name = "DataGridViewTextBoxColumn11"
-        Me.DataGridViewTextBoxColumn11.HeaderText = "Data Grid View Text Box Column11"
-        '
-        'DataGridViewTextBoxColumn12
-        '
-        Me.DataGridViewTextBoxColumn12.Name = "DataGridViewTextBoxColumn12"
-        Me.DataGridViewTextBoxColumn12.HeaderText = "Data Grid View Text Box Column12"
-        '
-        'DataGridViewTextBoxColumn13
-        '
-        Me.DataGridViewTextBoxColumn13.Name = "DataGridViewTextBoxColumn13"
-        Me.DataGridViewTextBoxColumn13.HeaderText = "Data Grid View Text Box Column13"
-        '
-        'DataGridViewTextBoxColumn14
-        '
-        Me.DataGridViewTextBoxColumn14.Name = "DataGridViewTextBoxColumn14"
-        Me.DataGridViewTextBoxColumn14.HeaderText = "Data Grid View Text Box Column14"
-        '
-        'grdBeihAlternativVers
-        '
-        Me.grdBeihAlternativVers.Name = "grdBeihAlternativVers"
-        Me.grdBeihAlternativVers.Location = New System.Drawing.Point(8, 210)
-        Me.grdBeihAlternativVers.Size = New System.Drawing.Size(560, 160)
-        Me.grdBeihAlternativVers.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn13, Me.DataGridViewTextBoxColumn14, Me.colID, Me.Anzahl, Me.Zahlungen})
-        '
-        'colID
-        '
-        Me.colID.Name = "colID"
-        Me.colID.HeaderText = "col ID"
-        '
-        'Jahr
-        '
-        Me.Jahr.Name = "Jahr"
-        Me.Jahr.HeaderText = "Jahr"
-        '
-        'Anzahl
-        '
-        Me.Anzahl.Name = "Anzahl"
-        Me.Anzahl.HeaderText = "Anzahl"
-        '
-        'Zahlungen
-        '
-        Me.Zahlungen.Name = "Zahlungen"
-        Me.Zahlungen.HeaderText = "Zahlungen"
-        '
-        'chkBeihAlternativ
-        '
-        Me.chkBeihAlternativ.Name = "chkBeihAlternativ"
-        Me.chkBeihAlternativ.Text = "Beih Alternativ"
-        Me.chkBeihAlternativ.Location = New System.Drawing.Point(574, 210)
-        Me.chkBeihAlternativ.Size = New System.Drawing.Size(200, 20)
-        '
-        'pnlBeihilfeGetrennt
-        '
-        Me.pnlBeihilfeGetrennt.Name = "pnlBeihilfeGetrennt"
-        Me.pnlBeihilfeGetrennt.Location = New System.Drawing.Point(8, 8)
-        Me.pnlBeihilfeGetrennt.Size = New System.Drawing.Size(800, 421)
-        Me.pnlBeihilfeGetrennt.AutoScroll = True
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.Panel13)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.Label189)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.Label188)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.grdBeihAlternativAng)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.grdBeihAlternativVers)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.chkBeihAlternativ)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.chkBeihGetrennt)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.chkBeihAllgemein)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.txtRgBeihilfeausgaben)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.Button10)
-        Me.pnlBeihilfeGetrennt.Controls.Add(Me.Button11)
-        '
-        'txtRGTarifWABeihM
-        '
-        Me.txtRGTarifWABeihM.Name = "txtRGTarifWABeihM"
-        Me.txtRGTarifWABeihM.Location = New System.Drawing.Point(8, 435)
-        Me.txtRGTarifWABeihM.Size = New System.Drawing.Size(120, 20)
-        '
-        'grdBht
-        '
-        Me.grdBht.Name = "grdBht"
-        Me.grdBht.Location = New System.Drawing.Point(134, 435)
-        Me.grdBht.Size = New System.Drawing.Size(560, 160)
-        Me.grdBht.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.TarifMann, Me.TarifFrau})
-        '
-        'Alter
-        '
-        Me.Alter.Name = "Alter"
-        Me.Alter.HeaderText = "Alter"
-        '
-        'TarifMann
-        '
-        Me.TarifMann.Name = "TarifMann"
-        Me.TarifMann.HeaderText = "Tarif Mann"
-        '
-        'TarifFrau
-        '
-        Me.TarifFrau.Name = "TarifFrau"
-        Me.TarifFrau.HeaderText = "Tarif Frau"
-        '
-        'cmbBhtTabellen
-        '
-        Me.cmbBhtTabellen.Name = "cmbBhtTabellen"
-        Me.cmbBhtTabellen.Location = New System.Drawing.Point(700, 435)
-        Me.cmbBhtTabellen.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtBeihlfeTarif
-        '
-        Me.txtBeihlfeTarif.Name = "txtBeihlfeTarif"
-        Me.txtBeihlfeTarif.Location = New System.Drawing.Point(8, 601)
-        Me.txtBeihlfeTarif.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRGTarifWABeihW
-        '
-        Me.txtRGTarifWABeihW.Name = "txtRGTarifWABeihW"
-        Me.txtRGTarifWABeihW.Location = New System.Drawing.Point(134, 601)
-        Me.txtRGTarifWABeihW.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRGTarifIrBeihW
-        '
-        Me.txtRGTarifIrBeihW.Name = "txtRGTarifIrBeihW"
-        Me.txtRGTarifIrBeihW.Location = New System.Drawing.Point(260, 601)
-        Me.txtRGTarifIrBeihW.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtRGTarifIrBeihM
-        '
-        Me.txtRGTarifIrBeihM.Name = "txtRGTarifIrBeihM"
-        Me.txtRGTarifIrBeihM.Location = New System.Drawing.Point(386, 601)
-        Me.txtRGTarifIrBeihM.Size = New System.Drawing.Size(120, 20)
-        '
-        'chkBeihGetrennt
-        '
-        Me.chkBeihGetrennt.Name = "chkBeihGetrennt"
-        Me.chkBeihGetrennt.Text = "Beih Getrennt"
-        Me.chkBeihGetrennt.Location = New System.Drawing.Point(8, 376)
-        Me.chkBeihGetrennt.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkBeihAllgemein
-        '
-        Me.chkBeihAllgemein.Name = "chkBeihAllgemein"
-        Me.chkBeihAllgemein.Text = "Beih Allgemein"
-        Me.chkBeihAllgemein.Location = New System.Drawing.Point(214, 376)
-        Me.chkBeihAllgemein.Size = New System.Drawing.Size(200, 20)
-        '
-        'txtRgBeihilfeausgaben
-        '
-        Me.txtRgBeihilfeausgaben.Name = "txtRgBeihilfeausgaben"
-        Me.txtRgBeihilfeausgaben.Location = New System.Drawing.Point(420, 376)
-        Me.txtRgBeihilfeausgaben.Size = New System.Drawing.Size(120, 20)
-        '
-        'Button10
-        '
-        Me.Button10.Name = "Button10"
-        Me.Button10.Text = ""
-        Me.Button10.Location = New System.Drawing.Point(546, 376)
-        Me.Button10.Size = New System.Drawing.Size(120, 25)
-        '
-        'Button11
-        '
-        Me.Button11.Name = "Button11"
-        Me.Button11.Text = ""
-        Me.Button11.Location = New System.Drawing.Point(672, 376)
-        Me.Button11.Size = New System.Drawing.Size(120, 25)
-        '
-        'tabPrognose
-        '
-        Me.tabPrognose.Name = "tabPrognose"
-        Me.tabPrognose.Text = "Prognose"
-        Me.tabPrognose.AutoScroll = True
-        Me.tabPrognose.Controls.Add(Me.pnlPrognose)
-        Me.tabPrognose.Controls.Add(Me.lblProgBesTab)
-        Me.tabPrognose.Controls.Add(Me.txtHinweisPrognose)
-        Me.tabPrognose.Controls.Add(Me.Button8)
-        Me.tabPrognose.Controls.Add(Me.Button9)
-        Me.tabPrognose.Controls.Add(Me.dgrPrognose)
-        Me.tabPrognose.Controls.Add(Me.Label81)
-        '
-        'pnlPrognose
-        '
-        Me.pnlPrognose.Name = "pnlPrognose"
-        Me.pnlPrognose.Location = New System.Drawing.Point(8, 8)
-        Me.pnlPrognose.Size = New System.Drawing.Size(108, 30)
-        Me.pnlPrognose.AutoScroll = True
-        '
-        'lblProgBesTab
-        '
-        Me.lblProgBesTab.Name = "lblProgBesTab"
-        Me.lblProgBesTab.Text = "Prog Bes Tab"
-        Me.lblProgBesTab.Location = New System.Drawing.Point(122, 8)
-        Me.lblProgBesTab.Size = New System.Drawing.Size(150, 17)
-        Me.lblProgBesTab.AutoSize = False
-        '
-        'txtHinweisPrognose
-        '
-        Me.txtHinweisPrognose.Name = "txtHinweisPrognose"
-        Me.txtHinweisPrognose.Location = New System.Drawing.Point(278, 8)
-        Me.txtHinweisPrognose.Size = New System.Drawing.Size(120, 20)
-        '
-        'Button8
-        '
-        Me.Button8.Name = "Button8"
-        Me.Button8.Text = ""
-        Me.Button8.Location = New System.Drawing.Point(404, 8)
-        Me.Button8.Size = New System.Drawing.Size(120, 25)
-        '
-        'Button9
-        '
-        Me.Button9.Name = "Button9"
-        Me.Button9.Text = ""
-        Me.Button9.Location = New System.Drawing.Point(530, 8)
-        Me.Button9.Size = New System.Drawing.Size(120, 25)
-        '
-        'dgrPrognose
-        '
-        Me.dgrPrognose.Name = "dgrPrognose"
-        Me.dgrPrognose.Location = New System.Drawing.Point(8, 44)
-        Me.dgrPrognose.Size = New System.Drawing.Size(560, 160)
-        Me.dgrPrognose.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.cPrognoseId, Me.cProgGueltig, Me.cProgAbBerStichtag, Me.cProgProzent, Me.cProgArt, Me.cProgAktive, Me.cProgLe, Me.cProgBeihilfe, Me.cProgVersorgungsart})
-        '
-        'Label81
-        '
-        Me.Label81.Name = "Label81"
-        Me.Label81.Text = ""
-        Me.Label81.Location = New System.Drawing.Point(574, 44)
-        Me.Label81.Size = New System.Drawing.Size(150, 17)
-        Me.Label81.AutoSize = False
-        '
-        'tabRTMod
-        '
-        Me.tabRTMod.Name = "tabRTMod"
-        Me.tabRTMod.Text = "RTMod"
-        Me.tabRTMod.AutoScroll = True
-        '
-        'pnlRT
-        '
-        Me.pnlRT.Name = "pnlRT"
-        Me.pnlRT.Location = New System.Drawing.Point(8, 202)
-        Me.pnlRT.Size = New System.Drawing.Size(108, 30)
-        Me.pnlRT.AutoScroll = True
-        '
-        'Label159
-        '
-        Me.Label159.Name = "Label159"
-        Me.Label159.Text = ""
-        Me.Label159.Location = New System.Drawing.Point(122, 202)
-        Me.Label159.Size = New System.Drawing.Size(150, 17)
-        Me.Label159.AutoSize = False
-        '
-        'txtModRtProjektionEnde
-        '
-        Me.txtModRtProjektionEnde.Name = "txtModRtProjektionEnde"
-        Me.txtModRtProjektionEnde.Location = New System.Drawing.Point(278, 202)
-        Me.txtModRtProjektionEnde.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label77
-        '
-        Me.Label77.Name = "Label77"
-        Me.Label77.Text = ""
-        Me.Label77.Location = New System.Drawing.Point(404, 202)
-        Me.Label77.Size = New System.Drawing.Size(150, 17)
-        Me.Label77.AutoSize = False
-        '
-        'cmdSaveModRT
-        '
-        Me.cmdSaveModRT.Name = "cmdSaveModRT"
-        Me.cmdSaveModRT.Text = "Save Mod RT"
-        Me.cmdSaveModRT.Location = New System.Drawing.Point(560, 202)
-        Me.cmdSaveModRT.Size = New System.Drawing.Size(120, 25)
-        '
-        'txtRTmodTrendJahre
-        '
-        Me.txtRTmodTrendJahre.Name = "txtRTmodTrendJahre"
-        Me.txtRTmodTrendJahre.Location = New System.Drawing.Point(686, 202)
-        Me.txtRTmodTrendJahre.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label123
-        '
-        Me.Label123.Name = "Label123"
-        Me.Label123.Text = ""
-        Me.Label123.Location = New System.Drawing.Point(8, 238)
-        Me.Label123.Size = New System.Drawing.Size(150, 17)
-        Me.Label123.AutoSize = False
-        '
-        'cmdRTmodAbbruch
-        '
-        Me.cmdRTmodAbbruch.Name = "cmdRTmodAbbruch"
-        Me.cmdRTmodAbbruch.Text = "RTmod Abbruch"
-        Me.cmdRTmodAbbruch.Location = New System.Drawing.Point(164, 238)
-        Me.cmdRTmodAbbruch.Size = New System.Drawing.Size(120, 25)
-        '
-        'txtRTAltersverschiebung
-        '
-        Me.txtRTAltersverschiebung.Name = "txtRTAltersverschiebung"
-        Me.txtRTAltersverschiebung.Location = New System.Drawing.Point(290, 238)
-        Me.txtRTAltersverschiebung.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label111
-        '
-        Me.Label111.Name = "Label111"
-        Me.Label111.Text = ""
-        Me.Label111.Location = New System.Drawing.Point(416, 238)
-        Me.Label111.Size = New System.Drawing.Size(150, 17)
-        Me.Label111.AutoSize = False
-        '
-        'Label115
-        '
-        Me.Label115.Name = "Label115"
-        Me.Label115.Text = ""
-        Me.Label115.Location = New System.Drawing.Point(572, 238)
-        Me.Label115.Size = New System.Drawing.Size(150, 17)
-        Me.Label115.AutoSize = False
-        '
-        'cmdRTModStandardWerte
-        '
-        Me.cmdRTModStandardWerte.Name = "cmdRTModStandardWerte"
-        Me.cmdRTModStandardWerte.Text = "RTMod Standard Werte"
-        Me.cmdRTModStandardWerte.Location = New System.Drawing.Point(728, 238)
-        Me.cmdRTModStandardWerte.Size = New System.Drawing.Size(120, 25)
-        '
-        'txtRtModyx
-        '
-        Me.txtRtModyx.Name = "txtRtModyx"
-        Me.txtRtModyx.Location = New System.Drawing.Point(8, 269)
-        Me.txtRtModyx.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label109
-        '
-        Me.Label109.Name = "Label109"
-        Me.Label109.Text = ""
-        Me.Label109.Location = New System.Drawing.Point(134, 269)
-        Me.Label109.Size = New System.Drawing.Size(150, 17)
-        Me.Label109.AutoSize = False
-        '
-        'Label148
-        '
-        Me.Label148.Name = "Label148"
-        Me.Label148.Text = ""
-        Me.Label148.Location = New System.Drawing.Point(290, 269)
-        Me.Label148.Size = New System.Drawing.Size(150, 17)
-        Me.Label148.AutoSize = False
-        '
-        'txtRtModhx
-        '
-        Me.txtRtModhx.Name = "txtRtModhx"
-        Me.txtRtModhx.Location = New System.Drawing.Point(446, 269)
-        Me.txtRtModhx.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label135
-        '
-        Me.Label135.Name = "Label135"
-        Me.Label135.Text = ""
-        Me.Label135.Location = New System.Drawing.Point(572, 269)
-        Me.Label135.Size = New System.Drawing.Size(150, 17)
-        Me.Label135.AutoSize = False
-        '
-        'txtRtModqxw
-        '
-        Me.txtRtModqxw.Name = "txtRtModqxw"
-        Me.txtRtModqxw.Location = New System.Drawing.Point(728, 269)
-        Me.txtRtModqxw.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label128
-        '
-        Me.Label128.Name = "Label128"
-        Me.Label128.Text = ""
-        Me.Label128.Location = New System.Drawing.Point(8, 295)
-        Me.Label128.Size = New System.Drawing.Size(150, 17)
-        Me.Label128.AutoSize = False
-        '
-        'txtRtModqxr
-        '
-        Me.txtRtModqxr.Name = "txtRtModqxr"
-        Me.txtRtModqxr.Location = New System.Drawing.Point(164, 295)
-        Me.txtRtModqxr.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label124
-        '
-        Me.Label124.Name = "Label124"
-        Me.Label124.Text = ""
-        Me.Label124.Location = New System.Drawing.Point(290, 295)
-        Me.Label124.Size = New System.Drawing.Size(150, 17)
-        Me.Label124.AutoSize = False
-        '
-        'Label116
-        '
-        Me.Label116.Name = "Label116"
-        Me.Label116.Text = ""
-        Me.Label116.Location = New System.Drawing.Point(446, 295)
-        Me.Label116.Size = New System.Drawing.Size(150, 17)
-        Me.Label116.AutoSize = False
-        '
-        'pnlMandantInfo
-        '
-        Me.pnlMandantInfo.Name = "pnlMandantInfo"
-        Me.pnlMandantInfo.Location = New System.Drawing.Point(8, 255)
-        Me.pnlMandantInfo.Size = New System.Drawing.Size(166, 45)
-        Me.pnlMandantInfo.AutoScroll = True
-        Me.pnlMandantInfo.Controls.Add(Me.lblMandantInfo)
-        '
-        'lblMandantInfo
-        '
-        Me.lblMandantInfo.Name = "lblMandantInfo"
-        Me.lblMandantInfo.Text = "Mandant Info"
-        Me.lblMandantInfo.Location = New System.Drawing.Point(8, 8)
-        Me.lblMandantInfo.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantInfo.AutoSize = False
-        '
-        'txtMandantZinsATZ
-        '
-        Me.txtMandantZinsATZ.Name = "txtMandantZinsATZ"
-        Me.txtMandantZinsATZ.Location = New System.Drawing.Point(446, 8)
-        Me.txtMandantZinsATZ.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtMandantZinsBH
-        '
-        Me.txtMandantZinsBH.Name = "txtMandantZinsBH"
-        Me.txtMandantZinsBH.Location = New System.Drawing.Point(572, 8)
-        Me.txtMandantZinsBH.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblMandantAnrechGesRenteProzCapt
-        '
-        Me.lblMandantAnrechGesRenteProzCapt.Name = "lblMandantAnrechGesRenteProzCapt"
-        Me.lblMandantAnrechGesRenteProzCapt.Text = "Mandant Anrech Ges Rente Proz Capt"
-        Me.lblMandantAnrechGesRenteProzCapt.Location = New System.Drawing.Point(164, 195)
-        Me.lblMandantAnrechGesRenteProzCapt.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantAnrechGesRenteProzCapt.AutoSize = False
-        '
-        'txtMandantZinsVers
-        '
-        Me.txtMandantZinsVers.Name = "txtMandantZinsVers"
-        Me.txtMandantZinsVers.Location = New System.Drawing.Point(698, 8)
-        Me.txtMandantZinsVers.Size = New System.Drawing.Size(120, 20)
-        '
-        'txt_mp_Gutachten
-        '
-        Me.txt_mp_Gutachten.Name = "txt_mp_Gutachten"
-        Me.txt_mp_Gutachten.Location = New System.Drawing.Point(8, 8)
-        Me.txt_mp_Gutachten.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtMandantHRWert
-        '
-        Me.txtMandantHRWert.Name = "txtMandantHRWert"
-        Me.txtMandantHRWert.Location = New System.Drawing.Point(8, 34)
-        Me.txtMandantHRWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtMandantAnzRen
-        '
-        Me.txtMandantAnzRen.Name = "txtMandantAnzRen"
-        Me.txtMandantAnzRen.Location = New System.Drawing.Point(134, 34)
-        Me.txtMandantAnzRen.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtMandantAnrechGesRenteProz
-        '
-        Me.txtMandantAnrechGesRenteProz.Name = "txtMandantAnrechGesRenteProz"
-        Me.txtMandantAnrechGesRenteProz.Location = New System.Drawing.Point(260, 34)
-        Me.txtMandantAnrechGesRenteProz.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblMandantHRWertCapt
-        '
-        Me.lblMandantHRWertCapt.Name = "lblMandantHRWertCapt"
-        Me.lblMandantHRWertCapt.Text = "Mandant HRWert Capt"
-        Me.lblMandantHRWertCapt.Location = New System.Drawing.Point(320, 195)
-        Me.lblMandantHRWertCapt.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantHRWertCapt.AutoSize = False
-        '
-        'cmb_mp_BundesLand
-        '
-        Me.cmb_mp_BundesLand.Name = "cmb_mp_BundesLand"
-        Me.cmb_mp_BundesLand.Location = New System.Drawing.Point(386, 34)
-        Me.cmb_mp_BundesLand.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtMandantWaisenEA
-        '
-        Me.txtMandantWaisenEA.Name = "txtMandantWaisenEA"
-        Me.txtMandantWaisenEA.Location = New System.Drawing.Point(542, 34)
-        Me.txtMandantWaisenEA.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblBundesLand
-        '
-        Me.lblBundesLand.Name = "lblBundesLand"
-        Me.lblBundesLand.Text = "Bundes Land"
-        Me.lblBundesLand.Location = New System.Drawing.Point(476, 195)
-        Me.lblBundesLand.Size = New System.Drawing.Size(150, 17)
-        Me.lblBundesLand.AutoSize = False
-        '
-        'lblMandantAnrechGesRenteProz
-        '
-        Me.lblMandantAnrechGesRenteProz.Name = "lblMandantAnrechGesRenteProz"
-        Me.lblMandantAnrechGesRenteProz.Text = "Mandant Anrech Ges Rente Proz"
-        Me.lblMandantAnrechGesRenteProz.Location = New System.Drawing.Point(632, 195)
-        Me.lblMandantAnrechGesRenteProz.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantAnrechGesRenteProz.AutoSize = False
-        '
-        'lblMandantGutachten
-        '
-        Me.lblMandantGutachten.Name = "lblMandantGutachten"
-        Me.lblMandantGutachten.Text = "Mandant Gutachten"
-        Me.lblMandantGutachten.Location = New System.Drawing.Point(8, 218)
-        Me.lblMandantGutachten.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantGutachten.AutoSize = False
-        '
-        'lblMandantHRWert
-        '
-        Me.lblMandantHRWert.Name = "lblMandantHRWert"
-        Me.lblMandantHRWert.Text = "Mandant HRWert"
-        Me.lblMandantHRWert.Location = New System.Drawing.Point(164, 218)
-        Me.lblMandantHRWert.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantHRWert.AutoSize = False
-        '
-        'pnlRgFluktuation
-        '
-        Me.pnlRgFluktuation.Name = "pnlRgFluktuation"
-        Me.pnlRgFluktuation.Location = New System.Drawing.Point(8, 515)
-        Me.pnlRgFluktuation.Size = New System.Drawing.Size(900, 313)
-        Me.pnlRgFluktuation.AutoScroll = True
-        Me.pnlRgFluktuation.Controls.Add(Me.opt_genauesalter)
-        Me.pnlRgFluktuation.Controls.Add(Me.opt_vtalter)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtRgFlukWahrscheinlichkeit)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtRgFLukEndAlter)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRgGhTechRentner)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRgGHKapital)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkTrendBeih)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtRGBilmogRententrend)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRGAmtszeitBeachten)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRG45Dienstjahre)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRentenEinIR)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbRGBundesLand)
-        Me.pnlRgFluktuation.Controls.Add(Me.berech_hblproz)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtRgEndalterFWB)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbBesTabelle)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkMindestversorgung)
-        Me.pnlRgFluktuation.Controls.Add(Me.Berech_MaxAnrRente_EUR)
-        Me.pnlRgFluktuation.Controls.Add(Me.Berech_AnrSV)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbErmittlungGRV)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkJubiRatierlich)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbRgATZBerech)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtRgAltersVerschiebung)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblRgRisiko)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblRgRisiko2)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbRgBeihilfetarif)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRgATZAbfindung)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbRGJubi)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblJubiVariante)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtProjektSpez)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRGVerteilung)
-        Me.pnlRgFluktuation.Controls.Add(Me.Berech_RentEnd)
-        Me.pnlRgFluktuation.Controls.Add(Me.berech_anzren)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbdynart)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbanspgew)
-        Me.pnlRgFluktuation.Controls.Add(Me.Berech_AktEnd)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label17)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblMandantAnrechGesRenteProzCapt)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblMandantHRWertCapt)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblBundesLand)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblMandantAnrechGesRenteProz)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblMandantGutachten)
-        Me.pnlRgFluktuation.Controls.Add(Me.lblMandantHRWert)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbZulage)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbFamilienZuschlag)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbBesoldungsGruppe)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbLaufbahn)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRGFlukJubi)
-        Me.pnlRgFluktuation.Controls.Add(Me.chkRGFlukBeih)
-        Me.pnlRgFluktuation.Controls.Add(Me.Combo_RT)
-        Me.pnlRgFluktuation.Controls.Add(Me.txtRgBerech_STG)
-        Me.pnlRgFluktuation.Controls.Add(Me.cmbRG45Dienstjahre)
-        Me.pnlRgFluktuation.Controls.Add(Me.Label57)
-        '
-        'cmbZulage
-        '
-        Me.cmbZulage.Name = "cmbZulage"
-        Me.cmbZulage.Location = New System.Drawing.Point(320, 218)
-        Me.cmbZulage.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbFamilienZuschlag
-        '
-        Me.cmbFamilienZuschlag.Name = "cmbFamilienZuschlag"
-        Me.cmbFamilienZuschlag.Location = New System.Drawing.Point(476, 218)
-        Me.cmbFamilienZuschlag.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbBesoldungsGruppe
-        '
-        Me.cmbBesoldungsGruppe.Name = "cmbBesoldungsGruppe"
-        Me.cmbBesoldungsGruppe.Location = New System.Drawing.Point(632, 218)
-        Me.cmbBesoldungsGruppe.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbLaufbahn
-        '
-        Me.cmbLaufbahn.Name = "cmbLaufbahn"
-        Me.cmbLaufbahn.Location = New System.Drawing.Point(8, 245)
-        Me.cmbLaufbahn.Size = New System.Drawing.Size(150, 21)
-        '
-        'optRgfGehaltErrechnen
-        '
-        Me.optRgfGehaltErrechnen.Name = "optRgfGehaltErrechnen"
-        Me.optRgfGehaltErrechnen.Text = "Rgf Gehalt Errechnen"
-        Me.optRgfGehaltErrechnen.Location = New System.Drawing.Point(134, 280)
-        Me.optRgfGehaltErrechnen.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkImpRGBeih
-        '
-        Me.chkImpRGBeih.Name = "chkImpRGBeih"
-        Me.chkImpRGBeih.Text = "Imp RGBeih"
-        Me.chkImpRGBeih.Location = New System.Drawing.Point(8, 8)
-        Me.chkImpRGBeih.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkImpRGPrognose
-        '
-        Me.chkImpRGPrognose.Name = "chkImpRGPrognose"
-        Me.chkImpRGPrognose.Text = "Imp RGPrognose"
-        Me.chkImpRGPrognose.Location = New System.Drawing.Point(214, 8)
-        Me.chkImpRGPrognose.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkImpElAkte
-        '
-        Me.chkImpElAkte.Name = "chkImpElAkte"
-        Me.chkImpElAkte.Text = "Imp El Akte"
-        Me.chkImpElAkte.Location = New System.Drawing.Point(420, 8)
-        Me.chkImpElAkte.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkImpRGjubi
-        '
-        Me.chkImpRGjubi.Name = "chkImpRGjubi"
-        Me.chkImpRGjubi.Text = "Imp RGjubi"
-        Me.chkImpRGjubi.Location = New System.Drawing.Point(626, 8)
-        Me.chkImpRGjubi.Size = New System.Drawing.Size(200, 20)
-        '
-        'pnlEinstellungenMSSQL
-        '
-        Me.pnlEinstellungenMSSQL.Name = "pnlEinstellungenMSSQL"
-        Me.pnlEinstellungenMSSQL.Location = New System.Drawing.Point(8, 95)
-        Me.pnlEinstellungenMSSQL.Size = New System.Drawing.Size(834, 48)
-        Me.pnlEinstellungenMSSQL.AutoScroll = True
-        Me.pnlEinstellungenMSSQL.Controls.Add(Me.chkImpRGBeih)
-        Me.pnlEinstellungenMSSQL.Controls.Add(Me.chkImpRGPrognose)
-        Me.pnlEinstellungenMSSQL.Controls.Add(Me.chkImpElAkte)
-        Me.pnlEinstellungenMSSQL.Controls.Add(Me.chkImpRGjubi)
-        '
-        'SplitContainer2
-        '
-        Me.SplitContainer2.Name = "SplitContainer2"
-        Me.SplitContainer2.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.SplitContainer2.Panel1.Controls.Add(Me.lstMandanten)
-        Me.SplitContainer2.Panel2.Controls.Add(Me.lstPersonen)
-        '
-        'ToolTip1
-        '
-        '
-        'StatusStripInfo
-        '
-        Me.StatusStripInfo.Name = "StatusStripInfo"
-        Me.StatusStripInfo.Text = "Status Strip Info"
         '
         'SplitContainer1
         '
-        Me.SplitContainer1.Name = "SplitContainer1"
+        Me.SplitContainer1.Panel1.Controls.Add(Me.SplitContainer2)
+        Me.SplitContainer1.Panel2.Controls.Add(Me.tabControl1)
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SplitContainer1.Name = "SplitContainer1"
+        Me.SplitContainer1.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.SplitContainer1.Panel1.Controls.Add(Me.SplitContainer2)
         Me.SplitContainer1.Panel2.Controls.Add(Me.tabControl1)
         '
-        'StatusStripDatenbank
+        'SplitContainer2
         '
-        Me.StatusStripDatenbank.Name = "StatusStripDatenbank"
-        Me.StatusStripDatenbank.Text = "Status Strip Datenbank"
+        Me.SplitContainer2.Panel1.Controls.Add(Me.lstMandanten)
+        Me.SplitContainer2.Panel2.Controls.Add(Me.lstPersonen)
+        Me.SplitContainer2.Panel2.Controls.Add(Me.grdEakte)
+        Me.SplitContainer2.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SplitContainer2.Name = "SplitContainer2"
+        Me.SplitContainer2.Panel1.Controls.Add(Me.lstMandanten)
+        Me.SplitContainer2.Panel2.Controls.Add(Me.lstPersonen)
+        Me.SplitContainer2.Size = New System.Drawing.Size(400, 300)
+        Me.SplitContainer2.TabIndex = 0
         '
         'lstMandanten
         '
-        Me.lstMandanten.Name = "lstMandanten"
-        Me.lstMandanten.Location = New System.Drawing.Point(8, 8)
-        Me.lstMandanten.Size = New System.Drawing.Size(560, 200)
         Me.lstMandanten.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lstMandanten.View = System.Windows.Forms.View.Details
         Me.lstMandanten.FullRowSelect = True
         Me.lstMandanten.HideSelection = False
+        Me.lstMandanten.Name = "lstMandanten"
+        Me.lstMandanten.Size = New System.Drawing.Size(500, 200)
+        Me.lstMandanten.TabIndex = 0
         Me.lstMandanten.UseCompatibleStateImageBehavior = False
+        Me.lstMandanten.View = System.Windows.Forms.View.Details
         '
         'lstPersonen
         '
-        Me.lstPersonen.Name = "lstPersonen"
-        Me.lstPersonen.Location = New System.Drawing.Point(8, 8)
-        Me.lstPersonen.Size = New System.Drawing.Size(560, 200)
         Me.lstPersonen.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lstPersonen.View = System.Windows.Forms.View.Details
         Me.lstPersonen.FullRowSelect = True
         Me.lstPersonen.HideSelection = False
+        Me.lstPersonen.Name = "lstPersonen"
+        Me.lstPersonen.Size = New System.Drawing.Size(500, 200)
+        Me.lstPersonen.TabIndex = 1
         Me.lstPersonen.UseCompatibleStateImageBehavior = False
-        Me.lstPersonen.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.Datum})
+        Me.lstPersonen.View = System.Windows.Forms.View.Details
         '
-        'lblDebug
+        'grdEakte
         '
-        Me.lblDebug.Name = "lblDebug"
-        Me.lblDebug.Text = "Debug"
-        Me.lblDebug.Location = New System.Drawing.Point(702, 108)
-        Me.lblDebug.Size = New System.Drawing.Size(150, 17)
-        Me.lblDebug.AutoSize = False
-        '
-        'txtListenDaten
-        '
-        Me.txtListenDaten.Name = "txtListenDaten"
-        Me.txtListenDaten.Text = "Listen Daten"
-        '
-        'bwImpExp
-        '
-        '
-        'BottomToolStripPanel
-        '
-        Me.BottomToolStripPanel.Name = "BottomToolStripPanel"
-        '
-        'TopToolStripPanel
-        '
-        Me.TopToolStripPanel.Name = "TopToolStripPanel"
-        '
-        'RightToolStripPanel
-        '
-        Me.RightToolStripPanel.Name = "RightToolStripPanel"
-        '
-        'LeftToolStripPanel
-        '
-        Me.LeftToolStripPanel.Name = "LeftToolStripPanel"
-        '
-        'ContentPanel
-        '
-        Me.ContentPanel.Name = "ContentPanel"
-        '
-        'pnlContent
-        '
-        Me.pnlContent.Name = "pnlContent"
-        Me.pnlContent.Location = New System.Drawing.Point(576, 1044)
-        Me.pnlContent.Size = New System.Drawing.Size(108, 30)
-        Me.pnlContent.AutoScroll = True
+        Me.grdEakte.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.Datum, Me.Inhalt, Me.Ersteller})
+        Me.grdEakte.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grdEakte.FullRowSelect = True
+        Me.grdEakte.HideSelection = False
+        Me.grdEakte.Name = "grdEakte"
+        Me.grdEakte.Size = New System.Drawing.Size(500, 200)
+        Me.grdEakte.TabIndex = 2
+        Me.grdEakte.UseCompatibleStateImageBehavior = False
+        Me.grdEakte.View = System.Windows.Forms.View.Details
+        Me.grdEakte.Visible = False
         '
         'tabControl1
         '
-        Me.tabControl1.Name = "tabControl1"
-        Me.tabControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tabControl1.Controls.Add(Me.tabDatenbank)
         Me.tabControl1.Controls.Add(Me.tabStart)
         Me.tabControl1.Controls.Add(Me.tabPageKennwortEingabe)
@@ -4927,1038 +1582,5248 @@ Partial Friend Class FrmBestand
         Me.tabControl1.Controls.Add(Me.tabRTMod)
         Me.tabControl1.Controls.Add(Me.tabPerson)
         Me.tabControl1.Controls.Add(Me.tabImpACC)
-        Me.tabControl1.Controls.Add(Me.tabRG2)
-        Me.tabControl1.Controls.Add(Me.tabTeilwerte)
+        Me.tabControl1.Controls.Add(Me.tabJubi)
         Me.tabControl1.Controls.Add(Me.tabPageInfo)
+        Me.tabControl1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tabControl1.Name = "tabControl1"
+        Me.tabControl1.Size = New System.Drawing.Size(1158, 506)
+        Me.tabControl1.TabIndex = 1
         '
-        'pnlLicence
+        'tabDatenbank
         '
-        Me.pnlLicence.Name = "pnlLicence"
-        Me.pnlLicence.Location = New System.Drawing.Point(8, 8)
-        Me.pnlLicence.Size = New System.Drawing.Size(108, 30)
-        Me.pnlLicence.AutoScroll = True
-        '
-        'txtBenutzerFirma
-        '
-        Me.txtBenutzerFirma.Name = "txtBenutzerFirma"
-        Me.txtBenutzerFirma.Location = New System.Drawing.Point(8, 67)
-        Me.txtBenutzerFirma.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBenutzerName
-        '
-        Me.txtBenutzerName.Name = "txtBenutzerName"
-        Me.txtBenutzerName.Location = New System.Drawing.Point(134, 67)
-        Me.txtBenutzerName.Size = New System.Drawing.Size(120, 20)
-        '
-        'btnLicenceCancel
-        '
-        Me.btnLicenceCancel.Name = "btnLicenceCancel"
-        Me.btnLicenceCancel.Text = "Licence Cancel"
-        Me.btnLicenceCancel.Location = New System.Drawing.Point(260, 67)
-        Me.btnLicenceCancel.Size = New System.Drawing.Size(120, 25)
-        '
-        'btnLicenceOk
-        '
-        Me.btnLicenceOk.Name = "btnLicenceOk"
-        Me.btnLicenceOk.Text = "Licence Ok"
-        Me.btnLicenceOk.Location = New System.Drawing.Point(386, 67)
-        Me.btnLicenceOk.Size = New System.Drawing.Size(120, 25)
-        '
-        'lblLicenceDescription
-        '
-        Me.lblLicenceDescription.Name = "lblLicenceDescription"
-        Me.lblLicenceDescription.Text = "Licence Description"
-        Me.lblLicenceDescription.Location = New System.Drawing.Point(512, 67)
-        Me.lblLicenceDescription.Size = New System.Drawing.Size(150, 17)
-        Me.lblLicenceDescription.AutoSize = False
-        '
-        'pnlKennwortEingabe
-        '
-        Me.pnlKennwortEingabe.Name = "pnlKennwortEingabe"
-        Me.pnlKennwortEingabe.Location = New System.Drawing.Point(8, 8)
-        Me.pnlKennwortEingabe.Size = New System.Drawing.Size(108, 30)
-        Me.pnlKennwortEingabe.AutoScroll = True
-        '
-        'txtKennWortName
-        '
-        Me.txtKennWortName.Name = "txtKennWortName"
-        Me.txtKennWortName.Location = New System.Drawing.Point(122, 8)
-        Me.txtKennWortName.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblKennwortEingabeUserKennwortDesc
-        '
-        Me.lblKennwortEingabeUserKennwortDesc.Name = "lblKennwortEingabeUserKennwortDesc"
-        Me.lblKennwortEingabeUserKennwortDesc.Text = "Kennwort Eingabe User Kennwort Desc"
-        Me.lblKennwortEingabeUserKennwortDesc.Location = New System.Drawing.Point(248, 8)
-        Me.lblKennwortEingabeUserKennwortDesc.Size = New System.Drawing.Size(150, 17)
-        Me.lblKennwortEingabeUserKennwortDesc.AutoSize = False
-        '
-        'txtKennWort
-        '
-        Me.txtKennWort.Name = "txtKennWort"
-        Me.txtKennWort.Location = New System.Drawing.Point(404, 8)
-        Me.txtKennWort.Size = New System.Drawing.Size(120, 20)
-        '
-        'btnKennwortEingabeAbbruch
-        '
-        Me.btnKennwortEingabeAbbruch.Name = "btnKennwortEingabeAbbruch"
-        Me.btnKennwortEingabeAbbruch.Text = "Kennwort Eingabe Abbruch"
-        Me.btnKennwortEingabeAbbruch.Location = New System.Drawing.Point(530, 8)
-        Me.btnKennwortEingabeAbbruch.Size = New System.Drawing.Size(120, 25)
-        '
-        'btnKennwortEingabeOk
-        '
-        Me.btnKennwortEingabeOk.Name = "btnKennwortEingabeOk"
-        Me.btnKennwortEingabeOk.Text = "Kennwort Eingabe Ok"
-        Me.btnKennwortEingabeOk.Location = New System.Drawing.Point(656, 8)
-        Me.btnKennwortEingabeOk.Size = New System.Drawing.Size(120, 25)
-        '
-        'lblKennwortEingabeDBKennwortDesc
-        '
-        Me.lblKennwortEingabeDBKennwortDesc.Name = "lblKennwortEingabeDBKennwortDesc"
-        Me.lblKennwortEingabeDBKennwortDesc.Text = "Kennwort Eingabe DBKennwort Desc"
-        Me.lblKennwortEingabeDBKennwortDesc.Location = New System.Drawing.Point(8, 44)
-        Me.lblKennwortEingabeDBKennwortDesc.Size = New System.Drawing.Size(150, 17)
-        Me.lblKennwortEingabeDBKennwortDesc.AutoSize = False
+        Me.tabDatenbank.Controls.Add(Me.pnlDatenBankFehler)
+        Me.tabDatenbank.Location = New System.Drawing.Point(4, 22)
+        Me.tabDatenbank.Name = "tabDatenbank"
+        Me.tabDatenbank.Size = New System.Drawing.Size(1150, 480)
+        Me.tabDatenbank.Text = "Datenbank"
         '
         'pnlDatenBankFehler
         '
+        Me.pnlDatenBankFehler.Controls.Add(Me.lblDatabaseErrorMessage)
+        Me.pnlDatenBankFehler.Controls.Add(Me.btnDatabasesSearch)
+        Me.pnlDatenBankFehler.Controls.Add(Me.btnDatabasesResume)
+        Me.pnlDatenBankFehler.Controls.Add(Me.btnDatabasesCancel)
+        Me.pnlDatenBankFehler.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pnlDatenBankFehler.Location = New System.Drawing.Point(6, 6)
         Me.pnlDatenBankFehler.Name = "pnlDatenBankFehler"
-        Me.pnlDatenBankFehler.Location = New System.Drawing.Point(8, 8)
-        Me.pnlDatenBankFehler.Size = New System.Drawing.Size(108, 30)
-        Me.pnlDatenBankFehler.AutoScroll = True
+        Me.pnlDatenBankFehler.Size = New System.Drawing.Size(520, 105)
+        Me.pnlDatenBankFehler.TabIndex = 0
+        Me.pnlDatenBankFehler.Tag = "Panel"
         '
-        'Panel5
+        'lblDatabaseErrorMessage
         '
-        Me.Panel5.Name = "Panel5"
-        Me.Panel5.Location = New System.Drawing.Point(8, 337)
-        Me.Panel5.Size = New System.Drawing.Size(888, 281)
-        Me.Panel5.AutoScroll = True
-        Me.Panel5.Controls.Add(Me.txt_mp_Gutachten)
-        Me.Panel5.Controls.Add(Me.cmb_mp_BilMon)
-        Me.Panel5.Controls.Add(Me.Label147)
-        Me.Panel5.Controls.Add(Me.cmbMandantPersonengruppe)
-        Me.Panel5.Controls.Add(Me.cmbMandantVersorgungsart)
-        Me.Panel5.Controls.Add(Me.Label187)
-        Me.Panel5.Controls.Add(Me.chkMandantArchiviert)
-        Me.Panel5.Controls.Add(Me.lblMandantBearbeitenDescription)
-        Me.Panel5.Controls.Add(Me.grdEakte)
-        Me.Panel5.Controls.Add(Me.lblPlzOrt)
-        Me.Panel5.Controls.Add(Me.lblStrasse)
+        Me.lblDatabaseErrorMessage.AutoSize = False
+        Me.lblDatabaseErrorMessage.Location = New System.Drawing.Point(10, 10)
+        Me.lblDatabaseErrorMessage.Name = "lblDatabaseErrorMessage"
+        Me.lblDatabaseErrorMessage.Size = New System.Drawing.Size(500, 60)
+        Me.lblDatabaseErrorMessage.TabIndex = 0
+        Me.lblDatabaseErrorMessage.Text = "Die Datenbank kann nicht geöffnet werden."
         '
-        'cmdMandantInfoAlleAnz
+        'btnDatabasesSearch
         '
-        Me.cmdMandantInfoAlleAnz.Name = "cmdMandantInfoAlleAnz"
-        Me.cmdMandantInfoAlleAnz.Text = "Mandant Info Alle Anz"
-        Me.cmdMandantInfoAlleAnz.Location = New System.Drawing.Point(8, 624)
-        Me.cmdMandantInfoAlleAnz.Size = New System.Drawing.Size(120, 25)
+        Me.btnDatabasesSearch.Location = New System.Drawing.Point(10, 76)
+        Me.btnDatabasesSearch.Name = "btnDatabasesSearch"
+        Me.btnDatabasesSearch.Size = New System.Drawing.Size(131, 23)
+        Me.btnDatabasesSearch.TabIndex = 1
+        Me.btnDatabasesSearch.Text = "Bestand suchen..."
         '
-        'Label76
+        'btnDatabasesResume
         '
-        Me.Label76.Name = "Label76"
-        Me.Label76.Text = ""
-        Me.Label76.Location = New System.Drawing.Point(134, 624)
-        Me.Label76.Size = New System.Drawing.Size(150, 17)
-        Me.Label76.AutoSize = False
+        Me.btnDatabasesResume.Location = New System.Drawing.Point(147, 76)
+        Me.btnDatabasesResume.Name = "btnDatabasesResume"
+        Me.btnDatabasesResume.Size = New System.Drawing.Size(85, 23)
+        Me.btnDatabasesResume.TabIndex = 2
+        Me.btnDatabasesResume.Text = "Fortsetzen"
         '
-        'cmb_mp_BilMon
+        'btnDatabasesCancel
         '
-        Me.cmb_mp_BilMon.Name = "cmb_mp_BilMon"
-        Me.cmb_mp_BilMon.Location = New System.Drawing.Point(134, 8)
-        Me.cmb_mp_BilMon.Size = New System.Drawing.Size(150, 21)
+        Me.btnDatabasesCancel.Location = New System.Drawing.Point(238, 76)
+        Me.btnDatabasesCancel.Name = "btnDatabasesCancel"
+        Me.btnDatabasesCancel.Size = New System.Drawing.Size(79, 23)
+        Me.btnDatabasesCancel.TabIndex = 3
+        Me.btnDatabasesCancel.Text = "Abbrechen"
         '
-        'Label147
+        'tabStart
         '
-        Me.Label147.Name = "Label147"
-        Me.Label147.Text = ""
-        Me.Label147.Location = New System.Drawing.Point(290, 8)
-        Me.Label147.Size = New System.Drawing.Size(150, 17)
-        Me.Label147.AutoSize = False
+        Me.tabStart.Location = New System.Drawing.Point(4, 22)
+        Me.tabStart.Name = "tabStart"
+        Me.tabStart.Size = New System.Drawing.Size(1150, 480)
+        Me.tabStart.Text = "Start"
         '
-        'cmbMandantPersonengruppe
+        'tabPageKennwortEingabe
         '
-        Me.cmbMandantPersonengruppe.Name = "cmbMandantPersonengruppe"
-        Me.cmbMandantPersonengruppe.Location = New System.Drawing.Point(446, 8)
-        Me.cmbMandantPersonengruppe.Size = New System.Drawing.Size(150, 21)
+        Me.tabPageKennwortEingabe.Controls.Add(Me.pnlKennwortEingabe)
+        Me.tabPageKennwortEingabe.Location = New System.Drawing.Point(4, 22)
+        Me.tabPageKennwortEingabe.Name = "tabPageKennwortEingabe"
+        Me.tabPageKennwortEingabe.Size = New System.Drawing.Size(1150, 480)
+        Me.tabPageKennwortEingabe.Text = "Kennwort"
         '
-        'cmbMandantVersorgungsart
+        'pnlKennwortEingabe
         '
-        Me.cmbMandantVersorgungsart.Name = "cmbMandantVersorgungsart"
-        Me.cmbMandantVersorgungsart.Location = New System.Drawing.Point(602, 8)
-        Me.cmbMandantVersorgungsart.Size = New System.Drawing.Size(150, 21)
+        Me.pnlKennwortEingabe.Controls.Add(Me.lblKennwortEingabeDBKennwortDesc)
+        Me.pnlKennwortEingabe.Controls.Add(Me.lblKennwortEingabeUserKennwortDesc)
+        Me.pnlKennwortEingabe.Controls.Add(lbl_txtKennWortName)
+        Me.pnlKennwortEingabe.Controls.Add(Me.txtKennWortName)
+        Me.pnlKennwortEingabe.Controls.Add(lbl_txtKennWort)
+        Me.pnlKennwortEingabe.Controls.Add(Me.txtKennWort)
+        Me.pnlKennwortEingabe.Controls.Add(Me.btnKennwortEingabeOk)
+        Me.pnlKennwortEingabe.Controls.Add(Me.btnKennwortEingabeAbbruch)
+        Me.pnlKennwortEingabe.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pnlKennwortEingabe.Location = New System.Drawing.Point(6, 6)
+        Me.pnlKennwortEingabe.Name = "pnlKennwortEingabe"
+        Me.pnlKennwortEingabe.Size = New System.Drawing.Size(440, 163)
+        Me.pnlKennwortEingabe.TabIndex = 0
+        Me.pnlKennwortEingabe.Tag = "Panel"
         '
-        'Label187
+        'lblKennwortEingabeDBKennwortDesc
         '
-        Me.Label187.Name = "Label187"
-        Me.Label187.Text = ""
-        Me.Label187.Location = New System.Drawing.Point(8, 35)
-        Me.Label187.Size = New System.Drawing.Size(150, 17)
-        Me.Label187.AutoSize = False
+        Me.lblKennwortEingabeDBKennwortDesc.AutoSize = False
+        Me.lblKennwortEingabeDBKennwortDesc.Location = New System.Drawing.Point(10, 10)
+        Me.lblKennwortEingabeDBKennwortDesc.Name = "lblKennwortEingabeDBKennwortDesc"
+        Me.lblKennwortEingabeDBKennwortDesc.Size = New System.Drawing.Size(420, 30)
+        Me.lblKennwortEingabeDBKennwortDesc.TabIndex = 0
+        Me.lblKennwortEingabeDBKennwortDesc.Text = "Die Datenbank ist durch ein Kennwort geschützt. Bitte geben Sie das Kennwort ein."
         '
-        'chkMandantArchiviert
+        'lblKennwortEingabeUserKennwortDesc
         '
-        Me.chkMandantArchiviert.Name = "chkMandantArchiviert"
-        Me.chkMandantArchiviert.Text = "Mandant Archiviert"
-        Me.chkMandantArchiviert.Location = New System.Drawing.Point(164, 35)
-        Me.chkMandantArchiviert.Size = New System.Drawing.Size(200, 20)
+        Me.lblKennwortEingabeUserKennwortDesc.AutoSize = False
+        Me.lblKennwortEingabeUserKennwortDesc.Location = New System.Drawing.Point(10, 46)
+        Me.lblKennwortEingabeUserKennwortDesc.Name = "lblKennwortEingabeUserKennwortDesc"
+        Me.lblKennwortEingabeUserKennwortDesc.Size = New System.Drawing.Size(420, 30)
+        Me.lblKennwortEingabeUserKennwortDesc.TabIndex = 1
+        Me.lblKennwortEingabeUserKennwortDesc.Text = "Bitte melden Sie sich mit Benutzername und Kennwort an."
         '
-        'lblMandantBearbeitenDescription
+        'lbl_txtKennWortName
         '
-        Me.lblMandantBearbeitenDescription.Name = "lblMandantBearbeitenDescription"
-        Me.lblMandantBearbeitenDescription.Text = "Mandant Bearbeiten Description"
-        Me.lblMandantBearbeitenDescription.Location = New System.Drawing.Point(370, 35)
-        Me.lblMandantBearbeitenDescription.Size = New System.Drawing.Size(150, 17)
-        Me.lblMandantBearbeitenDescription.AutoSize = False
+        lbl_txtKennWortName.AutoSize = True
+        lbl_txtKennWortName.Location = New System.Drawing.Point(10, 85)
+        lbl_txtKennWortName.Name = "lbl_txtKennWortName"
+        lbl_txtKennWortName.Size = New System.Drawing.Size(78, 13)
+        lbl_txtKennWortName.TabIndex = 2
+        lbl_txtKennWortName.Text = "Benutzername"
+        '
+        'txtKennWortName
+        '
+        Me.txtKennWortName.Location = New System.Drawing.Point(94, 82)
+        Me.txtKennWortName.Name = "txtKennWortName"
+        Me.txtKennWortName.Size = New System.Drawing.Size(200, 20)
+        Me.txtKennWortName.TabIndex = 3
+        '
+        'lbl_txtKennWort
+        '
+        lbl_txtKennWort.AutoSize = True
+        lbl_txtKennWort.Location = New System.Drawing.Point(10, 111)
+        lbl_txtKennWort.Name = "lbl_txtKennWort"
+        lbl_txtKennWort.Size = New System.Drawing.Size(52, 13)
+        lbl_txtKennWort.TabIndex = 4
+        lbl_txtKennWort.Text = "Kennwort"
+        '
+        'txtKennWort
+        '
+        Me.txtKennWort.Location = New System.Drawing.Point(94, 108)
+        Me.txtKennWort.Name = "txtKennWort"
+        Me.txtKennWort.Size = New System.Drawing.Size(200, 20)
+        Me.txtKennWort.TabIndex = 5
+        Me.txtKennWort.UseSystemPasswordChar = True
+        '
+        'btnKennwortEingabeOk
+        '
+        Me.btnKennwortEingabeOk.Location = New System.Drawing.Point(10, 134)
+        Me.btnKennwortEingabeOk.Name = "btnKennwortEingabeOk"
+        Me.btnKennwortEingabeOk.Size = New System.Drawing.Size(75, 23)
+        Me.btnKennwortEingabeOk.TabIndex = 6
+        Me.btnKennwortEingabeOk.Text = "&OK"
+        '
+        'btnKennwortEingabeAbbruch
+        '
+        Me.btnKennwortEingabeAbbruch.Location = New System.Drawing.Point(91, 134)
+        Me.btnKennwortEingabeAbbruch.Name = "btnKennwortEingabeAbbruch"
+        Me.btnKennwortEingabeAbbruch.Size = New System.Drawing.Size(85, 23)
+        Me.btnKennwortEingabeAbbruch.TabIndex = 7
+        Me.btnKennwortEingabeAbbruch.Text = "&Abbrechen"
+        '
+        'tabPageKennwortVerwaltung
+        '
+        Me.tabPageKennwortVerwaltung.Controls.Add(Me.pnlKennwortVerwaltung)
+        Me.tabPageKennwortVerwaltung.Location = New System.Drawing.Point(4, 22)
+        Me.tabPageKennwortVerwaltung.Name = "tabPageKennwortVerwaltung"
+        Me.tabPageKennwortVerwaltung.Size = New System.Drawing.Size(1150, 480)
+        Me.tabPageKennwortVerwaltung.Text = "Kennwortverwaltung"
         '
         'pnlKennwortVerwaltung
         '
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.lblDBKennwortVerwaltungDescription)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.lblUserKennWtVerwaltung)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.lblKwBisher)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.txtKennwortBisher)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.lblNeuesKennwort)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.txtNeuesKennwort)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.lblNeuesKennwortBest)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.txtNeuesKennwortBest)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.btnKennwortVerwaltungOk)
+        Me.pnlKennwortVerwaltung.Controls.Add(Me.btnKennwortVerwaltungCancel)
+        Me.pnlKennwortVerwaltung.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pnlKennwortVerwaltung.Location = New System.Drawing.Point(6, 6)
         Me.pnlKennwortVerwaltung.Name = "pnlKennwortVerwaltung"
-        Me.pnlKennwortVerwaltung.Location = New System.Drawing.Point(8, 8)
-        Me.pnlKennwortVerwaltung.Size = New System.Drawing.Size(108, 30)
-        Me.pnlKennwortVerwaltung.AutoScroll = True
-        '
-        'lblUserKennWtVerwaltung
-        '
-        Me.lblUserKennWtVerwaltung.Name = "lblUserKennWtVerwaltung"
-        Me.lblUserKennWtVerwaltung.Text = "User Kenn Wt Verwaltung"
-        Me.lblUserKennWtVerwaltung.Location = New System.Drawing.Point(122, 8)
-        Me.lblUserKennWtVerwaltung.Size = New System.Drawing.Size(150, 17)
-        Me.lblUserKennWtVerwaltung.AutoSize = False
-        '
-        'btnKennwortVerwaltungCancel
-        '
-        Me.btnKennwortVerwaltungCancel.Name = "btnKennwortVerwaltungCancel"
-        Me.btnKennwortVerwaltungCancel.Text = "Kennwort Verwaltung Cancel"
-        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(690, 1044)
-        Me.btnKennwortVerwaltungCancel.Size = New System.Drawing.Size(120, 25)
-        '
-        'btnKennwortVerwaltungOk
-        '
-        Me.btnKennwortVerwaltungOk.Name = "btnKennwortVerwaltungOk"
-        Me.btnKennwortVerwaltungOk.Text = "Kennwort Verwaltung Ok"
-        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(8, 1080)
-        Me.btnKennwortVerwaltungOk.Size = New System.Drawing.Size(120, 25)
-        '
-        'lblNeuesKennwort
-        '
-        Me.lblNeuesKennwort.Name = "lblNeuesKennwort"
-        Me.lblNeuesKennwort.Text = "Neues Kennwort"
-        Me.lblNeuesKennwort.Location = New System.Drawing.Point(134, 1080)
-        Me.lblNeuesKennwort.Size = New System.Drawing.Size(150, 17)
-        Me.lblNeuesKennwort.AutoSize = False
+        Me.pnlKennwortVerwaltung.Size = New System.Drawing.Size(440, 189)
+        Me.pnlKennwortVerwaltung.TabIndex = 0
+        Me.pnlKennwortVerwaltung.Tag = "Panel"
         '
         'lblDBKennwortVerwaltungDescription
         '
-        Me.lblDBKennwortVerwaltungDescription.Name = "lblDBKennwortVerwaltungDescription"
-        Me.lblDBKennwortVerwaltungDescription.Text = "DBKennwort Verwaltung Description"
-        Me.lblDBKennwortVerwaltungDescription.Location = New System.Drawing.Point(278, 8)
-        Me.lblDBKennwortVerwaltungDescription.Size = New System.Drawing.Size(150, 17)
         Me.lblDBKennwortVerwaltungDescription.AutoSize = False
+        Me.lblDBKennwortVerwaltungDescription.Location = New System.Drawing.Point(10, 10)
+        Me.lblDBKennwortVerwaltungDescription.Name = "lblDBKennwortVerwaltungDescription"
+        Me.lblDBKennwortVerwaltungDescription.Size = New System.Drawing.Size(420, 30)
+        Me.lblDBKennwortVerwaltungDescription.TabIndex = 0
+        Me.lblDBKennwortVerwaltungDescription.Text = "Ändern Sie hier das Kennwort der Datenbank."
+        '
+        'lblUserKennWtVerwaltung
+        '
+        Me.lblUserKennWtVerwaltung.AutoSize = False
+        Me.lblUserKennWtVerwaltung.Location = New System.Drawing.Point(10, 46)
+        Me.lblUserKennWtVerwaltung.Name = "lblUserKennWtVerwaltung"
+        Me.lblUserKennWtVerwaltung.Size = New System.Drawing.Size(420, 30)
+        Me.lblUserKennWtVerwaltung.TabIndex = 1
+        Me.lblUserKennWtVerwaltung.Text = "Ändern Sie hier Ihr Kennwort."
         '
         'lblKwBisher
         '
+        Me.lblKwBisher.AutoSize = True
+        Me.lblKwBisher.Location = New System.Drawing.Point(10, 85)
         Me.lblKwBisher.Name = "lblKwBisher"
-        Me.lblKwBisher.Text = "Kw Bisher"
-        Me.lblKwBisher.Location = New System.Drawing.Point(434, 8)
-        Me.lblKwBisher.Size = New System.Drawing.Size(150, 17)
-        Me.lblKwBisher.AutoSize = False
+        Me.lblKwBisher.Size = New System.Drawing.Size(124, 13)
+        Me.lblKwBisher.TabIndex = 2
+        Me.lblKwBisher.Text = "Bisheriges Kennwort"
+        '
+        'txtKennwortBisher
+        '
+        Me.txtKennwortBisher.Location = New System.Drawing.Point(179, 82)
+        Me.txtKennwortBisher.Name = "txtKennwortBisher"
+        Me.txtKennwortBisher.Size = New System.Drawing.Size(200, 20)
+        Me.txtKennwortBisher.TabIndex = 3
+        Me.txtKennwortBisher.UseSystemPasswordChar = True
+        '
+        'lblNeuesKennwort
+        '
+        Me.lblNeuesKennwort.AutoSize = True
+        Me.lblNeuesKennwort.Location = New System.Drawing.Point(10, 111)
+        Me.lblNeuesKennwort.Name = "lblNeuesKennwort"
+        Me.lblNeuesKennwort.Size = New System.Drawing.Size(91, 13)
+        Me.lblNeuesKennwort.TabIndex = 4
+        Me.lblNeuesKennwort.Text = "Neues Kennwort"
+        '
+        'txtNeuesKennwort
+        '
+        Me.txtNeuesKennwort.Location = New System.Drawing.Point(179, 108)
+        Me.txtNeuesKennwort.Name = "txtNeuesKennwort"
+        Me.txtNeuesKennwort.Size = New System.Drawing.Size(200, 20)
+        Me.txtNeuesKennwort.TabIndex = 5
+        Me.txtNeuesKennwort.UseSystemPasswordChar = True
         '
         'lblNeuesKennwortBest
         '
+        Me.lblNeuesKennwortBest.AutoSize = True
+        Me.lblNeuesKennwortBest.Location = New System.Drawing.Point(10, 137)
         Me.lblNeuesKennwortBest.Name = "lblNeuesKennwortBest"
-        Me.lblNeuesKennwortBest.Text = "Neues Kennwort Best"
-        Me.lblNeuesKennwortBest.Location = New System.Drawing.Point(590, 8)
-        Me.lblNeuesKennwortBest.Size = New System.Drawing.Size(150, 17)
-        Me.lblNeuesKennwortBest.AutoSize = False
-        '
-        'pnlOptionen
-        '
-        Me.pnlOptionen.Name = "pnlOptionen"
-        Me.pnlOptionen.Location = New System.Drawing.Point(692, 8)
-        Me.pnlOptionen.Size = New System.Drawing.Size(108, 30)
-        Me.pnlOptionen.AutoScroll = True
-        '
-        'Panel16
-        '
-        Me.Panel16.Name = "Panel16"
-        Me.Panel16.Location = New System.Drawing.Point(290, 1080)
-        Me.Panel16.Size = New System.Drawing.Size(108, 30)
-        Me.Panel16.AutoScroll = True
-        '
-        'fbAlterImportExport
-        '
-        Me.fbAlterImportExport.Name = "fbAlterImportExport"
-        Me.fbAlterImportExport.Text = "fb Alter Import Export"
-        Me.fbAlterImportExport.Location = New System.Drawing.Point(404, 1080)
-        Me.fbAlterImportExport.Size = New System.Drawing.Size(200, 20)
-        '
-        'rbNeuerImportExport
-        '
-        Me.rbNeuerImportExport.Name = "rbNeuerImportExport"
-        Me.rbNeuerImportExport.Text = "Neuer Import Export"
-        Me.rbNeuerImportExport.Location = New System.Drawing.Point(214, 88)
-        Me.rbNeuerImportExport.Size = New System.Drawing.Size(200, 20)
-        '
-        'Panel15
-        '
-        Me.Panel15.Name = "Panel15"
-        Me.Panel15.Location = New System.Drawing.Point(610, 1080)
-        Me.Panel15.Size = New System.Drawing.Size(108, 30)
-        Me.Panel15.AutoScroll = True
-        '
-        'optDefDB
-        '
-        Me.optDefDB.Name = "optDefDB"
-        Me.optDefDB.Text = "Def DB"
-        Me.optDefDB.Location = New System.Drawing.Point(420, 88)
-        Me.optDefDB.Size = New System.Drawing.Size(200, 20)
-        '
-        'optDefMandant
-        '
-        Me.optDefMandant.Name = "optDefMandant"
-        Me.optDefMandant.Text = "Def Mandant"
-        Me.optDefMandant.Location = New System.Drawing.Point(626, 88)
-        Me.optDefMandant.Size = New System.Drawing.Size(200, 20)
-        '
-        'cmdRgReportGuta
-        '
-        Me.cmdRgReportGuta.Name = "cmdRgReportGuta"
-        Me.cmdRgReportGuta.Text = "Rg Report Guta"
-        Me.cmdRgReportGuta.Location = New System.Drawing.Point(8, 114)
-        Me.cmdRgReportGuta.Size = New System.Drawing.Size(120, 25)
-        '
-        'txtEmailAdresse
-        '
-        Me.txtEmailAdresse.Name = "txtEmailAdresse"
-        Me.txtEmailAdresse.Location = New System.Drawing.Point(134, 114)
-        Me.txtEmailAdresse.Size = New System.Drawing.Size(120, 20)
-        '
-        'Panel14
-        '
-        Me.Panel14.Name = "Panel14"
-        Me.Panel14.Location = New System.Drawing.Point(8, 1116)
-        Me.Panel14.Size = New System.Drawing.Size(422, 48)
-        Me.Panel14.AutoScroll = True
-        Me.Panel14.Controls.Add(Me.rbCrystalReports)
-        Me.Panel14.Controls.Add(Me.rbFastReports)
-        '
-        'rbCrystalReports
-        '
-        Me.rbCrystalReports.Name = "rbCrystalReports"
-        Me.rbCrystalReports.Text = "Crystal Reports"
-        Me.rbCrystalReports.Location = New System.Drawing.Point(8, 8)
-        Me.rbCrystalReports.Size = New System.Drawing.Size(200, 20)
-        '
-        'rbFastReports
-        '
-        Me.rbFastReports.Name = "rbFastReports"
-        Me.rbFastReports.Text = "Fast Reports"
-        Me.rbFastReports.Location = New System.Drawing.Point(214, 8)
-        Me.rbFastReports.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkNurRelevanteBerichte
-        '
-        Me.chkNurRelevanteBerichte.Name = "chkNurRelevanteBerichte"
-        Me.chkNurRelevanteBerichte.Text = "Nur Relevante Berichte"
-        Me.chkNurRelevanteBerichte.Location = New System.Drawing.Point(260, 114)
-        Me.chkNurRelevanteBerichte.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkRGFlukJubi
-        '
-        Me.chkRGFlukJubi.Name = "chkRGFlukJubi"
-        Me.chkRGFlukJubi.Text = "RGFluk Jubi"
-        Me.chkRGFlukJubi.Location = New System.Drawing.Point(164, 245)
-        Me.chkRGFlukJubi.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkRGFlukBeih
-        '
-        Me.chkRGFlukBeih.Name = "chkRGFlukBeih"
-        Me.chkRGFlukBeih.Text = "RGFluk Beih"
-        Me.chkRGFlukBeih.Location = New System.Drawing.Point(370, 245)
-        Me.chkRGFlukBeih.Size = New System.Drawing.Size(200, 20)
-        '
-        'Berech_WaiEnd
-        '
-        Me.Berech_WaiEnd.Name = "Berech_WaiEnd"
-        Me.Berech_WaiEnd.Location = New System.Drawing.Point(8, 200)
-        Me.Berech_WaiEnd.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label16
-        '
-        Me.Label16.Name = "Label16"
-        Me.Label16.Text = ""
-        Me.Label16.Location = New System.Drawing.Point(134, 200)
-        Me.Label16.Size = New System.Drawing.Size(150, 17)
-        Me.Label16.AutoSize = False
-        '
-        'Combo_RT
-        '
-        Me.Combo_RT.Name = "Combo_RT"
-        Me.Combo_RT.Location = New System.Drawing.Point(576, 245)
-        Me.Combo_RT.Size = New System.Drawing.Size(150, 21)
-        '
-        'txtRgBerech_STG
-        '
-        Me.txtRgBerech_STG.Name = "txtRgBerech_STG"
-        Me.txtRgBerech_STG.Location = New System.Drawing.Point(732, 245)
-        Me.txtRgBerech_STG.Size = New System.Drawing.Size(120, 20)
-        '
-        'lblRGZins7Jahre
-        '
-        Me.lblRGZins7Jahre.Name = "lblRGZins7Jahre"
-        Me.lblRGZins7Jahre.Text = "RGZins7 Jahre"
-        Me.lblRGZins7Jahre.Location = New System.Drawing.Point(290, 200)
-        Me.lblRGZins7Jahre.Size = New System.Drawing.Size(150, 17)
-        Me.lblRGZins7Jahre.AutoSize = False
-        '
-        'chkEhemAktiveBereitsRatierlich
-        '
-        Me.chkEhemAktiveBereitsRatierlich.Name = "chkEhemAktiveBereitsRatierlich"
-        Me.chkEhemAktiveBereitsRatierlich.Text = "Ehem Aktive Bereits Ratierlich"
-        Me.chkEhemAktiveBereitsRatierlich.Location = New System.Drawing.Point(446, 200)
-        Me.chkEhemAktiveBereitsRatierlich.Size = New System.Drawing.Size(200, 20)
-        '
-        'tabPerson
-        '
-        Me.tabPerson.Name = "tabPerson"
-        Me.tabPerson.Text = "Person"
-        Me.tabPerson.AutoScroll = True
-        Me.tabPerson.Controls.Add(Me.lblBesTab)
-        Me.tabPerson.Controls.Add(Me.optKuerzErrechnen)
-        Me.tabPerson.Controls.Add(Me.grpDienstverhältnis)
-        Me.tabPerson.Controls.Add(Me.chkisAltersgeld)
-        Me.tabPerson.Controls.Add(Me.txtBAZWahl)
-        Me.tabPerson.Controls.Add(Me.lblBAZWahl)
-        Me.tabPerson.Controls.Add(Me.chkIsBeamterAufZeit)
-        Me.tabPerson.Controls.Add(Me.chkAbgangAusBv)
-        Me.tabPerson.Controls.Add(Me.pnlContent)
-        Me.tabPerson.Controls.Add(Me.btnKennwortVerwaltungCancel)
-        Me.tabPerson.Controls.Add(Me.btnKennwortVerwaltungOk)
-        Me.tabPerson.Controls.Add(Me.lblNeuesKennwort)
-        Me.tabPerson.Controls.Add(Me.Panel16)
-        Me.tabPerson.Controls.Add(Me.fbAlterImportExport)
-        Me.tabPerson.Controls.Add(Me.Panel15)
-        Me.tabPerson.Controls.Add(Me.Panel14)
-        Me.tabPerson.Controls.Add(Me.optRgfGehaltNichtErrechnen)
-        Me.tabPerson.Controls.Add(Me.chkNurAktiver)
-        Me.tabPerson.Controls.Add(Me.grpErgebnis)
-        Me.tabPerson.Controls.Add(Me.lblErgebnisDatum)
-        Me.tabPerson.Controls.Add(Me.Panel10)
-        Me.tabPerson.Controls.Add(Me.Panel11)
-        Me.tabPerson.Controls.Add(Me.Panel17)
-        Me.tabPerson.Controls.Add(Me.Panel19)
-        Me.tabPerson.Controls.Add(Me.splData)
-        Me.tabPerson.Controls.Add(Me.Panel1)
-        Me.tabPerson.Controls.Add(Me.grpPersonenDaten)
-        Me.tabPerson.Controls.Add(Me.Label203)
-        Me.tabPerson.Controls.Add(Me.Label73)
-        Me.tabPerson.Controls.Add(Me.tbcErweiterungen)
-        Me.tabPerson.Controls.Add(Me.Panel18)
-        Me.tabPerson.Controls.Add(Me.Panel21)
-        Me.tabPerson.Controls.Add(Me.Panel22)
-        Me.tabPerson.Controls.Add(Me.Panel23)
-        Me.tabPerson.Controls.Add(Me.Label208)
-        Me.tabPerson.Controls.Add(Me.pnlAuto)
-        Me.tabPerson.Controls.Add(Me.Label209)
-        '
-        'flwPnl
-        '
-        Me.flwPnl.Name = "flwPnl"
-        Me.flwPnl.Location = New System.Drawing.Point(340, 280)
-        Me.flwPnl.Size = New System.Drawing.Size(108, 30)
-        Me.flwPnl.AutoScroll = True
-        '
-        'grpBezuege
-        '
-        Me.grpBezuege.Name = "grpBezuege"
-        Me.grpBezuege.Text = "Bezuege"
-        Me.grpBezuege.Location = New System.Drawing.Point(8, 118)
-        Me.grpBezuege.Size = New System.Drawing.Size(858, 357)
-        Me.grpBezuege.Controls.Add(Me.txtBezIrWert)
-        Me.grpBezuege.Controls.Add(Me.txtRgfGehaltEingabe)
-        Me.grpBezuege.Controls.Add(Me.txtHrWert)
-        Me.grpBezuege.Controls.Add(Me.cmbHrWertArt)
-        Me.grpBezuege.Controls.Add(Me.cmbIrWertArt)
-        Me.grpBezuege.Controls.Add(Me.txtIrWert)
-        Me.grpBezuege.Controls.Add(Me.txtArWert)
-        Me.grpBezuege.Controls.Add(Me.cmbArWertArt)
-        Me.grpBezuege.Controls.Add(Me.txtIrhWert)
-        Me.grpBezuege.Controls.Add(Me.txtArhWert)
-        Me.grpBezuege.Controls.Add(Me.cmbIrhWertArt)
-        Me.grpBezuege.Controls.Add(Me.cmbArhWertArt)
-        Me.grpBezuege.Controls.Add(Me.txtRechnerisch)
-        Me.grpBezuege.Controls.Add(Me.txtDatumAbgang)
-        Me.grpBezuege.Controls.Add(Me.txtEndeAmtszeit)
-        Me.grpBezuege.Controls.Add(Me.lblEndeAmtszeit)
-        Me.grpBezuege.Controls.Add(Me.lblDatumAbgang)
-        Me.grpBezuege.Controls.Add(Me.txtDatumAnrBeg)
-        Me.grpBezuege.Controls.Add(Me.lblDatumAnrBeg)
-        Me.grpBezuege.Controls.Add(Me.txtDatumZusage)
-        Me.grpBezuege.Controls.Add(Me.grdJubi)
-        Me.grpBezuege.Controls.Add(Me.chkBeihilfePBetrag)
-        Me.grpBezuege.Controls.Add(Me.chkBeihilfeVBetrag)
-        Me.grpBezuege.Controls.Add(Me.txtBeteiligungsfaktor)
-        Me.grpBezuege.Controls.Add(Me.txtGebDatPartner)
-        Me.grpBezuege.Controls.Add(Me.txtAnrSVJahre)
-        Me.grpBezuege.Controls.Add(Me.txtPersonZinsFuss)
-        Me.grpBezuege.Controls.Add(Me.optRgfGehaltErrechnen)
-        Me.grpBezuege.Controls.Add(Me.flwPnl)
-        Me.grpBezuege.Controls.Add(Me.cmbBezStgWertArt)
-        Me.grpBezuege.Controls.Add(Me.chkBezStgJN)
-        Me.grpBezuege.Controls.Add(Me.txtBezStgWert)
-        Me.grpBezuege.Controls.Add(Me.txtBezHrWert)
-        Me.grpBezuege.Controls.Add(Me.cmbBezHrWertArt)
-        Me.grpBezuege.Controls.Add(Me.chkBezHrJN)
-        '
-        'cmbBezStgWertArt
-        '
-        Me.cmbBezStgWertArt.Name = "cmbBezStgWertArt"
-        Me.cmbBezStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbBezStgWertArt.Location = New System.Drawing.Point(454, 280)
-        Me.cmbBezStgWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'chkBezStgJN
-        '
-        Me.chkBezStgJN.Name = "chkBezStgJN"
-        Me.chkBezStgJN.Text = "Bez Stg JN"
-        Me.chkBezStgJN.Location = New System.Drawing.Point(610, 280)
-        Me.chkBezStgJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'txtBezStgWert
-        '
-        Me.txtBezStgWert.Name = "txtBezStgWert"
-        Me.txtBezStgWert.Location = New System.Drawing.Point(8, 316)
-        Me.txtBezStgWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtBezHrWert
-        '
-        Me.txtBezHrWert.Name = "txtBezHrWert"
-        Me.txtBezHrWert.Location = New System.Drawing.Point(134, 316)
-        Me.txtBezHrWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'cmbBezHrWertArt
-        '
-        Me.cmbBezHrWertArt.Name = "cmbBezHrWertArt"
-        Me.cmbBezHrWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbBezHrWertArt.Location = New System.Drawing.Point(260, 316)
-        Me.cmbBezHrWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'chkBezHrJN
-        '
-        Me.chkBezHrJN.Name = "chkBezHrJN"
-        Me.chkBezHrJN.Text = "Bez Hr JN"
-        Me.chkBezHrJN.Location = New System.Drawing.Point(416, 316)
-        Me.chkBezHrJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'lblBezWertEUR
-        '
-        Me.lblBezWertEUR.Name = "lblBezWertEUR"
-        Me.lblBezWertEUR.Text = "Bez Wert EUR"
-        Me.lblBezWertEUR.Location = New System.Drawing.Point(8, 481)
-        Me.lblBezWertEUR.Size = New System.Drawing.Size(150, 17)
-        Me.lblBezWertEUR.AutoSize = False
-        '
-        'chkBezIrJN
-        '
-        Me.chkBezIrJN.Name = "chkBezIrJN"
-        Me.chkBezIrJN.Text = "Bez Ir JN"
-        Me.chkBezIrJN.Location = New System.Drawing.Point(164, 481)
-        Me.chkBezIrJN.Size = New System.Drawing.Size(200, 20)
-        '
-        'lblBezArWertEUR
-        '
-        Me.lblBezArWertEUR.Name = "lblBezArWertEUR"
-        Me.lblBezArWertEUR.Text = "Bez Ar Wert EUR"
-        Me.lblBezArWertEUR.Location = New System.Drawing.Point(370, 481)
-        Me.lblBezArWertEUR.Size = New System.Drawing.Size(150, 17)
-        Me.lblBezArWertEUR.AutoSize = False
-        '
-        'txtBezArWert
-        '
-        Me.txtBezArWert.Name = "txtBezArWert"
-        Me.txtBezArWert.Location = New System.Drawing.Point(526, 481)
-        Me.txtBezArWert.Size = New System.Drawing.Size(120, 20)
-        '
-        'chkBezRenteAb
-        '
-        Me.chkBezRenteAb.Name = "chkBezRenteAb"
-        Me.chkBezRenteAb.Text = "Bez Rente Ab"
-        Me.chkBezRenteAb.Location = New System.Drawing.Point(652, 481)
-        Me.chkBezRenteAb.Size = New System.Drawing.Size(200, 20)
-        '
-        'grpBezuegeBeamte
-        '
-        Me.grpBezuegeBeamte.Name = "grpBezuegeBeamte"
-        Me.grpBezuegeBeamte.Text = "Bezuege Beamte"
-        Me.grpBezuegeBeamte.Location = New System.Drawing.Point(8, 8)
-        Me.grpBezuegeBeamte.Size = New System.Drawing.Size(874, 521)
-        Me.grpBezuegeBeamte.Controls.Add(Me.cmbStgWertArt)
-        Me.grpBezuegeBeamte.Controls.Add(Me.txtStgWert)
-        Me.grpBezuegeBeamte.Controls.Add(Me.btnSterbeGeld)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkStgJN)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkHrJN)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkIrAbgekuerzt)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkIrJN)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkArJN)
-        Me.grpBezuegeBeamte.Controls.Add(Me.txtVwWert)
-        Me.grpBezuegeBeamte.Controls.Add(Me.cmbVermoegensWert)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkVwJN)
-        Me.grpBezuegeBeamte.Controls.Add(Me.txtJubiStart)
-        Me.grpBezuegeBeamte.Controls.Add(Me.lblJubiAb)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkAbwStg)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkAbwHBL)
-        Me.grpBezuegeBeamte.Controls.Add(Me.grpBezuege)
-        Me.grpBezuegeBeamte.Controls.Add(Me.lblBezWertEUR)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkBezIrJN)
-        Me.grpBezuegeBeamte.Controls.Add(Me.lblBezArWertEUR)
-        Me.grpBezuegeBeamte.Controls.Add(Me.txtBezArWert)
-        Me.grpBezuegeBeamte.Controls.Add(Me.chkBezRenteAb)
-        '
-        'lblRechnerisch
-        '
-        Me.lblRechnerisch.Name = "lblRechnerisch"
-        Me.lblRechnerisch.Text = "Rechnerisch"
-        Me.lblRechnerisch.Location = New System.Drawing.Point(8, 535)
-        Me.lblRechnerisch.Size = New System.Drawing.Size(150, 17)
-        Me.lblRechnerisch.AutoSize = False
-        '
-        'lblZulage
-        '
-        Me.lblZulage.Name = "lblZulage"
-        Me.lblZulage.Text = "Zulage"
-        Me.lblZulage.Location = New System.Drawing.Point(164, 535)
-        Me.lblZulage.Size = New System.Drawing.Size(150, 17)
-        Me.lblZulage.AutoSize = False
-        '
-        'lblFamilienZuschlag
-        '
-        Me.lblFamilienZuschlag.Name = "lblFamilienZuschlag"
-        Me.lblFamilienZuschlag.Text = "Familien Zuschlag"
-        Me.lblFamilienZuschlag.Location = New System.Drawing.Point(320, 535)
-        Me.lblFamilienZuschlag.Size = New System.Drawing.Size(150, 17)
-        Me.lblFamilienZuschlag.AutoSize = False
-        '
-        'lblBesoldungsGruppe
-        '
-        Me.lblBesoldungsGruppe.Name = "lblBesoldungsGruppe"
-        Me.lblBesoldungsGruppe.Text = "Besoldungs Gruppe"
-        Me.lblBesoldungsGruppe.Location = New System.Drawing.Point(476, 535)
-        Me.lblBesoldungsGruppe.Size = New System.Drawing.Size(150, 17)
-        Me.lblBesoldungsGruppe.AutoSize = False
-        '
-        'optRgfGehaltNichtErrechnen
-        '
-        Me.optRgfGehaltNichtErrechnen.Name = "optRgfGehaltNichtErrechnen"
-        Me.optRgfGehaltNichtErrechnen.Text = "Rgf Gehalt Nicht Errechnen"
-        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(436, 1116)
-        Me.optRgfGehaltNichtErrechnen.Size = New System.Drawing.Size(200, 20)
-        '
-        'grpVersorgungsLeistungen
-        '
-        Me.grpVersorgungsLeistungen.Name = "grpVersorgungsLeistungen"
-        Me.grpVersorgungsLeistungen.Text = "Versorgungs Leistungen"
-        Me.grpVersorgungsLeistungen.Location = New System.Drawing.Point(8, 34)
-        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(890, 628)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.grpBezuegeBeamte)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.lblRechnerisch)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.lblZulage)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.lblFamilienZuschlag)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.lblBesoldungsGruppe)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtBeihilfePBetrag)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtBeihilfeVBetrag)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWUnverfallbar)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWWRente)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWWZinsaufwand)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWDatVO)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtVDWDatBeginnRente)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.lblHrWertBeamte)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.lblBezArWert)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.Label136)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.cmbIrStgWertArt)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.cmbArStgWertArt)
-        Me.grpVersorgungsLeistungen.Controls.Add(Me.labatzswitch)
-        '
-        'btnHinterbliebenenRente
-        '
-        Me.btnHinterbliebenenRente.Name = "btnHinterbliebenenRente"
-        Me.btnHinterbliebenenRente.Text = "Hinterbliebenen Rente"
-        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(8, 668)
-        Me.btnHinterbliebenenRente.Size = New System.Drawing.Size(120, 25)
-        '
-        'btnInvalidenRente
-        '
-        Me.btnInvalidenRente.Name = "btnInvalidenRente"
-        Me.btnInvalidenRente.Text = "Invaliden Rente"
-        Me.btnInvalidenRente.Location = New System.Drawing.Point(134, 668)
-        Me.btnInvalidenRente.Size = New System.Drawing.Size(120, 25)
-        '
-        'chkNurAktiver
-        '
-        Me.chkNurAktiver.Name = "chkNurAktiver"
-        Me.chkNurAktiver.Text = "Nur Aktiver"
-        Me.chkNurAktiver.Location = New System.Drawing.Point(642, 1116)
-        Me.chkNurAktiver.Size = New System.Drawing.Size(200, 20)
-        '
-        'grpErgebnis
-        '
-        Me.grpErgebnis.Name = "grpErgebnis"
-        Me.grpErgebnis.Text = "Ergebnis"
-        Me.grpErgebnis.Location = New System.Drawing.Point(8, 1170)
-        Me.grpErgebnis.Size = New System.Drawing.Size(840, 95)
-        Me.grpErgebnis.Controls.Add(Me.lblStatus)
-        Me.grpErgebnis.Controls.Add(Me.cmbJubiAllgemein)
-        Me.grpErgebnis.Controls.Add(Me.txtRechengrundlagen)
-        Me.grpErgebnis.Controls.Add(Me.lblRechenergebnis)
-        Me.grpErgebnis.Controls.Add(Me.chkPrognoseZumStichtag)
-        Me.grpErgebnis.Controls.Add(Me.lblFehlertext)
-        Me.grpErgebnis.Controls.Add(Me.Label125)
-        Me.grpErgebnis.Controls.Add(Me.Label114)
-        Me.grpErgebnis.Controls.Add(Me.Label113)
-        Me.grpErgebnis.Controls.Add(Me.Label112)
-        Me.grpErgebnis.Controls.Add(Me.Label164)
-        Me.grpErgebnis.Controls.Add(Me.Label163)
-        '
-        'lblErgebnisDatum
-        '
-        Me.lblErgebnisDatum.Name = "lblErgebnisDatum"
-        Me.lblErgebnisDatum.Text = "Ergebnis Datum"
-        Me.lblErgebnisDatum.Location = New System.Drawing.Point(8, 1271)
-        Me.lblErgebnisDatum.Size = New System.Drawing.Size(150, 17)
-        Me.lblErgebnisDatum.AutoSize = False
-        '
-        'lblFehlertext
-        '
-        Me.lblFehlertext.Name = "lblFehlertext"
-        Me.lblFehlertext.Text = "Fehlertext"
-        Me.lblFehlertext.Location = New System.Drawing.Point(8, 35)
-        Me.lblFehlertext.Size = New System.Drawing.Size(150, 17)
-        Me.lblFehlertext.AutoSize = False
-        '
-        'Label125
-        '
-        Me.Label125.Name = "Label125"
-        Me.Label125.Text = ""
-        Me.Label125.Location = New System.Drawing.Point(164, 35)
-        Me.Label125.Size = New System.Drawing.Size(150, 17)
-        Me.Label125.AutoSize = False
-        '
-        'Label114
-        '
-        Me.Label114.Name = "Label114"
-        Me.Label114.Text = ""
-        Me.Label114.Location = New System.Drawing.Point(320, 35)
-        Me.Label114.Size = New System.Drawing.Size(150, 17)
-        Me.Label114.AutoSize = False
-        '
-        'Label113
-        '
-        Me.Label113.Name = "Label113"
-        Me.Label113.Text = ""
-        Me.Label113.Location = New System.Drawing.Point(476, 35)
-        Me.Label113.Size = New System.Drawing.Size(150, 17)
-        Me.Label113.AutoSize = False
-        '
-        'Label112
-        '
-        Me.Label112.Name = "Label112"
-        Me.Label112.Text = ""
-        Me.Label112.Location = New System.Drawing.Point(632, 35)
-        Me.Label112.Size = New System.Drawing.Size(150, 17)
-        Me.Label112.AutoSize = False
-        '
-        'Label164
-        '
-        Me.Label164.Name = "Label164"
-        Me.Label164.Text = ""
-        Me.Label164.Location = New System.Drawing.Point(8, 58)
-        Me.Label164.Size = New System.Drawing.Size(150, 17)
-        Me.Label164.AutoSize = False
-        '
-        'Label163
-        '
-        Me.Label163.Name = "Label163"
-        Me.Label163.Text = ""
-        Me.Label163.Location = New System.Drawing.Point(164, 58)
-        Me.Label163.Size = New System.Drawing.Size(150, 17)
-        Me.Label163.AutoSize = False
-        '
-        'DataGridViewTextBoxColumn8
-        '
-        Me.DataGridViewTextBoxColumn8.Name = "DataGridViewTextBoxColumn8"
-        Me.DataGridViewTextBoxColumn8.HeaderText = "Data Grid View Text Box Column8"
-        '
-        'cJubiUrlaubstage
-        '
-        Me.cJubiUrlaubstage.Name = "cJubiUrlaubstage"
-        Me.cJubiUrlaubstage.HeaderText = "c Jubi Urlaubstage"
-        '
-        'DataGridViewTextBoxColumn9
-        '
-        Me.DataGridViewTextBoxColumn9.Name = "DataGridViewTextBoxColumn9"
-        Me.DataGridViewTextBoxColumn9.HeaderText = "Data Grid View Text Box Column9"
-        '
-        'DataGridViewTextBoxColumn10
-        '
-        Me.DataGridViewTextBoxColumn10.Name = "DataGridViewTextBoxColumn10"
-        Me.DataGridViewTextBoxColumn10.HeaderText = "Data Grid View Text Box Column10"
-        '
-        'tabImpACC
-        '
-        Me.tabImpACC.Name = "tabImpACC"
-        Me.tabImpACC.Text = "Imp ACC"
-        Me.tabImpACC.AutoScroll = True
-        Me.tabImpACC.Controls.Add(Me.pnlImpACCSelect)
-        Me.tabImpACC.Controls.Add(Me.chkImpUni)
-        Me.tabImpACC.Controls.Add(Me.chkImpRGRechengrundlagen)
-        '
-        'pnlImpACCSelect
-        '
-        Me.pnlImpACCSelect.Name = "pnlImpACCSelect"
-        Me.pnlImpACCSelect.Location = New System.Drawing.Point(8, 8)
-        Me.pnlImpACCSelect.Size = New System.Drawing.Size(784, 74)
-        Me.pnlImpACCSelect.AutoScroll = True
-        Me.pnlImpACCSelect.Controls.Add(Me.optSelect)
-        Me.pnlImpACCSelect.Controls.Add(Me.optAll)
-        Me.pnlImpACCSelect.Controls.Add(Me.lblImpInfoDelete)
-        Me.pnlImpACCSelect.Controls.Add(Me.chkImpBestand)
-        Me.pnlImpACCSelect.Controls.Add(Me.Label166)
-        Me.pnlImpACCSelect.Controls.Add(Me.txtImpRGDatei)
-        '
-        'chkImpUni
-        '
-        Me.chkImpUni.Name = "chkImpUni"
-        Me.chkImpUni.Text = "Imp Uni"
-        Me.chkImpUni.Location = New System.Drawing.Point(8, 88)
-        Me.chkImpUni.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkImpRGRechengrundlagen
-        '
-        Me.chkImpRGRechengrundlagen.Name = "chkImpRGRechengrundlagen"
-        Me.chkImpRGRechengrundlagen.Text = "Imp RGRechengrundlagen"
-        Me.chkImpRGRechengrundlagen.Location = New System.Drawing.Point(214, 88)
-        Me.chkImpRGRechengrundlagen.Size = New System.Drawing.Size(200, 20)
-        '
-        'optSelect
-        '
-        Me.optSelect.Name = "optSelect"
-        Me.optSelect.Text = "Select"
-        Me.optSelect.Location = New System.Drawing.Point(8, 8)
-        Me.optSelect.Size = New System.Drawing.Size(200, 20)
-        '
-        'optAll
-        '
-        Me.optAll.Name = "optAll"
-        Me.optAll.Text = "All"
-        Me.optAll.Location = New System.Drawing.Point(214, 8)
-        Me.optAll.Size = New System.Drawing.Size(200, 20)
-        '
-        'lblImpInfoDelete
-        '
-        Me.lblImpInfoDelete.Name = "lblImpInfoDelete"
-        Me.lblImpInfoDelete.Text = "Imp Info Delete"
-        Me.lblImpInfoDelete.Location = New System.Drawing.Point(420, 8)
-        Me.lblImpInfoDelete.Size = New System.Drawing.Size(150, 17)
-        Me.lblImpInfoDelete.AutoSize = False
-        '
-        'chkImpBestand
-        '
-        Me.chkImpBestand.Name = "chkImpBestand"
-        Me.chkImpBestand.Text = "Imp Bestand"
-        Me.chkImpBestand.Location = New System.Drawing.Point(576, 8)
-        Me.chkImpBestand.Size = New System.Drawing.Size(200, 20)
-        '
-        'Label166
-        '
-        Me.Label166.Name = "Label166"
-        Me.Label166.Text = ""
-        Me.Label166.Location = New System.Drawing.Point(8, 34)
-        Me.Label166.Size = New System.Drawing.Size(150, 17)
-        Me.Label166.AutoSize = False
-        '
-        'txtImpRGDatei
-        '
-        Me.txtImpRGDatei.Name = "txtImpRGDatei"
-        Me.txtImpRGDatei.Location = New System.Drawing.Point(164, 34)
-        Me.txtImpRGDatei.Size = New System.Drawing.Size(120, 20)
-        '
-        'tabRG2
-        '
-        Me.tabRG2.Name = "tabRG2"
-        Me.tabRG2.Text = "RG2"
-        Me.tabRG2.AutoScroll = True
-        '
-        'Panel10
-        '
-        Me.Panel10.Name = "Panel10"
-        Me.Panel10.Location = New System.Drawing.Point(164, 1271)
-        Me.Panel10.Size = New System.Drawing.Size(108, 30)
-        Me.Panel10.AutoScroll = True
-        '
-        'Panel11
-        '
-        Me.Panel11.Name = "Panel11"
-        Me.Panel11.Location = New System.Drawing.Point(278, 1271)
-        Me.Panel11.Size = New System.Drawing.Size(108, 30)
-        Me.Panel11.AutoScroll = True
-        '
-        'Panel17
-        '
-        Me.Panel17.Name = "Panel17"
-        Me.Panel17.Location = New System.Drawing.Point(392, 1271)
-        Me.Panel17.Size = New System.Drawing.Size(108, 30)
-        Me.Panel17.AutoScroll = True
-        '
-        'Panel19
-        '
-        Me.Panel19.Name = "Panel19"
-        Me.Panel19.Location = New System.Drawing.Point(506, 1271)
-        Me.Panel19.Size = New System.Drawing.Size(108, 30)
-        Me.Panel19.AutoScroll = True
+        Me.lblNeuesKennwortBest.Size = New System.Drawing.Size(163, 13)
+        Me.lblNeuesKennwortBest.TabIndex = 6
+        Me.lblNeuesKennwortBest.Text = "Neues Kennwort bestätigen"
+        '
+        'txtNeuesKennwortBest
+        '
+        Me.txtNeuesKennwortBest.Location = New System.Drawing.Point(179, 134)
+        Me.txtNeuesKennwortBest.Name = "txtNeuesKennwortBest"
+        Me.txtNeuesKennwortBest.Size = New System.Drawing.Size(200, 20)
+        Me.txtNeuesKennwortBest.TabIndex = 7
+        Me.txtNeuesKennwortBest.UseSystemPasswordChar = True
+        '
+        'btnKennwortVerwaltungOk
+        '
+        Me.btnKennwortVerwaltungOk.Location = New System.Drawing.Point(10, 160)
+        Me.btnKennwortVerwaltungOk.Name = "btnKennwortVerwaltungOk"
+        Me.btnKennwortVerwaltungOk.Size = New System.Drawing.Size(75, 23)
+        Me.btnKennwortVerwaltungOk.TabIndex = 8
+        Me.btnKennwortVerwaltungOk.Text = "&OK"
+        '
+        'btnKennwortVerwaltungCancel
+        '
+        Me.btnKennwortVerwaltungCancel.Location = New System.Drawing.Point(91, 160)
+        Me.btnKennwortVerwaltungCancel.Name = "btnKennwortVerwaltungCancel"
+        Me.btnKennwortVerwaltungCancel.Size = New System.Drawing.Size(85, 23)
+        Me.btnKennwortVerwaltungCancel.TabIndex = 9
+        Me.btnKennwortVerwaltungCancel.Text = "&Abbrechen"
+        '
+        'tabEinstellungen
+        '
+        Me.tabEinstellungen.Controls.Add(Me.pnlEinstellungenEakte)
+        Me.tabEinstellungen.Controls.Add(Me.pnlEinstellungenMSSQL)
+        Me.tabEinstellungen.Controls.Add(Me.chkEinstellungenUpdatesOnStart)
+        Me.tabEinstellungen.Controls.Add(Me.pnlAuto)
+        Me.tabEinstellungen.Location = New System.Drawing.Point(4, 22)
+        Me.tabEinstellungen.Name = "tabEinstellungen"
+        Me.tabEinstellungen.Size = New System.Drawing.Size(1150, 480)
+        Me.tabEinstellungen.Text = "Einstellungen"
+        '
+        'pnlEinstellungenEakte
+        '
+        Me.pnlEinstellungenEakte.Controls.Add(lbl_cmbEinstellungenScanner)
+        Me.pnlEinstellungenEakte.Controls.Add(Me.cmbEinstellungenScanner)
+        Me.pnlEinstellungenEakte.Controls.Add(Me.chkEinstellungenShowScannerDialog)
+        Me.pnlEinstellungenEakte.Location = New System.Drawing.Point(10, 10)
+        Me.pnlEinstellungenEakte.Name = "pnlEinstellungenEakte"
+        Me.pnlEinstellungenEakte.Size = New System.Drawing.Size(324, 70)
+        Me.pnlEinstellungenEakte.TabIndex = 0
+        Me.pnlEinstellungenEakte.Text = "Elektronische Akte"
+        '
+        'lbl_cmbEinstellungenScanner
+        '
+        lbl_cmbEinstellungenScanner.AutoSize = True
+        lbl_cmbEinstellungenScanner.Location = New System.Drawing.Point(8, 23)
+        lbl_cmbEinstellungenScanner.Name = "lbl_cmbEinstellungenScanner"
+        lbl_cmbEinstellungenScanner.Size = New System.Drawing.Size(46, 13)
+        lbl_cmbEinstellungenScanner.TabIndex = 0
+        lbl_cmbEinstellungenScanner.Text = "Scanner"
         '
         'cmbEinstellungenScanner
         '
+        Me.cmbEinstellungenScanner.Location = New System.Drawing.Point(60, 20)
         Me.cmbEinstellungenScanner.Name = "cmbEinstellungenScanner"
-        Me.cmbEinstellungenScanner.Location = New System.Drawing.Point(546, 8)
-        Me.cmbEinstellungenScanner.Size = New System.Drawing.Size(150, 21)
+        Me.cmbEinstellungenScanner.Size = New System.Drawing.Size(250, 21)
+        Me.cmbEinstellungenScanner.TabIndex = 1
         '
-        'splData
+        'chkEinstellungenShowScannerDialog
         '
-        Me.splData.Name = "splData"
+        Me.chkEinstellungenShowScannerDialog.AutoSize = True
+        Me.chkEinstellungenShowScannerDialog.Location = New System.Drawing.Point(8, 47)
+        Me.chkEinstellungenShowScannerDialog.Name = "chkEinstellungenShowScannerDialog"
+        Me.chkEinstellungenShowScannerDialog.Size = New System.Drawing.Size(165, 17)
+        Me.chkEinstellungenShowScannerDialog.TabIndex = 2
+        Me.chkEinstellungenShowScannerDialog.Text = "Scannerdialog anzeigen"
         '
-        'Panel1
+        'pnlEinstellungenMSSQL
         '
-        Me.Panel1.Name = "Panel1"
-        Me.Panel1.Location = New System.Drawing.Point(8, 1307)
-        Me.Panel1.Size = New System.Drawing.Size(900, 543)
-        Me.Panel1.AutoScroll = True
-        Me.Panel1.Controls.Add(Me.Panel2)
+        Me.pnlEinstellungenMSSQL.Controls.Add(lbl_txtEinstellungenDefSqlServer)
+        Me.pnlEinstellungenMSSQL.Controls.Add(Me.txtEinstellungenDefSqlServer)
+        Me.pnlEinstellungenMSSQL.Controls.Add(Me.cmdEinstellungenDefSQLServer)
+        Me.pnlEinstellungenMSSQL.Location = New System.Drawing.Point(10, 86)
+        Me.pnlEinstellungenMSSQL.Name = "pnlEinstellungenMSSQL"
+        Me.pnlEinstellungenMSSQL.Size = New System.Drawing.Size(430, 49)
+        Me.pnlEinstellungenMSSQL.TabIndex = 1
+        Me.pnlEinstellungenMSSQL.Text = "SQL Server"
+        '
+        'lbl_txtEinstellungenDefSqlServer
+        '
+        lbl_txtEinstellungenDefSqlServer.AutoSize = True
+        lbl_txtEinstellungenDefSqlServer.Location = New System.Drawing.Point(8, 23)
+        lbl_txtEinstellungenDefSqlServer.Name = "lbl_txtEinstellungenDefSqlServer"
+        lbl_txtEinstellungenDefSqlServer.Size = New System.Drawing.Size(124, 13)
+        lbl_txtEinstellungenDefSqlServer.TabIndex = 0
+        lbl_txtEinstellungenDefSqlServer.Text = "Standard SQL Server"
+        '
+        'txtEinstellungenDefSqlServer
+        '
+        Me.txtEinstellungenDefSqlServer.Location = New System.Drawing.Point(138, 20)
+        Me.txtEinstellungenDefSqlServer.Name = "txtEinstellungenDefSqlServer"
+        Me.txtEinstellungenDefSqlServer.Size = New System.Drawing.Size(250, 20)
+        Me.txtEinstellungenDefSqlServer.TabIndex = 1
+        '
+        'cmdEinstellungenDefSQLServer
+        '
+        Me.cmdEinstellungenDefSQLServer.Location = New System.Drawing.Point(394, 20)
+        Me.cmdEinstellungenDefSQLServer.Name = "cmdEinstellungenDefSQLServer"
+        Me.cmdEinstellungenDefSQLServer.Size = New System.Drawing.Size(28, 23)
+        Me.cmdEinstellungenDefSQLServer.TabIndex = 2
+        Me.cmdEinstellungenDefSQLServer.Text = "..."
+        '
+        'chkEinstellungenUpdatesOnStart
+        '
+        Me.chkEinstellungenUpdatesOnStart.AutoSize = True
+        Me.chkEinstellungenUpdatesOnStart.Location = New System.Drawing.Point(10, 141)
+        Me.chkEinstellungenUpdatesOnStart.Name = "chkEinstellungenUpdatesOnStart"
+        Me.chkEinstellungenUpdatesOnStart.Size = New System.Drawing.Size(217, 17)
+        Me.chkEinstellungenUpdatesOnStart.TabIndex = 2
+        Me.chkEinstellungenUpdatesOnStart.Text = "Beim Start nach Updates suchen"
+        '
+        'pnlAuto
+        '
+        Me.pnlAuto.Controls.Add(lbl_cmbMode)
+        Me.pnlAuto.Controls.Add(Me.cmbMode)
+        Me.pnlAuto.Location = New System.Drawing.Point(10, 164)
+        Me.pnlAuto.Name = "pnlAuto"
+        Me.pnlAuto.Size = New System.Drawing.Size(420, 29)
+        Me.pnlAuto.TabIndex = 3
+        '
+        'lbl_cmbMode
+        '
+        lbl_cmbMode.AutoSize = True
+        lbl_cmbMode.Location = New System.Drawing.Point(0, 5)
+        lbl_cmbMode.Name = "lbl_cmbMode"
+        lbl_cmbMode.Size = New System.Drawing.Size(208, 13)
+        lbl_cmbMode.TabIndex = 0
+        lbl_cmbMode.Text = "Modus Berechnungsautomatisierung"
+        '
+        'cmbMode
+        '
+        Me.cmbMode.Items.AddRange(New Object() {"", "Erfassungs-Client", "Berechnungs-Automatisierung"})
+        Me.cmbMode.Location = New System.Drawing.Point(214, 2)
+        Me.cmbMode.Name = "cmbMode"
+        Me.cmbMode.Size = New System.Drawing.Size(200, 21)
+        Me.cmbMode.TabIndex = 1
+        '
+        'tabPageLizenz
+        '
+        Me.tabPageLizenz.Controls.Add(Me.pnlLicence)
+        Me.tabPageLizenz.Location = New System.Drawing.Point(4, 22)
+        Me.tabPageLizenz.Name = "tabPageLizenz"
+        Me.tabPageLizenz.Size = New System.Drawing.Size(1150, 480)
+        Me.tabPageLizenz.Text = "Lizenz"
+        '
+        'pnlLicence
+        '
+        Me.pnlLicence.Controls.Add(Me.lblLicenceDescription)
+        Me.pnlLicence.Controls.Add(lbl_txtLicence)
+        Me.pnlLicence.Controls.Add(Me.txtLicence)
+        Me.pnlLicence.Controls.Add(lbl_txtBenutzerName)
+        Me.pnlLicence.Controls.Add(Me.txtBenutzerName)
+        Me.pnlLicence.Controls.Add(lbl_txtBenutzerFirma)
+        Me.pnlLicence.Controls.Add(Me.txtBenutzerFirma)
+        Me.pnlLicence.Controls.Add(Me.btnLicenceOk)
+        Me.pnlLicence.Controls.Add(Me.btnLicenceCancel)
+        Me.pnlLicence.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pnlLicence.Location = New System.Drawing.Point(6, 6)
+        Me.pnlLicence.Name = "pnlLicence"
+        Me.pnlLicence.Size = New System.Drawing.Size(480, 168)
+        Me.pnlLicence.TabIndex = 0
+        Me.pnlLicence.Tag = "Panel"
+        '
+        'lblLicenceDescription
+        '
+        Me.lblLicenceDescription.AutoSize = False
+        Me.lblLicenceDescription.Location = New System.Drawing.Point(10, 10)
+        Me.lblLicenceDescription.Name = "lblLicenceDescription"
+        Me.lblLicenceDescription.Size = New System.Drawing.Size(460, 45)
+        Me.lblLicenceDescription.TabIndex = 0
+        Me.lblLicenceDescription.Text = "Bitte tragen Sie Ihren Lizenzschlüssel ein."
+        '
+        'lbl_txtLicence
+        '
+        lbl_txtLicence.AutoSize = True
+        lbl_txtLicence.Location = New System.Drawing.Point(10, 64)
+        lbl_txtLicence.Name = "lbl_txtLicence"
+        lbl_txtLicence.Size = New System.Drawing.Size(98, 13)
+        lbl_txtLicence.TabIndex = 1
+        lbl_txtLicence.Text = "Lizenzschlüssel"
+        '
+        'txtLicence
+        '
+        Me.txtLicence.Location = New System.Drawing.Point(114, 61)
+        Me.txtLicence.Name = "txtLicence"
+        Me.txtLicence.Size = New System.Drawing.Size(320, 20)
+        Me.txtLicence.TabIndex = 2
+        '
+        'lbl_txtBenutzerName
+        '
+        lbl_txtBenutzerName.AutoSize = True
+        lbl_txtBenutzerName.Location = New System.Drawing.Point(10, 90)
+        lbl_txtBenutzerName.Name = "lbl_txtBenutzerName"
+        lbl_txtBenutzerName.Size = New System.Drawing.Size(52, 13)
+        lbl_txtBenutzerName.TabIndex = 3
+        lbl_txtBenutzerName.Text = "Benutzer"
+        '
+        'txtBenutzerName
+        '
+        Me.txtBenutzerName.Location = New System.Drawing.Point(114, 87)
+        Me.txtBenutzerName.Name = "txtBenutzerName"
+        Me.txtBenutzerName.Size = New System.Drawing.Size(320, 20)
+        Me.txtBenutzerName.TabIndex = 4
+        '
+        'lbl_txtBenutzerFirma
+        '
+        lbl_txtBenutzerFirma.AutoSize = True
+        lbl_txtBenutzerFirma.Location = New System.Drawing.Point(10, 116)
+        lbl_txtBenutzerFirma.Name = "lbl_txtBenutzerFirma"
+        lbl_txtBenutzerFirma.Size = New System.Drawing.Size(33, 13)
+        lbl_txtBenutzerFirma.TabIndex = 5
+        lbl_txtBenutzerFirma.Text = "Firma"
+        '
+        'txtBenutzerFirma
+        '
+        Me.txtBenutzerFirma.Location = New System.Drawing.Point(114, 113)
+        Me.txtBenutzerFirma.Name = "txtBenutzerFirma"
+        Me.txtBenutzerFirma.Size = New System.Drawing.Size(320, 20)
+        Me.txtBenutzerFirma.TabIndex = 6
+        '
+        'btnLicenceOk
+        '
+        Me.btnLicenceOk.Location = New System.Drawing.Point(10, 139)
+        Me.btnLicenceOk.Name = "btnLicenceOk"
+        Me.btnLicenceOk.Size = New System.Drawing.Size(75, 23)
+        Me.btnLicenceOk.TabIndex = 7
+        Me.btnLicenceOk.Text = "&OK"
+        '
+        'btnLicenceCancel
+        '
+        Me.btnLicenceCancel.Location = New System.Drawing.Point(91, 139)
+        Me.btnLicenceCancel.Name = "btnLicenceCancel"
+        Me.btnLicenceCancel.Size = New System.Drawing.Size(85, 23)
+        Me.btnLicenceCancel.TabIndex = 8
+        Me.btnLicenceCancel.Text = "&Abbrechen"
+        '
+        'tabMandant
+        '
+        Me.tabMandant.Controls.Add(Me.pnlMandantInfo)
+        Me.tabMandant.Controls.Add(Me.pnlMandantEdit)
+        Me.tabMandant.AutoScroll = True
+        Me.tabMandant.Location = New System.Drawing.Point(4, 22)
+        Me.tabMandant.Name = "tabMandant"
+        Me.tabMandant.Size = New System.Drawing.Size(1150, 480)
+        Me.tabMandant.Text = "Mandant"
+        '
+        'pnlMandantInfo
+        '
+        Me.pnlMandantInfo.Controls.Add(Me.lblMandantInfo)
+        Me.pnlMandantInfo.Controls.Add(Me.cmdMandantInfoAlleAnz)
+        Me.pnlMandantInfo.Location = New System.Drawing.Point(6, 6)
+        Me.pnlMandantInfo.Name = "pnlMandantInfo"
+        Me.pnlMandantInfo.Size = New System.Drawing.Size(431, 31)
+        Me.pnlMandantInfo.TabIndex = 0
+        '
+        'lblMandantInfo
+        '
+        Me.lblMandantInfo.AutoSize = False
+        Me.lblMandantInfo.Location = New System.Drawing.Point(0, 2)
+        Me.lblMandantInfo.Name = "lblMandantInfo"
+        Me.lblMandantInfo.Size = New System.Drawing.Size(320, 13)
+        Me.lblMandantInfo.TabIndex = 0
+        Me.lblMandantInfo.Text = ""
+        '
+        'cmdMandantInfoAlleAnz
+        '
+        Me.cmdMandantInfoAlleAnz.Location = New System.Drawing.Point(326, 2)
+        Me.cmdMandantInfoAlleAnz.Name = "cmdMandantInfoAlleAnz"
+        Me.cmdMandantInfoAlleAnz.Size = New System.Drawing.Size(105, 23)
+        Me.cmdMandantInfoAlleAnz.TabIndex = 1
+        Me.cmdMandantInfoAlleAnz.Text = "Alle anzeigen"
+        '
+        'pnlMandantEdit
+        '
+        Me.pnlMandantEdit.Controls.Add(Me.lblMandantBearbeitenHeader)
+        Me.pnlMandantEdit.Controls.Add(lbl_txt_mp_Mitglied)
+        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Mitglied)
+        Me.pnlMandantEdit.Controls.Add(lbl_txt_mp_OrgEinh)
+        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_OrgEinh)
+        Me.pnlMandantEdit.Controls.Add(lbl_txt_mp_Name)
+        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Name)
+        Me.pnlMandantEdit.Controls.Add(Me.lblStrasse)
+        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Strasse)
+        Me.pnlMandantEdit.Controls.Add(Me.lblPlzOrt)
+        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Plz)
+        Me.pnlMandantEdit.Controls.Add(Me.txt_mp_Ort)
+        Me.pnlMandantEdit.Controls.Add(Me.lblMandantHinweis)
+        Me.pnlMandantEdit.Controls.Add(Me.txtMandantHinweis)
+        Me.pnlMandantEdit.Controls.Add(Me.Label187)
+        Me.pnlMandantEdit.Controls.Add(Me.cmbMandantVersorgungsart)
+        Me.pnlMandantEdit.Controls.Add(Me.cmbMandantPersonengruppe)
+        Me.pnlMandantEdit.Controls.Add(Me.chkMandantArchiviert)
+        Me.pnlMandantEdit.Controls.Add(Me.Panel5)
+        Me.pnlMandantEdit.Controls.Add(Me.btnMandantBearbeitenOk)
+        Me.pnlMandantEdit.Location = New System.Drawing.Point(6, 43)
+        Me.pnlMandantEdit.Name = "pnlMandantEdit"
+        Me.pnlMandantEdit.Size = New System.Drawing.Size(843, 487)
+        Me.pnlMandantEdit.TabIndex = 1
+        Me.pnlMandantEdit.Tag = "Panel"
+        '
+        'lblMandantBearbeitenHeader
+        '
+        Me.lblMandantBearbeitenHeader.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
+        Me.lblMandantBearbeitenHeader.Location = New System.Drawing.Point(6, 6)
+        Me.lblMandantBearbeitenHeader.Name = "lblMandantBearbeitenHeader"
+        Me.lblMandantBearbeitenHeader.Size = New System.Drawing.Size(500, 18)
+        Me.lblMandantBearbeitenHeader.TabIndex = 0
+        Me.lblMandantBearbeitenHeader.Text = "Mandant bearbeiten"
+        '
+        'lbl_txt_mp_Mitglied
+        '
+        lbl_txt_mp_Mitglied.AutoSize = True
+        lbl_txt_mp_Mitglied.Location = New System.Drawing.Point(6, 33)
+        lbl_txt_mp_Mitglied.Name = "lbl_txt_mp_Mitglied"
+        lbl_txt_mp_Mitglied.Size = New System.Drawing.Size(52, 13)
+        lbl_txt_mp_Mitglied.TabIndex = 1
+        lbl_txt_mp_Mitglied.Text = "Mitglied"
+        '
+        'txt_mp_Mitglied
+        '
+        Me.txt_mp_Mitglied.Location = New System.Drawing.Point(64, 30)
+        Me.txt_mp_Mitglied.Name = "txt_mp_Mitglied"
+        Me.txt_mp_Mitglied.Size = New System.Drawing.Size(120, 20)
+        Me.txt_mp_Mitglied.TabIndex = 2
+        '
+        'lbl_txt_mp_OrgEinh
+        '
+        lbl_txt_mp_OrgEinh.AutoSize = True
+        lbl_txt_mp_OrgEinh.Location = New System.Drawing.Point(376, 33)
+        lbl_txt_mp_OrgEinh.Name = "lbl_txt_mp_OrgEinh"
+        lbl_txt_mp_OrgEinh.Size = New System.Drawing.Size(130, 13)
+        lbl_txt_mp_OrgEinh.TabIndex = 3
+        lbl_txt_mp_OrgEinh.Text = "Organisationseinheit"
+        '
+        'txt_mp_OrgEinh
+        '
+        Me.txt_mp_OrgEinh.Location = New System.Drawing.Point(512, 30)
+        Me.txt_mp_OrgEinh.Name = "txt_mp_OrgEinh"
+        Me.txt_mp_OrgEinh.Size = New System.Drawing.Size(200, 20)
+        Me.txt_mp_OrgEinh.TabIndex = 4
+        '
+        'lbl_txt_mp_Name
+        '
+        lbl_txt_mp_Name.AutoSize = True
+        lbl_txt_mp_Name.Location = New System.Drawing.Point(6, 59)
+        lbl_txt_mp_Name.Name = "lbl_txt_mp_Name"
+        lbl_txt_mp_Name.Size = New System.Drawing.Size(26, 13)
+        lbl_txt_mp_Name.TabIndex = 5
+        lbl_txt_mp_Name.Text = "Name"
+        '
+        'txt_mp_Name
+        '
+        Me.txt_mp_Name.Location = New System.Drawing.Point(64, 56)
+        Me.txt_mp_Name.Name = "txt_mp_Name"
+        Me.txt_mp_Name.Size = New System.Drawing.Size(300, 20)
+        Me.txt_mp_Name.TabIndex = 6
+        '
+        'lblStrasse
+        '
+        Me.lblStrasse.AutoSize = True
+        Me.lblStrasse.Location = New System.Drawing.Point(6, 85)
+        Me.lblStrasse.Name = "lblStrasse"
+        Me.lblStrasse.Size = New System.Drawing.Size(46, 13)
+        Me.lblStrasse.TabIndex = 7
+        Me.lblStrasse.Text = "Strasse"
+        '
+        'txt_mp_Strasse
+        '
+        Me.txt_mp_Strasse.Location = New System.Drawing.Point(64, 82)
+        Me.txt_mp_Strasse.Name = "txt_mp_Strasse"
+        Me.txt_mp_Strasse.Size = New System.Drawing.Size(300, 20)
+        Me.txt_mp_Strasse.TabIndex = 8
+        '
+        'lblPlzOrt
+        '
+        Me.lblPlzOrt.AutoSize = True
+        Me.lblPlzOrt.Location = New System.Drawing.Point(6, 111)
+        Me.lblPlzOrt.Name = "lblPlzOrt"
+        Me.lblPlzOrt.Size = New System.Drawing.Size(59, 13)
+        Me.lblPlzOrt.TabIndex = 9
+        Me.lblPlzOrt.Text = "PLZ / Ort"
+        '
+        'txt_mp_Plz
+        '
+        Me.txt_mp_Plz.Location = New System.Drawing.Point(71, 108)
+        Me.txt_mp_Plz.Name = "txt_mp_Plz"
+        Me.txt_mp_Plz.Size = New System.Drawing.Size(60, 20)
+        Me.txt_mp_Plz.TabIndex = 10
+        '
+        'txt_mp_Ort
+        '
+        Me.txt_mp_Ort.Location = New System.Drawing.Point(137, 108)
+        Me.txt_mp_Ort.Name = "txt_mp_Ort"
+        Me.txt_mp_Ort.Size = New System.Drawing.Size(234, 20)
+        Me.txt_mp_Ort.TabIndex = 11
+        '
+        'lblMandantHinweis
+        '
+        Me.lblMandantHinweis.AutoSize = True
+        Me.lblMandantHinweis.Location = New System.Drawing.Point(6, 137)
+        Me.lblMandantHinweis.Name = "lblMandantHinweis"
+        Me.lblMandantHinweis.Size = New System.Drawing.Size(46, 13)
+        Me.lblMandantHinweis.TabIndex = 12
+        Me.lblMandantHinweis.Text = "Hinweis"
+        '
+        'txtMandantHinweis
+        '
+        Me.txtMandantHinweis.Location = New System.Drawing.Point(64, 134)
+        Me.txtMandantHinweis.Name = "txtMandantHinweis"
+        Me.txtMandantHinweis.Size = New System.Drawing.Size(300, 20)
+        Me.txtMandantHinweis.TabIndex = 13
+        '
+        'Label187
+        '
+        Me.Label187.AutoSize = True
+        Me.Label187.Location = New System.Drawing.Point(6, 163)
+        Me.Label187.Name = "Label187"
+        Me.Label187.Size = New System.Drawing.Size(169, 13)
+        Me.Label187.TabIndex = 14
+        Me.Label187.Text = "Vorgaben für neue Personen"
+        '
+        'cmbMandantVersorgungsart
+        '
+        Me.cmbMandantVersorgungsart.Location = New System.Drawing.Point(181, 160)
+        Me.cmbMandantVersorgungsart.Name = "cmbMandantVersorgungsart"
+        Me.cmbMandantVersorgungsart.Size = New System.Drawing.Size(150, 21)
+        Me.cmbMandantVersorgungsart.TabIndex = 15
+        '
+        'cmbMandantPersonengruppe
+        '
+        Me.cmbMandantPersonengruppe.Location = New System.Drawing.Point(337, 160)
+        Me.cmbMandantPersonengruppe.Name = "cmbMandantPersonengruppe"
+        Me.cmbMandantPersonengruppe.Size = New System.Drawing.Size(150, 21)
+        Me.cmbMandantPersonengruppe.TabIndex = 16
+        '
+        'chkMandantArchiviert
+        '
+        Me.chkMandantArchiviert.AutoSize = True
+        Me.chkMandantArchiviert.Location = New System.Drawing.Point(6, 187)
+        Me.chkMandantArchiviert.Name = "chkMandantArchiviert"
+        Me.chkMandantArchiviert.Size = New System.Drawing.Size(87, 17)
+        Me.chkMandantArchiviert.TabIndex = 17
+        Me.chkMandantArchiviert.Text = "archiviert"
+        '
+        'Panel5
+        '
+        Me.Panel5.Controls.Add(lbl_cmbMandantBewertungsverfahren)
+        Me.Panel5.Controls.Add(Me.cmbMandantBewertungsverfahren)
+        Me.Panel5.Controls.Add(lbl_cmb_mp_BilMon)
+        Me.Panel5.Controls.Add(Me.cmb_mp_BilMon)
+        Me.Panel5.Controls.Add(lbl_cmbMandantFinBeg)
+        Me.Panel5.Controls.Add(Me.cmbMandantFinBeg)
+        Me.Panel5.Controls.Add(lbl_cmbMandantZins)
+        Me.Panel5.Controls.Add(Me.cmbMandantZins)
+        Me.Panel5.Controls.Add(lbl_txtMandantZinsVers)
+        Me.Panel5.Controls.Add(Me.txtMandantZinsVers)
+        Me.Panel5.Controls.Add(lbl_txtMandantZinsBH)
+        Me.Panel5.Controls.Add(Me.txtMandantZinsBH)
+        Me.Panel5.Controls.Add(lbl_txtMandantZinsATZ)
+        Me.Panel5.Controls.Add(Me.txtMandantZinsATZ)
+        Me.Panel5.Controls.Add(lbl_txtMandantRenteAb)
+        Me.Panel5.Controls.Add(Me.txtMandantRenteAb)
+        Me.Panel5.Controls.Add(lbl_txtMandantWaisenEA)
+        Me.Panel5.Controls.Add(Me.txtMandantWaisenEA)
+        Me.Panel5.Controls.Add(lbl_txtMandantAnzRen)
+        Me.Panel5.Controls.Add(Me.txtMandantAnzRen)
+        Me.Panel5.Controls.Add(Me.lblBundesLand)
+        Me.Panel5.Controls.Add(Me.cmb_mp_BundesLand)
+        Me.Panel5.Controls.Add(Me.lblMandantHRWertCapt)
+        Me.Panel5.Controls.Add(Me.txtMandantHRWert)
+        Me.Panel5.Controls.Add(Me.lblMandantHRWert)
+        Me.Panel5.Controls.Add(Me.lblMandantAnrechGesRenteProzCapt)
+        Me.Panel5.Controls.Add(Me.txtMandantAnrechGesRenteProz)
+        Me.Panel5.Controls.Add(Me.lblMandantAnrechGesRenteProz)
+        Me.Panel5.Controls.Add(Me.lblMandantGutachten)
+        Me.Panel5.Controls.Add(Me.txt_mp_Gutachten)
+        Me.Panel5.Location = New System.Drawing.Point(6, 210)
+        Me.Panel5.Name = "Panel5"
+        Me.Panel5.Size = New System.Drawing.Size(831, 242)
+        Me.Panel5.TabIndex = 18
+        '
+        'lbl_cmbMandantBewertungsverfahren
+        '
+        lbl_cmbMandantBewertungsverfahren.AutoSize = True
+        lbl_cmbMandantBewertungsverfahren.Location = New System.Drawing.Point(0, 7)
+        lbl_cmbMandantBewertungsverfahren.Name = "lbl_cmbMandantBewertungsverfahren"
+        lbl_cmbMandantBewertungsverfahren.Size = New System.Drawing.Size(124, 13)
+        lbl_cmbMandantBewertungsverfahren.TabIndex = 0
+        lbl_cmbMandantBewertungsverfahren.Text = "Bewertungsverfahren"
+        '
+        'cmbMandantBewertungsverfahren
+        '
+        Me.cmbMandantBewertungsverfahren.Location = New System.Drawing.Point(175, 4)
+        Me.cmbMandantBewertungsverfahren.Name = "cmbMandantBewertungsverfahren"
+        Me.cmbMandantBewertungsverfahren.Size = New System.Drawing.Size(300, 21)
+        Me.cmbMandantBewertungsverfahren.TabIndex = 1
+        '
+        'lbl_cmb_mp_BilMon
+        '
+        lbl_cmb_mp_BilMon.AutoSize = True
+        lbl_cmb_mp_BilMon.Location = New System.Drawing.Point(0, 34)
+        lbl_cmb_mp_BilMon.Name = "lbl_cmb_mp_BilMon"
+        lbl_cmb_mp_BilMon.Size = New System.Drawing.Size(72, 13)
+        lbl_cmb_mp_BilMon.TabIndex = 2
+        lbl_cmb_mp_BilMon.Text = "Bilanzmonat"
+        '
+        'cmb_mp_BilMon
+        '
+        Me.cmb_mp_BilMon.Location = New System.Drawing.Point(175, 31)
+        Me.cmb_mp_BilMon.Name = "cmb_mp_BilMon"
+        Me.cmb_mp_BilMon.Size = New System.Drawing.Size(120, 21)
+        Me.cmb_mp_BilMon.TabIndex = 3
+        '
+        'lbl_cmbMandantFinBeg
+        '
+        lbl_cmbMandantFinBeg.AutoSize = True
+        lbl_cmbMandantFinBeg.Location = New System.Drawing.Point(487, 34)
+        lbl_cmbMandantFinBeg.Name = "lbl_cmbMandantFinBeg"
+        lbl_cmbMandantFinBeg.Size = New System.Drawing.Size(124, 13)
+        lbl_cmbMandantFinBeg.TabIndex = 4
+        lbl_cmbMandantFinBeg.Text = "Finanzierungsbeginn"
+        '
+        'cmbMandantFinBeg
+        '
+        Me.cmbMandantFinBeg.Location = New System.Drawing.Point(675, 31)
+        Me.cmbMandantFinBeg.Name = "cmbMandantFinBeg"
+        Me.cmbMandantFinBeg.Size = New System.Drawing.Size(120, 21)
+        Me.cmbMandantFinBeg.TabIndex = 5
+        '
+        'lbl_cmbMandantZins
+        '
+        lbl_cmbMandantZins.AutoSize = True
+        lbl_cmbMandantZins.Location = New System.Drawing.Point(0, 61)
+        lbl_cmbMandantZins.Name = "lbl_cmbMandantZins"
+        lbl_cmbMandantZins.Size = New System.Drawing.Size(85, 13)
+        lbl_cmbMandantZins.TabIndex = 6
+        lbl_cmbMandantZins.Text = "Zinsgrundlage"
+        '
+        'cmbMandantZins
+        '
+        Me.cmbMandantZins.Location = New System.Drawing.Point(175, 58)
+        Me.cmbMandantZins.Name = "cmbMandantZins"
+        Me.cmbMandantZins.Size = New System.Drawing.Size(150, 21)
+        Me.cmbMandantZins.TabIndex = 7
+        '
+        'lbl_txtMandantZinsVers
+        '
+        lbl_txtMandantZinsVers.AutoSize = True
+        lbl_txtMandantZinsVers.Location = New System.Drawing.Point(487, 61)
+        lbl_txtMandantZinsVers.Name = "lbl_txtMandantZinsVers"
+        lbl_txtMandantZinsVers.Size = New System.Drawing.Size(182, 13)
+        lbl_txtMandantZinsVers.TabIndex = 8
+        lbl_txtMandantZinsVers.Text = "Rechnungszins für Versorgung"
+        '
+        'txtMandantZinsVers
+        '
+        Me.txtMandantZinsVers.Location = New System.Drawing.Point(675, 58)
+        Me.txtMandantZinsVers.Name = "txtMandantZinsVers"
+        Me.txtMandantZinsVers.Size = New System.Drawing.Size(60, 20)
+        Me.txtMandantZinsVers.TabIndex = 9
+        '
+        'lbl_txtMandantZinsBH
+        '
+        lbl_txtMandantZinsBH.AutoSize = True
+        lbl_txtMandantZinsBH.Location = New System.Drawing.Point(0, 88)
+        lbl_txtMandantZinsBH.Name = "lbl_txtMandantZinsBH"
+        lbl_txtMandantZinsBH.Size = New System.Drawing.Size(169, 13)
+        lbl_txtMandantZinsBH.TabIndex = 10
+        lbl_txtMandantZinsBH.Text = "Rechnungszins für Beihilfe"
+        '
+        'txtMandantZinsBH
+        '
+        Me.txtMandantZinsBH.Location = New System.Drawing.Point(175, 85)
+        Me.txtMandantZinsBH.Name = "txtMandantZinsBH"
+        Me.txtMandantZinsBH.Size = New System.Drawing.Size(60, 20)
+        Me.txtMandantZinsBH.TabIndex = 11
+        '
+        'lbl_txtMandantZinsATZ
+        '
+        lbl_txtMandantZinsATZ.AutoSize = True
+        lbl_txtMandantZinsATZ.Location = New System.Drawing.Point(487, 88)
+        lbl_txtMandantZinsATZ.Name = "lbl_txtMandantZinsATZ"
+        lbl_txtMandantZinsATZ.Size = New System.Drawing.Size(137, 13)
+        lbl_txtMandantZinsATZ.TabIndex = 12
+        lbl_txtMandantZinsATZ.Text = "Rechnungszins für ATZ"
+        '
+        'txtMandantZinsATZ
+        '
+        Me.txtMandantZinsATZ.Location = New System.Drawing.Point(675, 85)
+        Me.txtMandantZinsATZ.Name = "txtMandantZinsATZ"
+        Me.txtMandantZinsATZ.Size = New System.Drawing.Size(60, 20)
+        Me.txtMandantZinsATZ.TabIndex = 13
+        '
+        'lbl_txtMandantRenteAb
+        '
+        lbl_txtMandantRenteAb.AutoSize = True
+        lbl_txtMandantRenteAb.Location = New System.Drawing.Point(0, 114)
+        lbl_txtMandantRenteAb.Name = "lbl_txtMandantRenteAb"
+        lbl_txtMandantRenteAb.Size = New System.Drawing.Size(52, 13)
+        lbl_txtMandantRenteAb.TabIndex = 14
+        lbl_txtMandantRenteAb.Text = "Rente ab"
+        '
+        'txtMandantRenteAb
+        '
+        Me.txtMandantRenteAb.Location = New System.Drawing.Point(175, 111)
+        Me.txtMandantRenteAb.Name = "txtMandantRenteAb"
+        Me.txtMandantRenteAb.Size = New System.Drawing.Size(60, 20)
+        Me.txtMandantRenteAb.TabIndex = 15
+        '
+        'lbl_txtMandantWaisenEA
+        '
+        lbl_txtMandantWaisenEA.AutoSize = True
+        lbl_txtMandantWaisenEA.Location = New System.Drawing.Point(487, 114)
+        lbl_txtMandantWaisenEA.Name = "lbl_txtMandantWaisenEA"
+        lbl_txtMandantWaisenEA.Size = New System.Drawing.Size(163, 13)
+        lbl_txtMandantWaisenEA.TabIndex = 16
+        lbl_txtMandantWaisenEA.Text = "Endalter für Waisenbezüge"
+        '
+        'txtMandantWaisenEA
+        '
+        Me.txtMandantWaisenEA.Location = New System.Drawing.Point(675, 111)
+        Me.txtMandantWaisenEA.Name = "txtMandantWaisenEA"
+        Me.txtMandantWaisenEA.Size = New System.Drawing.Size(60, 20)
+        Me.txtMandantWaisenEA.TabIndex = 17
+        '
+        'lbl_txtMandantAnzRen
+        '
+        lbl_txtMandantAnzRen.AutoSize = True
+        lbl_txtMandantAnzRen.Location = New System.Drawing.Point(0, 140)
+        lbl_txtMandantAnzRen.Name = "lbl_txtMandantAnzRen"
+        lbl_txtMandantAnzRen.Size = New System.Drawing.Size(137, 13)
+        lbl_txtMandantAnzRen.TabIndex = 18
+        lbl_txtMandantAnzRen.Text = "Anzahl Zahlungen p.a."
+        '
+        'txtMandantAnzRen
+        '
+        Me.txtMandantAnzRen.Location = New System.Drawing.Point(175, 137)
+        Me.txtMandantAnzRen.Name = "txtMandantAnzRen"
+        Me.txtMandantAnzRen.Size = New System.Drawing.Size(60, 20)
+        Me.txtMandantAnzRen.TabIndex = 19
+        '
+        'lblBundesLand
+        '
+        Me.lblBundesLand.AutoSize = True
+        Me.lblBundesLand.Location = New System.Drawing.Point(487, 140)
+        Me.lblBundesLand.Name = "lblBundesLand"
+        Me.lblBundesLand.Size = New System.Drawing.Size(65, 13)
+        Me.lblBundesLand.TabIndex = 20
+        Me.lblBundesLand.Text = "Bundesland"
+        '
+        'cmb_mp_BundesLand
+        '
+        Me.cmb_mp_BundesLand.Location = New System.Drawing.Point(675, 137)
+        Me.cmb_mp_BundesLand.Name = "cmb_mp_BundesLand"
+        Me.cmb_mp_BundesLand.Size = New System.Drawing.Size(150, 21)
+        Me.cmb_mp_BundesLand.TabIndex = 21
+        '
+        'lblMandantHRWertCapt
+        '
+        Me.lblMandantHRWertCapt.AutoSize = True
+        Me.lblMandantHRWertCapt.Location = New System.Drawing.Point(0, 167)
+        Me.lblMandantHRWertCapt.Name = "lblMandantHRWertCapt"
+        Me.lblMandantHRWertCapt.Size = New System.Drawing.Size(202, 13)
+        Me.lblMandantHRWertCapt.TabIndex = 22
+        Me.lblMandantHRWertCapt.Text = "Hinterbliebenen Versorgungssatz"
+        '
+        'txtMandantHRWert
+        '
+        Me.txtMandantHRWert.Location = New System.Drawing.Point(208, 164)
+        Me.txtMandantHRWert.Name = "txtMandantHRWert"
+        Me.txtMandantHRWert.Size = New System.Drawing.Size(60, 20)
+        Me.txtMandantHRWert.TabIndex = 23
+        '
+        'lblMandantHRWert
+        '
+        Me.lblMandantHRWert.AutoSize = True
+        Me.lblMandantHRWert.Location = New System.Drawing.Point(274, 164)
+        Me.lblMandantHRWert.Name = "lblMandantHRWert"
+        Me.lblMandantHRWert.Size = New System.Drawing.Size(10, 13)
+        Me.lblMandantHRWert.TabIndex = 24
+        Me.lblMandantHRWert.Text = "%"
+        '
+        'lblMandantAnrechGesRenteProzCapt
+        '
+        Me.lblMandantAnrechGesRenteProzCapt.AutoSize = True
+        Me.lblMandantAnrechGesRenteProzCapt.Location = New System.Drawing.Point(0, 193)
+        Me.lblMandantAnrechGesRenteProzCapt.Name = "lblMandantAnrechGesRenteProzCapt"
+        Me.lblMandantAnrechGesRenteProzCapt.Size = New System.Drawing.Size(124, 13)
+        Me.lblMandantAnrechGesRenteProzCapt.TabIndex = 25
+        Me.lblMandantAnrechGesRenteProzCapt.Text = "Rechnungsfaktor GRV"
+        '
+        'txtMandantAnrechGesRenteProz
+        '
+        Me.txtMandantAnrechGesRenteProz.Location = New System.Drawing.Point(130, 190)
+        Me.txtMandantAnrechGesRenteProz.Name = "txtMandantAnrechGesRenteProz"
+        Me.txtMandantAnrechGesRenteProz.Size = New System.Drawing.Size(60, 20)
+        Me.txtMandantAnrechGesRenteProz.TabIndex = 26
+        '
+        'lblMandantAnrechGesRenteProz
+        '
+        Me.lblMandantAnrechGesRenteProz.AutoSize = True
+        Me.lblMandantAnrechGesRenteProz.Location = New System.Drawing.Point(196, 190)
+        Me.lblMandantAnrechGesRenteProz.Name = "lblMandantAnrechGesRenteProz"
+        Me.lblMandantAnrechGesRenteProz.Size = New System.Drawing.Size(10, 13)
+        Me.lblMandantAnrechGesRenteProz.TabIndex = 27
+        Me.lblMandantAnrechGesRenteProz.Text = "%"
+        '
+        'lblMandantGutachten
+        '
+        Me.lblMandantGutachten.AutoSize = True
+        Me.lblMandantGutachten.Location = New System.Drawing.Point(0, 219)
+        Me.lblMandantGutachten.Name = "lblMandantGutachten"
+        Me.lblMandantGutachten.Size = New System.Drawing.Size(130, 13)
+        Me.lblMandantGutachten.TabIndex = 28
+        Me.lblMandantGutachten.Text = "Gutachten-Textnummer"
+        '
+        'txt_mp_Gutachten
+        '
+        Me.txt_mp_Gutachten.Location = New System.Drawing.Point(175, 216)
+        Me.txt_mp_Gutachten.Name = "txt_mp_Gutachten"
+        Me.txt_mp_Gutachten.Size = New System.Drawing.Size(40, 20)
+        Me.txt_mp_Gutachten.TabIndex = 29
+        '
+        'btnMandantBearbeitenOk
+        '
+        Me.btnMandantBearbeitenOk.Location = New System.Drawing.Point(6, 458)
+        Me.btnMandantBearbeitenOk.Name = "btnMandantBearbeitenOk"
+        Me.btnMandantBearbeitenOk.Size = New System.Drawing.Size(75, 23)
+        Me.btnMandantBearbeitenOk.TabIndex = 19
+        Me.btnMandantBearbeitenOk.Text = "OK"
+        '
+        'tabOptionen
+        '
+        Me.tabOptionen.Controls.Add(Me.pnlOptionen)
+        Me.tabOptionen.AutoScroll = True
+        Me.tabOptionen.Location = New System.Drawing.Point(4, 22)
+        Me.tabOptionen.Name = "tabOptionen"
+        Me.tabOptionen.Size = New System.Drawing.Size(1150, 480)
+        Me.tabOptionen.Text = "Optionen"
+        '
+        'pnlOptionen
+        '
+        Me.pnlOptionen.Controls.Add(Me.pnlOptionenAnsicht)
+        Me.pnlOptionen.Controls.Add(Me.pnlAnsichtErgebnis)
+        Me.pnlOptionen.Controls.Add(Me.pnlOptionenDrucken)
+        Me.pnlOptionen.Controls.Add(Me.pnlOptionenFarben)
+        Me.pnlOptionen.Controls.Add(Me.pnlOptionenBeschrZusatzinfo)
+        Me.pnlOptionen.Controls.Add(Me.pnlOptionenGutachten)
+        Me.pnlOptionen.Controls.Add(Me.pnlOptionenEMailAdresse)
+        Me.pnlOptionen.Controls.Add(Me.Panel14)
+        Me.pnlOptionen.Controls.Add(Me.Panel16)
+        Me.pnlOptionen.Location = New System.Drawing.Point(6, 6)
+        Me.pnlOptionen.Name = "pnlOptionen"
+        Me.pnlOptionen.Size = New System.Drawing.Size(993, 334)
+        Me.pnlOptionen.TabIndex = 0
+        Me.pnlOptionen.Tag = "Panel"
+        '
+        'pnlOptionenAnsicht
+        '
+        Me.pnlOptionenAnsicht.Controls.Add(Me.optAnsicht1)
+        Me.pnlOptionenAnsicht.Controls.Add(Me.optAnsicht2)
+        Me.pnlOptionenAnsicht.Controls.Add(Me.optAnsicht3)
+        Me.pnlOptionenAnsicht.Controls.Add(Me.optAnsicht4)
+        Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(6, 6)
+        Me.pnlOptionenAnsicht.Name = "pnlOptionenAnsicht"
+        Me.pnlOptionenAnsicht.Size = New System.Drawing.Size(358, 43)
+        Me.pnlOptionenAnsicht.TabIndex = 0
+        Me.pnlOptionenAnsicht.Text = "Bildschirmaufteilung"
+        '
+        'optAnsicht1
+        '
+        Me.optAnsicht1.AutoSize = True
+        Me.optAnsicht1.Location = New System.Drawing.Point(8, 20)
+        Me.optAnsicht1.Name = "optAnsicht1"
+        Me.optAnsicht1.Size = New System.Drawing.Size(81, 17)
+        Me.optAnsicht1.TabIndex = 0
+        Me.optAnsicht1.Text = "Ansicht 1"
+        '
+        'optAnsicht2
+        '
+        Me.optAnsicht2.AutoSize = True
+        Me.optAnsicht2.Location = New System.Drawing.Point(95, 20)
+        Me.optAnsicht2.Name = "optAnsicht2"
+        Me.optAnsicht2.Size = New System.Drawing.Size(81, 17)
+        Me.optAnsicht2.TabIndex = 1
+        Me.optAnsicht2.Text = "Ansicht 2"
+        '
+        'optAnsicht3
+        '
+        Me.optAnsicht3.AutoSize = True
+        Me.optAnsicht3.Location = New System.Drawing.Point(182, 20)
+        Me.optAnsicht3.Name = "optAnsicht3"
+        Me.optAnsicht3.Size = New System.Drawing.Size(81, 17)
+        Me.optAnsicht3.TabIndex = 2
+        Me.optAnsicht3.Text = "Ansicht 3"
+        '
+        'optAnsicht4
+        '
+        Me.optAnsicht4.AutoSize = True
+        Me.optAnsicht4.Location = New System.Drawing.Point(269, 20)
+        Me.optAnsicht4.Name = "optAnsicht4"
+        Me.optAnsicht4.Size = New System.Drawing.Size(81, 17)
+        Me.optAnsicht4.TabIndex = 3
+        Me.optAnsicht4.Text = "Ansicht 4"
+        '
+        'pnlAnsichtErgebnis
+        '
+        Me.pnlAnsichtErgebnis.Controls.Add(Me.optDefDB)
+        Me.pnlAnsichtErgebnis.Controls.Add(Me.optDefMandant)
+        Me.pnlAnsichtErgebnis.Location = New System.Drawing.Point(370, 6)
+        Me.pnlAnsichtErgebnis.Name = "pnlAnsichtErgebnis"
+        Me.pnlAnsichtErgebnis.Size = New System.Drawing.Size(209, 43)
+        Me.pnlAnsichtErgebnis.TabIndex = 1
+        Me.pnlAnsichtErgebnis.Text = "Ergebnisansicht"
+        '
+        'optDefDB
+        '
+        Me.optDefDB.AutoSize = True
+        Me.optDefDB.Location = New System.Drawing.Point(8, 20)
+        Me.optDefDB.Name = "optDefDB"
+        Me.optDefDB.Size = New System.Drawing.Size(100, 17)
+        Me.optDefDB.TabIndex = 0
+        Me.optDefDB.Text = "je Datenbank"
+        '
+        'optDefMandant
+        '
+        Me.optDefMandant.AutoSize = True
+        Me.optDefMandant.Location = New System.Drawing.Point(114, 20)
+        Me.optDefMandant.Name = "optDefMandant"
+        Me.optDefMandant.Size = New System.Drawing.Size(87, 17)
+        Me.optDefMandant.TabIndex = 1
+        Me.optDefMandant.Text = "je Mandant"
+        '
+        'pnlOptionenDrucken
+        '
+        Me.pnlOptionenDrucken.Controls.Add(lbl_cmbMnuPrint)
+        Me.pnlOptionenDrucken.Controls.Add(Me.cmbMnuPrint)
+        Me.pnlOptionenDrucken.Controls.Add(lbl_txtOptionenAnzJahre)
+        Me.pnlOptionenDrucken.Controls.Add(Me.txtOptionenAnzJahre)
+        Me.pnlOptionenDrucken.Controls.Add(Me.optSortierungPersonName)
+        Me.pnlOptionenDrucken.Controls.Add(Me.optSortierungPersonNummer)
+        Me.pnlOptionenDrucken.Controls.Add(Me.chkNurRelevanteBerichte)
+        Me.pnlOptionenDrucken.Location = New System.Drawing.Point(6, 55)
+        Me.pnlOptionenDrucken.Name = "pnlOptionenDrucken"
+        Me.pnlOptionenDrucken.Size = New System.Drawing.Size(506, 93)
+        Me.pnlOptionenDrucken.TabIndex = 2
+        Me.pnlOptionenDrucken.Text = "Drucken"
+        '
+        'lbl_cmbMnuPrint
+        '
+        lbl_cmbMnuPrint.AutoSize = True
+        lbl_cmbMnuPrint.Location = New System.Drawing.Point(8, 23)
+        lbl_cmbMnuPrint.Name = "lbl_cmbMnuPrint"
+        lbl_cmbMnuPrint.Size = New System.Drawing.Size(59, 13)
+        lbl_cmbMnuPrint.TabIndex = 0
+        lbl_cmbMnuPrint.Text = "Druckmenü"
+        '
+        'cmbMnuPrint
+        '
+        Me.cmbMnuPrint.Location = New System.Drawing.Point(73, 20)
+        Me.cmbMnuPrint.Name = "cmbMnuPrint"
+        Me.cmbMnuPrint.Size = New System.Drawing.Size(150, 21)
+        Me.cmbMnuPrint.TabIndex = 1
+        '
+        'lbl_txtOptionenAnzJahre
+        '
+        lbl_txtOptionenAnzJahre.AutoSize = True
+        lbl_txtOptionenAnzJahre.Location = New System.Drawing.Point(309, 23)
+        lbl_txtOptionenAnzJahre.Name = "lbl_txtOptionenAnzJahre"
+        lbl_txtOptionenAnzJahre.Size = New System.Drawing.Size(137, 13)
+        lbl_txtOptionenAnzJahre.TabIndex = 2
+        lbl_txtOptionenAnzJahre.Text = "Anzahl Teilwertzeilen"
+        '
+        'txtOptionenAnzJahre
+        '
+        Me.txtOptionenAnzJahre.Location = New System.Drawing.Point(452, 20)
+        Me.txtOptionenAnzJahre.Name = "txtOptionenAnzJahre"
+        Me.txtOptionenAnzJahre.Size = New System.Drawing.Size(40, 20)
+        Me.txtOptionenAnzJahre.TabIndex = 3
+        '
+        'optSortierungPersonName
+        '
+        Me.optSortierungPersonName.AutoSize = True
+        Me.optSortierungPersonName.Location = New System.Drawing.Point(8, 47)
+        Me.optSortierungPersonName.Name = "optSortierungPersonName"
+        Me.optSortierungPersonName.Size = New System.Drawing.Size(204, 17)
+        Me.optSortierungPersonName.TabIndex = 4
+        Me.optSortierungPersonName.Text = "Personen nach Name sortieren"
+        '
+        'optSortierungPersonNummer
+        '
+        Me.optSortierungPersonNummer.AutoSize = True
+        Me.optSortierungPersonNummer.Location = New System.Drawing.Point(218, 47)
+        Me.optSortierungPersonNummer.Name = "optSortierungPersonNummer"
+        Me.optSortierungPersonNummer.Size = New System.Drawing.Size(217, 17)
+        Me.optSortierungPersonNummer.TabIndex = 5
+        Me.optSortierungPersonNummer.Text = "Personen nach Nummer sortieren"
+        '
+        'chkNurRelevanteBerichte
+        '
+        Me.chkNurRelevanteBerichte.AutoSize = True
+        Me.chkNurRelevanteBerichte.Location = New System.Drawing.Point(8, 70)
+        Me.chkNurRelevanteBerichte.Name = "chkNurRelevanteBerichte"
+        Me.chkNurRelevanteBerichte.Size = New System.Drawing.Size(224, 17)
+        Me.chkNurRelevanteBerichte.TabIndex = 6
+        Me.chkNurRelevanteBerichte.Text = "nur relevante Berichte anzeigen"
+        '
+        'pnlOptionenFarben
+        '
+        Me.pnlOptionenFarben.Controls.Add(Me.Label12)
+        Me.pnlOptionenFarben.Controls.Add(Me.Panel3)
+        Me.pnlOptionenFarben.Controls.Add(Me.Panel2)
+        Me.pnlOptionenFarben.Controls.Add(Me.Panel20)
+        Me.pnlOptionenFarben.Controls.Add(Me.Button12)
+        Me.pnlOptionenFarben.Location = New System.Drawing.Point(518, 55)
+        Me.pnlOptionenFarben.Name = "pnlOptionenFarben"
+        Me.pnlOptionenFarben.Size = New System.Drawing.Size(467, 49)
+        Me.pnlOptionenFarben.TabIndex = 3
+        Me.pnlOptionenFarben.Text = "Farben (Bezeichner, Hintergrund, Gruppe, Hervorhebung)"
+        '
+        'Label12
+        '
+        Me.Label12.AutoSize = False
+        Me.Label12.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Label12.Location = New System.Drawing.Point(8, 20)
+        Me.Label12.Name = "Label12"
+        Me.Label12.Size = New System.Drawing.Size(90, 20)
+        Me.Label12.TabIndex = 0
+        Me.Label12.Text = "Bezeichner"
+        '
+        'Panel3
+        '
+        Me.Panel3.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel3.Location = New System.Drawing.Point(104, 20)
+        Me.Panel3.Name = "Panel3"
+        Me.Panel3.Size = New System.Drawing.Size(60, 20)
+        Me.Panel3.TabIndex = 1
+        Me.Panel3.Text = "Hintergrund"
+        '
+        'Panel2
+        '
+        Me.Panel2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel2.Location = New System.Drawing.Point(170, 20)
+        Me.Panel2.Name = "Panel2"
+        Me.Panel2.Size = New System.Drawing.Size(60, 20)
+        Me.Panel2.TabIndex = 2
+        '
+        'Panel20
+        '
+        Me.Panel20.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel20.Location = New System.Drawing.Point(236, 20)
+        Me.Panel20.Name = "Panel20"
+        Me.Panel20.Size = New System.Drawing.Size(60, 20)
+        Me.Panel20.TabIndex = 3
+        '
+        'Button12
+        '
+        Me.Button12.Location = New System.Drawing.Point(302, 20)
+        Me.Button12.Name = "Button12"
+        Me.Button12.Size = New System.Drawing.Size(157, 23)
+        Me.Button12.TabIndex = 4
+        Me.Button12.Text = "Farbe Hervorhebung..."
+        '
+        'pnlOptionenBeschrZusatzinfo
+        '
+        Me.pnlOptionenBeschrZusatzinfo.Controls.Add(lbl_txtOptBeschriftungMandant)
+        Me.pnlOptionenBeschrZusatzinfo.Controls.Add(Me.txtOptBeschriftungMandant)
+        Me.pnlOptionenBeschrZusatzinfo.Controls.Add(lbl_txtOptionenZusatz1)
+        Me.pnlOptionenBeschrZusatzinfo.Controls.Add(Me.txtOptionenZusatz1)
+        Me.pnlOptionenBeschrZusatzinfo.Controls.Add(lbl_txtOptionenZusatz2)
+        Me.pnlOptionenBeschrZusatzinfo.Controls.Add(Me.txtOptionenZusatz2)
+        Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(6, 154)
+        Me.pnlOptionenBeschrZusatzinfo.Name = "pnlOptionenBeschrZusatzinfo"
+        Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(380, 98)
+        Me.pnlOptionenBeschrZusatzinfo.TabIndex = 4
+        Me.pnlOptionenBeschrZusatzinfo.Text = "Beschriftungen"
+        '
+        'lbl_txtOptBeschriftungMandant
+        '
+        lbl_txtOptBeschriftungMandant.AutoSize = True
+        lbl_txtOptBeschriftungMandant.Location = New System.Drawing.Point(8, 23)
+        lbl_txtOptBeschriftungMandant.Name = "lbl_txtOptBeschriftungMandant"
+        lbl_txtOptBeschriftungMandant.Size = New System.Drawing.Size(130, 13)
+        lbl_txtOptBeschriftungMandant.TabIndex = 0
+        lbl_txtOptBeschriftungMandant.Text = "Beschriftung Mandant"
+        '
+        'txtOptBeschriftungMandant
+        '
+        Me.txtOptBeschriftungMandant.Location = New System.Drawing.Point(216, 20)
+        Me.txtOptBeschriftungMandant.Name = "txtOptBeschriftungMandant"
+        Me.txtOptBeschriftungMandant.Size = New System.Drawing.Size(150, 20)
+        Me.txtOptBeschriftungMandant.TabIndex = 1
+        '
+        'lbl_txtOptionenZusatz1
+        '
+        lbl_txtOptionenZusatz1.AutoSize = True
+        lbl_txtOptionenZusatz1.Location = New System.Drawing.Point(8, 49)
+        lbl_txtOptionenZusatz1.Name = "lbl_txtOptionenZusatz1"
+        lbl_txtOptionenZusatz1.Size = New System.Drawing.Size(202, 13)
+        lbl_txtOptionenZusatz1.TabIndex = 2
+        lbl_txtOptionenZusatz1.Text = "Beschriftung Zusatzinformation1"
+        '
+        'txtOptionenZusatz1
+        '
+        Me.txtOptionenZusatz1.Location = New System.Drawing.Point(216, 46)
+        Me.txtOptionenZusatz1.Name = "txtOptionenZusatz1"
+        Me.txtOptionenZusatz1.Size = New System.Drawing.Size(150, 20)
+        Me.txtOptionenZusatz1.TabIndex = 3
+        '
+        'lbl_txtOptionenZusatz2
+        '
+        lbl_txtOptionenZusatz2.AutoSize = True
+        lbl_txtOptionenZusatz2.Location = New System.Drawing.Point(8, 75)
+        lbl_txtOptionenZusatz2.Name = "lbl_txtOptionenZusatz2"
+        lbl_txtOptionenZusatz2.Size = New System.Drawing.Size(202, 13)
+        lbl_txtOptionenZusatz2.TabIndex = 4
+        lbl_txtOptionenZusatz2.Text = "Beschriftung Zusatzinformation2"
+        '
+        'txtOptionenZusatz2
+        '
+        Me.txtOptionenZusatz2.Location = New System.Drawing.Point(216, 72)
+        Me.txtOptionenZusatz2.Name = "txtOptionenZusatz2"
+        Me.txtOptionenZusatz2.Size = New System.Drawing.Size(150, 20)
+        Me.txtOptionenZusatz2.TabIndex = 5
+        '
+        'pnlOptionenGutachten
+        '
+        Me.pnlOptionenGutachten.Controls.Add(lbl_txtRgReportGuta)
+        Me.pnlOptionenGutachten.Controls.Add(Me.txtRgReportGuta)
+        Me.pnlOptionenGutachten.Controls.Add(Me.cmdRgReportGuta)
+        Me.pnlOptionenGutachten.Controls.Add(lbl_cmbGutaPrinter)
+        Me.pnlOptionenGutachten.Controls.Add(Me.cmbGutaPrinter)
+        Me.pnlOptionenGutachten.Controls.Add(Me.chkGutaDruck)
+        Me.pnlOptionenGutachten.Controls.Add(Me.chkOptDuplex)
+        Me.pnlOptionenGutachten.Controls.Add(Me.chkAnoPersNr)
+        Me.pnlOptionenGutachten.Controls.Add(Me.chkAnoName)
+        Me.pnlOptionenGutachten.Controls.Add(Me.chkAnoZusatz)
+        Me.pnlOptionenGutachten.Location = New System.Drawing.Point(392, 154)
+        Me.pnlOptionenGutachten.Name = "pnlOptionenGutachten"
+        Me.pnlOptionenGutachten.Size = New System.Drawing.Size(595, 122)
+        Me.pnlOptionenGutachten.TabIndex = 5
+        Me.pnlOptionenGutachten.Text = "Gutachten"
+        '
+        'lbl_txtRgReportGuta
+        '
+        lbl_txtRgReportGuta.AutoSize = True
+        lbl_txtRgReportGuta.Location = New System.Drawing.Point(8, 23)
+        lbl_txtRgReportGuta.Name = "lbl_txtRgReportGuta"
+        lbl_txtRgReportGuta.Size = New System.Drawing.Size(104, 13)
+        lbl_txtRgReportGuta.TabIndex = 0
+        lbl_txtRgReportGuta.Text = "Gutachtenvorlage"
+        '
+        'txtRgReportGuta
+        '
+        Me.txtRgReportGuta.Location = New System.Drawing.Point(118, 20)
+        Me.txtRgReportGuta.Name = "txtRgReportGuta"
+        Me.txtRgReportGuta.Size = New System.Drawing.Size(200, 20)
+        Me.txtRgReportGuta.TabIndex = 1
+        '
+        'cmdRgReportGuta
+        '
+        Me.cmdRgReportGuta.Location = New System.Drawing.Point(324, 20)
+        Me.cmdRgReportGuta.Name = "cmdRgReportGuta"
+        Me.cmdRgReportGuta.Size = New System.Drawing.Size(28, 23)
+        Me.cmdRgReportGuta.TabIndex = 2
+        Me.cmdRgReportGuta.Text = "..."
+        '
+        'lbl_cmbGutaPrinter
+        '
+        lbl_cmbGutaPrinter.AutoSize = True
+        lbl_cmbGutaPrinter.Location = New System.Drawing.Point(8, 52)
+        lbl_cmbGutaPrinter.Name = "lbl_cmbGutaPrinter"
+        lbl_cmbGutaPrinter.Size = New System.Drawing.Size(46, 13)
+        lbl_cmbGutaPrinter.TabIndex = 3
+        lbl_cmbGutaPrinter.Text = "Drucker"
+        '
+        'cmbGutaPrinter
+        '
+        Me.cmbGutaPrinter.Location = New System.Drawing.Point(60, 49)
+        Me.cmbGutaPrinter.Name = "cmbGutaPrinter"
+        Me.cmbGutaPrinter.Size = New System.Drawing.Size(200, 21)
+        Me.cmbGutaPrinter.TabIndex = 4
+        '
+        'chkGutaDruck
+        '
+        Me.chkGutaDruck.AutoSize = True
+        Me.chkGutaDruck.Location = New System.Drawing.Point(8, 76)
+        Me.chkGutaDruck.Name = "chkGutaDruck"
+        Me.chkGutaDruck.Size = New System.Drawing.Size(133, 17)
+        Me.chkGutaDruck.TabIndex = 5
+        Me.chkGutaDruck.Text = "Gutachten drucken"
+        '
+        'chkOptDuplex
+        '
+        Me.chkOptDuplex.AutoSize = True
+        Me.chkOptDuplex.Location = New System.Drawing.Point(218, 76)
+        Me.chkOptDuplex.Name = "chkOptDuplex"
+        Me.chkOptDuplex.Size = New System.Drawing.Size(61, 17)
+        Me.chkOptDuplex.TabIndex = 6
+        Me.chkOptDuplex.Text = "Duplex"
+        '
+        'chkAnoPersNr
+        '
+        Me.chkAnoPersNr.AutoSize = True
+        Me.chkAnoPersNr.Location = New System.Drawing.Point(8, 99)
+        Me.chkAnoPersNr.Name = "chkAnoPersNr"
+        Me.chkAnoPersNr.Size = New System.Drawing.Size(204, 17)
+        Me.chkAnoPersNr.TabIndex = 7
+        Me.chkAnoPersNr.Text = "Personalnummer anonymisieren"
+        '
+        'chkAnoName
+        '
+        Me.chkAnoName.AutoSize = True
+        Me.chkAnoName.Location = New System.Drawing.Point(218, 99)
+        Me.chkAnoName.Name = "chkAnoName"
+        Me.chkAnoName.Size = New System.Drawing.Size(139, 17)
+        Me.chkAnoName.TabIndex = 8
+        Me.chkAnoName.Text = "Name anonymisieren"
+        '
+        'chkAnoZusatz
+        '
+        Me.chkAnoZusatz.AutoSize = True
+        Me.chkAnoZusatz.Location = New System.Drawing.Point(363, 99)
+        Me.chkAnoZusatz.Name = "chkAnoZusatz"
+        Me.chkAnoZusatz.Size = New System.Drawing.Size(224, 17)
+        Me.chkAnoZusatz.TabIndex = 9
+        Me.chkAnoZusatz.Text = "Zusatzinformation anonymisieren"
+        '
+        'pnlOptionenEMailAdresse
+        '
+        Me.pnlOptionenEMailAdresse.Controls.Add(lbl_txtEmailAdresse)
+        Me.pnlOptionenEMailAdresse.Controls.Add(Me.txtEmailAdresse)
+        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(6, 282)
+        Me.pnlOptionenEMailAdresse.Name = "pnlOptionenEMailAdresse"
+        Me.pnlOptionenEMailAdresse.Size = New System.Drawing.Size(369, 46)
+        Me.pnlOptionenEMailAdresse.TabIndex = 6
+        Me.pnlOptionenEMailAdresse.Text = "Support"
+        '
+        'lbl_txtEmailAdresse
+        '
+        lbl_txtEmailAdresse.AutoSize = True
+        lbl_txtEmailAdresse.Location = New System.Drawing.Point(8, 23)
+        lbl_txtEmailAdresse.Name = "lbl_txtEmailAdresse"
+        lbl_txtEmailAdresse.Size = New System.Drawing.Size(91, 13)
+        lbl_txtEmailAdresse.TabIndex = 0
+        lbl_txtEmailAdresse.Text = "E-Mail-Adresse"
+        '
+        'txtEmailAdresse
+        '
+        Me.txtEmailAdresse.Location = New System.Drawing.Point(105, 20)
+        Me.txtEmailAdresse.Name = "txtEmailAdresse"
+        Me.txtEmailAdresse.Size = New System.Drawing.Size(250, 20)
+        Me.txtEmailAdresse.TabIndex = 1
+        '
+        'Panel14
+        '
+        Me.Panel14.Controls.Add(Me.rbFastReports)
+        Me.Panel14.Controls.Add(Me.rbCrystalReports)
+        Me.Panel14.Location = New System.Drawing.Point(381, 282)
+        Me.Panel14.Name = "Panel14"
+        Me.Panel14.Size = New System.Drawing.Size(229, 29)
+        Me.Panel14.TabIndex = 7
+        Me.Panel14.Text = "Berichte"
+        '
+        'rbFastReports
+        '
+        Me.rbFastReports.AutoSize = True
+        Me.rbFastReports.Location = New System.Drawing.Point(8, 6)
+        Me.rbFastReports.Name = "rbFastReports"
+        Me.rbFastReports.Size = New System.Drawing.Size(87, 17)
+        Me.rbFastReports.TabIndex = 0
+        Me.rbFastReports.Text = "FastReport"
+        '
+        'rbCrystalReports
+        '
+        Me.rbCrystalReports.AutoSize = True
+        Me.rbCrystalReports.Location = New System.Drawing.Point(101, 6)
+        Me.rbCrystalReports.Name = "rbCrystalReports"
+        Me.rbCrystalReports.Size = New System.Drawing.Size(120, 17)
+        Me.rbCrystalReports.TabIndex = 1
+        Me.rbCrystalReports.Text = "Crystal Reports"
+        '
+        'Panel16
+        '
+        Me.Panel16.Controls.Add(Me.rbNeuerImportExport)
+        Me.Panel16.Controls.Add(Me.fbAlterImportExport)
+        Me.Panel16.Location = New System.Drawing.Point(616, 282)
+        Me.Panel16.Name = "Panel16"
+        Me.Panel16.Size = New System.Drawing.Size(314, 29)
+        Me.Panel16.TabIndex = 8
+        '
+        'rbNeuerImportExport
+        '
+        Me.rbNeuerImportExport.AutoSize = True
+        Me.rbNeuerImportExport.Location = New System.Drawing.Point(8, 6)
+        Me.rbNeuerImportExport.Name = "rbNeuerImportExport"
+        Me.rbNeuerImportExport.Size = New System.Drawing.Size(146, 17)
+        Me.rbNeuerImportExport.TabIndex = 0
+        Me.rbNeuerImportExport.Text = "neuer Import/Export"
+        '
+        'fbAlterImportExport
+        '
+        Me.fbAlterImportExport.AutoSize = True
+        Me.fbAlterImportExport.Location = New System.Drawing.Point(160, 6)
+        Me.fbAlterImportExport.Name = "fbAlterImportExport"
+        Me.fbAlterImportExport.Size = New System.Drawing.Size(146, 17)
+        Me.fbAlterImportExport.TabIndex = 1
+        Me.fbAlterImportExport.Text = "alter Import/Export"
+        '
+        'tabRechenGrundLage
+        '
+        Me.tabRechenGrundLage.Controls.Add(Me.pnlRG)
+        Me.tabRechenGrundLage.AutoScroll = True
+        Me.tabRechenGrundLage.Location = New System.Drawing.Point(4, 22)
+        Me.tabRechenGrundLage.Name = "tabRechenGrundLage"
+        Me.tabRechenGrundLage.Size = New System.Drawing.Size(1150, 480)
+        Me.tabRechenGrundLage.Text = "Rechengrundlagen"
+        '
+        'pnlRG
+        '
+        Me.pnlRG.Controls.Add(Me.pnlRGBerVariante)
+        Me.pnlRG.Controls.Add(Me.pnlRechenGrundLageAllg)
+        Me.pnlRG.Controls.Add(Me.pnlRgFluktuation)
+        Me.pnlRG.Controls.Add(Me.pnlRgBilmog)
+        Me.pnlRG.Controls.Add(Me.pnlRechenGrundLageBeamten)
+        Me.pnlRG.Controls.Add(Me.pnlRGAltersVerschiebung)
+        Me.pnlRG.AutoScroll = True
+        Me.pnlRG.Location = New System.Drawing.Point(6, 6)
+        Me.pnlRG.Name = "pnlRG"
+        Me.pnlRG.Size = New System.Drawing.Size(883, 791)
+        Me.pnlRG.TabIndex = 0
+        Me.pnlRG.Tag = "Panel"
+        '
+        'pnlRGBerVariante
+        '
+        Me.pnlRGBerVariante.Controls.Add(lbl_cmbBewertungsVerfahren)
+        Me.pnlRGBerVariante.Controls.Add(Me.cmbBewertungsVerfahren)
+        Me.pnlRGBerVariante.Controls.Add(lbl_txtRgBerech_STG)
+        Me.pnlRGBerVariante.Controls.Add(Me.txtRgBerech_STG)
+        Me.pnlRGBerVariante.Location = New System.Drawing.Point(6, 6)
+        Me.pnlRGBerVariante.Name = "pnlRGBerVariante"
+        Me.pnlRGBerVariante.Size = New System.Drawing.Size(688, 29)
+        Me.pnlRGBerVariante.TabIndex = 0
+        '
+        'lbl_cmbBewertungsVerfahren
+        '
+        lbl_cmbBewertungsVerfahren.AutoSize = True
+        lbl_cmbBewertungsVerfahren.Location = New System.Drawing.Point(0, 5)
+        lbl_cmbBewertungsVerfahren.Name = "lbl_cmbBewertungsVerfahren"
+        lbl_cmbBewertungsVerfahren.Size = New System.Drawing.Size(124, 13)
+        lbl_cmbBewertungsVerfahren.TabIndex = 0
+        lbl_cmbBewertungsVerfahren.Text = "Bewertungsverfahren"
+        '
+        'cmbBewertungsVerfahren
+        '
+        Me.cmbBewertungsVerfahren.Location = New System.Drawing.Point(130, 2)
+        Me.cmbBewertungsVerfahren.Name = "cmbBewertungsVerfahren"
+        Me.cmbBewertungsVerfahren.Size = New System.Drawing.Size(330, 21)
+        Me.cmbBewertungsVerfahren.TabIndex = 1
+        '
+        'lbl_txtRgBerech_STG
+        '
+        lbl_txtRgBerech_STG.AutoSize = True
+        lbl_txtRgBerech_STG.Location = New System.Drawing.Point(472, 5)
+        lbl_txtRgBerech_STG.Name = "lbl_txtRgBerech_STG"
+        lbl_txtRgBerech_STG.Size = New System.Drawing.Size(124, 13)
+        lbl_txtRgBerech_STG.TabIndex = 2
+        lbl_txtRgBerech_STG.Text = "Berechnungsstichtag"
+        '
+        'txtRgBerech_STG
+        '
+        Me.txtRgBerech_STG.Location = New System.Drawing.Point(602, 2)
+        Me.txtRgBerech_STG.Name = "txtRgBerech_STG"
+        Me.txtRgBerech_STG.Size = New System.Drawing.Size(80, 20)
+        Me.txtRgBerech_STG.TabIndex = 3
+        '
+        'pnlRechenGrundLageAllg
+        '
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_Combo_RT)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.Combo_RT)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_cmbRgBilmon)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.cmbRgBilmon)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_Berech_AktEnd)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.Berech_AktEnd)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_Berech_RentEnd)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.Berech_RentEnd)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_Berech_WaiEnd)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.Berech_WaiEnd)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_berech_anzren)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.berech_anzren)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_cmbdynart)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.cmbdynart)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_cmbanspgew)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.cmbanspgew)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.lblFbeg)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.cmbfbeg)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.fbeginn)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.optDominanzEintritt)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.optDominanzAnrechnung)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.opt_genauesalter)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.opt_vtalter)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_txtZinsVers)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.txtZinsVers)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_txtZinsBH)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.txtZinsBH)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_txtZinsATZ)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.txtZinsATZ)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.lblZinsJubi)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.txtZinsJubi)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.lblRGZins7Jahre)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.txtRGZinsVers2)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.lblZins2)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.cmdZinsKurve)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_cmbRgATZBerech)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.cmbRgATZBerech)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.chkRgATZAbfindung)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.lblJubiVariante)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.cmbRGJubi)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.chkJubiRatierlich)
+        Me.pnlRechenGrundLageAllg.Controls.Add(lbl_cmbRgBeihilfetarif)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.cmbRgBeihilfetarif)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.chkEhemAktiveBereitsRatierlich)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.Label118)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.lblProjektSpez)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.txtProjektSpez)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.lblProjektSpezDimension)
+        Me.pnlRechenGrundLageAllg.Controls.Add(Me.chkRGVerteilung)
+        Me.pnlRechenGrundLageAllg.Location = New System.Drawing.Point(6, 41)
+        Me.pnlRechenGrundLageAllg.Name = "pnlRechenGrundLageAllg"
+        Me.pnlRechenGrundLageAllg.Size = New System.Drawing.Size(830, 346)
+        Me.pnlRechenGrundLageAllg.TabIndex = 1
+        '
+        'lbl_Combo_RT
+        '
+        lbl_Combo_RT.AutoSize = True
+        lbl_Combo_RT.Location = New System.Drawing.Point(0, 5)
+        lbl_Combo_RT.Name = "lbl_Combo_RT"
+        lbl_Combo_RT.Size = New System.Drawing.Size(65, 13)
+        lbl_Combo_RT.TabIndex = 0
+        lbl_Combo_RT.Text = "Richttafel"
+        '
+        'Combo_RT
+        '
+        Me.Combo_RT.Location = New System.Drawing.Point(195, 2)
+        Me.Combo_RT.Name = "Combo_RT"
+        Me.Combo_RT.Size = New System.Drawing.Size(200, 21)
+        Me.Combo_RT.TabIndex = 1
+        '
+        'lbl_cmbRgBilmon
+        '
+        lbl_cmbRgBilmon.AutoSize = True
+        lbl_cmbRgBilmon.Location = New System.Drawing.Point(457, 5)
+        lbl_cmbRgBilmon.Name = "lbl_cmbRgBilmon"
+        lbl_cmbRgBilmon.Size = New System.Drawing.Size(72, 13)
+        lbl_cmbRgBilmon.TabIndex = 2
+        lbl_cmbRgBilmon.Text = "Bilanzmonat"
+        '
+        'cmbRgBilmon
+        '
+        Me.cmbRgBilmon.Location = New System.Drawing.Point(678, 2)
+        Me.cmbRgBilmon.Name = "cmbRgBilmon"
+        Me.cmbRgBilmon.Size = New System.Drawing.Size(100, 21)
+        Me.cmbRgBilmon.TabIndex = 3
+        '
+        'lbl_Berech_AktEnd
+        '
+        lbl_Berech_AktEnd.AutoSize = True
+        lbl_Berech_AktEnd.Location = New System.Drawing.Point(0, 32)
+        lbl_Berech_AktEnd.Name = "lbl_Berech_AktEnd"
+        lbl_Berech_AktEnd.Size = New System.Drawing.Size(98, 13)
+        lbl_Berech_AktEnd.TabIndex = 4
+        lbl_Berech_AktEnd.Text = "Aktivenendalter"
+        '
+        'Berech_AktEnd
+        '
+        Me.Berech_AktEnd.Location = New System.Drawing.Point(195, 29)
+        Me.Berech_AktEnd.Name = "Berech_AktEnd"
+        Me.Berech_AktEnd.Size = New System.Drawing.Size(60, 20)
+        Me.Berech_AktEnd.TabIndex = 5
+        '
+        'lbl_Berech_RentEnd
+        '
+        lbl_Berech_RentEnd.AutoSize = True
+        lbl_Berech_RentEnd.Location = New System.Drawing.Point(457, 32)
+        lbl_Berech_RentEnd.Name = "lbl_Berech_RentEnd"
+        lbl_Berech_RentEnd.Size = New System.Drawing.Size(98, 13)
+        lbl_Berech_RentEnd.TabIndex = 6
+        lbl_Berech_RentEnd.Text = "Rentnerendalter"
+        '
+        'Berech_RentEnd
+        '
+        Me.Berech_RentEnd.Location = New System.Drawing.Point(678, 29)
+        Me.Berech_RentEnd.Name = "Berech_RentEnd"
+        Me.Berech_RentEnd.Size = New System.Drawing.Size(60, 20)
+        Me.Berech_RentEnd.TabIndex = 7
+        '
+        'lbl_Berech_WaiEnd
+        '
+        lbl_Berech_WaiEnd.AutoSize = True
+        lbl_Berech_WaiEnd.Location = New System.Drawing.Point(0, 58)
+        lbl_Berech_WaiEnd.Name = "lbl_Berech_WaiEnd"
+        lbl_Berech_WaiEnd.Size = New System.Drawing.Size(91, 13)
+        lbl_Berech_WaiEnd.TabIndex = 8
+        lbl_Berech_WaiEnd.Text = "Waisenendalter"
+        '
+        'Berech_WaiEnd
+        '
+        Me.Berech_WaiEnd.Location = New System.Drawing.Point(195, 55)
+        Me.Berech_WaiEnd.Name = "Berech_WaiEnd"
+        Me.Berech_WaiEnd.Size = New System.Drawing.Size(60, 20)
+        Me.Berech_WaiEnd.TabIndex = 9
+        '
+        'lbl_berech_anzren
+        '
+        lbl_berech_anzren.AutoSize = True
+        lbl_berech_anzren.Location = New System.Drawing.Point(457, 58)
+        lbl_berech_anzren.Name = "lbl_berech_anzren"
+        lbl_berech_anzren.Size = New System.Drawing.Size(85, 13)
+        lbl_berech_anzren.TabIndex = 10
+        lbl_berech_anzren.Text = "Anzahl Renten"
+        '
+        'berech_anzren
+        '
+        Me.berech_anzren.Location = New System.Drawing.Point(678, 55)
+        Me.berech_anzren.Name = "berech_anzren"
+        Me.berech_anzren.Size = New System.Drawing.Size(60, 20)
+        Me.berech_anzren.TabIndex = 11
+        '
+        'lbl_cmbdynart
+        '
+        lbl_cmbdynart.AutoSize = True
+        lbl_cmbdynart.Location = New System.Drawing.Point(0, 84)
+        lbl_cmbdynart.Name = "lbl_cmbdynart"
+        lbl_cmbdynart.Size = New System.Drawing.Size(85, 13)
+        lbl_cmbdynart.TabIndex = 12
+        lbl_cmbdynart.Text = "Rentendynamik"
+        '
+        'cmbdynart
+        '
+        Me.cmbdynart.Location = New System.Drawing.Point(195, 81)
+        Me.cmbdynart.Name = "cmbdynart"
+        Me.cmbdynart.Size = New System.Drawing.Size(120, 21)
+        Me.cmbdynart.TabIndex = 13
+        '
+        'lbl_cmbanspgew
+        '
+        lbl_cmbanspgew.AutoSize = True
+        lbl_cmbanspgew.Location = New System.Drawing.Point(457, 84)
+        lbl_cmbanspgew.Name = "lbl_cmbanspgew"
+        lbl_cmbanspgew.Size = New System.Drawing.Size(215, 13)
+        lbl_cmbanspgew.TabIndex = 14
+        lbl_cmbanspgew.Text = "Anspruchsgewährung im ersten Jahr"
+        '
+        'cmbanspgew
+        '
+        Me.cmbanspgew.Location = New System.Drawing.Point(678, 81)
+        Me.cmbanspgew.Name = "cmbanspgew"
+        Me.cmbanspgew.Size = New System.Drawing.Size(120, 21)
+        Me.cmbanspgew.TabIndex = 15
+        '
+        'lblFbeg
+        '
+        Me.lblFbeg.AutoSize = True
+        Me.lblFbeg.Location = New System.Drawing.Point(0, 111)
+        Me.lblFbeg.Name = "lblFbeg"
+        Me.lblFbeg.Size = New System.Drawing.Size(124, 13)
+        Me.lblFbeg.TabIndex = 16
+        Me.lblFbeg.Text = "Finanzierungsbeginn"
+        '
+        'cmbfbeg
+        '
+        Me.cmbfbeg.Location = New System.Drawing.Point(130, 108)
+        Me.cmbfbeg.Name = "cmbfbeg"
+        Me.cmbfbeg.Size = New System.Drawing.Size(120, 21)
+        Me.cmbfbeg.TabIndex = 17
+        '
+        'fbeginn
+        '
+        Me.fbeginn.Location = New System.Drawing.Point(256, 108)
+        Me.fbeginn.Name = "fbeginn"
+        Me.fbeginn.Size = New System.Drawing.Size(40, 20)
+        Me.fbeginn.TabIndex = 18
+        '
+        'optDominanzEintritt
+        '
+        Me.optDominanzEintritt.AutoSize = True
+        Me.optDominanzEintritt.Location = New System.Drawing.Point(302, 108)
+        Me.optDominanzEintritt.Name = "optDominanzEintritt"
+        Me.optDominanzEintritt.Size = New System.Drawing.Size(139, 17)
+        Me.optDominanzEintritt.TabIndex = 19
+        Me.optDominanzEintritt.Text = "Eintritt dominiert"
+        '
+        'optDominanzAnrechnung
+        '
+        Me.optDominanzAnrechnung.AutoSize = True
+        Me.optDominanzAnrechnung.Location = New System.Drawing.Point(447, 108)
+        Me.optDominanzAnrechnung.Name = "optDominanzAnrechnung"
+        Me.optDominanzAnrechnung.Size = New System.Drawing.Size(152, 17)
+        Me.optDominanzAnrechnung.TabIndex = 20
+        Me.optDominanzAnrechnung.Text = "Anrechnung dominiert"
+        '
+        'opt_genauesalter
+        '
+        Me.opt_genauesalter.AutoSize = True
+        Me.opt_genauesalter.Location = New System.Drawing.Point(0, 135)
+        Me.opt_genauesalter.Name = "opt_genauesalter"
+        Me.opt_genauesalter.Size = New System.Drawing.Size(107, 17)
+        Me.opt_genauesalter.TabIndex = 21
+        Me.opt_genauesalter.Text = "genaues Alter"
+        '
+        'opt_vtalter
+        '
+        Me.opt_vtalter.AutoSize = True
+        Me.opt_vtalter.Location = New System.Drawing.Point(113, 135)
+        Me.opt_vtalter.Name = "opt_vtalter"
+        Me.opt_vtalter.Size = New System.Drawing.Size(217, 17)
+        Me.opt_vtalter.TabIndex = 22
+        Me.opt_vtalter.Text = "versicherungstechnisches Alter"
+        '
+        'lbl_txtZinsVers
+        '
+        lbl_txtZinsVers.AutoSize = True
+        lbl_txtZinsVers.Location = New System.Drawing.Point(0, 161)
+        lbl_txtZinsVers.Name = "lbl_txtZinsVers"
+        lbl_txtZinsVers.Size = New System.Drawing.Size(189, 13)
+        lbl_txtZinsVers.TabIndex = 23
+        lbl_txtZinsVers.Text = "Rechnungszins Versorgung in %"
+        '
+        'txtZinsVers
+        '
+        Me.txtZinsVers.Location = New System.Drawing.Point(195, 158)
+        Me.txtZinsVers.Name = "txtZinsVers"
+        Me.txtZinsVers.Size = New System.Drawing.Size(60, 20)
+        Me.txtZinsVers.TabIndex = 24
+        '
+        'lbl_txtZinsBH
+        '
+        lbl_txtZinsBH.AutoSize = True
+        lbl_txtZinsBH.Location = New System.Drawing.Point(457, 161)
+        lbl_txtZinsBH.Name = "lbl_txtZinsBH"
+        lbl_txtZinsBH.Size = New System.Drawing.Size(176, 13)
+        lbl_txtZinsBH.TabIndex = 25
+        lbl_txtZinsBH.Text = "Rechnungszins Beihilfe in %"
+        '
+        'txtZinsBH
+        '
+        Me.txtZinsBH.Location = New System.Drawing.Point(678, 158)
+        Me.txtZinsBH.Name = "txtZinsBH"
+        Me.txtZinsBH.Size = New System.Drawing.Size(60, 20)
+        Me.txtZinsBH.TabIndex = 26
+        '
+        'lbl_txtZinsATZ
+        '
+        lbl_txtZinsATZ.AutoSize = True
+        lbl_txtZinsATZ.Location = New System.Drawing.Point(0, 187)
+        lbl_txtZinsATZ.Name = "lbl_txtZinsATZ"
+        lbl_txtZinsATZ.Size = New System.Drawing.Size(143, 13)
+        lbl_txtZinsATZ.TabIndex = 27
+        lbl_txtZinsATZ.Text = "Rechnungszins ATZ in %"
+        '
+        'txtZinsATZ
+        '
+        Me.txtZinsATZ.Location = New System.Drawing.Point(195, 184)
+        Me.txtZinsATZ.Name = "txtZinsATZ"
+        Me.txtZinsATZ.Size = New System.Drawing.Size(60, 20)
+        Me.txtZinsATZ.TabIndex = 28
+        '
+        'lblZinsJubi
+        '
+        Me.lblZinsJubi.AutoSize = True
+        Me.lblZinsJubi.Location = New System.Drawing.Point(457, 187)
+        Me.lblZinsJubi.Name = "lblZinsJubi"
+        Me.lblZinsJubi.Size = New System.Drawing.Size(176, 13)
+        Me.lblZinsJubi.TabIndex = 29
+        Me.lblZinsJubi.Text = "Rechnungszins Jubiläum in %"
+        '
+        'txtZinsJubi
+        '
+        Me.txtZinsJubi.Location = New System.Drawing.Point(678, 184)
+        Me.txtZinsJubi.Name = "txtZinsJubi"
+        Me.txtZinsJubi.Size = New System.Drawing.Size(60, 20)
+        Me.txtZinsJubi.TabIndex = 30
+        '
+        'lblRGZins7Jahre
+        '
+        Me.lblRGZins7Jahre.AutoSize = True
+        Me.lblRGZins7Jahre.Location = New System.Drawing.Point(0, 213)
+        Me.lblRGZins7Jahre.Name = "lblRGZins7Jahre"
+        Me.lblRGZins7Jahre.Size = New System.Drawing.Size(137, 13)
+        Me.lblRGZins7Jahre.TabIndex = 31
+        Me.lblRGZins7Jahre.Text = "Rechnungszins 7 Jahre"
+        '
+        'txtRGZinsVers2
+        '
+        Me.txtRGZinsVers2.Location = New System.Drawing.Point(143, 210)
+        Me.txtRGZinsVers2.Name = "txtRGZinsVers2"
+        Me.txtRGZinsVers2.Size = New System.Drawing.Size(60, 20)
+        Me.txtRGZinsVers2.TabIndex = 32
+        '
+        'lblZins2
+        '
+        Me.lblZins2.AutoSize = True
+        Me.lblZins2.Location = New System.Drawing.Point(209, 210)
+        Me.lblZins2.Name = "lblZins2"
+        Me.lblZins2.Size = New System.Drawing.Size(10, 13)
+        Me.lblZins2.TabIndex = 33
+        Me.lblZins2.Text = "%"
+        '
+        'cmdZinsKurve
+        '
+        Me.cmdZinsKurve.Location = New System.Drawing.Point(225, 210)
+        Me.cmdZinsKurve.Name = "cmdZinsKurve"
+        Me.cmdZinsKurve.Size = New System.Drawing.Size(98, 23)
+        Me.cmdZinsKurve.TabIndex = 34
+        Me.cmdZinsKurve.Text = "Zinskurve..."
+        '
+        'lbl_cmbRgATZBerech
+        '
+        lbl_cmbRgATZBerech.AutoSize = True
+        lbl_cmbRgATZBerech.Location = New System.Drawing.Point(0, 242)
+        lbl_cmbRgATZBerech.Name = "lbl_cmbRgATZBerech"
+        lbl_cmbRgATZBerech.Size = New System.Drawing.Size(150, 13)
+        lbl_cmbRgATZBerech.TabIndex = 35
+        lbl_cmbRgATZBerech.Text = "ATZ Berechnungsvariante"
+        '
+        'cmbRgATZBerech
+        '
+        Me.cmbRgATZBerech.Location = New System.Drawing.Point(195, 239)
+        Me.cmbRgATZBerech.Name = "cmbRgATZBerech"
+        Me.cmbRgATZBerech.Size = New System.Drawing.Size(250, 21)
+        Me.cmbRgATZBerech.TabIndex = 36
+        '
+        'chkRgATZAbfindung
+        '
+        Me.chkRgATZAbfindung.AutoSize = True
+        Me.chkRgATZAbfindung.Location = New System.Drawing.Point(457, 239)
+        Me.chkRgATZAbfindung.Name = "chkRgATZAbfindung"
+        Me.chkRgATZAbfindung.Size = New System.Drawing.Size(133, 17)
+        Me.chkRgATZAbfindung.TabIndex = 37
+        Me.chkRgATZAbfindung.Text = "ATZ mit Abfindung"
+        '
+        'lblJubiVariante
+        '
+        Me.lblJubiVariante.AutoSize = True
+        Me.lblJubiVariante.Location = New System.Drawing.Point(0, 269)
+        Me.lblJubiVariante.Name = "lblJubiVariante"
+        Me.lblJubiVariante.Size = New System.Drawing.Size(182, 13)
+        Me.lblJubiVariante.TabIndex = 38
+        Me.lblJubiVariante.Text = "Berechnungsvariante Jubiläum"
+        '
+        'cmbRGJubi
+        '
+        Me.cmbRGJubi.Location = New System.Drawing.Point(195, 266)
+        Me.cmbRGJubi.Name = "cmbRGJubi"
+        Me.cmbRGJubi.Size = New System.Drawing.Size(180, 21)
+        Me.cmbRGJubi.TabIndex = 39
+        '
+        'chkJubiRatierlich
+        '
+        Me.chkJubiRatierlich.AutoSize = True
+        Me.chkJubiRatierlich.Location = New System.Drawing.Point(457, 266)
+        Me.chkJubiRatierlich.Name = "chkJubiRatierlich"
+        Me.chkJubiRatierlich.Size = New System.Drawing.Size(146, 17)
+        Me.chkJubiRatierlich.TabIndex = 40
+        Me.chkJubiRatierlich.Text = "Jubiläum ratierlich"
+        '
+        'lbl_cmbRgBeihilfetarif
+        '
+        lbl_cmbRgBeihilfetarif.AutoSize = True
+        lbl_cmbRgBeihilfetarif.Location = New System.Drawing.Point(0, 296)
+        lbl_cmbRgBeihilfetarif.Name = "lbl_cmbRgBeihilfetarif"
+        lbl_cmbRgBeihilfetarif.Size = New System.Drawing.Size(85, 13)
+        lbl_cmbRgBeihilfetarif.TabIndex = 41
+        lbl_cmbRgBeihilfetarif.Text = "Beihilfetarif"
+        '
+        'cmbRgBeihilfetarif
+        '
+        Me.cmbRgBeihilfetarif.Location = New System.Drawing.Point(91, 293)
+        Me.cmbRgBeihilfetarif.Name = "cmbRgBeihilfetarif"
+        Me.cmbRgBeihilfetarif.Size = New System.Drawing.Size(180, 21)
+        Me.cmbRgBeihilfetarif.TabIndex = 42
+        '
+        'chkEhemAktiveBereitsRatierlich
+        '
+        Me.chkEhemAktiveBereitsRatierlich.Location = New System.Drawing.Point(277, 293)
+        Me.chkEhemAktiveBereitsRatierlich.Name = "chkEhemAktiveBereitsRatierlich"
+        Me.chkEhemAktiveBereitsRatierlich.Size = New System.Drawing.Size(16, 17)
+        Me.chkEhemAktiveBereitsRatierlich.TabIndex = 43
+        Me.chkEhemAktiveBereitsRatierlich.Text = ""
+        '
+        'Label118
+        '
+        Me.Label118.AutoSize = True
+        Me.Label118.Location = New System.Drawing.Point(299, 293)
+        Me.Label118.Name = "Label118"
+        Me.Label118.Size = New System.Drawing.Size(231, 13)
+        Me.Label118.TabIndex = 44
+        Me.Label118.Text = "ehemalige Aktive bereits ratierlich"
+        '
+        'lblProjektSpez
+        '
+        Me.lblProjektSpez.AutoSize = True
+        Me.lblProjektSpez.Location = New System.Drawing.Point(0, 323)
+        Me.lblProjektSpez.Name = "lblProjektSpez"
+        Me.lblProjektSpez.Size = New System.Drawing.Size(182, 13)
+        Me.lblProjektSpez.TabIndex = 45
+        Me.lblProjektSpez.Text = "Projektspezifischer Zuschlag"
+        '
+        'txtProjektSpez
+        '
+        Me.txtProjektSpez.Location = New System.Drawing.Point(188, 320)
+        Me.txtProjektSpez.Name = "txtProjektSpez"
+        Me.txtProjektSpez.Size = New System.Drawing.Size(60, 20)
+        Me.txtProjektSpez.TabIndex = 46
+        '
+        'lblProjektSpezDimension
+        '
+        Me.lblProjektSpezDimension.AutoSize = True
+        Me.lblProjektSpezDimension.Location = New System.Drawing.Point(254, 320)
+        Me.lblProjektSpezDimension.Name = "lblProjektSpezDimension"
+        Me.lblProjektSpezDimension.Size = New System.Drawing.Size(10, 13)
+        Me.lblProjektSpezDimension.TabIndex = 47
+        Me.lblProjektSpezDimension.Text = "%"
+        '
+        'chkRGVerteilung
+        '
+        Me.chkRGVerteilung.AutoSize = True
+        Me.chkRGVerteilung.Location = New System.Drawing.Point(270, 320)
+        Me.chkRGVerteilung.Name = "chkRGVerteilung"
+        Me.chkRGVerteilung.Size = New System.Drawing.Size(87, 17)
+        Me.chkRGVerteilung.TabIndex = 48
+        Me.chkRGVerteilung.Text = "Verteilung"
+        '
+        'pnlRgFluktuation
+        '
+        Me.pnlRgFluktuation.Controls.Add(lbl_cmbFluktuation)
+        Me.pnlRgFluktuation.Controls.Add(Me.cmbFluktuation)
+        Me.pnlRgFluktuation.Controls.Add(Me.cmbRgFluktESTG)
+        Me.pnlRgFluktuation.Controls.Add(lbl_txtRgFlukWahrscheinlichkeit)
+        Me.pnlRgFluktuation.Controls.Add(Me.txtRgFlukWahrscheinlichkeit)
+        Me.pnlRgFluktuation.Controls.Add(lbl_txtRgFLukEndAlter)
+        Me.pnlRgFluktuation.Controls.Add(Me.txtRgFLukEndAlter)
+        Me.pnlRgFluktuation.Controls.Add(Me.chkRGFlukJubi)
+        Me.pnlRgFluktuation.Controls.Add(Me.chkRGFlukBeih)
+        Me.pnlRgFluktuation.Location = New System.Drawing.Point(6, 393)
+        Me.pnlRgFluktuation.Name = "pnlRgFluktuation"
+        Me.pnlRgFluktuation.Size = New System.Drawing.Size(620, 78)
+        Me.pnlRgFluktuation.TabIndex = 2
+        '
+        'lbl_cmbFluktuation
+        '
+        lbl_cmbFluktuation.AutoSize = True
+        lbl_cmbFluktuation.Location = New System.Drawing.Point(0, 5)
+        lbl_cmbFluktuation.Name = "lbl_cmbFluktuation"
+        lbl_cmbFluktuation.Size = New System.Drawing.Size(72, 13)
+        lbl_cmbFluktuation.TabIndex = 0
+        lbl_cmbFluktuation.Text = "Fluktuation"
+        '
+        'cmbFluktuation
+        '
+        Me.cmbFluktuation.Location = New System.Drawing.Point(78, 2)
+        Me.cmbFluktuation.Name = "cmbFluktuation"
+        Me.cmbFluktuation.Size = New System.Drawing.Size(120, 21)
+        Me.cmbFluktuation.TabIndex = 1
+        '
+        'cmbRgFluktESTG
+        '
+        Me.cmbRgFluktESTG.Location = New System.Drawing.Point(204, 2)
+        Me.cmbRgFluktESTG.Name = "cmbRgFluktESTG"
+        Me.cmbRgFluktESTG.Size = New System.Drawing.Size(120, 21)
+        Me.cmbRgFluktESTG.TabIndex = 2
+        '
+        'lbl_txtRgFlukWahrscheinlichkeit
+        '
+        lbl_txtRgFlukWahrscheinlichkeit.AutoSize = True
+        lbl_txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(0, 32)
+        lbl_txtRgFlukWahrscheinlichkeit.Name = "lbl_txtRgFlukWahrscheinlichkeit"
+        lbl_txtRgFlukWahrscheinlichkeit.Size = New System.Drawing.Size(104, 13)
+        lbl_txtRgFlukWahrscheinlichkeit.TabIndex = 3
+        lbl_txtRgFlukWahrscheinlichkeit.Text = "Fluktuationswert"
+        '
+        'txtRgFlukWahrscheinlichkeit
+        '
+        Me.txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(110, 29)
+        Me.txtRgFlukWahrscheinlichkeit.Name = "txtRgFlukWahrscheinlichkeit"
+        Me.txtRgFlukWahrscheinlichkeit.Size = New System.Drawing.Size(60, 20)
+        Me.txtRgFlukWahrscheinlichkeit.TabIndex = 4
+        '
+        'lbl_txtRgFLukEndAlter
+        '
+        lbl_txtRgFLukEndAlter.AutoSize = True
+        lbl_txtRgFLukEndAlter.Location = New System.Drawing.Point(274, 32)
+        lbl_txtRgFLukEndAlter.Name = "lbl_txtRgFLukEndAlter"
+        lbl_txtRgFLukEndAlter.Size = New System.Drawing.Size(182, 13)
+        lbl_txtRgFLukEndAlter.TabIndex = 5
+        lbl_txtRgFLukEndAlter.Text = "Endalter für die Fluktuation"
+        '
+        'txtRgFLukEndAlter
+        '
+        Me.txtRgFLukEndAlter.Location = New System.Drawing.Point(462, 29)
+        Me.txtRgFLukEndAlter.Name = "txtRgFLukEndAlter"
+        Me.txtRgFLukEndAlter.Size = New System.Drawing.Size(60, 20)
+        Me.txtRgFLukEndAlter.TabIndex = 6
+        '
+        'chkRGFlukJubi
+        '
+        Me.chkRGFlukJubi.AutoSize = True
+        Me.chkRGFlukJubi.Location = New System.Drawing.Point(0, 55)
+        Me.chkRGFlukJubi.Name = "chkRGFlukJubi"
+        Me.chkRGFlukJubi.Size = New System.Drawing.Size(152, 17)
+        Me.chkRGFlukJubi.TabIndex = 7
+        Me.chkRGFlukJubi.Text = "Fluktuation Jubiläum"
+        '
+        'chkRGFlukBeih
+        '
+        Me.chkRGFlukBeih.AutoSize = True
+        Me.chkRGFlukBeih.Location = New System.Drawing.Point(158, 55)
+        Me.chkRGFlukBeih.Name = "chkRGFlukBeih"
+        Me.chkRGFlukBeih.Size = New System.Drawing.Size(152, 17)
+        Me.chkRGFlukBeih.TabIndex = 8
+        Me.chkRGFlukBeih.Text = "Fluktuation Beihilfe"
+        '
+        'pnlRgBilmog
+        '
+        Me.pnlRgBilmog.Controls.Add(lbl_txtRGBilmogGehaltstrend)
+        Me.pnlRgBilmog.Controls.Add(Me.txtRGBilmogGehaltstrend)
+        Me.pnlRgBilmog.Controls.Add(Me.lblRGRentenTrend)
+        Me.pnlRgBilmog.Controls.Add(Me.txtRGBilmogRententrend)
+        Me.pnlRgBilmog.Controls.Add(Me.chkGehaltstrendATZ)
+        Me.pnlRgBilmog.Controls.Add(Me.chkGehaltsTrendJubi)
+        Me.pnlRgBilmog.Controls.Add(Me.chkRgGhEhAktive)
+        Me.pnlRgBilmog.Controls.Add(Me.chkRgGhTechRentner)
+        Me.pnlRgBilmog.Controls.Add(Me.chkRgGHKapital)
+        Me.pnlRgBilmog.Controls.Add(Me.chkTrendBeih)
+        Me.pnlRgBilmog.Controls.Add(Me.Panel7)
+        Me.pnlRgBilmog.Location = New System.Drawing.Point(6, 477)
+        Me.pnlRgBilmog.Name = "pnlRgBilmog"
+        Me.pnlRgBilmog.Size = New System.Drawing.Size(661, 107)
+        Me.pnlRgBilmog.TabIndex = 3
+        '
+        'lbl_txtRGBilmogGehaltstrend
+        '
+        lbl_txtRGBilmogGehaltstrend.AutoSize = True
+        lbl_txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(0, 5)
+        lbl_txtRGBilmogGehaltstrend.Name = "lbl_txtRGBilmogGehaltstrend"
+        lbl_txtRGBilmogGehaltstrend.Size = New System.Drawing.Size(111, 13)
+        lbl_txtRGBilmogGehaltstrend.TabIndex = 0
+        lbl_txtRGBilmogGehaltstrend.Text = "Gehaltstrend in %"
+        '
+        'txtRGBilmogGehaltstrend
+        '
+        Me.txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(117, 2)
+        Me.txtRGBilmogGehaltstrend.Name = "txtRGBilmogGehaltstrend"
+        Me.txtRGBilmogGehaltstrend.Size = New System.Drawing.Size(60, 20)
+        Me.txtRGBilmogGehaltstrend.TabIndex = 1
+        '
+        'lblRGRentenTrend
+        '
+        Me.lblRGRentenTrend.AutoSize = True
+        Me.lblRGRentenTrend.Location = New System.Drawing.Point(327, 5)
+        Me.lblRGRentenTrend.Name = "lblRGRentenTrend"
+        Me.lblRGRentenTrend.Size = New System.Drawing.Size(163, 13)
+        Me.lblRGRentenTrend.TabIndex = 2
+        Me.lblRGRentenTrend.Text = "Rententrend/Rentendynamik"
+        '
+        'txtRGBilmogRententrend
+        '
+        Me.txtRGBilmogRententrend.Location = New System.Drawing.Point(496, 2)
+        Me.txtRGBilmogRententrend.Name = "txtRGBilmogRententrend"
+        Me.txtRGBilmogRententrend.Size = New System.Drawing.Size(60, 20)
+        Me.txtRGBilmogRententrend.TabIndex = 3
+        '
+        'chkGehaltstrendATZ
+        '
+        Me.chkGehaltstrendATZ.AutoSize = True
+        Me.chkGehaltstrendATZ.Location = New System.Drawing.Point(0, 28)
+        Me.chkGehaltstrendATZ.Name = "chkGehaltstrendATZ"
+        Me.chkGehaltstrendATZ.Size = New System.Drawing.Size(126, 17)
+        Me.chkGehaltstrendATZ.TabIndex = 4
+        Me.chkGehaltstrendATZ.Text = "Gehaltstrend ATZ"
+        '
+        'chkGehaltsTrendJubi
+        '
+        Me.chkGehaltsTrendJubi.AutoSize = True
+        Me.chkGehaltsTrendJubi.Location = New System.Drawing.Point(204, 28)
+        Me.chkGehaltsTrendJubi.Name = "chkGehaltsTrendJubi"
+        Me.chkGehaltsTrendJubi.Size = New System.Drawing.Size(159, 17)
+        Me.chkGehaltsTrendJubi.TabIndex = 5
+        Me.chkGehaltsTrendJubi.Text = "Gehaltstrend Jubiläum"
+        '
+        'chkRgGhEhAktive
+        '
+        Me.chkRgGhEhAktive.AutoSize = True
+        Me.chkRgGhEhAktive.Location = New System.Drawing.Point(369, 28)
+        Me.chkRgGhEhAktive.Name = "chkRgGhEhAktive"
+        Me.chkRgGhEhAktive.Size = New System.Drawing.Size(185, 17)
+        Me.chkRgGhEhAktive.TabIndex = 6
+        Me.chkRgGhEhAktive.Text = "Gehaltstrend ehem. Aktive"
+        '
+        'chkRgGhTechRentner
+        '
+        Me.chkRgGhTechRentner.AutoSize = True
+        Me.chkRgGhTechRentner.Location = New System.Drawing.Point(0, 51)
+        Me.chkRgGhTechRentner.Name = "chkRgGhTechRentner"
+        Me.chkRgGhTechRentner.Size = New System.Drawing.Size(198, 17)
+        Me.chkRgGhTechRentner.TabIndex = 7
+        Me.chkRgGhTechRentner.Text = "Gehaltstrend techn. Rentner"
+        '
+        'chkRgGHKapital
+        '
+        Me.chkRgGHKapital.AutoSize = True
+        Me.chkRgGHKapital.Location = New System.Drawing.Point(204, 51)
+        Me.chkRgGHKapital.Name = "chkRgGHKapital"
+        Me.chkRgGHKapital.Size = New System.Drawing.Size(152, 17)
+        Me.chkRgGHKapital.TabIndex = 8
+        Me.chkRgGHKapital.Text = "Gehaltstrend Kapital"
+        '
+        'chkTrendBeih
+        '
+        Me.chkTrendBeih.AutoSize = True
+        Me.chkTrendBeih.Location = New System.Drawing.Point(369, 51)
+        Me.chkTrendBeih.Name = "chkTrendBeih"
+        Me.chkTrendBeih.Size = New System.Drawing.Size(113, 17)
+        Me.chkTrendBeih.TabIndex = 9
+        Me.chkTrendBeih.Text = "Trend Beihilfe"
+        '
+        'Panel7
+        '
+        Me.Panel7.Controls.Add(lbl_cmbMntelVersorgung)
+        Me.Panel7.Controls.Add(Me.cmbMntelVersorgung)
+        Me.Panel7.Controls.Add(Me.chkRgmntelBeih)
+        Me.Panel7.Location = New System.Drawing.Point(0, 74)
+        Me.Panel7.Name = "Panel7"
+        Me.Panel7.Size = New System.Drawing.Size(633, 27)
+        Me.Panel7.TabIndex = 10
+        '
+        'lbl_cmbMntelVersorgung
+        '
+        lbl_cmbMntelVersorgung.AutoSize = True
+        lbl_cmbMntelVersorgung.Location = New System.Drawing.Point(0, 3)
+        lbl_cmbMntelVersorgung.Name = "lbl_cmbMntelVersorgung"
+        lbl_cmbMntelVersorgung.Size = New System.Drawing.Size(189, 13)
+        lbl_cmbMntelVersorgung.TabIndex = 0
+        lbl_cmbMntelVersorgung.Text = "Kürzung der Versorgungszusage"
+        '
+        'cmbMntelVersorgung
+        '
+        Me.cmbMntelVersorgung.Location = New System.Drawing.Point(195, 0)
+        Me.cmbMntelVersorgung.Name = "cmbMntelVersorgung"
+        Me.cmbMntelVersorgung.Size = New System.Drawing.Size(300, 21)
+        Me.cmbMntelVersorgung.TabIndex = 1
+        '
+        'chkRgmntelBeih
+        '
+        Me.chkRgmntelBeih.AutoSize = True
+        Me.chkRgmntelBeih.Location = New System.Drawing.Point(507, 0)
+        Me.chkRgmntelBeih.Name = "chkRgmntelBeih"
+        Me.chkRgmntelBeih.Size = New System.Drawing.Size(126, 17)
+        Me.chkRgmntelBeih.TabIndex = 2
+        Me.chkRgmntelBeih.Text = "m/n-tel Beihilfe"
+        '
+        'pnlRechenGrundLageBeamten
+        '
+        Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_cmbRGBundesLand)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.cmbRGBundesLand)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_cmbBesTabelle)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.cmbBesTabelle)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_Berech_MaxAnrRente_EUR)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.Berech_MaxAnrRente_EUR)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_Berech_AnrSV)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.Berech_AnrSV)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_berech_hblproz)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.berech_hblproz)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_txtRgEndalterFWB)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.txtRgEndalterFWB)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_cmbErmittlungGRV)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.cmbErmittlungGRV)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.chkMindestversorgung)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.chkRGAmtszeitBeachten)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.chkRentenEinIR)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.chkRG45Dienstjahre)
+        Me.pnlRechenGrundLageBeamten.Controls.Add(Me.cmbRG45Dienstjahre)
+        Me.pnlRechenGrundLageBeamten.Location = New System.Drawing.Point(6, 590)
+        Me.pnlRechenGrundLageBeamten.Name = "pnlRechenGrundLageBeamten"
+        Me.pnlRechenGrundLageBeamten.Size = New System.Drawing.Size(871, 158)
+        Me.pnlRechenGrundLageBeamten.TabIndex = 4
+        '
+        'lbl_cmbRGBundesLand
+        '
+        lbl_cmbRGBundesLand.AutoSize = True
+        lbl_cmbRGBundesLand.Location = New System.Drawing.Point(0, 5)
+        lbl_cmbRGBundesLand.Name = "lbl_cmbRGBundesLand"
+        lbl_cmbRGBundesLand.Size = New System.Drawing.Size(65, 13)
+        lbl_cmbRGBundesLand.TabIndex = 0
+        lbl_cmbRGBundesLand.Text = "Bundesland"
+        '
+        'cmbRGBundesLand
+        '
+        Me.cmbRGBundesLand.Location = New System.Drawing.Point(175, 2)
+        Me.cmbRGBundesLand.Name = "cmbRGBundesLand"
+        Me.cmbRGBundesLand.Size = New System.Drawing.Size(150, 21)
+        Me.cmbRGBundesLand.TabIndex = 1
+        '
+        'lbl_cmbBesTabelle
+        '
+        lbl_cmbBesTabelle.AutoSize = True
+        lbl_cmbBesTabelle.Location = New System.Drawing.Point(437, 5)
+        lbl_cmbBesTabelle.Name = "lbl_cmbBesTabelle"
+        lbl_cmbBesTabelle.Size = New System.Drawing.Size(111, 13)
+        lbl_cmbBesTabelle.TabIndex = 2
+        lbl_cmbBesTabelle.Text = "Besoldungstabelle"
+        '
+        'cmbBesTabelle
+        '
+        Me.cmbBesTabelle.Location = New System.Drawing.Point(645, 2)
+        Me.cmbBesTabelle.Name = "cmbBesTabelle"
+        Me.cmbBesTabelle.Size = New System.Drawing.Size(220, 21)
+        Me.cmbBesTabelle.TabIndex = 3
+        '
+        'lbl_Berech_MaxAnrRente_EUR
+        '
+        lbl_Berech_MaxAnrRente_EUR.AutoSize = True
+        lbl_Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(0, 32)
+        lbl_Berech_MaxAnrRente_EUR.Name = "lbl_Berech_MaxAnrRente_EUR"
+        lbl_Berech_MaxAnrRente_EUR.Size = New System.Drawing.Size(137, 13)
+        lbl_Berech_MaxAnrRente_EUR.TabIndex = 4
+        lbl_Berech_MaxAnrRente_EUR.Text = "Maximalanrechnung EUR"
+        '
+        'Berech_MaxAnrRente_EUR
+        '
+        Me.Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(175, 29)
+        Me.Berech_MaxAnrRente_EUR.Name = "Berech_MaxAnrRente_EUR"
+        Me.Berech_MaxAnrRente_EUR.Size = New System.Drawing.Size(80, 20)
+        Me.Berech_MaxAnrRente_EUR.TabIndex = 5
+        '
+        'lbl_Berech_AnrSV
+        '
+        lbl_Berech_AnrSV.AutoSize = True
+        lbl_Berech_AnrSV.Location = New System.Drawing.Point(437, 32)
+        lbl_Berech_AnrSV.Name = "lbl_Berech_AnrSV"
+        lbl_Berech_AnrSV.Size = New System.Drawing.Size(169, 13)
+        lbl_Berech_AnrSV.TabIndex = 6
+        lbl_Berech_AnrSV.Text = "Anrechnung ges. Rente in %"
+        '
+        'Berech_AnrSV
+        '
+        Me.Berech_AnrSV.Location = New System.Drawing.Point(645, 29)
+        Me.Berech_AnrSV.Name = "Berech_AnrSV"
+        Me.Berech_AnrSV.Size = New System.Drawing.Size(60, 20)
+        Me.Berech_AnrSV.TabIndex = 7
+        '
+        'lbl_berech_hblproz
+        '
+        lbl_berech_hblproz.AutoSize = True
+        lbl_berech_hblproz.Location = New System.Drawing.Point(0, 58)
+        lbl_berech_hblproz.Name = "lbl_berech_hblproz"
+        lbl_berech_hblproz.Size = New System.Drawing.Size(169, 13)
+        lbl_berech_hblproz.TabIndex = 8
+        lbl_berech_hblproz.Text = "Höhe der HBL-Leistung in %"
+        '
+        'berech_hblproz
+        '
+        Me.berech_hblproz.Location = New System.Drawing.Point(175, 55)
+        Me.berech_hblproz.Name = "berech_hblproz"
+        Me.berech_hblproz.Size = New System.Drawing.Size(60, 20)
+        Me.berech_hblproz.TabIndex = 9
+        '
+        'lbl_txtRgEndalterFWB
+        '
+        lbl_txtRgEndalterFWB.AutoSize = True
+        lbl_txtRgEndalterFWB.Location = New System.Drawing.Point(437, 58)
+        lbl_txtRgEndalterFWB.Name = "lbl_txtRgEndalterFWB"
+        lbl_txtRgEndalterFWB.Size = New System.Drawing.Size(202, 13)
+        lbl_txtRgEndalterFWB.TabIndex = 10
+        lbl_txtRgEndalterFWB.Text = "Aktivenendalter Feuerwehrbeamte"
+        '
+        'txtRgEndalterFWB
+        '
+        Me.txtRgEndalterFWB.Location = New System.Drawing.Point(645, 55)
+        Me.txtRgEndalterFWB.Name = "txtRgEndalterFWB"
+        Me.txtRgEndalterFWB.Size = New System.Drawing.Size(60, 20)
+        Me.txtRgEndalterFWB.TabIndex = 11
+        '
+        'lbl_cmbErmittlungGRV
+        '
+        lbl_cmbErmittlungGRV.AutoSize = True
+        lbl_cmbErmittlungGRV.Location = New System.Drawing.Point(0, 84)
+        lbl_cmbErmittlungGRV.Name = "lbl_cmbErmittlungGRV"
+        lbl_cmbErmittlungGRV.Size = New System.Drawing.Size(156, 13)
+        lbl_cmbErmittlungGRV.TabIndex = 12
+        lbl_cmbErmittlungGRV.Text = "Ermittlungsverfahren GRV"
+        '
+        'cmbErmittlungGRV
+        '
+        Me.cmbErmittlungGRV.Location = New System.Drawing.Point(175, 81)
+        Me.cmbErmittlungGRV.Name = "cmbErmittlungGRV"
+        Me.cmbErmittlungGRV.Size = New System.Drawing.Size(250, 21)
+        Me.cmbErmittlungGRV.TabIndex = 13
+        '
+        'chkMindestversorgung
+        '
+        Me.chkMindestversorgung.AutoSize = True
+        Me.chkMindestversorgung.Location = New System.Drawing.Point(437, 81)
+        Me.chkMindestversorgung.Name = "chkMindestversorgung"
+        Me.chkMindestversorgung.Size = New System.Drawing.Size(191, 17)
+        Me.chkMindestversorgung.TabIndex = 14
+        Me.chkMindestversorgung.Text = "Mindestversorgung beachten"
+        '
+        'chkRGAmtszeitBeachten
+        '
+        Me.chkRGAmtszeitBeachten.AutoSize = True
+        Me.chkRGAmtszeitBeachten.Location = New System.Drawing.Point(0, 108)
+        Me.chkRGAmtszeitBeachten.Name = "chkRGAmtszeitBeachten"
+        Me.chkRGAmtszeitBeachten.Size = New System.Drawing.Size(133, 17)
+        Me.chkRGAmtszeitBeachten.TabIndex = 15
+        Me.chkRGAmtszeitBeachten.Text = "Amtszeit beachten"
+        '
+        'chkRentenEinIR
+        '
+        Me.chkRentenEinIR.AutoSize = True
+        Me.chkRentenEinIR.Location = New System.Drawing.Point(256, 108)
+        Me.chkRentenEinIR.Name = "chkRentenEinIR"
+        Me.chkRentenEinIR.Size = New System.Drawing.Size(152, 17)
+        Me.chkRentenEinIR.TabIndex = 16
+        Me.chkRentenEinIR.Text = "Renteneintritt in IR"
+        '
+        'chkRG45Dienstjahre
+        '
+        Me.chkRG45Dienstjahre.AutoSize = True
+        Me.chkRG45Dienstjahre.Location = New System.Drawing.Point(0, 131)
+        Me.chkRG45Dienstjahre.Name = "chkRG45Dienstjahre"
+        Me.chkRG45Dienstjahre.Size = New System.Drawing.Size(113, 17)
+        Me.chkRG45Dienstjahre.TabIndex = 17
+        Me.chkRG45Dienstjahre.Text = "45 Dienstjahre"
+        '
+        'cmbRG45Dienstjahre
+        '
+        Me.cmbRG45Dienstjahre.Location = New System.Drawing.Point(119, 131)
+        Me.cmbRG45Dienstjahre.Name = "cmbRG45Dienstjahre"
+        Me.cmbRG45Dienstjahre.Size = New System.Drawing.Size(200, 21)
+        Me.cmbRG45Dienstjahre.TabIndex = 18
+        '
+        'pnlRGAltersVerschiebung
+        '
+        Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblRgRisiko)
+        Me.pnlRGAltersVerschiebung.Controls.Add(Me.txtRgAltersVerschiebung)
+        Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblRgRisiko2)
+        Me.pnlRGAltersVerschiebung.Controls.Add(Me.cmdRGZinsVektor)
+        Me.pnlRGAltersVerschiebung.Location = New System.Drawing.Point(6, 754)
+        Me.pnlRGAltersVerschiebung.Name = "pnlRGAltersVerschiebung"
+        Me.pnlRGAltersVerschiebung.Size = New System.Drawing.Size(326, 31)
+        Me.pnlRGAltersVerschiebung.TabIndex = 5
+        '
+        'lblRgRisiko
+        '
+        Me.lblRgRisiko.AutoSize = True
+        Me.lblRgRisiko.Location = New System.Drawing.Point(0, 5)
+        Me.lblRgRisiko.Name = "lblRgRisiko"
+        Me.lblRgRisiko.Size = New System.Drawing.Size(117, 13)
+        Me.lblRgRisiko.TabIndex = 0
+        Me.lblRgRisiko.Text = "Altersverschiebung"
+        '
+        'txtRgAltersVerschiebung
+        '
+        Me.txtRgAltersVerschiebung.Location = New System.Drawing.Point(123, 2)
+        Me.txtRgAltersVerschiebung.Name = "txtRgAltersVerschiebung"
+        Me.txtRgAltersVerschiebung.Size = New System.Drawing.Size(50, 20)
+        Me.txtRgAltersVerschiebung.TabIndex = 1
+        '
+        'lblRgRisiko2
+        '
+        Me.lblRgRisiko2.AutoSize = True
+        Me.lblRgRisiko2.Location = New System.Drawing.Point(179, 2)
+        Me.lblRgRisiko2.Name = "lblRgRisiko2"
+        Me.lblRgRisiko2.Size = New System.Drawing.Size(36, 13)
+        Me.lblRgRisiko2.TabIndex = 2
+        Me.lblRgRisiko2.Text = "Jahre"
+        '
+        'cmdRGZinsVektor
+        '
+        Me.cmdRGZinsVektor.Location = New System.Drawing.Point(221, 2)
+        Me.cmdRGZinsVektor.Name = "cmdRGZinsVektor"
+        Me.cmdRGZinsVektor.Size = New System.Drawing.Size(105, 23)
+        Me.cmdRGZinsVektor.TabIndex = 3
+        Me.cmdRGZinsVektor.Text = "Zinsvektor..."
+        '
+        'TabBenutzerVerwaltung
+        '
+        Me.TabBenutzerVerwaltung.Controls.Add(Me.pnlBVAccess)
+        Me.TabBenutzerVerwaltung.Controls.Add(Me.pnlBVSqlServer)
+        Me.TabBenutzerVerwaltung.Location = New System.Drawing.Point(4, 22)
+        Me.TabBenutzerVerwaltung.Name = "TabBenutzerVerwaltung"
+        Me.TabBenutzerVerwaltung.Size = New System.Drawing.Size(1150, 480)
+        Me.TabBenutzerVerwaltung.Text = "Benutzerverwaltung"
+        '
+        'pnlBVAccess
+        '
+        Me.pnlBVAccess.Controls.Add(Me.grdBVAccess)
+        Me.pnlBVAccess.Controls.Add(Me.btnBVAccessOK)
+        Me.pnlBVAccess.Controls.Add(Me.btnBVAccessCancel)
+        Me.pnlBVAccess.Location = New System.Drawing.Point(6, 6)
+        Me.pnlBVAccess.Name = "pnlBVAccess"
+        Me.pnlBVAccess.Size = New System.Drawing.Size(600, 285)
+        Me.pnlBVAccess.TabIndex = 0
+        '
+        'grdBVAccess
+        '
+        Me.grdBVAccess.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ID, Me.Benutzername, Me.Kennwort, Me.Verwalten, Me.Rechnen, Me.Admin})
+        Me.grdBVAccess.Location = New System.Drawing.Point(0, 0)
+        Me.grdBVAccess.Name = "grdBVAccess"
+        Me.grdBVAccess.Size = New System.Drawing.Size(600, 250)
+        Me.grdBVAccess.TabIndex = 0
+        '
+        'btnBVAccessOK
+        '
+        Me.btnBVAccessOK.Location = New System.Drawing.Point(0, 256)
+        Me.btnBVAccessOK.Name = "btnBVAccessOK"
+        Me.btnBVAccessOK.Size = New System.Drawing.Size(75, 23)
+        Me.btnBVAccessOK.TabIndex = 1
+        Me.btnBVAccessOK.Text = "OK"
+        '
+        'btnBVAccessCancel
+        '
+        Me.btnBVAccessCancel.Location = New System.Drawing.Point(81, 256)
+        Me.btnBVAccessCancel.Name = "btnBVAccessCancel"
+        Me.btnBVAccessCancel.Size = New System.Drawing.Size(79, 23)
+        Me.btnBVAccessCancel.TabIndex = 2
+        Me.btnBVAccessCancel.Text = "Abbrechen"
+        '
+        'pnlBVSqlServer
+        '
+        Me.pnlBVSqlServer.Controls.Add(Me.grdBVSqlServer)
+        Me.pnlBVSqlServer.Controls.Add(Me.cmdBVSqlServerAddUser)
+        Me.pnlBVSqlServer.Controls.Add(Me.cmdBVSqlServerOK)
+        Me.pnlBVSqlServer.Controls.Add(Me.cmdBVSqlServerCancel)
+        Me.pnlBVSqlServer.Location = New System.Drawing.Point(612, 6)
+        Me.pnlBVSqlServer.Name = "pnlBVSqlServer"
+        Me.pnlBVSqlServer.Size = New System.Drawing.Size(600, 285)
+        Me.pnlBVSqlServer.TabIndex = 1
+        '
+        'grdBVSqlServer
+        '
+        Me.grdBVSqlServer.AllowUserToAddRows = False
+        Me.grdBVSqlServer.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn6, Me.DataGridViewTextBoxColumn7, Me.dbCreator, Me.sysAdmin, Me.db_reader, Me.db_writer, Me.db_owner})
+        Me.grdBVSqlServer.Location = New System.Drawing.Point(0, 0)
+        Me.grdBVSqlServer.Name = "grdBVSqlServer"
+        Me.grdBVSqlServer.Size = New System.Drawing.Size(600, 250)
+        Me.grdBVSqlServer.TabIndex = 0
+        '
+        'cmdBVSqlServerAddUser
+        '
+        Me.cmdBVSqlServerAddUser.Location = New System.Drawing.Point(0, 256)
+        Me.cmdBVSqlServerAddUser.Name = "cmdBVSqlServerAddUser"
+        Me.cmdBVSqlServerAddUser.Size = New System.Drawing.Size(144, 23)
+        Me.cmdBVSqlServerAddUser.TabIndex = 1
+        Me.cmdBVSqlServerAddUser.Text = "Benutzer hinzufügen"
+        '
+        'cmdBVSqlServerOK
+        '
+        Me.cmdBVSqlServerOK.Location = New System.Drawing.Point(150, 256)
+        Me.cmdBVSqlServerOK.Name = "cmdBVSqlServerOK"
+        Me.cmdBVSqlServerOK.Size = New System.Drawing.Size(75, 23)
+        Me.cmdBVSqlServerOK.TabIndex = 2
+        Me.cmdBVSqlServerOK.Text = "OK"
+        '
+        'cmdBVSqlServerCancel
+        '
+        Me.cmdBVSqlServerCancel.Location = New System.Drawing.Point(231, 256)
+        Me.cmdBVSqlServerCancel.Name = "cmdBVSqlServerCancel"
+        Me.cmdBVSqlServerCancel.Size = New System.Drawing.Size(79, 23)
+        Me.cmdBVSqlServerCancel.TabIndex = 3
+        Me.cmdBVSqlServerCancel.Text = "Abbrechen"
+        '
+        'TabPageEAP
+        '
+        Me.TabPageEAP.Controls.Add(Me.pnlEAkteParam)
+        Me.TabPageEAP.Location = New System.Drawing.Point(4, 22)
+        Me.TabPageEAP.Name = "TabPageEAP"
+        Me.TabPageEAP.Size = New System.Drawing.Size(1150, 480)
+        Me.TabPageEAP.Text = "Parameter el. Akte"
+        '
+        'pnlEAkteParam
+        '
+        Me.pnlEAkteParam.Controls.Add(lbl_txtpfad)
+        Me.pnlEAkteParam.Controls.Add(Me.txtpfad)
+        Me.pnlEAkteParam.Controls.Add(Me.btnEakteParamPfad)
+        Me.pnlEAkteParam.Controls.Add(Me.chkunterordner)
+        Me.pnlEAkteParam.Controls.Add(Me.chkgruppierung)
+        Me.pnlEAkteParam.Controls.Add(lbl_txtstellen)
+        Me.pnlEAkteParam.Controls.Add(Me.txtstellen)
+        Me.pnlEAkteParam.Controls.Add(Me.grdEAkteParam)
+        Me.pnlEAkteParam.Location = New System.Drawing.Point(6, 6)
+        Me.pnlEAkteParam.Name = "pnlEAkteParam"
+        Me.pnlEAkteParam.Size = New System.Drawing.Size(612, 267)
+        Me.pnlEAkteParam.TabIndex = 0
+        Me.pnlEAkteParam.Tag = "Panel"
+        '
+        'lbl_txtpfad
+        '
+        lbl_txtpfad.AutoSize = True
+        lbl_txtpfad.Location = New System.Drawing.Point(6, 9)
+        lbl_txtpfad.Name = "lbl_txtpfad"
+        lbl_txtpfad.Size = New System.Drawing.Size(65, 13)
+        lbl_txtpfad.TabIndex = 0
+        lbl_txtpfad.Text = "Archivpfad"
+        '
+        'txtpfad
+        '
+        Me.txtpfad.Location = New System.Drawing.Point(77, 6)
+        Me.txtpfad.Name = "txtpfad"
+        Me.txtpfad.Size = New System.Drawing.Size(350, 20)
+        Me.txtpfad.TabIndex = 1
+        '
+        'btnEakteParamPfad
+        '
+        Me.btnEakteParamPfad.Location = New System.Drawing.Point(433, 6)
+        Me.btnEakteParamPfad.Name = "btnEakteParamPfad"
+        Me.btnEakteParamPfad.Size = New System.Drawing.Size(28, 23)
+        Me.btnEakteParamPfad.TabIndex = 2
+        Me.btnEakteParamPfad.Text = "..."
+        '
+        'chkunterordner
+        '
+        Me.chkunterordner.AutoSize = True
+        Me.chkunterordner.Location = New System.Drawing.Point(6, 35)
+        Me.chkunterordner.Name = "chkunterordner"
+        Me.chkunterordner.Size = New System.Drawing.Size(165, 17)
+        Me.chkunterordner.TabIndex = 3
+        Me.chkunterordner.Text = "Unterordner je Mandant"
+        '
+        'chkgruppierung
+        '
+        Me.chkgruppierung.AutoSize = True
+        Me.chkgruppierung.Location = New System.Drawing.Point(177, 35)
+        Me.chkgruppierung.Name = "chkgruppierung"
+        Me.chkgruppierung.Size = New System.Drawing.Size(94, 17)
+        Me.chkgruppierung.TabIndex = 4
+        Me.chkgruppierung.Text = "Gruppierung"
+        '
+        'lbl_txtstellen
+        '
+        lbl_txtstellen.AutoSize = True
+        lbl_txtstellen.Location = New System.Drawing.Point(277, 38)
+        lbl_txtstellen.Name = "lbl_txtstellen"
+        lbl_txtstellen.Size = New System.Drawing.Size(46, 13)
+        lbl_txtstellen.TabIndex = 5
+        lbl_txtstellen.Text = "Stellen"
+        '
+        'txtstellen
+        '
+        Me.txtstellen.Location = New System.Drawing.Point(329, 35)
+        Me.txtstellen.Name = "txtstellen"
+        Me.txtstellen.Size = New System.Drawing.Size(40, 20)
+        Me.txtstellen.TabIndex = 6
+        '
+        'grdEAkteParam
+        '
+        Me.grdEAkteParam.AllowUserToAddRows = False
+        Me.grdEAkteParam.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.grdEakteColListe, Me.grdEakteColBeschreibung, Me.grdEAkteColIndividuell, Me.ReportName})
+        Me.grdEAkteParam.Location = New System.Drawing.Point(6, 61)
+        Me.grdEAkteParam.Name = "grdEAkteParam"
+        Me.grdEAkteParam.Size = New System.Drawing.Size(600, 200)
+        Me.grdEAkteParam.TabIndex = 7
+        '
+        'TabPageEAkte
+        '
+        Me.TabPageEAkte.Controls.Add(Me.WebBrowser1)
+        Me.TabPageEAkte.Controls.Add(Me.pnlEakte)
+        Me.TabPageEAkte.Controls.Add(Me.toolBarEakte)
+        Me.TabPageEAkte.Location = New System.Drawing.Point(4, 22)
+        Me.TabPageEAkte.Name = "TabPageEAkte"
+        Me.TabPageEAkte.Size = New System.Drawing.Size(1150, 480)
+        Me.TabPageEAkte.Text = "el. Akte"
+        '
+        'WebBrowser1
+        '
+        Me.WebBrowser1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.WebBrowser1.Name = "WebBrowser1"
+        Me.WebBrowser1.Size = New System.Drawing.Size(500, 300)
+        Me.WebBrowser1.TabIndex = 0
+        '
+        'pnlEakte
+        '
+        Me.pnlEakte.Controls.Add(lbl_txtElAkteDatum)
+        Me.pnlEakte.Controls.Add(Me.txtElAkteDatum)
+        Me.pnlEakte.Controls.Add(lbl_txtEakteInhalt)
+        Me.pnlEakte.Controls.Add(Me.txtEakteInhalt)
+        Me.pnlEakte.Controls.Add(lbl_txtEakteDatei)
+        Me.pnlEakte.Controls.Add(Me.txtEakteDatei)
+        Me.pnlEakte.Controls.Add(Me.lblSeiten)
+        Me.pnlEakte.Controls.Add(Me.lblImageControl)
+        Me.pnlEakte.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlEakte.Name = "pnlEakte"
+        Me.pnlEakte.Size = New System.Drawing.Size(1015, 32)
+        Me.pnlEakte.TabIndex = 1
+        '
+        'lbl_txtElAkteDatum
+        '
+        lbl_txtElAkteDatum.AutoSize = True
+        lbl_txtElAkteDatum.Location = New System.Drawing.Point(4, 8)
+        lbl_txtElAkteDatum.Name = "lbl_txtElAkteDatum"
+        lbl_txtElAkteDatum.Size = New System.Drawing.Size(33, 13)
+        lbl_txtElAkteDatum.TabIndex = 0
+        lbl_txtElAkteDatum.Text = "Datum"
+        '
+        'txtElAkteDatum
+        '
+        Me.txtElAkteDatum.Location = New System.Drawing.Point(43, 5)
+        Me.txtElAkteDatum.Name = "txtElAkteDatum"
+        Me.txtElAkteDatum.Size = New System.Drawing.Size(80, 20)
+        Me.txtElAkteDatum.TabIndex = 1
+        '
+        'lbl_txtEakteInhalt
+        '
+        lbl_txtEakteInhalt.AutoSize = True
+        lbl_txtEakteInhalt.Location = New System.Drawing.Point(129, 8)
+        lbl_txtEakteInhalt.Name = "lbl_txtEakteInhalt"
+        lbl_txtEakteInhalt.Size = New System.Drawing.Size(39, 13)
+        lbl_txtEakteInhalt.TabIndex = 2
+        lbl_txtEakteInhalt.Text = "Inhalt"
+        '
+        'txtEakteInhalt
+        '
+        Me.txtEakteInhalt.Location = New System.Drawing.Point(174, 5)
+        Me.txtEakteInhalt.Name = "txtEakteInhalt"
+        Me.txtEakteInhalt.Size = New System.Drawing.Size(300, 20)
+        Me.txtEakteInhalt.TabIndex = 3
+        '
+        'lbl_txtEakteDatei
+        '
+        lbl_txtEakteDatei.AutoSize = True
+        lbl_txtEakteDatei.Location = New System.Drawing.Point(480, 8)
+        lbl_txtEakteDatei.Name = "lbl_txtEakteDatei"
+        lbl_txtEakteDatei.Size = New System.Drawing.Size(33, 13)
+        lbl_txtEakteDatei.TabIndex = 4
+        lbl_txtEakteDatei.Text = "Datei"
+        '
+        'txtEakteDatei
+        '
+        Me.txtEakteDatei.Location = New System.Drawing.Point(519, 5)
+        Me.txtEakteDatei.Name = "txtEakteDatei"
+        Me.txtEakteDatei.ReadOnly = True
+        Me.txtEakteDatei.Size = New System.Drawing.Size(250, 20)
+        Me.txtEakteDatei.TabIndex = 5
+        '
+        'lblSeiten
+        '
+        Me.lblSeiten.Location = New System.Drawing.Point(775, 5)
+        Me.lblSeiten.Name = "lblSeiten"
+        Me.lblSeiten.Size = New System.Drawing.Size(80, 13)
+        Me.lblSeiten.TabIndex = 6
+        Me.lblSeiten.Text = ""
+        '
+        'lblImageControl
+        '
+        Me.lblImageControl.Location = New System.Drawing.Point(861, 5)
+        Me.lblImageControl.Name = "lblImageControl"
+        Me.lblImageControl.Size = New System.Drawing.Size(150, 13)
+        Me.lblImageControl.TabIndex = 7
+        Me.lblImageControl.Text = ""
+        '
+        'TabPageImpExp
+        '
+        Me.TabPageImpExp.Controls.Add(Me.pnlImpExp)
+        Me.TabPageImpExp.Controls.Add(Me.toolBarImpExp)
+        Me.TabPageImpExp.Location = New System.Drawing.Point(4, 22)
+        Me.TabPageImpExp.Name = "TabPageImpExp"
+        Me.TabPageImpExp.Size = New System.Drawing.Size(1150, 480)
+        Me.TabPageImpExp.Text = "Universalschnittstelle"
+        '
+        'pnlImpExp
+        '
+        Me.pnlImpExp.Controls.Add(Me.pnlImpExpKopf)
+        Me.pnlImpExp.Controls.Add(Me.chkIEAlle)
+        Me.pnlImpExp.Controls.Add(Me.grdIEFelder)
+        Me.pnlImpExp.Controls.Add(Me.btnIEExport)
+        Me.pnlImpExp.Controls.Add(Me.btnIEImport)
+        Me.pnlImpExp.Controls.Add(btnIEAbbrechen)
+        Me.pnlImpExp.Location = New System.Drawing.Point(6, 6)
+        Me.pnlImpExp.Name = "pnlImpExp"
+        Me.pnlImpExp.Size = New System.Drawing.Size(763, 544)
+        Me.pnlImpExp.TabIndex = 0
+        '
+        'pnlImpExpKopf
+        '
+        Me.pnlImpExpKopf.Controls.Add(lbl_cmbSchemaName)
+        Me.pnlImpExpKopf.Controls.Add(Me.cmbSchemaName)
+        Me.pnlImpExpKopf.Controls.Add(Me.chkIEPersonenAnlegen)
+        Me.pnlImpExpKopf.Controls.Add(Me.chkIEMandantenAnlegen)
+        Me.pnlImpExpKopf.Controls.Add(lbl_txtTextDatei)
+        Me.pnlImpExpKopf.Controls.Add(Me.txtTextDatei)
+        Me.pnlImpExpKopf.Controls.Add(btnTextDatei)
+        Me.pnlImpExpKopf.Controls.Add(Me.optTAB)
+        Me.pnlImpExpKopf.Controls.Add(Me.optTrennzeichen)
+        Me.pnlImpExpKopf.Controls.Add(Me.txtTrennzeichen)
+        Me.pnlImpExpKopf.Controls.Add(lbl_txtLogDatei)
+        Me.pnlImpExpKopf.Controls.Add(Me.txtLogDatei)
+        Me.pnlImpExpKopf.Controls.Add(Me.btnLogDatei)
+        Me.pnlImpExpKopf.Controls.Add(lbl_txtSql)
+        Me.pnlImpExpKopf.Controls.Add(Me.txtSql)
+        Me.pnlImpExpKopf.Controls.Add(lbl_chklbIEVersorgungsart)
+        Me.pnlImpExpKopf.Controls.Add(Me.chklbIEVersorgungsart)
+        Me.pnlImpExpKopf.Controls.Add(lbl_chklbIEGruppen)
+        Me.pnlImpExpKopf.Controls.Add(Me.chklbIEGruppen)
+        Me.pnlImpExpKopf.Controls.Add(Me.lblIEKVBWLogik)
+        Me.pnlImpExpKopf.Controls.Add(Me.cmbIEKVBWUmsetzung)
+        Me.pnlImpExpKopf.Controls.Add(Me.lblIEKVBWGebJahr)
+        Me.pnlImpExpKopf.Controls.Add(Me.txtIEKVBWGebJahr)
+        Me.pnlImpExpKopf.Location = New System.Drawing.Point(4, 4)
+        Me.pnlImpExpKopf.Name = "pnlImpExpKopf"
+        Me.pnlImpExpKopf.Size = New System.Drawing.Size(755, 256)
+        Me.pnlImpExpKopf.TabIndex = 0
+        '
+        'lbl_cmbSchemaName
+        '
+        lbl_cmbSchemaName.AutoSize = True
+        lbl_cmbSchemaName.Location = New System.Drawing.Point(0, 5)
+        lbl_cmbSchemaName.Name = "lbl_cmbSchemaName"
+        lbl_cmbSchemaName.Size = New System.Drawing.Size(39, 13)
+        lbl_cmbSchemaName.TabIndex = 0
+        lbl_cmbSchemaName.Text = "Schema"
+        '
+        'cmbSchemaName
+        '
+        Me.cmbSchemaName.Location = New System.Drawing.Point(78, 2)
+        Me.cmbSchemaName.Name = "cmbSchemaName"
+        Me.cmbSchemaName.Size = New System.Drawing.Size(250, 21)
+        Me.cmbSchemaName.TabIndex = 1
+        '
+        'chkIEPersonenAnlegen
+        '
+        Me.chkIEPersonenAnlegen.AutoSize = True
+        Me.chkIEPersonenAnlegen.Location = New System.Drawing.Point(490, 2)
+        Me.chkIEPersonenAnlegen.Name = "chkIEPersonenAnlegen"
+        Me.chkIEPersonenAnlegen.Size = New System.Drawing.Size(126, 17)
+        Me.chkIEPersonenAnlegen.TabIndex = 2
+        Me.chkIEPersonenAnlegen.Text = "Personen anlegen"
+        '
+        'chkIEMandantenAnlegen
+        '
+        Me.chkIEMandantenAnlegen.AutoSize = True
+        Me.chkIEMandantenAnlegen.Location = New System.Drawing.Point(622, 2)
+        Me.chkIEMandantenAnlegen.Name = "chkIEMandantenAnlegen"
+        Me.chkIEMandantenAnlegen.Size = New System.Drawing.Size(133, 17)
+        Me.chkIEMandantenAnlegen.TabIndex = 3
+        Me.chkIEMandantenAnlegen.Text = "Mandanten anlegen"
+        '
+        'lbl_txtTextDatei
+        '
+        lbl_txtTextDatei.AutoSize = True
+        lbl_txtTextDatei.Location = New System.Drawing.Point(0, 32)
+        lbl_txtTextDatei.Name = "lbl_txtTextDatei"
+        lbl_txtTextDatei.Size = New System.Drawing.Size(33, 13)
+        lbl_txtTextDatei.TabIndex = 4
+        lbl_txtTextDatei.Text = "Datei"
+        '
+        'txtTextDatei
+        '
+        Me.txtTextDatei.Location = New System.Drawing.Point(39, 29)
+        Me.txtTextDatei.Name = "txtTextDatei"
+        Me.txtTextDatei.Size = New System.Drawing.Size(400, 20)
+        Me.txtTextDatei.TabIndex = 5
+        '
+        'btnTextDatei
+        '
+        btnTextDatei.Location = New System.Drawing.Point(445, 29)
+        btnTextDatei.Name = "btnTextDatei"
+        btnTextDatei.Size = New System.Drawing.Size(28, 23)
+        btnTextDatei.TabIndex = 6
+        btnTextDatei.Text = "..."
+        '
+        'optTAB
+        '
+        Me.optTAB.AutoSize = True
+        Me.optTAB.Location = New System.Drawing.Point(0, 58)
+        Me.optTAB.Name = "optTAB"
+        Me.optTAB.Size = New System.Drawing.Size(81, 17)
+        Me.optTAB.TabIndex = 7
+        Me.optTAB.Text = "Tabulator"
+        '
+        'optTrennzeichen
+        '
+        Me.optTrennzeichen.AutoSize = True
+        Me.optTrennzeichen.Location = New System.Drawing.Point(87, 58)
+        Me.optTrennzeichen.Name = "optTrennzeichen"
+        Me.optTrennzeichen.Size = New System.Drawing.Size(107, 17)
+        Me.optTrennzeichen.TabIndex = 8
+        Me.optTrennzeichen.Text = "Trennzeichen:"
+        '
+        'txtTrennzeichen
+        '
+        Me.txtTrennzeichen.Location = New System.Drawing.Point(200, 58)
+        Me.txtTrennzeichen.Name = "txtTrennzeichen"
+        Me.txtTrennzeichen.Size = New System.Drawing.Size(30, 20)
+        Me.txtTrennzeichen.TabIndex = 9
+        '
+        'lbl_txtLogDatei
+        '
+        lbl_txtLogDatei.AutoSize = True
+        lbl_txtLogDatei.Location = New System.Drawing.Point(0, 87)
+        lbl_txtLogDatei.Name = "lbl_txtLogDatei"
+        lbl_txtLogDatei.Size = New System.Drawing.Size(130, 13)
+        lbl_txtLogDatei.TabIndex = 10
+        lbl_txtLogDatei.Text = "Protokollverzeichnis"
+        '
+        'txtLogDatei
+        '
+        Me.txtLogDatei.Location = New System.Drawing.Point(136, 84)
+        Me.txtLogDatei.Name = "txtLogDatei"
+        Me.txtLogDatei.Size = New System.Drawing.Size(400, 20)
+        Me.txtLogDatei.TabIndex = 11
+        '
+        'btnLogDatei
+        '
+        Me.btnLogDatei.Location = New System.Drawing.Point(542, 84)
+        Me.btnLogDatei.Name = "btnLogDatei"
+        Me.btnLogDatei.Size = New System.Drawing.Size(28, 23)
+        Me.btnLogDatei.TabIndex = 12
+        Me.btnLogDatei.Text = "..."
+        '
+        'lbl_txtSql
+        '
+        lbl_txtSql.AutoSize = True
+        lbl_txtSql.Location = New System.Drawing.Point(0, 116)
+        lbl_txtSql.Name = "lbl_txtSql"
+        lbl_txtSql.Size = New System.Drawing.Size(72, 13)
+        lbl_txtSql.TabIndex = 13
+        lbl_txtSql.Text = "SQL-Abfrage"
+        '
+        'txtSql
+        '
+        Me.txtSql.Location = New System.Drawing.Point(78, 113)
+        Me.txtSql.Multiline = True
+        Me.txtSql.Name = "txtSql"
+        Me.txtSql.Size = New System.Drawing.Size(400, 40)
+        Me.txtSql.TabIndex = 14
+        '
+        'lbl_chklbIEVersorgungsart
+        '
+        lbl_chklbIEVersorgungsart.AutoSize = True
+        lbl_chklbIEVersorgungsart.Location = New System.Drawing.Point(0, 162)
+        lbl_chklbIEVersorgungsart.Name = "lbl_chklbIEVersorgungsart"
+        lbl_chklbIEVersorgungsart.Size = New System.Drawing.Size(104, 13)
+        lbl_chklbIEVersorgungsart.TabIndex = 15
+        lbl_chklbIEVersorgungsart.Text = "Versorgungsarten"
+        '
+        'chklbIEVersorgungsart
+        '
+        Me.chklbIEVersorgungsart.Location = New System.Drawing.Point(110, 159)
+        Me.chklbIEVersorgungsart.Name = "chklbIEVersorgungsart"
+        Me.chklbIEVersorgungsart.Size = New System.Drawing.Size(180, 64)
+        Me.chklbIEVersorgungsart.TabIndex = 16
+        '
+        'lbl_chklbIEGruppen
+        '
+        lbl_chklbIEGruppen.AutoSize = True
+        lbl_chklbIEGruppen.Location = New System.Drawing.Point(296, 162)
+        lbl_chklbIEGruppen.Name = "lbl_chklbIEGruppen"
+        lbl_chklbIEGruppen.Size = New System.Drawing.Size(98, 13)
+        lbl_chklbIEGruppen.TabIndex = 17
+        lbl_chklbIEGruppen.Text = "Personengruppen"
+        '
+        'chklbIEGruppen
+        '
+        Me.chklbIEGruppen.Location = New System.Drawing.Point(400, 159)
+        Me.chklbIEGruppen.Name = "chklbIEGruppen"
+        Me.chklbIEGruppen.Size = New System.Drawing.Size(180, 64)
+        Me.chklbIEGruppen.TabIndex = 18
+        '
+        'lblIEKVBWLogik
+        '
+        Me.lblIEKVBWLogik.AutoSize = True
+        Me.lblIEKVBWLogik.Location = New System.Drawing.Point(0, 232)
+        Me.lblIEKVBWLogik.Name = "lblIEKVBWLogik"
+        Me.lblIEKVBWLogik.Size = New System.Drawing.Size(98, 13)
+        Me.lblIEKVBWLogik.TabIndex = 19
+        Me.lblIEKVBWLogik.Text = "Umsetzungslogik"
+        '
+        'cmbIEKVBWUmsetzung
+        '
+        Me.cmbIEKVBWUmsetzung.Location = New System.Drawing.Point(104, 229)
+        Me.cmbIEKVBWUmsetzung.Name = "cmbIEKVBWUmsetzung"
+        Me.cmbIEKVBWUmsetzung.Size = New System.Drawing.Size(200, 21)
+        Me.cmbIEKVBWUmsetzung.TabIndex = 20
+        '
+        'lblIEKVBWGebJahr
+        '
+        Me.lblIEKVBWGebJahr.AutoSize = True
+        Me.lblIEKVBWGebJahr.Location = New System.Drawing.Point(310, 232)
+        Me.lblIEKVBWGebJahr.Name = "lblIEKVBWGebJahr"
+        Me.lblIEKVBWGebJahr.Size = New System.Drawing.Size(72, 13)
+        Me.lblIEKVBWGebJahr.TabIndex = 21
+        Me.lblIEKVBWGebJahr.Text = "Geburtsjahr"
+        '
+        'txtIEKVBWGebJahr
+        '
+        Me.txtIEKVBWGebJahr.Location = New System.Drawing.Point(388, 229)
+        Me.txtIEKVBWGebJahr.Name = "txtIEKVBWGebJahr"
+        Me.txtIEKVBWGebJahr.Size = New System.Drawing.Size(60, 20)
+        Me.txtIEKVBWGebJahr.TabIndex = 22
+        '
+        'chkIEAlle
+        '
+        Me.chkIEAlle.AutoSize = True
+        Me.chkIEAlle.Location = New System.Drawing.Point(4, 266)
+        Me.chkIEAlle.Name = "chkIEAlle"
+        Me.chkIEAlle.Size = New System.Drawing.Size(94, 17)
+        Me.chkIEAlle.TabIndex = 1
+        Me.chkIEAlle.Text = "alle Felder"
+        '
+        'grdIEFelder
+        '
+        Me.grdIEFelder.AllowUserToAddRows = False
+        Me.grdIEFelder.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.IEExportieren, Me.IEFeldname, Me.DBFeldName, Me.TableName, Me.FeldTyp, Me.Nr})
+        Me.grdIEFelder.Location = New System.Drawing.Point(4, 289)
+        Me.grdIEFelder.Name = "grdIEFelder"
+        Me.grdIEFelder.Size = New System.Drawing.Size(640, 220)
+        Me.grdIEFelder.TabIndex = 2
+        '
+        'btnIEExport
+        '
+        Me.btnIEExport.Location = New System.Drawing.Point(4, 515)
+        Me.btnIEExport.Name = "btnIEExport"
+        Me.btnIEExport.Size = New System.Drawing.Size(92, 23)
+        Me.btnIEExport.TabIndex = 3
+        Me.btnIEExport.Text = "Exportieren"
+        '
+        'btnIEImport
+        '
+        Me.btnIEImport.Location = New System.Drawing.Point(102, 515)
+        Me.btnIEImport.Name = "btnIEImport"
+        Me.btnIEImport.Size = New System.Drawing.Size(92, 23)
+        Me.btnIEImport.TabIndex = 4
+        Me.btnIEImport.Text = "Importieren"
+        '
+        'btnIEAbbrechen
+        '
+        btnIEAbbrechen.Location = New System.Drawing.Point(200, 515)
+        btnIEAbbrechen.Name = "btnIEAbbrechen"
+        btnIEAbbrechen.Size = New System.Drawing.Size(79, 23)
+        btnIEAbbrechen.TabIndex = 5
+        btnIEAbbrechen.Text = "Abbrechen"
+        '
+        'TabPageBeamtenSchnittstelle
+        '
+        Me.TabPageBeamtenSchnittstelle.Controls.Add(Me.pnlBSS)
+        Me.TabPageBeamtenSchnittstelle.Location = New System.Drawing.Point(4, 22)
+        Me.TabPageBeamtenSchnittstelle.Name = "TabPageBeamtenSchnittstelle"
+        Me.TabPageBeamtenSchnittstelle.Size = New System.Drawing.Size(1150, 480)
+        Me.TabPageBeamtenSchnittstelle.Text = "Beamtenschnittstelle"
+        '
+        'pnlBSS
+        '
+        Me.pnlBSS.Controls.Add(lblBSSINFO)
+        Me.pnlBSS.Controls.Add(Me.pnlBssKopf)
+        Me.pnlBSS.Controls.Add(Me.lblBSSDescription)
+        Me.pnlBSS.Controls.Add(Me.pnlBSSSontiges)
+        Me.pnlBSS.Controls.Add(Me.pnlBSSFeuerwehr)
+        Me.pnlBSS.Controls.Add(Me.pnlBSSAltersgeld)
+        Me.pnlBSS.Controls.Add(Me.pnlBSSErgebnis)
+        Me.pnlBSS.Controls.Add(Me.lblBssFehlertext)
+        Me.pnlBSS.Controls.Add(Me.btnBSSOK)
+        Me.pnlBSS.Controls.Add(Me.btnBssSpeichernUnter)
+        Me.pnlBSS.Controls.Add(btnBSSAbbrechen)
+        Me.pnlBSS.Location = New System.Drawing.Point(6, 6)
+        Me.pnlBSS.Name = "pnlBSS"
+        Me.pnlBSS.Size = New System.Drawing.Size(870, 511)
+        Me.pnlBSS.TabIndex = 0
+        '
+        'lblBSSINFO
+        '
+        lblBSSINFO.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
+        lblBSSINFO.Location = New System.Drawing.Point(4, 4)
+        lblBSSINFO.Name = "lblBSSINFO"
+        lblBSSINFO.Size = New System.Drawing.Size(500, 18)
+        lblBSSINFO.TabIndex = 0
+        lblBSSINFO.Text = "Beamtenschnittstelle"
+        '
+        'pnlBssKopf
+        '
+        Me.pnlBssKopf.Controls.Add(lbl_txtBSSImportDatei)
+        Me.pnlBssKopf.Controls.Add(Me.txtBSSImportDatei)
+        Me.pnlBssKopf.Controls.Add(btnBSSImportDatei)
+        Me.pnlBssKopf.Controls.Add(cmdBssVorlage)
+        Me.pnlBssKopf.Controls.Add(lbl_cmbUmsetzungslogik)
+        Me.pnlBssKopf.Controls.Add(Me.cmbUmsetzungslogik)
+        Me.pnlBssKopf.Controls.Add(lbl_cmbBSSDatenBankLoeschen)
+        Me.pnlBssKopf.Controls.Add(Me.cmbBSSDatenBankLoeschen)
+        Me.pnlBssKopf.Controls.Add(lbl_cmbBSSFehlendeMandanten)
+        Me.pnlBssKopf.Controls.Add(Me.cmbBSSFehlendeMandanten)
+        Me.pnlBssKopf.Controls.Add(Me.lblBSSDatenAusJahr)
+        Me.pnlBssKopf.Controls.Add(Me.txtBSSDatenAusJahr)
+        Me.pnlBssKopf.Location = New System.Drawing.Point(4, 28)
+        Me.pnlBssKopf.Name = "pnlBssKopf"
+        Me.pnlBssKopf.Size = New System.Drawing.Size(553, 138)
+        Me.pnlBssKopf.TabIndex = 1
+        '
+        'lbl_txtBSSImportDatei
+        '
+        lbl_txtBSSImportDatei.AutoSize = True
+        lbl_txtBSSImportDatei.Location = New System.Drawing.Point(0, 5)
+        lbl_txtBSSImportDatei.Name = "lbl_txtBSSImportDatei"
+        lbl_txtBSSImportDatei.Size = New System.Drawing.Size(72, 13)
+        lbl_txtBSSImportDatei.TabIndex = 0
+        lbl_txtBSSImportDatei.Text = "Importdatei"
+        '
+        'txtBSSImportDatei
+        '
+        Me.txtBSSImportDatei.Location = New System.Drawing.Point(78, 2)
+        Me.txtBSSImportDatei.Name = "txtBSSImportDatei"
+        Me.txtBSSImportDatei.Size = New System.Drawing.Size(350, 20)
+        Me.txtBSSImportDatei.TabIndex = 1
+        '
+        'btnBSSImportDatei
+        '
+        btnBSSImportDatei.Location = New System.Drawing.Point(434, 2)
+        btnBSSImportDatei.Name = "btnBSSImportDatei"
+        btnBSSImportDatei.Size = New System.Drawing.Size(28, 23)
+        btnBSSImportDatei.TabIndex = 2
+        btnBSSImportDatei.Text = "..."
+        '
+        'cmdBssVorlage
+        '
+        cmdBssVorlage.Location = New System.Drawing.Point(468, 2)
+        cmdBssVorlage.Name = "cmdBssVorlage"
+        cmdBssVorlage.Size = New System.Drawing.Size(85, 23)
+        cmdBssVorlage.TabIndex = 3
+        cmdBssVorlage.Text = "Vorlage..."
+        '
+        'lbl_cmbUmsetzungslogik
+        '
+        lbl_cmbUmsetzungslogik.AutoSize = True
+        lbl_cmbUmsetzungslogik.Location = New System.Drawing.Point(0, 34)
+        lbl_cmbUmsetzungslogik.Name = "lbl_cmbUmsetzungslogik"
+        lbl_cmbUmsetzungslogik.Size = New System.Drawing.Size(98, 13)
+        lbl_cmbUmsetzungslogik.TabIndex = 4
+        lbl_cmbUmsetzungslogik.Text = "Umsetzungslogik"
+        '
+        'cmbUmsetzungslogik
+        '
+        Me.cmbUmsetzungslogik.Location = New System.Drawing.Point(123, 31)
+        Me.cmbUmsetzungslogik.Name = "cmbUmsetzungslogik"
+        Me.cmbUmsetzungslogik.Size = New System.Drawing.Size(250, 21)
+        Me.cmbUmsetzungslogik.TabIndex = 5
+        '
+        'lbl_cmbBSSDatenBankLoeschen
+        '
+        lbl_cmbBSSDatenBankLoeschen.AutoSize = True
+        lbl_cmbBSSDatenBankLoeschen.Location = New System.Drawing.Point(0, 61)
+        lbl_cmbBSSDatenBankLoeschen.Name = "lbl_cmbBSSDatenBankLoeschen"
+        lbl_cmbBSSDatenBankLoeschen.Size = New System.Drawing.Size(117, 13)
+        lbl_cmbBSSDatenBankLoeschen.TabIndex = 6
+        lbl_cmbBSSDatenBankLoeschen.Text = "Löschen im Bestand"
+        '
+        'cmbBSSDatenBankLoeschen
+        '
+        Me.cmbBSSDatenBankLoeschen.Location = New System.Drawing.Point(123, 58)
+        Me.cmbBSSDatenBankLoeschen.Name = "cmbBSSDatenBankLoeschen"
+        Me.cmbBSSDatenBankLoeschen.Size = New System.Drawing.Size(250, 21)
+        Me.cmbBSSDatenBankLoeschen.TabIndex = 7
+        '
+        'lbl_cmbBSSFehlendeMandanten
+        '
+        lbl_cmbBSSFehlendeMandanten.AutoSize = True
+        lbl_cmbBSSFehlendeMandanten.Location = New System.Drawing.Point(0, 88)
+        lbl_cmbBSSFehlendeMandanten.Name = "lbl_cmbBSSFehlendeMandanten"
+        lbl_cmbBSSFehlendeMandanten.Size = New System.Drawing.Size(117, 13)
+        lbl_cmbBSSFehlendeMandanten.TabIndex = 8
+        lbl_cmbBSSFehlendeMandanten.Text = "Fehlende Mandanten"
+        '
+        'cmbBSSFehlendeMandanten
+        '
+        Me.cmbBSSFehlendeMandanten.Location = New System.Drawing.Point(123, 85)
+        Me.cmbBSSFehlendeMandanten.Name = "cmbBSSFehlendeMandanten"
+        Me.cmbBSSFehlendeMandanten.Size = New System.Drawing.Size(250, 21)
+        Me.cmbBSSFehlendeMandanten.TabIndex = 9
+        '
+        'lblBSSDatenAusJahr
+        '
+        Me.lblBSSDatenAusJahr.AutoSize = True
+        Me.lblBSSDatenAusJahr.Location = New System.Drawing.Point(0, 115)
+        Me.lblBSSDatenAusJahr.Name = "lblBSSDatenAusJahr"
+        Me.lblBSSDatenAusJahr.Size = New System.Drawing.Size(91, 13)
+        Me.lblBSSDatenAusJahr.TabIndex = 10
+        Me.lblBSSDatenAusJahr.Text = "Daten aus Jahr"
+        '
+        'txtBSSDatenAusJahr
+        '
+        Me.txtBSSDatenAusJahr.Location = New System.Drawing.Point(123, 112)
+        Me.txtBSSDatenAusJahr.Name = "txtBSSDatenAusJahr"
+        Me.txtBSSDatenAusJahr.Size = New System.Drawing.Size(70, 20)
+        Me.txtBSSDatenAusJahr.TabIndex = 11
+        '
+        'lblBSSDescription
+        '
+        Me.lblBSSDescription.AutoSize = False
+        Me.lblBSSDescription.Location = New System.Drawing.Point(4, 172)
+        Me.lblBSSDescription.Name = "lblBSSDescription"
+        Me.lblBSSDescription.Size = New System.Drawing.Size(600, 30)
+        Me.lblBSSDescription.TabIndex = 2
+        Me.lblBSSDescription.Text = ""
+        '
+        'pnlBSSSontiges
+        '
+        Me.pnlBSSSontiges.Controls.Add(lbl_cmbSonstArab)
+        Me.pnlBSSSontiges.Controls.Add(Me.cmbSonstArab)
+        Me.pnlBSSSontiges.Controls.Add(Me.lblBssAnzZahlungen)
+        Me.pnlBSSSontiges.Controls.Add(Me.cmbBSSAnzZahlungenPA)
+        Me.pnlBSSSontiges.Controls.Add(Me.lblBssHBLFaktor)
+        Me.pnlBSSSontiges.Controls.Add(Me.cmbBSSHBLFaktor)
+        Me.pnlBSSSontiges.Controls.Add(Me.lblBssDummy)
+        Me.pnlBSSSontiges.Controls.Add(Me.txtBssDummy)
+        Me.pnlBSSSontiges.Controls.Add(lbl_txtMindestalterEintritt)
+        Me.pnlBSSSontiges.Controls.Add(Me.txtMindestalterEintritt)
+        Me.pnlBSSSontiges.Controls.Add(lbl_txtMindestalterAnr)
+        Me.pnlBSSSontiges.Controls.Add(Me.txtMindestalterAnr)
+        Me.pnlBSSSontiges.Location = New System.Drawing.Point(4, 208)
+        Me.pnlBSSSontiges.Name = "pnlBSSSontiges"
+        Me.pnlBSSSontiges.Size = New System.Drawing.Size(453, 100)
+        Me.pnlBSSSontiges.TabIndex = 3
+        Me.pnlBSSSontiges.Text = "Sonstiges"
+        '
+        'lbl_cmbSonstArab
+        '
+        lbl_cmbSonstArab.AutoSize = True
+        lbl_cmbSonstArab.Location = New System.Drawing.Point(8, 23)
+        lbl_cmbSonstArab.Name = "lbl_cmbSonstArab"
+        lbl_cmbSonstArab.Size = New System.Drawing.Size(52, 13)
+        lbl_cmbSonstArab.TabIndex = 0
+        lbl_cmbSonstArab.Text = "Rente ab"
+        '
+        'cmbSonstArab
+        '
+        Me.cmbSonstArab.Location = New System.Drawing.Point(151, 20)
+        Me.cmbSonstArab.Name = "cmbSonstArab"
+        Me.cmbSonstArab.Size = New System.Drawing.Size(60, 21)
+        Me.cmbSonstArab.TabIndex = 1
+        '
+        'lblBssAnzZahlungen
+        '
+        Me.lblBssAnzZahlungen.AutoSize = True
+        Me.lblBssAnzZahlungen.Location = New System.Drawing.Point(223, 23)
+        Me.lblBssAnzZahlungen.Name = "lblBssAnzZahlungen"
+        Me.lblBssAnzZahlungen.Size = New System.Drawing.Size(104, 13)
+        Me.lblBssAnzZahlungen.TabIndex = 2
+        Me.lblBssAnzZahlungen.Text = "Anzahl Zahlungen"
+        '
+        'cmbBSSAnzZahlungenPA
+        '
+        Me.cmbBSSAnzZahlungenPA.Location = New System.Drawing.Point(379, 20)
+        Me.cmbBSSAnzZahlungenPA.Name = "cmbBSSAnzZahlungenPA"
+        Me.cmbBSSAnzZahlungenPA.Size = New System.Drawing.Size(60, 21)
+        Me.cmbBSSAnzZahlungenPA.TabIndex = 3
+        '
+        'lblBssHBLFaktor
+        '
+        Me.lblBssHBLFaktor.AutoSize = True
+        Me.lblBssHBLFaktor.Location = New System.Drawing.Point(8, 50)
+        Me.lblBssHBLFaktor.Name = "lblBssHBLFaktor"
+        Me.lblBssHBLFaktor.Size = New System.Drawing.Size(65, 13)
+        Me.lblBssHBLFaktor.TabIndex = 4
+        Me.lblBssHBLFaktor.Text = "HBL-Faktor"
+        '
+        'cmbBSSHBLFaktor
+        '
+        Me.cmbBSSHBLFaktor.Location = New System.Drawing.Point(151, 47)
+        Me.cmbBSSHBLFaktor.Name = "cmbBSSHBLFaktor"
+        Me.cmbBSSHBLFaktor.Size = New System.Drawing.Size(60, 21)
+        Me.cmbBSSHBLFaktor.TabIndex = 5
+        '
+        'lblBssDummy
+        '
+        Me.lblBssDummy.AutoSize = True
+        Me.lblBssDummy.Location = New System.Drawing.Point(223, 50)
+        Me.lblBssDummy.Name = "lblBssDummy"
+        Me.lblBssDummy.Size = New System.Drawing.Size(111, 13)
+        Me.lblBssDummy.TabIndex = 6
+        Me.lblBssDummy.Text = "Benutzerdefiniert"
+        '
+        'txtBssDummy
+        '
+        Me.txtBssDummy.Location = New System.Drawing.Point(379, 47)
+        Me.txtBssDummy.Name = "txtBssDummy"
+        Me.txtBssDummy.Size = New System.Drawing.Size(60, 20)
+        Me.txtBssDummy.TabIndex = 7
+        '
+        'lbl_txtMindestalterEintritt
+        '
+        lbl_txtMindestalterEintritt.AutoSize = True
+        lbl_txtMindestalterEintritt.Location = New System.Drawing.Point(8, 77)
+        lbl_txtMindestalterEintritt.Name = "lbl_txtMindestalterEintritt"
+        lbl_txtMindestalterEintritt.Size = New System.Drawing.Size(137, 13)
+        lbl_txtMindestalterEintritt.TabIndex = 8
+        lbl_txtMindestalterEintritt.Text = "Mindestalter Eintritt"
+        '
+        'txtMindestalterEintritt
+        '
+        Me.txtMindestalterEintritt.Location = New System.Drawing.Point(151, 74)
+        Me.txtMindestalterEintritt.Name = "txtMindestalterEintritt"
+        Me.txtMindestalterEintritt.Size = New System.Drawing.Size(60, 20)
+        Me.txtMindestalterEintritt.TabIndex = 9
+        '
+        'lbl_txtMindestalterAnr
+        '
+        lbl_txtMindestalterAnr.AutoSize = True
+        lbl_txtMindestalterAnr.Location = New System.Drawing.Point(223, 77)
+        lbl_txtMindestalterAnr.Name = "lbl_txtMindestalterAnr"
+        lbl_txtMindestalterAnr.Size = New System.Drawing.Size(150, 13)
+        lbl_txtMindestalterAnr.TabIndex = 10
+        lbl_txtMindestalterAnr.Text = "Mindestalter Anrechnung"
+        '
+        'txtMindestalterAnr
+        '
+        Me.txtMindestalterAnr.Location = New System.Drawing.Point(379, 74)
+        Me.txtMindestalterAnr.Name = "txtMindestalterAnr"
+        Me.txtMindestalterAnr.Size = New System.Drawing.Size(60, 20)
+        Me.txtMindestalterAnr.TabIndex = 11
+        '
+        'pnlBSSFeuerwehr
+        '
+        Me.pnlBSSFeuerwehr.Controls.Add(lbl_txtfeu_arab)
+        Me.pnlBSSFeuerwehr.Controls.Add(Me.txtfeu_arab)
+        Me.pnlBSSFeuerwehr.Controls.Add(lbl_txtfeu_svanr)
+        Me.pnlBSSFeuerwehr.Controls.Add(Me.txtfeu_svanr)
+        Me.pnlBSSFeuerwehr.Controls.Add(lbl_txtfeu_zurech)
+        Me.pnlBSSFeuerwehr.Controls.Add(Me.txtfeu_zurech)
+        Me.pnlBSSFeuerwehr.Location = New System.Drawing.Point(463, 208)
+        Me.pnlBSSFeuerwehr.Name = "pnlBSSFeuerwehr"
+        Me.pnlBSSFeuerwehr.Size = New System.Drawing.Size(179, 98)
+        Me.pnlBSSFeuerwehr.TabIndex = 4
+        Me.pnlBSSFeuerwehr.Text = "Feuerwehrbeamte"
+        '
+        'lbl_txtfeu_arab
+        '
+        lbl_txtfeu_arab.AutoSize = True
+        lbl_txtfeu_arab.Location = New System.Drawing.Point(8, 23)
+        lbl_txtfeu_arab.Name = "lbl_txtfeu_arab"
+        lbl_txtfeu_arab.Size = New System.Drawing.Size(52, 13)
+        lbl_txtfeu_arab.TabIndex = 0
+        lbl_txtfeu_arab.Text = "Rente ab"
+        '
+        'txtfeu_arab
+        '
+        Me.txtfeu_arab.Location = New System.Drawing.Point(105, 20)
+        Me.txtfeu_arab.Name = "txtfeu_arab"
+        Me.txtfeu_arab.Size = New System.Drawing.Size(60, 20)
+        Me.txtfeu_arab.TabIndex = 1
+        '
+        'lbl_txtfeu_svanr
+        '
+        lbl_txtfeu_svanr.AutoSize = True
+        lbl_txtfeu_svanr.Location = New System.Drawing.Point(8, 49)
+        lbl_txtfeu_svanr.Name = "lbl_txtfeu_svanr"
+        lbl_txtfeu_svanr.Size = New System.Drawing.Size(91, 13)
+        lbl_txtfeu_svanr.TabIndex = 2
+        lbl_txtfeu_svanr.Text = "Anrechnung GRV"
+        '
+        'txtfeu_svanr
+        '
+        Me.txtfeu_svanr.Location = New System.Drawing.Point(105, 46)
+        Me.txtfeu_svanr.Name = "txtfeu_svanr"
+        Me.txtfeu_svanr.Size = New System.Drawing.Size(60, 20)
+        Me.txtfeu_svanr.TabIndex = 3
+        '
+        'lbl_txtfeu_zurech
+        '
+        lbl_txtfeu_zurech.AutoSize = True
+        lbl_txtfeu_zurech.Location = New System.Drawing.Point(8, 75)
+        lbl_txtfeu_zurech.Name = "lbl_txtfeu_zurech"
+        lbl_txtfeu_zurech.Size = New System.Drawing.Size(65, 13)
+        lbl_txtfeu_zurech.TabIndex = 4
+        lbl_txtfeu_zurech.Text = "Zurechnung"
+        '
+        'txtfeu_zurech
+        '
+        Me.txtfeu_zurech.Location = New System.Drawing.Point(105, 72)
+        Me.txtfeu_zurech.Name = "txtfeu_zurech"
+        Me.txtfeu_zurech.Size = New System.Drawing.Size(60, 20)
+        Me.txtfeu_zurech.TabIndex = 5
+        '
+        'pnlBSSAltersgeld
+        '
+        Me.pnlBSSAltersgeld.Controls.Add(lbl_txtBSSAGEAbschlaege)
+        Me.pnlBSSAltersgeld.Controls.Add(Me.txtBSSAGEAbschlaege)
+        Me.pnlBSSAltersgeld.Controls.Add(lbl_txtBSSAGEIR)
+        Me.pnlBSSAltersgeld.Controls.Add(Me.txtBSSAGEIR)
+        Me.pnlBSSAltersgeld.Controls.Add(lbl_txtBSSAGEHR)
+        Me.pnlBSSAltersgeld.Controls.Add(Me.txtBSSAGEHR)
+        Me.pnlBSSAltersgeld.Controls.Add(lbl_txtBSSAGEStg)
+        Me.pnlBSSAltersgeld.Controls.Add(Me.txtBSSAGEStg)
+        Me.pnlBSSAltersgeld.Location = New System.Drawing.Point(648, 208)
+        Me.pnlBSSAltersgeld.Name = "pnlBSSAltersgeld"
+        Me.pnlBSSAltersgeld.Size = New System.Drawing.Size(218, 124)
+        Me.pnlBSSAltersgeld.TabIndex = 5
+        Me.pnlBSSAltersgeld.Text = "Altersgeld"
+        '
+        'lbl_txtBSSAGEAbschlaege
+        '
+        lbl_txtBSSAGEAbschlaege.AutoSize = True
+        lbl_txtBSSAGEAbschlaege.Location = New System.Drawing.Point(8, 23)
+        lbl_txtBSSAGEAbschlaege.Name = "lbl_txtBSSAGEAbschlaege"
+        lbl_txtBSSAGEAbschlaege.Size = New System.Drawing.Size(59, 13)
+        lbl_txtBSSAGEAbschlaege.TabIndex = 0
+        lbl_txtBSSAGEAbschlaege.Text = "Abschläge"
+        '
+        'txtBSSAGEAbschlaege
+        '
+        Me.txtBSSAGEAbschlaege.Location = New System.Drawing.Point(144, 20)
+        Me.txtBSSAGEAbschlaege.Name = "txtBSSAGEAbschlaege"
+        Me.txtBSSAGEAbschlaege.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSAGEAbschlaege.TabIndex = 1
+        '
+        'lbl_txtBSSAGEIR
+        '
+        lbl_txtBSSAGEIR.AutoSize = True
+        lbl_txtBSSAGEIR.Location = New System.Drawing.Point(8, 49)
+        lbl_txtBSSAGEIR.Name = "lbl_txtBSSAGEIR"
+        lbl_txtBSSAGEIR.Size = New System.Drawing.Size(91, 13)
+        lbl_txtBSSAGEIR.TabIndex = 2
+        lbl_txtBSSAGEIR.Text = "Invalidenrente"
+        '
+        'txtBSSAGEIR
+        '
+        Me.txtBSSAGEIR.Location = New System.Drawing.Point(144, 46)
+        Me.txtBSSAGEIR.Name = "txtBSSAGEIR"
+        Me.txtBSSAGEIR.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSAGEIR.TabIndex = 3
+        '
+        'lbl_txtBSSAGEHR
+        '
+        lbl_txtBSSAGEHR.AutoSize = True
+        lbl_txtBSSAGEHR.Location = New System.Drawing.Point(8, 75)
+        lbl_txtBSSAGEHR.Name = "lbl_txtBSSAGEHR"
+        lbl_txtBSSAGEHR.Size = New System.Drawing.Size(130, 13)
+        lbl_txtBSSAGEHR.TabIndex = 4
+        lbl_txtBSSAGEHR.Text = "Hinterbliebenenrente"
+        '
+        'txtBSSAGEHR
+        '
+        Me.txtBSSAGEHR.Location = New System.Drawing.Point(144, 72)
+        Me.txtBSSAGEHR.Name = "txtBSSAGEHR"
+        Me.txtBSSAGEHR.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSAGEHR.TabIndex = 5
+        '
+        'lbl_txtBSSAGEStg
+        '
+        lbl_txtBSSAGEStg.AutoSize = True
+        lbl_txtBSSAGEStg.Location = New System.Drawing.Point(8, 101)
+        lbl_txtBSSAGEStg.Name = "lbl_txtBSSAGEStg"
+        lbl_txtBSSAGEStg.Size = New System.Drawing.Size(65, 13)
+        lbl_txtBSSAGEStg.TabIndex = 6
+        lbl_txtBSSAGEStg.Text = "Sterbegeld"
+        '
+        'txtBSSAGEStg
+        '
+        Me.txtBSSAGEStg.Location = New System.Drawing.Point(144, 98)
+        Me.txtBSSAGEStg.Name = "txtBSSAGEStg"
+        Me.txtBSSAGEStg.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSAGEStg.TabIndex = 7
+        '
+        'pnlBSSErgebnis
+        '
+        Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgDSGelesen)
+        Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgDSGelesen)
+        Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgSaetzeOK)
+        Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgSaetzeOK)
+        Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgFehlerhaft)
+        Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgFehlerhaft)
+        Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgNeu)
+        Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgNeu)
+        Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgAktualisiert)
+        Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgAktualisiert)
+        Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgNichtZuUebernehmen)
+        Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgNichtZuUebernehmen)
+        Me.pnlBSSErgebnis.Location = New System.Drawing.Point(4, 338)
+        Me.pnlBSSErgebnis.Name = "pnlBSSErgebnis"
+        Me.pnlBSSErgebnis.Size = New System.Drawing.Size(563, 72)
+        Me.pnlBSSErgebnis.TabIndex = 6
+        Me.pnlBSSErgebnis.Text = "Ergebnis"
+        '
+        'lbl_txtBSSErgDSGelesen
+        '
+        lbl_txtBSSErgDSGelesen.AutoSize = True
+        lbl_txtBSSErgDSGelesen.Location = New System.Drawing.Point(8, 23)
+        lbl_txtBSSErgDSGelesen.Name = "lbl_txtBSSErgDSGelesen"
+        lbl_txtBSSErgDSGelesen.Size = New System.Drawing.Size(117, 13)
+        lbl_txtBSSErgDSGelesen.TabIndex = 0
+        lbl_txtBSSErgDSGelesen.Text = "Datensätze gelesen"
+        '
+        'txtBSSErgDSGelesen
+        '
+        Me.txtBSSErgDSGelesen.Location = New System.Drawing.Point(131, 20)
+        Me.txtBSSErgDSGelesen.Name = "txtBSSErgDSGelesen"
+        Me.txtBSSErgDSGelesen.ReadOnly = True
+        Me.txtBSSErgDSGelesen.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSErgDSGelesen.TabIndex = 1
+        '
+        'lbl_txtBSSErgSaetzeOK
+        '
+        lbl_txtBSSErgSaetzeOK.AutoSize = True
+        lbl_txtBSSErgSaetzeOK.Location = New System.Drawing.Point(203, 23)
+        lbl_txtBSSErgSaetzeOK.Name = "lbl_txtBSSErgSaetzeOK"
+        lbl_txtBSSErgSaetzeOK.Size = New System.Drawing.Size(52, 13)
+        lbl_txtBSSErgSaetzeOK.TabIndex = 2
+        lbl_txtBSSErgSaetzeOK.Text = "Sätze OK"
+        '
+        'txtBSSErgSaetzeOK
+        '
+        Me.txtBSSErgSaetzeOK.Location = New System.Drawing.Point(287, 20)
+        Me.txtBSSErgSaetzeOK.Name = "txtBSSErgSaetzeOK"
+        Me.txtBSSErgSaetzeOK.ReadOnly = True
+        Me.txtBSSErgSaetzeOK.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSErgSaetzeOK.TabIndex = 3
+        '
+        'lbl_txtBSSErgFehlerhaft
+        '
+        lbl_txtBSSErgFehlerhaft.AutoSize = True
+        lbl_txtBSSErgFehlerhaft.Location = New System.Drawing.Point(359, 23)
+        lbl_txtBSSErgFehlerhaft.Name = "lbl_txtBSSErgFehlerhaft"
+        lbl_txtBSSErgFehlerhaft.Size = New System.Drawing.Size(65, 13)
+        lbl_txtBSSErgFehlerhaft.TabIndex = 4
+        lbl_txtBSSErgFehlerhaft.Text = "fehlerhaft"
+        '
+        'txtBSSErgFehlerhaft
+        '
+        Me.txtBSSErgFehlerhaft.Location = New System.Drawing.Point(489, 20)
+        Me.txtBSSErgFehlerhaft.Name = "txtBSSErgFehlerhaft"
+        Me.txtBSSErgFehlerhaft.ReadOnly = True
+        Me.txtBSSErgFehlerhaft.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSErgFehlerhaft.TabIndex = 5
+        '
+        'lbl_txtBSSErgNeu
+        '
+        lbl_txtBSSErgNeu.AutoSize = True
+        lbl_txtBSSErgNeu.Location = New System.Drawing.Point(8, 49)
+        lbl_txtBSSErgNeu.Name = "lbl_txtBSSErgNeu"
+        lbl_txtBSSErgNeu.Size = New System.Drawing.Size(20, 13)
+        lbl_txtBSSErgNeu.TabIndex = 6
+        lbl_txtBSSErgNeu.Text = "neu"
+        '
+        'txtBSSErgNeu
+        '
+        Me.txtBSSErgNeu.Location = New System.Drawing.Point(131, 46)
+        Me.txtBSSErgNeu.Name = "txtBSSErgNeu"
+        Me.txtBSSErgNeu.ReadOnly = True
+        Me.txtBSSErgNeu.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSErgNeu.TabIndex = 7
+        '
+        'lbl_txtBSSErgAktualisiert
+        '
+        lbl_txtBSSErgAktualisiert.AutoSize = True
+        lbl_txtBSSErgAktualisiert.Location = New System.Drawing.Point(203, 49)
+        lbl_txtBSSErgAktualisiert.Name = "lbl_txtBSSErgAktualisiert"
+        lbl_txtBSSErgAktualisiert.Size = New System.Drawing.Size(78, 13)
+        lbl_txtBSSErgAktualisiert.TabIndex = 8
+        lbl_txtBSSErgAktualisiert.Text = "aktualisiert"
+        '
+        'txtBSSErgAktualisiert
+        '
+        Me.txtBSSErgAktualisiert.Location = New System.Drawing.Point(287, 46)
+        Me.txtBSSErgAktualisiert.Name = "txtBSSErgAktualisiert"
+        Me.txtBSSErgAktualisiert.ReadOnly = True
+        Me.txtBSSErgAktualisiert.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSErgAktualisiert.TabIndex = 9
+        '
+        'lbl_txtBSSErgNichtZuUebernehmen
+        '
+        lbl_txtBSSErgNichtZuUebernehmen.AutoSize = True
+        lbl_txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(359, 49)
+        lbl_txtBSSErgNichtZuUebernehmen.Name = "lbl_txtBSSErgNichtZuUebernehmen"
+        lbl_txtBSSErgNichtZuUebernehmen.Size = New System.Drawing.Size(124, 13)
+        lbl_txtBSSErgNichtZuUebernehmen.TabIndex = 10
+        lbl_txtBSSErgNichtZuUebernehmen.Text = "nicht zu übernehmen"
+        '
+        'txtBSSErgNichtZuUebernehmen
+        '
+        Me.txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(489, 46)
+        Me.txtBSSErgNichtZuUebernehmen.Name = "txtBSSErgNichtZuUebernehmen"
+        Me.txtBSSErgNichtZuUebernehmen.ReadOnly = True
+        Me.txtBSSErgNichtZuUebernehmen.Size = New System.Drawing.Size(60, 20)
+        Me.txtBSSErgNichtZuUebernehmen.TabIndex = 11
+        '
+        'lblBssFehlertext
+        '
+        Me.lblBssFehlertext.Location = New System.Drawing.Point(4, 416)
+        Me.lblBssFehlertext.Multiline = True
+        Me.lblBssFehlertext.Name = "lblBssFehlertext"
+        Me.lblBssFehlertext.ReadOnly = True
+        Me.lblBssFehlertext.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.lblBssFehlertext.Size = New System.Drawing.Size(600, 60)
+        Me.lblBssFehlertext.TabIndex = 7
+        '
+        'btnBSSOK
+        '
+        Me.btnBSSOK.Location = New System.Drawing.Point(4, 482)
+        Me.btnBSSOK.Name = "btnBSSOK"
+        Me.btnBSSOK.Size = New System.Drawing.Size(111, 23)
+        Me.btnBSSOK.TabIndex = 8
+        Me.btnBSSOK.Text = "Import starten"
+        '
+        'btnBssSpeichernUnter
+        '
+        Me.btnBssSpeichernUnter.Location = New System.Drawing.Point(121, 482)
+        Me.btnBssSpeichernUnter.Name = "btnBssSpeichernUnter"
+        Me.btnBssSpeichernUnter.Size = New System.Drawing.Size(137, 23)
+        Me.btnBssSpeichernUnter.TabIndex = 9
+        Me.btnBssSpeichernUnter.Text = "Speichern unter..."
+        '
+        'btnBSSAbbrechen
+        '
+        btnBSSAbbrechen.Location = New System.Drawing.Point(264, 482)
+        btnBSSAbbrechen.Name = "btnBSSAbbrechen"
+        btnBSSAbbrechen.Size = New System.Drawing.Size(79, 23)
+        btnBSSAbbrechen.TabIndex = 10
+        btnBSSAbbrechen.Text = "Abbrechen"
+        '
+        'tabPageKonvert
+        '
+        Me.tabPageKonvert.Controls.Add(Me.pnlKonvert)
+        Me.tabPageKonvert.Location = New System.Drawing.Point(4, 22)
+        Me.tabPageKonvert.Name = "tabPageKonvert"
+        Me.tabPageKonvert.Size = New System.Drawing.Size(1150, 480)
+        Me.tabPageKonvert.Text = "Konvertierung"
+        '
+        'pnlKonvert
+        '
+        Me.pnlKonvert.Controls.Add(Me.lstKonvert)
+        Me.pnlKonvert.Controls.Add(Me.btnKonvertAbbrechen)
+        Me.pnlKonvert.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pnlKonvert.Location = New System.Drawing.Point(6, 6)
+        Me.pnlKonvert.Name = "pnlKonvert"
+        Me.pnlKonvert.Size = New System.Drawing.Size(520, 295)
+        Me.pnlKonvert.TabIndex = 0
+        Me.pnlKonvert.Tag = "Panel"
+        '
+        'lstKonvert
+        '
+        Me.lstKonvert.Location = New System.Drawing.Point(10, 10)
+        Me.lstKonvert.Name = "lstKonvert"
+        Me.lstKonvert.Size = New System.Drawing.Size(500, 250)
+        Me.lstKonvert.TabIndex = 0
+        '
+        'btnKonvertAbbrechen
+        '
+        Me.btnKonvertAbbrechen.Location = New System.Drawing.Point(10, 266)
+        Me.btnKonvertAbbrechen.Name = "btnKonvertAbbrechen"
+        Me.btnKonvertAbbrechen.Size = New System.Drawing.Size(79, 23)
+        Me.btnKonvertAbbrechen.TabIndex = 1
+        Me.btnKonvertAbbrechen.Text = "Abbrechen"
+        '
+        'TabPageSuchen
+        '
+        Me.TabPageSuchen.Controls.Add(Me.pnlSuchenPerson)
+        Me.TabPageSuchen.Controls.Add(Me.pnlSuchenMandant)
+        Me.TabPageSuchen.Location = New System.Drawing.Point(4, 22)
+        Me.TabPageSuchen.Name = "TabPageSuchen"
+        Me.TabPageSuchen.Size = New System.Drawing.Size(1150, 480)
+        Me.TabPageSuchen.Text = "Suchen"
+        '
+        'pnlSuchenPerson
+        '
+        Me.pnlSuchenPerson.Controls.Add(lbl_cmbSuchenPerson)
+        Me.pnlSuchenPerson.Controls.Add(Me.cmbSuchenPerson)
+        Me.pnlSuchenPerson.Controls.Add(Me.txtSuchenPerson)
+        Me.pnlSuchenPerson.Controls.Add(Me.cmdSuchenPerson)
+        Me.pnlSuchenPerson.Controls.Add(lbl_cmbSuchenStatus)
+        Me.pnlSuchenPerson.Controls.Add(Me.cmbSuchenStatus)
+        Me.pnlSuchenPerson.Controls.Add(Me.chkSuchenGanzerBestand)
+        Me.pnlSuchenPerson.Controls.Add(lbl_chkLBFilterVersorgungsart)
+        Me.pnlSuchenPerson.Controls.Add(Me.chkLBFilterVersorgungsart)
+        Me.pnlSuchenPerson.Controls.Add(lbl_chkLBFilterPersonengruppe)
+        Me.pnlSuchenPerson.Controls.Add(Me.chkLBFilterPersonengruppe)
+        Me.pnlSuchenPerson.Location = New System.Drawing.Point(6, 6)
+        Me.pnlSuchenPerson.Name = "pnlSuchenPerson"
+        Me.pnlSuchenPerson.Size = New System.Drawing.Size(580, 136)
+        Me.pnlSuchenPerson.TabIndex = 0
+        Me.pnlSuchenPerson.Tag = "Panel"
+        '
+        'lbl_cmbSuchenPerson
+        '
+        lbl_cmbSuchenPerson.AutoSize = True
+        lbl_cmbSuchenPerson.Location = New System.Drawing.Point(10, 13)
+        lbl_cmbSuchenPerson.Name = "lbl_cmbSuchenPerson"
+        lbl_cmbSuchenPerson.Size = New System.Drawing.Size(72, 13)
+        lbl_cmbSuchenPerson.TabIndex = 0
+        lbl_cmbSuchenPerson.Text = "Suchen nach"
+        '
+        'cmbSuchenPerson
+        '
+        Me.cmbSuchenPerson.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbSuchenPerson.Location = New System.Drawing.Point(88, 10)
+        Me.cmbSuchenPerson.Name = "cmbSuchenPerson"
+        Me.cmbSuchenPerson.Size = New System.Drawing.Size(150, 21)
+        Me.cmbSuchenPerson.TabIndex = 1
+        '
+        'txtSuchenPerson
+        '
+        Me.txtSuchenPerson.Location = New System.Drawing.Point(244, 10)
+        Me.txtSuchenPerson.Name = "txtSuchenPerson"
+        Me.txtSuchenPerson.Size = New System.Drawing.Size(200, 20)
+        Me.txtSuchenPerson.TabIndex = 2
+        '
+        'cmdSuchenPerson
+        '
+        Me.cmdSuchenPerson.Location = New System.Drawing.Point(450, 10)
+        Me.cmdSuchenPerson.Name = "cmdSuchenPerson"
+        Me.cmdSuchenPerson.Size = New System.Drawing.Size(75, 23)
+        Me.cmdSuchenPerson.TabIndex = 3
+        Me.cmdSuchenPerson.Text = "Suchen"
+        '
+        'lbl_cmbSuchenStatus
+        '
+        lbl_cmbSuchenStatus.AutoSize = True
+        lbl_cmbSuchenStatus.Location = New System.Drawing.Point(10, 42)
+        lbl_cmbSuchenStatus.Name = "lbl_cmbSuchenStatus"
+        lbl_cmbSuchenStatus.Size = New System.Drawing.Size(39, 13)
+        lbl_cmbSuchenStatus.TabIndex = 4
+        lbl_cmbSuchenStatus.Text = "Status"
+        '
+        'cmbSuchenStatus
+        '
+        Me.cmbSuchenStatus.Location = New System.Drawing.Point(55, 39)
+        Me.cmbSuchenStatus.Name = "cmbSuchenStatus"
+        Me.cmbSuchenStatus.Size = New System.Drawing.Size(150, 21)
+        Me.cmbSuchenStatus.TabIndex = 5
+        '
+        'chkSuchenGanzerBestand
+        '
+        Me.chkSuchenGanzerBestand.AutoSize = True
+        Me.chkSuchenGanzerBestand.Location = New System.Drawing.Point(217, 39)
+        Me.chkSuchenGanzerBestand.Name = "chkSuchenGanzerBestand"
+        Me.chkSuchenGanzerBestand.Size = New System.Drawing.Size(178, 17)
+        Me.chkSuchenGanzerBestand.TabIndex = 6
+        Me.chkSuchenGanzerBestand.Text = "im ganzen Bestand suchen"
+        '
+        'lbl_chkLBFilterVersorgungsart
+        '
+        lbl_chkLBFilterVersorgungsart.AutoSize = True
+        lbl_chkLBFilterVersorgungsart.Location = New System.Drawing.Point(10, 69)
+        lbl_chkLBFilterVersorgungsart.Name = "lbl_chkLBFilterVersorgungsart"
+        lbl_chkLBFilterVersorgungsart.Size = New System.Drawing.Size(91, 13)
+        lbl_chkLBFilterVersorgungsart.TabIndex = 7
+        lbl_chkLBFilterVersorgungsart.Text = "Versorgungsart"
+        '
+        'chkLBFilterVersorgungsart
+        '
+        Me.chkLBFilterVersorgungsart.Location = New System.Drawing.Point(107, 66)
+        Me.chkLBFilterVersorgungsart.Name = "chkLBFilterVersorgungsart"
+        Me.chkLBFilterVersorgungsart.Size = New System.Drawing.Size(180, 64)
+        Me.chkLBFilterVersorgungsart.TabIndex = 8
+        '
+        'lbl_chkLBFilterPersonengruppe
+        '
+        lbl_chkLBFilterPersonengruppe.AutoSize = True
+        lbl_chkLBFilterPersonengruppe.Location = New System.Drawing.Point(293, 69)
+        lbl_chkLBFilterPersonengruppe.Name = "lbl_chkLBFilterPersonengruppe"
+        lbl_chkLBFilterPersonengruppe.Size = New System.Drawing.Size(91, 13)
+        lbl_chkLBFilterPersonengruppe.TabIndex = 9
+        lbl_chkLBFilterPersonengruppe.Text = "Personengruppe"
+        '
+        'chkLBFilterPersonengruppe
+        '
+        Me.chkLBFilterPersonengruppe.Location = New System.Drawing.Point(390, 66)
+        Me.chkLBFilterPersonengruppe.Name = "chkLBFilterPersonengruppe"
+        Me.chkLBFilterPersonengruppe.Size = New System.Drawing.Size(180, 64)
+        Me.chkLBFilterPersonengruppe.TabIndex = 10
+        '
+        'pnlSuchenMandant
+        '
+        Me.pnlSuchenMandant.Controls.Add(lbl_cmbSuchenMandant)
+        Me.pnlSuchenMandant.Controls.Add(Me.cmbSuchenMandant)
+        Me.pnlSuchenMandant.Controls.Add(Me.txtSuchenMandant)
+        Me.pnlSuchenMandant.Controls.Add(Me.cmdSuchenMandant)
+        Me.pnlSuchenMandant.Location = New System.Drawing.Point(592, 6)
+        Me.pnlSuchenMandant.Name = "pnlSuchenMandant"
+        Me.pnlSuchenMandant.Size = New System.Drawing.Size(535, 39)
+        Me.pnlSuchenMandant.TabIndex = 1
+        '
+        'lbl_cmbSuchenMandant
+        '
+        lbl_cmbSuchenMandant.AutoSize = True
+        lbl_cmbSuchenMandant.Location = New System.Drawing.Point(10, 13)
+        lbl_cmbSuchenMandant.Name = "lbl_cmbSuchenMandant"
+        lbl_cmbSuchenMandant.Size = New System.Drawing.Size(72, 13)
+        lbl_cmbSuchenMandant.TabIndex = 0
+        lbl_cmbSuchenMandant.Text = "Suchen nach"
+        '
+        'cmbSuchenMandant
+        '
+        Me.cmbSuchenMandant.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbSuchenMandant.Location = New System.Drawing.Point(88, 10)
+        Me.cmbSuchenMandant.Name = "cmbSuchenMandant"
+        Me.cmbSuchenMandant.Size = New System.Drawing.Size(150, 21)
+        Me.cmbSuchenMandant.TabIndex = 1
+        '
+        'txtSuchenMandant
+        '
+        Me.txtSuchenMandant.Location = New System.Drawing.Point(244, 10)
+        Me.txtSuchenMandant.Name = "txtSuchenMandant"
+        Me.txtSuchenMandant.Size = New System.Drawing.Size(200, 20)
+        Me.txtSuchenMandant.TabIndex = 2
+        '
+        'cmdSuchenMandant
+        '
+        Me.cmdSuchenMandant.Location = New System.Drawing.Point(450, 10)
+        Me.cmdSuchenMandant.Name = "cmdSuchenMandant"
+        Me.cmdSuchenMandant.Size = New System.Drawing.Size(75, 23)
+        Me.cmdSuchenMandant.TabIndex = 3
+        Me.cmdSuchenMandant.Text = "Suchen"
+        '
+        'TabPageReports
+        '
+        Me.TabPageReports.Controls.Add(Me.pnlReports)
+        Me.TabPageReports.Location = New System.Drawing.Point(4, 22)
+        Me.TabPageReports.Name = "TabPageReports"
+        Me.TabPageReports.Size = New System.Drawing.Size(1150, 480)
+        Me.TabPageReports.Text = "Berichte"
+        '
+        'pnlReports
+        '
+        Me.pnlReports.Controls.Add(Me.grdReports)
+        Me.pnlReports.Controls.Add(Me.cmdReportsSpeichern)
+        Me.pnlReports.Controls.Add(Me.cmdReportsReset)
+        Me.pnlReports.Location = New System.Drawing.Point(6, 6)
+        Me.pnlReports.Name = "pnlReports"
+        Me.pnlReports.Size = New System.Drawing.Size(812, 341)
+        Me.pnlReports.TabIndex = 0
+        '
+        'grdReports
+        '
+        Me.grdReports.AllowUserToAddRows = False
+        Me.grdReports.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Aktiv, Me.Beschreibung, Me.Datei, Me.Headline, Me.Version})
+        Me.grdReports.Location = New System.Drawing.Point(6, 6)
+        Me.grdReports.Name = "grdReports"
+        Me.grdReports.Size = New System.Drawing.Size(800, 300)
+        Me.grdReports.TabIndex = 0
+        '
+        'cmdReportsSpeichern
+        '
+        Me.cmdReportsSpeichern.Location = New System.Drawing.Point(6, 312)
+        Me.cmdReportsSpeichern.Name = "cmdReportsSpeichern"
+        Me.cmdReportsSpeichern.Size = New System.Drawing.Size(79, 23)
+        Me.cmdReportsSpeichern.TabIndex = 1
+        Me.cmdReportsSpeichern.Text = "Speichern"
+        '
+        'cmdReportsReset
+        '
+        Me.cmdReportsReset.Location = New System.Drawing.Point(91, 312)
+        Me.cmdReportsReset.Name = "cmdReportsReset"
+        Me.cmdReportsReset.Size = New System.Drawing.Size(98, 23)
+        Me.cmdReportsReset.TabIndex = 2
+        Me.cmdReportsReset.Text = "Zurücksetzen"
+        '
+        'tabBeihilfe
+        '
+        Me.tabBeihilfe.Controls.Add(Me.pnlRgBhT)
+        Me.tabBeihilfe.Location = New System.Drawing.Point(4, 22)
+        Me.tabBeihilfe.Name = "tabBeihilfe"
+        Me.tabBeihilfe.Size = New System.Drawing.Size(1150, 480)
+        Me.tabBeihilfe.Text = "Beihilfe"
+        '
+        'pnlRgBhT
+        '
+        Me.pnlRgBhT.Controls.Add(Me.chkBeihGetrennt)
+        Me.pnlRgBhT.Controls.Add(Me.chkBeihAllgemein)
+        Me.pnlRgBhT.Controls.Add(Me.txtRgBeihilfeausgaben)
+        Me.pnlRgBhT.Controls.Add(Me.chkBeihAlternativ)
+        Me.pnlRgBhT.Controls.Add(Me.pnlBeihilfeGetrennt)
+        Me.pnlRgBhT.Controls.Add(Me.Panel13)
+        Me.pnlRgBhT.Controls.Add(Me.Button11)
+        Me.pnlRgBhT.Controls.Add(Me.Button10)
+        Me.pnlRgBhT.Location = New System.Drawing.Point(6, 6)
+        Me.pnlRgBhT.Name = "pnlRgBhT"
+        Me.pnlRgBhT.Size = New System.Drawing.Size(830, 432)
+        Me.pnlRgBhT.TabIndex = 0
+        '
+        'chkBeihGetrennt
+        '
+        Me.chkBeihGetrennt.AutoSize = True
+        Me.chkBeihGetrennt.Location = New System.Drawing.Point(6, 6)
+        Me.chkBeihGetrennt.Name = "chkBeihGetrennt"
+        Me.chkBeihGetrennt.Size = New System.Drawing.Size(334, 17)
+        Me.chkBeihGetrennt.TabIndex = 0
+        Me.chkBeihGetrennt.Text = "Beihilfetarif getrennt nach Alter und Geschlecht"
+        '
+        'chkBeihAllgemein
+        '
+        Me.chkBeihAllgemein.AutoSize = True
+        Me.chkBeihAllgemein.Location = New System.Drawing.Point(346, 6)
+        Me.chkBeihAllgemein.Name = "chkBeihAllgemein"
+        Me.chkBeihAllgemein.Size = New System.Drawing.Size(198, 17)
+        Me.chkBeihAllgemein.TabIndex = 1
+        Me.chkBeihAllgemein.Text = "Beihilfeausgaben allgemein:"
+        '
+        'txtRgBeihilfeausgaben
+        '
+        Me.txtRgBeihilfeausgaben.Location = New System.Drawing.Point(550, 6)
+        Me.txtRgBeihilfeausgaben.Name = "txtRgBeihilfeausgaben"
+        Me.txtRgBeihilfeausgaben.Size = New System.Drawing.Size(80, 20)
+        Me.txtRgBeihilfeausgaben.TabIndex = 2
+        '
+        'chkBeihAlternativ
+        '
+        Me.chkBeihAlternativ.AutoSize = True
+        Me.chkBeihAlternativ.Location = New System.Drawing.Point(636, 6)
+        Me.chkBeihAlternativ.Name = "chkBeihAlternativ"
+        Me.chkBeihAlternativ.Size = New System.Drawing.Size(152, 17)
+        Me.chkBeihAlternativ.TabIndex = 3
+        Me.chkBeihAlternativ.Text = "alternative Beihilfe"
+        '
+        'pnlBeihilfeGetrennt
+        '
+        Me.pnlBeihilfeGetrennt.Controls.Add(lbl_txtBeihlfeTarif)
+        Me.pnlBeihilfeGetrennt.Controls.Add(Me.txtBeihlfeTarif)
+        Me.pnlBeihilfeGetrennt.Controls.Add(lbl_cmbBhtTabellen)
+        Me.pnlBeihilfeGetrennt.Controls.Add(Me.cmbBhtTabellen)
+        Me.pnlBeihilfeGetrennt.Controls.Add(Me.btnBhtSave)
+        Me.pnlBeihilfeGetrennt.Controls.Add(Me.grdBht)
+        Me.pnlBeihilfeGetrennt.Controls.Add(lbl_txtRGTarifWABeihM)
+        Me.pnlBeihilfeGetrennt.Controls.Add(Me.txtRGTarifWABeihM)
+        Me.pnlBeihilfeGetrennt.Controls.Add(lbl_txtRGTarifWABeihW)
+        Me.pnlBeihilfeGetrennt.Controls.Add(Me.txtRGTarifWABeihW)
+        Me.pnlBeihilfeGetrennt.Controls.Add(lbl_txtRGTarifIrBeihM)
+        Me.pnlBeihilfeGetrennt.Controls.Add(Me.txtRGTarifIrBeihM)
+        Me.pnlBeihilfeGetrennt.Controls.Add(lbl_txtRGTarifIrBeihW)
+        Me.pnlBeihilfeGetrennt.Controls.Add(Me.txtRGTarifIrBeihW)
+        Me.pnlBeihilfeGetrennt.Location = New System.Drawing.Point(6, 32)
+        Me.pnlBeihilfeGetrennt.Name = "pnlBeihilfeGetrennt"
+        Me.pnlBeihilfeGetrennt.Size = New System.Drawing.Size(512, 365)
+        Me.pnlBeihilfeGetrennt.TabIndex = 4
+        '
+        'lbl_txtBeihlfeTarif
+        '
+        lbl_txtBeihlfeTarif.AutoSize = True
+        lbl_txtBeihlfeTarif.Location = New System.Drawing.Point(0, 5)
+        lbl_txtBeihlfeTarif.Name = "lbl_txtBeihlfeTarif"
+        lbl_txtBeihlfeTarif.Size = New System.Drawing.Size(111, 13)
+        lbl_txtBeihlfeTarif.TabIndex = 0
+        lbl_txtBeihlfeTarif.Text = "Verwendeter Tarif"
+        '
+        'txtBeihlfeTarif
+        '
+        Me.txtBeihlfeTarif.Location = New System.Drawing.Point(117, 2)
+        Me.txtBeihlfeTarif.Name = "txtBeihlfeTarif"
+        Me.txtBeihlfeTarif.Size = New System.Drawing.Size(200, 20)
+        Me.txtBeihlfeTarif.TabIndex = 1
+        '
+        'lbl_cmbBhtTabellen
+        '
+        lbl_cmbBhtTabellen.AutoSize = True
+        lbl_cmbBhtTabellen.Location = New System.Drawing.Point(0, 31)
+        lbl_cmbBhtTabellen.Name = "lbl_cmbBhtTabellen"
+        lbl_cmbBhtTabellen.Size = New System.Drawing.Size(104, 13)
+        lbl_cmbBhtTabellen.TabIndex = 2
+        lbl_cmbBhtTabellen.Text = "Tarif bearbeiten"
+        '
+        'cmbBhtTabellen
+        '
+        Me.cmbBhtTabellen.Location = New System.Drawing.Point(110, 28)
+        Me.cmbBhtTabellen.Name = "cmbBhtTabellen"
+        Me.cmbBhtTabellen.Size = New System.Drawing.Size(200, 21)
+        Me.cmbBhtTabellen.TabIndex = 3
+        '
+        'btnBhtSave
+        '
+        Me.btnBhtSave.Location = New System.Drawing.Point(316, 28)
+        Me.btnBhtSave.Name = "btnBhtSave"
+        Me.btnBhtSave.Size = New System.Drawing.Size(79, 23)
+        Me.btnBhtSave.TabIndex = 4
+        Me.btnBhtSave.Text = "Speichern"
+        '
+        'grdBht
+        '
+        Me.grdBht.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Alter, Me.TarifMann, Me.TarifFrau})
+        Me.grdBht.Location = New System.Drawing.Point(0, 57)
+        Me.grdBht.Name = "grdBht"
+        Me.grdBht.Size = New System.Drawing.Size(300, 250)
+        Me.grdBht.TabIndex = 5
+        '
+        'lbl_txtRGTarifWABeihM
+        '
+        lbl_txtRGTarifWABeihM.AutoSize = True
+        lbl_txtRGTarifWABeihM.Location = New System.Drawing.Point(0, 316)
+        lbl_txtRGTarifWABeihM.Name = "lbl_txtRGTarifWABeihM"
+        lbl_txtRGTarifWABeihM.Size = New System.Drawing.Size(98, 13)
+        lbl_txtRGTarifWABeihM.TabIndex = 6
+        lbl_txtRGTarifWABeihM.Text = "Waisen männlich"
+        '
+        'txtRGTarifWABeihM
+        '
+        Me.txtRGTarifWABeihM.Location = New System.Drawing.Point(117, 313)
+        Me.txtRGTarifWABeihM.Name = "txtRGTarifWABeihM"
+        Me.txtRGTarifWABeihM.Size = New System.Drawing.Size(60, 20)
+        Me.txtRGTarifWABeihM.TabIndex = 7
+        '
+        'lbl_txtRGTarifWABeihW
+        '
+        lbl_txtRGTarifWABeihW.AutoSize = True
+        lbl_txtRGTarifWABeihW.Location = New System.Drawing.Point(329, 316)
+        lbl_txtRGTarifWABeihW.Name = "lbl_txtRGTarifWABeihW"
+        lbl_txtRGTarifWABeihW.Size = New System.Drawing.Size(98, 13)
+        lbl_txtRGTarifWABeihW.TabIndex = 8
+        lbl_txtRGTarifWABeihW.Text = "Waisen weiblich"
+        '
+        'txtRGTarifWABeihW
+        '
+        Me.txtRGTarifWABeihW.Location = New System.Drawing.Point(446, 313)
+        Me.txtRGTarifWABeihW.Name = "txtRGTarifWABeihW"
+        Me.txtRGTarifWABeihW.Size = New System.Drawing.Size(60, 20)
+        Me.txtRGTarifWABeihW.TabIndex = 9
+        '
+        'lbl_txtRGTarifIrBeihM
+        '
+        lbl_txtRGTarifIrBeihM.AutoSize = True
+        lbl_txtRGTarifIrBeihM.Location = New System.Drawing.Point(0, 342)
+        lbl_txtRGTarifIrBeihM.Name = "lbl_txtRGTarifIrBeihM"
+        lbl_txtRGTarifIrBeihM.Size = New System.Drawing.Size(111, 13)
+        lbl_txtRGTarifIrBeihM.TabIndex = 10
+        lbl_txtRGTarifIrBeihM.Text = "Invalide männlich"
+        '
+        'txtRGTarifIrBeihM
+        '
+        Me.txtRGTarifIrBeihM.Location = New System.Drawing.Point(117, 339)
+        Me.txtRGTarifIrBeihM.Name = "txtRGTarifIrBeihM"
+        Me.txtRGTarifIrBeihM.Size = New System.Drawing.Size(60, 20)
+        Me.txtRGTarifIrBeihM.TabIndex = 11
+        '
+        'lbl_txtRGTarifIrBeihW
+        '
+        lbl_txtRGTarifIrBeihW.AutoSize = True
+        lbl_txtRGTarifIrBeihW.Location = New System.Drawing.Point(329, 342)
+        lbl_txtRGTarifIrBeihW.Name = "lbl_txtRGTarifIrBeihW"
+        lbl_txtRGTarifIrBeihW.Size = New System.Drawing.Size(111, 13)
+        lbl_txtRGTarifIrBeihW.TabIndex = 12
+        lbl_txtRGTarifIrBeihW.Text = "Invalide weiblich"
+        '
+        'txtRGTarifIrBeihW
+        '
+        Me.txtRGTarifIrBeihW.Location = New System.Drawing.Point(446, 339)
+        Me.txtRGTarifIrBeihW.Name = "txtRGTarifIrBeihW"
+        Me.txtRGTarifIrBeihW.Size = New System.Drawing.Size(60, 20)
+        Me.txtRGTarifIrBeihW.TabIndex = 13
+        '
+        'Panel13
+        '
+        Me.Panel13.Controls.Add(lbl_grdBeihAlternativVers)
+        Me.Panel13.Controls.Add(Me.grdBeihAlternativVers)
+        Me.Panel13.Controls.Add(lbl_grdBeihAlternativAng)
+        Me.Panel13.Controls.Add(Me.grdBeihAlternativAng)
+        Me.Panel13.Location = New System.Drawing.Point(524, 32)
+        Me.Panel13.Name = "Panel13"
+        Me.Panel13.Size = New System.Drawing.Size(300, 286)
+        Me.Panel13.TabIndex = 5
+        '
+        'lbl_grdBeihAlternativVers
+        '
+        lbl_grdBeihAlternativVers.AutoSize = True
+        lbl_grdBeihAlternativVers.Location = New System.Drawing.Point(0, 2)
+        lbl_grdBeihAlternativVers.Name = "lbl_grdBeihAlternativVers"
+        lbl_grdBeihAlternativVers.Size = New System.Drawing.Size(78, 13)
+        lbl_grdBeihAlternativVers.TabIndex = 0
+        lbl_grdBeihAlternativVers.Text = "Versicherter"
+        '
+        'grdBeihAlternativVers
+        '
+        Me.grdBeihAlternativVers.AllowUserToAddRows = False
+        Me.grdBeihAlternativVers.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colID, Me.Jahr, Me.Anzahl, Me.Zahlungen})
+        Me.grdBeihAlternativVers.Location = New System.Drawing.Point(0, 18)
+        Me.grdBeihAlternativVers.Name = "grdBeihAlternativVers"
+        Me.grdBeihAlternativVers.Size = New System.Drawing.Size(300, 120)
+        Me.grdBeihAlternativVers.TabIndex = 1
+        '
+        'lbl_grdBeihAlternativAng
+        '
+        lbl_grdBeihAlternativAng.AutoSize = True
+        lbl_grdBeihAlternativAng.Location = New System.Drawing.Point(0, 144)
+        lbl_grdBeihAlternativAng.Name = "lbl_grdBeihAlternativAng"
+        lbl_grdBeihAlternativAng.Size = New System.Drawing.Size(65, 13)
+        lbl_grdBeihAlternativAng.TabIndex = 2
+        lbl_grdBeihAlternativAng.Text = "Ehepartner"
+        '
+        'grdBeihAlternativAng
+        '
+        Me.grdBeihAlternativAng.AllowUserToAddRows = False
+        Me.grdBeihAlternativAng.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn11, Me.DataGridViewTextBoxColumn12, Me.DataGridViewTextBoxColumn13, Me.DataGridViewTextBoxColumn14})
+        Me.grdBeihAlternativAng.Location = New System.Drawing.Point(0, 160)
+        Me.grdBeihAlternativAng.Name = "grdBeihAlternativAng"
+        Me.grdBeihAlternativAng.Size = New System.Drawing.Size(300, 120)
+        Me.grdBeihAlternativAng.TabIndex = 3
+        '
+        'Button11
+        '
+        Me.Button11.Location = New System.Drawing.Point(6, 403)
+        Me.Button11.Name = "Button11"
+        Me.Button11.Size = New System.Drawing.Size(79, 23)
+        Me.Button11.TabIndex = 6
+        Me.Button11.Text = "Speichern"
+        '
+        'Button10
+        '
+        Me.Button10.Location = New System.Drawing.Point(91, 403)
+        Me.Button10.Name = "Button10"
+        Me.Button10.Size = New System.Drawing.Size(79, 23)
+        Me.Button10.TabIndex = 7
+        Me.Button10.Text = "Abbrechen"
+        '
+        'tabPrognose
+        '
+        Me.tabPrognose.Controls.Add(Me.pnlPrognose)
+        Me.tabPrognose.Location = New System.Drawing.Point(4, 22)
+        Me.tabPrognose.Name = "tabPrognose"
+        Me.tabPrognose.Size = New System.Drawing.Size(1150, 480)
+        Me.tabPrognose.Text = "Prognose"
+        '
+        'pnlPrognose
+        '
+        Me.pnlPrognose.Controls.Add(Me.lblProgBesTab)
+        Me.pnlPrognose.Controls.Add(Me.dgrPrognose)
+        Me.pnlPrognose.Controls.Add(lbl_txtHinweisPrognose)
+        Me.pnlPrognose.Controls.Add(Me.txtHinweisPrognose)
+        Me.pnlPrognose.Controls.Add(Me.Button9)
+        Me.pnlPrognose.Controls.Add(Me.Button8)
+        Me.pnlPrognose.Location = New System.Drawing.Point(6, 6)
+        Me.pnlPrognose.Name = "pnlPrognose"
+        Me.pnlPrognose.Size = New System.Drawing.Size(832, 346)
+        Me.pnlPrognose.TabIndex = 0
+        '
+        'lblProgBesTab
+        '
+        Me.lblProgBesTab.Location = New System.Drawing.Point(6, 6)
+        Me.lblProgBesTab.Name = "lblProgBesTab"
+        Me.lblProgBesTab.Size = New System.Drawing.Size(400, 13)
+        Me.lblProgBesTab.TabIndex = 0
+        Me.lblProgBesTab.Text = ""
+        '
+        'dgrPrognose
+        '
+        Me.dgrPrognose.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.cPrognoseId, Me.cProgGueltig, Me.cProgAbBerStichtag, Me.cProgProzent, Me.cProgArt, Me.cProgAktive, Me.cProgLe, Me.cProgBeihilfe, Me.cProgVersorgungsart})
+        Me.dgrPrognose.Location = New System.Drawing.Point(6, 25)
+        Me.dgrPrognose.Name = "dgrPrognose"
+        Me.dgrPrognose.Size = New System.Drawing.Size(820, 260)
+        Me.dgrPrognose.TabIndex = 1
+        '
+        'lbl_txtHinweisPrognose
+        '
+        lbl_txtHinweisPrognose.AutoSize = True
+        lbl_txtHinweisPrognose.Location = New System.Drawing.Point(6, 294)
+        lbl_txtHinweisPrognose.Name = "lbl_txtHinweisPrognose"
+        lbl_txtHinweisPrognose.Size = New System.Drawing.Size(46, 13)
+        lbl_txtHinweisPrognose.TabIndex = 2
+        lbl_txtHinweisPrognose.Text = "Hinweis"
+        '
+        'txtHinweisPrognose
+        '
+        Me.txtHinweisPrognose.Location = New System.Drawing.Point(58, 291)
+        Me.txtHinweisPrognose.Name = "txtHinweisPrognose"
+        Me.txtHinweisPrognose.Size = New System.Drawing.Size(600, 20)
+        Me.txtHinweisPrognose.TabIndex = 3
+        '
+        'Button9
+        '
+        Me.Button9.Location = New System.Drawing.Point(6, 317)
+        Me.Button9.Name = "Button9"
+        Me.Button9.Size = New System.Drawing.Size(79, 23)
+        Me.Button9.TabIndex = 4
+        Me.Button9.Text = "Speichern"
+        '
+        'Button8
+        '
+        Me.Button8.Location = New System.Drawing.Point(91, 317)
+        Me.Button8.Name = "Button8"
+        Me.Button8.Size = New System.Drawing.Size(79, 23)
+        Me.Button8.TabIndex = 5
+        Me.Button8.Text = "Abbrechen"
+        '
+        'tabRTMod
+        '
+        Me.tabRTMod.Controls.Add(Me.pnlRT)
+        Me.tabRTMod.Location = New System.Drawing.Point(4, 22)
+        Me.tabRTMod.Name = "tabRTMod"
+        Me.tabRTMod.Size = New System.Drawing.Size(1150, 480)
+        Me.tabRTMod.Text = "Richttafel modifizieren"
+        '
+        'pnlRT
+        '
+        Me.pnlRT.Controls.Add(lbl_txtRTmodqxaa)
+        Me.pnlRT.Controls.Add(Me.txtRTmodqxaa)
+        Me.pnlRT.Controls.Add(lbl_txtRTmodix)
+        Me.pnlRT.Controls.Add(Me.txtRTmodix)
+        Me.pnlRT.Controls.Add(lbl_txtRTmodqxi)
+        Me.pnlRT.Controls.Add(Me.txtRTmodqxi)
+        Me.pnlRT.Controls.Add(lbl_txtRtModqxr)
+        Me.pnlRT.Controls.Add(Me.txtRtModqxr)
+        Me.pnlRT.Controls.Add(lbl_txtRtModqxw)
+        Me.pnlRT.Controls.Add(Me.txtRtModqxw)
+        Me.pnlRT.Controls.Add(lbl_txtRtModhx)
+        Me.pnlRT.Controls.Add(Me.txtRtModhx)
+        Me.pnlRT.Controls.Add(lbl_txtRTmodsx)
+        Me.pnlRT.Controls.Add(Me.txtRTmodsx)
+        Me.pnlRT.Controls.Add(lbl_txtRtModyx)
+        Me.pnlRT.Controls.Add(Me.txtRtModyx)
+        Me.pnlRT.Controls.Add(lbl_txtRTAltersverschiebung)
+        Me.pnlRT.Controls.Add(Me.txtRTAltersverschiebung)
+        Me.pnlRT.Controls.Add(lbl_txtModRtProjektionEnde)
+        Me.pnlRT.Controls.Add(Me.txtModRtProjektionEnde)
+        Me.pnlRT.Controls.Add(lbl_txtRTmodTrendJahre)
+        Me.pnlRT.Controls.Add(Me.txtRTmodTrendJahre)
+        Me.pnlRT.Controls.Add(Me.cmdSaveModRT)
+        Me.pnlRT.Controls.Add(Me.cmdRTmodAbbruch)
+        Me.pnlRT.Controls.Add(Me.cmdRTModStandardWerte)
+        Me.pnlRT.Location = New System.Drawing.Point(6, 6)
+        Me.pnlRT.Name = "pnlRT"
+        Me.pnlRT.Size = New System.Drawing.Size(508, 195)
+        Me.pnlRT.TabIndex = 0
+        Me.pnlRT.Tag = "Panel"
+        '
+        'lbl_txtRTmodqxaa
+        '
+        lbl_txtRTmodqxaa.AutoSize = True
+        lbl_txtRTmodqxaa.Location = New System.Drawing.Point(10, 13)
+        lbl_txtRTmodqxaa.Name = "lbl_txtRTmodqxaa"
+        lbl_txtRTmodqxaa.Size = New System.Drawing.Size(150, 13)
+        lbl_txtRTmodqxaa.TabIndex = 0
+        lbl_txtRTmodqxaa.Text = "Faktor qx Aktive (qxaa)"
+        '
+        'txtRTmodqxaa
+        '
+        Me.txtRTmodqxaa.Location = New System.Drawing.Point(172, 10)
+        Me.txtRTmodqxaa.Name = "txtRTmodqxaa"
+        Me.txtRTmodqxaa.Size = New System.Drawing.Size(60, 20)
+        Me.txtRTmodqxaa.TabIndex = 1
+        '
+        'lbl_txtRTmodix
+        '
+        lbl_txtRTmodix.AutoSize = True
+        lbl_txtRTmodix.Location = New System.Drawing.Point(244, 13)
+        lbl_txtRTmodix.Name = "lbl_txtRTmodix"
+        lbl_txtRTmodix.Size = New System.Drawing.Size(176, 13)
+        lbl_txtRTmodix.TabIndex = 2
+        lbl_txtRTmodix.Text = "Faktor Invalidisierung (ix)"
+        '
+        'txtRTmodix
+        '
+        Me.txtRTmodix.Location = New System.Drawing.Point(432, 10)
+        Me.txtRTmodix.Name = "txtRTmodix"
+        Me.txtRTmodix.Size = New System.Drawing.Size(60, 20)
+        Me.txtRTmodix.TabIndex = 3
+        '
+        'lbl_txtRTmodqxi
+        '
+        lbl_txtRTmodqxi.AutoSize = True
+        lbl_txtRTmodqxi.Location = New System.Drawing.Point(10, 39)
+        lbl_txtRTmodqxi.Name = "lbl_txtRTmodqxi"
+        lbl_txtRTmodqxi.Size = New System.Drawing.Size(156, 13)
+        lbl_txtRTmodqxi.TabIndex = 4
+        lbl_txtRTmodqxi.Text = "Faktor qx Invalide (qxi)"
+        '
+        'txtRTmodqxi
+        '
+        Me.txtRTmodqxi.Location = New System.Drawing.Point(172, 36)
+        Me.txtRTmodqxi.Name = "txtRTmodqxi"
+        Me.txtRTmodqxi.Size = New System.Drawing.Size(60, 20)
+        Me.txtRTmodqxi.TabIndex = 5
+        '
+        'lbl_txtRtModqxr
+        '
+        lbl_txtRtModqxr.AutoSize = True
+        lbl_txtRtModqxr.Location = New System.Drawing.Point(244, 39)
+        lbl_txtRtModqxr.Name = "lbl_txtRtModqxr"
+        lbl_txtRtModqxr.Size = New System.Drawing.Size(150, 13)
+        lbl_txtRtModqxr.TabIndex = 6
+        lbl_txtRtModqxr.Text = "Faktor qx Rentner (qxr)"
+        '
+        'txtRtModqxr
+        '
+        Me.txtRtModqxr.Location = New System.Drawing.Point(432, 36)
+        Me.txtRtModqxr.Name = "txtRtModqxr"
+        Me.txtRtModqxr.Size = New System.Drawing.Size(60, 20)
+        Me.txtRtModqxr.TabIndex = 7
+        '
+        'lbl_txtRtModqxw
+        '
+        lbl_txtRtModqxw.AutoSize = True
+        lbl_txtRtModqxw.Location = New System.Drawing.Point(10, 65)
+        lbl_txtRtModqxw.Name = "lbl_txtRtModqxw"
+        lbl_txtRtModqxw.Size = New System.Drawing.Size(143, 13)
+        lbl_txtRtModqxw.TabIndex = 8
+        lbl_txtRtModqxw.Text = "Faktor qx Witwen (qxw)"
+        '
+        'txtRtModqxw
+        '
+        Me.txtRtModqxw.Location = New System.Drawing.Point(172, 62)
+        Me.txtRtModqxw.Name = "txtRtModqxw"
+        Me.txtRtModqxw.Size = New System.Drawing.Size(60, 20)
+        Me.txtRtModqxw.TabIndex = 9
+        '
+        'lbl_txtRtModhx
+        '
+        lbl_txtRtModhx.AutoSize = True
+        lbl_txtRtModhx.Location = New System.Drawing.Point(244, 65)
+        lbl_txtRtModhx.Name = "lbl_txtRtModhx"
+        lbl_txtRtModhx.Size = New System.Drawing.Size(156, 13)
+        lbl_txtRtModhx.TabIndex = 10
+        lbl_txtRtModhx.Text = "Faktor Verheiratung (hx)"
+        '
+        'txtRtModhx
+        '
+        Me.txtRtModhx.Location = New System.Drawing.Point(432, 62)
+        Me.txtRtModhx.Name = "txtRtModhx"
+        Me.txtRtModhx.Size = New System.Drawing.Size(60, 20)
+        Me.txtRtModhx.TabIndex = 11
+        '
+        'lbl_txtRTmodsx
+        '
+        lbl_txtRTmodsx.AutoSize = True
+        lbl_txtRTmodsx.Location = New System.Drawing.Point(10, 91)
+        lbl_txtRTmodsx.Name = "lbl_txtRTmodsx"
+        lbl_txtRTmodsx.Size = New System.Drawing.Size(59, 13)
+        lbl_txtRTmodsx.TabIndex = 12
+        lbl_txtRTmodsx.Text = "Faktor sx"
+        '
+        'txtRTmodsx
+        '
+        Me.txtRTmodsx.Location = New System.Drawing.Point(172, 88)
+        Me.txtRTmodsx.Name = "txtRTmodsx"
+        Me.txtRTmodsx.Size = New System.Drawing.Size(60, 20)
+        Me.txtRTmodsx.TabIndex = 13
+        '
+        'lbl_txtRtModyx
+        '
+        lbl_txtRtModyx.AutoSize = True
+        lbl_txtRtModyx.Location = New System.Drawing.Point(244, 91)
+        lbl_txtRtModyx.Name = "lbl_txtRtModyx"
+        lbl_txtRtModyx.Size = New System.Drawing.Size(182, 13)
+        lbl_txtRtModyx.TabIndex = 14
+        lbl_txtRtModyx.Text = "Summand Altersdifferenz (yx)"
+        '
+        'txtRtModyx
+        '
+        Me.txtRtModyx.Location = New System.Drawing.Point(432, 88)
+        Me.txtRtModyx.Name = "txtRtModyx"
+        Me.txtRtModyx.Size = New System.Drawing.Size(60, 20)
+        Me.txtRtModyx.TabIndex = 15
+        '
+        'lbl_txtRTAltersverschiebung
+        '
+        lbl_txtRTAltersverschiebung.AutoSize = True
+        lbl_txtRTAltersverschiebung.Location = New System.Drawing.Point(10, 117)
+        lbl_txtRTAltersverschiebung.Name = "lbl_txtRTAltersverschiebung"
+        lbl_txtRTAltersverschiebung.Size = New System.Drawing.Size(117, 13)
+        lbl_txtRTAltersverschiebung.TabIndex = 16
+        lbl_txtRTAltersverschiebung.Text = "Altersverschiebung"
+        '
+        'txtRTAltersverschiebung
+        '
+        Me.txtRTAltersverschiebung.Location = New System.Drawing.Point(172, 114)
+        Me.txtRTAltersverschiebung.Name = "txtRTAltersverschiebung"
+        Me.txtRTAltersverschiebung.Size = New System.Drawing.Size(60, 20)
+        Me.txtRTAltersverschiebung.TabIndex = 17
+        '
+        'lbl_txtModRtProjektionEnde
+        '
+        lbl_txtModRtProjektionEnde.AutoSize = True
+        lbl_txtModRtProjektionEnde.Location = New System.Drawing.Point(244, 117)
+        lbl_txtModRtProjektionEnde.Name = "lbl_txtModRtProjektionEnde"
+        lbl_txtModRtProjektionEnde.Size = New System.Drawing.Size(98, 13)
+        lbl_txtModRtProjektionEnde.TabIndex = 18
+        lbl_txtModRtProjektionEnde.Text = "Projektionsende"
+        '
+        'txtModRtProjektionEnde
+        '
+        Me.txtModRtProjektionEnde.Location = New System.Drawing.Point(432, 114)
+        Me.txtModRtProjektionEnde.Name = "txtModRtProjektionEnde"
+        Me.txtModRtProjektionEnde.Size = New System.Drawing.Size(60, 20)
+        Me.txtModRtProjektionEnde.TabIndex = 19
+        '
+        'lbl_txtRTmodTrendJahre
+        '
+        lbl_txtRTmodTrendJahre.AutoSize = True
+        lbl_txtRTmodTrendJahre.Location = New System.Drawing.Point(10, 143)
+        lbl_txtRTmodTrendJahre.Name = "lbl_txtRTmodTrendJahre"
+        lbl_txtRTmodTrendJahre.Size = New System.Drawing.Size(65, 13)
+        lbl_txtRTmodTrendJahre.TabIndex = 20
+        lbl_txtRTmodTrendJahre.Text = "Trendjahre"
+        '
+        'txtRTmodTrendJahre
+        '
+        Me.txtRTmodTrendJahre.Location = New System.Drawing.Point(172, 140)
+        Me.txtRTmodTrendJahre.Name = "txtRTmodTrendJahre"
+        Me.txtRTmodTrendJahre.Size = New System.Drawing.Size(60, 20)
+        Me.txtRTmodTrendJahre.TabIndex = 21
+        '
+        'cmdSaveModRT
+        '
+        Me.cmdSaveModRT.Location = New System.Drawing.Point(10, 166)
+        Me.cmdSaveModRT.Name = "cmdSaveModRT"
+        Me.cmdSaveModRT.Size = New System.Drawing.Size(79, 23)
+        Me.cmdSaveModRT.TabIndex = 22
+        Me.cmdSaveModRT.Text = "Speichern"
+        '
+        'cmdRTmodAbbruch
+        '
+        Me.cmdRTmodAbbruch.Location = New System.Drawing.Point(95, 166)
+        Me.cmdRTmodAbbruch.Name = "cmdRTmodAbbruch"
+        Me.cmdRTmodAbbruch.Size = New System.Drawing.Size(79, 23)
+        Me.cmdRTmodAbbruch.TabIndex = 23
+        Me.cmdRTmodAbbruch.Text = "Abbrechen"
+        '
+        'cmdRTModStandardWerte
+        '
+        Me.cmdRTModStandardWerte.Location = New System.Drawing.Point(180, 166)
+        Me.cmdRTModStandardWerte.Name = "cmdRTModStandardWerte"
+        Me.cmdRTModStandardWerte.Size = New System.Drawing.Size(105, 23)
+        Me.cmdRTModStandardWerte.TabIndex = 24
+        Me.cmdRTModStandardWerte.Text = "Standardwerte"
+        '
+        'tabPerson
+        '
+        Me.tabPerson.Controls.Add(Me.grpPersonenDaten)
+        Me.tabPerson.Controls.Add(Me.grpVersorgungsart)
+        Me.tabPerson.Controls.Add(Me.grpDienstverhältnis)
+        Me.tabPerson.Controls.Add(Me.flwPnl)
+        Me.tabPerson.Controls.Add(Me.splData)
+        Me.tabPerson.Location = New System.Drawing.Point(4, 22)
+        Me.tabPerson.Name = "tabPerson"
+        Me.tabPerson.Size = New System.Drawing.Size(1150, 480)
+        Me.tabPerson.Text = "Person"
         '
         'grpPersonenDaten
         '
-        Me.grpPersonenDaten.Name = "grpPersonenDaten"
-        Me.grpPersonenDaten.Text = "Personen Daten"
-        Me.grpPersonenDaten.Location = New System.Drawing.Point(8, 8)
-        Me.grpPersonenDaten.Size = New System.Drawing.Size(900, 979)
-        Me.grpPersonenDaten.Controls.Add(Me.txtBezRenteAb)
-        Me.grpPersonenDaten.Controls.Add(Me.txtGebDat)
-        Me.grpPersonenDaten.Controls.Add(Me.cmbGeschlecht)
+        Me.grpPersonenDaten.Controls.Add(lbl_txtPersonNummer)
         Me.grpPersonenDaten.Controls.Add(Me.txtPersonNummer)
+        Me.grpPersonenDaten.Controls.Add(lbl_txtPersonName)
         Me.grpPersonenDaten.Controls.Add(Me.txtPersonName)
-        Me.grpPersonenDaten.Controls.Add(Me.txtRenteBis)
-        Me.grpPersonenDaten.Controls.Add(Me.txtArRenDynProz)
-        Me.grpPersonenDaten.Controls.Add(Me.txtAnrSVProzent)
-        Me.grpPersonenDaten.Controls.Add(Me.txtRenteAb)
-        Me.grpPersonenDaten.Controls.Add(Me.txtAnzZahlungen)
-        Me.grpPersonenDaten.Controls.Add(Me.txtHrWertBeamte)
-        Me.grpPersonenDaten.Controls.Add(Me.cmbFinanzierungsBeginn)
+        Me.grpPersonenDaten.Controls.Add(lbl_txtGebDat)
+        Me.grpPersonenDaten.Controls.Add(Me.txtGebDat)
         Me.grpPersonenDaten.Controls.Add(Me.lblGeschlecht)
-        Me.grpPersonenDaten.Controls.Add(Me.grpDynVektoren)
-        Me.grpPersonenDaten.Controls.Add(Me.txtTWFolgejahr)
-        Me.grpPersonenDaten.Controls.Add(Me.txtTWUbergang)
-        Me.grpPersonenDaten.Controls.Add(Me.txtUbergangsJahr)
-        Me.grpPersonenDaten.Controls.Add(Me.Label177)
-        Me.grpPersonenDaten.Controls.Add(Me.Label165)
-        Me.grpPersonenDaten.Controls.Add(Me.Label142)
+        Me.grpPersonenDaten.Controls.Add(Me.cmbGeschlecht)
+        Me.grpPersonenDaten.Controls.Add(Me.lblPersonZusatz1)
+        Me.grpPersonenDaten.Controls.Add(Me.txtPersonZusatzInfo1)
+        Me.grpPersonenDaten.Controls.Add(Me.lblPersonZusatz2)
+        Me.grpPersonenDaten.Controls.Add(Me.txtPersonZusatzInfo2)
+        Me.grpPersonenDaten.Controls.Add(lbl_lblAendDatum)
+        Me.grpPersonenDaten.Controls.Add(Me.lblAendDatum)
+        Me.grpPersonenDaten.Controls.Add(Me.lblPersonEditMeldung)
+        Me.grpPersonenDaten.Controls.Add(Me.lblDebug)
+        Me.grpPersonenDaten.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.grpPersonenDaten.Location = New System.Drawing.Point(6, 6)
+        Me.grpPersonenDaten.Name = "grpPersonenDaten"
+        Me.grpPersonenDaten.Size = New System.Drawing.Size(1140, 73)
+        Me.grpPersonenDaten.TabIndex = 0
+        Me.grpPersonenDaten.Text = "Personendaten"
         '
-        'txtPersonId
+        'lbl_txtPersonNummer
         '
-        Me.txtPersonId.Name = "txtPersonId"
-        Me.txtPersonId.Location = New System.Drawing.Point(134, 39)
-        Me.txtPersonId.Size = New System.Drawing.Size(120, 20)
+        lbl_txtPersonNummer.AutoSize = True
+        lbl_txtPersonNummer.Location = New System.Drawing.Point(8, 23)
+        lbl_txtPersonNummer.Name = "lbl_txtPersonNummer"
+        lbl_txtPersonNummer.Size = New System.Drawing.Size(91, 13)
+        lbl_txtPersonNummer.TabIndex = 0
+        lbl_txtPersonNummer.Text = "Personalnummer"
+        '
+        'txtPersonNummer
+        '
+        Me.txtPersonNummer.Location = New System.Drawing.Point(131, 20)
+        Me.txtPersonNummer.Name = "txtPersonNummer"
+        Me.txtPersonNummer.Size = New System.Drawing.Size(90, 20)
+        Me.txtPersonNummer.TabIndex = 1
+        '
+        'lbl_txtPersonName
+        '
+        lbl_txtPersonName.AutoSize = True
+        lbl_txtPersonName.Location = New System.Drawing.Point(233, 23)
+        lbl_txtPersonName.Name = "lbl_txtPersonName"
+        lbl_txtPersonName.Size = New System.Drawing.Size(26, 13)
+        lbl_txtPersonName.TabIndex = 2
+        lbl_txtPersonName.Text = "Name"
+        '
+        'txtPersonName
+        '
+        Me.txtPersonName.Location = New System.Drawing.Point(356, 20)
+        Me.txtPersonName.Name = "txtPersonName"
+        Me.txtPersonName.Size = New System.Drawing.Size(220, 20)
+        Me.txtPersonName.TabIndex = 3
+        '
+        'lbl_txtGebDat
+        '
+        lbl_txtGebDat.AutoSize = True
+        lbl_txtGebDat.Location = New System.Drawing.Point(588, 23)
+        lbl_txtGebDat.Name = "lbl_txtGebDat"
+        lbl_txtGebDat.Size = New System.Drawing.Size(78, 13)
+        lbl_txtGebDat.TabIndex = 4
+        lbl_txtGebDat.Text = "Geburtsdatum"
+        '
+        'txtGebDat
+        '
+        Me.txtGebDat.Location = New System.Drawing.Point(672, 20)
+        Me.txtGebDat.Name = "txtGebDat"
+        Me.txtGebDat.Size = New System.Drawing.Size(80, 20)
+        Me.txtGebDat.TabIndex = 5
         '
         'lblGeschlecht
         '
+        Me.lblGeschlecht.AutoSize = True
+        Me.lblGeschlecht.Location = New System.Drawing.Point(794, 23)
         Me.lblGeschlecht.Name = "lblGeschlecht"
+        Me.lblGeschlecht.Size = New System.Drawing.Size(65, 13)
+        Me.lblGeschlecht.TabIndex = 6
         Me.lblGeschlecht.Text = "Geschlecht"
-        Me.lblGeschlecht.Location = New System.Drawing.Point(8, 62)
-        Me.lblGeschlecht.Size = New System.Drawing.Size(150, 17)
-        Me.lblGeschlecht.AutoSize = False
         '
-        'lblPersonZusatz2
+        'cmbGeschlecht
         '
-        Me.lblPersonZusatz2.Name = "lblPersonZusatz2"
-        Me.lblPersonZusatz2.Text = "Person Zusatz2"
-        Me.lblPersonZusatz2.Location = New System.Drawing.Point(466, 114)
-        Me.lblPersonZusatz2.Size = New System.Drawing.Size(150, 17)
-        Me.lblPersonZusatz2.AutoSize = False
-        '
-        'txtPersonZusatzInfo2
-        '
-        Me.txtPersonZusatzInfo2.Name = "txtPersonZusatzInfo2"
-        Me.txtPersonZusatzInfo2.Location = New System.Drawing.Point(8, 8)
-        Me.txtPersonZusatzInfo2.Size = New System.Drawing.Size(120, 20)
+        Me.cmbGeschlecht.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbGeschlecht.Location = New System.Drawing.Point(865, 20)
+        Me.cmbGeschlecht.Name = "cmbGeschlecht"
+        Me.cmbGeschlecht.Size = New System.Drawing.Size(90, 21)
+        Me.cmbGeschlecht.TabIndex = 7
         '
         'lblPersonZusatz1
         '
+        Me.lblPersonZusatz1.AutoSize = True
+        Me.lblPersonZusatz1.Location = New System.Drawing.Point(8, 50)
         Me.lblPersonZusatz1.Name = "lblPersonZusatz1"
-        Me.lblPersonZusatz1.Text = "Person Zusatz1"
-        Me.lblPersonZusatz1.Location = New System.Drawing.Point(622, 114)
-        Me.lblPersonZusatz1.Size = New System.Drawing.Size(150, 17)
-        Me.lblPersonZusatz1.AutoSize = False
+        Me.lblPersonZusatz1.Size = New System.Drawing.Size(117, 13)
+        Me.lblPersonZusatz1.TabIndex = 8
+        Me.lblPersonZusatz1.Text = "Zusatzinformation1"
         '
         'txtPersonZusatzInfo1
         '
+        Me.txtPersonZusatzInfo1.Location = New System.Drawing.Point(131, 47)
         Me.txtPersonZusatzInfo1.Name = "txtPersonZusatzInfo1"
-        Me.txtPersonZusatzInfo1.Location = New System.Drawing.Point(134, 8)
-        Me.txtPersonZusatzInfo1.Size = New System.Drawing.Size(120, 20)
+        Me.txtPersonZusatzInfo1.Size = New System.Drawing.Size(90, 20)
+        Me.txtPersonZusatzInfo1.TabIndex = 9
         '
-        'lblPersonEditMeldung
+        'lblPersonZusatz2
         '
-        Me.lblPersonEditMeldung.Name = "lblPersonEditMeldung"
-        Me.lblPersonEditMeldung.Text = "Person Edit Meldung"
-        Me.lblPersonEditMeldung.Location = New System.Drawing.Point(260, 8)
-        Me.lblPersonEditMeldung.Size = New System.Drawing.Size(150, 17)
-        Me.lblPersonEditMeldung.AutoSize = False
+        Me.lblPersonZusatz2.AutoSize = True
+        Me.lblPersonZusatz2.Location = New System.Drawing.Point(233, 50)
+        Me.lblPersonZusatz2.Name = "lblPersonZusatz2"
+        Me.lblPersonZusatz2.Size = New System.Drawing.Size(117, 13)
+        Me.lblPersonZusatz2.TabIndex = 10
+        Me.lblPersonZusatz2.Text = "Zusatzinformation2"
+        '
+        'txtPersonZusatzInfo2
+        '
+        Me.txtPersonZusatzInfo2.Location = New System.Drawing.Point(356, 47)
+        Me.txtPersonZusatzInfo2.Name = "txtPersonZusatzInfo2"
+        Me.txtPersonZusatzInfo2.Size = New System.Drawing.Size(220, 20)
+        Me.txtPersonZusatzInfo2.TabIndex = 11
+        '
+        'lbl_lblAendDatum
+        '
+        lbl_lblAendDatum.AutoSize = True
+        lbl_lblAendDatum.Location = New System.Drawing.Point(588, 50)
+        lbl_lblAendDatum.Name = "lbl_lblAendDatum"
+        lbl_lblAendDatum.Size = New System.Drawing.Size(72, 13)
+        lbl_lblAendDatum.TabIndex = 12
+        lbl_lblAendDatum.Text = "Geändert am"
         '
         'lblAendDatum
         '
+        Me.lblAendDatum.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblAendDatum.Location = New System.Drawing.Point(672, 47)
         Me.lblAendDatum.Name = "lblAendDatum"
-        Me.lblAendDatum.Text = "Aend Datum"
-        Me.lblAendDatum.Location = New System.Drawing.Point(416, 8)
-        Me.lblAendDatum.Size = New System.Drawing.Size(150, 17)
-        Me.lblAendDatum.AutoSize = False
+        Me.lblAendDatum.Size = New System.Drawing.Size(110, 20)
+        Me.lblAendDatum.TabIndex = 13
+        Me.lblAendDatum.Text = ""
+        '
+        'lblPersonEditMeldung
+        '
+        Me.lblPersonEditMeldung.ForeColor = System.Drawing.Color.Red
+        Me.lblPersonEditMeldung.Location = New System.Drawing.Point(794, 47)
+        Me.lblPersonEditMeldung.Name = "lblPersonEditMeldung"
+        Me.lblPersonEditMeldung.Size = New System.Drawing.Size(200, 13)
+        Me.lblPersonEditMeldung.TabIndex = 14
+        Me.lblPersonEditMeldung.Text = ""
+        '
+        'lblDebug
+        '
+        Me.lblDebug.ForeColor = System.Drawing.Color.Red
+        Me.lblDebug.Location = New System.Drawing.Point(1000, 47)
+        Me.lblDebug.Name = "lblDebug"
+        Me.lblDebug.Size = New System.Drawing.Size(160, 13)
+        Me.lblDebug.TabIndex = 15
+        Me.lblDebug.Text = ""
+        Me.lblDebug.Visible = False
+        '
+        'grpVersorgungsart
+        '
+        Me.grpVersorgungsart.Controls.Add(lbl_cmbVersorgungsart)
+        Me.grpVersorgungsart.Controls.Add(Me.cmbVersorgungsart)
+        Me.grpVersorgungsart.Controls.Add(lbl_cmbPersonenGruppe)
+        Me.grpVersorgungsart.Controls.Add(Me.cmbPersonenGruppe)
+        Me.grpVersorgungsart.Controls.Add(Me.chkAbgangAusBv)
+        Me.grpVersorgungsart.Controls.Add(Me.chkisAltersgeld)
+        Me.grpVersorgungsart.Controls.Add(Me.pnlBAZ)
+        Me.grpVersorgungsart.Location = New System.Drawing.Point(6, 85)
+        Me.grpVersorgungsart.Name = "grpVersorgungsart"
+        Me.grpVersorgungsart.Size = New System.Drawing.Size(508, 79)
+        Me.grpVersorgungsart.TabIndex = 1
+        Me.grpVersorgungsart.Text = "Versorgungsart"
+        '
+        'lbl_cmbVersorgungsart
+        '
+        lbl_cmbVersorgungsart.AutoSize = True
+        lbl_cmbVersorgungsart.Location = New System.Drawing.Point(8, 23)
+        lbl_cmbVersorgungsart.Name = "lbl_cmbVersorgungsart"
+        lbl_cmbVersorgungsart.Size = New System.Drawing.Size(91, 13)
+        lbl_cmbVersorgungsart.TabIndex = 0
+        lbl_cmbVersorgungsart.Text = "Versorgungsart"
+        '
+        'cmbVersorgungsart
+        '
+        Me.cmbVersorgungsart.Location = New System.Drawing.Point(105, 20)
+        Me.cmbVersorgungsart.Name = "cmbVersorgungsart"
+        Me.cmbVersorgungsart.Size = New System.Drawing.Size(140, 21)
+        Me.cmbVersorgungsart.TabIndex = 1
+        '
+        'lbl_cmbPersonenGruppe
+        '
+        lbl_cmbPersonenGruppe.AutoSize = True
+        lbl_cmbPersonenGruppe.Location = New System.Drawing.Point(257, 23)
+        lbl_cmbPersonenGruppe.Name = "lbl_cmbPersonenGruppe"
+        lbl_cmbPersonenGruppe.Size = New System.Drawing.Size(91, 13)
+        lbl_cmbPersonenGruppe.TabIndex = 2
+        lbl_cmbPersonenGruppe.Text = "Personengruppe"
+        '
+        'cmbPersonenGruppe
+        '
+        Me.cmbPersonenGruppe.Location = New System.Drawing.Point(354, 20)
+        Me.cmbPersonenGruppe.Name = "cmbPersonenGruppe"
+        Me.cmbPersonenGruppe.Size = New System.Drawing.Size(140, 21)
+        Me.cmbPersonenGruppe.TabIndex = 3
+        '
+        'chkAbgangAusBv
+        '
+        Me.chkAbgangAusBv.AutoSize = True
+        Me.chkAbgangAusBv.Location = New System.Drawing.Point(8, 47)
+        Me.chkAbgangAusBv.Name = "chkAbgangAusBv"
+        Me.chkAbgangAusBv.Size = New System.Drawing.Size(204, 17)
+        Me.chkAbgangAusBv.TabIndex = 4
+        Me.chkAbgangAusBv.Text = "Abgang aus Beamtenverhältnis"
+        '
+        'chkisAltersgeld
+        '
+        Me.chkisAltersgeld.AutoSize = True
+        Me.chkisAltersgeld.Location = New System.Drawing.Point(218, 47)
+        Me.chkisAltersgeld.Name = "chkisAltersgeld"
+        Me.chkisAltersgeld.Size = New System.Drawing.Size(87, 17)
+        Me.chkisAltersgeld.TabIndex = 5
+        Me.chkisAltersgeld.Text = "Altersgeld"
+        '
+        'pnlBAZ
+        '
+        Me.pnlBAZ.Controls.Add(Me.chkIsBeamterAufZeit)
+        Me.pnlBAZ.Controls.Add(Me.lblBAZWahl)
+        Me.pnlBAZ.Controls.Add(Me.txtBAZWahl)
+        Me.pnlBAZ.Location = New System.Drawing.Point(8, 47)
+        Me.pnlBAZ.Name = "pnlBAZ"
+        Me.pnlBAZ.Size = New System.Drawing.Size(277, 26)
+        Me.pnlBAZ.TabIndex = 6
+        Me.pnlBAZ.Visible = False
+        '
+        'chkIsBeamterAufZeit
+        '
+        Me.chkIsBeamterAufZeit.AutoSize = True
+        Me.chkIsBeamterAufZeit.Location = New System.Drawing.Point(0, 0)
+        Me.chkIsBeamterAufZeit.Name = "chkIsBeamterAufZeit"
+        Me.chkIsBeamterAufZeit.Size = New System.Drawing.Size(126, 17)
+        Me.chkIsBeamterAufZeit.TabIndex = 0
+        Me.chkIsBeamterAufZeit.Text = "Beamter auf Zeit"
+        '
+        'lblBAZWahl
+        '
+        Me.lblBAZWahl.AutoSize = True
+        Me.lblBAZWahl.Location = New System.Drawing.Point(132, 3)
+        Me.lblBAZWahl.Name = "lblBAZWahl"
+        Me.lblBAZWahl.Size = New System.Drawing.Size(59, 13)
+        Me.lblBAZWahl.TabIndex = 1
+        Me.lblBAZWahl.Text = "Wahldatum"
+        '
+        'txtBAZWahl
+        '
+        Me.txtBAZWahl.Location = New System.Drawing.Point(197, 0)
+        Me.txtBAZWahl.Name = "txtBAZWahl"
+        Me.txtBAZWahl.Size = New System.Drawing.Size(80, 20)
+        Me.txtBAZWahl.TabIndex = 2
+        '
+        'grpDienstverhältnis
+        '
+        Me.grpDienstverhältnis.Controls.Add(Me.lblDatumErstZugang)
+        Me.grpDienstverhältnis.Controls.Add(Me.txtDatumErstZugang)
+        Me.grpDienstverhältnis.Controls.Add(Me.lblDatumZusage)
+        Me.grpDienstverhältnis.Controls.Add(Me.txtDatumZusage)
+        Me.grpDienstverhältnis.Controls.Add(Me.lblDatumAnrBeg)
+        Me.grpDienstverhältnis.Controls.Add(Me.txtDatumAnrBeg)
+        Me.grpDienstverhältnis.Controls.Add(Me.lblDatumAbgang)
+        Me.grpDienstverhältnis.Controls.Add(Me.txtDatumAbgang)
+        Me.grpDienstverhältnis.Controls.Add(Me.lblJubiAb)
+        Me.grpDienstverhältnis.Controls.Add(Me.txtJubiStart)
+        Me.grpDienstverhältnis.Controls.Add(Me.txtEndeAmtszeit)
+        Me.grpDienstverhältnis.Controls.Add(Me.lblEndeAmtszeit)
+        Me.grpDienstverhältnis.Location = New System.Drawing.Point(520, 85)
+        Me.grpDienstverhältnis.Name = "grpDienstverhältnis"
+        Me.grpDienstverhältnis.Size = New System.Drawing.Size(578, 72)
+        Me.grpDienstverhältnis.TabIndex = 2
+        Me.grpDienstverhältnis.Text = "Dienstverhältnis"
+        '
+        'lblDatumErstZugang
+        '
+        Me.lblDatumErstZugang.AutoSize = True
+        Me.lblDatumErstZugang.Location = New System.Drawing.Point(8, 23)
+        Me.lblDatumErstZugang.Name = "lblDatumErstZugang"
+        Me.lblDatumErstZugang.Size = New System.Drawing.Size(91, 13)
+        Me.lblDatumErstZugang.TabIndex = 0
+        Me.lblDatumErstZugang.Text = "Eintrittsdatum"
+        '
+        'txtDatumErstZugang
+        '
+        Me.txtDatumErstZugang.Location = New System.Drawing.Point(105, 20)
+        Me.txtDatumErstZugang.Name = "txtDatumErstZugang"
+        Me.txtDatumErstZugang.Size = New System.Drawing.Size(80, 20)
+        Me.txtDatumErstZugang.TabIndex = 1
+        '
+        'lblDatumZusage
+        '
+        Me.lblDatumZusage.AutoSize = True
+        Me.lblDatumZusage.Location = New System.Drawing.Point(197, 23)
+        Me.lblDatumZusage.Name = "lblDatumZusage"
+        Me.lblDatumZusage.Size = New System.Drawing.Size(72, 13)
+        Me.lblDatumZusage.TabIndex = 2
+        Me.lblDatumZusage.Text = "Zusagedatum"
+        '
+        'txtDatumZusage
+        '
+        Me.txtDatumZusage.Location = New System.Drawing.Point(275, 20)
+        Me.txtDatumZusage.Name = "txtDatumZusage"
+        Me.txtDatumZusage.Size = New System.Drawing.Size(80, 20)
+        Me.txtDatumZusage.TabIndex = 3
+        '
+        'lblDatumAnrBeg
+        '
+        Me.lblDatumAnrBeg.AutoSize = True
+        Me.lblDatumAnrBeg.Location = New System.Drawing.Point(367, 23)
+        Me.lblDatumAnrBeg.Name = "lblDatumAnrBeg"
+        Me.lblDatumAnrBeg.Size = New System.Drawing.Size(111, 13)
+        Me.lblDatumAnrBeg.TabIndex = 4
+        Me.lblDatumAnrBeg.Text = "Anrechnungsbeginn"
+        '
+        'txtDatumAnrBeg
+        '
+        Me.txtDatumAnrBeg.Location = New System.Drawing.Point(484, 20)
+        Me.txtDatumAnrBeg.Name = "txtDatumAnrBeg"
+        Me.txtDatumAnrBeg.Size = New System.Drawing.Size(80, 20)
+        Me.txtDatumAnrBeg.TabIndex = 5
+        '
+        'lblDatumAbgang
+        '
+        Me.lblDatumAbgang.AutoSize = True
+        Me.lblDatumAbgang.Location = New System.Drawing.Point(8, 49)
+        Me.lblDatumAbgang.Name = "lblDatumAbgang"
+        Me.lblDatumAbgang.Size = New System.Drawing.Size(91, 13)
+        Me.lblDatumAbgang.TabIndex = 6
+        Me.lblDatumAbgang.Text = "Austrittsdatum"
+        '
+        'txtDatumAbgang
+        '
+        Me.txtDatumAbgang.Location = New System.Drawing.Point(105, 46)
+        Me.txtDatumAbgang.Name = "txtDatumAbgang"
+        Me.txtDatumAbgang.Size = New System.Drawing.Size(80, 20)
+        Me.txtDatumAbgang.TabIndex = 7
+        '
+        'lblJubiAb
+        '
+        Me.lblJubiAb.AutoSize = True
+        Me.lblJubiAb.Location = New System.Drawing.Point(197, 49)
+        Me.lblJubiAb.Name = "lblJubiAb"
+        Me.lblJubiAb.Size = New System.Drawing.Size(72, 13)
+        Me.lblJubiAb.TabIndex = 8
+        Me.lblJubiAb.Text = "Jubiläum ab"
+        '
+        'txtJubiStart
+        '
+        Me.txtJubiStart.Location = New System.Drawing.Point(275, 46)
+        Me.txtJubiStart.Name = "txtJubiStart"
+        Me.txtJubiStart.Size = New System.Drawing.Size(80, 20)
+        Me.txtJubiStart.TabIndex = 9
+        '
+        'txtEndeAmtszeit
+        '
+        Me.txtEndeAmtszeit.Location = New System.Drawing.Point(105, 46)
+        Me.txtEndeAmtszeit.Name = "txtEndeAmtszeit"
+        Me.txtEndeAmtszeit.Size = New System.Drawing.Size(80, 20)
+        Me.txtEndeAmtszeit.TabIndex = 10
+        '
+        'lblEndeAmtszeit
+        '
+        Me.lblEndeAmtszeit.AutoSize = True
+        Me.lblEndeAmtszeit.Location = New System.Drawing.Point(8, 49)
+        Me.lblEndeAmtszeit.Name = "lblEndeAmtszeit"
+        Me.lblEndeAmtszeit.Size = New System.Drawing.Size(91, 13)
+        Me.lblEndeAmtszeit.TabIndex = 11
+        Me.lblEndeAmtszeit.Text = "Ende der Amtszeit"
+        '
+        'flwPnl
+        '
+        Me.flwPnl.Controls.Add(Me.grpBezuege)
+        Me.flwPnl.Controls.Add(Me.grpBezuegeBeamte)
+        Me.flwPnl.Controls.Add(Me.grpVersorgungsLeistungen)
+        Me.flwPnl.Controls.Add(Me.grpDynVektoren)
+        Me.flwPnl.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.flwPnl.Location = New System.Drawing.Point(6, 170)
+        Me.flwPnl.Name = "flwPnl"
+        Me.flwPnl.Size = New System.Drawing.Size(1140, 126)
+        Me.flwPnl.TabIndex = 3
+        Me.flwPnl.WrapContents = False
+        '
+        'grpBezuege
+        '
+        Me.grpBezuege.Controls.Add(Me.chkBezRenteAb)
+        Me.grpBezuege.Controls.Add(Me.txtBezRenteAb)
+        Me.grpBezuege.Controls.Add(Me.lblBezArWert)
+        Me.grpBezuege.Controls.Add(Me.txtBezArWert)
+        Me.grpBezuege.Controls.Add(Me.lblBezArWertEUR)
+        Me.grpBezuege.Controls.Add(Me.chkBezIrJN)
+        Me.grpBezuege.Controls.Add(Me.txtBezIrWert)
+        Me.grpBezuege.Controls.Add(Me.lblBezWertEUR)
+        Me.grpBezuege.Controls.Add(Me.chkBezHrJN)
+        Me.grpBezuege.Controls.Add(Me.txtBezHrWert)
+        Me.grpBezuege.Controls.Add(Me.cmbBezHrWertArt)
+        Me.grpBezuege.Controls.Add(Me.chkBezStgJN)
+        Me.grpBezuege.Controls.Add(Me.txtBezStgWert)
+        Me.grpBezuege.Controls.Add(Me.cmbBezStgWertArt)
+        Me.grpBezuege.Location = New System.Drawing.Point(0, 0)
+        Me.grpBezuege.Name = "grpBezuege"
+        Me.grpBezuege.Size = New System.Drawing.Size(328, 152)
+        Me.grpBezuege.TabIndex = 0
+        Me.grpBezuege.Text = "Bezüge"
+        '
+        'chkBezRenteAb
+        '
+        Me.chkBezRenteAb.Location = New System.Drawing.Point(8, 20)
+        Me.chkBezRenteAb.Name = "chkBezRenteAb"
+        Me.chkBezRenteAb.Size = New System.Drawing.Size(180, 17)
+        Me.chkBezRenteAb.TabIndex = 0
+        Me.chkBezRenteAb.Text = "Rente ab"
+        '
+        'txtBezRenteAb
+        '
+        Me.txtBezRenteAb.Location = New System.Drawing.Point(194, 20)
+        Me.txtBezRenteAb.Name = "txtBezRenteAb"
+        Me.txtBezRenteAb.Size = New System.Drawing.Size(80, 20)
+        Me.txtBezRenteAb.TabIndex = 1
+        '
+        'lblBezArWert
+        '
+        Me.lblBezArWert.Location = New System.Drawing.Point(8, 46)
+        Me.lblBezArWert.Name = "lblBezArWert"
+        Me.lblBezArWert.Size = New System.Drawing.Size(180, 13)
+        Me.lblBezArWert.TabIndex = 2
+        Me.lblBezArWert.Text = "Versorgungsleistung (AR)"
+        '
+        'txtBezArWert
+        '
+        Me.txtBezArWert.Location = New System.Drawing.Point(194, 46)
+        Me.txtBezArWert.Name = "txtBezArWert"
+        Me.txtBezArWert.Size = New System.Drawing.Size(80, 20)
+        Me.txtBezArWert.TabIndex = 3
+        '
+        'lblBezArWertEUR
+        '
+        Me.lblBezArWertEUR.AutoSize = True
+        Me.lblBezArWertEUR.Location = New System.Drawing.Point(280, 46)
+        Me.lblBezArWertEUR.Name = "lblBezArWertEUR"
+        Me.lblBezArWertEUR.Size = New System.Drawing.Size(23, 13)
+        Me.lblBezArWertEUR.TabIndex = 4
+        Me.lblBezArWertEUR.Text = "EUR"
+        '
+        'chkBezIrJN
+        '
+        Me.chkBezIrJN.Location = New System.Drawing.Point(8, 72)
+        Me.chkBezIrJN.Name = "chkBezIrJN"
+        Me.chkBezIrJN.Size = New System.Drawing.Size(180, 17)
+        Me.chkBezIrJN.TabIndex = 5
+        Me.chkBezIrJN.Text = "Invalidenrente (IR)"
+        '
+        'txtBezIrWert
+        '
+        Me.txtBezIrWert.Location = New System.Drawing.Point(194, 72)
+        Me.txtBezIrWert.Name = "txtBezIrWert"
+        Me.txtBezIrWert.Size = New System.Drawing.Size(80, 20)
+        Me.txtBezIrWert.TabIndex = 6
+        '
+        'lblBezWertEUR
+        '
+        Me.lblBezWertEUR.AutoSize = True
+        Me.lblBezWertEUR.Location = New System.Drawing.Point(280, 72)
+        Me.lblBezWertEUR.Name = "lblBezWertEUR"
+        Me.lblBezWertEUR.Size = New System.Drawing.Size(23, 13)
+        Me.lblBezWertEUR.TabIndex = 7
+        Me.lblBezWertEUR.Text = "EUR"
+        '
+        'chkBezHrJN
+        '
+        Me.chkBezHrJN.Location = New System.Drawing.Point(8, 98)
+        Me.chkBezHrJN.Name = "chkBezHrJN"
+        Me.chkBezHrJN.Size = New System.Drawing.Size(180, 17)
+        Me.chkBezHrJN.TabIndex = 8
+        Me.chkBezHrJN.Text = "Hinterbliebenenrente (HR)"
+        '
+        'txtBezHrWert
+        '
+        Me.txtBezHrWert.Location = New System.Drawing.Point(194, 98)
+        Me.txtBezHrWert.Name = "txtBezHrWert"
+        Me.txtBezHrWert.Size = New System.Drawing.Size(80, 20)
+        Me.txtBezHrWert.TabIndex = 9
+        '
+        'cmbBezHrWertArt
+        '
+        Me.cmbBezHrWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbBezHrWertArt.Location = New System.Drawing.Point(280, 98)
+        Me.cmbBezHrWertArt.Name = "cmbBezHrWertArt"
+        Me.cmbBezHrWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbBezHrWertArt.TabIndex = 10
+        '
+        'chkBezStgJN
+        '
+        Me.chkBezStgJN.Location = New System.Drawing.Point(8, 125)
+        Me.chkBezStgJN.Name = "chkBezStgJN"
+        Me.chkBezStgJN.Size = New System.Drawing.Size(180, 17)
+        Me.chkBezStgJN.TabIndex = 11
+        Me.chkBezStgJN.Text = "Sterbegeld (Stg)"
+        '
+        'txtBezStgWert
+        '
+        Me.txtBezStgWert.Location = New System.Drawing.Point(194, 125)
+        Me.txtBezStgWert.Name = "txtBezStgWert"
+        Me.txtBezStgWert.Size = New System.Drawing.Size(80, 20)
+        Me.txtBezStgWert.TabIndex = 12
+        '
+        'cmbBezStgWertArt
+        '
+        Me.cmbBezStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbBezStgWertArt.Location = New System.Drawing.Point(280, 125)
+        Me.cmbBezStgWertArt.Name = "cmbBezStgWertArt"
+        Me.cmbBezStgWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbBezStgWertArt.TabIndex = 13
+        '
+        'grpBezuegeBeamte
+        '
+        Me.grpBezuegeBeamte.Controls.Add(lbl_cmbLaufbahn)
+        Me.grpBezuegeBeamte.Controls.Add(Me.cmbLaufbahn)
+        Me.grpBezuegeBeamte.Controls.Add(Me.lblBesoldungsGruppe)
+        Me.grpBezuegeBeamte.Controls.Add(Me.cmbBesoldungsGruppe)
+        Me.grpBezuegeBeamte.Controls.Add(Me.lblFamilienZuschlag)
+        Me.grpBezuegeBeamte.Controls.Add(Me.cmbFamilienZuschlag)
+        Me.grpBezuegeBeamte.Controls.Add(Me.lblZulage)
+        Me.grpBezuegeBeamte.Controls.Add(Me.cmbZulage)
+        Me.grpBezuegeBeamte.Controls.Add(Me.lblRechnerisch)
+        Me.grpBezuegeBeamte.Controls.Add(Me.txtRechnerisch)
+        Me.grpBezuegeBeamte.Controls.Add(Me.optRgfGehaltErrechnen)
+        Me.grpBezuegeBeamte.Controls.Add(Me.optRgfGehaltNichtErrechnen)
+        Me.grpBezuegeBeamte.Controls.Add(Me.txtRgfGehaltEingabe)
+        Me.grpBezuegeBeamte.Controls.Add(Me.lblBesTab)
+        Me.grpBezuegeBeamte.Location = New System.Drawing.Point(334, 0)
+        Me.grpBezuegeBeamte.Name = "grpBezuegeBeamte"
+        Me.grpBezuegeBeamte.Size = New System.Drawing.Size(324, 199)
+        Me.grpBezuegeBeamte.TabIndex = 1
+        Me.grpBezuegeBeamte.Text = "Bezüge"
+        '
+        'lbl_cmbLaufbahn
+        '
+        lbl_cmbLaufbahn.AutoSize = True
+        lbl_cmbLaufbahn.Location = New System.Drawing.Point(8, 23)
+        lbl_cmbLaufbahn.Name = "lbl_cmbLaufbahn"
+        lbl_cmbLaufbahn.Size = New System.Drawing.Size(52, 13)
+        lbl_cmbLaufbahn.TabIndex = 0
+        lbl_cmbLaufbahn.Text = "Laufbahn"
+        '
+        'cmbLaufbahn
+        '
+        Me.cmbLaufbahn.Location = New System.Drawing.Point(170, 20)
+        Me.cmbLaufbahn.Name = "cmbLaufbahn"
+        Me.cmbLaufbahn.Size = New System.Drawing.Size(170, 21)
+        Me.cmbLaufbahn.TabIndex = 1
+        '
+        'lblBesoldungsGruppe
+        '
+        Me.lblBesoldungsGruppe.AutoSize = True
+        Me.lblBesoldungsGruppe.Location = New System.Drawing.Point(8, 50)
+        Me.lblBesoldungsGruppe.Name = "lblBesoldungsGruppe"
+        Me.lblBesoldungsGruppe.Size = New System.Drawing.Size(104, 13)
+        Me.lblBesoldungsGruppe.TabIndex = 2
+        Me.lblBesoldungsGruppe.Text = "Besoldungsgruppe"
+        '
+        'cmbBesoldungsGruppe
+        '
+        Me.cmbBesoldungsGruppe.Location = New System.Drawing.Point(170, 47)
+        Me.cmbBesoldungsGruppe.Name = "cmbBesoldungsGruppe"
+        Me.cmbBesoldungsGruppe.Size = New System.Drawing.Size(170, 21)
+        Me.cmbBesoldungsGruppe.TabIndex = 3
+        '
+        'lblFamilienZuschlag
+        '
+        Me.lblFamilienZuschlag.AutoSize = True
+        Me.lblFamilienZuschlag.Location = New System.Drawing.Point(8, 77)
+        Me.lblFamilienZuschlag.Name = "lblFamilienZuschlag"
+        Me.lblFamilienZuschlag.Size = New System.Drawing.Size(104, 13)
+        Me.lblFamilienZuschlag.TabIndex = 4
+        Me.lblFamilienZuschlag.Text = "Familienzuschlag"
+        '
+        'cmbFamilienZuschlag
+        '
+        Me.cmbFamilienZuschlag.Location = New System.Drawing.Point(170, 74)
+        Me.cmbFamilienZuschlag.Name = "cmbFamilienZuschlag"
+        Me.cmbFamilienZuschlag.Size = New System.Drawing.Size(170, 21)
+        Me.cmbFamilienZuschlag.TabIndex = 5
+        '
+        'lblZulage
+        '
+        Me.lblZulage.AutoSize = True
+        Me.lblZulage.Location = New System.Drawing.Point(8, 104)
+        Me.lblZulage.Name = "lblZulage"
+        Me.lblZulage.Size = New System.Drawing.Size(39, 13)
+        Me.lblZulage.TabIndex = 6
+        Me.lblZulage.Text = "Zulage"
+        '
+        'cmbZulage
+        '
+        Me.cmbZulage.Location = New System.Drawing.Point(170, 101)
+        Me.cmbZulage.Name = "cmbZulage"
+        Me.cmbZulage.Size = New System.Drawing.Size(170, 21)
+        Me.cmbZulage.TabIndex = 7
+        '
+        'lblRechnerisch
+        '
+        Me.lblRechnerisch.AutoSize = True
+        Me.lblRechnerisch.Location = New System.Drawing.Point(8, 131)
+        Me.lblRechnerisch.Name = "lblRechnerisch"
+        Me.lblRechnerisch.Size = New System.Drawing.Size(156, 13)
+        Me.lblRechnerisch.TabIndex = 8
+        Me.lblRechnerisch.Text = "Ruhegehaltfähiges Gehalt"
+        '
+        'txtRechnerisch
+        '
+        Me.txtRechnerisch.Location = New System.Drawing.Point(170, 128)
+        Me.txtRechnerisch.Name = "txtRechnerisch"
+        Me.txtRechnerisch.ReadOnly = True
+        Me.txtRechnerisch.Size = New System.Drawing.Size(80, 20)
+        Me.txtRechnerisch.TabIndex = 9
+        '
+        'optRgfGehaltErrechnen
+        '
+        Me.optRgfGehaltErrechnen.AutoSize = True
+        Me.optRgfGehaltErrechnen.Location = New System.Drawing.Point(8, 154)
+        Me.optRgfGehaltErrechnen.Name = "optRgfGehaltErrechnen"
+        Me.optRgfGehaltErrechnen.Size = New System.Drawing.Size(81, 17)
+        Me.optRgfGehaltErrechnen.TabIndex = 10
+        Me.optRgfGehaltErrechnen.Text = "errechnen"
+        '
+        'optRgfGehaltNichtErrechnen
+        '
+        Me.optRgfGehaltNichtErrechnen.AutoSize = True
+        Me.optRgfGehaltNichtErrechnen.Location = New System.Drawing.Point(95, 154)
+        Me.optRgfGehaltNichtErrechnen.Name = "optRgfGehaltNichtErrechnen"
+        Me.optRgfGehaltNichtErrechnen.Size = New System.Drawing.Size(81, 17)
+        Me.optRgfGehaltNichtErrechnen.TabIndex = 11
+        Me.optRgfGehaltNichtErrechnen.Text = "eingeben:"
+        '
+        'txtRgfGehaltEingabe
+        '
+        Me.txtRgfGehaltEingabe.Location = New System.Drawing.Point(182, 154)
+        Me.txtRgfGehaltEingabe.Name = "txtRgfGehaltEingabe"
+        Me.txtRgfGehaltEingabe.Size = New System.Drawing.Size(80, 20)
+        Me.txtRgfGehaltEingabe.TabIndex = 12
+        '
+        'lblBesTab
+        '
+        Me.lblBesTab.Location = New System.Drawing.Point(8, 180)
+        Me.lblBesTab.Name = "lblBesTab"
+        Me.lblBesTab.Size = New System.Drawing.Size(300, 13)
+        Me.lblBesTab.TabIndex = 13
+        Me.lblBesTab.Text = ""
+        '
+        'grpVersorgungsLeistungen
+        '
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.chkArJN)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtArWert)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.cmbArWertArt)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.btnAltersRente)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.chkNurAktiver)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.chkIrJN)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtIrWert)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.cmbIrWertArt)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.btnInvalidenRente)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.chkIrAbgekuerzt)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.chkHrJN)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtHrWert)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.cmbHrWertArt)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.btnHinterbliebenenRente)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.chkStgJN)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.txtStgWert)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.cmbStgWertArt)
+        Me.grpVersorgungsLeistungen.Controls.Add(Me.btnSterbeGeld)
+        Me.grpVersorgungsLeistungen.Location = New System.Drawing.Point(664, 0)
+        Me.grpVersorgungsLeistungen.Name = "grpVersorgungsLeistungen"
+        Me.grpVersorgungsLeistungen.Size = New System.Drawing.Size(414, 117)
+        Me.grpVersorgungsLeistungen.TabIndex = 2
+        Me.grpVersorgungsLeistungen.Text = "Versorgungsleistungen"
+        '
+        'chkArJN
+        '
+        Me.chkArJN.AutoSize = False
+        Me.chkArJN.Location = New System.Drawing.Point(6, 16)
+        Me.chkArJN.Name = "chkArJN"
+        Me.chkArJN.Size = New System.Drawing.Size(176, 17)
+        Me.chkArJN.TabIndex = 0
+        Me.chkArJN.Text = "Altersrente (AR)"
+        '
+        'txtArWert
+        '
+        Me.txtArWert.Location = New System.Drawing.Point(188, 16)
+        Me.txtArWert.Name = "txtArWert"
+        Me.txtArWert.Size = New System.Drawing.Size(48, 20)
+        Me.txtArWert.TabIndex = 1
+        '
+        'cmbArWertArt
+        '
+        Me.cmbArWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbArWertArt.Location = New System.Drawing.Point(242, 16)
+        Me.cmbArWertArt.Name = "cmbArWertArt"
+        Me.cmbArWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbArWertArt.TabIndex = 2
+        '
+        'btnAltersRente
+        '
+        Me.btnAltersRente.Location = New System.Drawing.Point(298, 16)
+        Me.btnAltersRente.Name = "btnAltersRente"
+        Me.btnAltersRente.Size = New System.Drawing.Size(30, 23)
+        Me.btnAltersRente.TabIndex = 3
+        Me.btnAltersRente.Text = "..."
+        '
+        'chkNurAktiver
+        '
+        Me.chkNurAktiver.AutoSize = False
+        Me.chkNurAktiver.Location = New System.Drawing.Point(334, 16)
+        Me.chkNurAktiver.Name = "chkNurAktiver"
+        Me.chkNurAktiver.Size = New System.Drawing.Size(74, 17)
+        Me.chkNurAktiver.TabIndex = 4
+        Me.chkNurAktiver.Text = "nur aktiv"
+        '
+        'chkIrJN
+        '
+        Me.chkIrJN.AutoSize = False
+        Me.chkIrJN.Location = New System.Drawing.Point(6, 41)
+        Me.chkIrJN.Name = "chkIrJN"
+        Me.chkIrJN.Size = New System.Drawing.Size(176, 17)
+        Me.chkIrJN.TabIndex = 5
+        Me.chkIrJN.Text = "Invalidenrente (IR)"
+        '
+        'txtIrWert
+        '
+        Me.txtIrWert.Location = New System.Drawing.Point(188, 41)
+        Me.txtIrWert.Name = "txtIrWert"
+        Me.txtIrWert.Size = New System.Drawing.Size(48, 20)
+        Me.txtIrWert.TabIndex = 6
+        '
+        'cmbIrWertArt
+        '
+        Me.cmbIrWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbIrWertArt.Location = New System.Drawing.Point(242, 41)
+        Me.cmbIrWertArt.Name = "cmbIrWertArt"
+        Me.cmbIrWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbIrWertArt.TabIndex = 7
+        '
+        'btnInvalidenRente
+        '
+        Me.btnInvalidenRente.Location = New System.Drawing.Point(298, 41)
+        Me.btnInvalidenRente.Name = "btnInvalidenRente"
+        Me.btnInvalidenRente.Size = New System.Drawing.Size(30, 23)
+        Me.btnInvalidenRente.TabIndex = 8
+        Me.btnInvalidenRente.Text = "..."
+        '
+        'chkIrAbgekuerzt
+        '
+        Me.chkIrAbgekuerzt.AutoSize = False
+        Me.chkIrAbgekuerzt.Location = New System.Drawing.Point(334, 41)
+        Me.chkIrAbgekuerzt.Name = "chkIrAbgekuerzt"
+        Me.chkIrAbgekuerzt.Size = New System.Drawing.Size(74, 17)
+        Me.chkIrAbgekuerzt.TabIndex = 9
+        Me.chkIrAbgekuerzt.Text = "abgekürzt"
+        '
+        'chkHrJN
+        '
+        Me.chkHrJN.AutoSize = False
+        Me.chkHrJN.Location = New System.Drawing.Point(6, 66)
+        Me.chkHrJN.Name = "chkHrJN"
+        Me.chkHrJN.Size = New System.Drawing.Size(176, 17)
+        Me.chkHrJN.TabIndex = 10
+        Me.chkHrJN.Text = "Hinterbliebenenrente (HR)"
+        '
+        'txtHrWert
+        '
+        Me.txtHrWert.Location = New System.Drawing.Point(188, 66)
+        Me.txtHrWert.Name = "txtHrWert"
+        Me.txtHrWert.Size = New System.Drawing.Size(48, 20)
+        Me.txtHrWert.TabIndex = 11
+        '
+        'cmbHrWertArt
+        '
+        Me.cmbHrWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbHrWertArt.Location = New System.Drawing.Point(242, 66)
+        Me.cmbHrWertArt.Name = "cmbHrWertArt"
+        Me.cmbHrWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbHrWertArt.TabIndex = 12
+        '
+        'btnHinterbliebenenRente
+        '
+        Me.btnHinterbliebenenRente.Location = New System.Drawing.Point(298, 66)
+        Me.btnHinterbliebenenRente.Name = "btnHinterbliebenenRente"
+        Me.btnHinterbliebenenRente.Size = New System.Drawing.Size(30, 23)
+        Me.btnHinterbliebenenRente.TabIndex = 13
+        Me.btnHinterbliebenenRente.Text = "..."
+        '
+        'chkStgJN
+        '
+        Me.chkStgJN.AutoSize = False
+        Me.chkStgJN.Location = New System.Drawing.Point(6, 91)
+        Me.chkStgJN.Name = "chkStgJN"
+        Me.chkStgJN.Size = New System.Drawing.Size(176, 17)
+        Me.chkStgJN.TabIndex = 14
+        Me.chkStgJN.Text = "Sterbegeld (Stg)"
+        '
+        'txtStgWert
+        '
+        Me.txtStgWert.Location = New System.Drawing.Point(188, 91)
+        Me.txtStgWert.Name = "txtStgWert"
+        Me.txtStgWert.Size = New System.Drawing.Size(48, 20)
+        Me.txtStgWert.TabIndex = 15
+        '
+        'cmbStgWertArt
+        '
+        Me.cmbStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbStgWertArt.Location = New System.Drawing.Point(242, 91)
+        Me.cmbStgWertArt.Name = "cmbStgWertArt"
+        Me.cmbStgWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbStgWertArt.TabIndex = 16
+        '
+        'btnSterbeGeld
+        '
+        Me.btnSterbeGeld.Location = New System.Drawing.Point(298, 91)
+        Me.btnSterbeGeld.Name = "btnSterbeGeld"
+        Me.btnSterbeGeld.Size = New System.Drawing.Size(30, 23)
+        Me.btnSterbeGeld.TabIndex = 17
+        Me.btnSterbeGeld.Text = "..."
         '
         'grpDynVektoren
         '
-        Me.grpDynVektoren.Name = "grpDynVektoren"
-        Me.grpDynVektoren.Text = "Dyn Vektoren"
-        Me.grpDynVektoren.Location = New System.Drawing.Point(8, 85)
-        Me.grpDynVektoren.Size = New System.Drawing.Size(900, 848)
-        Me.grpDynVektoren.Controls.Add(Me.txtDatumErstZugang)
-        Me.grpDynVektoren.Controls.Add(Me.grpVersorgungsLeistungen)
-        Me.grpDynVektoren.Controls.Add(Me.btnHinterbliebenenRente)
-        Me.grpDynVektoren.Controls.Add(Me.btnInvalidenRente)
         Me.grpDynVektoren.Controls.Add(Me.grdVektoren)
+        Me.grpDynVektoren.Location = New System.Drawing.Point(1084, 0)
+        Me.grpDynVektoren.Name = "grpDynVektoren"
+        Me.grpDynVektoren.Size = New System.Drawing.Size(300, 117)
+        Me.grpDynVektoren.TabIndex = 3
+        Me.grpDynVektoren.Text = "Dynamisierung"
         '
         'grdVektoren
         '
+        Me.grdVektoren.AllowUserToAddRows = False
+        Me.grdVektoren.AllowUserToDeleteRows = False
+        Me.grdVektoren.Dock = System.Windows.Forms.DockStyle.Fill
         Me.grdVektoren.Name = "grdVektoren"
-        Me.grdVektoren.Location = New System.Drawing.Point(260, 668)
-        Me.grdVektoren.Size = New System.Drawing.Size(560, 160)
-        Me.grdVektoren.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn8, Me.cJubiUrlaubstage, Me.DataGridViewTextBoxColumn9, Me.DataGridViewTextBoxColumn10, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4, Me.cJubiJahr, Me.cUrlaubstage, Me.cJubiBetrag, Me.cJubiZins})
+        Me.grdVektoren.ReadOnly = True
+        Me.grdVektoren.RowHeadersVisible = False
+        Me.grdVektoren.Size = New System.Drawing.Size(500, 150)
+        Me.grdVektoren.TabIndex = 0
         '
-        'Label203
+        'splData
         '
-        Me.Label203.Name = "Label203"
-        Me.Label203.Text = ""
-        Me.Label203.Location = New System.Drawing.Point(8, 1856)
-        Me.Label203.Size = New System.Drawing.Size(150, 17)
-        Me.Label203.AutoSize = False
-        '
-        'Label73
-        '
-        Me.Label73.Name = "Label73"
-        Me.Label73.Text = ""
-        Me.Label73.Location = New System.Drawing.Point(164, 1856)
-        Me.Label73.Size = New System.Drawing.Size(150, 17)
-        Me.Label73.AutoSize = False
+        Me.splData.Panel1.Controls.Add(Me.tbcErweiterungen)
+        Me.splData.Panel2.Controls.Add(Me.grpErgebnis)
+        Me.splData.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.splData.Location = New System.Drawing.Point(6, 302)
+        Me.splData.Name = "splData"
+        Me.splData.Size = New System.Drawing.Size(1140, 220)
+        Me.splData.SplitterDistance = 760
+        Me.splData.TabIndex = 4
         '
         'tbcErweiterungen
         '
-        Me.tbcErweiterungen.Name = "tbcErweiterungen"
-        Me.tbcErweiterungen.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.tbcErweiterungen.Height = 320
-        Me.tbcErweiterungen.Controls.Add(Me.tabJubi)
+        Me.tbcErweiterungen.Controls.Add(Me.tabTeilwerte)
         Me.tbcErweiterungen.Controls.Add(Me.tabHinweis)
         Me.tbcErweiterungen.Controls.Add(Me.tabTeilzeit)
         Me.tbcErweiterungen.Controls.Add(Me.tabJubilaeum)
@@ -5969,1020 +6834,2393 @@ Partial Friend Class FrmBestand
         Me.tbcErweiterungen.Controls.Add(Me.tabAbweichungen)
         Me.tbcErweiterungen.Controls.Add(Me.tabVW)
         Me.tbcErweiterungen.Controls.Add(Me.tabAbwZusagen)
-        Me.tbcErweiterungen.Controls.Add(Me.tabDebug)
         Me.tbcErweiterungen.Controls.Add(Me.tabLiquiditaet)
+        Me.tbcErweiterungen.Controls.Add(Me.tabDebug)
+        Me.tbcErweiterungen.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tbcErweiterungen.Name = "tbcErweiterungen"
+        Me.tbcErweiterungen.Size = New System.Drawing.Size(760, 220)
+        Me.tbcErweiterungen.TabIndex = 0
         '
         'tabTeilwerte
         '
+        Me.tabTeilwerte.Controls.Add(Me.grdErgebnis)
+        Me.tabTeilwerte.Location = New System.Drawing.Point(4, 22)
         Me.tabTeilwerte.Name = "tabTeilwerte"
+        Me.tabTeilwerte.Size = New System.Drawing.Size(752, 194)
         Me.tabTeilwerte.Text = "Teilwerte"
-        Me.tabTeilwerte.AutoScroll = True
+        '
+        'grdErgebnis
+        '
+        Me.grdErgebnis.AllowUserToAddRows = False
+        Me.grdErgebnis.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grdErgebnis.Name = "grdErgebnis"
+        Me.grdErgebnis.ReadOnly = True
+        Me.grdErgebnis.Size = New System.Drawing.Size(500, 150)
+        Me.grdErgebnis.TabIndex = 0
         '
         'tabHinweis
         '
+        Me.tabHinweis.Controls.Add(Me.txtBemerkungen)
+        Me.tabHinweis.Location = New System.Drawing.Point(4, 22)
         Me.tabHinweis.Name = "tabHinweis"
+        Me.tabHinweis.Size = New System.Drawing.Size(752, 194)
         Me.tabHinweis.Text = "Hinweis"
-        Me.tabHinweis.AutoScroll = True
-        Me.tabHinweis.Controls.Add(Me.chklbIEVersorgungsart)
-        Me.tabHinweis.Controls.Add(Me.chklbIEGruppen)
-        Me.tabHinweis.Controls.Add(Me.Label183)
-        Me.tabHinweis.Controls.Add(Me.chkLBFilterVersorgungsart)
-        Me.tabHinweis.Controls.Add(Me.chkSuchenGanzerBestand)
-        Me.tabHinweis.Controls.Add(Me.chkLBFilterPersonengruppe)
-        Me.tabHinweis.Controls.Add(Me.cmbSuchenStatus)
-        Me.tabHinweis.Controls.Add(Me.txtSuchenPerson)
-        Me.tabHinweis.Controls.Add(Me.lblDebug)
+        '
+        'txtBemerkungen
+        '
+        Me.txtBemerkungen.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.txtBemerkungen.Multiline = True
+        Me.txtBemerkungen.Name = "txtBemerkungen"
+        Me.txtBemerkungen.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.txtBemerkungen.Size = New System.Drawing.Size(100, 20)
+        Me.txtBemerkungen.TabIndex = 0
         '
         'tabTeilzeit
         '
-        Me.tabTeilzeit.Name = "tabTeilzeit"
-        Me.tabTeilzeit.Text = "Teilzeit"
-        Me.tabTeilzeit.AutoScroll = True
-        Me.tabTeilzeit.Controls.Add(Me.grdKuerzungsFaktor)
-        Me.tabTeilzeit.Controls.Add(Me.txtKuerzfaktor)
+        Me.tabTeilzeit.Controls.Add(Me.optKuerzErrechnen)
         Me.tabTeilzeit.Controls.Add(Me.optKuerzNichtErrechnen)
+        Me.tabTeilzeit.Controls.Add(Me.txtKuerzfaktor)
+        Me.tabTeilzeit.Controls.Add(Me.grdKuerzungsFaktor)
+        Me.tabTeilzeit.Location = New System.Drawing.Point(4, 22)
+        Me.tabTeilzeit.Name = "tabTeilzeit"
+        Me.tabTeilzeit.Size = New System.Drawing.Size(752, 194)
+        Me.tabTeilzeit.Text = "Teilzeit"
         '
-        'DataGridViewTextBoxColumn3
+        'optKuerzErrechnen
         '
-        Me.DataGridViewTextBoxColumn3.Name = "DataGridViewTextBoxColumn3"
-        Me.DataGridViewTextBoxColumn3.HeaderText = "Data Grid View Text Box Column3"
+        Me.optKuerzErrechnen.AutoSize = True
+        Me.optKuerzErrechnen.Location = New System.Drawing.Point(6, 6)
+        Me.optKuerzErrechnen.Name = "optKuerzErrechnen"
+        Me.optKuerzErrechnen.Size = New System.Drawing.Size(178, 17)
+        Me.optKuerzErrechnen.TabIndex = 0
+        Me.optKuerzErrechnen.Text = "Kürzungsfaktor errechnen"
         '
-        'DataGridViewTextBoxColumn4
+        'optKuerzNichtErrechnen
         '
-        Me.DataGridViewTextBoxColumn4.Name = "DataGridViewTextBoxColumn4"
-        Me.DataGridViewTextBoxColumn4.HeaderText = "Data Grid View Text Box Column4"
+        Me.optKuerzNichtErrechnen.AutoSize = True
+        Me.optKuerzNichtErrechnen.Location = New System.Drawing.Point(190, 6)
+        Me.optKuerzNichtErrechnen.Name = "optKuerzNichtErrechnen"
+        Me.optKuerzNichtErrechnen.Size = New System.Drawing.Size(178, 17)
+        Me.optKuerzNichtErrechnen.TabIndex = 1
+        Me.optKuerzNichtErrechnen.Text = "Kürzungsfaktor eingeben:"
+        '
+        'txtKuerzfaktor
+        '
+        Me.txtKuerzfaktor.Location = New System.Drawing.Point(374, 6)
+        Me.txtKuerzfaktor.Name = "txtKuerzfaktor"
+        Me.txtKuerzfaktor.Size = New System.Drawing.Size(60, 20)
+        Me.txtKuerzfaktor.TabIndex = 2
+        '
+        'grdKuerzungsFaktor
+        '
+        Me.grdKuerzungsFaktor.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4})
+        Me.grdKuerzungsFaktor.Location = New System.Drawing.Point(6, 32)
+        Me.grdKuerzungsFaktor.Name = "grdKuerzungsFaktor"
+        Me.grdKuerzungsFaktor.Size = New System.Drawing.Size(260, 150)
+        Me.grdKuerzungsFaktor.TabIndex = 3
         '
         'tabJubilaeum
         '
+        Me.tabJubilaeum.Controls.Add(Me.Panel22)
+        Me.tabJubilaeum.Location = New System.Drawing.Point(4, 22)
         Me.tabJubilaeum.Name = "tabJubilaeum"
-        Me.tabJubilaeum.Text = "Jubilaeum"
-        Me.tabJubilaeum.AutoScroll = True
+        Me.tabJubilaeum.Size = New System.Drawing.Size(752, 194)
+        Me.tabJubilaeum.Text = "Jubiläum"
         '
-        'cJubiJahr
+        'Panel22
         '
-        Me.cJubiJahr.Name = "cJubiJahr"
-        Me.cJubiJahr.HeaderText = "c Jubi Jahr"
+        Me.Panel22.Controls.Add(Me.grdJubi)
+        Me.Panel22.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Panel22.Name = "Panel22"
+        Me.Panel22.Size = New System.Drawing.Size(454, 222)
+        Me.Panel22.TabIndex = 0
         '
-        'cUrlaubstage
+        'grdJubi
         '
-        Me.cUrlaubstage.Name = "cUrlaubstage"
-        Me.cUrlaubstage.HeaderText = "c Urlaubstage"
-        '
-        'cJubiBetrag
-        '
-        Me.cJubiBetrag.Name = "cJubiBetrag"
-        Me.cJubiBetrag.HeaderText = "c Jubi Betrag"
-        '
-        'cJubiZins
-        '
-        Me.cJubiZins.Name = "cJubiZins"
-        Me.cJubiZins.HeaderText = "c Jubi Zins"
+        Me.grdJubi.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.cJubiJahr, Me.cUrlaubstage, Me.cJubiBetrag, Me.cJubiZins})
+        Me.grdJubi.Location = New System.Drawing.Point(17, 16)
+        Me.grdJubi.Name = "grdJubi"
+        Me.grdJubi.Size = New System.Drawing.Size(420, 200)
+        Me.grdJubi.TabIndex = 0
         '
         'tabBeihilfePerson
         '
+        Me.tabBeihilfePerson.Controls.Add(Me.Panel23)
+        Me.tabBeihilfePerson.Location = New System.Drawing.Point(4, 22)
         Me.tabBeihilfePerson.Name = "tabBeihilfePerson"
-        Me.tabBeihilfePerson.Text = "Beihilfe Person"
-        Me.tabBeihilfePerson.AutoScroll = True
-        Me.tabBeihilfePerson.Controls.Add(Me.pnlRgBilmog)
-        Me.tabBeihilfePerson.Controls.Add(Me.pnlRGBerVariante)
-        Me.tabBeihilfePerson.Controls.Add(Me.grpVersorgungsart)
-        Me.tabBeihilfePerson.Controls.Add(Me.cmdBVSqlServerCancel)
-        Me.tabBeihilfePerson.Controls.Add(Me.cmdBVSqlServerOK)
-        Me.tabBeihilfePerson.Controls.Add(Me.pnlBVAccess)
-        Me.tabBeihilfePerson.Controls.Add(Me.pnlBSS)
-        Me.tabBeihilfePerson.Controls.Add(Me.pnlRgFluktuation)
+        Me.tabBeihilfePerson.Size = New System.Drawing.Size(752, 194)
+        Me.tabBeihilfePerson.Text = "Beihilfe"
         '
-        'txtBeihilfePBetrag
+        'Panel23
         '
-        Me.txtBeihilfePBetrag.Name = "txtBeihilfePBetrag"
-        Me.txtBeihilfePBetrag.Location = New System.Drawing.Point(632, 535)
-        Me.txtBeihilfePBetrag.Size = New System.Drawing.Size(120, 20)
+        Me.Panel23.Controls.Add(Me.chkBeihilfeVBetrag)
+        Me.Panel23.Controls.Add(Me.txtBeihilfeVBetrag)
+        Me.Panel23.Controls.Add(Me.chkBeihilfePBetrag)
+        Me.Panel23.Controls.Add(Me.txtBeihilfePBetrag)
+        Me.Panel23.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Panel23.Name = "Panel23"
+        Me.Panel23.Size = New System.Drawing.Size(318, 58)
+        Me.Panel23.TabIndex = 0
+        '
+        'chkBeihilfeVBetrag
+        '
+        Me.chkBeihilfeVBetrag.Location = New System.Drawing.Point(6, 6)
+        Me.chkBeihilfeVBetrag.Name = "chkBeihilfeVBetrag"
+        Me.chkBeihilfeVBetrag.Size = New System.Drawing.Size(220, 17)
+        Me.chkBeihilfeVBetrag.TabIndex = 0
+        Me.chkBeihilfeVBetrag.Text = "Beihilfe für den Versicherten"
         '
         'txtBeihilfeVBetrag
         '
+        Me.txtBeihilfeVBetrag.Location = New System.Drawing.Point(232, 6)
         Me.txtBeihilfeVBetrag.Name = "txtBeihilfeVBetrag"
-        Me.txtBeihilfeVBetrag.Location = New System.Drawing.Point(758, 535)
-        Me.txtBeihilfeVBetrag.Size = New System.Drawing.Size(120, 20)
+        Me.txtBeihilfeVBetrag.Size = New System.Drawing.Size(80, 20)
+        Me.txtBeihilfeVBetrag.TabIndex = 1
+        '
+        'chkBeihilfePBetrag
+        '
+        Me.chkBeihilfePBetrag.Location = New System.Drawing.Point(6, 32)
+        Me.chkBeihilfePBetrag.Name = "chkBeihilfePBetrag"
+        Me.chkBeihilfePBetrag.Size = New System.Drawing.Size(220, 17)
+        Me.chkBeihilfePBetrag.TabIndex = 2
+        Me.chkBeihilfePBetrag.Text = "Beihilfe für den Ehepartner"
+        '
+        'txtBeihilfePBetrag
+        '
+        Me.txtBeihilfePBetrag.Location = New System.Drawing.Point(232, 32)
+        Me.txtBeihilfePBetrag.Name = "txtBeihilfePBetrag"
+        Me.txtBeihilfePBetrag.Size = New System.Drawing.Size(80, 20)
+        Me.txtBeihilfePBetrag.TabIndex = 3
         '
         'tabATZ
         '
-        Me.tabATZ.Name = "tabATZ"
-        Me.tabATZ.Text = "ATZ"
-        Me.tabATZ.AutoScroll = True
-        Me.tabATZ.Controls.Add(Me.pnlATZDatum)
-        Me.tabATZ.Controls.Add(Me.pnlATZBetrag)
         Me.tabATZ.Controls.Add(Me.pnlAtz)
+        Me.tabATZ.Location = New System.Drawing.Point(4, 22)
+        Me.tabATZ.Name = "tabATZ"
+        Me.tabATZ.Size = New System.Drawing.Size(752, 194)
+        Me.tabATZ.Text = "ATZ"
         '
         'pnlAtz
         '
+        Me.pnlAtz.Controls.Add(Me.chkATZ)
+        Me.pnlAtz.Controls.Add(pnlATZArt)
+        Me.pnlAtz.Controls.Add(Me.pnlATZDatum)
+        Me.pnlAtz.Controls.Add(Me.pnlATZBetrag)
+        Me.pnlAtz.Location = New System.Drawing.Point(6, 6)
         Me.pnlAtz.Name = "pnlAtz"
-        Me.pnlAtz.Location = New System.Drawing.Point(8, 194)
-        Me.pnlAtz.Size = New System.Drawing.Size(108, 30)
-        Me.pnlAtz.AutoScroll = True
+        Me.pnlAtz.Size = New System.Drawing.Size(556, 226)
+        Me.pnlAtz.TabIndex = 0
+        '
+        'chkATZ
+        '
+        Me.chkATZ.AutoSize = True
+        Me.chkATZ.Location = New System.Drawing.Point(4, 4)
+        Me.chkATZ.Name = "chkATZ"
+        Me.chkATZ.Size = New System.Drawing.Size(113, 17)
+        Me.chkATZ.TabIndex = 0
+        Me.chkATZ.Text = "Altersteilzeit"
+        '
+        'pnlATZArt
+        '
+        pnlATZArt.Controls.Add(lbl_cmbATZArt)
+        pnlATZArt.Controls.Add(Me.cmbATZArt)
+        pnlATZArt.Location = New System.Drawing.Point(4, 27)
+        pnlATZArt.Name = "pnlATZArt"
+        pnlATZArt.Size = New System.Drawing.Size(416, 29)
+        pnlATZArt.TabIndex = 1
+        '
+        'lbl_cmbATZArt
+        '
+        lbl_cmbATZArt.AutoSize = True
+        lbl_cmbATZArt.Location = New System.Drawing.Point(0, 5)
+        lbl_cmbATZArt.Name = "lbl_cmbATZArt"
+        lbl_cmbATZArt.Size = New System.Drawing.Size(124, 13)
+        lbl_cmbATZArt.TabIndex = 0
+        lbl_cmbATZArt.Text = "Berechnungsvariante"
         '
         'cmbATZArt
         '
+        Me.cmbATZArt.Location = New System.Drawing.Point(130, 2)
         Me.cmbATZArt.Name = "cmbATZArt"
-        Me.cmbATZArt.Location = New System.Drawing.Point(638, 34)
-        Me.cmbATZArt.Size = New System.Drawing.Size(150, 21)
+        Me.cmbATZArt.Size = New System.Drawing.Size(280, 21)
+        Me.cmbATZArt.TabIndex = 1
         '
-        'Label149
+        'pnlATZDatum
         '
-        Me.Label149.Name = "Label149"
-        Me.Label149.Text = ""
-        Me.Label149.Location = New System.Drawing.Point(8, 61)
-        Me.Label149.Size = New System.Drawing.Size(150, 17)
-        Me.Label149.AutoSize = False
+        Me.pnlATZDatum.Controls.Add(lbl_txtVertragsDatum)
+        Me.pnlATZDatum.Controls.Add(Me.txtVertragsDatum)
+        Me.pnlATZDatum.Controls.Add(lbl_txtBeginnArbeitsPhase)
+        Me.pnlATZDatum.Controls.Add(Me.txtBeginnArbeitsPhase)
+        Me.pnlATZDatum.Controls.Add(Me.lblBeginnFrei)
+        Me.pnlATZDatum.Controls.Add(Me.txtBeginnFreistellungsPhase)
+        Me.pnlATZDatum.Controls.Add(lbl_txtRentenEintritt)
+        Me.pnlATZDatum.Controls.Add(Me.txtRentenEintritt)
+        Me.pnlATZDatum.Controls.Add(lbl_txtZinsFuss)
+        Me.pnlATZDatum.Controls.Add(Me.txtZinsFuss)
+        Me.pnlATZDatum.Controls.Add(Me.txtATZHerkunft)
+        Me.pnlATZDatum.Location = New System.Drawing.Point(4, 62)
+        Me.pnlATZDatum.Name = "pnlATZDatum"
+        Me.pnlATZDatum.Size = New System.Drawing.Size(255, 132)
+        Me.pnlATZDatum.TabIndex = 2
         '
-        'Label182
+        'lbl_txtVertragsDatum
         '
-        Me.Label182.Name = "Label182"
-        Me.Label182.Text = ""
-        Me.Label182.Location = New System.Drawing.Point(164, 61)
-        Me.Label182.Size = New System.Drawing.Size(150, 17)
-        Me.Label182.AutoSize = False
+        lbl_txtVertragsDatum.AutoSize = True
+        lbl_txtVertragsDatum.Location = New System.Drawing.Point(0, 5)
+        lbl_txtVertragsDatum.Name = "lbl_txtVertragsDatum"
+        lbl_txtVertragsDatum.Size = New System.Drawing.Size(85, 13)
+        lbl_txtVertragsDatum.TabIndex = 0
+        lbl_txtVertragsDatum.Text = "Vertragsdatum"
+        '
+        'txtVertragsDatum
+        '
+        Me.txtVertragsDatum.Location = New System.Drawing.Point(169, 2)
+        Me.txtVertragsDatum.Name = "txtVertragsDatum"
+        Me.txtVertragsDatum.Size = New System.Drawing.Size(80, 20)
+        Me.txtVertragsDatum.TabIndex = 1
+        '
+        'lbl_txtBeginnArbeitsPhase
+        '
+        lbl_txtBeginnArbeitsPhase.AutoSize = True
+        lbl_txtBeginnArbeitsPhase.Location = New System.Drawing.Point(0, 31)
+        lbl_txtBeginnArbeitsPhase.Name = "lbl_txtBeginnArbeitsPhase"
+        lbl_txtBeginnArbeitsPhase.Size = New System.Drawing.Size(124, 13)
+        lbl_txtBeginnArbeitsPhase.TabIndex = 2
+        lbl_txtBeginnArbeitsPhase.Text = "Beginn Arbeitsphase"
+        '
+        'txtBeginnArbeitsPhase
+        '
+        Me.txtBeginnArbeitsPhase.Location = New System.Drawing.Point(169, 28)
+        Me.txtBeginnArbeitsPhase.Name = "txtBeginnArbeitsPhase"
+        Me.txtBeginnArbeitsPhase.Size = New System.Drawing.Size(80, 20)
+        Me.txtBeginnArbeitsPhase.TabIndex = 3
         '
         'lblBeginnFrei
         '
+        Me.lblBeginnFrei.AutoSize = True
+        Me.lblBeginnFrei.Location = New System.Drawing.Point(0, 57)
         Me.lblBeginnFrei.Name = "lblBeginnFrei"
-        Me.lblBeginnFrei.Text = "Beginn Frei"
-        Me.lblBeginnFrei.Location = New System.Drawing.Point(320, 61)
-        Me.lblBeginnFrei.Size = New System.Drawing.Size(150, 17)
-        Me.lblBeginnFrei.AutoSize = False
+        Me.lblBeginnFrei.Size = New System.Drawing.Size(163, 13)
+        Me.lblBeginnFrei.TabIndex = 4
+        Me.lblBeginnFrei.Text = "Beginn Freistellungsphase"
         '
-        'Label185
+        'txtBeginnFreistellungsPhase
         '
-        Me.Label185.Name = "Label185"
-        Me.Label185.Text = ""
-        Me.Label185.Location = New System.Drawing.Point(476, 61)
-        Me.Label185.Size = New System.Drawing.Size(150, 17)
-        Me.Label185.AutoSize = False
+        Me.txtBeginnFreistellungsPhase.Location = New System.Drawing.Point(169, 54)
+        Me.txtBeginnFreistellungsPhase.Name = "txtBeginnFreistellungsPhase"
+        Me.txtBeginnFreistellungsPhase.Size = New System.Drawing.Size(80, 20)
+        Me.txtBeginnFreistellungsPhase.TabIndex = 5
         '
-        'Label192
+        'lbl_txtRentenEintritt
         '
-        Me.Label192.Name = "Label192"
-        Me.Label192.Text = ""
-        Me.Label192.Location = New System.Drawing.Point(632, 61)
-        Me.Label192.Size = New System.Drawing.Size(150, 17)
-        Me.Label192.AutoSize = False
+        lbl_txtRentenEintritt.AutoSize = True
+        lbl_txtRentenEintritt.Location = New System.Drawing.Point(0, 83)
+        lbl_txtRentenEintritt.Name = "lbl_txtRentenEintritt"
+        lbl_txtRentenEintritt.Size = New System.Drawing.Size(130, 13)
+        lbl_txtRentenEintritt.TabIndex = 6
+        lbl_txtRentenEintritt.Text = "Datum Renteneintritt"
         '
-        'Label193
+        'txtRentenEintritt
         '
-        Me.Label193.Name = "Label193"
-        Me.Label193.Text = ""
-        Me.Label193.Location = New System.Drawing.Point(8, 84)
-        Me.Label193.Size = New System.Drawing.Size(150, 17)
-        Me.Label193.AutoSize = False
+        Me.txtRentenEintritt.Location = New System.Drawing.Point(169, 80)
+        Me.txtRentenEintritt.Name = "txtRentenEintritt"
+        Me.txtRentenEintritt.Size = New System.Drawing.Size(80, 20)
+        Me.txtRentenEintritt.TabIndex = 7
         '
-        'Label194
+        'lbl_txtZinsFuss
         '
-        Me.Label194.Name = "Label194"
-        Me.Label194.Text = ""
-        Me.Label194.Location = New System.Drawing.Point(164, 84)
-        Me.Label194.Size = New System.Drawing.Size(150, 17)
-        Me.Label194.AutoSize = False
+        lbl_txtZinsFuss.AutoSize = True
+        lbl_txtZinsFuss.Location = New System.Drawing.Point(0, 109)
+        lbl_txtZinsFuss.Name = "lbl_txtZinsFuss"
+        lbl_txtZinsFuss.Size = New System.Drawing.Size(59, 13)
+        lbl_txtZinsFuss.TabIndex = 8
+        lbl_txtZinsFuss.Text = "Zins in %"
         '
-        'Label195
+        'txtZinsFuss
         '
-        Me.Label195.Name = "Label195"
-        Me.Label195.Text = ""
-        Me.Label195.Location = New System.Drawing.Point(320, 84)
-        Me.Label195.Size = New System.Drawing.Size(150, 17)
-        Me.Label195.AutoSize = False
+        Me.txtZinsFuss.Location = New System.Drawing.Point(65, 106)
+        Me.txtZinsFuss.Name = "txtZinsFuss"
+        Me.txtZinsFuss.Size = New System.Drawing.Size(45, 20)
+        Me.txtZinsFuss.TabIndex = 9
         '
-        'Label200
+        'txtATZHerkunft
         '
-        Me.Label200.Name = "Label200"
-        Me.Label200.Text = ""
-        Me.Label200.Location = New System.Drawing.Point(476, 84)
-        Me.Label200.Size = New System.Drawing.Size(150, 17)
-        Me.Label200.AutoSize = False
+        Me.txtATZHerkunft.Location = New System.Drawing.Point(116, 106)
+        Me.txtATZHerkunft.Name = "txtATZHerkunft"
+        Me.txtATZHerkunft.ReadOnly = True
+        Me.txtATZHerkunft.Size = New System.Drawing.Size(35, 20)
+        Me.txtATZHerkunft.TabIndex = 10
         '
-        'Label202
+        'pnlATZBetrag
         '
-        Me.Label202.Name = "Label202"
-        Me.Label202.Text = ""
-        Me.Label202.Location = New System.Drawing.Point(632, 84)
-        Me.Label202.Size = New System.Drawing.Size(150, 17)
-        Me.Label202.AutoSize = False
+        Me.pnlATZBetrag.Controls.Add(Me.labatzswitch)
+        Me.pnlATZBetrag.Controls.Add(Me.txtBruttoTz)
+        Me.pnlATZBetrag.Controls.Add(lbl_txtSVBeitraege)
+        Me.pnlATZBetrag.Controls.Add(Me.txtSVBeitraege)
+        Me.pnlATZBetrag.Controls.Add(lbl_txtAufstockungsBetrag)
+        Me.pnlATZBetrag.Controls.Add(Me.txtAufstockungsBetrag)
+        Me.pnlATZBetrag.Controls.Add(lbl_txtZusatzBeitragGRV)
+        Me.pnlATZBetrag.Controls.Add(Me.txtZusatzBeitragGRV)
+        Me.pnlATZBetrag.Controls.Add(lbl_txtEinmalAufwand)
+        Me.pnlATZBetrag.Controls.Add(Me.txtEinmalAufwand)
+        Me.pnlATZBetrag.Controls.Add(lbl_txtATZAnzZahlungen)
+        Me.pnlATZBetrag.Controls.Add(Me.txtATZAnzZahlungen)
+        Me.pnlATZBetrag.Location = New System.Drawing.Point(265, 62)
+        Me.pnlATZBetrag.Name = "pnlATZBetrag"
+        Me.pnlATZBetrag.Size = New System.Drawing.Size(287, 158)
+        Me.pnlATZBetrag.TabIndex = 3
+        '
+        'labatzswitch
+        '
+        Me.labatzswitch.AutoSize = True
+        Me.labatzswitch.Location = New System.Drawing.Point(0, 5)
+        Me.labatzswitch.Name = "labatzswitch"
+        Me.labatzswitch.Size = New System.Drawing.Size(137, 13)
+        Me.labatzswitch.TabIndex = 0
+        Me.labatzswitch.Text = "Brutto-Teilzeitgehalt"
+        '
+        'txtBruttoTz
+        '
+        Me.txtBruttoTz.Location = New System.Drawing.Point(201, 2)
+        Me.txtBruttoTz.Name = "txtBruttoTz"
+        Me.txtBruttoTz.Size = New System.Drawing.Size(80, 20)
+        Me.txtBruttoTz.TabIndex = 1
+        '
+        'lbl_txtSVBeitraege
+        '
+        lbl_txtSVBeitraege.AutoSize = True
+        lbl_txtSVBeitraege.Location = New System.Drawing.Point(0, 31)
+        lbl_txtSVBeitraege.Name = "lbl_txtSVBeitraege"
+        lbl_txtSVBeitraege.Size = New System.Drawing.Size(195, 13)
+        lbl_txtSVBeitraege.TabIndex = 2
+        lbl_txtSVBeitraege.Text = "SV-Beiträge für Teilzeitgehalt"
+        '
+        'txtSVBeitraege
+        '
+        Me.txtSVBeitraege.Location = New System.Drawing.Point(201, 28)
+        Me.txtSVBeitraege.Name = "txtSVBeitraege"
+        Me.txtSVBeitraege.Size = New System.Drawing.Size(80, 20)
+        Me.txtSVBeitraege.TabIndex = 3
+        '
+        'lbl_txtAufstockungsBetrag
+        '
+        lbl_txtAufstockungsBetrag.AutoSize = True
+        lbl_txtAufstockungsBetrag.Location = New System.Drawing.Point(0, 57)
+        lbl_txtAufstockungsBetrag.Name = "lbl_txtAufstockungsBetrag"
+        lbl_txtAufstockungsBetrag.Size = New System.Drawing.Size(117, 13)
+        lbl_txtAufstockungsBetrag.TabIndex = 4
+        lbl_txtAufstockungsBetrag.Text = "Aufstockungsbetrag"
+        '
+        'txtAufstockungsBetrag
+        '
+        Me.txtAufstockungsBetrag.Location = New System.Drawing.Point(201, 54)
+        Me.txtAufstockungsBetrag.Name = "txtAufstockungsBetrag"
+        Me.txtAufstockungsBetrag.Size = New System.Drawing.Size(80, 20)
+        Me.txtAufstockungsBetrag.TabIndex = 5
+        '
+        'lbl_txtZusatzBeitragGRV
+        '
+        lbl_txtZusatzBeitragGRV.AutoSize = True
+        lbl_txtZusatzBeitragGRV.Location = New System.Drawing.Point(0, 83)
+        lbl_txtZusatzBeitragGRV.Name = "lbl_txtZusatzBeitragGRV"
+        lbl_txtZusatzBeitragGRV.Size = New System.Drawing.Size(143, 13)
+        lbl_txtZusatzBeitragGRV.TabIndex = 6
+        lbl_txtZusatzBeitragGRV.Text = "Zusatzbeitrag GRV / ZV"
+        '
+        'txtZusatzBeitragGRV
+        '
+        Me.txtZusatzBeitragGRV.Location = New System.Drawing.Point(201, 80)
+        Me.txtZusatzBeitragGRV.Name = "txtZusatzBeitragGRV"
+        Me.txtZusatzBeitragGRV.Size = New System.Drawing.Size(80, 20)
+        Me.txtZusatzBeitragGRV.TabIndex = 7
+        '
+        'lbl_txtEinmalAufwand
+        '
+        lbl_txtEinmalAufwand.AutoSize = True
+        lbl_txtEinmalAufwand.Location = New System.Drawing.Point(0, 109)
+        lbl_txtEinmalAufwand.Name = "lbl_txtEinmalAufwand"
+        lbl_txtEinmalAufwand.Size = New System.Drawing.Size(85, 13)
+        lbl_txtEinmalAufwand.TabIndex = 8
+        lbl_txtEinmalAufwand.Text = "Einmalaufwand"
+        '
+        'txtEinmalAufwand
+        '
+        Me.txtEinmalAufwand.Location = New System.Drawing.Point(201, 106)
+        Me.txtEinmalAufwand.Name = "txtEinmalAufwand"
+        Me.txtEinmalAufwand.Size = New System.Drawing.Size(80, 20)
+        Me.txtEinmalAufwand.TabIndex = 9
+        '
+        'lbl_txtATZAnzZahlungen
+        '
+        lbl_txtATZAnzZahlungen.AutoSize = True
+        lbl_txtATZAnzZahlungen.Location = New System.Drawing.Point(0, 135)
+        lbl_txtATZAnzZahlungen.Name = "lbl_txtATZAnzZahlungen"
+        lbl_txtATZAnzZahlungen.Size = New System.Drawing.Size(137, 13)
+        lbl_txtATZAnzZahlungen.TabIndex = 10
+        lbl_txtATZAnzZahlungen.Text = "Anzahl Zahlungen p.a."
+        '
+        'txtATZAnzZahlungen
+        '
+        Me.txtATZAnzZahlungen.Location = New System.Drawing.Point(201, 132)
+        Me.txtATZAnzZahlungen.Name = "txtATZAnzZahlungen"
+        Me.txtATZAnzZahlungen.Size = New System.Drawing.Size(80, 20)
+        Me.txtATZAnzZahlungen.TabIndex = 11
         '
         'tabVerteilung
         '
+        Me.tabVerteilung.Controls.Add(lbl_txtUbergangsJahr)
+        Me.tabVerteilung.Controls.Add(Me.txtUbergangsJahr)
+        Me.tabVerteilung.Controls.Add(lbl_txtTWUbergang)
+        Me.tabVerteilung.Controls.Add(Me.txtTWUbergang)
+        Me.tabVerteilung.Controls.Add(lbl_txtTWFolgejahr)
+        Me.tabVerteilung.Controls.Add(Me.txtTWFolgejahr)
+        Me.tabVerteilung.Location = New System.Drawing.Point(4, 22)
         Me.tabVerteilung.Name = "tabVerteilung"
+        Me.tabVerteilung.Size = New System.Drawing.Size(752, 194)
         Me.tabVerteilung.Text = "Verteilung"
-        Me.tabVerteilung.AutoScroll = True
-        Me.tabVerteilung.Controls.Add(Me.txtPersonZusatzInfo2)
-        Me.tabVerteilung.Controls.Add(Me.txtPersonZusatzInfo1)
-        Me.tabVerteilung.Controls.Add(Me.lblPersonEditMeldung)
-        Me.tabVerteilung.Controls.Add(Me.lblAendDatum)
-        Me.tabVerteilung.Controls.Add(Me.txtVDWNach2)
-        Me.tabVerteilung.Controls.Add(Me.txtVDWNach3)
-        Me.tabVerteilung.Controls.Add(Me.txtVDWNach1)
-        Me.tabVerteilung.Controls.Add(Me.Label173)
-        Me.tabVerteilung.Controls.Add(Me.Label176)
-        Me.tabVerteilung.Controls.Add(Me.Label175)
-        Me.tabVerteilung.Controls.Add(Me.Label174)
-        Me.tabVerteilung.Controls.Add(Me.Label172)
-        Me.tabVerteilung.Controls.Add(Me.Label171)
-        Me.tabVerteilung.Controls.Add(Me.Label170)
-        Me.tabVerteilung.Controls.Add(Me.Label118)
-        Me.tabVerteilung.Controls.Add(Me.txtZinsHerkunft)
-        Me.tabVerteilung.Controls.Add(Me.lblBeteiligungsfaktor)
-        Me.tabVerteilung.Controls.Add(Me.txtArStg)
-        Me.tabVerteilung.Controls.Add(Me.txtIrStg)
-        Me.tabVerteilung.Controls.Add(Me.grdSystemJubi)
-        Me.tabVerteilung.Controls.Add(Me.cmdVekIrSg)
-        Me.tabVerteilung.Controls.Add(Me.cmdVekArSg)
         '
-        'Label179
+        'lbl_txtUbergangsJahr
         '
-        Me.Label179.Name = "Label179"
-        Me.Label179.Text = ""
-        Me.Label179.Location = New System.Drawing.Point(8, 107)
-        Me.Label179.Size = New System.Drawing.Size(150, 17)
-        Me.Label179.AutoSize = False
-        '
-        'Label178
-        '
-        Me.Label178.Name = "Label178"
-        Me.Label178.Text = ""
-        Me.Label178.Location = New System.Drawing.Point(164, 107)
-        Me.Label178.Size = New System.Drawing.Size(150, 17)
-        Me.Label178.AutoSize = False
-        '
-        'txtTWFolgejahr
-        '
-        Me.txtTWFolgejahr.Name = "txtTWFolgejahr"
-        Me.txtTWFolgejahr.Location = New System.Drawing.Point(8, 939)
-        Me.txtTWFolgejahr.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtTWUbergang
-        '
-        Me.txtTWUbergang.Name = "txtTWUbergang"
-        Me.txtTWUbergang.Location = New System.Drawing.Point(134, 939)
-        Me.txtTWUbergang.Size = New System.Drawing.Size(120, 20)
+        lbl_txtUbergangsJahr.AutoSize = True
+        lbl_txtUbergangsJahr.Location = New System.Drawing.Point(6, 9)
+        lbl_txtUbergangsJahr.Name = "lbl_txtUbergangsJahr"
+        lbl_txtUbergangsJahr.Size = New System.Drawing.Size(111, 13)
+        lbl_txtUbergangsJahr.TabIndex = 0
+        lbl_txtUbergangsJahr.Text = "Übergangsstichtag"
         '
         'txtUbergangsJahr
         '
+        Me.txtUbergangsJahr.Location = New System.Drawing.Point(149, 6)
         Me.txtUbergangsJahr.Name = "txtUbergangsJahr"
-        Me.txtUbergangsJahr.Location = New System.Drawing.Point(260, 939)
-        Me.txtUbergangsJahr.Size = New System.Drawing.Size(120, 20)
+        Me.txtUbergangsJahr.ReadOnly = True
+        Me.txtUbergangsJahr.Size = New System.Drawing.Size(80, 20)
+        Me.txtUbergangsJahr.TabIndex = 1
         '
-        'Label177
+        'lbl_txtTWUbergang
         '
-        Me.Label177.Name = "Label177"
-        Me.Label177.Text = ""
-        Me.Label177.Location = New System.Drawing.Point(386, 939)
-        Me.Label177.Size = New System.Drawing.Size(150, 17)
-        Me.Label177.AutoSize = False
+        lbl_txtTWUbergang.AutoSize = True
+        lbl_txtTWUbergang.Location = New System.Drawing.Point(6, 35)
+        lbl_txtTWUbergang.Name = "lbl_txtTWUbergang"
+        lbl_txtTWUbergang.Size = New System.Drawing.Size(137, 13)
+        lbl_txtTWUbergang.TabIndex = 2
+        lbl_txtTWUbergang.Text = "Teilwert zum Übergang"
         '
-        'Label165
+        'txtTWUbergang
         '
-        Me.Label165.Name = "Label165"
-        Me.Label165.Text = ""
-        Me.Label165.Location = New System.Drawing.Point(542, 939)
-        Me.Label165.Size = New System.Drawing.Size(150, 17)
-        Me.Label165.AutoSize = False
+        Me.txtTWUbergang.Location = New System.Drawing.Point(149, 32)
+        Me.txtTWUbergang.Name = "txtTWUbergang"
+        Me.txtTWUbergang.ReadOnly = True
+        Me.txtTWUbergang.Size = New System.Drawing.Size(100, 20)
+        Me.txtTWUbergang.TabIndex = 3
         '
-        'Label142
+        'lbl_txtTWFolgejahr
         '
-        Me.Label142.Name = "Label142"
-        Me.Label142.Text = ""
-        Me.Label142.Location = New System.Drawing.Point(698, 939)
-        Me.Label142.Size = New System.Drawing.Size(150, 17)
-        Me.Label142.AutoSize = False
+        lbl_txtTWFolgejahr.AutoSize = True
+        lbl_txtTWFolgejahr.Location = New System.Drawing.Point(6, 61)
+        lbl_txtTWFolgejahr.Name = "lbl_txtTWFolgejahr"
+        lbl_txtTWFolgejahr.Size = New System.Drawing.Size(117, 13)
+        lbl_txtTWFolgejahr.TabIndex = 4
+        lbl_txtTWFolgejahr.Text = "Teilwert Folgejahr"
+        '
+        'txtTWFolgejahr
+        '
+        Me.txtTWFolgejahr.Location = New System.Drawing.Point(149, 58)
+        Me.txtTWFolgejahr.Name = "txtTWFolgejahr"
+        Me.txtTWFolgejahr.ReadOnly = True
+        Me.txtTWFolgejahr.Size = New System.Drawing.Size(100, 20)
+        Me.txtTWFolgejahr.TabIndex = 5
         '
         'tabVDW
         '
+        Me.tabVDW.Controls.Add(lbl_txtVDWDatVO)
+        Me.tabVDW.Controls.Add(Me.txtVDWDatVO)
+        Me.tabVDW.Controls.Add(lbl_txtVDWDatBeginnRente)
+        Me.tabVDW.Controls.Add(Me.txtVDWDatBeginnRente)
+        Me.tabVDW.Controls.Add(lbl_txtVDWNach1)
+        Me.tabVDW.Controls.Add(Me.txtVDWNach1)
+        Me.tabVDW.Controls.Add(lbl_txtVDWUnverfallbar)
+        Me.tabVDW.Controls.Add(Me.txtVDWUnverfallbar)
+        Me.tabVDW.Controls.Add(lbl_txtVDWNach2)
+        Me.tabVDW.Controls.Add(Me.txtVDWNach2)
+        Me.tabVDW.Controls.Add(lbl_txtVDWWRente)
+        Me.tabVDW.Controls.Add(Me.txtVDWWRente)
+        Me.tabVDW.Controls.Add(lbl_txtVDWNach3)
+        Me.tabVDW.Controls.Add(Me.txtVDWNach3)
+        Me.tabVDW.Controls.Add(lbl_txtVDWWZinsaufwand)
+        Me.tabVDW.Controls.Add(Me.txtVDWWZinsaufwand)
+        Me.tabVDW.Location = New System.Drawing.Point(4, 22)
         Me.tabVDW.Name = "tabVDW"
+        Me.tabVDW.Size = New System.Drawing.Size(752, 194)
         Me.tabVDW.Text = "VDW"
-        Me.tabVDW.AutoScroll = True
         '
-        'txtVDWUnverfallbar
+        'lbl_txtVDWDatVO
         '
-        Me.txtVDWUnverfallbar.Name = "txtVDWUnverfallbar"
-        Me.txtVDWUnverfallbar.Location = New System.Drawing.Point(8, 561)
-        Me.txtVDWUnverfallbar.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtVDWWRente
-        '
-        Me.txtVDWWRente.Name = "txtVDWWRente"
-        Me.txtVDWWRente.Location = New System.Drawing.Point(134, 561)
-        Me.txtVDWWRente.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtVDWWZinsaufwand
-        '
-        Me.txtVDWWZinsaufwand.Name = "txtVDWWZinsaufwand"
-        Me.txtVDWWZinsaufwand.Location = New System.Drawing.Point(260, 561)
-        Me.txtVDWWZinsaufwand.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtVDWNach2
-        '
-        Me.txtVDWNach2.Name = "txtVDWNach2"
-        Me.txtVDWNach2.Location = New System.Drawing.Point(572, 8)
-        Me.txtVDWNach2.Size = New System.Drawing.Size(120, 20)
+        lbl_txtVDWDatVO.AutoSize = True
+        lbl_txtVDWDatVO.Location = New System.Drawing.Point(6, 9)
+        lbl_txtVDWDatVO.Name = "lbl_txtVDWDatVO"
+        lbl_txtVDWDatVO.Size = New System.Drawing.Size(156, 13)
+        lbl_txtVDWDatVO.TabIndex = 0
+        lbl_txtVDWDatVO.Text = "Datum Versorgungsordnung"
         '
         'txtVDWDatVO
         '
+        Me.txtVDWDatVO.Location = New System.Drawing.Point(168, 6)
         Me.txtVDWDatVO.Name = "txtVDWDatVO"
-        Me.txtVDWDatVO.Location = New System.Drawing.Point(386, 561)
-        Me.txtVDWDatVO.Size = New System.Drawing.Size(120, 20)
+        Me.txtVDWDatVO.Size = New System.Drawing.Size(80, 20)
+        Me.txtVDWDatVO.TabIndex = 1
+        '
+        'lbl_txtVDWDatBeginnRente
+        '
+        lbl_txtVDWDatBeginnRente.AutoSize = True
+        lbl_txtVDWDatBeginnRente.Location = New System.Drawing.Point(260, 9)
+        lbl_txtVDWDatBeginnRente.Name = "lbl_txtVDWDatBeginnRente"
+        lbl_txtVDWDatBeginnRente.Size = New System.Drawing.Size(78, 13)
+        lbl_txtVDWDatBeginnRente.TabIndex = 2
+        lbl_txtVDWDatBeginnRente.Text = "Beginn Rente"
         '
         'txtVDWDatBeginnRente
         '
+        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(377, 6)
         Me.txtVDWDatBeginnRente.Name = "txtVDWDatBeginnRente"
-        Me.txtVDWDatBeginnRente.Location = New System.Drawing.Point(512, 561)
-        Me.txtVDWDatBeginnRente.Size = New System.Drawing.Size(120, 20)
+        Me.txtVDWDatBeginnRente.Size = New System.Drawing.Size(80, 20)
+        Me.txtVDWDatBeginnRente.TabIndex = 3
         '
-        'txtVDWNach3
+        'lbl_txtVDWNach1
         '
-        Me.txtVDWNach3.Name = "txtVDWNach3"
-        Me.txtVDWNach3.Location = New System.Drawing.Point(698, 8)
-        Me.txtVDWNach3.Size = New System.Drawing.Size(120, 20)
+        lbl_txtVDWNach1.AutoSize = True
+        lbl_txtVDWNach1.Location = New System.Drawing.Point(6, 35)
+        lbl_txtVDWNach1.Name = "lbl_txtVDWNach1"
+        lbl_txtVDWNach1.Size = New System.Drawing.Size(65, 13)
+        lbl_txtVDWNach1.TabIndex = 4
+        lbl_txtVDWNach1.Text = "Nachtrag 1"
         '
         'txtVDWNach1
         '
+        Me.txtVDWNach1.Location = New System.Drawing.Point(168, 32)
         Me.txtVDWNach1.Name = "txtVDWNach1"
-        Me.txtVDWNach1.Location = New System.Drawing.Point(8, 34)
-        Me.txtVDWNach1.Size = New System.Drawing.Size(120, 20)
+        Me.txtVDWNach1.Size = New System.Drawing.Size(80, 20)
+        Me.txtVDWNach1.TabIndex = 5
         '
-        'Label173
+        'lbl_txtVDWUnverfallbar
         '
-        Me.Label173.Name = "Label173"
-        Me.Label173.Text = ""
-        Me.Label173.Location = New System.Drawing.Point(134, 34)
-        Me.Label173.Size = New System.Drawing.Size(150, 17)
-        Me.Label173.AutoSize = False
+        lbl_txtVDWUnverfallbar.AutoSize = True
+        lbl_txtVDWUnverfallbar.Location = New System.Drawing.Point(260, 35)
+        lbl_txtVDWUnverfallbar.Name = "lbl_txtVDWUnverfallbar"
+        lbl_txtVDWUnverfallbar.Size = New System.Drawing.Size(111, 13)
+        lbl_txtVDWUnverfallbar.TabIndex = 6
+        lbl_txtVDWUnverfallbar.Text = "unverfallbar seit"
         '
-        'Label176
+        'txtVDWUnverfallbar
         '
-        Me.Label176.Name = "Label176"
-        Me.Label176.Text = ""
-        Me.Label176.Location = New System.Drawing.Point(290, 34)
-        Me.Label176.Size = New System.Drawing.Size(150, 17)
-        Me.Label176.AutoSize = False
+        Me.txtVDWUnverfallbar.Location = New System.Drawing.Point(377, 32)
+        Me.txtVDWUnverfallbar.Name = "txtVDWUnverfallbar"
+        Me.txtVDWUnverfallbar.Size = New System.Drawing.Size(80, 20)
+        Me.txtVDWUnverfallbar.TabIndex = 7
         '
-        'Label175
+        'lbl_txtVDWNach2
         '
-        Me.Label175.Name = "Label175"
-        Me.Label175.Text = ""
-        Me.Label175.Location = New System.Drawing.Point(446, 34)
-        Me.Label175.Size = New System.Drawing.Size(150, 17)
-        Me.Label175.AutoSize = False
+        lbl_txtVDWNach2.AutoSize = True
+        lbl_txtVDWNach2.Location = New System.Drawing.Point(6, 61)
+        lbl_txtVDWNach2.Name = "lbl_txtVDWNach2"
+        lbl_txtVDWNach2.Size = New System.Drawing.Size(65, 13)
+        lbl_txtVDWNach2.TabIndex = 8
+        lbl_txtVDWNach2.Text = "Nachtrag 2"
         '
-        'Label174
+        'txtVDWNach2
         '
-        Me.Label174.Name = "Label174"
-        Me.Label174.Text = ""
-        Me.Label174.Location = New System.Drawing.Point(602, 34)
-        Me.Label174.Size = New System.Drawing.Size(150, 17)
-        Me.Label174.AutoSize = False
+        Me.txtVDWNach2.Location = New System.Drawing.Point(168, 58)
+        Me.txtVDWNach2.Name = "txtVDWNach2"
+        Me.txtVDWNach2.Size = New System.Drawing.Size(80, 20)
+        Me.txtVDWNach2.TabIndex = 9
         '
-        'Label172
+        'lbl_txtVDWWRente
         '
-        Me.Label172.Name = "Label172"
-        Me.Label172.Text = ""
-        Me.Label172.Location = New System.Drawing.Point(8, 60)
-        Me.Label172.Size = New System.Drawing.Size(150, 17)
-        Me.Label172.AutoSize = False
+        lbl_txtVDWWRente.AutoSize = True
+        lbl_txtVDWWRente.Location = New System.Drawing.Point(260, 61)
+        lbl_txtVDWWRente.Name = "lbl_txtVDWWRente"
+        lbl_txtVDWWRente.Size = New System.Drawing.Size(65, 13)
+        lbl_txtVDWWRente.TabIndex = 10
+        lbl_txtVDWWRente.Text = "Wert Rente"
         '
-        'Label171
+        'txtVDWWRente
         '
-        Me.Label171.Name = "Label171"
-        Me.Label171.Text = ""
-        Me.Label171.Location = New System.Drawing.Point(164, 60)
-        Me.Label171.Size = New System.Drawing.Size(150, 17)
-        Me.Label171.AutoSize = False
+        Me.txtVDWWRente.Location = New System.Drawing.Point(377, 58)
+        Me.txtVDWWRente.Name = "txtVDWWRente"
+        Me.txtVDWWRente.Size = New System.Drawing.Size(80, 20)
+        Me.txtVDWWRente.TabIndex = 11
         '
-        'Label170
+        'lbl_txtVDWNach3
         '
-        Me.Label170.Name = "Label170"
-        Me.Label170.Text = ""
-        Me.Label170.Location = New System.Drawing.Point(320, 60)
-        Me.Label170.Size = New System.Drawing.Size(150, 17)
-        Me.Label170.AutoSize = False
+        lbl_txtVDWNach3.AutoSize = True
+        lbl_txtVDWNach3.Location = New System.Drawing.Point(6, 87)
+        lbl_txtVDWNach3.Name = "lbl_txtVDWNach3"
+        lbl_txtVDWNach3.Size = New System.Drawing.Size(65, 13)
+        lbl_txtVDWNach3.TabIndex = 12
+        lbl_txtVDWNach3.Text = "Nachtrag 3"
         '
-        'Label118
+        'txtVDWNach3
         '
-        Me.Label118.Name = "Label118"
-        Me.Label118.Text = ""
-        Me.Label118.Location = New System.Drawing.Point(476, 60)
-        Me.Label118.Size = New System.Drawing.Size(150, 17)
-        Me.Label118.AutoSize = False
+        Me.txtVDWNach3.Location = New System.Drawing.Point(168, 84)
+        Me.txtVDWNach3.Name = "txtVDWNach3"
+        Me.txtVDWNach3.Size = New System.Drawing.Size(80, 20)
+        Me.txtVDWNach3.TabIndex = 13
+        '
+        'lbl_txtVDWWZinsaufwand
+        '
+        lbl_txtVDWWZinsaufwand.AutoSize = True
+        lbl_txtVDWWZinsaufwand.Location = New System.Drawing.Point(260, 87)
+        lbl_txtVDWWZinsaufwand.Name = "lbl_txtVDWWZinsaufwand"
+        lbl_txtVDWWZinsaufwand.Size = New System.Drawing.Size(104, 13)
+        lbl_txtVDWWZinsaufwand.TabIndex = 14
+        lbl_txtVDWWZinsaufwand.Text = "Wert Zinsaufwand"
+        '
+        'txtVDWWZinsaufwand
+        '
+        Me.txtVDWWZinsaufwand.Location = New System.Drawing.Point(377, 84)
+        Me.txtVDWWZinsaufwand.Name = "txtVDWWZinsaufwand"
+        Me.txtVDWWZinsaufwand.Size = New System.Drawing.Size(80, 20)
+        Me.txtVDWWZinsaufwand.TabIndex = 15
         '
         'tabAbweichungen
         '
-        Me.tabAbweichungen.Name = "tabAbweichungen"
-        Me.tabAbweichungen.Text = "Abweichungen"
-        Me.tabAbweichungen.AutoScroll = True
-        Me.tabAbweichungen.Controls.Add(Me.lblFinanzierungsBeginn)
-        Me.tabAbweichungen.Controls.Add(Me.lblPersonZins)
-        Me.tabAbweichungen.Controls.Add(Me.lblGebDatPartner)
+        Me.tabAbweichungen.Controls.Add(Me.lblRenteAb)
+        Me.tabAbweichungen.Controls.Add(Me.txtRenteAb)
         Me.tabAbweichungen.Controls.Add(Me.lblRenteBis)
+        Me.tabAbweichungen.Controls.Add(Me.txtRenteBis)
+        Me.tabAbweichungen.Controls.Add(Me.lblPersonZins)
+        Me.tabAbweichungen.Controls.Add(Me.txtPersonZinsFuss)
+        Me.tabAbweichungen.Controls.Add(Me.txtZinsHerkunft)
+        Me.tabAbweichungen.Controls.Add(Me.lblAnzahlZahlungen)
+        Me.tabAbweichungen.Controls.Add(Me.txtAnzZahlungen)
+        Me.tabAbweichungen.Controls.Add(Me.lblArRenDynProz)
+        Me.tabAbweichungen.Controls.Add(Me.txtArRenDynProz)
+        Me.tabAbweichungen.Controls.Add(Me.lblFinanzierungsBeginn)
+        Me.tabAbweichungen.Controls.Add(Me.cmbFinanzierungsBeginn)
+        Me.tabAbweichungen.Controls.Add(Me.lblGebDatPartner)
+        Me.tabAbweichungen.Controls.Add(Me.txtGebDatPartner)
+        Me.tabAbweichungen.Controls.Add(Me.lblHrWertBeamte)
+        Me.tabAbweichungen.Controls.Add(Me.txtHrWertBeamte)
+        Me.tabAbweichungen.Controls.Add(Me.lblAnrSVProzent)
+        Me.tabAbweichungen.Controls.Add(Me.txtAnrSVProzent)
+        Me.tabAbweichungen.Controls.Add(Me.lblAnrSVJahre)
+        Me.tabAbweichungen.Controls.Add(Me.txtAnrSVJahre)
+        Me.tabAbweichungen.Controls.Add(Me.lblBeteiligungsfaktor)
+        Me.tabAbweichungen.Controls.Add(Me.txtBeteiligungsfaktor)
+        Me.tabAbweichungen.Location = New System.Drawing.Point(4, 22)
+        Me.tabAbweichungen.Name = "tabAbweichungen"
+        Me.tabAbweichungen.Size = New System.Drawing.Size(752, 194)
+        Me.tabAbweichungen.Text = "Abweichungen"
         '
-        'txtZinsHerkunft
+        'lblRenteAb
         '
-        Me.txtZinsHerkunft.Name = "txtZinsHerkunft"
-        Me.txtZinsHerkunft.Location = New System.Drawing.Point(632, 60)
-        Me.txtZinsHerkunft.Size = New System.Drawing.Size(120, 20)
+        Me.lblRenteAb.AutoSize = True
+        Me.lblRenteAb.Location = New System.Drawing.Point(6, 9)
+        Me.lblRenteAb.Name = "lblRenteAb"
+        Me.lblRenteAb.Size = New System.Drawing.Size(52, 13)
+        Me.lblRenteAb.TabIndex = 0
+        Me.lblRenteAb.Text = "Rente ab"
         '
-        'lblBeteiligungsfaktor
+        'txtRenteAb
         '
-        Me.lblBeteiligungsfaktor.Name = "lblBeteiligungsfaktor"
-        Me.lblBeteiligungsfaktor.Text = "Beteiligungsfaktor"
-        Me.lblBeteiligungsfaktor.Location = New System.Drawing.Point(8, 86)
-        Me.lblBeteiligungsfaktor.Size = New System.Drawing.Size(150, 17)
-        Me.lblBeteiligungsfaktor.AutoSize = False
-        '
-        'lblFinanzierungsBeginn
-        '
-        Me.lblFinanzierungsBeginn.Name = "lblFinanzierungsBeginn"
-        Me.lblFinanzierungsBeginn.Text = "Finanzierungs Beginn"
-        Me.lblFinanzierungsBeginn.Location = New System.Drawing.Point(8, 8)
-        Me.lblFinanzierungsBeginn.Size = New System.Drawing.Size(150, 17)
-        Me.lblFinanzierungsBeginn.AutoSize = False
-        '
-        'lblPersonZins
-        '
-        Me.lblPersonZins.Name = "lblPersonZins"
-        Me.lblPersonZins.Text = "Person Zins"
-        Me.lblPersonZins.Location = New System.Drawing.Point(164, 8)
-        Me.lblPersonZins.Size = New System.Drawing.Size(150, 17)
-        Me.lblPersonZins.AutoSize = False
-        '
-        'lblGebDatPartner
-        '
-        Me.lblGebDatPartner.Name = "lblGebDatPartner"
-        Me.lblGebDatPartner.Text = "Geb Dat Partner"
-        Me.lblGebDatPartner.Location = New System.Drawing.Point(320, 8)
-        Me.lblGebDatPartner.Size = New System.Drawing.Size(150, 17)
-        Me.lblGebDatPartner.AutoSize = False
+        Me.txtRenteAb.Location = New System.Drawing.Point(142, 6)
+        Me.txtRenteAb.Name = "txtRenteAb"
+        Me.txtRenteAb.Size = New System.Drawing.Size(60, 20)
+        Me.txtRenteAb.TabIndex = 1
         '
         'lblRenteBis
         '
+        Me.lblRenteBis.AutoSize = True
+        Me.lblRenteBis.Location = New System.Drawing.Point(234, 9)
         Me.lblRenteBis.Name = "lblRenteBis"
-        Me.lblRenteBis.Text = "Rente Bis"
-        Me.lblRenteBis.Location = New System.Drawing.Point(476, 8)
-        Me.lblRenteBis.Size = New System.Drawing.Size(150, 17)
-        Me.lblRenteBis.AutoSize = False
+        Me.lblRenteBis.Size = New System.Drawing.Size(98, 13)
+        Me.lblRenteBis.TabIndex = 2
+        Me.lblRenteBis.Text = "Rente bis Alter"
+        '
+        'txtRenteBis
+        '
+        Me.txtRenteBis.Location = New System.Drawing.Point(442, 6)
+        Me.txtRenteBis.Name = "txtRenteBis"
+        Me.txtRenteBis.Size = New System.Drawing.Size(60, 20)
+        Me.txtRenteBis.TabIndex = 3
+        '
+        'lblPersonZins
+        '
+        Me.lblPersonZins.AutoSize = True
+        Me.lblPersonZins.Location = New System.Drawing.Point(6, 35)
+        Me.lblPersonZins.Name = "lblPersonZins"
+        Me.lblPersonZins.Size = New System.Drawing.Size(85, 13)
+        Me.lblPersonZins.TabIndex = 4
+        Me.lblPersonZins.Text = "Rechnungszins"
+        '
+        'txtPersonZinsFuss
+        '
+        Me.txtPersonZinsFuss.Location = New System.Drawing.Point(97, 32)
+        Me.txtPersonZinsFuss.Name = "txtPersonZinsFuss"
+        Me.txtPersonZinsFuss.Size = New System.Drawing.Size(60, 20)
+        Me.txtPersonZinsFuss.TabIndex = 5
+        '
+        'txtZinsHerkunft
+        '
+        Me.txtZinsHerkunft.Location = New System.Drawing.Point(163, 32)
+        Me.txtZinsHerkunft.Name = "txtZinsHerkunft"
+        Me.txtZinsHerkunft.ReadOnly = True
+        Me.txtZinsHerkunft.Size = New System.Drawing.Size(100, 20)
+        Me.txtZinsHerkunft.TabIndex = 6
         '
         'lblAnzahlZahlungen
         '
+        Me.lblAnzahlZahlungen.AutoSize = True
+        Me.lblAnzahlZahlungen.Location = New System.Drawing.Point(269, 35)
         Me.lblAnzahlZahlungen.Name = "lblAnzahlZahlungen"
-        Me.lblAnzahlZahlungen.Text = "Anzahl Zahlungen"
-        Me.lblAnzahlZahlungen.Location = New System.Drawing.Point(8, 8)
-        Me.lblAnzahlZahlungen.Size = New System.Drawing.Size(150, 17)
-        Me.lblAnzahlZahlungen.AutoSize = False
+        Me.lblAnzahlZahlungen.Size = New System.Drawing.Size(137, 13)
+        Me.lblAnzahlZahlungen.TabIndex = 7
+        Me.lblAnzahlZahlungen.Text = "Anzahl Zahlungen p.a."
+        '
+        'txtAnzZahlungen
+        '
+        Me.txtAnzZahlungen.Location = New System.Drawing.Point(412, 32)
+        Me.txtAnzZahlungen.Name = "txtAnzZahlungen"
+        Me.txtAnzZahlungen.Size = New System.Drawing.Size(60, 20)
+        Me.txtAnzZahlungen.TabIndex = 8
         '
         'lblArRenDynProz
         '
+        Me.lblArRenDynProz.AutoSize = True
+        Me.lblArRenDynProz.Location = New System.Drawing.Point(6, 61)
         Me.lblArRenDynProz.Name = "lblArRenDynProz"
-        Me.lblArRenDynProz.Text = "Ar Ren Dyn Proz"
-        Me.lblArRenDynProz.Location = New System.Drawing.Point(164, 8)
-        Me.lblArRenDynProz.Size = New System.Drawing.Size(150, 17)
-        Me.lblArRenDynProz.AutoSize = False
+        Me.lblArRenDynProz.Size = New System.Drawing.Size(117, 13)
+        Me.lblArRenDynProz.TabIndex = 9
+        Me.lblArRenDynProz.Text = "Rentendynamik in %"
         '
-        'lblAnrSVProzent
+        'txtArRenDynProz
         '
-        Me.lblAnrSVProzent.Name = "lblAnrSVProzent"
-        Me.lblAnrSVProzent.Text = "Anr SVProzent"
-        Me.lblAnrSVProzent.Location = New System.Drawing.Point(320, 8)
-        Me.lblAnrSVProzent.Size = New System.Drawing.Size(150, 17)
-        Me.lblAnrSVProzent.AutoSize = False
+        Me.txtArRenDynProz.Location = New System.Drawing.Point(142, 58)
+        Me.txtArRenDynProz.Name = "txtArRenDynProz"
+        Me.txtArRenDynProz.Size = New System.Drawing.Size(60, 20)
+        Me.txtArRenDynProz.TabIndex = 10
+        '
+        'lblFinanzierungsBeginn
+        '
+        Me.lblFinanzierungsBeginn.AutoSize = True
+        Me.lblFinanzierungsBeginn.Location = New System.Drawing.Point(234, 61)
+        Me.lblFinanzierungsBeginn.Name = "lblFinanzierungsBeginn"
+        Me.lblFinanzierungsBeginn.Size = New System.Drawing.Size(124, 13)
+        Me.lblFinanzierungsBeginn.TabIndex = 11
+        Me.lblFinanzierungsBeginn.Text = "Finanzierungsbeginn"
+        '
+        'cmbFinanzierungsBeginn
+        '
+        Me.cmbFinanzierungsBeginn.Location = New System.Drawing.Point(442, 58)
+        Me.cmbFinanzierungsBeginn.Name = "cmbFinanzierungsBeginn"
+        Me.cmbFinanzierungsBeginn.Size = New System.Drawing.Size(100, 21)
+        Me.cmbFinanzierungsBeginn.TabIndex = 12
+        '
+        'lblGebDatPartner
+        '
+        Me.lblGebDatPartner.AutoSize = True
+        Me.lblGebDatPartner.Location = New System.Drawing.Point(6, 88)
+        Me.lblGebDatPartner.Name = "lblGebDatPartner"
+        Me.lblGebDatPartner.Size = New System.Drawing.Size(130, 13)
+        Me.lblGebDatPartner.TabIndex = 13
+        Me.lblGebDatPartner.Text = "Geburtsdatum Partner"
+        '
+        'txtGebDatPartner
+        '
+        Me.txtGebDatPartner.Location = New System.Drawing.Point(142, 85)
+        Me.txtGebDatPartner.Name = "txtGebDatPartner"
+        Me.txtGebDatPartner.Size = New System.Drawing.Size(80, 20)
+        Me.txtGebDatPartner.TabIndex = 14
         '
         'lblHrWertBeamte
         '
+        Me.lblHrWertBeamte.AutoSize = True
+        Me.lblHrWertBeamte.Location = New System.Drawing.Point(234, 88)
         Me.lblHrWertBeamte.Name = "lblHrWertBeamte"
-        Me.lblHrWertBeamte.Text = "Hr Wert Beamte"
-        Me.lblHrWertBeamte.Location = New System.Drawing.Point(638, 561)
-        Me.lblHrWertBeamte.Size = New System.Drawing.Size(150, 17)
-        Me.lblHrWertBeamte.AutoSize = False
+        Me.lblHrWertBeamte.Size = New System.Drawing.Size(202, 13)
+        Me.lblHrWertBeamte.TabIndex = 15
+        Me.lblHrWertBeamte.Text = "Hinterbliebenen Versorgungssatz"
+        '
+        'txtHrWertBeamte
+        '
+        Me.txtHrWertBeamte.Location = New System.Drawing.Point(442, 85)
+        Me.txtHrWertBeamte.Name = "txtHrWertBeamte"
+        Me.txtHrWertBeamte.Size = New System.Drawing.Size(60, 20)
+        Me.txtHrWertBeamte.TabIndex = 16
+        '
+        'lblAnrSVProzent
+        '
+        Me.lblAnrSVProzent.AutoSize = True
+        Me.lblAnrSVProzent.Location = New System.Drawing.Point(6, 114)
+        Me.lblAnrSVProzent.Name = "lblAnrSVProzent"
+        Me.lblAnrSVProzent.Size = New System.Drawing.Size(124, 13)
+        Me.lblAnrSVProzent.TabIndex = 17
+        Me.lblAnrSVProzent.Text = "Anrechnung GRV in %"
+        '
+        'txtAnrSVProzent
+        '
+        Me.txtAnrSVProzent.Location = New System.Drawing.Point(142, 111)
+        Me.txtAnrSVProzent.Name = "txtAnrSVProzent"
+        Me.txtAnrSVProzent.Size = New System.Drawing.Size(60, 20)
+        Me.txtAnrSVProzent.TabIndex = 18
         '
         'lblAnrSVJahre
         '
+        Me.lblAnrSVJahre.AutoSize = True
+        Me.lblAnrSVJahre.Location = New System.Drawing.Point(234, 114)
         Me.lblAnrSVJahre.Name = "lblAnrSVJahre"
-        Me.lblAnrSVJahre.Text = "Anr SVJahre"
-        Me.lblAnrSVJahre.Location = New System.Drawing.Point(476, 8)
-        Me.lblAnrSVJahre.Size = New System.Drawing.Size(150, 17)
-        Me.lblAnrSVJahre.AutoSize = False
+        Me.lblAnrSVJahre.Size = New System.Drawing.Size(130, 13)
+        Me.lblAnrSVJahre.TabIndex = 19
+        Me.lblAnrSVJahre.Text = "Anrechnung GRV Jahre"
+        '
+        'txtAnrSVJahre
+        '
+        Me.txtAnrSVJahre.Location = New System.Drawing.Point(442, 111)
+        Me.txtAnrSVJahre.Name = "txtAnrSVJahre"
+        Me.txtAnrSVJahre.Size = New System.Drawing.Size(60, 20)
+        Me.txtAnrSVJahre.TabIndex = 20
+        '
+        'lblBeteiligungsfaktor
+        '
+        Me.lblBeteiligungsfaktor.AutoSize = True
+        Me.lblBeteiligungsfaktor.Location = New System.Drawing.Point(6, 140)
+        Me.lblBeteiligungsfaktor.Name = "lblBeteiligungsfaktor"
+        Me.lblBeteiligungsfaktor.Size = New System.Drawing.Size(117, 13)
+        Me.lblBeteiligungsfaktor.TabIndex = 21
+        Me.lblBeteiligungsfaktor.Text = "Beteiligungsfaktor"
+        '
+        'txtBeteiligungsfaktor
+        '
+        Me.txtBeteiligungsfaktor.Location = New System.Drawing.Point(142, 137)
+        Me.txtBeteiligungsfaktor.Name = "txtBeteiligungsfaktor"
+        Me.txtBeteiligungsfaktor.Size = New System.Drawing.Size(60, 20)
+        Me.txtBeteiligungsfaktor.TabIndex = 22
         '
         'tabVW
         '
+        Me.tabVW.Controls.Add(Me.chkVwJN)
+        Me.tabVW.Controls.Add(Me.txtVwWert)
+        Me.tabVW.Controls.Add(Me.cmbVermoegensWert)
+        Me.tabVW.Location = New System.Drawing.Point(4, 22)
         Me.tabVW.Name = "tabVW"
-        Me.tabVW.Text = "VW"
-        Me.tabVW.AutoScroll = True
+        Me.tabVW.Size = New System.Drawing.Size(752, 194)
+        Me.tabVW.Text = "Vermögenswert"
+        '
+        'chkVwJN
+        '
+        Me.chkVwJN.Location = New System.Drawing.Point(6, 6)
+        Me.chkVwJN.Name = "chkVwJN"
+        Me.chkVwJN.Size = New System.Drawing.Size(172, 17)
+        Me.chkVwJN.TabIndex = 0
+        Me.chkVwJN.Text = "Vermögenswert"
+        '
+        'txtVwWert
+        '
+        Me.txtVwWert.Location = New System.Drawing.Point(184, 6)
+        Me.txtVwWert.Name = "txtVwWert"
+        Me.txtVwWert.Size = New System.Drawing.Size(80, 20)
+        Me.txtVwWert.TabIndex = 1
+        '
+        'cmbVermoegensWert
+        '
+        Me.cmbVermoegensWert.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbVermoegensWert.Location = New System.Drawing.Point(270, 6)
+        Me.cmbVermoegensWert.Name = "cmbVermoegensWert"
+        Me.cmbVermoegensWert.Size = New System.Drawing.Size(50, 21)
+        Me.cmbVermoegensWert.TabIndex = 2
         '
         'tabAbwZusagen
         '
-        Me.tabAbwZusagen.Name = "tabAbwZusagen"
-        Me.tabAbwZusagen.Text = "Abw Zusagen"
-        Me.tabAbwZusagen.AutoScroll = True
-        Me.tabAbwZusagen.Controls.Add(Me.lblAnzahlZahlungen)
-        Me.tabAbwZusagen.Controls.Add(Me.lblArRenDynProz)
-        Me.tabAbwZusagen.Controls.Add(Me.lblAnrSVProzent)
-        Me.tabAbwZusagen.Controls.Add(Me.lblAnrSVJahre)
-        Me.tabAbwZusagen.Controls.Add(Me.lblIrSg)
-        Me.tabAbwZusagen.Controls.Add(Me.lblArSg)
-        Me.tabAbwZusagen.Controls.Add(Me.lblIRH)
-        Me.tabAbwZusagen.Controls.Add(Me.btnInvalidenHinterbliebenenRente)
+        Me.tabAbwZusagen.Controls.Add(Me.chkAbwHBL)
         Me.tabAbwZusagen.Controls.Add(Me.lblARH)
+        Me.tabAbwZusagen.Controls.Add(Me.txtArhWert)
+        Me.tabAbwZusagen.Controls.Add(Me.cmbArhWertArt)
         Me.tabAbwZusagen.Controls.Add(Me.btnAltersHinterBliebenenRente)
-        Me.tabAbwZusagen.Controls.Add(Me.Label205)
-        Me.tabAbwZusagen.Controls.Add(Me.txtw)
-        Me.tabAbwZusagen.Controls.Add(Me.Label207)
-        Me.tabAbwZusagen.Controls.Add(Me.txth)
-        Me.tabAbwZusagen.Controls.Add(Me.Label206)
+        Me.tabAbwZusagen.Controls.Add(Me.lblIRH)
+        Me.tabAbwZusagen.Controls.Add(Me.txtIrhWert)
+        Me.tabAbwZusagen.Controls.Add(Me.cmbIrhWertArt)
+        Me.tabAbwZusagen.Controls.Add(Me.btnInvalidenHinterbliebenenRente)
+        Me.tabAbwZusagen.Controls.Add(Me.chkAbwStg)
+        Me.tabAbwZusagen.Controls.Add(Me.lblArSg)
+        Me.tabAbwZusagen.Controls.Add(Me.txtArStg)
+        Me.tabAbwZusagen.Controls.Add(Me.cmbArStgWertArt)
+        Me.tabAbwZusagen.Controls.Add(Me.cmdVekArSg)
+        Me.tabAbwZusagen.Controls.Add(Me.lblIrSg)
+        Me.tabAbwZusagen.Controls.Add(Me.txtIrStg)
+        Me.tabAbwZusagen.Controls.Add(Me.cmbIrStgWertArt)
+        Me.tabAbwZusagen.Controls.Add(Me.cmdVekIrSg)
+        Me.tabAbwZusagen.Location = New System.Drawing.Point(4, 22)
+        Me.tabAbwZusagen.Name = "tabAbwZusagen"
+        Me.tabAbwZusagen.Size = New System.Drawing.Size(752, 194)
+        Me.tabAbwZusagen.Text = "Abw. Zusagen"
         '
-        'lblIrSg
+        'chkAbwHBL
         '
-        Me.lblIrSg.Name = "lblIrSg"
-        Me.lblIrSg.Text = "Ir Sg"
-        Me.lblIrSg.Location = New System.Drawing.Point(632, 8)
-        Me.lblIrSg.Size = New System.Drawing.Size(150, 17)
-        Me.lblIrSg.AutoSize = False
-        '
-        'lblArSg
-        '
-        Me.lblArSg.Name = "lblArSg"
-        Me.lblArSg.Text = "Ar Sg"
-        Me.lblArSg.Location = New System.Drawing.Point(8, 31)
-        Me.lblArSg.Size = New System.Drawing.Size(150, 17)
-        Me.lblArSg.AutoSize = False
-        '
-        'lblIRH
-        '
-        Me.lblIRH.Name = "lblIRH"
-        Me.lblIRH.Text = "IRH"
-        Me.lblIRH.Location = New System.Drawing.Point(164, 31)
-        Me.lblIRH.Size = New System.Drawing.Size(150, 17)
-        Me.lblIRH.AutoSize = False
-        '
-        'btnInvalidenHinterbliebenenRente
-        '
-        Me.btnInvalidenHinterbliebenenRente.Name = "btnInvalidenHinterbliebenenRente"
-        Me.btnInvalidenHinterbliebenenRente.Text = "Invaliden Hinterbliebenen Rente"
-        Me.btnInvalidenHinterbliebenenRente.Location = New System.Drawing.Point(320, 31)
-        Me.btnInvalidenHinterbliebenenRente.Size = New System.Drawing.Size(120, 25)
+        Me.chkAbwHBL.AutoSize = True
+        Me.chkAbwHBL.Location = New System.Drawing.Point(6, 6)
+        Me.chkAbwHBL.Name = "chkAbwHBL"
+        Me.chkAbwHBL.Size = New System.Drawing.Size(230, 17)
+        Me.chkAbwHBL.TabIndex = 0
+        Me.chkAbwHBL.Text = "abweichende Hinterbliebenenrente"
         '
         'lblARH
         '
+        Me.lblARH.AutoSize = True
+        Me.lblARH.Location = New System.Drawing.Point(6, 32)
         Me.lblARH.Name = "lblARH"
-        Me.lblARH.Text = "ARH"
-        Me.lblARH.Location = New System.Drawing.Point(446, 31)
-        Me.lblARH.Size = New System.Drawing.Size(150, 17)
-        Me.lblARH.AutoSize = False
+        Me.lblARH.Size = New System.Drawing.Size(273, 13)
+        Me.lblARH.TabIndex = 1
+        Me.lblARH.Text = "Hbl. Rente bei Tod als Altersrentner (ARH)"
+        '
+        'txtArhWert
+        '
+        Me.txtArhWert.Location = New System.Drawing.Point(285, 29)
+        Me.txtArhWert.Name = "txtArhWert"
+        Me.txtArhWert.Size = New System.Drawing.Size(80, 20)
+        Me.txtArhWert.TabIndex = 2
+        '
+        'cmbArhWertArt
+        '
+        Me.cmbArhWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbArhWertArt.Location = New System.Drawing.Point(527, 29)
+        Me.cmbArhWertArt.Name = "cmbArhWertArt"
+        Me.cmbArhWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbArhWertArt.TabIndex = 3
         '
         'btnAltersHinterBliebenenRente
         '
+        Me.btnAltersHinterBliebenenRente.Location = New System.Drawing.Point(583, 29)
         Me.btnAltersHinterBliebenenRente.Name = "btnAltersHinterBliebenenRente"
-        Me.btnAltersHinterBliebenenRente.Text = "Alters Hinter Bliebenen Rente"
-        Me.btnAltersHinterBliebenenRente.Location = New System.Drawing.Point(602, 31)
-        Me.btnAltersHinterBliebenenRente.Size = New System.Drawing.Size(120, 25)
+        Me.btnAltersHinterBliebenenRente.Size = New System.Drawing.Size(30, 23)
+        Me.btnAltersHinterBliebenenRente.TabIndex = 4
+        Me.btnAltersHinterBliebenenRente.Text = "..."
+        '
+        'lblIRH
+        '
+        Me.lblIRH.AutoSize = True
+        Me.lblIRH.Location = New System.Drawing.Point(6, 61)
+        Me.lblIRH.Name = "lblIRH"
+        Me.lblIRH.Size = New System.Drawing.Size(241, 13)
+        Me.lblIRH.TabIndex = 5
+        Me.lblIRH.Text = "Hbl. Rente bei Tod als Invalide (IRH)"
+        '
+        'txtIrhWert
+        '
+        Me.txtIrhWert.Location = New System.Drawing.Point(285, 58)
+        Me.txtIrhWert.Name = "txtIrhWert"
+        Me.txtIrhWert.Size = New System.Drawing.Size(80, 20)
+        Me.txtIrhWert.TabIndex = 6
+        '
+        'cmbIrhWertArt
+        '
+        Me.cmbIrhWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbIrhWertArt.Location = New System.Drawing.Point(527, 58)
+        Me.cmbIrhWertArt.Name = "cmbIrhWertArt"
+        Me.cmbIrhWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbIrhWertArt.TabIndex = 7
+        '
+        'btnInvalidenHinterbliebenenRente
+        '
+        Me.btnInvalidenHinterbliebenenRente.Location = New System.Drawing.Point(583, 58)
+        Me.btnInvalidenHinterbliebenenRente.Name = "btnInvalidenHinterbliebenenRente"
+        Me.btnInvalidenHinterbliebenenRente.Size = New System.Drawing.Size(30, 23)
+        Me.btnInvalidenHinterbliebenenRente.TabIndex = 8
+        Me.btnInvalidenHinterbliebenenRente.Text = "..."
+        '
+        'chkAbwStg
+        '
+        Me.chkAbwStg.AutoSize = True
+        Me.chkAbwStg.Location = New System.Drawing.Point(6, 87)
+        Me.chkAbwStg.Name = "chkAbwStg"
+        Me.chkAbwStg.Size = New System.Drawing.Size(172, 17)
+        Me.chkAbwStg.TabIndex = 9
+        Me.chkAbwStg.Text = "abweichendes Sterbegeld"
+        '
+        'lblArSg
+        '
+        Me.lblArSg.AutoSize = True
+        Me.lblArSg.Location = New System.Drawing.Point(6, 113)
+        Me.lblArSg.Name = "lblArSg"
+        Me.lblArSg.Size = New System.Drawing.Size(234, 13)
+        Me.lblArSg.TabIndex = 10
+        Me.lblArSg.Text = "Sterbegeld bei Tod als Altersrentner"
+        '
+        'txtArStg
+        '
+        Me.txtArStg.Location = New System.Drawing.Point(285, 110)
+        Me.txtArStg.Name = "txtArStg"
+        Me.txtArStg.Size = New System.Drawing.Size(80, 20)
+        Me.txtArStg.TabIndex = 11
+        '
+        'cmbArStgWertArt
+        '
+        Me.cmbArStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbArStgWertArt.Location = New System.Drawing.Point(527, 110)
+        Me.cmbArStgWertArt.Name = "cmbArStgWertArt"
+        Me.cmbArStgWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbArStgWertArt.TabIndex = 12
+        '
+        'cmdVekArSg
+        '
+        Me.cmdVekArSg.Location = New System.Drawing.Point(583, 110)
+        Me.cmdVekArSg.Name = "cmdVekArSg"
+        Me.cmdVekArSg.Size = New System.Drawing.Size(30, 23)
+        Me.cmdVekArSg.TabIndex = 13
+        Me.cmdVekArSg.Text = "..."
+        '
+        'lblIrSg
+        '
+        Me.lblIrSg.AutoSize = True
+        Me.lblIrSg.Location = New System.Drawing.Point(6, 142)
+        Me.lblIrSg.Name = "lblIrSg"
+        Me.lblIrSg.Size = New System.Drawing.Size(202, 13)
+        Me.lblIrSg.TabIndex = 14
+        Me.lblIrSg.Text = "Sterbegeld bei Tod als Invalide"
+        '
+        'txtIrStg
+        '
+        Me.txtIrStg.Location = New System.Drawing.Point(285, 139)
+        Me.txtIrStg.Name = "txtIrStg"
+        Me.txtIrStg.Size = New System.Drawing.Size(80, 20)
+        Me.txtIrStg.TabIndex = 15
+        '
+        'cmbIrStgWertArt
+        '
+        Me.cmbIrStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
+        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(527, 139)
+        Me.cmbIrStgWertArt.Name = "cmbIrStgWertArt"
+        Me.cmbIrStgWertArt.Size = New System.Drawing.Size(50, 21)
+        Me.cmbIrStgWertArt.TabIndex = 16
+        '
+        'cmdVekIrSg
+        '
+        Me.cmdVekIrSg.Location = New System.Drawing.Point(583, 139)
+        Me.cmdVekIrSg.Name = "cmdVekIrSg"
+        Me.cmdVekIrSg.Size = New System.Drawing.Size(30, 23)
+        Me.cmdVekIrSg.TabIndex = 17
+        Me.cmdVekIrSg.Text = "..."
+        '
+        'tabLiquiditaet
+        '
+        Me.tabLiquiditaet.Controls.Add(Me.grdLiquiditaet)
+        Me.tabLiquiditaet.Location = New System.Drawing.Point(4, 22)
+        Me.tabLiquiditaet.Name = "tabLiquiditaet"
+        Me.tabLiquiditaet.Size = New System.Drawing.Size(752, 194)
+        Me.tabLiquiditaet.Text = "Liquidität"
+        '
+        'grdLiquiditaet
+        '
+        Me.grdLiquiditaet.AllowUserToAddRows = False
+        Me.grdLiquiditaet.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colStichtag, Me.colAlterAmSt, Me.colLiqGesamt, Me.colLiqAR, Me.colLiqIR, Me.colLiqHR, Me.colLiqJub, Me.colLiqATZ})
+        Me.grdLiquiditaet.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grdLiquiditaet.Name = "grdLiquiditaet"
+        Me.grdLiquiditaet.ReadOnly = True
+        Me.grdLiquiditaet.Size = New System.Drawing.Size(500, 150)
+        Me.grdLiquiditaet.TabIndex = 0
         '
         'tabDebug
         '
-        Me.tabDebug.Name = "tabDebug"
-        Me.tabDebug.Text = "Debug"
-        Me.tabDebug.AutoScroll = True
         Me.tabDebug.Controls.Add(Me.pnlDebug)
+        Me.tabDebug.Location = New System.Drawing.Point(4, 22)
+        Me.tabDebug.Name = "tabDebug"
+        Me.tabDebug.Size = New System.Drawing.Size(752, 194)
+        Me.tabDebug.Text = "Debug"
         '
-        'Label205
+        'pnlDebug
         '
-        Me.Label205.Name = "Label205"
-        Me.Label205.Text = ""
-        Me.Label205.Location = New System.Drawing.Point(728, 31)
-        Me.Label205.Size = New System.Drawing.Size(150, 17)
-        Me.Label205.AutoSize = False
+        Me.pnlDebug.Controls.Add(Me.lblPersonId)
+        Me.pnlDebug.Controls.Add(Me.txtPersonId)
+        Me.pnlDebug.Controls.Add(Me.lblPersonMID)
+        Me.pnlDebug.Controls.Add(Me.txtPersonMID)
+        Me.pnlDebug.Controls.Add(Me.lblMandantId)
+        Me.pnlDebug.Controls.Add(Me.txt_mp_MandantId)
+        Me.pnlDebug.Controls.Add(Me.cmdReportsVersioning)
+        Me.pnlDebug.Controls.Add(Me.cmdSupport)
+        Me.pnlDebug.Controls.Add(Me.cmdZusageEntw)
+        Me.pnlDebug.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.pnlDebug.Name = "pnlDebug"
+        Me.pnlDebug.Size = New System.Drawing.Size(689, 61)
+        Me.pnlDebug.TabIndex = 0
         '
-        'txtw
+        'lblPersonId
         '
-        Me.txtw.Name = "txtw"
-        Me.txtw.Location = New System.Drawing.Point(8, 62)
-        Me.txtw.Size = New System.Drawing.Size(120, 20)
+        Me.lblPersonId.AutoSize = True
+        Me.lblPersonId.Location = New System.Drawing.Point(6, 9)
+        Me.lblPersonId.Name = "lblPersonId"
+        Me.lblPersonId.Size = New System.Drawing.Size(59, 13)
+        Me.lblPersonId.TabIndex = 0
+        Me.lblPersonId.Text = "Person-ID"
         '
-        'Label207
+        'txtPersonId
         '
-        Me.Label207.Name = "Label207"
-        Me.Label207.Text = ""
-        Me.Label207.Location = New System.Drawing.Point(134, 62)
-        Me.Label207.Size = New System.Drawing.Size(150, 17)
-        Me.Label207.AutoSize = False
+        Me.txtPersonId.Location = New System.Drawing.Point(71, 6)
+        Me.txtPersonId.Name = "txtPersonId"
+        Me.txtPersonId.ReadOnly = True
+        Me.txtPersonId.Size = New System.Drawing.Size(80, 20)
+        Me.txtPersonId.TabIndex = 1
         '
-        'txth
+        'lblPersonMID
         '
-        Me.txth.Name = "txth"
-        Me.txth.Location = New System.Drawing.Point(290, 62)
-        Me.txth.Size = New System.Drawing.Size(120, 20)
+        Me.lblPersonMID.AutoSize = True
+        Me.lblPersonMID.Location = New System.Drawing.Point(214, 9)
+        Me.lblPersonMID.Name = "lblPersonMID"
+        Me.lblPersonMID.Size = New System.Drawing.Size(65, 13)
+        Me.lblPersonMID.TabIndex = 2
+        Me.lblPersonMID.Text = "Mandant-ID"
         '
-        'Label206
+        'txtPersonMID
         '
-        Me.Label206.Name = "Label206"
-        Me.Label206.Text = ""
-        Me.Label206.Location = New System.Drawing.Point(416, 62)
-        Me.Label206.Size = New System.Drawing.Size(150, 17)
-        Me.Label206.AutoSize = False
+        Me.txtPersonMID.Location = New System.Drawing.Point(285, 6)
+        Me.txtPersonMID.Name = "txtPersonMID"
+        Me.txtPersonMID.ReadOnly = True
+        Me.txtPersonMID.Size = New System.Drawing.Size(80, 20)
+        Me.txtPersonMID.TabIndex = 3
+        '
+        'lblMandantId
+        '
+        Me.lblMandantId.AutoSize = True
+        Me.lblMandantId.Location = New System.Drawing.Point(377, 9)
+        Me.lblMandantId.Name = "lblMandantId"
+        Me.lblMandantId.Size = New System.Drawing.Size(163, 13)
+        Me.lblMandantId.TabIndex = 4
+        Me.lblMandantId.Text = "Mandant-ID (Mandantseite)"
+        '
+        'txt_mp_MandantId
+        '
+        Me.txt_mp_MandantId.Location = New System.Drawing.Point(546, 6)
+        Me.txt_mp_MandantId.Name = "txt_mp_MandantId"
+        Me.txt_mp_MandantId.ReadOnly = True
+        Me.txt_mp_MandantId.Size = New System.Drawing.Size(80, 20)
+        Me.txt_mp_MandantId.TabIndex = 5
+        '
+        'cmdReportsVersioning
+        '
+        Me.cmdReportsVersioning.Location = New System.Drawing.Point(6, 32)
+        Me.cmdReportsVersioning.Name = "cmdReportsVersioning"
+        Me.cmdReportsVersioning.Size = New System.Drawing.Size(131, 23)
+        Me.cmdReportsVersioning.TabIndex = 6
+        Me.cmdReportsVersioning.Text = "Berichtsversionen"
+        '
+        'cmdSupport
+        '
+        Me.cmdSupport.Location = New System.Drawing.Point(143, 32)
+        Me.cmdSupport.Name = "cmdSupport"
+        Me.cmdSupport.Size = New System.Drawing.Size(75, 23)
+        Me.cmdSupport.TabIndex = 7
+        Me.cmdSupport.Text = "Support"
+        '
+        'cmdZusageEntw
+        '
+        Me.cmdZusageEntw.Location = New System.Drawing.Point(229, 32)
+        Me.cmdZusageEntw.Name = "cmdZusageEntw"
+        Me.cmdZusageEntw.Size = New System.Drawing.Size(131, 23)
+        Me.cmdZusageEntw.TabIndex = 8
+        Me.cmdZusageEntw.Text = "Zusageentwicklung"
+        '
+        'grpErgebnis
+        '
+        Me.grpErgebnis.Controls.Add(Me.lblStatus)
+        Me.grpErgebnis.Controls.Add(Me.Label203)
+        Me.grpErgebnis.Controls.Add(Me.lblRechenergebnis)
+        Me.grpErgebnis.Controls.Add(Me.lblErgebnisDatum)
+        Me.grpErgebnis.Controls.Add(Me.chkPrognoseZumStichtag)
+        Me.grpErgebnis.Controls.Add(Me.txtRechengrundlagen)
+        Me.grpErgebnis.Controls.Add(Me.lblFehlertext)
+        Me.grpErgebnis.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grpErgebnis.Name = "grpErgebnis"
+        Me.grpErgebnis.Size = New System.Drawing.Size(376, 220)
+        Me.grpErgebnis.TabIndex = 1
+        Me.grpErgebnis.Text = "Ergebnis"
+        '
+        'lblStatus
+        '
+        Me.lblStatus.AutoSize = False
+        Me.lblStatus.Location = New System.Drawing.Point(6, 16)
+        Me.lblStatus.Name = "lblStatus"
+        Me.lblStatus.Size = New System.Drawing.Size(120, 13)
+        Me.lblStatus.TabIndex = 0
+        Me.lblStatus.Text = ""
+        '
+        'Label203
+        '
+        Me.Label203.AutoSize = False
+        Me.Label203.Location = New System.Drawing.Point(132, 16)
+        Me.Label203.Name = "Label203"
+        Me.Label203.Size = New System.Drawing.Size(95, 13)
+        Me.Label203.TabIndex = 1
+        Me.Label203.Text = "Rechenergebnis:"
+        '
+        'lblRechenergebnis
+        '
+        Me.lblRechenergebnis.AutoSize = False
+        Me.lblRechenergebnis.Location = New System.Drawing.Point(233, 16)
+        Me.lblRechenergebnis.Name = "lblRechenergebnis"
+        Me.lblRechenergebnis.Size = New System.Drawing.Size(150, 13)
+        Me.lblRechenergebnis.TabIndex = 2
+        Me.lblRechenergebnis.Text = ""
+        '
+        'lblErgebnisDatum
+        '
+        Me.lblErgebnisDatum.AutoSize = False
+        Me.lblErgebnisDatum.Location = New System.Drawing.Point(6, 31)
+        Me.lblErgebnisDatum.Name = "lblErgebnisDatum"
+        Me.lblErgebnisDatum.Size = New System.Drawing.Size(120, 13)
+        Me.lblErgebnisDatum.TabIndex = 3
+        Me.lblErgebnisDatum.Text = ""
+        '
+        'chkPrognoseZumStichtag
+        '
+        Me.chkPrognoseZumStichtag.AutoSize = True
+        Me.chkPrognoseZumStichtag.Location = New System.Drawing.Point(132, 31)
+        Me.chkPrognoseZumStichtag.Name = "chkPrognoseZumStichtag"
+        Me.chkPrognoseZumStichtag.Size = New System.Drawing.Size(159, 17)
+        Me.chkPrognoseZumStichtag.TabIndex = 4
+        Me.chkPrognoseZumStichtag.Text = "Prognose zum Stichtag"
+        '
+        'txtRechengrundlagen
+        '
+        Me.txtRechengrundlagen.AutoSize = False
+        Me.txtRechengrundlagen.Location = New System.Drawing.Point(6, 50)
+        Me.txtRechengrundlagen.Name = "txtRechengrundlagen"
+        Me.txtRechengrundlagen.Size = New System.Drawing.Size(360, 140)
+        Me.txtRechengrundlagen.TabIndex = 5
+        Me.txtRechengrundlagen.Text = ""
+        '
+        'lblFehlertext
+        '
+        Me.lblFehlertext.AutoSize = False
+        Me.lblFehlertext.ForeColor = System.Drawing.Color.Red
+        Me.lblFehlertext.Location = New System.Drawing.Point(132, 16)
+        Me.lblFehlertext.Name = "lblFehlertext"
+        Me.lblFehlertext.Size = New System.Drawing.Size(95, 13)
+        Me.lblFehlertext.TabIndex = 6
+        Me.lblFehlertext.Text = ""
+        '
+        'tabImpACC
+        '
+        Me.tabImpACC.Controls.Add(lbl_txtImpRGDatei)
+        Me.tabImpACC.Controls.Add(Me.txtImpRGDatei)
+        Me.tabImpACC.Controls.Add(Me.cmdImpRG)
+        Me.tabImpACC.Controls.Add(Me.optAll)
+        Me.tabImpACC.Controls.Add(Me.chkImpBestand)
+        Me.tabImpACC.Controls.Add(Me.lblImpInfoDelete)
+        Me.tabImpACC.Controls.Add(Me.optSelect)
+        Me.tabImpACC.Controls.Add(Me.pnlImpACCSelect)
+        Me.tabImpACC.Controls.Add(Me.cmdImport)
+        Me.tabImpACC.Location = New System.Drawing.Point(4, 22)
+        Me.tabImpACC.Name = "tabImpACC"
+        Me.tabImpACC.Size = New System.Drawing.Size(1150, 480)
+        Me.tabImpACC.Text = "Daten übernehmen"
+        '
+        'lbl_txtImpRGDatei
+        '
+        lbl_txtImpRGDatei.AutoSize = True
+        lbl_txtImpRGDatei.Location = New System.Drawing.Point(10, 13)
+        lbl_txtImpRGDatei.Name = "lbl_txtImpRGDatei"
+        lbl_txtImpRGDatei.Size = New System.Drawing.Size(72, 13)
+        lbl_txtImpRGDatei.TabIndex = 0
+        lbl_txtImpRGDatei.Text = "HPR Bestand"
+        '
+        'txtImpRGDatei
+        '
+        Me.txtImpRGDatei.Location = New System.Drawing.Point(88, 10)
+        Me.txtImpRGDatei.Name = "txtImpRGDatei"
+        Me.txtImpRGDatei.Size = New System.Drawing.Size(400, 20)
+        Me.txtImpRGDatei.TabIndex = 1
+        '
+        'cmdImpRG
+        '
+        Me.cmdImpRG.Location = New System.Drawing.Point(494, 10)
+        Me.cmdImpRG.Name = "cmdImpRG"
+        Me.cmdImpRG.Size = New System.Drawing.Size(28, 23)
+        Me.cmdImpRG.TabIndex = 2
+        Me.cmdImpRG.Text = "..."
+        '
+        'optAll
+        '
+        Me.optAll.AutoSize = True
+        Me.optAll.Location = New System.Drawing.Point(10, 39)
+        Me.optAll.Name = "optAll"
+        Me.optAll.Size = New System.Drawing.Size(126, 17)
+        Me.optAll.TabIndex = 3
+        Me.optAll.Text = "Alles übernehmen"
+        '
+        'chkImpBestand
+        '
+        Me.chkImpBestand.AutoSize = True
+        Me.chkImpBestand.Location = New System.Drawing.Point(162, 39)
+        Me.chkImpBestand.Name = "chkImpBestand"
+        Me.chkImpBestand.Size = New System.Drawing.Size(256, 17)
+        Me.chkImpBestand.TabIndex = 4
+        Me.chkImpBestand.Text = "mit Bestand (Mandanten und Personen)"
+        '
+        'lblImpInfoDelete
+        '
+        Me.lblImpInfoDelete.AutoSize = False
+        Me.lblImpInfoDelete.ForeColor = System.Drawing.Color.Red
+        Me.lblImpInfoDelete.Location = New System.Drawing.Point(10, 62)
+        Me.lblImpInfoDelete.Name = "lblImpInfoDelete"
+        Me.lblImpInfoDelete.Size = New System.Drawing.Size(400, 13)
+        Me.lblImpInfoDelete.TabIndex = 5
+        Me.lblImpInfoDelete.Text = "Achtung: die vorhandenen Daten werden ersetzt."
+        '
+        'optSelect
+        '
+        Me.optSelect.AutoSize = True
+        Me.optSelect.Location = New System.Drawing.Point(10, 81)
+        Me.optSelect.Name = "optSelect"
+        Me.optSelect.Size = New System.Drawing.Size(146, 17)
+        Me.optSelect.TabIndex = 6
+        Me.optSelect.Text = "Auswahl übernehmen:"
+        '
+        'pnlImpACCSelect
+        '
+        Me.pnlImpACCSelect.Controls.Add(Me.chkImpRGRechengrundlagen)
+        Me.pnlImpACCSelect.Controls.Add(Me.chkImpRGBeih)
+        Me.pnlImpACCSelect.Controls.Add(Me.chkImpRGjubi)
+        Me.pnlImpACCSelect.Controls.Add(Me.chkImpRGPrognose)
+        Me.pnlImpACCSelect.Controls.Add(Me.chkImpElAkte)
+        Me.pnlImpACCSelect.Controls.Add(Me.chkImpUni)
+        Me.pnlImpACCSelect.Location = New System.Drawing.Point(30, 104)
+        Me.pnlImpACCSelect.Name = "pnlImpACCSelect"
+        Me.pnlImpACCSelect.Size = New System.Drawing.Size(377, 46)
+        Me.pnlImpACCSelect.TabIndex = 7
+        '
+        'chkImpRGRechengrundlagen
+        '
+        Me.chkImpRGRechengrundlagen.AutoSize = True
+        Me.chkImpRGRechengrundlagen.Location = New System.Drawing.Point(0, 0)
+        Me.chkImpRGRechengrundlagen.Name = "chkImpRGRechengrundlagen"
+        Me.chkImpRGRechengrundlagen.Size = New System.Drawing.Size(126, 17)
+        Me.chkImpRGRechengrundlagen.TabIndex = 0
+        Me.chkImpRGRechengrundlagen.Text = "Rechengrundlagen"
+        '
+        'chkImpRGBeih
+        '
+        Me.chkImpRGBeih.AutoSize = True
+        Me.chkImpRGBeih.Location = New System.Drawing.Point(132, 0)
+        Me.chkImpRGBeih.Name = "chkImpRGBeih"
+        Me.chkImpRGBeih.Size = New System.Drawing.Size(74, 17)
+        Me.chkImpRGBeih.TabIndex = 1
+        Me.chkImpRGBeih.Text = "Beihilfe"
+        '
+        'chkImpRGjubi
+        '
+        Me.chkImpRGjubi.AutoSize = True
+        Me.chkImpRGjubi.Location = New System.Drawing.Point(212, 0)
+        Me.chkImpRGjubi.Name = "chkImpRGjubi"
+        Me.chkImpRGjubi.Size = New System.Drawing.Size(74, 17)
+        Me.chkImpRGjubi.TabIndex = 2
+        Me.chkImpRGjubi.Text = "Jubiläum"
+        '
+        'chkImpRGPrognose
+        '
+        Me.chkImpRGPrognose.AutoSize = True
+        Me.chkImpRGPrognose.Location = New System.Drawing.Point(0, 23)
+        Me.chkImpRGPrognose.Name = "chkImpRGPrognose"
+        Me.chkImpRGPrognose.Size = New System.Drawing.Size(74, 17)
+        Me.chkImpRGPrognose.TabIndex = 3
+        Me.chkImpRGPrognose.Text = "Prognose"
+        '
+        'chkImpElAkte
+        '
+        Me.chkImpElAkte.AutoSize = True
+        Me.chkImpElAkte.Location = New System.Drawing.Point(132, 23)
+        Me.chkImpElAkte.Name = "chkImpElAkte"
+        Me.chkImpElAkte.Size = New System.Drawing.Size(74, 17)
+        Me.chkImpElAkte.TabIndex = 4
+        Me.chkImpElAkte.Text = "el. Akte"
+        '
+        'chkImpUni
+        '
+        Me.chkImpUni.AutoSize = True
+        Me.chkImpUni.Location = New System.Drawing.Point(212, 23)
+        Me.chkImpUni.Name = "chkImpUni"
+        Me.chkImpUni.Size = New System.Drawing.Size(165, 17)
+        Me.chkImpUni.TabIndex = 5
+        Me.chkImpUni.Text = "Universalschnittstelle"
+        '
+        'cmdImport
+        '
+        Me.cmdImport.Location = New System.Drawing.Point(10, 156)
+        Me.cmdImport.Name = "cmdImport"
+        Me.cmdImport.Size = New System.Drawing.Size(85, 23)
+        Me.cmdImport.TabIndex = 8
+        Me.cmdImport.Text = "Übernehmen"
+        '
+        'tabJubi
+        '
+        Me.tabJubi.Controls.Add(lbl_cmbJubiAllgemein)
+        Me.tabJubi.Controls.Add(Me.cmbJubiAllgemein)
+        Me.tabJubi.Controls.Add(Me.grdSystemJubi)
+        Me.tabJubi.Location = New System.Drawing.Point(4, 22)
+        Me.tabJubi.Name = "tabJubi"
+        Me.tabJubi.Size = New System.Drawing.Size(1150, 480)
+        Me.tabJubi.Text = "Jubiläum"
+        '
+        'lbl_cmbJubiAllgemein
+        '
+        lbl_cmbJubiAllgemein.AutoSize = True
+        lbl_cmbJubiAllgemein.Location = New System.Drawing.Point(10, 13)
+        lbl_cmbJubiAllgemein.Name = "lbl_cmbJubiAllgemein"
+        lbl_cmbJubiAllgemein.Size = New System.Drawing.Size(163, 13)
+        lbl_cmbJubiAllgemein.TabIndex = 0
+        lbl_cmbJubiAllgemein.Text = "Allgemeine Jubiläumsdaten"
+        '
+        'cmbJubiAllgemein
+        '
+        Me.cmbJubiAllgemein.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbJubiAllgemein.Location = New System.Drawing.Point(179, 10)
+        Me.cmbJubiAllgemein.Name = "cmbJubiAllgemein"
+        Me.cmbJubiAllgemein.Size = New System.Drawing.Size(150, 21)
+        Me.cmbJubiAllgemein.TabIndex = 1
+        '
+        'grdSystemJubi
+        '
+        Me.grdSystemJubi.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn8, Me.cJubiUrlaubstage, Me.DataGridViewTextBoxColumn9})
+        Me.grdSystemJubi.Location = New System.Drawing.Point(10, 37)
+        Me.grdSystemJubi.Name = "grdSystemJubi"
+        Me.grdSystemJubi.Size = New System.Drawing.Size(330, 250)
+        Me.grdSystemJubi.TabIndex = 2
+        '
+        'tabPageInfo
+        '
+        Me.tabPageInfo.Controls.Add(Me.pnlInfo)
+        Me.tabPageInfo.Location = New System.Drawing.Point(4, 22)
+        Me.tabPageInfo.Name = "tabPageInfo"
+        Me.tabPageInfo.Size = New System.Drawing.Size(1150, 480)
+        Me.tabPageInfo.Text = "Info"
+        '
+        'pnlInfo
+        '
+        Me.pnlInfo.Controls.Add(Me.lstInfo)
+        Me.pnlInfo.Controls.Add(Me.btnInfoOk)
+        Me.pnlInfo.Controls.Add(Me.btnInfoAbbrechen)
+        Me.pnlInfo.Controls.Add(Me.btnInfoFortsetzen)
+        Me.pnlInfo.Controls.Add(Me.btnInfoNaechsterFehler)
+        Me.pnlInfo.Controls.Add(Me.lblDauer)
+        Me.pnlInfo.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.pnlInfo.Name = "pnlInfo"
+        Me.pnlInfo.Size = New System.Drawing.Size(1128, 439)
+        Me.pnlInfo.TabIndex = 0
+        '
+        'lstInfo
+        '
+        Me.lstInfo.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lstInfo.FullRowSelect = True
+        Me.lstInfo.FullRowSelect = True
+        Me.lstInfo.HideSelection = False
+        Me.lstInfo.HideSelection = False
+        Me.lstInfo.Location = New System.Drawing.Point(4, 4)
+        Me.lstInfo.Name = "lstInfo"
+        Me.lstInfo.Size = New System.Drawing.Size(1120, 400)
+        Me.lstInfo.TabIndex = 0
+        Me.lstInfo.UseCompatibleStateImageBehavior = False
+        Me.lstInfo.View = System.Windows.Forms.View.Details
+        Me.lstInfo.View = System.Windows.Forms.View.Details
+        '
+        'btnInfoOk
+        '
+        Me.btnInfoOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnInfoOk.Location = New System.Drawing.Point(4, 410)
+        Me.btnInfoOk.Name = "btnInfoOk"
+        Me.btnInfoOk.Size = New System.Drawing.Size(79, 23)
+        Me.btnInfoOk.TabIndex = 1
+        Me.btnInfoOk.Text = "Berechnen"
+        '
+        'btnInfoAbbrechen
+        '
+        Me.btnInfoAbbrechen.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnInfoAbbrechen.Location = New System.Drawing.Point(89, 410)
+        Me.btnInfoAbbrechen.Name = "btnInfoAbbrechen"
+        Me.btnInfoAbbrechen.Size = New System.Drawing.Size(79, 23)
+        Me.btnInfoAbbrechen.TabIndex = 2
+        Me.btnInfoAbbrechen.Text = "Abbrechen"
+        '
+        'btnInfoFortsetzen
+        '
+        Me.btnInfoFortsetzen.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnInfoFortsetzen.Location = New System.Drawing.Point(174, 410)
+        Me.btnInfoFortsetzen.Name = "btnInfoFortsetzen"
+        Me.btnInfoFortsetzen.Size = New System.Drawing.Size(85, 23)
+        Me.btnInfoFortsetzen.TabIndex = 3
+        Me.btnInfoFortsetzen.Text = "Fortsetzen"
+        '
+        'btnInfoNaechsterFehler
+        '
+        Me.btnInfoNaechsterFehler.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnInfoNaechsterFehler.Location = New System.Drawing.Point(265, 410)
+        Me.btnInfoNaechsterFehler.Name = "btnInfoNaechsterFehler"
+        Me.btnInfoNaechsterFehler.Size = New System.Drawing.Size(118, 23)
+        Me.btnInfoNaechsterFehler.TabIndex = 4
+        Me.btnInfoNaechsterFehler.Text = "Nächster Fehler"
+        '
+        'lblDauer
+        '
+        Me.lblDauer.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.lblDauer.AutoSize = False
+        Me.lblDauer.Location = New System.Drawing.Point(389, 410)
+        Me.lblDauer.Name = "lblDauer"
+        Me.lblDauer.Size = New System.Drawing.Size(200, 13)
+        Me.lblDauer.TabIndex = 5
+        Me.lblDauer.Text = ""
+        '
+        'Button3
+        '
+        Me.Button3.Name = "Button3"
+        '
+        'Button4
+        '
+        Me.Button4.Name = "Button4"
+        '
+        'Button6
+        '
+        Me.Button6.Name = "Button6"
+        '
+        'Button7
+        '
+        Me.Button7.Name = "Button7"
+        '
+        'TextBox2
+        '
+        Me.TextBox2.Name = "TextBox2"
+        '
+        'TextBox3
+        '
+        Me.TextBox3.Name = "TextBox3"
+        '
+        'TextBox4
+        '
+        Me.TextBox4.Name = "TextBox4"
+        '
+        'Label1
+        '
+        Me.Label1.Name = "Label1"
+        '
+        'Label2
+        '
+        Me.Label2.Name = "Label2"
+        '
+        'Label3
+        '
+        Me.Label3.Name = "Label3"
+        '
+        'Label4
+        '
+        Me.Label4.Name = "Label4"
+        '
+        'Label5
+        '
+        Me.Label5.Name = "Label5"
+        '
+        'Label35
+        '
+        Me.Label35.Name = "Label35"
+        '
+        'Label36
+        '
+        Me.Label36.Name = "Label36"
+        '
+        'DataGridView1
+        '
+        Me.DataGridView1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn1, Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn5, Me.DataGridViewCheckBoxColumn1, Me.DataGridViewCheckBoxColumn2, Me.DataGridViewCheckBoxColumn3})
+        Me.DataGridView1.Name = "DataGridView1"
+        '
+        'tabRG2
+        '
+        Me.tabRG2.Name = "tabRG2"
+        '
+        'Panel1
+        '
+        Me.Panel1.Name = "Panel1"
+        '
+        'Panel6
+        '
+        Me.Panel6.Name = "Panel6"
+        '
+        'Panel10
+        '
+        Me.Panel10.Name = "Panel10"
+        '
+        'Panel11
+        '
+        Me.Panel11.Name = "Panel11"
+        '
+        'Panel15
+        '
+        Me.Panel15.Name = "Panel15"
+        '
+        'Panel17
+        '
+        Me.Panel17.Name = "Panel17"
         '
         'Panel18
         '
         Me.Panel18.Name = "Panel18"
-        Me.Panel18.Location = New System.Drawing.Point(320, 1856)
-        Me.Panel18.Size = New System.Drawing.Size(108, 30)
-        Me.Panel18.AutoScroll = True
+        '
+        'Panel19
+        '
+        Me.Panel19.Name = "Panel19"
         '
         'Panel21
         '
         Me.Panel21.Name = "Panel21"
-        Me.Panel21.Location = New System.Drawing.Point(434, 1856)
-        Me.Panel21.Size = New System.Drawing.Size(108, 30)
-        Me.Panel21.AutoScroll = True
         '
-        'Panel22
+        'pnlContent
         '
-        Me.Panel22.Name = "Panel22"
-        Me.Panel22.Location = New System.Drawing.Point(548, 1856)
-        Me.Panel22.Size = New System.Drawing.Size(108, 30)
-        Me.Panel22.AutoScroll = True
+        Me.pnlContent.Name = "pnlContent"
         '
-        'Panel23
+        'txth
         '
-        Me.Panel23.Name = "Panel23"
-        Me.Panel23.Location = New System.Drawing.Point(662, 1856)
-        Me.Panel23.Size = New System.Drawing.Size(108, 30)
-        Me.Panel23.AutoScroll = True
+        Me.txth.Name = "txth"
         '
-        'Label208
+        'txtw
         '
-        Me.Label208.Name = "Label208"
-        Me.Label208.Text = ""
-        Me.Label208.Location = New System.Drawing.Point(8, 1892)
-        Me.Label208.Size = New System.Drawing.Size(150, 17)
-        Me.Label208.AutoSize = False
+        Me.txtw.Name = "txtw"
         '
-        'lblBezArWert
+        'lblMandantBearbeitenDescription
         '
-        Me.lblBezArWert.Name = "lblBezArWert"
-        Me.lblBezArWert.Text = "Bez Ar Wert"
-        Me.lblBezArWert.Location = New System.Drawing.Point(8, 587)
-        Me.lblBezArWert.Size = New System.Drawing.Size(150, 17)
-        Me.lblBezArWert.AutoSize = False
+        Me.lblMandantBearbeitenDescription.Name = "lblMandantBearbeitenDescription"
         '
-        'Label136
+        'Label16
         '
-        Me.Label136.Name = "Label136"
-        Me.Label136.Text = ""
-        Me.Label136.Location = New System.Drawing.Point(164, 587)
-        Me.Label136.Size = New System.Drawing.Size(150, 17)
-        Me.Label136.AutoSize = False
+        Me.Label16.Name = "Label16"
         '
-        'bwInitialize
+        'Label17
         '
+        Me.Label17.Name = "Label17"
         '
-        'grdEakte
+        'Label33
         '
-        Me.grdEakte.Name = "grdEakte"
-        Me.grdEakte.Location = New System.Drawing.Point(8, 61)
-        Me.grdEakte.Size = New System.Drawing.Size(560, 200)
-        Me.grdEakte.View = System.Windows.Forms.View.Details
-        Me.grdEakte.FullRowSelect = True
-        Me.grdEakte.HideSelection = False
-        Me.grdEakte.UseCompatibleStateImageBehavior = False
+        Me.Label33.Name = "Label33"
         '
-        'cmbRG45Dienstjahre
+        'Label34
         '
-        Me.cmbRG45Dienstjahre.Name = "cmbRG45Dienstjahre"
-        Me.cmbRG45Dienstjahre.Location = New System.Drawing.Point(8, 272)
-        Me.cmbRG45Dienstjahre.Size = New System.Drawing.Size(150, 21)
+        Me.Label34.Name = "Label34"
         '
         'Label57
         '
         Me.Label57.Name = "Label57"
-        Me.Label57.Text = ""
-        Me.Label57.Location = New System.Drawing.Point(164, 272)
-        Me.Label57.Size = New System.Drawing.Size(150, 17)
-        Me.Label57.AutoSize = False
         '
-        'tabLiquiditaet
+        'Label59
         '
-        Me.tabLiquiditaet.Name = "tabLiquiditaet"
-        Me.tabLiquiditaet.Text = "Liquiditaet"
-        Me.tabLiquiditaet.AutoScroll = True
+        Me.Label59.Name = "Label59"
         '
-        'grdLiquiditaet
+        'Label73
         '
-        Me.grdLiquiditaet.Name = "grdLiquiditaet"
-        Me.grdLiquiditaet.AllowUserToAddRows = False
-        Me.grdLiquiditaet.Location = New System.Drawing.Point(248, 8)
-        Me.grdLiquiditaet.Size = New System.Drawing.Size(560, 160)
-        Me.grdLiquiditaet.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colStichtag, Me.colAlterAmSt, Me.colLiqGesamt, Me.colLiqAR, Me.colLiqIR})
+        Me.Label73.Name = "Label73"
         '
-        'tabPageInfo
+        'Label76
         '
-        Me.tabPageInfo.Name = "tabPageInfo"
-        Me.tabPageInfo.Text = "Page Info"
-        Me.tabPageInfo.AutoScroll = True
-        Me.tabPageInfo.Controls.Add(Me.pnlInfo)
-        Me.tabPageInfo.Controls.Add(Me.btnInfoNaechsterFehler)
-        Me.tabPageInfo.Controls.Add(Me.grdLiquiditaet)
+        Me.Label76.Name = "Label76"
         '
-        'cPrognoseId
+        'Label77
         '
-        Me.cPrognoseId.Name = "cPrognoseId"
-        Me.cPrognoseId.HeaderText = "c Prognose Id"
+        Me.Label77.Name = "Label77"
         '
-        'cProgGueltig
+        'Label81
         '
-        Me.cProgGueltig.Name = "cProgGueltig"
-        Me.cProgGueltig.HeaderText = "c Prog Gueltig"
+        Me.Label81.Name = "Label81"
         '
-        'cProgAbBerStichtag
+        'Label84
         '
-        Me.cProgAbBerStichtag.Name = "cProgAbBerStichtag"
-        Me.cProgAbBerStichtag.HeaderText = "c Prog Ab Ber Stichtag"
+        Me.Label84.Name = "Label84"
         '
-        'cProgProzent
+        'Label96
         '
-        Me.cProgProzent.Name = "cProgProzent"
-        Me.cProgProzent.HeaderText = "c Prog Prozent"
+        Me.Label96.Name = "Label96"
         '
-        'cProgArt
+        'Label104
         '
-        Me.cProgArt.Name = "cProgArt"
-        Me.cProgArt.HeaderText = "c Prog Art"
+        Me.Label104.Name = "Label104"
         '
-        'cProgAktive
+        'Label105
         '
-        Me.cProgAktive.Name = "cProgAktive"
-        Me.cProgAktive.HeaderText = "c Prog Aktive"
+        Me.Label105.Name = "Label105"
         '
-        'cProgLe
+        'Label106
         '
-        Me.cProgLe.Name = "cProgLe"
-        Me.cProgLe.HeaderText = "c Prog Le"
+        Me.Label106.Name = "Label106"
         '
-        'cProgBeihilfe
+        'Label107
         '
-        Me.cProgBeihilfe.Name = "cProgBeihilfe"
-        Me.cProgBeihilfe.HeaderText = "c Prog Beihilfe"
+        Me.Label107.Name = "Label107"
         '
-        'cProgVersorgungsart
+        'Label109
         '
-        Me.cProgVersorgungsart.Name = "cProgVersorgungsart"
-        Me.cProgVersorgungsart.HeaderText = "c Prog Versorgungsart"
+        Me.Label109.Name = "Label109"
         '
-        'pnlAuto
+        'Label111
         '
-        Me.pnlAuto.Name = "pnlAuto"
-        Me.pnlAuto.Location = New System.Drawing.Point(8, 1915)
-        Me.pnlAuto.Size = New System.Drawing.Size(860, 49)
-        Me.pnlAuto.AutoScroll = True
-        Me.pnlAuto.Controls.Add(Me.chkEinstellungenUpdatesOnStart)
-        Me.pnlAuto.Controls.Add(Me.chkEinstellungenShowScannerDialog)
-        Me.pnlAuto.Controls.Add(Me.txtEinstellungenDefSqlServer)
-        Me.pnlAuto.Controls.Add(Me.cmbEinstellungenScanner)
-        Me.pnlAuto.Controls.Add(Me.cmbMode)
+        Me.Label111.Name = "Label111"
+        '
+        'Label112
+        '
+        Me.Label112.Name = "Label112"
+        '
+        'Label113
+        '
+        Me.Label113.Name = "Label113"
+        '
+        'Label114
+        '
+        Me.Label114.Name = "Label114"
+        '
+        'Label115
+        '
+        Me.Label115.Name = "Label115"
+        '
+        'Label116
+        '
+        Me.Label116.Name = "Label116"
+        '
+        'Label121
+        '
+        Me.Label121.Name = "Label121"
+        '
+        'Label123
+        '
+        Me.Label123.Name = "Label123"
+        '
+        'Label124
+        '
+        Me.Label124.Name = "Label124"
+        '
+        'Label125
+        '
+        Me.Label125.Name = "Label125"
+        '
+        'Label128
+        '
+        Me.Label128.Name = "Label128"
+        '
+        'Label135
+        '
+        Me.Label135.Name = "Label135"
+        '
+        'Label136
+        '
+        Me.Label136.Name = "Label136"
+        '
+        'Label142
+        '
+        Me.Label142.Name = "Label142"
+        '
+        'Label147
+        '
+        Me.Label147.Name = "Label147"
+        '
+        'Label148
+        '
+        Me.Label148.Name = "Label148"
+        '
+        'Label149
+        '
+        Me.Label149.Name = "Label149"
+        '
+        'Label159
+        '
+        Me.Label159.Name = "Label159"
+        '
+        'Label163
+        '
+        Me.Label163.Name = "Label163"
+        '
+        'Label164
+        '
+        Me.Label164.Name = "Label164"
+        '
+        'Label165
+        '
+        Me.Label165.Name = "Label165"
+        '
+        'Label166
+        '
+        Me.Label166.Name = "Label166"
+        '
+        'Label170
+        '
+        Me.Label170.Name = "Label170"
+        '
+        'Label171
+        '
+        Me.Label171.Name = "Label171"
+        '
+        'Label172
+        '
+        Me.Label172.Name = "Label172"
+        '
+        'Label173
+        '
+        Me.Label173.Name = "Label173"
+        '
+        'Label174
+        '
+        Me.Label174.Name = "Label174"
+        '
+        'Label175
+        '
+        Me.Label175.Name = "Label175"
+        '
+        'Label176
+        '
+        Me.Label176.Name = "Label176"
+        '
+        'Label177
+        '
+        Me.Label177.Name = "Label177"
+        '
+        'Label178
+        '
+        Me.Label178.Name = "Label178"
+        '
+        'Label179
+        '
+        Me.Label179.Name = "Label179"
+        '
+        'Label182
+        '
+        Me.Label182.Name = "Label182"
+        '
+        'Label183
+        '
+        Me.Label183.Name = "Label183"
+        '
+        'Label185
+        '
+        Me.Label185.Name = "Label185"
+        '
+        'Label186
+        '
+        Me.Label186.Name = "Label186"
+        '
+        'Label188
+        '
+        Me.Label188.Name = "Label188"
+        '
+        'Label189
+        '
+        Me.Label189.Name = "Label189"
+        '
+        'Label192
+        '
+        Me.Label192.Name = "Label192"
+        '
+        'Label193
+        '
+        Me.Label193.Name = "Label193"
+        '
+        'Label194
+        '
+        Me.Label194.Name = "Label194"
+        '
+        'Label195
+        '
+        Me.Label195.Name = "Label195"
+        '
+        'Label200
+        '
+        Me.Label200.Name = "Label200"
+        '
+        'Label202
+        '
+        Me.Label202.Name = "Label202"
+        '
+        'Label205
+        '
+        Me.Label205.Name = "Label205"
+        '
+        'Label206
+        '
+        Me.Label206.Name = "Label206"
+        '
+        'Label207
+        '
+        Me.Label207.Name = "Label207"
+        '
+        'Label208
+        '
+        Me.Label208.Name = "Label208"
         '
         'Label209
         '
         Me.Label209.Name = "Label209"
-        Me.Label209.Text = ""
-        Me.Label209.Location = New System.Drawing.Point(8, 1970)
-        Me.Label209.Size = New System.Drawing.Size(150, 17)
-        Me.Label209.AutoSize = False
         '
-        'cmbMode
+        'DataGridViewTextBoxColumn6
         '
-        Me.cmbMode.Name = "cmbMode"
-        Me.cmbMode.Location = New System.Drawing.Point(702, 8)
-        Me.cmbMode.Size = New System.Drawing.Size(150, 21)
+        Me.DataGridViewTextBoxColumn6.HeaderText = ""
+        Me.DataGridViewTextBoxColumn6.Name = "DataGridViewTextBoxColumn6"
+        Me.DataGridViewTextBoxColumn6.Visible = False
+        '
+        'DataGridViewTextBoxColumn7
+        '
+        Me.DataGridViewTextBoxColumn7.HeaderText = "Benutzer"
+        Me.DataGridViewTextBoxColumn7.Name = "DataGridViewTextBoxColumn7"
+        Me.DataGridViewTextBoxColumn7.ReadOnly = True
+        Me.DataGridViewTextBoxColumn7.Width = 200
+        '
+        'dbCreator
+        '
+        Me.dbCreator.HeaderText = "dbcreator"
+        Me.dbCreator.Name = "dbCreator"
+        '
+        'sysAdmin
+        '
+        Me.sysAdmin.HeaderText = "sysadmin"
+        Me.sysAdmin.Name = "sysAdmin"
+        '
+        'db_reader
+        '
+        Me.db_reader.HeaderText = "db_datareader"
+        Me.db_reader.Name = "db_reader"
+        '
+        'db_writer
+        '
+        Me.db_writer.HeaderText = "db_datawriter"
+        Me.db_writer.Name = "db_writer"
+        '
+        'db_owner
+        '
+        Me.db_owner.HeaderText = "db_owner"
+        Me.db_owner.Name = "db_owner"
+        '
+        'ID
+        '
+        Me.ID.HeaderText = "ID"
+        Me.ID.Name = "ID"
+        Me.ID.Visible = False
+        '
+        'Benutzername
+        '
+        Me.Benutzername.HeaderText = "Benutzername"
+        Me.Benutzername.Name = "Benutzername"
+        Me.Benutzername.Width = 150
+        '
+        'Kennwort
+        '
+        Me.Kennwort.HeaderText = "Kennwort"
+        Me.Kennwort.Name = "Kennwort"
+        Me.Kennwort.Width = 120
+        '
+        'Verwalten
+        '
+        Me.Verwalten.HeaderText = "Verwalten"
+        Me.Verwalten.Name = "Verwalten"
+        '
+        'Rechnen
+        '
+        Me.Rechnen.HeaderText = "Rechnen"
+        Me.Rechnen.Name = "Rechnen"
+        '
+        'Admin
+        '
+        Me.Admin.HeaderText = "Admin"
+        Me.Admin.Name = "Admin"
+        '
+        'grdEakteColListe
+        '
+        Me.grdEakteColListe.HeaderText = "Bericht"
+        Me.grdEakteColListe.Name = "grdEakteColListe"
+        Me.grdEakteColListe.ReadOnly = True
+        Me.grdEakteColListe.Width = 200
+        '
+        'grdEakteColBeschreibung
+        '
+        Me.grdEakteColBeschreibung.HeaderText = "Beschreibung"
+        Me.grdEakteColBeschreibung.Name = "grdEakteColBeschreibung"
+        Me.grdEakteColBeschreibung.Width = 250
+        '
+        'grdEAkteColIndividuell
+        '
+        Me.grdEAkteColIndividuell.HeaderText = "Individuell"
+        Me.grdEAkteColIndividuell.Name = "grdEAkteColIndividuell"
+        '
+        'ReportName
+        '
+        Me.ReportName.HeaderText = "Berichtsname"
+        Me.ReportName.Name = "ReportName"
+        Me.ReportName.Visible = False
+        '
+        'IEExportieren
+        '
+        Me.IEExportieren.HeaderText = "Auswahl"
+        Me.IEExportieren.Name = "IEExportieren"
+        Me.IEExportieren.Width = 60
+        '
+        'IEFeldname
+        '
+        Me.IEFeldname.HeaderText = "Feld"
+        Me.IEFeldname.Name = "IEFeldname"
+        Me.IEFeldname.ReadOnly = True
+        Me.IEFeldname.Width = 250
+        '
+        'DBFeldName
+        '
+        Me.DBFeldName.HeaderText = "Datenbankfeld"
+        Me.DBFeldName.Name = "DBFeldName"
+        Me.DBFeldName.ReadOnly = True
+        Me.DBFeldName.Width = 150
+        '
+        'TableName
+        '
+        Me.TableName.HeaderText = "Tabelle"
+        Me.TableName.Name = "TableName"
+        Me.TableName.ReadOnly = True
+        '
+        'FeldTyp
+        '
+        Me.FeldTyp.HeaderText = "Datentyp"
+        Me.FeldTyp.Name = "FeldTyp"
+        Me.FeldTyp.ReadOnly = True
+        '
+        'Nr
+        '
+        Me.Nr.HeaderText = "Nr"
+        Me.Nr.Name = "Nr"
+        Me.Nr.Width = 50
+        '
+        'Aktiv
+        '
+        Me.Aktiv.HeaderText = "Aktiv"
+        Me.Aktiv.Name = "Aktiv"
+        Me.Aktiv.Width = 50
+        '
+        'Beschreibung
+        '
+        Me.Beschreibung.HeaderText = "Beschreibung"
+        Me.Beschreibung.Name = "Beschreibung"
+        Me.Beschreibung.ReadOnly = True
+        Me.Beschreibung.Width = 350
+        '
+        'Datei
+        '
+        Me.Datei.HeaderText = "Datei"
+        Me.Datei.Name = "Datei"
+        Me.Datei.ReadOnly = True
+        Me.Datei.Width = 150
+        '
+        'Headline
+        '
+        Me.Headline.HeaderText = "Überschrift"
+        Me.Headline.Name = "Headline"
+        Me.Headline.Width = 150
+        '
+        'Version
+        '
+        Me.Version.HeaderText = "Version"
+        Me.Version.Name = "Version"
+        Me.Version.ReadOnly = True
+        Me.Version.Width = 60
+        '
+        'colID
+        '
+        Me.colID.HeaderText = "ID"
+        Me.colID.Name = "colID"
+        Me.colID.Visible = False
+        '
+        'Jahr
+        '
+        Me.Jahr.HeaderText = "Jahr"
+        Me.Jahr.Name = "Jahr"
+        Me.Jahr.Width = 70
+        '
+        'Anzahl
+        '
+        Me.Anzahl.HeaderText = "Anzahl"
+        Me.Anzahl.Name = "Anzahl"
+        Me.Anzahl.Width = 70
+        '
+        'Zahlungen
+        '
+        Me.Zahlungen.HeaderText = "Zahlungen"
+        Me.Zahlungen.Name = "Zahlungen"
+        Me.Zahlungen.Width = 90
+        '
+        'DataGridViewTextBoxColumn11
+        '
+        Me.DataGridViewTextBoxColumn11.HeaderText = "ID"
+        Me.DataGridViewTextBoxColumn11.Name = "DataGridViewTextBoxColumn11"
+        Me.DataGridViewTextBoxColumn11.Visible = False
+        '
+        'DataGridViewTextBoxColumn12
+        '
+        Me.DataGridViewTextBoxColumn12.HeaderText = "Jahr"
+        Me.DataGridViewTextBoxColumn12.Name = "DataGridViewTextBoxColumn12"
+        Me.DataGridViewTextBoxColumn12.Width = 70
+        '
+        'DataGridViewTextBoxColumn13
+        '
+        Me.DataGridViewTextBoxColumn13.HeaderText = "Anzahl"
+        Me.DataGridViewTextBoxColumn13.Name = "DataGridViewTextBoxColumn13"
+        Me.DataGridViewTextBoxColumn13.Width = 70
+        '
+        'DataGridViewTextBoxColumn14
+        '
+        Me.DataGridViewTextBoxColumn14.HeaderText = "Zahlungen"
+        Me.DataGridViewTextBoxColumn14.Name = "DataGridViewTextBoxColumn14"
+        Me.DataGridViewTextBoxColumn14.Width = 90
+        '
+        'Alter
+        '
+        Me.Alter.HeaderText = "Alter"
+        Me.Alter.Name = "Alter"
+        Me.Alter.Width = 60
+        '
+        'TarifMann
+        '
+        Me.TarifMann.HeaderText = "Tarif Mann"
+        Me.TarifMann.Name = "TarifMann"
+        Me.TarifMann.Width = 90
+        '
+        'TarifFrau
+        '
+        Me.TarifFrau.HeaderText = "Tarif Frau"
+        Me.TarifFrau.Name = "TarifFrau"
+        Me.TarifFrau.Width = 90
+        '
+        'DataGridViewTextBoxColumn8
+        '
+        Me.DataGridViewTextBoxColumn8.HeaderText = "Jahre"
+        Me.DataGridViewTextBoxColumn8.Name = "DataGridViewTextBoxColumn8"
+        Me.DataGridViewTextBoxColumn8.Width = 70
+        '
+        'cJubiUrlaubstage
+        '
+        Me.cJubiUrlaubstage.HeaderText = "Urlaubstage"
+        Me.cJubiUrlaubstage.Name = "cJubiUrlaubstage"
+        Me.cJubiUrlaubstage.Width = 90
+        '
+        'DataGridViewTextBoxColumn9
+        '
+        Me.DataGridViewTextBoxColumn9.HeaderText = "Betrag"
+        Me.DataGridViewTextBoxColumn9.Name = "DataGridViewTextBoxColumn9"
+        Me.DataGridViewTextBoxColumn9.Width = 100
+        '
+        'DataGridViewTextBoxColumn3
+        '
+        Me.DataGridViewTextBoxColumn3.HeaderText = "Jahr"
+        Me.DataGridViewTextBoxColumn3.Name = "DataGridViewTextBoxColumn3"
+        Me.DataGridViewTextBoxColumn3.Width = 80
+        '
+        'DataGridViewTextBoxColumn4
+        '
+        Me.DataGridViewTextBoxColumn4.HeaderText = "Faktor"
+        Me.DataGridViewTextBoxColumn4.Name = "DataGridViewTextBoxColumn4"
+        Me.DataGridViewTextBoxColumn4.Width = 80
+        '
+        'cJubiJahr
+        '
+        Me.cJubiJahr.HeaderText = "Jahre"
+        Me.cJubiJahr.Name = "cJubiJahr"
+        Me.cJubiJahr.Width = 70
+        '
+        'cUrlaubstage
+        '
+        Me.cUrlaubstage.HeaderText = "Urlaubstage"
+        Me.cUrlaubstage.Name = "cUrlaubstage"
+        Me.cUrlaubstage.Width = 90
+        '
+        'cJubiBetrag
+        '
+        Me.cJubiBetrag.HeaderText = "Betrag"
+        Me.cJubiBetrag.Name = "cJubiBetrag"
+        Me.cJubiBetrag.Width = 100
+        '
+        'cJubiZins
+        '
+        Me.cJubiZins.HeaderText = "Zins"
+        Me.cJubiZins.Name = "cJubiZins"
+        Me.cJubiZins.Width = 80
+        '
+        'cPrognoseId
+        '
+        Me.cPrognoseId.HeaderText = "ID"
+        Me.cPrognoseId.Name = "cPrognoseId"
+        Me.cPrognoseId.Visible = False
+        '
+        'cProgGueltig
+        '
+        Me.cProgGueltig.HeaderText = "gültig ab"
+        Me.cProgGueltig.Name = "cProgGueltig"
+        Me.cProgGueltig.Width = 90
+        '
+        'cProgAbBerStichtag
+        '
+        Me.cProgAbBerStichtag.HeaderText = "ab Berechnungsstichtag"
+        Me.cProgAbBerStichtag.Name = "cProgAbBerStichtag"
+        Me.cProgAbBerStichtag.Width = 90
+        '
+        'cProgProzent
+        '
+        Me.cProgProzent.HeaderText = "Wert"
+        Me.cProgProzent.Name = "cProgProzent"
+        Me.cProgProzent.Width = 70
+        '
+        'cProgArt
+        '
+        Me.cProgArt.HeaderText = "Art"
+        Me.cProgArt.Items.AddRange(New Object() {"%", "EUR"})
+        Me.cProgArt.Name = "cProgArt"
+        Me.cProgArt.Width = 60
+        '
+        'cProgAktive
+        '
+        Me.cProgAktive.HeaderText = "Aktive"
+        Me.cProgAktive.Name = "cProgAktive"
+        Me.cProgAktive.Width = 60
+        '
+        'cProgLe
+        '
+        Me.cProgLe.HeaderText = "Leistungsempfänger"
+        Me.cProgLe.Name = "cProgLe"
+        Me.cProgLe.Width = 110
+        '
+        'cProgBeihilfe
+        '
+        Me.cProgBeihilfe.HeaderText = "Beihilfe"
+        Me.cProgBeihilfe.Name = "cProgBeihilfe"
+        Me.cProgBeihilfe.Width = 60
+        '
+        'cProgVersorgungsart
+        '
+        Me.cProgVersorgungsart.HeaderText = "Versorgungsart"
+        Me.cProgVersorgungsart.Items.AddRange(New Object() {"Beamtenversorgung", "Dynamik", "Kapitalzusage"})
+        Me.cProgVersorgungsart.Name = "cProgVersorgungsart"
+        Me.cProgVersorgungsart.Width = 130
+        '
+        'colStichtag
+        '
+        Me.colStichtag.HeaderText = "Stichtag"
+        Me.colStichtag.Name = "colStichtag"
+        '
+        'colAlterAmSt
+        '
+        Me.colAlterAmSt.HeaderText = "Alter"
+        Me.colAlterAmSt.Name = "colAlterAmSt"
+        '
+        'colLiqGesamt
+        '
+        Me.colLiqGesamt.HeaderText = "Gesamt"
+        Me.colLiqGesamt.Name = "colLiqGesamt"
+        '
+        'colLiqAR
+        '
+        Me.colLiqAR.HeaderText = "AR"
+        Me.colLiqAR.Name = "colLiqAR"
+        '
+        'colLiqIR
+        '
+        Me.colLiqIR.HeaderText = "IR"
+        Me.colLiqIR.Name = "colLiqIR"
+        '
+        'colLiqHR
+        '
+        Me.colLiqHR.HeaderText = "HR"
+        Me.colLiqHR.Name = "colLiqHR"
+        '
+        'colLiqJub
+        '
+        Me.colLiqJub.HeaderText = "Jubiläum"
+        Me.colLiqJub.Name = "colLiqJub"
+        '
+        'colLiqATZ
+        '
+        Me.colLiqATZ.HeaderText = "ATZ"
+        Me.colLiqATZ.Name = "colLiqATZ"
+        '
+        'DataGridViewTextBoxColumn1
+        '
+        Me.DataGridViewTextBoxColumn1.HeaderText = ""
+        Me.DataGridViewTextBoxColumn1.Name = "DataGridViewTextBoxColumn1"
+        '
+        'DataGridViewTextBoxColumn2
+        '
+        Me.DataGridViewTextBoxColumn2.HeaderText = ""
+        Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
+        '
+        'DataGridViewTextBoxColumn5
+        '
+        Me.DataGridViewTextBoxColumn5.HeaderText = ""
+        Me.DataGridViewTextBoxColumn5.Name = "DataGridViewTextBoxColumn5"
+        '
+        'DataGridViewCheckBoxColumn1
+        '
+        Me.DataGridViewCheckBoxColumn1.HeaderText = ""
+        Me.DataGridViewCheckBoxColumn1.Name = "DataGridViewCheckBoxColumn1"
+        '
+        'DataGridViewCheckBoxColumn2
+        '
+        Me.DataGridViewCheckBoxColumn2.HeaderText = ""
+        Me.DataGridViewCheckBoxColumn2.Name = "DataGridViewCheckBoxColumn2"
+        '
+        'DataGridViewCheckBoxColumn3
+        '
+        Me.DataGridViewCheckBoxColumn3.HeaderText = ""
+        Me.DataGridViewCheckBoxColumn3.Name = "DataGridViewCheckBoxColumn3"
+        '
+        'DataGridViewTextBoxColumn10
+        '
+        Me.DataGridViewTextBoxColumn10.HeaderText = "Zins"
+        Me.DataGridViewTextBoxColumn10.Name = "DataGridViewTextBoxColumn10"
+        '
+        'HelpProvider1
+        '
+        '
+        'ToolTip1
+        '
+        '
+        'bwImpExp
+        '
+        '
+        'bwInitialize
+        '
+        '
+        'apiStates
+        '
+        '
+        'StatusStripInfo
+        '
+        Me.StatusStripInfo.Name = "StatusStripInfo"
+        Me.StatusStripInfo.Text = "Status Strip Info"
+        '
+        'StatusStripDatenbank
+        '
+        Me.StatusStripDatenbank.Name = "StatusStripDatenbank"
+        Me.StatusStripDatenbank.Text = "Status Strip Datenbank"
+        '
+        'txtListenDaten
+        '
+        Me.txtListenDaten.Name = "txtListenDaten"
+        Me.txtListenDaten.Text = "Listen Daten"
+        '
+        'BottomToolStripPanel
+        '
+        Me.BottomToolStripPanel.Name = "BottomToolStripPanel"
+        '
+        'TopToolStripPanel
+        '
+        Me.TopToolStripPanel.Name = "TopToolStripPanel"
+        '
+        'RightToolStripPanel
+        '
+        Me.RightToolStripPanel.Name = "RightToolStripPanel"
+        '
+        'LeftToolStripPanel
+        '
+        Me.LeftToolStripPanel.Name = "LeftToolStripPanel"
+        '
+        'ContentPanel
+        '
+        Me.ContentPanel.Name = "ContentPanel"
         '
         'lblApi
         '
         Me.lblApi.Name = "lblApi"
         Me.lblApi.Text = "Api"
         '
-        'apiStates
-        '
-        '
-        'lblPlzOrt
-        '
-        Me.lblPlzOrt.Name = "lblPlzOrt"
-        Me.lblPlzOrt.Text = "Plz Ort"
-        Me.lblPlzOrt.Location = New System.Drawing.Point(574, 61)
-        Me.lblPlzOrt.Size = New System.Drawing.Size(150, 17)
-        Me.lblPlzOrt.AutoSize = False
-        '
-        'lblStrasse
-        '
-        Me.lblStrasse.Name = "lblStrasse"
-        Me.lblStrasse.Text = "Strasse"
-        Me.lblStrasse.Location = New System.Drawing.Point(730, 61)
-        Me.lblStrasse.Size = New System.Drawing.Size(150, 17)
-        Me.lblStrasse.AutoSize = False
-        '
-        'colStichtag
-        '
-        Me.colStichtag.Name = "colStichtag"
-        Me.colStichtag.HeaderText = "col Stichtag"
-        '
-        'colAlterAmSt
-        '
-        Me.colAlterAmSt.Name = "colAlterAmSt"
-        Me.colAlterAmSt.HeaderText = "col Alter Am St"
-        '
-        'colLiqGesamt
-        '
-        Me.colLiqGesamt.Name = "colLiqGesamt"
-        Me.colLiqGesamt.HeaderText = "col Liq Gesamt"
-        '
-        'colLiqAR
-        '
-        Me.colLiqAR.Name = "colLiqAR"
-        Me.colLiqAR.HeaderText = "col Liq AR"
-        '
-        'colLiqIR
-        '
-        Me.colLiqIR.Name = "colLiqIR"
-        Me.colLiqIR.HeaderText = "col Liq IR"
-        '
-        'colLiqHR
-        '
-        Me.colLiqHR.Name = "colLiqHR"
-        Me.colLiqHR.HeaderText = "col Liq HR"
-        '
-        'colLiqJub
-        '
-        Me.colLiqJub.Name = "colLiqJub"
-        Me.colLiqJub.HeaderText = "col Liq Jub"
-        '
-        'colLiqATZ
-        '
-        Me.colLiqATZ.Name = "colLiqATZ"
-        Me.colLiqATZ.HeaderText = "col Liq ATZ"
-        '
-        'chkAnoZusatz
-        '
-        Me.chkAnoZusatz.Name = "chkAnoZusatz"
-        Me.chkAnoZusatz.Text = "Ano Zusatz"
-        Me.chkAnoZusatz.Location = New System.Drawing.Point(8, 145)
-        Me.chkAnoZusatz.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkAnoName
-        '
-        Me.chkAnoName.Name = "chkAnoName"
-        Me.chkAnoName.Text = "Ano Name"
-        Me.chkAnoName.Location = New System.Drawing.Point(214, 145)
-        Me.chkAnoName.Size = New System.Drawing.Size(200, 20)
-        '
-        'chkAnoPersNr
-        '
-        Me.chkAnoPersNr.Name = "chkAnoPersNr"
-        Me.chkAnoPersNr.Text = "Ano Pers Nr"
-        Me.chkAnoPersNr.Location = New System.Drawing.Point(420, 145)
-        Me.chkAnoPersNr.Size = New System.Drawing.Size(200, 20)
-        '
-        'Button3
-        '
-        Me.Button3.Name = "Button3"
-        Me.Button3.Text = ""
-        Me.Button3.Location = New System.Drawing.Point(626, 145)
-        Me.Button3.Size = New System.Drawing.Size(120, 25)
-        '
-        'Button4
-        '
-        Me.Button4.Name = "Button4"
-        Me.Button4.Text = ""
-        Me.Button4.Location = New System.Drawing.Point(752, 145)
-        Me.Button4.Size = New System.Drawing.Size(120, 25)
-        '
-        'TextBox2
-        '
-        Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Location = New System.Drawing.Point(8, 176)
-        Me.TextBox2.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label1
-        '
-        Me.Label1.Name = "Label1"
-        Me.Label1.Text = ""
-        Me.Label1.Location = New System.Drawing.Point(134, 176)
-        Me.Label1.Size = New System.Drawing.Size(150, 17)
-        Me.Label1.AutoSize = False
-        '
-        'TextBox3
-        '
-        Me.TextBox3.Name = "TextBox3"
-        Me.TextBox3.Location = New System.Drawing.Point(290, 176)
-        Me.TextBox3.Size = New System.Drawing.Size(120, 20)
-        '
-        'TextBox4
-        '
-        Me.TextBox4.Name = "TextBox4"
-        Me.TextBox4.Location = New System.Drawing.Point(416, 176)
-        Me.TextBox4.Size = New System.Drawing.Size(120, 20)
-        '
-        'Label2
-        '
-        Me.Label2.Name = "Label2"
-        Me.Label2.Text = ""
-        Me.Label2.Location = New System.Drawing.Point(542, 176)
-        Me.Label2.Size = New System.Drawing.Size(150, 17)
-        Me.Label2.AutoSize = False
-        '
-        'Label3
-        '
-        Me.Label3.Name = "Label3"
-        Me.Label3.Text = ""
-        Me.Label3.Location = New System.Drawing.Point(698, 176)
-        Me.Label3.Size = New System.Drawing.Size(150, 17)
-        Me.Label3.AutoSize = False
-        '
-        'Label4
-        '
-        Me.Label4.Name = "Label4"
-        Me.Label4.Text = ""
-        Me.Label4.Location = New System.Drawing.Point(8, 202)
-        Me.Label4.Size = New System.Drawing.Size(150, 17)
-        Me.Label4.AutoSize = False
-        '
-        'Label5
-        '
-        Me.Label5.Name = "Label5"
-        Me.Label5.Text = ""
-        Me.Label5.Location = New System.Drawing.Point(164, 202)
-        Me.Label5.Size = New System.Drawing.Size(150, 17)
-        Me.Label5.AutoSize = False
-        '
         'StatusStrip1
         '
         Me.StatusStrip1.Name = "StatusStrip1"
         Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusStripInfo, Me.StatusStripDatenbank, Me.txtListenDaten, Me.lblApi, Me.StatusStripLockedIcon, Me.StatusStripUnlockedIcon, Me.ToolStripProgressBar1})
-        '
-        'DataGridView1
-        '
-        Me.DataGridView1.Name = "DataGridView1"
-        Me.DataGridView1.Location = New System.Drawing.Point(320, 202)
-        Me.DataGridView1.Size = New System.Drawing.Size(560, 160)
-        Me.DataGridView1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colLiqHR, Me.colLiqJub, Me.colLiqATZ, Me.DataGridViewTextBoxColumn1, Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn5, Me.DataGridViewCheckBoxColumn1, Me.DataGridViewCheckBoxColumn2, Me.DataGridViewCheckBoxColumn3})
-        '
-        'DataGridViewTextBoxColumn1
-        '
-        Me.DataGridViewTextBoxColumn1.Name = "DataGridViewTextBoxColumn1"
-        Me.DataGridViewTextBoxColumn1.HeaderText = "Data Grid View Text Box Column1"
-        '
-        'DataGridViewTextBoxColumn2
-        '
-        Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
-        Me.DataGridViewTextBoxColumn2.HeaderText = "Data Grid View Text Box Column2"
-        '
-        'DataGridViewTextBoxColumn5
-        '
-        Me.DataGridViewTextBoxColumn5.Name = "DataGridViewTextBoxColumn5"
-        Me.DataGridViewTextBoxColumn5.HeaderText = "Data Grid View Text Box Column5"
-        '
-        'DataGridViewCheckBoxColumn1
-        '
-        Me.DataGridViewCheckBoxColumn1.Name = "DataGridViewCheckBoxColumn1"
-        Me.DataGridViewCheckBoxColumn1.HeaderText = "Data Grid View Check Box Column1"
-        '
-        'DataGridViewCheckBoxColumn2
-        '
-        Me.DataGridViewCheckBoxColumn2.Name = "DataGridViewCheckBoxColumn2"
-        Me.DataGridViewCheckBoxColumn2.HeaderText = "Data Grid View Check Box Column2"
-        '
-        'DataGridViewCheckBoxColumn3
-        '
-        Me.DataGridViewCheckBoxColumn3.Name = "DataGridViewCheckBoxColumn3"
-        Me.DataGridViewCheckBoxColumn3.HeaderText = "Data Grid View Check Box Column3"
-        '
-        'Label35
-        '
-        Me.Label35.Name = "Label35"
-        Me.Label35.Text = ""
-        Me.Label35.Location = New System.Drawing.Point(8, 368)
-        Me.Label35.Size = New System.Drawing.Size(150, 17)
-        Me.Label35.AutoSize = False
-        '
-        'Label36
-        '
-        Me.Label36.Name = "Label36"
-        Me.Label36.Text = ""
-        Me.Label36.Location = New System.Drawing.Point(164, 368)
-        Me.Label36.Size = New System.Drawing.Size(150, 17)
-        Me.Label36.AutoSize = False
-        '
-        'Button6
-        '
-        Me.Button6.Name = "Button6"
-        Me.Button6.Text = ""
-        Me.Button6.Location = New System.Drawing.Point(320, 368)
-        Me.Button6.Size = New System.Drawing.Size(120, 25)
-        '
-        'Button7
-        '
-        Me.Button7.Name = "Button7"
-        Me.Button7.Text = ""
-        Me.Button7.Location = New System.Drawing.Point(446, 368)
-        Me.Button7.Size = New System.Drawing.Size(120, 25)
         '
         'StatusStripLockedIcon
         '
@@ -6997,60 +9235,6 @@ Partial Friend Class FrmBestand
         'ToolStripProgressBar1
         '
         Me.ToolStripProgressBar1.Name = "ToolStripProgressBar1"
-        '
-        'txtArStg
-        '
-        Me.txtArStg.Name = "txtArStg"
-        Me.txtArStg.Location = New System.Drawing.Point(164, 86)
-        Me.txtArStg.Size = New System.Drawing.Size(120, 20)
-        '
-        'txtIrStg
-        '
-        Me.txtIrStg.Name = "txtIrStg"
-        Me.txtIrStg.Location = New System.Drawing.Point(290, 86)
-        Me.txtIrStg.Size = New System.Drawing.Size(120, 20)
-        '
-        'grdSystemJubi
-        '
-        Me.grdSystemJubi.Name = "grdSystemJubi"
-        Me.grdSystemJubi.Location = New System.Drawing.Point(8, 112)
-        Me.grdSystemJubi.Size = New System.Drawing.Size(560, 160)
-        '
-        'cmdVekIrSg
-        '
-        Me.cmdVekIrSg.Name = "cmdVekIrSg"
-        Me.cmdVekIrSg.Text = "Vek Ir Sg"
-        Me.cmdVekIrSg.Location = New System.Drawing.Point(574, 112)
-        Me.cmdVekIrSg.Size = New System.Drawing.Size(120, 25)
-        '
-        'cmdVekArSg
-        '
-        Me.cmdVekArSg.Name = "cmdVekArSg"
-        Me.cmdVekArSg.Text = "Vek Ar Sg"
-        Me.cmdVekArSg.Location = New System.Drawing.Point(700, 112)
-        Me.cmdVekArSg.Size = New System.Drawing.Size(120, 25)
-        '
-        'cmbIrStgWertArt
-        '
-        Me.cmbIrStgWertArt.Name = "cmbIrStgWertArt"
-        Me.cmbIrStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(320, 587)
-        Me.cmbIrStgWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'cmbArStgWertArt
-        '
-        Me.cmbArStgWertArt.Name = "cmbArStgWertArt"
-        Me.cmbArStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbArStgWertArt.Location = New System.Drawing.Point(476, 587)
-        Me.cmbArStgWertArt.Size = New System.Drawing.Size(150, 21)
-        '
-        'labatzswitch
-        '
-        Me.labatzswitch.Name = "labatzswitch"
-        Me.labatzswitch.Text = "labatzswitch"
-        Me.labatzswitch.Location = New System.Drawing.Point(632, 587)
-        Me.labatzswitch.Size = New System.Drawing.Size(150, 17)
-        Me.labatzswitch.AutoSize = False
         '
         'MenuStrip1
         '
@@ -7572,7 +9756,7 @@ Partial Friend Class FrmBestand
         '
         Me.mnuSQLServer.Name = "mnuSQLServer"
         Me.mnuSQLServer.Text = "SQL-Server"
-        Me.mnuSQLServer.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSQLServerLogin, Me.mnuSQLBestandOpen, Me.mnuSQLServerDBAnlegen, Me.mnuSQLDatenAusACC, Me.mnuSQLServerChangePWD, Me.mnuSQLKillDB})
+        Me.mnuSQLServer.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSQLServerLogin, Me.mnuSQLBestandOpen, Me.mnuNeuerSQLServerBestand, Me.mnuSQLServerDBAnlegen, Me.mnuSQLDatenAusACC, Me.mnuSQLServerChangePWD, Me.mnuSQLKillDB})
         '
         'mnuSQLServerLogin
         '
@@ -7649,7 +9833,7 @@ Partial Friend Class FrmBestand
         '
         Me.mnuHilfe.Name = "mnuHilfe"
         Me.mnuHilfe.Text = "Hilfe"
-        Me.mnuHilfe.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuInfo, Me.mnuHilfeSupport, Me.ToolStripSeparator45, Me.tlUpdate, Me.mnuAktOhneInt, Me.mnuUpdateRuntime})
+        Me.mnuHilfe.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SuchenInDerHilfeToolStripMenuItem, Me.mnuInfo, Me.mnuHilfeSupport, Me.ToolStripSeparator45, Me.tlUpdate, Me.mnuAktOhneInt, Me.mnuUpdateRuntime})
         '
         'mnuInfo
         '
@@ -7982,7 +10166,7 @@ Partial Friend Class FrmBestand
         'ContextMenuGrdErgebnis
         '
         Me.ContextMenuGrdErgebnis.Name = "ContextMenuGrdErgebnis"
-        Me.ContextMenuGrdErgebnis.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuGrdErgebnisKopieren, Me.ctxErgebnisClose, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4, Me.ToolStripMenuItem5, Me.ToolStripMenuItem6, Me.ToolStripMenuItem7, Me.ToolStripMenuItem8, Me.ToolStripMenuItem9, Me.ToolStripMenuItem10, Me.ToolStripMenuItem11, Me.ToolStripMenuItem12, Me.ToolStripMenuItem13, Me.ToolStripMenuItem14, Me.ToolStripMenuItem1, Me.ToolStripMenuItem15, Me.ATZErfüllungsrückstandToolStripMenuItem, Me.ATZAufstockungToolStripMenuItem, Me.ATZEinmalaufwandToolStripMenuItem, Me.ToolStripMenuItem2, Me.FaktorPrognosetabelleToolStripMenuItem, Me.RechenzinsToolStripMenuItem, Me.Rechenzins7JToolStripMenuItem, Me.ToolStripMenuItem16, Me.ToolStripMenuItem17})
+        Me.ContextMenuGrdErgebnis.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuGrdErgebnisKopieren, Me.ctxErgebnisClose, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4, Me.ToolStripMenuItem5, Me.ToolStripMenuItem6, Me.ToolStripMenuItem7, Me.ToolStripMenuItem8, Me.ToolStripMenuItem9, Me.ToolStripMenuItem10, Me.ToolStripMenuItem11, Me.ToolStripMenuItem12, Me.ToolStripMenuItem13, Me.ToolStripMenuItem14, Me.ToolStripMenuItem1, Me.ToolStripMenuItem15, Me.ATZErfüllungsrückstandToolStripMenuItem, Me.ATZAufstockungToolStripMenuItem, Me.ATZEinmalaufwandToolStripMenuItem, Me.ToolStripMenuItem2, Me.FaktorPrognosetabelleToolStripMenuItem, Me.RechenzinsToolStripMenuItem, Me.Rechenzins7JToolStripMenuItem, Me.ToolStripMenuItem16, Me.ToolStripMenuItem17, Me.ToolStripMenuGrdErgebnisReset})
         Me.grdErgebnis.ContextMenuStrip = Me.ContextMenuGrdErgebnis
         '
         'ToolStripMenuGrdErgebnisKopieren
@@ -8296,6 +10480,22 @@ Partial Friend Class FrmBestand
         Me.ctxJubiLöschen.Name = "ctxJubiLöschen"
         Me.ctxJubiLöschen.Text = "löschen"
         '
+        'mnuNeuerSQLServerBestand
+        '
+        Me.mnuNeuerSQLServerBestand.Name = "mnuNeuerSQLServerBestand"
+        Me.mnuNeuerSQLServerBestand.Text = "Neuer SQL Server Bestand..."
+        '
+        'SuchenInDerHilfeToolStripMenuItem
+        '
+        Me.SuchenInDerHilfeToolStripMenuItem.Name = "SuchenInDerHilfeToolStripMenuItem"
+        Me.SuchenInDerHilfeToolStripMenuItem.Text = "Suchen in der Hilfe"
+        '
+        'ToolStripMenuGrdErgebnisReset
+        '
+        Me.ToolStripMenuGrdErgebnisReset.Name = "ToolStripMenuGrdErgebnisReset"
+        Me.ToolStripMenuGrdErgebnisReset.Tag = "text"
+        Me.ToolStripMenuGrdErgebnisReset.Text = "Ansicht zurücksetzen"
+        '
         'FrmBestand
         '
         Me.ClientSize = New System.Drawing.Size(1200, 800)
@@ -8306,173 +10506,233 @@ Partial Friend Class FrmBestand
         Me.MainMenuStrip = Me.MenuStrip1
         Me.Name = "FrmBestand"
         Me.Text = "HPR Pensionsrückstellung"
-        CType(Me.grdSystemJubi, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ContextMenuEakte.ResumeLayout(False)
         Me.toolBarImpExp.ResumeLayout(False)
-        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.StatusStrip1.ResumeLayout(False)
         Me.ContextMenuDrucken.ResumeLayout(False)
-        Me.pnlAuto.ResumeLayout(False)
-        Me.tabPageInfo.ResumeLayout(False)
-        CType(Me.grdLiquiditaet, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.tabLiquiditaet.ResumeLayout(False)
-        Me.Panel23.ResumeLayout(False)
-        Me.Panel22.ResumeLayout(False)
-        Me.Panel21.ResumeLayout(False)
-        Me.Panel18.ResumeLayout(False)
-        Me.tabDebug.ResumeLayout(False)
-        Me.tabAbwZusagen.ResumeLayout(False)
-        Me.tabVW.ResumeLayout(False)
-        Me.tabAbweichungen.ResumeLayout(False)
-        Me.tabVDW.ResumeLayout(False)
-        Me.tabVerteilung.ResumeLayout(False)
-        Me.pnlAtz.ResumeLayout(False)
-        Me.tabATZ.ResumeLayout(False)
-        Me.tabBeihilfePerson.ResumeLayout(False)
-        Me.tabJubilaeum.ResumeLayout(False)
-        Me.tabTeilzeit.ResumeLayout(False)
-        Me.tabHinweis.ResumeLayout(False)
-        Me.tabTeilwerte.ResumeLayout(False)
-        Me.tbcErweiterungen.ResumeLayout(False)
-        CType(Me.grdVektoren, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.grpDynVektoren.ResumeLayout(False)
-        Me.grpPersonenDaten.ResumeLayout(False)
-        Me.Panel1.ResumeLayout(False)
-        Me.Panel19.ResumeLayout(False)
-        Me.Panel17.ResumeLayout(False)
-        Me.Panel11.ResumeLayout(False)
-        Me.Panel10.ResumeLayout(False)
-        Me.tabRG2.ResumeLayout(False)
-        Me.pnlImpACCSelect.ResumeLayout(False)
-        Me.tabImpACC.ResumeLayout(False)
-        Me.grpErgebnis.ResumeLayout(False)
-        Me.grpVersorgungsLeistungen.ResumeLayout(False)
-        Me.grpBezuegeBeamte.ResumeLayout(False)
-        Me.grpBezuege.ResumeLayout(False)
-        Me.flwPnl.ResumeLayout(False)
-        Me.tabPerson.ResumeLayout(False)
-        Me.Panel14.ResumeLayout(False)
-        Me.Panel15.ResumeLayout(False)
-        Me.Panel16.ResumeLayout(False)
-        Me.pnlOptionen.ResumeLayout(False)
-        Me.pnlKennwortVerwaltung.ResumeLayout(False)
-        Me.Panel5.ResumeLayout(False)
-        Me.pnlDatenBankFehler.ResumeLayout(False)
-        Me.pnlKennwortEingabe.ResumeLayout(False)
-        Me.pnlLicence.ResumeLayout(False)
-        Me.tabControl1.ResumeLayout(False)
-        Me.pnlContent.ResumeLayout(False)
         Me.ctxPrognose.ResumeLayout(False)
         Me.ctxmJubi.ResumeLayout(False)
         Me.MenuStrip1.ResumeLayout(False)
         Me.ContextMenuStripPersonen.ResumeLayout(False)
         Me.ContextMenuStripMandanten.ResumeLayout(False)
-        Me.pnlEinstellungenMSSQL.ResumeLayout(False)
-        Me.pnlRgFluktuation.ResumeLayout(False)
         Me.ToolStrip1.ResumeLayout(False)
-        Me.pnlMandantInfo.ResumeLayout(False)
+        Me.ContextMenuGrdErgebnis.ResumeLayout(False)
+        Me.ContextMenuBeihAlternativ.ResumeLayout(False)
+        Me.toolBarEakte.ResumeLayout(False)
+        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlInfo.ResumeLayout(False)
+        Me.tabPageInfo.ResumeLayout(False)
+        CType(Me.grdSystemJubi, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabJubi.ResumeLayout(False)
+        Me.tabJubi.PerformLayout()
+        Me.pnlImpACCSelect.ResumeLayout(False)
+        Me.pnlImpACCSelect.PerformLayout()
+        Me.tabImpACC.ResumeLayout(False)
+        Me.tabImpACC.PerformLayout()
+        Me.grpErgebnis.ResumeLayout(False)
+        Me.grpErgebnis.PerformLayout()
+        Me.pnlDebug.ResumeLayout(False)
+        Me.pnlDebug.PerformLayout()
+        Me.tabDebug.ResumeLayout(False)
+        CType(Me.grdLiquiditaet, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabLiquiditaet.ResumeLayout(False)
+        Me.tabAbwZusagen.ResumeLayout(False)
+        Me.tabAbwZusagen.PerformLayout()
+        Me.tabVW.ResumeLayout(False)
+        Me.tabAbweichungen.ResumeLayout(False)
+        Me.tabAbweichungen.PerformLayout()
+        Me.tabVDW.ResumeLayout(False)
+        Me.tabVDW.PerformLayout()
+        Me.tabVerteilung.ResumeLayout(False)
+        Me.tabVerteilung.PerformLayout()
+        Me.pnlATZBetrag.ResumeLayout(False)
+        Me.pnlATZBetrag.PerformLayout()
+        Me.pnlATZDatum.ResumeLayout(False)
+        Me.pnlATZDatum.PerformLayout()
+        pnlATZArt.ResumeLayout(False)
+        pnlATZArt.PerformLayout()
+        Me.pnlAtz.ResumeLayout(False)
+        Me.pnlAtz.PerformLayout()
+        Me.tabATZ.ResumeLayout(False)
+        Me.Panel23.ResumeLayout(False)
+        Me.tabBeihilfePerson.ResumeLayout(False)
+        CType(Me.grdJubi, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Panel22.ResumeLayout(False)
+        Me.tabJubilaeum.ResumeLayout(False)
+        CType(Me.grdKuerzungsFaktor, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabTeilzeit.ResumeLayout(False)
+        Me.tabTeilzeit.PerformLayout()
+        Me.tabHinweis.ResumeLayout(False)
+        CType(Me.grdErgebnis, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabTeilwerte.ResumeLayout(False)
+        Me.tbcErweiterungen.ResumeLayout(False)
+        Me.splData.Panel1.ResumeLayout(False)
+        Me.splData.Panel2.ResumeLayout(False)
+        CType(Me.splData, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.splData.ResumeLayout(False)
+        CType(Me.grdVektoren, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpDynVektoren.ResumeLayout(False)
+        Me.grpVersorgungsLeistungen.ResumeLayout(False)
+        Me.grpBezuegeBeamte.ResumeLayout(False)
+        Me.grpBezuegeBeamte.PerformLayout()
+        Me.grpBezuege.ResumeLayout(False)
+        Me.grpBezuege.PerformLayout()
+        Me.flwPnl.ResumeLayout(False)
+        Me.grpDienstverhältnis.ResumeLayout(False)
+        Me.grpDienstverhältnis.PerformLayout()
+        Me.pnlBAZ.ResumeLayout(False)
+        Me.pnlBAZ.PerformLayout()
+        Me.grpVersorgungsart.ResumeLayout(False)
+        Me.grpVersorgungsart.PerformLayout()
+        Me.grpPersonenDaten.ResumeLayout(False)
+        Me.grpPersonenDaten.PerformLayout()
+        Me.tabPerson.ResumeLayout(False)
         Me.pnlRT.ResumeLayout(False)
+        Me.pnlRT.PerformLayout()
         Me.tabRTMod.ResumeLayout(False)
         CType(Me.dgrPrognose, System.ComponentModel.ISupportInitialize).EndInit()
         Me.pnlPrognose.ResumeLayout(False)
+        Me.pnlPrognose.PerformLayout()
         Me.tabPrognose.ResumeLayout(False)
+        CType(Me.grdBeihAlternativAng, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.grdBeihAlternativVers, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Panel13.ResumeLayout(False)
+        Me.Panel13.PerformLayout()
         CType(Me.grdBht, System.ComponentModel.ISupportInitialize).EndInit()
         Me.pnlBeihilfeGetrennt.ResumeLayout(False)
-        CType(Me.grdBeihAlternativVers, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.grdBeihAlternativAng, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.Panel13.ResumeLayout(False)
+        Me.pnlBeihilfeGetrennt.PerformLayout()
         Me.pnlRgBhT.ResumeLayout(False)
+        Me.pnlRgBhT.PerformLayout()
         Me.tabBeihilfe.ResumeLayout(False)
         CType(Me.grdReports, System.ComponentModel.ISupportInitialize).EndInit()
         Me.pnlReports.ResumeLayout(False)
         Me.TabPageReports.ResumeLayout(False)
         Me.pnlSuchenMandant.ResumeLayout(False)
+        Me.pnlSuchenMandant.PerformLayout()
         Me.pnlSuchenPerson.ResumeLayout(False)
-        Me.Panel6.ResumeLayout(False)
+        Me.pnlSuchenPerson.PerformLayout()
         Me.TabPageSuchen.ResumeLayout(False)
         Me.pnlKonvert.ResumeLayout(False)
         Me.tabPageKonvert.ResumeLayout(False)
-        Me.pnlInfo.ResumeLayout(False)
-        Me.pnlBSSFeuerwehr.ResumeLayout(False)
-        Me.pnlBSSSontiges.ResumeLayout(False)
         Me.pnlBSSErgebnis.ResumeLayout(False)
-        Me.pnlBssKopf.ResumeLayout(False)
+        Me.pnlBSSErgebnis.PerformLayout()
         Me.pnlBSSAltersgeld.ResumeLayout(False)
+        Me.pnlBSSAltersgeld.PerformLayout()
+        Me.pnlBSSFeuerwehr.ResumeLayout(False)
+        Me.pnlBSSFeuerwehr.PerformLayout()
+        Me.pnlBSSSontiges.ResumeLayout(False)
+        Me.pnlBSSSontiges.PerformLayout()
+        CType(Me.txtBSSDatenAusJahr, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlBssKopf.ResumeLayout(False)
+        Me.pnlBssKopf.PerformLayout()
         Me.pnlBSS.ResumeLayout(False)
         Me.TabPageBeamtenSchnittstelle.ResumeLayout(False)
-        Me.pnlImpExpKopf.ResumeLayout(False)
-        CType(Me.grdJubi, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.pnlDebug.ResumeLayout(False)
         CType(Me.grdIEFelder, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlImpExpKopf.ResumeLayout(False)
+        Me.pnlImpExpKopf.PerformLayout()
         Me.pnlImpExp.ResumeLayout(False)
+        Me.pnlImpExp.PerformLayout()
         Me.TabPageImpExp.ResumeLayout(False)
         Me.pnlEakte.ResumeLayout(False)
+        Me.pnlEakte.PerformLayout()
         Me.TabPageEAkte.ResumeLayout(False)
         CType(Me.grdEAkteParam, System.ComponentModel.ISupportInitialize).EndInit()
         Me.pnlEAkteParam.ResumeLayout(False)
+        Me.pnlEAkteParam.PerformLayout()
         Me.TabPageEAP.ResumeLayout(False)
-        CType(Me.grdBVAccess, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.pnlBVAccess.ResumeLayout(False)
         CType(Me.grdBVSqlServer, System.ComponentModel.ISupportInitialize).EndInit()
         Me.pnlBVSqlServer.ResumeLayout(False)
+        CType(Me.grdBVAccess, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlBVAccess.ResumeLayout(False)
         Me.TabBenutzerVerwaltung.ResumeLayout(False)
-        Me.pnlBAZ.ResumeLayout(False)
-        Me.grpVersorgungsart.ResumeLayout(False)
-        Me.grpDienstverhältnis.ResumeLayout(False)
-        CType(Me.grdKuerzungsFaktor, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.grdErgebnis, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.pnlEinstellungenEakte.ResumeLayout(False)
+        Me.pnlRGAltersVerschiebung.ResumeLayout(False)
+        Me.pnlRGAltersVerschiebung.PerformLayout()
+        Me.pnlRechenGrundLageBeamten.ResumeLayout(False)
+        Me.pnlRechenGrundLageBeamten.PerformLayout()
+        Me.Panel7.ResumeLayout(False)
+        Me.Panel7.PerformLayout()
+        Me.pnlRgBilmog.ResumeLayout(False)
+        Me.pnlRgBilmog.PerformLayout()
+        Me.pnlRgFluktuation.ResumeLayout(False)
+        Me.pnlRgFluktuation.PerformLayout()
+        Me.pnlRechenGrundLageAllg.ResumeLayout(False)
+        Me.pnlRechenGrundLageAllg.PerformLayout()
+        Me.pnlRGBerVariante.ResumeLayout(False)
+        Me.pnlRGBerVariante.PerformLayout()
         Me.pnlRG.ResumeLayout(False)
         Me.tabRechenGrundLage.ResumeLayout(False)
-        Me.pnlOptionenAnsicht.ResumeLayout(False)
+        Me.Panel16.ResumeLayout(False)
+        Me.Panel16.PerformLayout()
+        Me.Panel14.ResumeLayout(False)
+        Me.Panel14.PerformLayout()
+        Me.pnlOptionenEMailAdresse.ResumeLayout(False)
+        Me.pnlOptionenEMailAdresse.PerformLayout()
+        Me.pnlOptionenGutachten.ResumeLayout(False)
+        Me.pnlOptionenGutachten.PerformLayout()
+        Me.pnlOptionenBeschrZusatzinfo.ResumeLayout(False)
+        Me.pnlOptionenBeschrZusatzinfo.PerformLayout()
         Me.pnlOptionenFarben.ResumeLayout(False)
         Me.pnlOptionenDrucken.ResumeLayout(False)
-        Me.pnlOptionenBeschrZusatzinfo.ResumeLayout(False)
-        Me.pnlOptionenEMailAdresse.ResumeLayout(False)
-        Me.pnlOptionenGutachten.ResumeLayout(False)
+        Me.pnlOptionenDrucken.PerformLayout()
         Me.pnlAnsichtErgebnis.ResumeLayout(False)
+        Me.pnlAnsichtErgebnis.PerformLayout()
+        Me.pnlOptionenAnsicht.ResumeLayout(False)
+        Me.pnlOptionenAnsicht.PerformLayout()
+        Me.pnlOptionen.ResumeLayout(False)
         Me.tabOptionen.ResumeLayout(False)
+        Me.Panel5.ResumeLayout(False)
+        Me.Panel5.PerformLayout()
         Me.pnlMandantEdit.ResumeLayout(False)
+        Me.pnlMandantEdit.PerformLayout()
+        Me.pnlMandantInfo.ResumeLayout(False)
         Me.tabMandant.ResumeLayout(False)
+        Me.pnlLicence.ResumeLayout(False)
+        Me.pnlLicence.PerformLayout()
         Me.tabPageLizenz.ResumeLayout(False)
-        Me.pnlRechenGrundLageAllg.ResumeLayout(False)
-        Me.pnlRGAltersVerschiebung.ResumeLayout(False)
-        Me.pnlRGBerVariante.ResumeLayout(False)
-        Me.pnlRechenGrundLageBeamten.ResumeLayout(False)
-        Me.pnlRgBilmog.ResumeLayout(False)
-        Me.Panel7.ResumeLayout(False)
-        Me.ContextMenuGrdErgebnis.ResumeLayout(False)
-        Me.Panel20.ResumeLayout(False)
-        Me.Panel2.ResumeLayout(False)
-        Me.Panel3.ResumeLayout(False)
+        Me.pnlAuto.ResumeLayout(False)
+        Me.pnlAuto.PerformLayout()
+        Me.pnlEinstellungenMSSQL.ResumeLayout(False)
+        Me.pnlEinstellungenMSSQL.PerformLayout()
+        Me.pnlEinstellungenEakte.ResumeLayout(False)
+        Me.pnlEinstellungenEakte.PerformLayout()
         Me.tabEinstellungen.ResumeLayout(False)
-        Me.tabJubi.ResumeLayout(False)
+        Me.tabEinstellungen.PerformLayout()
+        Me.pnlKennwortVerwaltung.ResumeLayout(False)
+        Me.pnlKennwortVerwaltung.PerformLayout()
         Me.tabPageKennwortVerwaltung.ResumeLayout(False)
+        Me.pnlKennwortEingabe.ResumeLayout(False)
+        Me.pnlKennwortEingabe.PerformLayout()
         Me.tabPageKennwortEingabe.ResumeLayout(False)
-        Me.tabStart.ResumeLayout(False)
-        Me.ContextMenuBeihAlternativ.ResumeLayout(False)
-        Me.toolBarEakte.ResumeLayout(False)
-        Me.pnlATZBetrag.ResumeLayout(False)
-        Me.pnlATZDatum.ResumeLayout(False)
+        Me.pnlDatenBankFehler.ResumeLayout(False)
         Me.tabDatenbank.ResumeLayout(False)
-        Me.splData.Panel1.ResumeLayout(False)
-        Me.splData.Panel2.ResumeLayout(False)
-        CType(Me.splData, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.splData.ResumeLayout(False)
-        Me.SplitContainer1.Panel1.ResumeLayout(False)
-        Me.SplitContainer1.Panel2.ResumeLayout(False)
-        CType(Me.SplitContainer1, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.SplitContainer1.ResumeLayout(False)
+        Me.tabControl1.ResumeLayout(False)
         Me.SplitContainer2.Panel1.ResumeLayout(False)
         Me.SplitContainer2.Panel2.ResumeLayout(False)
         CType(Me.SplitContainer2, System.ComponentModel.ISupportInitialize).EndInit()
         Me.SplitContainer2.ResumeLayout(False)
+        Me.SplitContainer1.Panel1.ResumeLayout(False)
+        Me.SplitContainer1.Panel2.ResumeLayout(False)
+        CType(Me.SplitContainer1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SplitContainer1.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
-
     End Sub
 
     Friend WithEvents mnuHilfe As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuInfo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnMandantBearbeitenOk As System.Windows.Forms.Button
+    Friend WithEvents btnDatabasesSearch As System.Windows.Forms.Button
+    Friend WithEvents btnDatabasesResume As System.Windows.Forms.Button
+    Friend WithEvents btnDatabasesCancel As System.Windows.Forms.Button
+    Friend WithEvents btnBhtSave As System.Windows.Forms.Button
+    Friend WithEvents cmdImpRG As System.Windows.Forms.Button
+    Friend WithEvents cmdImport As System.Windows.Forms.Button
+    Friend WithEvents cmdEinstellungenDefSQLServer As System.Windows.Forms.Button
+    Friend WithEvents btnEakteParamPfad As System.Windows.Forms.Button
+    Friend WithEvents btnAltersRente As System.Windows.Forms.Button
+    Friend WithEvents Button12 As System.Windows.Forms.Button
+    Friend WithEvents mnuNeuerSQLServerBestand As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuchenInDerHilfeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuGrdErgebnisReset As System.Windows.Forms.ToolStripMenuItem
 
 End Class

@@ -330,7 +330,7 @@ Partial Friend Class FrmBestand
             MsgBox("Fehler beim Komprimieren: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         End Try
     End Sub
-    Private Sub btnDatabasesSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDatabasesSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDatabasesSearch.Click
         If frmBestandFunc.sucheMDB Then buildStartScreen()
 
 

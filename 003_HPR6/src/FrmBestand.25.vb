@@ -419,7 +419,7 @@ Partial Class FrmBestand
     End Sub
 
 
-    Private Sub btnEakteParamPfad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnEakteParamPfad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEakteParamPfad.Click
         Dim fd As New FolderBrowserDialog
         fd.SelectedPath = txtpfad.Text
         ' Any result other than Cancel accepts the chosen folder.

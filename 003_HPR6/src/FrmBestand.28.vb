@@ -263,7 +263,7 @@ Partial Friend Class FrmBestand
     Private Sub ContextMenuGrdErgebnis_Opening(sender As Object, e As CancelEventArgs) Handles ContextMenuGrdErgebnis.Opening
         openContextMenuGrdErgebnis(ContextMenuGrdErgebnis, grdErgebnis)
     End Sub
-    Private Sub ToolStripMenuGrdErgebnisReset_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuGrdErgebnisReset_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuGrdErgebnisReset.Click
         Try
             Cursor = Cursors.WaitCursor
             resetGrdErgebnis()

@@ -615,7 +615,7 @@ Partial Friend Class FrmBestand
         End Try
     End Sub
 
-    Private Sub btnBhtSave_Click(sender As Object, e As EventArgs)
+    Private Sub btnBhtSave_Click(sender As Object, e As EventArgs) Handles btnBhtSave.Click
         saveBeihilfe()
     End Sub
     Private Sub deleteBeihilfeTarif()
@@ -632,7 +632,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub SuchenInDerHilfeToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub SuchenInDerHilfeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SuchenInDerHilfeToolStripMenuItem.Click
         ' Any error while opening the help is ignored.
         On Error Resume Next
 

@@ -118,7 +118,7 @@ Partial Friend Class FrmBestand
     End Sub
 
 
-    Private Sub cmdImpRG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdImpRG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdImpRG.Click
         Dim fileName As String
 
         Dim impRecDat = New OpenFileDialog
@@ -179,7 +179,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub cmdImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdImport.Click
         Try
             Dim allImp As Boolean = optAll.Checked
             ScreenWait(True, "")
@@ -619,7 +619,7 @@ Partial Friend Class FrmBestand
         End Try
 
     End Sub
-    Private Sub mnuNeuerSQLServerBestand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNeuerSQLServerBestand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNeuerSQLServerBestand.Click
         Dim sqlBest As frmSQLBestand
         sqlBest = New frmSQLBestand
         sqlBest.init("neu", sysparFNC.dtSysPar, hpr5Conn)

@@ -317,7 +317,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         Dim obj_Dlg As New ColorDialog
         obj_Dlg.Color = Panel20.BackColor
         obj_Dlg.ShowDialog()

@@ -131,11 +131,11 @@ Partial Friend Class FrmBestand
 
 #Region "Filling of Listviews"
 
-    Private Sub btnDatabasesResume_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnDatabasesResume_Click(sender As System.Object, e As System.EventArgs) Handles btnDatabasesResume.Click
         buildStartScreen()
     End Sub
 
-    Private Sub btnDatabasesCancel_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnDatabasesCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnDatabasesCancel.Click
         abbrechen()
     End Sub
 

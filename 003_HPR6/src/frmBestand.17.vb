@@ -480,7 +480,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub btnMandantBearbeitenOk_Click(sender As Object, e As EventArgs)
+    Private Sub btnMandantBearbeitenOk_Click(sender As Object, e As EventArgs) Handles btnMandantBearbeitenOk.Click
         Me.saveMandant()
     End Sub
 

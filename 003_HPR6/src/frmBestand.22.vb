@@ -455,7 +455,7 @@ Partial Friend Class FrmBestand
         personKopieren()
     End Sub
 
-    Private Sub btnAltersRente_Click(sender As Object, e As EventArgs)
+    Private Sub btnAltersRente_Click(sender As Object, e As EventArgs) Handles btnAltersRente.Click
 
         ' The curve dialog needs an amount to start from, so an empty field stops here.
         If txtArWert.TextLength = 0 Then

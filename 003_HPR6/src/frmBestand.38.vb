@@ -121,7 +121,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub cmdEinstellungenDefSQLServer_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdEinstellungenDefSQLServer_Click(sender As System.Object, e As System.EventArgs) Handles cmdEinstellungenDefSQLServer.Click
         Dim oFD As OpenFileDialog
 
         oFD = New OpenFileDialog
