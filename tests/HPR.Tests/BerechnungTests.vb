@@ -108,15 +108,15 @@ Public Class BerechnungTests
                         "CREATE TEMP TABLE d AS SELECT * FROM PersDyn WHERE PersId=(SELECT id FROM Person WHERE PersNr='1001');" &
                         "UPDATE d SET id=NULL, PersId=(SELECT id FROM Person WHERE PersNr='999'); INSERT INTO PersDyn SELECT * FROM d")
                 GlobalVars.glob_standard = False
-                ' Abbrechen, sobald die erste Person läuft: der Lauf endet vor der zweiten.
-                Dim abbruch As New Windows.Forms.Timer With {.Interval = 1}
-                AddHandler abbruch.Tick,
+                ' Abbrechen, sobald der Lauf beginnt (Startzeit in lblDauer): er endet vor der ersten Person.
+                Dim dauer As Label = CType(teil(frm, "lblDauer"), Label)
+                Dim abbruch As EventHandler =
                     Sub()
-                        If frm.lstInfo.Items.Count = 0 OrElse GlobalVars.glob_break Then Exit Sub
-                        abbruch.Stop()
+                        If Not dauer.Text.StartsWith("Start") Then Exit Sub
+                        RemoveHandler dauer.TextChanged, abbruch
                         klicke(frm, "btnInfoAbbrechen")
                     End Sub
-                abbruch.Start()
+                AddHandler dauer.TextChanged, abbruch
                 frm.mnuBestandBerechnen.PerformClick()
                 fortsetzbar = CType(teil(frm, "btnInfoFortsetzen"), Button).Enabled
                 klicke(frm, "btnInfoFortsetzen")
