@@ -22,7 +22,7 @@ Friend Module DBInfo
     Friend Function getDBInfo(ByVal code As String, ByVal defaultWert As Object) As Object
         If mds Is Nothing Then Return defaultWert
         For Each dr As DataRow In mds.DataTable("DBInfo").Rows
-            If dr.RowState <> DataRowState.Deleted AndAlso ("" & dr("Code")).Equals(code, StringComparison.OrdinalIgnoreCase) Then
+            If dr.RowState <> DataRowState.Deleted AndAlso String.Equals("" & dr("Code"), code, StringComparison.OrdinalIgnoreCase) Then
                 If IsDBNull(dr("Wert")) Then Return defaultWert
                 Return dr("Wert")
             End If
@@ -39,7 +39,7 @@ Friend Module DBInfo
         Dim dt As DataTable = mds.DataTable("DBInfo")
         Dim zeile As DataRow = Nothing
         For Each dr As DataRow In dt.Rows
-            If dr.RowState <> DataRowState.Deleted AndAlso ("" & dr("Code")).Equals(code, StringComparison.OrdinalIgnoreCase) Then zeile = dr
+            If dr.RowState <> DataRowState.Deleted AndAlso String.Equals("" & dr("Code"), code, StringComparison.OrdinalIgnoreCase) Then zeile = dr
         Next
         If zeile Is Nothing Then
             zeile = dt.NewRow

@@ -64,6 +64,8 @@ Friend Module General
         copyIfNotExists("ReportsDB", benutzerdaten)
         copyIfNotExists("ReportsPB", benutzerdaten)
         copyIfNotExists("ReportsDBV", benutzerdaten)
+        ' The data definition for new SQL Server databases (sqlServer.doNewDatabase) lies in the folder itself.
+        If Not IO.File.Exists(benutzerdaten & "/HPRSQLServer.sql") AndAlso IO.File.Exists("HPRSQLServer.sql") Then IO.File.Copy("HPRSQLServer.sql", benutzerdaten & "/HPRSQLServer.sql")
 
         ' A second pass covers the files just copied, which may carry read-only attributes from
         ' the source.

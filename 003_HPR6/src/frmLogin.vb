@@ -14,7 +14,7 @@ Friend Class frmLogin
 
     Friend Sub init(ByVal serverName As String, ByVal db As String, ByVal authMode As String, ByVal userId As String, ByVal modus As String)
         Me.modus = modus
-        Me.authMode = If(authMode.ToUpper = "W", "W", "S")
+        Me.authMode = If(UCase(authMode) = "W", "W", "S")
         txtServer.Text = serverName
         txtDatenbank.Text = db
         txtUser.Text = userId

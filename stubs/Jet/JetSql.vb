@@ -134,7 +134,7 @@ Namespace Global.System.Data.OleDb
         ''' Zerlegt das SQL in Wörter, Zahlen, Zeichenketten ('..' und ".."), [Namen], #Datum#,
         ''' Leerraum und Operatoren.
         ''' </summary>
-        Private Function tokenize(ByVal sql As String) As List(Of String)
+        Friend Function tokenize(ByVal sql As String) As List(Of String)
             Dim toks As New List(Of String)
             Dim i As Integer = 0
             While i < sql.Length

@@ -6,7 +6,7 @@ Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
-    Friend NotInheritable Class OleDbCommand
+    Friend Class OleDbCommand
         Inherits DbCommand
 
         Private conn As OleDbConnection

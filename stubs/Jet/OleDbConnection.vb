@@ -6,7 +6,7 @@ Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
-    Friend NotInheritable Class OleDbConnection
+    Friend Class OleDbConnection
         Inherits DbConnection
 
         Private connStr As String = ""
@@ -53,6 +53,11 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
+        ''' <summary>Die Datei, die Open öffnet.</summary>
+        Friend Overridable Function datei() As String
+            Return DataSource
+        End Function
+
         Public Overrides ReadOnly Property ServerVersion As String
             Get
                 Return "04.00.0000"
@@ -66,7 +71,7 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Public Overrides Sub Open()
-            Dim file As String = realPath(DataSource.Replace("\"c, IO.Path.DirectorySeparatorChar))
+            Dim file As String = realPath(datei().Replace("\"c, IO.Path.DirectorySeparatorChar))
             Try
                 If getKey("Extended Properties").StartsWith("Excel", StringComparison.OrdinalIgnoreCase) Then
                     Excel = New JetExcel(file, Not getKey("Extended Properties").ToUpper.Replace(" ", "").Contains("HDR=NO"))

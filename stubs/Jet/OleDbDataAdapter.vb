@@ -5,7 +5,7 @@ Imports System.Data.Common
 
 Namespace Global.System.Data.OleDb
 
-    Friend NotInheritable Class OleDbDataAdapter
+    Friend Class OleDbDataAdapter
         Inherits DbDataAdapter
 
         Public Event RowUpdating(ByVal sender As Object, ByVal e As RowUpdatingEventArgs)
@@ -26,7 +26,7 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
-    Friend NotInheritable Class OleDbCommandBuilder
+    Friend Class OleDbCommandBuilder
         Inherits DbCommandBuilder
 
         ''' <summary>

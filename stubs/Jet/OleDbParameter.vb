@@ -20,7 +20,7 @@ Namespace Global.System.Data.OleDb
         LongVarWChar = 203
     End Enum
 
-    Friend NotInheritable Class OleDbParameter
+    Friend Class OleDbParameter
         Inherits DbParameter
 
         Public Sub New()
