@@ -127,7 +127,7 @@ Public Class BerechnungTests
 
     ''' <summary>
     ''' Bestand berechnen über die Infoliste: eine Person ohne Geburtsdatum bekommt den Fehlertext, die anderen werden
-    ''' berechnet; ein Abbruch lässt sich fortsetzen, „Nächster Fehler“ springt auf sie. Die doppelte Rente gibt den
+    ''' berechnet; ein abgebrochener Lauf lässt sich fortsetzen, „Nächster Fehler“ springt auf sie. Die doppelte Rente gibt den
     ''' doppelten Barwert.
     ''' </summary>
     <Fact>
@@ -143,16 +143,12 @@ Public Class BerechnungTests
                         "CREATE TEMP TABLE d AS SELECT * FROM PersDyn WHERE PersId=(SELECT id FROM Person WHERE PersNr='1001');" &
                         "UPDATE d SET id=NULL, PersId=(SELECT id FROM Person WHERE PersNr='999'); INSERT INTO PersDyn SELECT * FROM d")
                 GlobalVars.glob_standard = False
-                ' Abbrechen, sobald die erste Person läuft: der Lauf endet vor der zweiten.
-                Dim abbruch As New Windows.Forms.Timer With {.Interval = 1}
-                AddHandler abbruch.Tick,
-                    Sub()
-                        If frm.lstInfo.Items.Count = 0 OrElse GlobalVars.glob_break Then Exit Sub
-                        abbruch.Stop()
-                        klicke(frm, "btnInfoAbbrechen")
-                    End Sub
-                abbruch.Start()
+                ' Abbrechen, sobald der Lauf die Startzeit zeigt: er endet vor der ersten Person.
+                Dim dauer As Label = CType(teil(frm, "lblDauer"), Label)
+                Dim abbruch As EventHandler = Sub() If dauer.Text.StartsWith("Start") Then klicke(frm, "btnInfoAbbrechen")
+                AddHandler dauer.TextChanged, abbruch
                 frm.mnuBestandBerechnen.PerformClick()
+                RemoveHandler dauer.TextChanged, abbruch
                 fortsetzbar = CType(teil(frm, "btnInfoFortsetzen"), Button).Enabled
                 klicke(frm, "btnInfoFortsetzen")
                 status = frm.lstInfo.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems("Status").Text).ToList
@@ -220,6 +216,76 @@ Public Class BerechnungTests
         Finally
             File.Delete(bestand)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Die Bausteine auf demselben Kern, hinter ihrer Lizenz (die Flags, die die Prüfung setzte, und was der Start mit ihnen
+    ''' einrichtet): ein Beamter nach der Platzhalter-Besoldung des Bundes mit 45 Dienstjahren, Altersteilzeit, Jubiläum,
+    ''' Beihilfe, wahrscheinliche Verpflichtungen und der Vergleichszins (HGB) in einem Bestandslauf, danach die
+    ''' Bestandsentwicklung der Berichte 683/684.
+    ''' </summary>
+    <Fact>
+    Public Sub Bausteine_hinter_der_Lizenz_rechnen()
+        Dim erg As DataTable = Nothing
+        Dim koepfe, renten As DataTable
+        Dim meldungen As List(Of String) = imHauptfenster(
+            Sub(frm)
+                aendere("UPDATE RechengrundlagenAllgemein SET rente45DJneu='E', BeihTarif='Tarif'; UPDATE Mandant SET RenteAb='67', bewertungsverfahren='HGB Teilwertverfahren';" &
+                        "UPDATE Rechengrundlagen SET RechnungsZins2='1,7' WHERE Bewertungsverfahren='HGB Teilwertverfahren';" &
+                        "INSERT INTO BhTarif (Name) VALUES ('Tarif'); INSERT INTO BhtWerte (BhtId, RentenEintrittsAlter, tarif_m, tarif_w) VALUES (1, 65, 2000, 2200);" &
+                        "UPDATE Person SET BeihilfeVJN=-1, BeihilfePJN=-1;" &
+                        "UPDATE Person SET ATZJN=-1, BeginnArbeitsphase='2024-01-01', BeginnFreistellungsPhase='2027-01-01', ATZRentenEintritt='2030-01-01'," &
+                        " BruttoTeilzeitGehalt=2000, SVBeitraege=400, AufstockungsBetrag=400 WHERE PersNr='1001';" &
+                        "INSERT INTO PersJub (PersId, Jahr, Betrag) VALUES (1, 35, 2000);" &
+                        "CREATE TEMP TABLE p AS SELECT * FROM Person WHERE PersNr='1001'; UPDATE p SET id=NULL, PersNr='2001', Name='Beamter, Bernd'," &
+                        " Versorgungsart='Beamtenversorgung', Laufbahn='höherer Dienst', Besoldungsgruppe='A13', Familienzuschlag='verheiratet'," &
+                        " RgfGehaltErrechnen=-1, DatumErstZugang='1987-08-01', RenteAb=NULL, ATZJN=0; INSERT INTO Person SELECT * FROM p;" &
+                        "CREATE TEMP TABLE d AS SELECT * FROM PersDyn WHERE PersId=1; UPDATE d SET id=NULL, PersId=(SELECT id FROM Person WHERE PersNr='2001');" &
+                        "INSERT INTO PersDyn SELECT * FROM d")
+                GlobalVars.glob_standard = False
+                GlobalVars.glob_beamt = True
+                GlobalVars.glob_atz = True
+                GlobalVars.glob_Jubilaeum = True
+                GlobalVars.glob_beih = True
+                GlobalVars.glob_liquiditaet = True
+                GlobalVars.glob_7jahreZins = True
+                Try
+                    rechengrundlagen.rgInit(Nothing)
+                    Produkt.bausteinBerechtigung("")
+                    _modBundesland.init(rechengrundlagen.getDrRGa("BundesLand", "Bund"), rechengrundlagen.getDrRGa("Stichtag", CStr(PrConst.defStichtag)))
+                    _45Dienstjahre.init45Dienstjahre()
+                    frm.mnuBestandBerechnen.PerformClick()
+                    erg = lies("SELECT p.PersNr, p.Status, e.*, e2.ErgZins2, (SELECT max(twg2) FROM PersTW t WHERE t.persid=p.id) AS twg2," &
+                               " (SELECT count(*) FROM PersLiq l WHERE l.PersId=p.id) AS liq FROM Person p JOIN PersErg e ON e.PersId=p.id JOIN PersErg2 e2 ON e2.persid=p.id")
+                    koepfe = New DS683().loadData(1, -1, -1, 0, Nothing).Tables("BestandsEntwicklung")
+                    renten = New DS684().loadData(1, -1, -1, 0, Nothing).Tables("BestandsEntwicklung")
+                Finally
+                    GlobalVars.glob_beamt = False
+                    GlobalVars.glob_atz = False
+                    GlobalVars.glob_Jubilaeum = False
+                    GlobalVars.glob_beih = False
+                    GlobalVars.glob_liquiditaet = False
+                    GlobalVars.glob_7jahreZins = False
+                End Try
+            End Sub)
+
+        Assert.DoesNotContain(meldungen, Function(m) m <> "Daten werden gelesen.")
+        Dim zeile = Function(nr As String) erg.Rows.Cast(Of DataRow).First(Function(r) CStr(r("PersNr")) = nr)
+        For Each r As DataRow In erg.Rows
+            Assert.Equal("OK", CStr(r("Status")))
+            Assert.True(CDbl(r("ErgTeilwertVorsorge")) > 0 AndAlso CDbl(r("ErgTeilwertBeihilfe")) > 0 AndAlso CInt(r("liq")) > 0, CStr(r("PersNr")))
+            Assert.Equal("1,70", CStr(r("ErgZins2")))
+            Assert.True(CDbl(r("twg2")) > 0)
+        Next
+        ' A13 4200 und Familienzuschlag 150 aus der Platzhaltertabelle; 45 Dienstjahre mit 63 Jahren: Ruhestand mit 65 statt 67.
+        Assert.Equal(4350.0, CDbl(zeile("2001")("ErgRgfGehalt")))
+        Assert.Equal("65", CStr(zeile("2001")("ErgRenteAb")))
+        Assert.True(CDbl(zeile("1001")("ErgBarwertATZ")) > 0 AndAlso CDbl(zeile("1001")("ErgTeilwertJub")) > 0)
+        ' Bestandsentwicklung: Max und der Beamte, 54 im Stichjahr, leben im Jahr darauf mit 55 noch mit je einer
+        ' Wahrscheinlichkeit unter 1.
+        Dim leben As Double = CDbl(koepfe.Rows.Cast(Of DataRow).First(Function(r) CInt(r("Alter")) = 55)(2))
+        Assert.InRange(leben, 1.9, 1.9999)
+        Assert.True(renten.Rows.Cast(Of DataRow).Sum(Function(r) CDbl(r(1))) > 0)
     End Sub
 
 End Class

@@ -48,14 +48,28 @@ CREATE TABLE BsgVBundesland (id INTEGER PRIMARY KEY, secid INT);
 CREATE TABLE BsgW (id INTEGER PRIMARY KEY, secid INT, Waehrung VARCHAR(3));
 CREATE TABLE BsgWBundesland (id INTEGER PRIMARY KEY, secid INT);
 CREATE TABLE BesoldungRP (id INTEGER PRIMARY KEY, secid INT, A04RP REAL);
-CREATE TABLE FamilienzuschlagA (id INTEGER PRIMARY KEY, secid INT, sid INT, Waehrung VARCHAR(3));
-CREATE TABLE FamilienzuschlagABundesland (id INTEGER PRIMARY KEY, secid INT, sid INT);
-CREATE TABLE FamilienzuschlagB (id INTEGER PRIMARY KEY, secid INT, sid INT, Waehrung VARCHAR(3));
-CREATE TABLE FamilienzuschlagBBundesland (id INTEGER PRIMARY KEY, secid INT, sid INT);
-CREATE TABLE FamilienzuschlagC (id INTEGER PRIMARY KEY, secid INT, sid INT, ab DATETIME, zum DATETIME);
-CREATE TABLE FamilienzuschlagCBundesland (id INTEGER PRIMARY KEY, secid INT, sid INT);
+CREATE TABLE FamilienzuschlagA (id INTEGER PRIMARY KEY, secid INT, sid INT, Waehrung VARCHAR(3),
+ A01 REAL, A02 REAL, A03 REAL, A04 REAL, A05 REAL, A06 REAL, A07 REAL, A08 REAL, A09 REAL, A10 REAL, A11 REAL, A12 REAL, A13 REAL, A14 REAL, A15 REAL, A16 REAL);
+CREATE TABLE FamilienzuschlagABundesland (id INTEGER PRIMARY KEY, secid INT, sid INT,
+ A01 REAL, A02 REAL, A03 REAL, A04 REAL, A05 REAL, A06 REAL, A07 REAL, A08 REAL, A09 REAL, A10 REAL, A11 REAL, A12 REAL, A13 REAL, A14 REAL, A15 REAL, A16 REAL);
+CREATE TABLE FamilienzuschlagB (id INTEGER PRIMARY KEY, secid INT, sid INT, Waehrung VARCHAR(3), B01 REAL, B02 REAL, B03 REAL, B04 REAL, B05 REAL, B06 REAL, B07 REAL, B08 REAL, B09 REAL, B10 REAL, B11 REAL);
+CREATE TABLE FamilienzuschlagBBundesland (id INTEGER PRIMARY KEY, secid INT, sid INT, B01 REAL, B02 REAL, B03 REAL, B04 REAL, B05 REAL, B06 REAL, B07 REAL, B08 REAL, B09 REAL, B10 REAL, B11 REAL);
+CREATE TABLE FamilienzuschlagC (id INTEGER PRIMARY KEY, secid INT, sid INT, ab DATETIME, zum DATETIME, C01 REAL, C02 REAL, C03 REAL, C04 REAL);
+CREATE TABLE FamilienzuschlagCBundesland (id INTEGER PRIMARY KEY, secid INT, sid INT, C01 REAL, C02 REAL, C03 REAL, C04 REAL);
 CREATE TABLE FamilienzuschlagBayern (id INTEGER PRIMARY KEY, secid INT, sid INT);
 CREATE TABLE Feuerwehrzulage (id INTEGER PRIMARY KEY, secid INT, Zulage REAL, Waehrung VARCHAR(3));
 CREATE TABLE FeuerwehrzulageBundesland (id INTEGER PRIMARY KEY, secid INT, Zulage REAL, A6 REAL, A7A8 REAL, A9 REAL);
 CREATE TABLE AmtZu (id INTEGER PRIMARY KEY, secid INT, Zulageart21 REAL, Zulageart31 REAL, Waehrung VARCHAR(3));
 CREATE TABLE AmtZuBundesland (id INTEGER PRIMARY KEY, secid INT, Zulageart21 REAL, Zulageart31 REAL);
+
+-- PLATZHALTER fuer Beamte: eine Besoldungstabelle des Bundes (zum Anpassungsstand 1), keine veroeffentlichten Werte;
+-- Grundgehalt A01 1800 bis A16 4800 in Schritten von 200, B01 5000 bis B11 10000, C01 4000 bis C04 5500 EUR im Monat;
+-- Familienzuschlag (verheiratet) 150 EUR, Amtszulagen 300/400 EUR. Die Laender haben keine eigenen Zeilen.
+INSERT INTO BsgA (secid, ab, zum, Waehrung, mindestversorgung, A01, A02, A03, A04, A05, A06, A07, A08, A09, A10, A11, A12, A13, A14, A15, A16, A09m, A13g)
+ VALUES (1, '2002-01-01 00:00:00', '2002-01-01 00:00:00', 'EUR', 1800, 1800, 2000, 2200, 2400, 2600, 2800, 3000, 3200, 3400, 3600, 3800, 4000, 4200, 4400, 4600, 4800, 3400, 4200);
+INSERT INTO BsgB (secid, Waehrung, B01, B02, B03, B04, B05, B06, B07, B08, B09, B10, B11) VALUES (1, 'EUR', 5000, 5500, 6000, 6500, 7000, 7500, 8000, 8500, 9000, 9500, 10000);
+INSERT INTO BsgC (secid, ab, zum, Waehrung, C01, C02, C03, C04) VALUES (1, '2002-01-01 00:00:00', '2002-01-01 00:00:00', 'EUR', 4000, 4500, 5000, 5500);
+INSERT INTO FamilienzuschlagA (secid, Waehrung, A01, A02, A03, A04, A05, A06, A07, A08, A09, A10, A11, A12, A13, A14, A15, A16) VALUES (1, 'EUR', 150, 150, 150, 150, 150, 150, 150, 150, 150, 150, 150, 150, 150, 150, 150, 150);
+INSERT INTO FamilienzuschlagB (secid, Waehrung, B01, B02, B03, B04, B05, B06, B07, B08, B09, B10, B11) VALUES (1, 'EUR', 150, 150, 150, 150, 150, 150, 150, 150, 150, 150, 150);
+INSERT INTO FamilienzuschlagC (secid, ab, zum, C01, C02, C03, C04) VALUES (1, '2002-01-01 00:00:00', '2002-01-01 00:00:00', 150, 150, 150, 150);
+INSERT INTO AmtZu (secid, Zulageart21, Zulageart31, Waehrung) VALUES (1, 300, 400, 'EUR');
