@@ -127,8 +127,8 @@ Public Class BerechnungTests
 
     ''' <summary>
     ''' Bestand berechnen über die Infoliste: eine Person ohne Geburtsdatum bekommt den Fehlertext, die anderen werden
-    ''' berechnet; ein abgebrochener Lauf lässt sich fortsetzen, „Nächster Fehler“ springt auf sie. Die doppelte Rente gibt den
-    ''' doppelten Barwert.
+    ''' berechnet; ein abgebrochener Lauf lässt sich fortsetzen, „Nächster Fehler“ springt auf sie, „zur Liste“ führt von der
+    ''' Person zurück. Die doppelte Rente gibt den doppelten Barwert.
     ''' </summary>
     <Fact>
     Public Sub Bestand_berechnen_mit_Fehler_Abbruch_und_doppelter_Rente()
@@ -136,6 +136,7 @@ Public Class BerechnungTests
         Dim status As List(Of String) = Nothing
         Dim fortsetzbar As Boolean
         Dim gewaehlt As String = ""
+        Dim zurListe As Boolean
         Dim meldungen As List(Of String) = imHauptfenster(
             Sub(frm)
                 aendere("CREATE TEMP TABLE p AS SELECT * FROM Person WHERE PersNr='1001';" &
@@ -158,10 +159,16 @@ Public Class BerechnungTests
                 aendere("UPDATE PersDyn SET ArWert=2*ArWert, IrWert=2*IrWert")
                 frm.mnuBestandBerechnen.PerformClick()
                 dann = lies("SELECT p.PersNr, e.ErgBarwertVorsorge FROM Person p LEFT JOIN PersErg e ON e.PersId=p.id ORDER BY p.PersNr")
+                ' Von der Person „zur Liste“ zurück (das Öffnen des Menüs Bestand schaltet den Eintrag frei).
+                waehle(frm, "Muster, Max")
+                GetType(FrmBestand).GetMethod("setMnuInfolist", alle).Invoke(frm, Nothing)
+                klicke(frm, "mnuBestandBerechnenZurListe")
+                zurListe = frm.tabControl1.SelectedTab Is frm.tabPageInfo
             End Sub)
 
         Assert.DoesNotContain(meldungen, Function(m) m.Contains("Fehler"))
         Assert.True(fortsetzbar)
+        Assert.True(zurListe)
         Assert.Equal(3, status.Count)
         Assert.StartsWith("Fehler", status(0))
         Assert.Equal("999", gewaehlt)
