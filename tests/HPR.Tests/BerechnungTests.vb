@@ -128,7 +128,7 @@ Public Class BerechnungTests
     ''' <summary>
     ''' Bestand berechnen über die Infoliste: eine Person ohne Geburtsdatum bekommt den Fehlertext, die anderen werden
     ''' berechnet; ein abgebrochener Lauf lässt sich fortsetzen, „Nächster Fehler“ springt auf sie, „zur Liste“ führt von der
-    ''' Person zurück. Die doppelte Rente gibt den doppelten Barwert.
+    ''' Person zurück. Die doppelte Rente gibt im Lauf des Mandanten den doppelten Barwert.
     ''' </summary>
     <Fact>
     Public Sub Bestand_berechnen_mit_Fehler_Abbruch_und_doppelter_Rente()
@@ -157,7 +157,11 @@ Public Class BerechnungTests
                 gewaehlt = frm.lstInfo.Items.Cast(Of ListViewItem).First(Function(i) i.Selected).SubItems("Nummer").Text
                 erst = lies("SELECT p.PersNr, p.Status, p.Fehlertext, e.ErgTeilwertVorsorge, e.ErgBarwertVorsorge FROM Person p LEFT JOIN PersErg e ON e.PersId=p.id ORDER BY p.PersNr")
                 aendere("UPDATE PersDyn SET ArWert=2*ArWert, IrWert=2*IrWert")
-                frm.mnuBestandBerechnen.PerformClick()
+                ' diesmal als Lauf des gewählten Mandanten (die Rechte der Edition, wie der Start sie mit der Lizenz setzt)
+                Produkt.bausteinBerechtigung("")
+                GetType(FrmBestand).GetMethod("setBerechtigungen", alle).Invoke(frm, Nothing)
+                frm.lstMandanten.Items(0).Selected = True
+                frm.mnuMandantBerechnen.PerformClick()
                 dann = lies("SELECT p.PersNr, e.ErgBarwertVorsorge FROM Person p LEFT JOIN PersErg e ON e.PersId=p.id ORDER BY p.PersNr")
                 ' Von der Person „zur Liste“ zurück (das Öffnen des Menüs Bestand schaltet den Eintrag frei).
                 waehle(frm, "Muster, Max")
