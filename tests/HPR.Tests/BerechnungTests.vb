@@ -144,12 +144,16 @@ Public Class BerechnungTests
                         "CREATE TEMP TABLE d AS SELECT * FROM PersDyn WHERE PersId=(SELECT id FROM Person WHERE PersNr='1001');" &
                         "UPDATE d SET id=NULL, PersId=(SELECT id FROM Person WHERE PersNr='999'); INSERT INTO PersDyn SELECT * FROM d")
                 GlobalVars.glob_standard = False
-                ' Abbrechen, sobald der Lauf die Startzeit zeigt: er endet vor der ersten Person.
+                ' Abbrechen, sobald der Lauf beginnt (Startzeit in lblDauer): er endet vor der ersten Person.
                 Dim dauer As Label = CType(teil(frm, "lblDauer"), Label)
-                Dim abbruch As EventHandler = Sub() If dauer.Text.StartsWith("Start") Then klicke(frm, "btnInfoAbbrechen")
+                Dim abbruch As EventHandler =
+                    Sub()
+                        If Not dauer.Text.StartsWith("Start") Then Exit Sub
+                        RemoveHandler dauer.TextChanged, abbruch
+                        klicke(frm, "btnInfoAbbrechen")
+                    End Sub
                 AddHandler dauer.TextChanged, abbruch
                 frm.mnuBestandBerechnen.PerformClick()
-                RemoveHandler dauer.TextChanged, abbruch
                 fortsetzbar = CType(teil(frm, "btnInfoFortsetzen"), Button).Enabled
                 klicke(frm, "btnInfoFortsetzen")
                 status = frm.lstInfo.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems("Status").Text).ToList
