@@ -24,7 +24,9 @@ Partial Friend Class FrmBestand
         Dim pnlATZArt As System.Windows.Forms.Panel
         Dim lbl_txtKennWortName As System.Windows.Forms.Label
         Dim lbl_txtKennWort As System.Windows.Forms.Label
+        Dim lblElektronischeAkte As System.Windows.Forms.Label
         Dim lbl_cmbEinstellungenScanner As System.Windows.Forms.Label
+        Dim lblSqlServer As System.Windows.Forms.Label
         Dim lbl_txtEinstellungenDefSqlServer As System.Windows.Forms.Label
         Dim lbl_cmbMode As System.Windows.Forms.Label
         Dim lbl_txtLicence As System.Windows.Forms.Label
@@ -43,14 +45,24 @@ Partial Friend Class FrmBestand
         Dim lbl_txtMandantRenteAb As System.Windows.Forms.Label
         Dim lbl_txtMandantWaisenEA As System.Windows.Forms.Label
         Dim lbl_txtMandantAnzRen As System.Windows.Forms.Label
+        Dim lblBildschirmaufteilung As System.Windows.Forms.Label
+        Dim lblErgebnisansicht As System.Windows.Forms.Label
+        Dim lblDrucken As System.Windows.Forms.Label
         Dim lbl_cmbMnuPrint As System.Windows.Forms.Label
         Dim lbl_txtOptionenAnzJahre As System.Windows.Forms.Label
+        Dim lblFarben As System.Windows.Forms.Label
+        Dim lblGruppe As System.Windows.Forms.Label
+        Dim lblHervorhebung As System.Windows.Forms.Label
+        Dim lblBeschriftungen As System.Windows.Forms.Label
         Dim lbl_txtOptBeschriftungMandant As System.Windows.Forms.Label
         Dim lbl_txtOptionenZusatz1 As System.Windows.Forms.Label
         Dim lbl_txtOptionenZusatz2 As System.Windows.Forms.Label
+        Dim lblGutachten As System.Windows.Forms.Label
         Dim lbl_txtRgReportGuta As System.Windows.Forms.Label
         Dim lbl_cmbGutaPrinter As System.Windows.Forms.Label
+        Dim lblSupport As System.Windows.Forms.Label
         Dim lbl_txtEmailAdresse As System.Windows.Forms.Label
+        Dim lblBerichte As System.Windows.Forms.Label
         Dim lbl_cmbBewertungsVerfahren As System.Windows.Forms.Label
         Dim lbl_txtRgBerech_STG As System.Windows.Forms.Label
         Dim lbl_Combo_RT As System.Windows.Forms.Label
@@ -93,16 +105,20 @@ Partial Friend Class FrmBestand
         Dim lbl_cmbUmsetzungslogik As System.Windows.Forms.Label
         Dim lbl_cmbBSSDatenBankLoeschen As System.Windows.Forms.Label
         Dim lbl_cmbBSSFehlendeMandanten As System.Windows.Forms.Label
+        Dim lblSonstiges As System.Windows.Forms.Label
         Dim lbl_cmbSonstArab As System.Windows.Forms.Label
         Dim lbl_txtMindestalterEintritt As System.Windows.Forms.Label
         Dim lbl_txtMindestalterAnr As System.Windows.Forms.Label
+        Dim lblFeuerwehrbeamte As System.Windows.Forms.Label
         Dim lbl_txtfeu_arab As System.Windows.Forms.Label
         Dim lbl_txtfeu_svanr As System.Windows.Forms.Label
         Dim lbl_txtfeu_zurech As System.Windows.Forms.Label
+        Dim lblAltersgeld As System.Windows.Forms.Label
         Dim lbl_txtBSSAGEAbschlaege As System.Windows.Forms.Label
         Dim lbl_txtBSSAGEIR As System.Windows.Forms.Label
         Dim lbl_txtBSSAGEHR As System.Windows.Forms.Label
         Dim lbl_txtBSSAGEStg As System.Windows.Forms.Label
+        Dim lblErgebnis As System.Windows.Forms.Label
         Dim lbl_txtBSSErgDSGelesen As System.Windows.Forms.Label
         Dim lbl_txtBSSErgSaetzeOK As System.Windows.Forms.Label
         Dim lbl_txtBSSErgFehlerhaft As System.Windows.Forms.Label
@@ -136,8 +152,8 @@ Partial Friend Class FrmBestand
         Dim lbl_txtRTmodTrendJahre As System.Windows.Forms.Label
         Dim lbl_txtPersonNummer As System.Windows.Forms.Label
         Dim lbl_txtPersonName As System.Windows.Forms.Label
-        Dim lbl_txtGebDat As System.Windows.Forms.Label
         Dim lbl_lblAendDatum As System.Windows.Forms.Label
+        Dim lbl_txtGebDat As System.Windows.Forms.Label
         Dim lbl_cmbVersorgungsart As System.Windows.Forms.Label
         Dim lbl_cmbPersonenGruppe As System.Windows.Forms.Label
         Dim lbl_cmbLaufbahn As System.Windows.Forms.Label
@@ -1211,7 +1227,9 @@ Partial Friend Class FrmBestand
         pnlATZArt = New System.Windows.Forms.Panel()
         lbl_txtKennWortName = New System.Windows.Forms.Label()
         lbl_txtKennWort = New System.Windows.Forms.Label()
+        lblElektronischeAkte = New System.Windows.Forms.Label()
         lbl_cmbEinstellungenScanner = New System.Windows.Forms.Label()
+        lblSqlServer = New System.Windows.Forms.Label()
         lbl_txtEinstellungenDefSqlServer = New System.Windows.Forms.Label()
         lbl_cmbMode = New System.Windows.Forms.Label()
         lbl_txtLicence = New System.Windows.Forms.Label()
@@ -1230,14 +1248,24 @@ Partial Friend Class FrmBestand
         lbl_txtMandantRenteAb = New System.Windows.Forms.Label()
         lbl_txtMandantWaisenEA = New System.Windows.Forms.Label()
         lbl_txtMandantAnzRen = New System.Windows.Forms.Label()
+        lblBildschirmaufteilung = New System.Windows.Forms.Label()
+        lblErgebnisansicht = New System.Windows.Forms.Label()
+        lblDrucken = New System.Windows.Forms.Label()
         lbl_cmbMnuPrint = New System.Windows.Forms.Label()
         lbl_txtOptionenAnzJahre = New System.Windows.Forms.Label()
+        lblFarben = New System.Windows.Forms.Label()
+        lblGruppe = New System.Windows.Forms.Label()
+        lblHervorhebung = New System.Windows.Forms.Label()
+        lblBeschriftungen = New System.Windows.Forms.Label()
         lbl_txtOptBeschriftungMandant = New System.Windows.Forms.Label()
         lbl_txtOptionenZusatz1 = New System.Windows.Forms.Label()
         lbl_txtOptionenZusatz2 = New System.Windows.Forms.Label()
+        lblGutachten = New System.Windows.Forms.Label()
         lbl_txtRgReportGuta = New System.Windows.Forms.Label()
         lbl_cmbGutaPrinter = New System.Windows.Forms.Label()
+        lblSupport = New System.Windows.Forms.Label()
         lbl_txtEmailAdresse = New System.Windows.Forms.Label()
+        lblBerichte = New System.Windows.Forms.Label()
         lbl_cmbBewertungsVerfahren = New System.Windows.Forms.Label()
         lbl_txtRgBerech_STG = New System.Windows.Forms.Label()
         lbl_Combo_RT = New System.Windows.Forms.Label()
@@ -1280,16 +1308,20 @@ Partial Friend Class FrmBestand
         lbl_cmbUmsetzungslogik = New System.Windows.Forms.Label()
         lbl_cmbBSSDatenBankLoeschen = New System.Windows.Forms.Label()
         lbl_cmbBSSFehlendeMandanten = New System.Windows.Forms.Label()
+        lblSonstiges = New System.Windows.Forms.Label()
         lbl_cmbSonstArab = New System.Windows.Forms.Label()
         lbl_txtMindestalterEintritt = New System.Windows.Forms.Label()
         lbl_txtMindestalterAnr = New System.Windows.Forms.Label()
+        lblFeuerwehrbeamte = New System.Windows.Forms.Label()
         lbl_txtfeu_arab = New System.Windows.Forms.Label()
         lbl_txtfeu_svanr = New System.Windows.Forms.Label()
         lbl_txtfeu_zurech = New System.Windows.Forms.Label()
+        lblAltersgeld = New System.Windows.Forms.Label()
         lbl_txtBSSAGEAbschlaege = New System.Windows.Forms.Label()
         lbl_txtBSSAGEIR = New System.Windows.Forms.Label()
         lbl_txtBSSAGEHR = New System.Windows.Forms.Label()
         lbl_txtBSSAGEStg = New System.Windows.Forms.Label()
+        lblErgebnis = New System.Windows.Forms.Label()
         lbl_txtBSSErgDSGelesen = New System.Windows.Forms.Label()
         lbl_txtBSSErgSaetzeOK = New System.Windows.Forms.Label()
         lbl_txtBSSErgFehlerhaft = New System.Windows.Forms.Label()
@@ -1323,8 +1355,8 @@ Partial Friend Class FrmBestand
         lbl_txtRTmodTrendJahre = New System.Windows.Forms.Label()
         lbl_txtPersonNummer = New System.Windows.Forms.Label()
         lbl_txtPersonName = New System.Windows.Forms.Label()
-        lbl_txtGebDat = New System.Windows.Forms.Label()
         lbl_lblAendDatum = New System.Windows.Forms.Label()
+        lbl_txtGebDat = New System.Windows.Forms.Label()
         lbl_cmbVersorgungsart = New System.Windows.Forms.Label()
         lbl_cmbPersonenGruppe = New System.Windows.Forms.Label()
         lbl_cmbLaufbahn = New System.Windows.Forms.Label()
@@ -1382,6 +1414,7 @@ Partial Friend Class FrmBestand
         Me.pnlAnsichtErgebnis.SuspendLayout()
         Me.pnlOptionenDrucken.SuspendLayout()
         Me.pnlOptionenFarben.SuspendLayout()
+        Me.Panel3.SuspendLayout()
         Me.pnlOptionenBeschrZusatzinfo.SuspendLayout()
         Me.pnlOptionenGutachten.SuspendLayout()
         Me.pnlOptionenEMailAdresse.SuspendLayout()
@@ -1867,79 +1900,99 @@ Partial Friend Class FrmBestand
         '
         'pnlEinstellungenEakte
         '
+        Me.pnlEinstellungenEakte.Controls.Add(lblElektronischeAkte)
         Me.pnlEinstellungenEakte.Controls.Add(lbl_cmbEinstellungenScanner)
         Me.pnlEinstellungenEakte.Controls.Add(Me.cmbEinstellungenScanner)
         Me.pnlEinstellungenEakte.Controls.Add(Me.chkEinstellungenShowScannerDialog)
         Me.pnlEinstellungenEakte.Location = New System.Drawing.Point(10, 10)
         Me.pnlEinstellungenEakte.Name = "pnlEinstellungenEakte"
-        Me.pnlEinstellungenEakte.Size = New System.Drawing.Size(324, 70)
+        Me.pnlEinstellungenEakte.Size = New System.Drawing.Size(324, 87)
         Me.pnlEinstellungenEakte.TabIndex = 0
-        Me.pnlEinstellungenEakte.Text = "Elektronische Akte"
+        '
+        'lblElektronischeAkte
+        '
+        lblElektronischeAkte.AutoSize = True
+        lblElektronischeAkte.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblElektronischeAkte.Location = New System.Drawing.Point(8, 20)
+        lblElektronischeAkte.Name = "lblElektronischeAkte"
+        lblElektronischeAkte.Size = New System.Drawing.Size(120, 13)
+        lblElektronischeAkte.TabIndex = 0
+        lblElektronischeAkte.Text = "Elektronische Akte"
         '
         'lbl_cmbEinstellungenScanner
         '
         lbl_cmbEinstellungenScanner.AutoSize = True
-        lbl_cmbEinstellungenScanner.Location = New System.Drawing.Point(8, 23)
+        lbl_cmbEinstellungenScanner.Location = New System.Drawing.Point(8, 40)
         lbl_cmbEinstellungenScanner.Name = "lbl_cmbEinstellungenScanner"
         lbl_cmbEinstellungenScanner.Size = New System.Drawing.Size(46, 13)
-        lbl_cmbEinstellungenScanner.TabIndex = 0
+        lbl_cmbEinstellungenScanner.TabIndex = 1
         lbl_cmbEinstellungenScanner.Text = "Scanner"
         '
         'cmbEinstellungenScanner
         '
-        Me.cmbEinstellungenScanner.Location = New System.Drawing.Point(60, 20)
+        Me.cmbEinstellungenScanner.Location = New System.Drawing.Point(60, 37)
         Me.cmbEinstellungenScanner.Name = "cmbEinstellungenScanner"
         Me.cmbEinstellungenScanner.Size = New System.Drawing.Size(250, 21)
-        Me.cmbEinstellungenScanner.TabIndex = 1
+        Me.cmbEinstellungenScanner.TabIndex = 2
         '
         'chkEinstellungenShowScannerDialog
         '
         Me.chkEinstellungenShowScannerDialog.AutoSize = True
-        Me.chkEinstellungenShowScannerDialog.Location = New System.Drawing.Point(8, 47)
+        Me.chkEinstellungenShowScannerDialog.Location = New System.Drawing.Point(8, 64)
         Me.chkEinstellungenShowScannerDialog.Name = "chkEinstellungenShowScannerDialog"
         Me.chkEinstellungenShowScannerDialog.Size = New System.Drawing.Size(165, 17)
-        Me.chkEinstellungenShowScannerDialog.TabIndex = 2
+        Me.chkEinstellungenShowScannerDialog.TabIndex = 3
         Me.chkEinstellungenShowScannerDialog.Text = "Scannerdialog anzeigen"
         '
         'pnlEinstellungenMSSQL
         '
+        Me.pnlEinstellungenMSSQL.Controls.Add(lblSqlServer)
         Me.pnlEinstellungenMSSQL.Controls.Add(lbl_txtEinstellungenDefSqlServer)
         Me.pnlEinstellungenMSSQL.Controls.Add(Me.txtEinstellungenDefSqlServer)
         Me.pnlEinstellungenMSSQL.Controls.Add(Me.cmdEinstellungenDefSQLServer)
-        Me.pnlEinstellungenMSSQL.Location = New System.Drawing.Point(10, 86)
+        Me.pnlEinstellungenMSSQL.Location = New System.Drawing.Point(10, 103)
         Me.pnlEinstellungenMSSQL.Name = "pnlEinstellungenMSSQL"
-        Me.pnlEinstellungenMSSQL.Size = New System.Drawing.Size(430, 49)
+        Me.pnlEinstellungenMSSQL.Size = New System.Drawing.Size(430, 66)
         Me.pnlEinstellungenMSSQL.TabIndex = 1
-        Me.pnlEinstellungenMSSQL.Text = "SQL Server"
+        '
+        'lblSqlServer
+        '
+        lblSqlServer.AutoSize = True
+        lblSqlServer.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblSqlServer.Location = New System.Drawing.Point(8, 20)
+        lblSqlServer.Name = "lblSqlServer"
+        lblSqlServer.Size = New System.Drawing.Size(68, 13)
+        lblSqlServer.TabIndex = 0
+        lblSqlServer.Text = "SQL Server"
         '
         'lbl_txtEinstellungenDefSqlServer
         '
         lbl_txtEinstellungenDefSqlServer.AutoSize = True
-        lbl_txtEinstellungenDefSqlServer.Location = New System.Drawing.Point(8, 23)
+        lbl_txtEinstellungenDefSqlServer.Location = New System.Drawing.Point(8, 40)
         lbl_txtEinstellungenDefSqlServer.Name = "lbl_txtEinstellungenDefSqlServer"
         lbl_txtEinstellungenDefSqlServer.Size = New System.Drawing.Size(124, 13)
-        lbl_txtEinstellungenDefSqlServer.TabIndex = 0
+        lbl_txtEinstellungenDefSqlServer.TabIndex = 1
         lbl_txtEinstellungenDefSqlServer.Text = "Standard SQL Server"
         '
         'txtEinstellungenDefSqlServer
         '
-        Me.txtEinstellungenDefSqlServer.Location = New System.Drawing.Point(138, 20)
+        Me.txtEinstellungenDefSqlServer.Location = New System.Drawing.Point(138, 37)
         Me.txtEinstellungenDefSqlServer.Name = "txtEinstellungenDefSqlServer"
         Me.txtEinstellungenDefSqlServer.Size = New System.Drawing.Size(250, 20)
-        Me.txtEinstellungenDefSqlServer.TabIndex = 1
+        Me.txtEinstellungenDefSqlServer.TabIndex = 2
         '
         'cmdEinstellungenDefSQLServer
         '
-        Me.cmdEinstellungenDefSQLServer.Location = New System.Drawing.Point(394, 20)
+        Me.cmdEinstellungenDefSQLServer.Location = New System.Drawing.Point(394, 37)
         Me.cmdEinstellungenDefSQLServer.Name = "cmdEinstellungenDefSQLServer"
         Me.cmdEinstellungenDefSQLServer.Size = New System.Drawing.Size(28, 23)
-        Me.cmdEinstellungenDefSQLServer.TabIndex = 2
+        Me.cmdEinstellungenDefSQLServer.TabIndex = 3
         Me.cmdEinstellungenDefSQLServer.Text = "..."
         '
         'chkEinstellungenUpdatesOnStart
         '
         Me.chkEinstellungenUpdatesOnStart.AutoSize = True
-        Me.chkEinstellungenUpdatesOnStart.Location = New System.Drawing.Point(10, 141)
+        Me.chkEinstellungenUpdatesOnStart.Location = New System.Drawing.Point(10, 175)
         Me.chkEinstellungenUpdatesOnStart.Name = "chkEinstellungenUpdatesOnStart"
         Me.chkEinstellungenUpdatesOnStart.Size = New System.Drawing.Size(217, 17)
         Me.chkEinstellungenUpdatesOnStart.TabIndex = 2
@@ -1949,7 +2002,7 @@ Partial Friend Class FrmBestand
         '
         Me.pnlAuto.Controls.Add(lbl_cmbMode)
         Me.pnlAuto.Controls.Add(Me.cmbMode)
-        Me.pnlAuto.Location = New System.Drawing.Point(10, 164)
+        Me.pnlAuto.Location = New System.Drawing.Point(10, 198)
         Me.pnlAuto.Name = "pnlAuto"
         Me.pnlAuto.Size = New System.Drawing.Size(420, 29)
         Me.pnlAuto.TabIndex = 3
@@ -2094,7 +2147,7 @@ Partial Friend Class FrmBestand
         Me.lblMandantInfo.AutoSize = False
         Me.lblMandantInfo.Location = New System.Drawing.Point(0, 2)
         Me.lblMandantInfo.Name = "lblMandantInfo"
-        Me.lblMandantInfo.Size = New System.Drawing.Size(320, 13)
+        Me.lblMandantInfo.Size = New System.Drawing.Size(320, 17)
         Me.lblMandantInfo.TabIndex = 0
         Me.lblMandantInfo.Text = ""
         '
@@ -2132,7 +2185,6 @@ Partial Friend Class FrmBestand
         Me.pnlMandantEdit.Name = "pnlMandantEdit"
         Me.pnlMandantEdit.Size = New System.Drawing.Size(843, 487)
         Me.pnlMandantEdit.TabIndex = 1
-        Me.pnlMandantEdit.Tag = "Panel"
         '
         'lblMandantBearbeitenHeader
         '
@@ -2587,88 +2639,108 @@ Partial Friend Class FrmBestand
         Me.pnlOptionen.Controls.Add(Me.Panel16)
         Me.pnlOptionen.Location = New System.Drawing.Point(6, 6)
         Me.pnlOptionen.Name = "pnlOptionen"
-        Me.pnlOptionen.Size = New System.Drawing.Size(993, 334)
+        Me.pnlOptionen.Size = New System.Drawing.Size(1001, 402)
         Me.pnlOptionen.TabIndex = 0
-        Me.pnlOptionen.Tag = "Panel"
         '
         'pnlOptionenAnsicht
         '
+        Me.pnlOptionenAnsicht.Controls.Add(lblBildschirmaufteilung)
         Me.pnlOptionenAnsicht.Controls.Add(Me.optAnsicht1)
         Me.pnlOptionenAnsicht.Controls.Add(Me.optAnsicht2)
         Me.pnlOptionenAnsicht.Controls.Add(Me.optAnsicht3)
         Me.pnlOptionenAnsicht.Controls.Add(Me.optAnsicht4)
         Me.pnlOptionenAnsicht.Location = New System.Drawing.Point(6, 6)
         Me.pnlOptionenAnsicht.Name = "pnlOptionenAnsicht"
-        Me.pnlOptionenAnsicht.Size = New System.Drawing.Size(358, 43)
+        Me.pnlOptionenAnsicht.Size = New System.Drawing.Size(358, 60)
         Me.pnlOptionenAnsicht.TabIndex = 0
-        Me.pnlOptionenAnsicht.Text = "Bildschirmaufteilung"
+        '
+        'lblBildschirmaufteilung
+        '
+        lblBildschirmaufteilung.AutoSize = True
+        lblBildschirmaufteilung.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblBildschirmaufteilung.Location = New System.Drawing.Point(8, 20)
+        lblBildschirmaufteilung.Name = "lblBildschirmaufteilung"
+        lblBildschirmaufteilung.Size = New System.Drawing.Size(133, 13)
+        lblBildschirmaufteilung.TabIndex = 0
+        lblBildschirmaufteilung.Text = "Bildschirmaufteilung"
         '
         'optAnsicht1
         '
         Me.optAnsicht1.AutoSize = True
-        Me.optAnsicht1.Location = New System.Drawing.Point(8, 20)
+        Me.optAnsicht1.Location = New System.Drawing.Point(8, 37)
         Me.optAnsicht1.Name = "optAnsicht1"
         Me.optAnsicht1.Size = New System.Drawing.Size(81, 17)
-        Me.optAnsicht1.TabIndex = 0
+        Me.optAnsicht1.TabIndex = 1
         Me.optAnsicht1.Text = "Ansicht 1"
         '
         'optAnsicht2
         '
         Me.optAnsicht2.AutoSize = True
-        Me.optAnsicht2.Location = New System.Drawing.Point(95, 20)
+        Me.optAnsicht2.Location = New System.Drawing.Point(95, 37)
         Me.optAnsicht2.Name = "optAnsicht2"
         Me.optAnsicht2.Size = New System.Drawing.Size(81, 17)
-        Me.optAnsicht2.TabIndex = 1
+        Me.optAnsicht2.TabIndex = 2
         Me.optAnsicht2.Text = "Ansicht 2"
         '
         'optAnsicht3
         '
         Me.optAnsicht3.AutoSize = True
-        Me.optAnsicht3.Location = New System.Drawing.Point(182, 20)
+        Me.optAnsicht3.Location = New System.Drawing.Point(182, 37)
         Me.optAnsicht3.Name = "optAnsicht3"
         Me.optAnsicht3.Size = New System.Drawing.Size(81, 17)
-        Me.optAnsicht3.TabIndex = 2
+        Me.optAnsicht3.TabIndex = 3
         Me.optAnsicht3.Text = "Ansicht 3"
         '
         'optAnsicht4
         '
         Me.optAnsicht4.AutoSize = True
-        Me.optAnsicht4.Location = New System.Drawing.Point(269, 20)
+        Me.optAnsicht4.Location = New System.Drawing.Point(269, 37)
         Me.optAnsicht4.Name = "optAnsicht4"
         Me.optAnsicht4.Size = New System.Drawing.Size(81, 17)
-        Me.optAnsicht4.TabIndex = 3
+        Me.optAnsicht4.TabIndex = 4
         Me.optAnsicht4.Text = "Ansicht 4"
         '
         'pnlAnsichtErgebnis
         '
+        Me.pnlAnsichtErgebnis.Controls.Add(lblErgebnisansicht)
         Me.pnlAnsichtErgebnis.Controls.Add(Me.optDefDB)
         Me.pnlAnsichtErgebnis.Controls.Add(Me.optDefMandant)
         Me.pnlAnsichtErgebnis.Location = New System.Drawing.Point(370, 6)
         Me.pnlAnsichtErgebnis.Name = "pnlAnsichtErgebnis"
-        Me.pnlAnsichtErgebnis.Size = New System.Drawing.Size(209, 43)
+        Me.pnlAnsichtErgebnis.Size = New System.Drawing.Size(209, 60)
         Me.pnlAnsichtErgebnis.TabIndex = 1
-        Me.pnlAnsichtErgebnis.Text = "Ergebnisansicht"
+        '
+        'lblErgebnisansicht
+        '
+        lblErgebnisansicht.AutoSize = True
+        lblErgebnisansicht.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblErgebnisansicht.Location = New System.Drawing.Point(8, 20)
+        lblErgebnisansicht.Name = "lblErgebnisansicht"
+        lblErgebnisansicht.Size = New System.Drawing.Size(101, 13)
+        lblErgebnisansicht.TabIndex = 0
+        lblErgebnisansicht.Text = "Ergebnisansicht"
         '
         'optDefDB
         '
         Me.optDefDB.AutoSize = True
-        Me.optDefDB.Location = New System.Drawing.Point(8, 20)
+        Me.optDefDB.Location = New System.Drawing.Point(8, 37)
         Me.optDefDB.Name = "optDefDB"
         Me.optDefDB.Size = New System.Drawing.Size(100, 17)
-        Me.optDefDB.TabIndex = 0
+        Me.optDefDB.TabIndex = 1
         Me.optDefDB.Text = "je Datenbank"
         '
         'optDefMandant
         '
         Me.optDefMandant.AutoSize = True
-        Me.optDefMandant.Location = New System.Drawing.Point(114, 20)
+        Me.optDefMandant.Location = New System.Drawing.Point(114, 37)
         Me.optDefMandant.Name = "optDefMandant"
         Me.optDefMandant.Size = New System.Drawing.Size(87, 17)
-        Me.optDefMandant.TabIndex = 1
+        Me.optDefMandant.TabIndex = 2
         Me.optDefMandant.Text = "je Mandant"
         '
         'pnlOptionenDrucken
         '
+        Me.pnlOptionenDrucken.Controls.Add(lblDrucken)
         Me.pnlOptionenDrucken.Controls.Add(lbl_cmbMnuPrint)
         Me.pnlOptionenDrucken.Controls.Add(Me.cmbMnuPrint)
         Me.pnlOptionenDrucken.Controls.Add(lbl_txtOptionenAnzJahre)
@@ -2676,191 +2748,239 @@ Partial Friend Class FrmBestand
         Me.pnlOptionenDrucken.Controls.Add(Me.optSortierungPersonName)
         Me.pnlOptionenDrucken.Controls.Add(Me.optSortierungPersonNummer)
         Me.pnlOptionenDrucken.Controls.Add(Me.chkNurRelevanteBerichte)
-        Me.pnlOptionenDrucken.Location = New System.Drawing.Point(6, 55)
+        Me.pnlOptionenDrucken.Location = New System.Drawing.Point(6, 72)
         Me.pnlOptionenDrucken.Name = "pnlOptionenDrucken"
-        Me.pnlOptionenDrucken.Size = New System.Drawing.Size(506, 93)
+        Me.pnlOptionenDrucken.Size = New System.Drawing.Size(443, 110)
         Me.pnlOptionenDrucken.TabIndex = 2
-        Me.pnlOptionenDrucken.Text = "Drucken"
+        '
+        'lblDrucken
+        '
+        lblDrucken.AutoSize = True
+        lblDrucken.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblDrucken.Location = New System.Drawing.Point(8, 20)
+        lblDrucken.Name = "lblDrucken"
+        lblDrucken.Size = New System.Drawing.Size(49, 13)
+        lblDrucken.TabIndex = 0
+        lblDrucken.Text = "Drucken"
         '
         'lbl_cmbMnuPrint
         '
         lbl_cmbMnuPrint.AutoSize = True
-        lbl_cmbMnuPrint.Location = New System.Drawing.Point(8, 23)
+        lbl_cmbMnuPrint.Location = New System.Drawing.Point(8, 40)
         lbl_cmbMnuPrint.Name = "lbl_cmbMnuPrint"
         lbl_cmbMnuPrint.Size = New System.Drawing.Size(59, 13)
-        lbl_cmbMnuPrint.TabIndex = 0
+        lbl_cmbMnuPrint.TabIndex = 1
         lbl_cmbMnuPrint.Text = "Druckmenü"
         '
         'cmbMnuPrint
         '
-        Me.cmbMnuPrint.Location = New System.Drawing.Point(73, 20)
+        Me.cmbMnuPrint.Location = New System.Drawing.Point(73, 37)
         Me.cmbMnuPrint.Name = "cmbMnuPrint"
         Me.cmbMnuPrint.Size = New System.Drawing.Size(150, 21)
-        Me.cmbMnuPrint.TabIndex = 1
+        Me.cmbMnuPrint.TabIndex = 2
         '
         'lbl_txtOptionenAnzJahre
         '
         lbl_txtOptionenAnzJahre.AutoSize = True
-        lbl_txtOptionenAnzJahre.Location = New System.Drawing.Point(309, 23)
+        lbl_txtOptionenAnzJahre.Location = New System.Drawing.Point(235, 40)
         lbl_txtOptionenAnzJahre.Name = "lbl_txtOptionenAnzJahre"
         lbl_txtOptionenAnzJahre.Size = New System.Drawing.Size(137, 13)
-        lbl_txtOptionenAnzJahre.TabIndex = 2
+        lbl_txtOptionenAnzJahre.TabIndex = 3
         lbl_txtOptionenAnzJahre.Text = "Anzahl Teilwertzeilen"
         '
         'txtOptionenAnzJahre
         '
-        Me.txtOptionenAnzJahre.Location = New System.Drawing.Point(452, 20)
+        Me.txtOptionenAnzJahre.Location = New System.Drawing.Point(378, 37)
         Me.txtOptionenAnzJahre.Name = "txtOptionenAnzJahre"
         Me.txtOptionenAnzJahre.Size = New System.Drawing.Size(40, 20)
-        Me.txtOptionenAnzJahre.TabIndex = 3
+        Me.txtOptionenAnzJahre.TabIndex = 4
         '
         'optSortierungPersonName
         '
         Me.optSortierungPersonName.AutoSize = True
-        Me.optSortierungPersonName.Location = New System.Drawing.Point(8, 47)
+        Me.optSortierungPersonName.Location = New System.Drawing.Point(8, 64)
         Me.optSortierungPersonName.Name = "optSortierungPersonName"
         Me.optSortierungPersonName.Size = New System.Drawing.Size(204, 17)
-        Me.optSortierungPersonName.TabIndex = 4
+        Me.optSortierungPersonName.TabIndex = 5
         Me.optSortierungPersonName.Text = "Personen nach Name sortieren"
         '
         'optSortierungPersonNummer
         '
         Me.optSortierungPersonNummer.AutoSize = True
-        Me.optSortierungPersonNummer.Location = New System.Drawing.Point(218, 47)
+        Me.optSortierungPersonNummer.Location = New System.Drawing.Point(218, 64)
         Me.optSortierungPersonNummer.Name = "optSortierungPersonNummer"
         Me.optSortierungPersonNummer.Size = New System.Drawing.Size(217, 17)
-        Me.optSortierungPersonNummer.TabIndex = 5
+        Me.optSortierungPersonNummer.TabIndex = 6
         Me.optSortierungPersonNummer.Text = "Personen nach Nummer sortieren"
         '
         'chkNurRelevanteBerichte
         '
         Me.chkNurRelevanteBerichte.AutoSize = True
-        Me.chkNurRelevanteBerichte.Location = New System.Drawing.Point(8, 70)
+        Me.chkNurRelevanteBerichte.Location = New System.Drawing.Point(8, 87)
         Me.chkNurRelevanteBerichte.Name = "chkNurRelevanteBerichte"
         Me.chkNurRelevanteBerichte.Size = New System.Drawing.Size(224, 17)
-        Me.chkNurRelevanteBerichte.TabIndex = 6
+        Me.chkNurRelevanteBerichte.TabIndex = 7
         Me.chkNurRelevanteBerichte.Text = "nur relevante Berichte anzeigen"
         '
         'pnlOptionenFarben
         '
-        Me.pnlOptionenFarben.Controls.Add(Me.Label12)
+        Me.pnlOptionenFarben.Controls.Add(lblFarben)
         Me.pnlOptionenFarben.Controls.Add(Me.Panel3)
+        Me.pnlOptionenFarben.Controls.Add(lblGruppe)
         Me.pnlOptionenFarben.Controls.Add(Me.Panel2)
+        Me.pnlOptionenFarben.Controls.Add(lblHervorhebung)
         Me.pnlOptionenFarben.Controls.Add(Me.Panel20)
         Me.pnlOptionenFarben.Controls.Add(Me.Button12)
-        Me.pnlOptionenFarben.Location = New System.Drawing.Point(518, 55)
+        Me.pnlOptionenFarben.Location = New System.Drawing.Point(455, 72)
         Me.pnlOptionenFarben.Name = "pnlOptionenFarben"
-        Me.pnlOptionenFarben.Size = New System.Drawing.Size(467, 49)
+        Me.pnlOptionenFarben.Size = New System.Drawing.Size(540, 59)
         Me.pnlOptionenFarben.TabIndex = 3
-        Me.pnlOptionenFarben.Text = "Farben (Bezeichner, Hintergrund, Gruppe, Hervorhebung)"
+        '
+        'lblFarben
+        '
+        lblFarben.AutoSize = True
+        lblFarben.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblFarben.Location = New System.Drawing.Point(8, 6)
+        lblFarben.Name = "lblFarben"
+        lblFarben.Size = New System.Drawing.Size(42, 13)
+        lblFarben.TabIndex = 0
+        lblFarben.Text = "Farben"
+        '
+        'Panel3
+        '
+        Me.Panel3.Controls.Add(Me.Label12)
+        Me.Panel3.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel3.Location = New System.Drawing.Point(8, 23)
+        Me.Panel3.Name = "Panel3"
+        Me.Panel3.Size = New System.Drawing.Size(120, 30)
+        Me.Panel3.TabIndex = 1
         '
         'Label12
         '
         Me.Label12.AutoSize = False
-        Me.Label12.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Label12.Location = New System.Drawing.Point(8, 20)
+        Me.Label12.Location = New System.Drawing.Point(6, 6)
         Me.Label12.Name = "Label12"
-        Me.Label12.Size = New System.Drawing.Size(90, 20)
+        Me.Label12.Size = New System.Drawing.Size(90, 17)
         Me.Label12.TabIndex = 0
         Me.Label12.Text = "Bezeichner"
         '
-        'Panel3
+        'lblGruppe
         '
-        Me.Panel3.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel3.Location = New System.Drawing.Point(104, 20)
-        Me.Panel3.Name = "Panel3"
-        Me.Panel3.Size = New System.Drawing.Size(60, 20)
-        Me.Panel3.TabIndex = 1
-        Me.Panel3.Text = "Hintergrund"
+        lblGruppe.AutoSize = True
+        lblGruppe.Location = New System.Drawing.Point(134, 23)
+        lblGruppe.Name = "lblGruppe"
+        lblGruppe.Size = New System.Drawing.Size(49, 13)
+        lblGruppe.TabIndex = 2
+        lblGruppe.Text = "Gruppe:"
         '
         'Panel2
         '
         Me.Panel2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel2.Location = New System.Drawing.Point(170, 20)
+        Me.Panel2.Location = New System.Drawing.Point(189, 23)
         Me.Panel2.Name = "Panel2"
-        Me.Panel2.Size = New System.Drawing.Size(60, 20)
-        Me.Panel2.TabIndex = 2
+        Me.Panel2.Size = New System.Drawing.Size(40, 20)
+        Me.Panel2.TabIndex = 3
+        '
+        'lblHervorhebung
+        '
+        lblHervorhebung.AutoSize = True
+        lblHervorhebung.Location = New System.Drawing.Point(235, 23)
+        lblHervorhebung.Name = "lblHervorhebung"
+        lblHervorhebung.Size = New System.Drawing.Size(88, 13)
+        lblHervorhebung.TabIndex = 4
+        lblHervorhebung.Text = "Hervorhebung:"
         '
         'Panel20
         '
         Me.Panel20.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel20.Location = New System.Drawing.Point(236, 20)
+        Me.Panel20.Location = New System.Drawing.Point(329, 23)
         Me.Panel20.Name = "Panel20"
-        Me.Panel20.Size = New System.Drawing.Size(60, 20)
-        Me.Panel20.TabIndex = 3
+        Me.Panel20.Size = New System.Drawing.Size(40, 20)
+        Me.Panel20.TabIndex = 5
         '
         'Button12
         '
-        Me.Button12.Location = New System.Drawing.Point(302, 20)
+        Me.Button12.Location = New System.Drawing.Point(375, 23)
         Me.Button12.Name = "Button12"
         Me.Button12.Size = New System.Drawing.Size(157, 23)
-        Me.Button12.TabIndex = 4
+        Me.Button12.TabIndex = 6
         Me.Button12.Text = "Farbe Hervorhebung..."
         '
         'pnlOptionenBeschrZusatzinfo
         '
+        Me.pnlOptionenBeschrZusatzinfo.Controls.Add(lblBeschriftungen)
         Me.pnlOptionenBeschrZusatzinfo.Controls.Add(lbl_txtOptBeschriftungMandant)
         Me.pnlOptionenBeschrZusatzinfo.Controls.Add(Me.txtOptBeschriftungMandant)
         Me.pnlOptionenBeschrZusatzinfo.Controls.Add(lbl_txtOptionenZusatz1)
         Me.pnlOptionenBeschrZusatzinfo.Controls.Add(Me.txtOptionenZusatz1)
         Me.pnlOptionenBeschrZusatzinfo.Controls.Add(lbl_txtOptionenZusatz2)
         Me.pnlOptionenBeschrZusatzinfo.Controls.Add(Me.txtOptionenZusatz2)
-        Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(6, 154)
+        Me.pnlOptionenBeschrZusatzinfo.Location = New System.Drawing.Point(6, 188)
         Me.pnlOptionenBeschrZusatzinfo.Name = "pnlOptionenBeschrZusatzinfo"
-        Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(380, 98)
+        Me.pnlOptionenBeschrZusatzinfo.Size = New System.Drawing.Size(380, 115)
         Me.pnlOptionenBeschrZusatzinfo.TabIndex = 4
-        Me.pnlOptionenBeschrZusatzinfo.Text = "Beschriftungen"
+        '
+        'lblBeschriftungen
+        '
+        lblBeschriftungen.AutoSize = True
+        lblBeschriftungen.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblBeschriftungen.Location = New System.Drawing.Point(8, 20)
+        lblBeschriftungen.Name = "lblBeschriftungen"
+        lblBeschriftungen.Size = New System.Drawing.Size(94, 13)
+        lblBeschriftungen.TabIndex = 0
+        lblBeschriftungen.Text = "Beschriftungen"
         '
         'lbl_txtOptBeschriftungMandant
         '
         lbl_txtOptBeschriftungMandant.AutoSize = True
-        lbl_txtOptBeschriftungMandant.Location = New System.Drawing.Point(8, 23)
+        lbl_txtOptBeschriftungMandant.Location = New System.Drawing.Point(8, 40)
         lbl_txtOptBeschriftungMandant.Name = "lbl_txtOptBeschriftungMandant"
         lbl_txtOptBeschriftungMandant.Size = New System.Drawing.Size(130, 13)
-        lbl_txtOptBeschriftungMandant.TabIndex = 0
+        lbl_txtOptBeschriftungMandant.TabIndex = 1
         lbl_txtOptBeschriftungMandant.Text = "Beschriftung Mandant"
         '
         'txtOptBeschriftungMandant
         '
-        Me.txtOptBeschriftungMandant.Location = New System.Drawing.Point(216, 20)
+        Me.txtOptBeschriftungMandant.Location = New System.Drawing.Point(216, 37)
         Me.txtOptBeschriftungMandant.Name = "txtOptBeschriftungMandant"
         Me.txtOptBeschriftungMandant.Size = New System.Drawing.Size(150, 20)
-        Me.txtOptBeschriftungMandant.TabIndex = 1
+        Me.txtOptBeschriftungMandant.TabIndex = 2
         '
         'lbl_txtOptionenZusatz1
         '
         lbl_txtOptionenZusatz1.AutoSize = True
-        lbl_txtOptionenZusatz1.Location = New System.Drawing.Point(8, 49)
+        lbl_txtOptionenZusatz1.Location = New System.Drawing.Point(8, 66)
         lbl_txtOptionenZusatz1.Name = "lbl_txtOptionenZusatz1"
         lbl_txtOptionenZusatz1.Size = New System.Drawing.Size(202, 13)
-        lbl_txtOptionenZusatz1.TabIndex = 2
+        lbl_txtOptionenZusatz1.TabIndex = 3
         lbl_txtOptionenZusatz1.Text = "Beschriftung Zusatzinformation1"
         '
         'txtOptionenZusatz1
         '
-        Me.txtOptionenZusatz1.Location = New System.Drawing.Point(216, 46)
+        Me.txtOptionenZusatz1.Location = New System.Drawing.Point(216, 63)
         Me.txtOptionenZusatz1.Name = "txtOptionenZusatz1"
         Me.txtOptionenZusatz1.Size = New System.Drawing.Size(150, 20)
-        Me.txtOptionenZusatz1.TabIndex = 3
+        Me.txtOptionenZusatz1.TabIndex = 4
         '
         'lbl_txtOptionenZusatz2
         '
         lbl_txtOptionenZusatz2.AutoSize = True
-        lbl_txtOptionenZusatz2.Location = New System.Drawing.Point(8, 75)
+        lbl_txtOptionenZusatz2.Location = New System.Drawing.Point(8, 92)
         lbl_txtOptionenZusatz2.Name = "lbl_txtOptionenZusatz2"
         lbl_txtOptionenZusatz2.Size = New System.Drawing.Size(202, 13)
-        lbl_txtOptionenZusatz2.TabIndex = 4
+        lbl_txtOptionenZusatz2.TabIndex = 5
         lbl_txtOptionenZusatz2.Text = "Beschriftung Zusatzinformation2"
         '
         'txtOptionenZusatz2
         '
-        Me.txtOptionenZusatz2.Location = New System.Drawing.Point(216, 72)
+        Me.txtOptionenZusatz2.Location = New System.Drawing.Point(216, 89)
         Me.txtOptionenZusatz2.Name = "txtOptionenZusatz2"
         Me.txtOptionenZusatz2.Size = New System.Drawing.Size(150, 20)
-        Me.txtOptionenZusatz2.TabIndex = 5
+        Me.txtOptionenZusatz2.TabIndex = 6
         '
         'pnlOptionenGutachten
         '
+        Me.pnlOptionenGutachten.Controls.Add(lblGutachten)
         Me.pnlOptionenGutachten.Controls.Add(lbl_txtRgReportGuta)
         Me.pnlOptionenGutachten.Controls.Add(Me.txtRgReportGuta)
         Me.pnlOptionenGutachten.Controls.Add(Me.cmdRgReportGuta)
@@ -2871,156 +2991,185 @@ Partial Friend Class FrmBestand
         Me.pnlOptionenGutachten.Controls.Add(Me.chkAnoPersNr)
         Me.pnlOptionenGutachten.Controls.Add(Me.chkAnoName)
         Me.pnlOptionenGutachten.Controls.Add(Me.chkAnoZusatz)
-        Me.pnlOptionenGutachten.Location = New System.Drawing.Point(392, 154)
+        Me.pnlOptionenGutachten.Location = New System.Drawing.Point(392, 188)
         Me.pnlOptionenGutachten.Name = "pnlOptionenGutachten"
-        Me.pnlOptionenGutachten.Size = New System.Drawing.Size(595, 122)
+        Me.pnlOptionenGutachten.Size = New System.Drawing.Size(595, 139)
         Me.pnlOptionenGutachten.TabIndex = 5
-        Me.pnlOptionenGutachten.Text = "Gutachten"
+        '
+        'lblGutachten
+        '
+        lblGutachten.AutoSize = True
+        lblGutachten.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblGutachten.Location = New System.Drawing.Point(8, 20)
+        lblGutachten.Name = "lblGutachten"
+        lblGutachten.Size = New System.Drawing.Size(62, 13)
+        lblGutachten.TabIndex = 0
+        lblGutachten.Text = "Gutachten"
         '
         'lbl_txtRgReportGuta
         '
         lbl_txtRgReportGuta.AutoSize = True
-        lbl_txtRgReportGuta.Location = New System.Drawing.Point(8, 23)
+        lbl_txtRgReportGuta.Location = New System.Drawing.Point(8, 40)
         lbl_txtRgReportGuta.Name = "lbl_txtRgReportGuta"
         lbl_txtRgReportGuta.Size = New System.Drawing.Size(104, 13)
-        lbl_txtRgReportGuta.TabIndex = 0
+        lbl_txtRgReportGuta.TabIndex = 1
         lbl_txtRgReportGuta.Text = "Gutachtenvorlage"
         '
         'txtRgReportGuta
         '
-        Me.txtRgReportGuta.Location = New System.Drawing.Point(118, 20)
+        Me.txtRgReportGuta.Location = New System.Drawing.Point(118, 37)
         Me.txtRgReportGuta.Name = "txtRgReportGuta"
         Me.txtRgReportGuta.Size = New System.Drawing.Size(200, 20)
-        Me.txtRgReportGuta.TabIndex = 1
+        Me.txtRgReportGuta.TabIndex = 2
         '
         'cmdRgReportGuta
         '
-        Me.cmdRgReportGuta.Location = New System.Drawing.Point(324, 20)
+        Me.cmdRgReportGuta.Location = New System.Drawing.Point(324, 37)
         Me.cmdRgReportGuta.Name = "cmdRgReportGuta"
         Me.cmdRgReportGuta.Size = New System.Drawing.Size(28, 23)
-        Me.cmdRgReportGuta.TabIndex = 2
+        Me.cmdRgReportGuta.TabIndex = 3
         Me.cmdRgReportGuta.Text = "..."
         '
         'lbl_cmbGutaPrinter
         '
         lbl_cmbGutaPrinter.AutoSize = True
-        lbl_cmbGutaPrinter.Location = New System.Drawing.Point(8, 52)
+        lbl_cmbGutaPrinter.Location = New System.Drawing.Point(8, 69)
         lbl_cmbGutaPrinter.Name = "lbl_cmbGutaPrinter"
         lbl_cmbGutaPrinter.Size = New System.Drawing.Size(46, 13)
-        lbl_cmbGutaPrinter.TabIndex = 3
+        lbl_cmbGutaPrinter.TabIndex = 4
         lbl_cmbGutaPrinter.Text = "Drucker"
         '
         'cmbGutaPrinter
         '
-        Me.cmbGutaPrinter.Location = New System.Drawing.Point(60, 49)
+        Me.cmbGutaPrinter.Location = New System.Drawing.Point(60, 66)
         Me.cmbGutaPrinter.Name = "cmbGutaPrinter"
         Me.cmbGutaPrinter.Size = New System.Drawing.Size(200, 21)
-        Me.cmbGutaPrinter.TabIndex = 4
+        Me.cmbGutaPrinter.TabIndex = 5
         '
         'chkGutaDruck
         '
         Me.chkGutaDruck.AutoSize = True
-        Me.chkGutaDruck.Location = New System.Drawing.Point(8, 76)
+        Me.chkGutaDruck.Location = New System.Drawing.Point(8, 93)
         Me.chkGutaDruck.Name = "chkGutaDruck"
         Me.chkGutaDruck.Size = New System.Drawing.Size(133, 17)
-        Me.chkGutaDruck.TabIndex = 5
+        Me.chkGutaDruck.TabIndex = 6
         Me.chkGutaDruck.Text = "Gutachten drucken"
         '
         'chkOptDuplex
         '
         Me.chkOptDuplex.AutoSize = True
-        Me.chkOptDuplex.Location = New System.Drawing.Point(218, 76)
+        Me.chkOptDuplex.Location = New System.Drawing.Point(147, 93)
         Me.chkOptDuplex.Name = "chkOptDuplex"
         Me.chkOptDuplex.Size = New System.Drawing.Size(61, 17)
-        Me.chkOptDuplex.TabIndex = 6
+        Me.chkOptDuplex.TabIndex = 7
         Me.chkOptDuplex.Text = "Duplex"
         '
         'chkAnoPersNr
         '
         Me.chkAnoPersNr.AutoSize = True
-        Me.chkAnoPersNr.Location = New System.Drawing.Point(8, 99)
+        Me.chkAnoPersNr.Location = New System.Drawing.Point(8, 116)
         Me.chkAnoPersNr.Name = "chkAnoPersNr"
         Me.chkAnoPersNr.Size = New System.Drawing.Size(204, 17)
-        Me.chkAnoPersNr.TabIndex = 7
+        Me.chkAnoPersNr.TabIndex = 8
         Me.chkAnoPersNr.Text = "Personalnummer anonymisieren"
         '
         'chkAnoName
         '
         Me.chkAnoName.AutoSize = True
-        Me.chkAnoName.Location = New System.Drawing.Point(218, 99)
+        Me.chkAnoName.Location = New System.Drawing.Point(218, 116)
         Me.chkAnoName.Name = "chkAnoName"
         Me.chkAnoName.Size = New System.Drawing.Size(139, 17)
-        Me.chkAnoName.TabIndex = 8
+        Me.chkAnoName.TabIndex = 9
         Me.chkAnoName.Text = "Name anonymisieren"
         '
         'chkAnoZusatz
         '
         Me.chkAnoZusatz.AutoSize = True
-        Me.chkAnoZusatz.Location = New System.Drawing.Point(363, 99)
+        Me.chkAnoZusatz.Location = New System.Drawing.Point(363, 116)
         Me.chkAnoZusatz.Name = "chkAnoZusatz"
         Me.chkAnoZusatz.Size = New System.Drawing.Size(224, 17)
-        Me.chkAnoZusatz.TabIndex = 9
+        Me.chkAnoZusatz.TabIndex = 10
         Me.chkAnoZusatz.Text = "Zusatzinformation anonymisieren"
         '
         'pnlOptionenEMailAdresse
         '
+        Me.pnlOptionenEMailAdresse.Controls.Add(lblSupport)
         Me.pnlOptionenEMailAdresse.Controls.Add(lbl_txtEmailAdresse)
         Me.pnlOptionenEMailAdresse.Controls.Add(Me.txtEmailAdresse)
-        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(6, 282)
+        Me.pnlOptionenEMailAdresse.Location = New System.Drawing.Point(6, 333)
         Me.pnlOptionenEMailAdresse.Name = "pnlOptionenEMailAdresse"
-        Me.pnlOptionenEMailAdresse.Size = New System.Drawing.Size(369, 46)
+        Me.pnlOptionenEMailAdresse.Size = New System.Drawing.Size(369, 63)
         Me.pnlOptionenEMailAdresse.TabIndex = 6
-        Me.pnlOptionenEMailAdresse.Text = "Support"
+        '
+        'lblSupport
+        '
+        lblSupport.AutoSize = True
+        lblSupport.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblSupport.Location = New System.Drawing.Point(8, 20)
+        lblSupport.Name = "lblSupport"
+        lblSupport.Size = New System.Drawing.Size(49, 13)
+        lblSupport.TabIndex = 0
+        lblSupport.Text = "Support"
         '
         'lbl_txtEmailAdresse
         '
         lbl_txtEmailAdresse.AutoSize = True
-        lbl_txtEmailAdresse.Location = New System.Drawing.Point(8, 23)
+        lbl_txtEmailAdresse.Location = New System.Drawing.Point(8, 40)
         lbl_txtEmailAdresse.Name = "lbl_txtEmailAdresse"
         lbl_txtEmailAdresse.Size = New System.Drawing.Size(91, 13)
-        lbl_txtEmailAdresse.TabIndex = 0
+        lbl_txtEmailAdresse.TabIndex = 1
         lbl_txtEmailAdresse.Text = "E-Mail-Adresse"
         '
         'txtEmailAdresse
         '
-        Me.txtEmailAdresse.Location = New System.Drawing.Point(105, 20)
+        Me.txtEmailAdresse.Location = New System.Drawing.Point(105, 37)
         Me.txtEmailAdresse.Name = "txtEmailAdresse"
         Me.txtEmailAdresse.Size = New System.Drawing.Size(250, 20)
-        Me.txtEmailAdresse.TabIndex = 1
+        Me.txtEmailAdresse.TabIndex = 2
         '
         'Panel14
         '
+        Me.Panel14.Controls.Add(lblBerichte)
         Me.Panel14.Controls.Add(Me.rbFastReports)
         Me.Panel14.Controls.Add(Me.rbCrystalReports)
-        Me.Panel14.Location = New System.Drawing.Point(381, 282)
+        Me.Panel14.Location = New System.Drawing.Point(381, 333)
         Me.Panel14.Name = "Panel14"
-        Me.Panel14.Size = New System.Drawing.Size(229, 29)
+        Me.Panel14.Size = New System.Drawing.Size(229, 46)
         Me.Panel14.TabIndex = 7
-        Me.Panel14.Text = "Berichte"
+        '
+        'lblBerichte
+        '
+        lblBerichte.AutoSize = True
+        lblBerichte.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblBerichte.Location = New System.Drawing.Point(8, 6)
+        lblBerichte.Name = "lblBerichte"
+        lblBerichte.Size = New System.Drawing.Size(55, 13)
+        lblBerichte.TabIndex = 0
+        lblBerichte.Text = "Berichte"
         '
         'rbFastReports
         '
         Me.rbFastReports.AutoSize = True
-        Me.rbFastReports.Location = New System.Drawing.Point(8, 6)
+        Me.rbFastReports.Location = New System.Drawing.Point(8, 23)
         Me.rbFastReports.Name = "rbFastReports"
         Me.rbFastReports.Size = New System.Drawing.Size(87, 17)
-        Me.rbFastReports.TabIndex = 0
+        Me.rbFastReports.TabIndex = 1
         Me.rbFastReports.Text = "FastReport"
         '
         'rbCrystalReports
         '
         Me.rbCrystalReports.AutoSize = True
-        Me.rbCrystalReports.Location = New System.Drawing.Point(101, 6)
+        Me.rbCrystalReports.Location = New System.Drawing.Point(101, 23)
         Me.rbCrystalReports.Name = "rbCrystalReports"
         Me.rbCrystalReports.Size = New System.Drawing.Size(120, 17)
-        Me.rbCrystalReports.TabIndex = 1
+        Me.rbCrystalReports.TabIndex = 2
         Me.rbCrystalReports.Text = "Crystal Reports"
         '
         'Panel16
         '
         Me.Panel16.Controls.Add(Me.rbNeuerImportExport)
         Me.Panel16.Controls.Add(Me.fbAlterImportExport)
-        Me.Panel16.Location = New System.Drawing.Point(616, 282)
+        Me.Panel16.Location = New System.Drawing.Point(616, 333)
         Me.Panel16.Name = "Panel16"
         Me.Panel16.Size = New System.Drawing.Size(314, 29)
         Me.Panel16.TabIndex = 8
@@ -3060,12 +3209,10 @@ Partial Friend Class FrmBestand
         Me.pnlRG.Controls.Add(Me.pnlRgBilmog)
         Me.pnlRG.Controls.Add(Me.pnlRechenGrundLageBeamten)
         Me.pnlRG.Controls.Add(Me.pnlRGAltersVerschiebung)
-        Me.pnlRG.AutoScroll = True
         Me.pnlRG.Location = New System.Drawing.Point(6, 6)
         Me.pnlRG.Name = "pnlRG"
         Me.pnlRG.Size = New System.Drawing.Size(883, 791)
         Me.pnlRG.TabIndex = 0
-        Me.pnlRG.Tag = "Panel"
         '
         'pnlRGBerVariante
         '
@@ -3580,7 +3727,7 @@ Partial Friend Class FrmBestand
         Me.pnlRgFluktuation.Controls.Add(Me.chkRGFlukBeih)
         Me.pnlRgFluktuation.Location = New System.Drawing.Point(6, 393)
         Me.pnlRgFluktuation.Name = "pnlRgFluktuation"
-        Me.pnlRgFluktuation.Size = New System.Drawing.Size(620, 78)
+        Me.pnlRgFluktuation.Size = New System.Drawing.Size(436, 78)
         Me.pnlRgFluktuation.TabIndex = 2
         '
         'lbl_cmbFluktuation
@@ -3625,7 +3772,7 @@ Partial Friend Class FrmBestand
         'lbl_txtRgFLukEndAlter
         '
         lbl_txtRgFLukEndAlter.AutoSize = True
-        lbl_txtRgFLukEndAlter.Location = New System.Drawing.Point(274, 32)
+        lbl_txtRgFLukEndAlter.Location = New System.Drawing.Point(182, 32)
         lbl_txtRgFLukEndAlter.Name = "lbl_txtRgFLukEndAlter"
         lbl_txtRgFLukEndAlter.Size = New System.Drawing.Size(182, 13)
         lbl_txtRgFLukEndAlter.TabIndex = 5
@@ -3633,7 +3780,7 @@ Partial Friend Class FrmBestand
         '
         'txtRgFLukEndAlter
         '
-        Me.txtRgFLukEndAlter.Location = New System.Drawing.Point(462, 29)
+        Me.txtRgFLukEndAlter.Location = New System.Drawing.Point(370, 29)
         Me.txtRgFLukEndAlter.Name = "txtRgFLukEndAlter"
         Me.txtRgFLukEndAlter.Size = New System.Drawing.Size(60, 20)
         Me.txtRgFLukEndAlter.TabIndex = 6
@@ -3671,7 +3818,7 @@ Partial Friend Class FrmBestand
         Me.pnlRgBilmog.Controls.Add(Me.Panel7)
         Me.pnlRgBilmog.Location = New System.Drawing.Point(6, 477)
         Me.pnlRgBilmog.Name = "pnlRgBilmog"
-        Me.pnlRgBilmog.Size = New System.Drawing.Size(661, 107)
+        Me.pnlRgBilmog.Size = New System.Drawing.Size(633, 107)
         Me.pnlRgBilmog.TabIndex = 3
         '
         'lbl_txtRGBilmogGehaltstrend
@@ -3693,7 +3840,7 @@ Partial Friend Class FrmBestand
         'lblRGRentenTrend
         '
         Me.lblRGRentenTrend.AutoSize = True
-        Me.lblRGRentenTrend.Location = New System.Drawing.Point(327, 5)
+        Me.lblRGRentenTrend.Location = New System.Drawing.Point(189, 5)
         Me.lblRGRentenTrend.Name = "lblRGRentenTrend"
         Me.lblRGRentenTrend.Size = New System.Drawing.Size(163, 13)
         Me.lblRGRentenTrend.TabIndex = 2
@@ -3701,7 +3848,7 @@ Partial Friend Class FrmBestand
         '
         'txtRGBilmogRententrend
         '
-        Me.txtRGBilmogRententrend.Location = New System.Drawing.Point(496, 2)
+        Me.txtRGBilmogRententrend.Location = New System.Drawing.Point(358, 2)
         Me.txtRGBilmogRententrend.Name = "txtRGBilmogRententrend"
         Me.txtRGBilmogRententrend.Size = New System.Drawing.Size(60, 20)
         Me.txtRGBilmogRententrend.TabIndex = 3
@@ -3718,7 +3865,7 @@ Partial Friend Class FrmBestand
         'chkGehaltsTrendJubi
         '
         Me.chkGehaltsTrendJubi.AutoSize = True
-        Me.chkGehaltsTrendJubi.Location = New System.Drawing.Point(204, 28)
+        Me.chkGehaltsTrendJubi.Location = New System.Drawing.Point(132, 28)
         Me.chkGehaltsTrendJubi.Name = "chkGehaltsTrendJubi"
         Me.chkGehaltsTrendJubi.Size = New System.Drawing.Size(159, 17)
         Me.chkGehaltsTrendJubi.TabIndex = 5
@@ -3727,7 +3874,7 @@ Partial Friend Class FrmBestand
         'chkRgGhEhAktive
         '
         Me.chkRgGhEhAktive.AutoSize = True
-        Me.chkRgGhEhAktive.Location = New System.Drawing.Point(369, 28)
+        Me.chkRgGhEhAktive.Location = New System.Drawing.Point(297, 28)
         Me.chkRgGhEhAktive.Name = "chkRgGhEhAktive"
         Me.chkRgGhEhAktive.Size = New System.Drawing.Size(185, 17)
         Me.chkRgGhEhAktive.TabIndex = 6
@@ -3754,7 +3901,7 @@ Partial Friend Class FrmBestand
         'chkTrendBeih
         '
         Me.chkTrendBeih.AutoSize = True
-        Me.chkTrendBeih.Location = New System.Drawing.Point(369, 51)
+        Me.chkTrendBeih.Location = New System.Drawing.Point(362, 51)
         Me.chkTrendBeih.Name = "chkTrendBeih"
         Me.chkTrendBeih.Size = New System.Drawing.Size(113, 17)
         Me.chkTrendBeih.TabIndex = 9
@@ -3954,7 +4101,7 @@ Partial Friend Class FrmBestand
         'chkRentenEinIR
         '
         Me.chkRentenEinIR.AutoSize = True
-        Me.chkRentenEinIR.Location = New System.Drawing.Point(256, 108)
+        Me.chkRentenEinIR.Location = New System.Drawing.Point(139, 108)
         Me.chkRentenEinIR.Name = "chkRentenEinIR"
         Me.chkRentenEinIR.Size = New System.Drawing.Size(152, 17)
         Me.chkRentenEinIR.TabIndex = 16
@@ -4069,7 +4216,7 @@ Partial Friend Class FrmBestand
         Me.pnlBVSqlServer.Controls.Add(Me.cmdBVSqlServerAddUser)
         Me.pnlBVSqlServer.Controls.Add(Me.cmdBVSqlServerOK)
         Me.pnlBVSqlServer.Controls.Add(Me.cmdBVSqlServerCancel)
-        Me.pnlBVSqlServer.Location = New System.Drawing.Point(612, 6)
+        Me.pnlBVSqlServer.Location = New System.Drawing.Point(6, 6)
         Me.pnlBVSqlServer.Name = "pnlBVSqlServer"
         Me.pnlBVSqlServer.Size = New System.Drawing.Size(600, 285)
         Me.pnlBVSqlServer.TabIndex = 1
@@ -4283,7 +4430,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblSeiten.Location = New System.Drawing.Point(775, 5)
         Me.lblSeiten.Name = "lblSeiten"
-        Me.lblSeiten.Size = New System.Drawing.Size(80, 13)
+        Me.lblSeiten.Size = New System.Drawing.Size(80, 17)
         Me.lblSeiten.TabIndex = 6
         Me.lblSeiten.Text = ""
         '
@@ -4291,7 +4438,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblImageControl.Location = New System.Drawing.Point(861, 5)
         Me.lblImageControl.Name = "lblImageControl"
-        Me.lblImageControl.Size = New System.Drawing.Size(150, 13)
+        Me.lblImageControl.Size = New System.Drawing.Size(150, 17)
         Me.lblImageControl.TabIndex = 7
         Me.lblImageControl.Text = ""
         '
@@ -4600,17 +4747,16 @@ Partial Friend Class FrmBestand
         Me.pnlBSS.Controls.Add(btnBSSAbbrechen)
         Me.pnlBSS.Location = New System.Drawing.Point(6, 6)
         Me.pnlBSS.Name = "pnlBSS"
-        Me.pnlBSS.Size = New System.Drawing.Size(870, 511)
+        Me.pnlBSS.Size = New System.Drawing.Size(870, 572)
         Me.pnlBSS.TabIndex = 0
         '
         'lblBSSINFO
         '
-        lblBSSINFO.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
         lblBSSINFO.Location = New System.Drawing.Point(4, 4)
         lblBSSINFO.Name = "lblBSSINFO"
-        lblBSSINFO.Size = New System.Drawing.Size(500, 18)
+        lblBSSINFO.Size = New System.Drawing.Size(700, 45)
         lblBSSINFO.TabIndex = 0
-        lblBSSINFO.Text = "Beamtenschnittstelle"
+        lblBSSINFO.Text = ""
         '
         'pnlBssKopf
         '
@@ -4626,7 +4772,7 @@ Partial Friend Class FrmBestand
         Me.pnlBssKopf.Controls.Add(Me.cmbBSSFehlendeMandanten)
         Me.pnlBssKopf.Controls.Add(Me.lblBSSDatenAusJahr)
         Me.pnlBssKopf.Controls.Add(Me.txtBSSDatenAusJahr)
-        Me.pnlBssKopf.Location = New System.Drawing.Point(4, 28)
+        Me.pnlBssKopf.Location = New System.Drawing.Point(4, 55)
         Me.pnlBssKopf.Name = "pnlBssKopf"
         Me.pnlBssKopf.Size = New System.Drawing.Size(553, 138)
         Me.pnlBssKopf.TabIndex = 1
@@ -4730,7 +4876,7 @@ Partial Friend Class FrmBestand
         'lblBSSDescription
         '
         Me.lblBSSDescription.AutoSize = False
-        Me.lblBSSDescription.Location = New System.Drawing.Point(4, 172)
+        Me.lblBSSDescription.Location = New System.Drawing.Point(4, 199)
         Me.lblBSSDescription.Name = "lblBSSDescription"
         Me.lblBSSDescription.Size = New System.Drawing.Size(600, 30)
         Me.lblBSSDescription.TabIndex = 2
@@ -4738,6 +4884,7 @@ Partial Friend Class FrmBestand
         '
         'pnlBSSSontiges
         '
+        Me.pnlBSSSontiges.Controls.Add(lblSonstiges)
         Me.pnlBSSSontiges.Controls.Add(lbl_cmbSonstArab)
         Me.pnlBSSSontiges.Controls.Add(Me.cmbSonstArab)
         Me.pnlBSSSontiges.Controls.Add(Me.lblBssAnzZahlungen)
@@ -4750,172 +4897,192 @@ Partial Friend Class FrmBestand
         Me.pnlBSSSontiges.Controls.Add(Me.txtMindestalterEintritt)
         Me.pnlBSSSontiges.Controls.Add(lbl_txtMindestalterAnr)
         Me.pnlBSSSontiges.Controls.Add(Me.txtMindestalterAnr)
-        Me.pnlBSSSontiges.Location = New System.Drawing.Point(4, 208)
+        Me.pnlBSSSontiges.Location = New System.Drawing.Point(4, 235)
         Me.pnlBSSSontiges.Name = "pnlBSSSontiges"
-        Me.pnlBSSSontiges.Size = New System.Drawing.Size(453, 100)
+        Me.pnlBSSSontiges.Size = New System.Drawing.Size(453, 117)
         Me.pnlBSSSontiges.TabIndex = 3
-        Me.pnlBSSSontiges.Text = "Sonstiges"
+        '
+        'lblSonstiges
+        '
+        lblSonstiges.AutoSize = True
+        lblSonstiges.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblSonstiges.Location = New System.Drawing.Point(8, 20)
+        lblSonstiges.Name = "lblSonstiges"
+        lblSonstiges.Size = New System.Drawing.Size(62, 13)
+        lblSonstiges.TabIndex = 0
+        lblSonstiges.Text = "Sonstiges"
         '
         'lbl_cmbSonstArab
         '
         lbl_cmbSonstArab.AutoSize = True
-        lbl_cmbSonstArab.Location = New System.Drawing.Point(8, 23)
+        lbl_cmbSonstArab.Location = New System.Drawing.Point(8, 40)
         lbl_cmbSonstArab.Name = "lbl_cmbSonstArab"
         lbl_cmbSonstArab.Size = New System.Drawing.Size(52, 13)
-        lbl_cmbSonstArab.TabIndex = 0
+        lbl_cmbSonstArab.TabIndex = 1
         lbl_cmbSonstArab.Text = "Rente ab"
         '
         'cmbSonstArab
         '
-        Me.cmbSonstArab.Location = New System.Drawing.Point(151, 20)
+        Me.cmbSonstArab.Location = New System.Drawing.Point(151, 37)
         Me.cmbSonstArab.Name = "cmbSonstArab"
         Me.cmbSonstArab.Size = New System.Drawing.Size(60, 21)
-        Me.cmbSonstArab.TabIndex = 1
+        Me.cmbSonstArab.TabIndex = 2
         '
         'lblBssAnzZahlungen
         '
         Me.lblBssAnzZahlungen.AutoSize = True
-        Me.lblBssAnzZahlungen.Location = New System.Drawing.Point(223, 23)
+        Me.lblBssAnzZahlungen.Location = New System.Drawing.Point(223, 40)
         Me.lblBssAnzZahlungen.Name = "lblBssAnzZahlungen"
         Me.lblBssAnzZahlungen.Size = New System.Drawing.Size(104, 13)
-        Me.lblBssAnzZahlungen.TabIndex = 2
+        Me.lblBssAnzZahlungen.TabIndex = 3
         Me.lblBssAnzZahlungen.Text = "Anzahl Zahlungen"
         '
         'cmbBSSAnzZahlungenPA
         '
-        Me.cmbBSSAnzZahlungenPA.Location = New System.Drawing.Point(379, 20)
+        Me.cmbBSSAnzZahlungenPA.Location = New System.Drawing.Point(379, 37)
         Me.cmbBSSAnzZahlungenPA.Name = "cmbBSSAnzZahlungenPA"
         Me.cmbBSSAnzZahlungenPA.Size = New System.Drawing.Size(60, 21)
-        Me.cmbBSSAnzZahlungenPA.TabIndex = 3
+        Me.cmbBSSAnzZahlungenPA.TabIndex = 4
         '
         'lblBssHBLFaktor
         '
         Me.lblBssHBLFaktor.AutoSize = True
-        Me.lblBssHBLFaktor.Location = New System.Drawing.Point(8, 50)
+        Me.lblBssHBLFaktor.Location = New System.Drawing.Point(8, 67)
         Me.lblBssHBLFaktor.Name = "lblBssHBLFaktor"
         Me.lblBssHBLFaktor.Size = New System.Drawing.Size(65, 13)
-        Me.lblBssHBLFaktor.TabIndex = 4
+        Me.lblBssHBLFaktor.TabIndex = 5
         Me.lblBssHBLFaktor.Text = "HBL-Faktor"
         '
         'cmbBSSHBLFaktor
         '
-        Me.cmbBSSHBLFaktor.Location = New System.Drawing.Point(151, 47)
+        Me.cmbBSSHBLFaktor.Location = New System.Drawing.Point(151, 64)
         Me.cmbBSSHBLFaktor.Name = "cmbBSSHBLFaktor"
         Me.cmbBSSHBLFaktor.Size = New System.Drawing.Size(60, 21)
-        Me.cmbBSSHBLFaktor.TabIndex = 5
+        Me.cmbBSSHBLFaktor.TabIndex = 6
         '
         'lblBssDummy
         '
         Me.lblBssDummy.AutoSize = True
-        Me.lblBssDummy.Location = New System.Drawing.Point(223, 50)
+        Me.lblBssDummy.Location = New System.Drawing.Point(223, 67)
         Me.lblBssDummy.Name = "lblBssDummy"
         Me.lblBssDummy.Size = New System.Drawing.Size(111, 13)
-        Me.lblBssDummy.TabIndex = 6
+        Me.lblBssDummy.TabIndex = 7
         Me.lblBssDummy.Text = "Benutzerdefiniert"
         '
         'txtBssDummy
         '
-        Me.txtBssDummy.Location = New System.Drawing.Point(379, 47)
+        Me.txtBssDummy.Location = New System.Drawing.Point(379, 64)
         Me.txtBssDummy.Name = "txtBssDummy"
         Me.txtBssDummy.Size = New System.Drawing.Size(60, 20)
-        Me.txtBssDummy.TabIndex = 7
+        Me.txtBssDummy.TabIndex = 8
         '
         'lbl_txtMindestalterEintritt
         '
         lbl_txtMindestalterEintritt.AutoSize = True
-        lbl_txtMindestalterEintritt.Location = New System.Drawing.Point(8, 77)
+        lbl_txtMindestalterEintritt.Location = New System.Drawing.Point(8, 94)
         lbl_txtMindestalterEintritt.Name = "lbl_txtMindestalterEintritt"
         lbl_txtMindestalterEintritt.Size = New System.Drawing.Size(137, 13)
-        lbl_txtMindestalterEintritt.TabIndex = 8
+        lbl_txtMindestalterEintritt.TabIndex = 9
         lbl_txtMindestalterEintritt.Text = "Mindestalter Eintritt"
         '
         'txtMindestalterEintritt
         '
-        Me.txtMindestalterEintritt.Location = New System.Drawing.Point(151, 74)
+        Me.txtMindestalterEintritt.Location = New System.Drawing.Point(151, 91)
         Me.txtMindestalterEintritt.Name = "txtMindestalterEintritt"
         Me.txtMindestalterEintritt.Size = New System.Drawing.Size(60, 20)
-        Me.txtMindestalterEintritt.TabIndex = 9
+        Me.txtMindestalterEintritt.TabIndex = 10
         '
         'lbl_txtMindestalterAnr
         '
         lbl_txtMindestalterAnr.AutoSize = True
-        lbl_txtMindestalterAnr.Location = New System.Drawing.Point(223, 77)
+        lbl_txtMindestalterAnr.Location = New System.Drawing.Point(223, 94)
         lbl_txtMindestalterAnr.Name = "lbl_txtMindestalterAnr"
         lbl_txtMindestalterAnr.Size = New System.Drawing.Size(150, 13)
-        lbl_txtMindestalterAnr.TabIndex = 10
+        lbl_txtMindestalterAnr.TabIndex = 11
         lbl_txtMindestalterAnr.Text = "Mindestalter Anrechnung"
         '
         'txtMindestalterAnr
         '
-        Me.txtMindestalterAnr.Location = New System.Drawing.Point(379, 74)
+        Me.txtMindestalterAnr.Location = New System.Drawing.Point(379, 91)
         Me.txtMindestalterAnr.Name = "txtMindestalterAnr"
         Me.txtMindestalterAnr.Size = New System.Drawing.Size(60, 20)
-        Me.txtMindestalterAnr.TabIndex = 11
+        Me.txtMindestalterAnr.TabIndex = 12
         '
         'pnlBSSFeuerwehr
         '
+        Me.pnlBSSFeuerwehr.Controls.Add(lblFeuerwehrbeamte)
         Me.pnlBSSFeuerwehr.Controls.Add(lbl_txtfeu_arab)
         Me.pnlBSSFeuerwehr.Controls.Add(Me.txtfeu_arab)
         Me.pnlBSSFeuerwehr.Controls.Add(lbl_txtfeu_svanr)
         Me.pnlBSSFeuerwehr.Controls.Add(Me.txtfeu_svanr)
         Me.pnlBSSFeuerwehr.Controls.Add(lbl_txtfeu_zurech)
         Me.pnlBSSFeuerwehr.Controls.Add(Me.txtfeu_zurech)
-        Me.pnlBSSFeuerwehr.Location = New System.Drawing.Point(463, 208)
+        Me.pnlBSSFeuerwehr.Location = New System.Drawing.Point(463, 235)
         Me.pnlBSSFeuerwehr.Name = "pnlBSSFeuerwehr"
-        Me.pnlBSSFeuerwehr.Size = New System.Drawing.Size(179, 98)
+        Me.pnlBSSFeuerwehr.Size = New System.Drawing.Size(179, 115)
         Me.pnlBSSFeuerwehr.TabIndex = 4
-        Me.pnlBSSFeuerwehr.Text = "Feuerwehrbeamte"
+        '
+        'lblFeuerwehrbeamte
+        '
+        lblFeuerwehrbeamte.AutoSize = True
+        lblFeuerwehrbeamte.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblFeuerwehrbeamte.Location = New System.Drawing.Point(8, 20)
+        lblFeuerwehrbeamte.Name = "lblFeuerwehrbeamte"
+        lblFeuerwehrbeamte.Size = New System.Drawing.Size(101, 13)
+        lblFeuerwehrbeamte.TabIndex = 0
+        lblFeuerwehrbeamte.Text = "Feuerwehrbeamte"
         '
         'lbl_txtfeu_arab
         '
         lbl_txtfeu_arab.AutoSize = True
-        lbl_txtfeu_arab.Location = New System.Drawing.Point(8, 23)
+        lbl_txtfeu_arab.Location = New System.Drawing.Point(8, 40)
         lbl_txtfeu_arab.Name = "lbl_txtfeu_arab"
         lbl_txtfeu_arab.Size = New System.Drawing.Size(52, 13)
-        lbl_txtfeu_arab.TabIndex = 0
+        lbl_txtfeu_arab.TabIndex = 1
         lbl_txtfeu_arab.Text = "Rente ab"
         '
         'txtfeu_arab
         '
-        Me.txtfeu_arab.Location = New System.Drawing.Point(105, 20)
+        Me.txtfeu_arab.Location = New System.Drawing.Point(105, 37)
         Me.txtfeu_arab.Name = "txtfeu_arab"
         Me.txtfeu_arab.Size = New System.Drawing.Size(60, 20)
-        Me.txtfeu_arab.TabIndex = 1
+        Me.txtfeu_arab.TabIndex = 2
         '
         'lbl_txtfeu_svanr
         '
         lbl_txtfeu_svanr.AutoSize = True
-        lbl_txtfeu_svanr.Location = New System.Drawing.Point(8, 49)
+        lbl_txtfeu_svanr.Location = New System.Drawing.Point(8, 66)
         lbl_txtfeu_svanr.Name = "lbl_txtfeu_svanr"
         lbl_txtfeu_svanr.Size = New System.Drawing.Size(91, 13)
-        lbl_txtfeu_svanr.TabIndex = 2
+        lbl_txtfeu_svanr.TabIndex = 3
         lbl_txtfeu_svanr.Text = "Anrechnung GRV"
         '
         'txtfeu_svanr
         '
-        Me.txtfeu_svanr.Location = New System.Drawing.Point(105, 46)
+        Me.txtfeu_svanr.Location = New System.Drawing.Point(105, 63)
         Me.txtfeu_svanr.Name = "txtfeu_svanr"
         Me.txtfeu_svanr.Size = New System.Drawing.Size(60, 20)
-        Me.txtfeu_svanr.TabIndex = 3
+        Me.txtfeu_svanr.TabIndex = 4
         '
         'lbl_txtfeu_zurech
         '
         lbl_txtfeu_zurech.AutoSize = True
-        lbl_txtfeu_zurech.Location = New System.Drawing.Point(8, 75)
+        lbl_txtfeu_zurech.Location = New System.Drawing.Point(8, 92)
         lbl_txtfeu_zurech.Name = "lbl_txtfeu_zurech"
         lbl_txtfeu_zurech.Size = New System.Drawing.Size(65, 13)
-        lbl_txtfeu_zurech.TabIndex = 4
+        lbl_txtfeu_zurech.TabIndex = 5
         lbl_txtfeu_zurech.Text = "Zurechnung"
         '
         'txtfeu_zurech
         '
-        Me.txtfeu_zurech.Location = New System.Drawing.Point(105, 72)
+        Me.txtfeu_zurech.Location = New System.Drawing.Point(105, 89)
         Me.txtfeu_zurech.Name = "txtfeu_zurech"
         Me.txtfeu_zurech.Size = New System.Drawing.Size(60, 20)
-        Me.txtfeu_zurech.TabIndex = 5
+        Me.txtfeu_zurech.TabIndex = 6
         '
         'pnlBSSAltersgeld
         '
+        Me.pnlBSSAltersgeld.Controls.Add(lblAltersgeld)
         Me.pnlBSSAltersgeld.Controls.Add(lbl_txtBSSAGEAbschlaege)
         Me.pnlBSSAltersgeld.Controls.Add(Me.txtBSSAGEAbschlaege)
         Me.pnlBSSAltersgeld.Controls.Add(lbl_txtBSSAGEIR)
@@ -4924,78 +5091,88 @@ Partial Friend Class FrmBestand
         Me.pnlBSSAltersgeld.Controls.Add(Me.txtBSSAGEHR)
         Me.pnlBSSAltersgeld.Controls.Add(lbl_txtBSSAGEStg)
         Me.pnlBSSAltersgeld.Controls.Add(Me.txtBSSAGEStg)
-        Me.pnlBSSAltersgeld.Location = New System.Drawing.Point(648, 208)
+        Me.pnlBSSAltersgeld.Location = New System.Drawing.Point(648, 235)
         Me.pnlBSSAltersgeld.Name = "pnlBSSAltersgeld"
-        Me.pnlBSSAltersgeld.Size = New System.Drawing.Size(218, 124)
+        Me.pnlBSSAltersgeld.Size = New System.Drawing.Size(218, 141)
         Me.pnlBSSAltersgeld.TabIndex = 5
-        Me.pnlBSSAltersgeld.Text = "Altersgeld"
+        '
+        'lblAltersgeld
+        '
+        lblAltersgeld.AutoSize = True
+        lblAltersgeld.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblAltersgeld.Location = New System.Drawing.Point(8, 20)
+        lblAltersgeld.Name = "lblAltersgeld"
+        lblAltersgeld.Size = New System.Drawing.Size(68, 13)
+        lblAltersgeld.TabIndex = 0
+        lblAltersgeld.Text = "Altersgeld"
         '
         'lbl_txtBSSAGEAbschlaege
         '
         lbl_txtBSSAGEAbschlaege.AutoSize = True
-        lbl_txtBSSAGEAbschlaege.Location = New System.Drawing.Point(8, 23)
+        lbl_txtBSSAGEAbschlaege.Location = New System.Drawing.Point(8, 40)
         lbl_txtBSSAGEAbschlaege.Name = "lbl_txtBSSAGEAbschlaege"
         lbl_txtBSSAGEAbschlaege.Size = New System.Drawing.Size(59, 13)
-        lbl_txtBSSAGEAbschlaege.TabIndex = 0
+        lbl_txtBSSAGEAbschlaege.TabIndex = 1
         lbl_txtBSSAGEAbschlaege.Text = "Abschläge"
         '
         'txtBSSAGEAbschlaege
         '
-        Me.txtBSSAGEAbschlaege.Location = New System.Drawing.Point(144, 20)
+        Me.txtBSSAGEAbschlaege.Location = New System.Drawing.Point(144, 37)
         Me.txtBSSAGEAbschlaege.Name = "txtBSSAGEAbschlaege"
         Me.txtBSSAGEAbschlaege.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSAGEAbschlaege.TabIndex = 1
+        Me.txtBSSAGEAbschlaege.TabIndex = 2
         '
         'lbl_txtBSSAGEIR
         '
         lbl_txtBSSAGEIR.AutoSize = True
-        lbl_txtBSSAGEIR.Location = New System.Drawing.Point(8, 49)
+        lbl_txtBSSAGEIR.Location = New System.Drawing.Point(8, 66)
         lbl_txtBSSAGEIR.Name = "lbl_txtBSSAGEIR"
         lbl_txtBSSAGEIR.Size = New System.Drawing.Size(91, 13)
-        lbl_txtBSSAGEIR.TabIndex = 2
+        lbl_txtBSSAGEIR.TabIndex = 3
         lbl_txtBSSAGEIR.Text = "Invalidenrente"
         '
         'txtBSSAGEIR
         '
-        Me.txtBSSAGEIR.Location = New System.Drawing.Point(144, 46)
+        Me.txtBSSAGEIR.Location = New System.Drawing.Point(144, 63)
         Me.txtBSSAGEIR.Name = "txtBSSAGEIR"
         Me.txtBSSAGEIR.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSAGEIR.TabIndex = 3
+        Me.txtBSSAGEIR.TabIndex = 4
         '
         'lbl_txtBSSAGEHR
         '
         lbl_txtBSSAGEHR.AutoSize = True
-        lbl_txtBSSAGEHR.Location = New System.Drawing.Point(8, 75)
+        lbl_txtBSSAGEHR.Location = New System.Drawing.Point(8, 92)
         lbl_txtBSSAGEHR.Name = "lbl_txtBSSAGEHR"
         lbl_txtBSSAGEHR.Size = New System.Drawing.Size(130, 13)
-        lbl_txtBSSAGEHR.TabIndex = 4
+        lbl_txtBSSAGEHR.TabIndex = 5
         lbl_txtBSSAGEHR.Text = "Hinterbliebenenrente"
         '
         'txtBSSAGEHR
         '
-        Me.txtBSSAGEHR.Location = New System.Drawing.Point(144, 72)
+        Me.txtBSSAGEHR.Location = New System.Drawing.Point(144, 89)
         Me.txtBSSAGEHR.Name = "txtBSSAGEHR"
         Me.txtBSSAGEHR.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSAGEHR.TabIndex = 5
+        Me.txtBSSAGEHR.TabIndex = 6
         '
         'lbl_txtBSSAGEStg
         '
         lbl_txtBSSAGEStg.AutoSize = True
-        lbl_txtBSSAGEStg.Location = New System.Drawing.Point(8, 101)
+        lbl_txtBSSAGEStg.Location = New System.Drawing.Point(8, 118)
         lbl_txtBSSAGEStg.Name = "lbl_txtBSSAGEStg"
         lbl_txtBSSAGEStg.Size = New System.Drawing.Size(65, 13)
-        lbl_txtBSSAGEStg.TabIndex = 6
+        lbl_txtBSSAGEStg.TabIndex = 7
         lbl_txtBSSAGEStg.Text = "Sterbegeld"
         '
         'txtBSSAGEStg
         '
-        Me.txtBSSAGEStg.Location = New System.Drawing.Point(144, 98)
+        Me.txtBSSAGEStg.Location = New System.Drawing.Point(144, 115)
         Me.txtBSSAGEStg.Name = "txtBSSAGEStg"
         Me.txtBSSAGEStg.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSAGEStg.TabIndex = 7
+        Me.txtBSSAGEStg.TabIndex = 8
         '
         'pnlBSSErgebnis
         '
+        Me.pnlBSSErgebnis.Controls.Add(lblErgebnis)
         Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgDSGelesen)
         Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgDSGelesen)
         Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgSaetzeOK)
@@ -5008,117 +5185,126 @@ Partial Friend Class FrmBestand
         Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgAktualisiert)
         Me.pnlBSSErgebnis.Controls.Add(lbl_txtBSSErgNichtZuUebernehmen)
         Me.pnlBSSErgebnis.Controls.Add(Me.txtBSSErgNichtZuUebernehmen)
-        Me.pnlBSSErgebnis.Location = New System.Drawing.Point(4, 338)
+        Me.pnlBSSErgebnis.Location = New System.Drawing.Point(4, 382)
         Me.pnlBSSErgebnis.Name = "pnlBSSErgebnis"
-        Me.pnlBSSErgebnis.Size = New System.Drawing.Size(563, 72)
+        Me.pnlBSSErgebnis.Size = New System.Drawing.Size(563, 89)
         Me.pnlBSSErgebnis.TabIndex = 6
-        Me.pnlBSSErgebnis.Text = "Ergebnis"
+        '
+        'lblErgebnis
+        '
+        lblErgebnis.AutoSize = True
+        lblErgebnis.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblErgebnis.Location = New System.Drawing.Point(8, 20)
+        lblErgebnis.Name = "lblErgebnis"
+        lblErgebnis.Size = New System.Drawing.Size(55, 13)
+        lblErgebnis.TabIndex = 0
+        lblErgebnis.Text = "Ergebnis"
         '
         'lbl_txtBSSErgDSGelesen
         '
         lbl_txtBSSErgDSGelesen.AutoSize = True
-        lbl_txtBSSErgDSGelesen.Location = New System.Drawing.Point(8, 23)
+        lbl_txtBSSErgDSGelesen.Location = New System.Drawing.Point(8, 40)
         lbl_txtBSSErgDSGelesen.Name = "lbl_txtBSSErgDSGelesen"
         lbl_txtBSSErgDSGelesen.Size = New System.Drawing.Size(117, 13)
-        lbl_txtBSSErgDSGelesen.TabIndex = 0
+        lbl_txtBSSErgDSGelesen.TabIndex = 1
         lbl_txtBSSErgDSGelesen.Text = "Datensätze gelesen"
         '
         'txtBSSErgDSGelesen
         '
-        Me.txtBSSErgDSGelesen.Location = New System.Drawing.Point(131, 20)
+        Me.txtBSSErgDSGelesen.Location = New System.Drawing.Point(131, 37)
         Me.txtBSSErgDSGelesen.Name = "txtBSSErgDSGelesen"
         Me.txtBSSErgDSGelesen.ReadOnly = True
         Me.txtBSSErgDSGelesen.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSErgDSGelesen.TabIndex = 1
+        Me.txtBSSErgDSGelesen.TabIndex = 2
         '
         'lbl_txtBSSErgSaetzeOK
         '
         lbl_txtBSSErgSaetzeOK.AutoSize = True
-        lbl_txtBSSErgSaetzeOK.Location = New System.Drawing.Point(203, 23)
+        lbl_txtBSSErgSaetzeOK.Location = New System.Drawing.Point(203, 40)
         lbl_txtBSSErgSaetzeOK.Name = "lbl_txtBSSErgSaetzeOK"
         lbl_txtBSSErgSaetzeOK.Size = New System.Drawing.Size(52, 13)
-        lbl_txtBSSErgSaetzeOK.TabIndex = 2
+        lbl_txtBSSErgSaetzeOK.TabIndex = 3
         lbl_txtBSSErgSaetzeOK.Text = "Sätze OK"
         '
         'txtBSSErgSaetzeOK
         '
-        Me.txtBSSErgSaetzeOK.Location = New System.Drawing.Point(287, 20)
+        Me.txtBSSErgSaetzeOK.Location = New System.Drawing.Point(287, 37)
         Me.txtBSSErgSaetzeOK.Name = "txtBSSErgSaetzeOK"
         Me.txtBSSErgSaetzeOK.ReadOnly = True
         Me.txtBSSErgSaetzeOK.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSErgSaetzeOK.TabIndex = 3
+        Me.txtBSSErgSaetzeOK.TabIndex = 4
         '
         'lbl_txtBSSErgFehlerhaft
         '
         lbl_txtBSSErgFehlerhaft.AutoSize = True
-        lbl_txtBSSErgFehlerhaft.Location = New System.Drawing.Point(359, 23)
+        lbl_txtBSSErgFehlerhaft.Location = New System.Drawing.Point(359, 40)
         lbl_txtBSSErgFehlerhaft.Name = "lbl_txtBSSErgFehlerhaft"
         lbl_txtBSSErgFehlerhaft.Size = New System.Drawing.Size(65, 13)
-        lbl_txtBSSErgFehlerhaft.TabIndex = 4
+        lbl_txtBSSErgFehlerhaft.TabIndex = 5
         lbl_txtBSSErgFehlerhaft.Text = "fehlerhaft"
         '
         'txtBSSErgFehlerhaft
         '
-        Me.txtBSSErgFehlerhaft.Location = New System.Drawing.Point(489, 20)
+        Me.txtBSSErgFehlerhaft.Location = New System.Drawing.Point(489, 37)
         Me.txtBSSErgFehlerhaft.Name = "txtBSSErgFehlerhaft"
         Me.txtBSSErgFehlerhaft.ReadOnly = True
         Me.txtBSSErgFehlerhaft.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSErgFehlerhaft.TabIndex = 5
+        Me.txtBSSErgFehlerhaft.TabIndex = 6
         '
         'lbl_txtBSSErgNeu
         '
         lbl_txtBSSErgNeu.AutoSize = True
-        lbl_txtBSSErgNeu.Location = New System.Drawing.Point(8, 49)
+        lbl_txtBSSErgNeu.Location = New System.Drawing.Point(8, 66)
         lbl_txtBSSErgNeu.Name = "lbl_txtBSSErgNeu"
         lbl_txtBSSErgNeu.Size = New System.Drawing.Size(20, 13)
-        lbl_txtBSSErgNeu.TabIndex = 6
+        lbl_txtBSSErgNeu.TabIndex = 7
         lbl_txtBSSErgNeu.Text = "neu"
         '
         'txtBSSErgNeu
         '
-        Me.txtBSSErgNeu.Location = New System.Drawing.Point(131, 46)
+        Me.txtBSSErgNeu.Location = New System.Drawing.Point(131, 63)
         Me.txtBSSErgNeu.Name = "txtBSSErgNeu"
         Me.txtBSSErgNeu.ReadOnly = True
         Me.txtBSSErgNeu.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSErgNeu.TabIndex = 7
+        Me.txtBSSErgNeu.TabIndex = 8
         '
         'lbl_txtBSSErgAktualisiert
         '
         lbl_txtBSSErgAktualisiert.AutoSize = True
-        lbl_txtBSSErgAktualisiert.Location = New System.Drawing.Point(203, 49)
+        lbl_txtBSSErgAktualisiert.Location = New System.Drawing.Point(203, 66)
         lbl_txtBSSErgAktualisiert.Name = "lbl_txtBSSErgAktualisiert"
         lbl_txtBSSErgAktualisiert.Size = New System.Drawing.Size(78, 13)
-        lbl_txtBSSErgAktualisiert.TabIndex = 8
+        lbl_txtBSSErgAktualisiert.TabIndex = 9
         lbl_txtBSSErgAktualisiert.Text = "aktualisiert"
         '
         'txtBSSErgAktualisiert
         '
-        Me.txtBSSErgAktualisiert.Location = New System.Drawing.Point(287, 46)
+        Me.txtBSSErgAktualisiert.Location = New System.Drawing.Point(287, 63)
         Me.txtBSSErgAktualisiert.Name = "txtBSSErgAktualisiert"
         Me.txtBSSErgAktualisiert.ReadOnly = True
         Me.txtBSSErgAktualisiert.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSErgAktualisiert.TabIndex = 9
+        Me.txtBSSErgAktualisiert.TabIndex = 10
         '
         'lbl_txtBSSErgNichtZuUebernehmen
         '
         lbl_txtBSSErgNichtZuUebernehmen.AutoSize = True
-        lbl_txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(359, 49)
+        lbl_txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(359, 66)
         lbl_txtBSSErgNichtZuUebernehmen.Name = "lbl_txtBSSErgNichtZuUebernehmen"
         lbl_txtBSSErgNichtZuUebernehmen.Size = New System.Drawing.Size(124, 13)
-        lbl_txtBSSErgNichtZuUebernehmen.TabIndex = 10
+        lbl_txtBSSErgNichtZuUebernehmen.TabIndex = 11
         lbl_txtBSSErgNichtZuUebernehmen.Text = "nicht zu übernehmen"
         '
         'txtBSSErgNichtZuUebernehmen
         '
-        Me.txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(489, 46)
+        Me.txtBSSErgNichtZuUebernehmen.Location = New System.Drawing.Point(489, 63)
         Me.txtBSSErgNichtZuUebernehmen.Name = "txtBSSErgNichtZuUebernehmen"
         Me.txtBSSErgNichtZuUebernehmen.ReadOnly = True
         Me.txtBSSErgNichtZuUebernehmen.Size = New System.Drawing.Size(60, 20)
-        Me.txtBSSErgNichtZuUebernehmen.TabIndex = 11
+        Me.txtBSSErgNichtZuUebernehmen.TabIndex = 12
         '
         'lblBssFehlertext
         '
-        Me.lblBssFehlertext.Location = New System.Drawing.Point(4, 416)
+        Me.lblBssFehlertext.Location = New System.Drawing.Point(4, 477)
         Me.lblBssFehlertext.Multiline = True
         Me.lblBssFehlertext.Name = "lblBssFehlertext"
         Me.lblBssFehlertext.ReadOnly = True
@@ -5128,7 +5314,7 @@ Partial Friend Class FrmBestand
         '
         'btnBSSOK
         '
-        Me.btnBSSOK.Location = New System.Drawing.Point(4, 482)
+        Me.btnBSSOK.Location = New System.Drawing.Point(4, 543)
         Me.btnBSSOK.Name = "btnBSSOK"
         Me.btnBSSOK.Size = New System.Drawing.Size(111, 23)
         Me.btnBSSOK.TabIndex = 8
@@ -5136,7 +5322,7 @@ Partial Friend Class FrmBestand
         '
         'btnBssSpeichernUnter
         '
-        Me.btnBssSpeichernUnter.Location = New System.Drawing.Point(121, 482)
+        Me.btnBssSpeichernUnter.Location = New System.Drawing.Point(121, 543)
         Me.btnBssSpeichernUnter.Name = "btnBssSpeichernUnter"
         Me.btnBssSpeichernUnter.Size = New System.Drawing.Size(137, 23)
         Me.btnBssSpeichernUnter.TabIndex = 9
@@ -5144,7 +5330,7 @@ Partial Friend Class FrmBestand
         '
         'btnBSSAbbrechen
         '
-        btnBSSAbbrechen.Location = New System.Drawing.Point(264, 482)
+        btnBSSAbbrechen.Location = New System.Drawing.Point(264, 543)
         btnBSSAbbrechen.Name = "btnBSSAbbrechen"
         btnBSSAbbrechen.Size = New System.Drawing.Size(79, 23)
         btnBSSAbbrechen.TabIndex = 10
@@ -5507,6 +5693,7 @@ Partial Friend Class FrmBestand
         '
         'grdBht
         '
+        Me.grdBht.AllowUserToAddRows = False
         Me.grdBht.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Alter, Me.TarifMann, Me.TarifFrau})
         Me.grdBht.Location = New System.Drawing.Point(0, 57)
         Me.grdBht.Name = "grdBht"
@@ -5658,21 +5845,21 @@ Partial Friend Class FrmBestand
         Me.pnlPrognose.Controls.Add(Me.Button8)
         Me.pnlPrognose.Location = New System.Drawing.Point(6, 6)
         Me.pnlPrognose.Name = "pnlPrognose"
-        Me.pnlPrognose.Size = New System.Drawing.Size(832, 346)
+        Me.pnlPrognose.Size = New System.Drawing.Size(832, 350)
         Me.pnlPrognose.TabIndex = 0
         '
         'lblProgBesTab
         '
         Me.lblProgBesTab.Location = New System.Drawing.Point(6, 6)
         Me.lblProgBesTab.Name = "lblProgBesTab"
-        Me.lblProgBesTab.Size = New System.Drawing.Size(400, 13)
+        Me.lblProgBesTab.Size = New System.Drawing.Size(400, 17)
         Me.lblProgBesTab.TabIndex = 0
         Me.lblProgBesTab.Text = ""
         '
         'dgrPrognose
         '
         Me.dgrPrognose.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.cPrognoseId, Me.cProgGueltig, Me.cProgAbBerStichtag, Me.cProgProzent, Me.cProgArt, Me.cProgAktive, Me.cProgLe, Me.cProgBeihilfe, Me.cProgVersorgungsart})
-        Me.dgrPrognose.Location = New System.Drawing.Point(6, 25)
+        Me.dgrPrognose.Location = New System.Drawing.Point(6, 29)
         Me.dgrPrognose.Name = "dgrPrognose"
         Me.dgrPrognose.Size = New System.Drawing.Size(820, 260)
         Me.dgrPrognose.TabIndex = 1
@@ -5680,7 +5867,7 @@ Partial Friend Class FrmBestand
         'lbl_txtHinweisPrognose
         '
         lbl_txtHinweisPrognose.AutoSize = True
-        lbl_txtHinweisPrognose.Location = New System.Drawing.Point(6, 294)
+        lbl_txtHinweisPrognose.Location = New System.Drawing.Point(6, 298)
         lbl_txtHinweisPrognose.Name = "lbl_txtHinweisPrognose"
         lbl_txtHinweisPrognose.Size = New System.Drawing.Size(46, 13)
         lbl_txtHinweisPrognose.TabIndex = 2
@@ -5688,14 +5875,14 @@ Partial Friend Class FrmBestand
         '
         'txtHinweisPrognose
         '
-        Me.txtHinweisPrognose.Location = New System.Drawing.Point(58, 291)
+        Me.txtHinweisPrognose.Location = New System.Drawing.Point(58, 295)
         Me.txtHinweisPrognose.Name = "txtHinweisPrognose"
         Me.txtHinweisPrognose.Size = New System.Drawing.Size(600, 20)
         Me.txtHinweisPrognose.TabIndex = 3
         '
         'Button9
         '
-        Me.Button9.Location = New System.Drawing.Point(6, 317)
+        Me.Button9.Location = New System.Drawing.Point(6, 321)
         Me.Button9.Name = "Button9"
         Me.Button9.Size = New System.Drawing.Size(79, 23)
         Me.Button9.TabIndex = 4
@@ -5703,7 +5890,7 @@ Partial Friend Class FrmBestand
         '
         'Button8
         '
-        Me.Button8.Location = New System.Drawing.Point(91, 317)
+        Me.Button8.Location = New System.Drawing.Point(91, 321)
         Me.Button8.Name = "Button8"
         Me.Button8.Size = New System.Drawing.Size(79, 23)
         Me.Button8.TabIndex = 5
@@ -5968,22 +6155,21 @@ Partial Friend Class FrmBestand
         Me.grpPersonenDaten.Controls.Add(Me.txtPersonNummer)
         Me.grpPersonenDaten.Controls.Add(lbl_txtPersonName)
         Me.grpPersonenDaten.Controls.Add(Me.txtPersonName)
+        Me.grpPersonenDaten.Controls.Add(lbl_lblAendDatum)
+        Me.grpPersonenDaten.Controls.Add(Me.lblAendDatum)
         Me.grpPersonenDaten.Controls.Add(lbl_txtGebDat)
         Me.grpPersonenDaten.Controls.Add(Me.txtGebDat)
         Me.grpPersonenDaten.Controls.Add(Me.lblGeschlecht)
         Me.grpPersonenDaten.Controls.Add(Me.cmbGeschlecht)
+        Me.grpPersonenDaten.Controls.Add(Me.lblDebug)
         Me.grpPersonenDaten.Controls.Add(Me.lblPersonZusatz1)
         Me.grpPersonenDaten.Controls.Add(Me.txtPersonZusatzInfo1)
         Me.grpPersonenDaten.Controls.Add(Me.lblPersonZusatz2)
         Me.grpPersonenDaten.Controls.Add(Me.txtPersonZusatzInfo2)
-        Me.grpPersonenDaten.Controls.Add(lbl_lblAendDatum)
-        Me.grpPersonenDaten.Controls.Add(Me.lblAendDatum)
         Me.grpPersonenDaten.Controls.Add(Me.lblPersonEditMeldung)
-        Me.grpPersonenDaten.Controls.Add(Me.lblDebug)
-        Me.grpPersonenDaten.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.grpPersonenDaten.Location = New System.Drawing.Point(6, 6)
         Me.grpPersonenDaten.Name = "grpPersonenDaten"
-        Me.grpPersonenDaten.Size = New System.Drawing.Size(1140, 73)
+        Me.grpPersonenDaten.Size = New System.Drawing.Size(810, 99)
         Me.grpPersonenDaten.TabIndex = 0
         Me.grpPersonenDaten.Text = "Personendaten"
         '
@@ -6016,110 +6202,110 @@ Partial Friend Class FrmBestand
         '
         Me.txtPersonName.Location = New System.Drawing.Point(356, 20)
         Me.txtPersonName.Name = "txtPersonName"
-        Me.txtPersonName.Size = New System.Drawing.Size(220, 20)
+        Me.txtPersonName.Size = New System.Drawing.Size(230, 20)
         Me.txtPersonName.TabIndex = 3
-        '
-        'lbl_txtGebDat
-        '
-        lbl_txtGebDat.AutoSize = True
-        lbl_txtGebDat.Location = New System.Drawing.Point(588, 23)
-        lbl_txtGebDat.Name = "lbl_txtGebDat"
-        lbl_txtGebDat.Size = New System.Drawing.Size(78, 13)
-        lbl_txtGebDat.TabIndex = 4
-        lbl_txtGebDat.Text = "Geburtsdatum"
-        '
-        'txtGebDat
-        '
-        Me.txtGebDat.Location = New System.Drawing.Point(672, 20)
-        Me.txtGebDat.Name = "txtGebDat"
-        Me.txtGebDat.Size = New System.Drawing.Size(80, 20)
-        Me.txtGebDat.TabIndex = 5
-        '
-        'lblGeschlecht
-        '
-        Me.lblGeschlecht.AutoSize = True
-        Me.lblGeschlecht.Location = New System.Drawing.Point(794, 23)
-        Me.lblGeschlecht.Name = "lblGeschlecht"
-        Me.lblGeschlecht.Size = New System.Drawing.Size(65, 13)
-        Me.lblGeschlecht.TabIndex = 6
-        Me.lblGeschlecht.Text = "Geschlecht"
-        '
-        'cmbGeschlecht
-        '
-        Me.cmbGeschlecht.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbGeschlecht.Location = New System.Drawing.Point(865, 20)
-        Me.cmbGeschlecht.Name = "cmbGeschlecht"
-        Me.cmbGeschlecht.Size = New System.Drawing.Size(90, 21)
-        Me.cmbGeschlecht.TabIndex = 7
-        '
-        'lblPersonZusatz1
-        '
-        Me.lblPersonZusatz1.AutoSize = True
-        Me.lblPersonZusatz1.Location = New System.Drawing.Point(8, 50)
-        Me.lblPersonZusatz1.Name = "lblPersonZusatz1"
-        Me.lblPersonZusatz1.Size = New System.Drawing.Size(117, 13)
-        Me.lblPersonZusatz1.TabIndex = 8
-        Me.lblPersonZusatz1.Text = "Zusatzinformation1"
-        '
-        'txtPersonZusatzInfo1
-        '
-        Me.txtPersonZusatzInfo1.Location = New System.Drawing.Point(131, 47)
-        Me.txtPersonZusatzInfo1.Name = "txtPersonZusatzInfo1"
-        Me.txtPersonZusatzInfo1.Size = New System.Drawing.Size(90, 20)
-        Me.txtPersonZusatzInfo1.TabIndex = 9
-        '
-        'lblPersonZusatz2
-        '
-        Me.lblPersonZusatz2.AutoSize = True
-        Me.lblPersonZusatz2.Location = New System.Drawing.Point(233, 50)
-        Me.lblPersonZusatz2.Name = "lblPersonZusatz2"
-        Me.lblPersonZusatz2.Size = New System.Drawing.Size(117, 13)
-        Me.lblPersonZusatz2.TabIndex = 10
-        Me.lblPersonZusatz2.Text = "Zusatzinformation2"
-        '
-        'txtPersonZusatzInfo2
-        '
-        Me.txtPersonZusatzInfo2.Location = New System.Drawing.Point(356, 47)
-        Me.txtPersonZusatzInfo2.Name = "txtPersonZusatzInfo2"
-        Me.txtPersonZusatzInfo2.Size = New System.Drawing.Size(220, 20)
-        Me.txtPersonZusatzInfo2.TabIndex = 11
         '
         'lbl_lblAendDatum
         '
         lbl_lblAendDatum.AutoSize = True
-        lbl_lblAendDatum.Location = New System.Drawing.Point(588, 50)
+        lbl_lblAendDatum.Location = New System.Drawing.Point(598, 23)
         lbl_lblAendDatum.Name = "lbl_lblAendDatum"
         lbl_lblAendDatum.Size = New System.Drawing.Size(72, 13)
-        lbl_lblAendDatum.TabIndex = 12
+        lbl_lblAendDatum.TabIndex = 4
         lbl_lblAendDatum.Text = "Geändert am"
         '
         'lblAendDatum
         '
         Me.lblAendDatum.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.lblAendDatum.Location = New System.Drawing.Point(672, 47)
+        Me.lblAendDatum.Location = New System.Drawing.Point(676, 20)
         Me.lblAendDatum.Name = "lblAendDatum"
-        Me.lblAendDatum.Size = New System.Drawing.Size(110, 20)
-        Me.lblAendDatum.TabIndex = 13
+        Me.lblAendDatum.Size = New System.Drawing.Size(120, 20)
+        Me.lblAendDatum.TabIndex = 5
         Me.lblAendDatum.Text = ""
         '
-        'lblPersonEditMeldung
+        'lbl_txtGebDat
         '
-        Me.lblPersonEditMeldung.ForeColor = System.Drawing.Color.Red
-        Me.lblPersonEditMeldung.Location = New System.Drawing.Point(794, 47)
-        Me.lblPersonEditMeldung.Name = "lblPersonEditMeldung"
-        Me.lblPersonEditMeldung.Size = New System.Drawing.Size(200, 13)
-        Me.lblPersonEditMeldung.TabIndex = 14
-        Me.lblPersonEditMeldung.Text = ""
+        lbl_txtGebDat.AutoSize = True
+        lbl_txtGebDat.Location = New System.Drawing.Point(8, 49)
+        lbl_txtGebDat.Name = "lbl_txtGebDat"
+        lbl_txtGebDat.Size = New System.Drawing.Size(78, 13)
+        lbl_txtGebDat.TabIndex = 6
+        lbl_txtGebDat.Text = "Geburtsdatum"
+        '
+        'txtGebDat
+        '
+        Me.txtGebDat.Location = New System.Drawing.Point(131, 46)
+        Me.txtGebDat.Name = "txtGebDat"
+        Me.txtGebDat.Size = New System.Drawing.Size(80, 20)
+        Me.txtGebDat.TabIndex = 7
+        '
+        'lblGeschlecht
+        '
+        Me.lblGeschlecht.AutoSize = True
+        Me.lblGeschlecht.Location = New System.Drawing.Point(233, 49)
+        Me.lblGeschlecht.Name = "lblGeschlecht"
+        Me.lblGeschlecht.Size = New System.Drawing.Size(65, 13)
+        Me.lblGeschlecht.TabIndex = 8
+        Me.lblGeschlecht.Text = "Geschlecht"
+        '
+        'cmbGeschlecht
+        '
+        Me.cmbGeschlecht.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbGeschlecht.Location = New System.Drawing.Point(356, 46)
+        Me.cmbGeschlecht.Name = "cmbGeschlecht"
+        Me.cmbGeschlecht.Size = New System.Drawing.Size(90, 21)
+        Me.cmbGeschlecht.TabIndex = 9
         '
         'lblDebug
         '
         Me.lblDebug.ForeColor = System.Drawing.Color.Red
-        Me.lblDebug.Location = New System.Drawing.Point(1000, 47)
+        Me.lblDebug.Location = New System.Drawing.Point(598, 46)
         Me.lblDebug.Name = "lblDebug"
-        Me.lblDebug.Size = New System.Drawing.Size(160, 13)
-        Me.lblDebug.TabIndex = 15
+        Me.lblDebug.Size = New System.Drawing.Size(160, 17)
+        Me.lblDebug.TabIndex = 10
         Me.lblDebug.Text = ""
         Me.lblDebug.Visible = False
+        '
+        'lblPersonZusatz1
+        '
+        Me.lblPersonZusatz1.AutoSize = True
+        Me.lblPersonZusatz1.Location = New System.Drawing.Point(8, 76)
+        Me.lblPersonZusatz1.Name = "lblPersonZusatz1"
+        Me.lblPersonZusatz1.Size = New System.Drawing.Size(117, 13)
+        Me.lblPersonZusatz1.TabIndex = 11
+        Me.lblPersonZusatz1.Text = "Zusatzinformation1"
+        '
+        'txtPersonZusatzInfo1
+        '
+        Me.txtPersonZusatzInfo1.Location = New System.Drawing.Point(131, 73)
+        Me.txtPersonZusatzInfo1.Name = "txtPersonZusatzInfo1"
+        Me.txtPersonZusatzInfo1.Size = New System.Drawing.Size(90, 20)
+        Me.txtPersonZusatzInfo1.TabIndex = 12
+        '
+        'lblPersonZusatz2
+        '
+        Me.lblPersonZusatz2.AutoSize = True
+        Me.lblPersonZusatz2.Location = New System.Drawing.Point(233, 76)
+        Me.lblPersonZusatz2.Name = "lblPersonZusatz2"
+        Me.lblPersonZusatz2.Size = New System.Drawing.Size(117, 13)
+        Me.lblPersonZusatz2.TabIndex = 13
+        Me.lblPersonZusatz2.Text = "Zusatzinformation2"
+        '
+        'txtPersonZusatzInfo2
+        '
+        Me.txtPersonZusatzInfo2.Location = New System.Drawing.Point(356, 73)
+        Me.txtPersonZusatzInfo2.Name = "txtPersonZusatzInfo2"
+        Me.txtPersonZusatzInfo2.Size = New System.Drawing.Size(230, 20)
+        Me.txtPersonZusatzInfo2.TabIndex = 14
+        '
+        'lblPersonEditMeldung
+        '
+        Me.lblPersonEditMeldung.ForeColor = System.Drawing.Color.Red
+        Me.lblPersonEditMeldung.Location = New System.Drawing.Point(598, 73)
+        Me.lblPersonEditMeldung.Name = "lblPersonEditMeldung"
+        Me.lblPersonEditMeldung.Size = New System.Drawing.Size(200, 17)
+        Me.lblPersonEditMeldung.TabIndex = 15
+        Me.lblPersonEditMeldung.Text = ""
         '
         'grpVersorgungsart
         '
@@ -6130,9 +6316,10 @@ Partial Friend Class FrmBestand
         Me.grpVersorgungsart.Controls.Add(Me.chkAbgangAusBv)
         Me.grpVersorgungsart.Controls.Add(Me.chkisAltersgeld)
         Me.grpVersorgungsart.Controls.Add(Me.pnlBAZ)
-        Me.grpVersorgungsart.Location = New System.Drawing.Point(6, 85)
+        Me.grpVersorgungsart.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.grpVersorgungsart.Location = New System.Drawing.Point(822, 6)
         Me.grpVersorgungsart.Name = "grpVersorgungsart"
-        Me.grpVersorgungsart.Size = New System.Drawing.Size(508, 79)
+        Me.grpVersorgungsart.Size = New System.Drawing.Size(324, 105)
         Me.grpVersorgungsart.TabIndex = 1
         Me.grpVersorgungsart.Text = "Versorgungsart"
         '
@@ -6149,13 +6336,13 @@ Partial Friend Class FrmBestand
         '
         Me.cmbVersorgungsart.Location = New System.Drawing.Point(105, 20)
         Me.cmbVersorgungsart.Name = "cmbVersorgungsart"
-        Me.cmbVersorgungsart.Size = New System.Drawing.Size(140, 21)
+        Me.cmbVersorgungsart.Size = New System.Drawing.Size(160, 21)
         Me.cmbVersorgungsart.TabIndex = 1
         '
         'lbl_cmbPersonenGruppe
         '
         lbl_cmbPersonenGruppe.AutoSize = True
-        lbl_cmbPersonenGruppe.Location = New System.Drawing.Point(257, 23)
+        lbl_cmbPersonenGruppe.Location = New System.Drawing.Point(8, 50)
         lbl_cmbPersonenGruppe.Name = "lbl_cmbPersonenGruppe"
         lbl_cmbPersonenGruppe.Size = New System.Drawing.Size(91, 13)
         lbl_cmbPersonenGruppe.TabIndex = 2
@@ -6163,15 +6350,15 @@ Partial Friend Class FrmBestand
         '
         'cmbPersonenGruppe
         '
-        Me.cmbPersonenGruppe.Location = New System.Drawing.Point(354, 20)
+        Me.cmbPersonenGruppe.Location = New System.Drawing.Point(105, 47)
         Me.cmbPersonenGruppe.Name = "cmbPersonenGruppe"
-        Me.cmbPersonenGruppe.Size = New System.Drawing.Size(140, 21)
+        Me.cmbPersonenGruppe.Size = New System.Drawing.Size(160, 21)
         Me.cmbPersonenGruppe.TabIndex = 3
         '
         'chkAbgangAusBv
         '
         Me.chkAbgangAusBv.AutoSize = True
-        Me.chkAbgangAusBv.Location = New System.Drawing.Point(8, 47)
+        Me.chkAbgangAusBv.Location = New System.Drawing.Point(8, 74)
         Me.chkAbgangAusBv.Name = "chkAbgangAusBv"
         Me.chkAbgangAusBv.Size = New System.Drawing.Size(204, 17)
         Me.chkAbgangAusBv.TabIndex = 4
@@ -6180,7 +6367,7 @@ Partial Friend Class FrmBestand
         'chkisAltersgeld
         '
         Me.chkisAltersgeld.AutoSize = True
-        Me.chkisAltersgeld.Location = New System.Drawing.Point(218, 47)
+        Me.chkisAltersgeld.Location = New System.Drawing.Point(218, 74)
         Me.chkisAltersgeld.Name = "chkisAltersgeld"
         Me.chkisAltersgeld.Size = New System.Drawing.Size(87, 17)
         Me.chkisAltersgeld.TabIndex = 5
@@ -6191,7 +6378,7 @@ Partial Friend Class FrmBestand
         Me.pnlBAZ.Controls.Add(Me.chkIsBeamterAufZeit)
         Me.pnlBAZ.Controls.Add(Me.lblBAZWahl)
         Me.pnlBAZ.Controls.Add(Me.txtBAZWahl)
-        Me.pnlBAZ.Location = New System.Drawing.Point(8, 47)
+        Me.pnlBAZ.Location = New System.Drawing.Point(8, 74)
         Me.pnlBAZ.Name = "pnlBAZ"
         Me.pnlBAZ.Size = New System.Drawing.Size(277, 26)
         Me.pnlBAZ.TabIndex = 6
@@ -6236,9 +6423,10 @@ Partial Friend Class FrmBestand
         Me.grpDienstverhältnis.Controls.Add(Me.txtJubiStart)
         Me.grpDienstverhältnis.Controls.Add(Me.txtEndeAmtszeit)
         Me.grpDienstverhältnis.Controls.Add(Me.lblEndeAmtszeit)
-        Me.grpDienstverhältnis.Location = New System.Drawing.Point(520, 85)
+        Me.grpDienstverhältnis.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.grpDienstverhältnis.Location = New System.Drawing.Point(6, 117)
         Me.grpDienstverhältnis.Name = "grpDienstverhältnis"
-        Me.grpDienstverhältnis.Size = New System.Drawing.Size(578, 72)
+        Me.grpDienstverhältnis.Size = New System.Drawing.Size(1140, 46)
         Me.grpDienstverhältnis.TabIndex = 2
         Me.grpDienstverhältnis.Text = "Dienstverhältnis"
         '
@@ -6255,13 +6443,13 @@ Partial Friend Class FrmBestand
         '
         Me.txtDatumErstZugang.Location = New System.Drawing.Point(105, 20)
         Me.txtDatumErstZugang.Name = "txtDatumErstZugang"
-        Me.txtDatumErstZugang.Size = New System.Drawing.Size(80, 20)
+        Me.txtDatumErstZugang.Size = New System.Drawing.Size(75, 20)
         Me.txtDatumErstZugang.TabIndex = 1
         '
         'lblDatumZusage
         '
         Me.lblDatumZusage.AutoSize = True
-        Me.lblDatumZusage.Location = New System.Drawing.Point(197, 23)
+        Me.lblDatumZusage.Location = New System.Drawing.Point(192, 23)
         Me.lblDatumZusage.Name = "lblDatumZusage"
         Me.lblDatumZusage.Size = New System.Drawing.Size(72, 13)
         Me.lblDatumZusage.TabIndex = 2
@@ -6269,15 +6457,15 @@ Partial Friend Class FrmBestand
         '
         'txtDatumZusage
         '
-        Me.txtDatumZusage.Location = New System.Drawing.Point(275, 20)
+        Me.txtDatumZusage.Location = New System.Drawing.Point(270, 20)
         Me.txtDatumZusage.Name = "txtDatumZusage"
-        Me.txtDatumZusage.Size = New System.Drawing.Size(80, 20)
+        Me.txtDatumZusage.Size = New System.Drawing.Size(75, 20)
         Me.txtDatumZusage.TabIndex = 3
         '
         'lblDatumAnrBeg
         '
         Me.lblDatumAnrBeg.AutoSize = True
-        Me.lblDatumAnrBeg.Location = New System.Drawing.Point(367, 23)
+        Me.lblDatumAnrBeg.Location = New System.Drawing.Point(357, 23)
         Me.lblDatumAnrBeg.Name = "lblDatumAnrBeg"
         Me.lblDatumAnrBeg.Size = New System.Drawing.Size(111, 13)
         Me.lblDatumAnrBeg.TabIndex = 4
@@ -6285,15 +6473,15 @@ Partial Friend Class FrmBestand
         '
         'txtDatumAnrBeg
         '
-        Me.txtDatumAnrBeg.Location = New System.Drawing.Point(484, 20)
+        Me.txtDatumAnrBeg.Location = New System.Drawing.Point(474, 20)
         Me.txtDatumAnrBeg.Name = "txtDatumAnrBeg"
-        Me.txtDatumAnrBeg.Size = New System.Drawing.Size(80, 20)
+        Me.txtDatumAnrBeg.Size = New System.Drawing.Size(75, 20)
         Me.txtDatumAnrBeg.TabIndex = 5
         '
         'lblDatumAbgang
         '
         Me.lblDatumAbgang.AutoSize = True
-        Me.lblDatumAbgang.Location = New System.Drawing.Point(8, 49)
+        Me.lblDatumAbgang.Location = New System.Drawing.Point(561, 23)
         Me.lblDatumAbgang.Name = "lblDatumAbgang"
         Me.lblDatumAbgang.Size = New System.Drawing.Size(91, 13)
         Me.lblDatumAbgang.TabIndex = 6
@@ -6301,15 +6489,15 @@ Partial Friend Class FrmBestand
         '
         'txtDatumAbgang
         '
-        Me.txtDatumAbgang.Location = New System.Drawing.Point(105, 46)
+        Me.txtDatumAbgang.Location = New System.Drawing.Point(658, 20)
         Me.txtDatumAbgang.Name = "txtDatumAbgang"
-        Me.txtDatumAbgang.Size = New System.Drawing.Size(80, 20)
+        Me.txtDatumAbgang.Size = New System.Drawing.Size(75, 20)
         Me.txtDatumAbgang.TabIndex = 7
         '
         'lblJubiAb
         '
         Me.lblJubiAb.AutoSize = True
-        Me.lblJubiAb.Location = New System.Drawing.Point(197, 49)
+        Me.lblJubiAb.Location = New System.Drawing.Point(745, 23)
         Me.lblJubiAb.Name = "lblJubiAb"
         Me.lblJubiAb.Size = New System.Drawing.Size(72, 13)
         Me.lblJubiAb.TabIndex = 8
@@ -6317,26 +6505,26 @@ Partial Friend Class FrmBestand
         '
         'txtJubiStart
         '
-        Me.txtJubiStart.Location = New System.Drawing.Point(275, 46)
+        Me.txtJubiStart.Location = New System.Drawing.Point(823, 20)
         Me.txtJubiStart.Name = "txtJubiStart"
-        Me.txtJubiStart.Size = New System.Drawing.Size(80, 20)
+        Me.txtJubiStart.Size = New System.Drawing.Size(75, 20)
         Me.txtJubiStart.TabIndex = 9
         '
         'txtEndeAmtszeit
         '
-        Me.txtEndeAmtszeit.Location = New System.Drawing.Point(105, 46)
+        Me.txtEndeAmtszeit.Location = New System.Drawing.Point(658, 20)
         Me.txtEndeAmtszeit.Name = "txtEndeAmtszeit"
-        Me.txtEndeAmtszeit.Size = New System.Drawing.Size(80, 20)
+        Me.txtEndeAmtszeit.Size = New System.Drawing.Size(75, 20)
         Me.txtEndeAmtszeit.TabIndex = 10
         '
         'lblEndeAmtszeit
         '
         Me.lblEndeAmtszeit.AutoSize = True
-        Me.lblEndeAmtszeit.Location = New System.Drawing.Point(8, 49)
+        Me.lblEndeAmtszeit.Location = New System.Drawing.Point(561, 23)
         Me.lblEndeAmtszeit.Name = "lblEndeAmtszeit"
         Me.lblEndeAmtszeit.Size = New System.Drawing.Size(91, 13)
         Me.lblEndeAmtszeit.TabIndex = 11
-        Me.lblEndeAmtszeit.Text = "Ende der Amtszeit"
+        Me.lblEndeAmtszeit.Text = "Ende Amtszeit"
         '
         'flwPnl
         '
@@ -6345,7 +6533,7 @@ Partial Friend Class FrmBestand
         Me.flwPnl.Controls.Add(Me.grpVersorgungsLeistungen)
         Me.flwPnl.Controls.Add(Me.grpDynVektoren)
         Me.flwPnl.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.flwPnl.Location = New System.Drawing.Point(6, 170)
+        Me.flwPnl.Location = New System.Drawing.Point(6, 169)
         Me.flwPnl.Name = "flwPnl"
         Me.flwPnl.Size = New System.Drawing.Size(1140, 126)
         Me.flwPnl.TabIndex = 3
@@ -6392,7 +6580,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBezArWert.Location = New System.Drawing.Point(8, 46)
         Me.lblBezArWert.Name = "lblBezArWert"
-        Me.lblBezArWert.Size = New System.Drawing.Size(180, 13)
+        Me.lblBezArWert.Size = New System.Drawing.Size(180, 17)
         Me.lblBezArWert.TabIndex = 2
         Me.lblBezArWert.Text = "Versorgungsleistung (AR)"
         '
@@ -6500,7 +6688,7 @@ Partial Friend Class FrmBestand
         Me.grpBezuegeBeamte.Controls.Add(Me.lblBesTab)
         Me.grpBezuegeBeamte.Location = New System.Drawing.Point(334, 0)
         Me.grpBezuegeBeamte.Name = "grpBezuegeBeamte"
-        Me.grpBezuegeBeamte.Size = New System.Drawing.Size(324, 199)
+        Me.grpBezuegeBeamte.Size = New System.Drawing.Size(324, 203)
         Me.grpBezuegeBeamte.TabIndex = 1
         Me.grpBezuegeBeamte.Text = "Bezüge"
         '
@@ -6517,7 +6705,7 @@ Partial Friend Class FrmBestand
         '
         Me.cmbLaufbahn.Location = New System.Drawing.Point(170, 20)
         Me.cmbLaufbahn.Name = "cmbLaufbahn"
-        Me.cmbLaufbahn.Size = New System.Drawing.Size(170, 21)
+        Me.cmbLaufbahn.Size = New System.Drawing.Size(150, 21)
         Me.cmbLaufbahn.TabIndex = 1
         '
         'lblBesoldungsGruppe
@@ -6533,7 +6721,7 @@ Partial Friend Class FrmBestand
         '
         Me.cmbBesoldungsGruppe.Location = New System.Drawing.Point(170, 47)
         Me.cmbBesoldungsGruppe.Name = "cmbBesoldungsGruppe"
-        Me.cmbBesoldungsGruppe.Size = New System.Drawing.Size(170, 21)
+        Me.cmbBesoldungsGruppe.Size = New System.Drawing.Size(150, 21)
         Me.cmbBesoldungsGruppe.TabIndex = 3
         '
         'lblFamilienZuschlag
@@ -6549,7 +6737,7 @@ Partial Friend Class FrmBestand
         '
         Me.cmbFamilienZuschlag.Location = New System.Drawing.Point(170, 74)
         Me.cmbFamilienZuschlag.Name = "cmbFamilienZuschlag"
-        Me.cmbFamilienZuschlag.Size = New System.Drawing.Size(170, 21)
+        Me.cmbFamilienZuschlag.Size = New System.Drawing.Size(150, 21)
         Me.cmbFamilienZuschlag.TabIndex = 5
         '
         'lblZulage
@@ -6565,7 +6753,7 @@ Partial Friend Class FrmBestand
         '
         Me.cmbZulage.Location = New System.Drawing.Point(170, 101)
         Me.cmbZulage.Name = "cmbZulage"
-        Me.cmbZulage.Size = New System.Drawing.Size(170, 21)
+        Me.cmbZulage.Size = New System.Drawing.Size(150, 21)
         Me.cmbZulage.TabIndex = 7
         '
         'lblRechnerisch
@@ -6614,7 +6802,7 @@ Partial Friend Class FrmBestand
         '
         Me.lblBesTab.Location = New System.Drawing.Point(8, 180)
         Me.lblBesTab.Name = "lblBesTab"
-        Me.lblBesTab.Size = New System.Drawing.Size(300, 13)
+        Me.lblBesTab.Size = New System.Drawing.Size(300, 17)
         Me.lblBesTab.TabIndex = 13
         Me.lblBesTab.Text = ""
         '
@@ -6815,7 +7003,7 @@ Partial Friend Class FrmBestand
         Me.splData.Panel1.Controls.Add(Me.tbcErweiterungen)
         Me.splData.Panel2.Controls.Add(Me.grpErgebnis)
         Me.splData.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.splData.Location = New System.Drawing.Point(6, 302)
+        Me.splData.Location = New System.Drawing.Point(6, 301)
         Me.splData.Name = "splData"
         Me.splData.Size = New System.Drawing.Size(1140, 220)
         Me.splData.SplitterDistance = 760
@@ -7483,27 +7671,27 @@ Partial Friend Class FrmBestand
         '
         'tabAbweichungen
         '
-        Me.tabAbweichungen.Controls.Add(Me.lblRenteAb)
-        Me.tabAbweichungen.Controls.Add(Me.txtRenteAb)
-        Me.tabAbweichungen.Controls.Add(Me.lblRenteBis)
-        Me.tabAbweichungen.Controls.Add(Me.txtRenteBis)
         Me.tabAbweichungen.Controls.Add(Me.lblPersonZins)
         Me.tabAbweichungen.Controls.Add(Me.txtPersonZinsFuss)
         Me.tabAbweichungen.Controls.Add(Me.txtZinsHerkunft)
-        Me.tabAbweichungen.Controls.Add(Me.lblAnzahlZahlungen)
-        Me.tabAbweichungen.Controls.Add(Me.txtAnzZahlungen)
-        Me.tabAbweichungen.Controls.Add(Me.lblArRenDynProz)
-        Me.tabAbweichungen.Controls.Add(Me.txtArRenDynProz)
         Me.tabAbweichungen.Controls.Add(Me.lblFinanzierungsBeginn)
         Me.tabAbweichungen.Controls.Add(Me.cmbFinanzierungsBeginn)
+        Me.tabAbweichungen.Controls.Add(Me.lblAnzahlZahlungen)
+        Me.tabAbweichungen.Controls.Add(Me.txtAnzZahlungen)
         Me.tabAbweichungen.Controls.Add(Me.lblGebDatPartner)
         Me.tabAbweichungen.Controls.Add(Me.txtGebDatPartner)
+        Me.tabAbweichungen.Controls.Add(Me.lblRenteAb)
+        Me.tabAbweichungen.Controls.Add(Me.txtRenteAb)
         Me.tabAbweichungen.Controls.Add(Me.lblHrWertBeamte)
         Me.tabAbweichungen.Controls.Add(Me.txtHrWertBeamte)
-        Me.tabAbweichungen.Controls.Add(Me.lblAnrSVProzent)
-        Me.tabAbweichungen.Controls.Add(Me.txtAnrSVProzent)
+        Me.tabAbweichungen.Controls.Add(Me.lblArRenDynProz)
+        Me.tabAbweichungen.Controls.Add(Me.txtArRenDynProz)
         Me.tabAbweichungen.Controls.Add(Me.lblAnrSVJahre)
         Me.tabAbweichungen.Controls.Add(Me.txtAnrSVJahre)
+        Me.tabAbweichungen.Controls.Add(Me.lblRenteBis)
+        Me.tabAbweichungen.Controls.Add(Me.txtRenteBis)
+        Me.tabAbweichungen.Controls.Add(Me.lblAnrSVProzent)
+        Me.tabAbweichungen.Controls.Add(Me.txtAnrSVProzent)
         Me.tabAbweichungen.Controls.Add(Me.lblBeteiligungsfaktor)
         Me.tabAbweichungen.Controls.Add(Me.txtBeteiligungsfaktor)
         Me.tabAbweichungen.Location = New System.Drawing.Point(4, 22)
@@ -7511,178 +7699,178 @@ Partial Friend Class FrmBestand
         Me.tabAbweichungen.Size = New System.Drawing.Size(752, 194)
         Me.tabAbweichungen.Text = "Abweichungen"
         '
-        'lblRenteAb
-        '
-        Me.lblRenteAb.AutoSize = True
-        Me.lblRenteAb.Location = New System.Drawing.Point(6, 9)
-        Me.lblRenteAb.Name = "lblRenteAb"
-        Me.lblRenteAb.Size = New System.Drawing.Size(52, 13)
-        Me.lblRenteAb.TabIndex = 0
-        Me.lblRenteAb.Text = "Rente ab"
-        '
-        'txtRenteAb
-        '
-        Me.txtRenteAb.Location = New System.Drawing.Point(142, 6)
-        Me.txtRenteAb.Name = "txtRenteAb"
-        Me.txtRenteAb.Size = New System.Drawing.Size(60, 20)
-        Me.txtRenteAb.TabIndex = 1
-        '
-        'lblRenteBis
-        '
-        Me.lblRenteBis.AutoSize = True
-        Me.lblRenteBis.Location = New System.Drawing.Point(234, 9)
-        Me.lblRenteBis.Name = "lblRenteBis"
-        Me.lblRenteBis.Size = New System.Drawing.Size(98, 13)
-        Me.lblRenteBis.TabIndex = 2
-        Me.lblRenteBis.Text = "Rente bis Alter"
-        '
-        'txtRenteBis
-        '
-        Me.txtRenteBis.Location = New System.Drawing.Point(442, 6)
-        Me.txtRenteBis.Name = "txtRenteBis"
-        Me.txtRenteBis.Size = New System.Drawing.Size(60, 20)
-        Me.txtRenteBis.TabIndex = 3
-        '
         'lblPersonZins
         '
         Me.lblPersonZins.AutoSize = True
-        Me.lblPersonZins.Location = New System.Drawing.Point(6, 35)
+        Me.lblPersonZins.Location = New System.Drawing.Point(6, 10)
         Me.lblPersonZins.Name = "lblPersonZins"
         Me.lblPersonZins.Size = New System.Drawing.Size(85, 13)
-        Me.lblPersonZins.TabIndex = 4
+        Me.lblPersonZins.TabIndex = 0
         Me.lblPersonZins.Text = "Rechnungszins"
         '
         'txtPersonZinsFuss
         '
-        Me.txtPersonZinsFuss.Location = New System.Drawing.Point(97, 32)
+        Me.txtPersonZinsFuss.Location = New System.Drawing.Point(149, 7)
         Me.txtPersonZinsFuss.Name = "txtPersonZinsFuss"
         Me.txtPersonZinsFuss.Size = New System.Drawing.Size(60, 20)
-        Me.txtPersonZinsFuss.TabIndex = 5
+        Me.txtPersonZinsFuss.TabIndex = 1
         '
         'txtZinsHerkunft
         '
-        Me.txtZinsHerkunft.Location = New System.Drawing.Point(163, 32)
+        Me.txtZinsHerkunft.Location = New System.Drawing.Point(221, 7)
         Me.txtZinsHerkunft.Name = "txtZinsHerkunft"
         Me.txtZinsHerkunft.ReadOnly = True
-        Me.txtZinsHerkunft.Size = New System.Drawing.Size(100, 20)
-        Me.txtZinsHerkunft.TabIndex = 6
-        '
-        'lblAnzahlZahlungen
-        '
-        Me.lblAnzahlZahlungen.AutoSize = True
-        Me.lblAnzahlZahlungen.Location = New System.Drawing.Point(269, 35)
-        Me.lblAnzahlZahlungen.Name = "lblAnzahlZahlungen"
-        Me.lblAnzahlZahlungen.Size = New System.Drawing.Size(137, 13)
-        Me.lblAnzahlZahlungen.TabIndex = 7
-        Me.lblAnzahlZahlungen.Text = "Anzahl Zahlungen p.a."
-        '
-        'txtAnzZahlungen
-        '
-        Me.txtAnzZahlungen.Location = New System.Drawing.Point(412, 32)
-        Me.txtAnzZahlungen.Name = "txtAnzZahlungen"
-        Me.txtAnzZahlungen.Size = New System.Drawing.Size(60, 20)
-        Me.txtAnzZahlungen.TabIndex = 8
-        '
-        'lblArRenDynProz
-        '
-        Me.lblArRenDynProz.AutoSize = True
-        Me.lblArRenDynProz.Location = New System.Drawing.Point(6, 61)
-        Me.lblArRenDynProz.Name = "lblArRenDynProz"
-        Me.lblArRenDynProz.Size = New System.Drawing.Size(117, 13)
-        Me.lblArRenDynProz.TabIndex = 9
-        Me.lblArRenDynProz.Text = "Rentendynamik in %"
-        '
-        'txtArRenDynProz
-        '
-        Me.txtArRenDynProz.Location = New System.Drawing.Point(142, 58)
-        Me.txtArRenDynProz.Name = "txtArRenDynProz"
-        Me.txtArRenDynProz.Size = New System.Drawing.Size(60, 20)
-        Me.txtArRenDynProz.TabIndex = 10
+        Me.txtZinsHerkunft.Size = New System.Drawing.Size(90, 20)
+        Me.txtZinsHerkunft.TabIndex = 2
         '
         'lblFinanzierungsBeginn
         '
         Me.lblFinanzierungsBeginn.AutoSize = True
-        Me.lblFinanzierungsBeginn.Location = New System.Drawing.Point(234, 61)
+        Me.lblFinanzierungsBeginn.Location = New System.Drawing.Point(317, 10)
         Me.lblFinanzierungsBeginn.Name = "lblFinanzierungsBeginn"
         Me.lblFinanzierungsBeginn.Size = New System.Drawing.Size(124, 13)
-        Me.lblFinanzierungsBeginn.TabIndex = 11
+        Me.lblFinanzierungsBeginn.TabIndex = 3
         Me.lblFinanzierungsBeginn.Text = "Finanzierungsbeginn"
         '
         'cmbFinanzierungsBeginn
         '
-        Me.cmbFinanzierungsBeginn.Location = New System.Drawing.Point(442, 58)
+        Me.cmbFinanzierungsBeginn.Location = New System.Drawing.Point(525, 7)
         Me.cmbFinanzierungsBeginn.Name = "cmbFinanzierungsBeginn"
         Me.cmbFinanzierungsBeginn.Size = New System.Drawing.Size(100, 21)
-        Me.cmbFinanzierungsBeginn.TabIndex = 12
+        Me.cmbFinanzierungsBeginn.TabIndex = 4
+        '
+        'lblAnzahlZahlungen
+        '
+        Me.lblAnzahlZahlungen.AutoSize = True
+        Me.lblAnzahlZahlungen.Location = New System.Drawing.Point(6, 37)
+        Me.lblAnzahlZahlungen.Name = "lblAnzahlZahlungen"
+        Me.lblAnzahlZahlungen.Size = New System.Drawing.Size(137, 13)
+        Me.lblAnzahlZahlungen.TabIndex = 5
+        Me.lblAnzahlZahlungen.Text = "Anzahl Zahlungen p.a."
+        '
+        'txtAnzZahlungen
+        '
+        Me.txtAnzZahlungen.Location = New System.Drawing.Point(149, 34)
+        Me.txtAnzZahlungen.Name = "txtAnzZahlungen"
+        Me.txtAnzZahlungen.Size = New System.Drawing.Size(60, 20)
+        Me.txtAnzZahlungen.TabIndex = 6
         '
         'lblGebDatPartner
         '
         Me.lblGebDatPartner.AutoSize = True
-        Me.lblGebDatPartner.Location = New System.Drawing.Point(6, 88)
+        Me.lblGebDatPartner.Location = New System.Drawing.Point(323, 37)
         Me.lblGebDatPartner.Name = "lblGebDatPartner"
         Me.lblGebDatPartner.Size = New System.Drawing.Size(130, 13)
-        Me.lblGebDatPartner.TabIndex = 13
+        Me.lblGebDatPartner.TabIndex = 7
         Me.lblGebDatPartner.Text = "Geburtsdatum Partner"
         '
         'txtGebDatPartner
         '
-        Me.txtGebDatPartner.Location = New System.Drawing.Point(142, 85)
+        Me.txtGebDatPartner.Location = New System.Drawing.Point(531, 34)
         Me.txtGebDatPartner.Name = "txtGebDatPartner"
         Me.txtGebDatPartner.Size = New System.Drawing.Size(80, 20)
-        Me.txtGebDatPartner.TabIndex = 14
+        Me.txtGebDatPartner.TabIndex = 8
+        '
+        'lblRenteAb
+        '
+        Me.lblRenteAb.AutoSize = True
+        Me.lblRenteAb.Location = New System.Drawing.Point(6, 64)
+        Me.lblRenteAb.Name = "lblRenteAb"
+        Me.lblRenteAb.Size = New System.Drawing.Size(52, 13)
+        Me.lblRenteAb.TabIndex = 9
+        Me.lblRenteAb.Text = "Rente ab"
+        '
+        'txtRenteAb
+        '
+        Me.txtRenteAb.Location = New System.Drawing.Point(149, 61)
+        Me.txtRenteAb.Name = "txtRenteAb"
+        Me.txtRenteAb.Size = New System.Drawing.Size(60, 20)
+        Me.txtRenteAb.TabIndex = 10
         '
         'lblHrWertBeamte
         '
         Me.lblHrWertBeamte.AutoSize = True
-        Me.lblHrWertBeamte.Location = New System.Drawing.Point(234, 88)
+        Me.lblHrWertBeamte.Location = New System.Drawing.Point(323, 64)
         Me.lblHrWertBeamte.Name = "lblHrWertBeamte"
         Me.lblHrWertBeamte.Size = New System.Drawing.Size(202, 13)
-        Me.lblHrWertBeamte.TabIndex = 15
+        Me.lblHrWertBeamte.TabIndex = 11
         Me.lblHrWertBeamte.Text = "Hinterbliebenen Versorgungssatz"
         '
         'txtHrWertBeamte
         '
-        Me.txtHrWertBeamte.Location = New System.Drawing.Point(442, 85)
+        Me.txtHrWertBeamte.Location = New System.Drawing.Point(531, 61)
         Me.txtHrWertBeamte.Name = "txtHrWertBeamte"
         Me.txtHrWertBeamte.Size = New System.Drawing.Size(60, 20)
-        Me.txtHrWertBeamte.TabIndex = 16
+        Me.txtHrWertBeamte.TabIndex = 12
         '
-        'lblAnrSVProzent
+        'lblArRenDynProz
         '
-        Me.lblAnrSVProzent.AutoSize = True
-        Me.lblAnrSVProzent.Location = New System.Drawing.Point(6, 114)
-        Me.lblAnrSVProzent.Name = "lblAnrSVProzent"
-        Me.lblAnrSVProzent.Size = New System.Drawing.Size(124, 13)
-        Me.lblAnrSVProzent.TabIndex = 17
-        Me.lblAnrSVProzent.Text = "Anrechnung GRV in %"
+        Me.lblArRenDynProz.AutoSize = True
+        Me.lblArRenDynProz.Location = New System.Drawing.Point(6, 91)
+        Me.lblArRenDynProz.Name = "lblArRenDynProz"
+        Me.lblArRenDynProz.Size = New System.Drawing.Size(117, 13)
+        Me.lblArRenDynProz.TabIndex = 13
+        Me.lblArRenDynProz.Text = "Rentendynamik in %"
         '
-        'txtAnrSVProzent
+        'txtArRenDynProz
         '
-        Me.txtAnrSVProzent.Location = New System.Drawing.Point(142, 111)
-        Me.txtAnrSVProzent.Name = "txtAnrSVProzent"
-        Me.txtAnrSVProzent.Size = New System.Drawing.Size(60, 20)
-        Me.txtAnrSVProzent.TabIndex = 18
+        Me.txtArRenDynProz.Location = New System.Drawing.Point(149, 88)
+        Me.txtArRenDynProz.Name = "txtArRenDynProz"
+        Me.txtArRenDynProz.Size = New System.Drawing.Size(60, 20)
+        Me.txtArRenDynProz.TabIndex = 14
         '
         'lblAnrSVJahre
         '
         Me.lblAnrSVJahre.AutoSize = True
-        Me.lblAnrSVJahre.Location = New System.Drawing.Point(234, 114)
+        Me.lblAnrSVJahre.Location = New System.Drawing.Point(323, 91)
         Me.lblAnrSVJahre.Name = "lblAnrSVJahre"
         Me.lblAnrSVJahre.Size = New System.Drawing.Size(130, 13)
-        Me.lblAnrSVJahre.TabIndex = 19
+        Me.lblAnrSVJahre.TabIndex = 15
         Me.lblAnrSVJahre.Text = "Anrechnung GRV Jahre"
         '
         'txtAnrSVJahre
         '
-        Me.txtAnrSVJahre.Location = New System.Drawing.Point(442, 111)
+        Me.txtAnrSVJahre.Location = New System.Drawing.Point(531, 88)
         Me.txtAnrSVJahre.Name = "txtAnrSVJahre"
         Me.txtAnrSVJahre.Size = New System.Drawing.Size(60, 20)
-        Me.txtAnrSVJahre.TabIndex = 20
+        Me.txtAnrSVJahre.TabIndex = 16
+        '
+        'lblRenteBis
+        '
+        Me.lblRenteBis.AutoSize = True
+        Me.lblRenteBis.Location = New System.Drawing.Point(6, 118)
+        Me.lblRenteBis.Name = "lblRenteBis"
+        Me.lblRenteBis.Size = New System.Drawing.Size(98, 13)
+        Me.lblRenteBis.TabIndex = 17
+        Me.lblRenteBis.Text = "Rente bis Alter"
+        '
+        'txtRenteBis
+        '
+        Me.txtRenteBis.Location = New System.Drawing.Point(149, 115)
+        Me.txtRenteBis.Name = "txtRenteBis"
+        Me.txtRenteBis.Size = New System.Drawing.Size(60, 20)
+        Me.txtRenteBis.TabIndex = 18
+        '
+        'lblAnrSVProzent
+        '
+        Me.lblAnrSVProzent.AutoSize = True
+        Me.lblAnrSVProzent.Location = New System.Drawing.Point(323, 118)
+        Me.lblAnrSVProzent.Name = "lblAnrSVProzent"
+        Me.lblAnrSVProzent.Size = New System.Drawing.Size(124, 13)
+        Me.lblAnrSVProzent.TabIndex = 19
+        Me.lblAnrSVProzent.Text = "Anrechnung GRV in %"
+        '
+        'txtAnrSVProzent
+        '
+        Me.txtAnrSVProzent.Location = New System.Drawing.Point(531, 115)
+        Me.txtAnrSVProzent.Name = "txtAnrSVProzent"
+        Me.txtAnrSVProzent.Size = New System.Drawing.Size(60, 20)
+        Me.txtAnrSVProzent.TabIndex = 20
         '
         'lblBeteiligungsfaktor
         '
         Me.lblBeteiligungsfaktor.AutoSize = True
-        Me.lblBeteiligungsfaktor.Location = New System.Drawing.Point(6, 140)
+        Me.lblBeteiligungsfaktor.Location = New System.Drawing.Point(6, 145)
         Me.lblBeteiligungsfaktor.Name = "lblBeteiligungsfaktor"
         Me.lblBeteiligungsfaktor.Size = New System.Drawing.Size(117, 13)
         Me.lblBeteiligungsfaktor.TabIndex = 21
@@ -7690,7 +7878,7 @@ Partial Friend Class FrmBestand
         '
         'txtBeteiligungsfaktor
         '
-        Me.txtBeteiligungsfaktor.Location = New System.Drawing.Point(142, 137)
+        Me.txtBeteiligungsfaktor.Location = New System.Drawing.Point(149, 142)
         Me.txtBeteiligungsfaktor.Name = "txtBeteiligungsfaktor"
         Me.txtBeteiligungsfaktor.Size = New System.Drawing.Size(60, 20)
         Me.txtBeteiligungsfaktor.TabIndex = 22
@@ -7781,14 +7969,14 @@ Partial Friend Class FrmBestand
         'cmbArhWertArt
         '
         Me.cmbArhWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbArhWertArt.Location = New System.Drawing.Point(527, 29)
+        Me.cmbArhWertArt.Location = New System.Drawing.Point(377, 29)
         Me.cmbArhWertArt.Name = "cmbArhWertArt"
         Me.cmbArhWertArt.Size = New System.Drawing.Size(50, 21)
         Me.cmbArhWertArt.TabIndex = 3
         '
         'btnAltersHinterBliebenenRente
         '
-        Me.btnAltersHinterBliebenenRente.Location = New System.Drawing.Point(583, 29)
+        Me.btnAltersHinterBliebenenRente.Location = New System.Drawing.Point(433, 29)
         Me.btnAltersHinterBliebenenRente.Name = "btnAltersHinterBliebenenRente"
         Me.btnAltersHinterBliebenenRente.Size = New System.Drawing.Size(30, 23)
         Me.btnAltersHinterBliebenenRente.TabIndex = 4
@@ -7813,14 +8001,14 @@ Partial Friend Class FrmBestand
         'cmbIrhWertArt
         '
         Me.cmbIrhWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbIrhWertArt.Location = New System.Drawing.Point(527, 58)
+        Me.cmbIrhWertArt.Location = New System.Drawing.Point(377, 58)
         Me.cmbIrhWertArt.Name = "cmbIrhWertArt"
         Me.cmbIrhWertArt.Size = New System.Drawing.Size(50, 21)
         Me.cmbIrhWertArt.TabIndex = 7
         '
         'btnInvalidenHinterbliebenenRente
         '
-        Me.btnInvalidenHinterbliebenenRente.Location = New System.Drawing.Point(583, 58)
+        Me.btnInvalidenHinterbliebenenRente.Location = New System.Drawing.Point(433, 58)
         Me.btnInvalidenHinterbliebenenRente.Name = "btnInvalidenHinterbliebenenRente"
         Me.btnInvalidenHinterbliebenenRente.Size = New System.Drawing.Size(30, 23)
         Me.btnInvalidenHinterbliebenenRente.TabIndex = 8
@@ -7854,14 +8042,14 @@ Partial Friend Class FrmBestand
         'cmbArStgWertArt
         '
         Me.cmbArStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbArStgWertArt.Location = New System.Drawing.Point(527, 110)
+        Me.cmbArStgWertArt.Location = New System.Drawing.Point(377, 110)
         Me.cmbArStgWertArt.Name = "cmbArStgWertArt"
         Me.cmbArStgWertArt.Size = New System.Drawing.Size(50, 21)
         Me.cmbArStgWertArt.TabIndex = 12
         '
         'cmdVekArSg
         '
-        Me.cmdVekArSg.Location = New System.Drawing.Point(583, 110)
+        Me.cmdVekArSg.Location = New System.Drawing.Point(433, 110)
         Me.cmdVekArSg.Name = "cmdVekArSg"
         Me.cmdVekArSg.Size = New System.Drawing.Size(30, 23)
         Me.cmdVekArSg.TabIndex = 13
@@ -7886,14 +8074,14 @@ Partial Friend Class FrmBestand
         'cmbIrStgWertArt
         '
         Me.cmbIrStgWertArt.Items.AddRange(New Object() {"EUR", "%"})
-        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(527, 139)
+        Me.cmbIrStgWertArt.Location = New System.Drawing.Point(377, 139)
         Me.cmbIrStgWertArt.Name = "cmbIrStgWertArt"
         Me.cmbIrStgWertArt.Size = New System.Drawing.Size(50, 21)
         Me.cmbIrStgWertArt.TabIndex = 16
         '
         'cmdVekIrSg
         '
-        Me.cmdVekIrSg.Location = New System.Drawing.Point(583, 139)
+        Me.cmdVekIrSg.Location = New System.Drawing.Point(433, 139)
         Me.cmdVekIrSg.Name = "cmdVekIrSg"
         Me.cmdVekIrSg.Size = New System.Drawing.Size(30, 23)
         Me.cmdVekIrSg.TabIndex = 17
@@ -7938,7 +8126,7 @@ Partial Friend Class FrmBestand
         Me.pnlDebug.Controls.Add(Me.cmdZusageEntw)
         Me.pnlDebug.Dock = System.Windows.Forms.DockStyle.Fill
         Me.pnlDebug.Name = "pnlDebug"
-        Me.pnlDebug.Size = New System.Drawing.Size(689, 61)
+        Me.pnlDebug.Size = New System.Drawing.Size(587, 61)
         Me.pnlDebug.TabIndex = 0
         '
         'lblPersonId
@@ -7961,7 +8149,7 @@ Partial Friend Class FrmBestand
         'lblPersonMID
         '
         Me.lblPersonMID.AutoSize = True
-        Me.lblPersonMID.Location = New System.Drawing.Point(214, 9)
+        Me.lblPersonMID.Location = New System.Drawing.Point(163, 9)
         Me.lblPersonMID.Name = "lblPersonMID"
         Me.lblPersonMID.Size = New System.Drawing.Size(65, 13)
         Me.lblPersonMID.TabIndex = 2
@@ -7969,7 +8157,7 @@ Partial Friend Class FrmBestand
         '
         'txtPersonMID
         '
-        Me.txtPersonMID.Location = New System.Drawing.Point(285, 6)
+        Me.txtPersonMID.Location = New System.Drawing.Point(234, 6)
         Me.txtPersonMID.Name = "txtPersonMID"
         Me.txtPersonMID.ReadOnly = True
         Me.txtPersonMID.Size = New System.Drawing.Size(80, 20)
@@ -7978,7 +8166,7 @@ Partial Friend Class FrmBestand
         'lblMandantId
         '
         Me.lblMandantId.AutoSize = True
-        Me.lblMandantId.Location = New System.Drawing.Point(377, 9)
+        Me.lblMandantId.Location = New System.Drawing.Point(326, 9)
         Me.lblMandantId.Name = "lblMandantId"
         Me.lblMandantId.Size = New System.Drawing.Size(163, 13)
         Me.lblMandantId.TabIndex = 4
@@ -7986,7 +8174,7 @@ Partial Friend Class FrmBestand
         '
         'txt_mp_MandantId
         '
-        Me.txt_mp_MandantId.Location = New System.Drawing.Point(546, 6)
+        Me.txt_mp_MandantId.Location = New System.Drawing.Point(495, 6)
         Me.txt_mp_MandantId.Name = "txt_mp_MandantId"
         Me.txt_mp_MandantId.ReadOnly = True
         Me.txt_mp_MandantId.Size = New System.Drawing.Size(80, 20)
@@ -8010,7 +8198,7 @@ Partial Friend Class FrmBestand
         '
         'cmdZusageEntw
         '
-        Me.cmdZusageEntw.Location = New System.Drawing.Point(229, 32)
+        Me.cmdZusageEntw.Location = New System.Drawing.Point(224, 32)
         Me.cmdZusageEntw.Name = "cmdZusageEntw"
         Me.cmdZusageEntw.Size = New System.Drawing.Size(131, 23)
         Me.cmdZusageEntw.TabIndex = 8
@@ -8036,7 +8224,7 @@ Partial Friend Class FrmBestand
         Me.lblStatus.AutoSize = False
         Me.lblStatus.Location = New System.Drawing.Point(6, 16)
         Me.lblStatus.Name = "lblStatus"
-        Me.lblStatus.Size = New System.Drawing.Size(120, 13)
+        Me.lblStatus.Size = New System.Drawing.Size(120, 17)
         Me.lblStatus.TabIndex = 0
         Me.lblStatus.Text = ""
         '
@@ -8045,7 +8233,7 @@ Partial Friend Class FrmBestand
         Me.Label203.AutoSize = False
         Me.Label203.Location = New System.Drawing.Point(132, 16)
         Me.Label203.Name = "Label203"
-        Me.Label203.Size = New System.Drawing.Size(95, 13)
+        Me.Label203.Size = New System.Drawing.Size(95, 17)
         Me.Label203.TabIndex = 1
         Me.Label203.Text = "Rechenergebnis:"
         '
@@ -8054,23 +8242,23 @@ Partial Friend Class FrmBestand
         Me.lblRechenergebnis.AutoSize = False
         Me.lblRechenergebnis.Location = New System.Drawing.Point(233, 16)
         Me.lblRechenergebnis.Name = "lblRechenergebnis"
-        Me.lblRechenergebnis.Size = New System.Drawing.Size(150, 13)
+        Me.lblRechenergebnis.Size = New System.Drawing.Size(150, 17)
         Me.lblRechenergebnis.TabIndex = 2
         Me.lblRechenergebnis.Text = ""
         '
         'lblErgebnisDatum
         '
         Me.lblErgebnisDatum.AutoSize = False
-        Me.lblErgebnisDatum.Location = New System.Drawing.Point(6, 31)
+        Me.lblErgebnisDatum.Location = New System.Drawing.Point(6, 35)
         Me.lblErgebnisDatum.Name = "lblErgebnisDatum"
-        Me.lblErgebnisDatum.Size = New System.Drawing.Size(120, 13)
+        Me.lblErgebnisDatum.Size = New System.Drawing.Size(120, 17)
         Me.lblErgebnisDatum.TabIndex = 3
         Me.lblErgebnisDatum.Text = ""
         '
         'chkPrognoseZumStichtag
         '
         Me.chkPrognoseZumStichtag.AutoSize = True
-        Me.chkPrognoseZumStichtag.Location = New System.Drawing.Point(132, 31)
+        Me.chkPrognoseZumStichtag.Location = New System.Drawing.Point(132, 35)
         Me.chkPrognoseZumStichtag.Name = "chkPrognoseZumStichtag"
         Me.chkPrognoseZumStichtag.Size = New System.Drawing.Size(159, 17)
         Me.chkPrognoseZumStichtag.TabIndex = 4
@@ -8079,7 +8267,7 @@ Partial Friend Class FrmBestand
         'txtRechengrundlagen
         '
         Me.txtRechengrundlagen.AutoSize = False
-        Me.txtRechengrundlagen.Location = New System.Drawing.Point(6, 50)
+        Me.txtRechengrundlagen.Location = New System.Drawing.Point(6, 54)
         Me.txtRechengrundlagen.Name = "txtRechengrundlagen"
         Me.txtRechengrundlagen.Size = New System.Drawing.Size(360, 140)
         Me.txtRechengrundlagen.TabIndex = 5
@@ -8091,7 +8279,7 @@ Partial Friend Class FrmBestand
         Me.lblFehlertext.ForeColor = System.Drawing.Color.Red
         Me.lblFehlertext.Location = New System.Drawing.Point(132, 16)
         Me.lblFehlertext.Name = "lblFehlertext"
-        Me.lblFehlertext.Size = New System.Drawing.Size(95, 13)
+        Me.lblFehlertext.Size = New System.Drawing.Size(95, 17)
         Me.lblFehlertext.TabIndex = 6
         Me.lblFehlertext.Text = ""
         '
@@ -8147,7 +8335,7 @@ Partial Friend Class FrmBestand
         'chkImpBestand
         '
         Me.chkImpBestand.AutoSize = True
-        Me.chkImpBestand.Location = New System.Drawing.Point(162, 39)
+        Me.chkImpBestand.Location = New System.Drawing.Point(142, 39)
         Me.chkImpBestand.Name = "chkImpBestand"
         Me.chkImpBestand.Size = New System.Drawing.Size(256, 17)
         Me.chkImpBestand.TabIndex = 4
@@ -8159,14 +8347,14 @@ Partial Friend Class FrmBestand
         Me.lblImpInfoDelete.ForeColor = System.Drawing.Color.Red
         Me.lblImpInfoDelete.Location = New System.Drawing.Point(10, 62)
         Me.lblImpInfoDelete.Name = "lblImpInfoDelete"
-        Me.lblImpInfoDelete.Size = New System.Drawing.Size(400, 13)
+        Me.lblImpInfoDelete.Size = New System.Drawing.Size(400, 17)
         Me.lblImpInfoDelete.TabIndex = 5
         Me.lblImpInfoDelete.Text = "Achtung: die vorhandenen Daten werden ersetzt."
         '
         'optSelect
         '
         Me.optSelect.AutoSize = True
-        Me.optSelect.Location = New System.Drawing.Point(10, 81)
+        Me.optSelect.Location = New System.Drawing.Point(10, 85)
         Me.optSelect.Name = "optSelect"
         Me.optSelect.Size = New System.Drawing.Size(146, 17)
         Me.optSelect.TabIndex = 6
@@ -8180,9 +8368,9 @@ Partial Friend Class FrmBestand
         Me.pnlImpACCSelect.Controls.Add(Me.chkImpRGPrognose)
         Me.pnlImpACCSelect.Controls.Add(Me.chkImpElAkte)
         Me.pnlImpACCSelect.Controls.Add(Me.chkImpUni)
-        Me.pnlImpACCSelect.Location = New System.Drawing.Point(30, 104)
+        Me.pnlImpACCSelect.Location = New System.Drawing.Point(30, 108)
         Me.pnlImpACCSelect.Name = "pnlImpACCSelect"
-        Me.pnlImpACCSelect.Size = New System.Drawing.Size(377, 46)
+        Me.pnlImpACCSelect.Size = New System.Drawing.Size(325, 46)
         Me.pnlImpACCSelect.TabIndex = 7
         '
         'chkImpRGRechengrundlagen
@@ -8224,7 +8412,7 @@ Partial Friend Class FrmBestand
         'chkImpElAkte
         '
         Me.chkImpElAkte.AutoSize = True
-        Me.chkImpElAkte.Location = New System.Drawing.Point(132, 23)
+        Me.chkImpElAkte.Location = New System.Drawing.Point(80, 23)
         Me.chkImpElAkte.Name = "chkImpElAkte"
         Me.chkImpElAkte.Size = New System.Drawing.Size(74, 17)
         Me.chkImpElAkte.TabIndex = 4
@@ -8233,7 +8421,7 @@ Partial Friend Class FrmBestand
         'chkImpUni
         '
         Me.chkImpUni.AutoSize = True
-        Me.chkImpUni.Location = New System.Drawing.Point(212, 23)
+        Me.chkImpUni.Location = New System.Drawing.Point(160, 23)
         Me.chkImpUni.Name = "chkImpUni"
         Me.chkImpUni.Size = New System.Drawing.Size(165, 17)
         Me.chkImpUni.TabIndex = 5
@@ -8241,7 +8429,7 @@ Partial Friend Class FrmBestand
         '
         'cmdImport
         '
-        Me.cmdImport.Location = New System.Drawing.Point(10, 156)
+        Me.cmdImport.Location = New System.Drawing.Point(10, 160)
         Me.cmdImport.Name = "cmdImport"
         Me.cmdImport.Size = New System.Drawing.Size(85, 23)
         Me.cmdImport.TabIndex = 8
@@ -8360,7 +8548,7 @@ Partial Friend Class FrmBestand
         Me.lblDauer.AutoSize = False
         Me.lblDauer.Location = New System.Drawing.Point(389, 410)
         Me.lblDauer.Name = "lblDauer"
-        Me.lblDauer.Size = New System.Drawing.Size(200, 13)
+        Me.lblDauer.Size = New System.Drawing.Size(200, 17)
         Me.lblDauer.TabIndex = 5
         Me.lblDauer.Text = ""
         '
@@ -10671,7 +10859,9 @@ Partial Friend Class FrmBestand
         Me.pnlOptionenGutachten.PerformLayout()
         Me.pnlOptionenBeschrZusatzinfo.ResumeLayout(False)
         Me.pnlOptionenBeschrZusatzinfo.PerformLayout()
+        Me.Panel3.ResumeLayout(False)
         Me.pnlOptionenFarben.ResumeLayout(False)
+        Me.pnlOptionenFarben.PerformLayout()
         Me.pnlOptionenDrucken.ResumeLayout(False)
         Me.pnlOptionenDrucken.PerformLayout()
         Me.pnlAnsichtErgebnis.ResumeLayout(False)

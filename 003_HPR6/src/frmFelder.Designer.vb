@@ -45,7 +45,7 @@ Partial Class frmFelder
     '
     'cmdFelderSave
     '
-    Me.cmdFelderSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+    Me.cmdFelderSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
     Me.cmdFelderSave.Image = CType(resources.GetObject("cmdFelderSave.Image"), System.Drawing.Image)
     Me.cmdFelderSave.ImageTransparentColor = System.Drawing.Color.Magenta
     Me.cmdFelderSave.Name = "cmdFelderSave"

@@ -71,7 +71,7 @@ Partial Class frmMassenAenderungen
         '
         'cmdAusfuehren
         '
-        Me.cmdAusfuehren.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.cmdAusfuehren.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.cmdAusfuehren.Image = CType(resources.GetObject("cmdAusfuehren.Image"), System.Drawing.Image)
         Me.cmdAusfuehren.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.cmdAusfuehren.Name = "cmdAusfuehren"
@@ -82,16 +82,17 @@ Partial Class frmMassenAenderungen
         '
         'cmdDelete
         '
-        Me.cmdDelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.cmdDelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.cmdDelete.Image = CType(resources.GetObject("cmdDelete.Image"), System.Drawing.Image)
         Me.cmdDelete.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.cmdDelete.Name = "cmdDelete"
         Me.cmdDelete.Size = New System.Drawing.Size(23, 22)
+        Me.cmdDelete.Text = "Löschen"
         Me.cmdDelete.ToolTipText = "Betroffene Datensätze löschen"
         '
         'cmdCount
         '
-        Me.cmdCount.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.cmdCount.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.cmdCount.Image = CType(resources.GetObject("cmdCount.Image"), System.Drawing.Image)
         Me.cmdCount.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.cmdCount.Name = "cmdCount"

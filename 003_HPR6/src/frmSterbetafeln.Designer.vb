@@ -87,7 +87,7 @@ Partial Class frmSterbetafeln
         'C_STNeu
         '
         Me.C_STNeu.AutoSize = False
-        Me.C_STNeu.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.C_STNeu.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.C_STNeu.Image = CType(resources.GetObject("C_STNeu.Image"), System.Drawing.Image)
         Me.C_STNeu.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.C_STNeu.Name = "C_STNeu"
@@ -97,7 +97,7 @@ Partial Class frmSterbetafeln
         'tlSpeichern
         '
         Me.tlSpeichern.AutoSize = False
-        Me.tlSpeichern.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.tlSpeichern.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.tlSpeichern.Image = CType(resources.GetObject("tlSpeichern.Image"), System.Drawing.Image)
         Me.tlSpeichern.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tlSpeichern.Name = "tlSpeichern"
@@ -107,7 +107,7 @@ Partial Class frmSterbetafeln
         'C_STdelete
         '
         Me.C_STdelete.AutoSize = False
-        Me.C_STdelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.C_STdelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.C_STdelete.Image = CType(resources.GetObject("C_STdelete.Image"), System.Drawing.Image)
         Me.C_STdelete.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.C_STdelete.Name = "C_STdelete"
