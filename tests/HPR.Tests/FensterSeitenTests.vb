@@ -66,6 +66,8 @@ Public Class FensterSeitenTests
             File.Copy(datei, Path.Combine(ordner, Path.GetFileName(datei)))
         Next
         Dim vorher As clsConn = GlobalVars.hpr5Conn
+        Dim system As clsConn = systemTabellen.hpr5SystemConn
+        Dim datenOrdner As String = GlobalVars.data_lib
         Dim fenster As FrmBestand = frmBestandFunc.globFrmBestand
         Try
             PrConst.init()
@@ -77,7 +79,8 @@ Public Class FensterSeitenTests
             End Using
         Finally
             GlobalVars.hpr5Conn = vorher
-            systemTabellen.hpr5SystemConn = Nothing
+            systemTabellen.hpr5SystemConn = system
+            GlobalVars.data_lib = datenOrdner
             frmBestandFunc.globFrmBestand = fenster
             Mono.Data.Sqlite.SqliteConnection.ClearAllPools()
             Directory.Delete(ordner, True)
