@@ -78,11 +78,14 @@ Partial Friend Class FrmBestand
         Dim lbl_txtZinsATZ As System.Windows.Forms.Label
         Dim lbl_cmbRgATZBerech As System.Windows.Forms.Label
         Dim lbl_cmbRgBeihilfetarif As System.Windows.Forms.Label
+        Dim lblFluktuation As System.Windows.Forms.Label
         Dim lbl_cmbFluktuation As System.Windows.Forms.Label
         Dim lbl_txtRgFlukWahrscheinlichkeit As System.Windows.Forms.Label
         Dim lbl_txtRgFLukEndAlter As System.Windows.Forms.Label
+        Dim lblTrends As System.Windows.Forms.Label
         Dim lbl_txtRGBilmogGehaltstrend As System.Windows.Forms.Label
         Dim lbl_cmbMntelVersorgung As System.Windows.Forms.Label
+        Dim lblBeamte As System.Windows.Forms.Label
         Dim lbl_cmbRGBundesLand As System.Windows.Forms.Label
         Dim lbl_cmbBesTabelle As System.Windows.Forms.Label
         Dim lbl_Berech_MaxAnrRente_EUR As System.Windows.Forms.Label
@@ -1281,11 +1284,14 @@ Partial Friend Class FrmBestand
         lbl_txtZinsATZ = New System.Windows.Forms.Label()
         lbl_cmbRgATZBerech = New System.Windows.Forms.Label()
         lbl_cmbRgBeihilfetarif = New System.Windows.Forms.Label()
+        lblFluktuation = New System.Windows.Forms.Label()
         lbl_cmbFluktuation = New System.Windows.Forms.Label()
         lbl_txtRgFlukWahrscheinlichkeit = New System.Windows.Forms.Label()
         lbl_txtRgFLukEndAlter = New System.Windows.Forms.Label()
+        lblTrends = New System.Windows.Forms.Label()
         lbl_txtRGBilmogGehaltstrend = New System.Windows.Forms.Label()
         lbl_cmbMntelVersorgung = New System.Windows.Forms.Label()
+        lblBeamte = New System.Windows.Forms.Label()
         lbl_cmbRGBundesLand = New System.Windows.Forms.Label()
         lbl_cmbBesTabelle = New System.Windows.Forms.Label()
         lbl_Berech_MaxAnrRente_EUR = New System.Windows.Forms.Label()
@@ -3211,7 +3217,7 @@ Partial Friend Class FrmBestand
         Me.pnlRG.Controls.Add(Me.pnlRGAltersVerschiebung)
         Me.pnlRG.Location = New System.Drawing.Point(6, 6)
         Me.pnlRG.Name = "pnlRG"
-        Me.pnlRG.Size = New System.Drawing.Size(883, 791)
+        Me.pnlRG.Size = New System.Drawing.Size(883, 842)
         Me.pnlRG.TabIndex = 0
         '
         'pnlRGBerVariante
@@ -3716,6 +3722,7 @@ Partial Friend Class FrmBestand
         '
         'pnlRgFluktuation
         '
+        Me.pnlRgFluktuation.Controls.Add(lblFluktuation)
         Me.pnlRgFluktuation.Controls.Add(lbl_cmbFluktuation)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbFluktuation)
         Me.pnlRgFluktuation.Controls.Add(Me.cmbRgFluktESTG)
@@ -3727,84 +3734,95 @@ Partial Friend Class FrmBestand
         Me.pnlRgFluktuation.Controls.Add(Me.chkRGFlukBeih)
         Me.pnlRgFluktuation.Location = New System.Drawing.Point(6, 393)
         Me.pnlRgFluktuation.Name = "pnlRgFluktuation"
-        Me.pnlRgFluktuation.Size = New System.Drawing.Size(436, 78)
+        Me.pnlRgFluktuation.Size = New System.Drawing.Size(436, 95)
         Me.pnlRgFluktuation.TabIndex = 2
+        '
+        'lblFluktuation
+        '
+        lblFluktuation.AutoSize = True
+        lblFluktuation.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblFluktuation.Location = New System.Drawing.Point(0, 2)
+        lblFluktuation.Name = "lblFluktuation"
+        lblFluktuation.Size = New System.Drawing.Size(75, 13)
+        lblFluktuation.TabIndex = 0
+        lblFluktuation.Text = "Fluktuation"
         '
         'lbl_cmbFluktuation
         '
         lbl_cmbFluktuation.AutoSize = True
-        lbl_cmbFluktuation.Location = New System.Drawing.Point(0, 5)
+        lbl_cmbFluktuation.Location = New System.Drawing.Point(0, 22)
         lbl_cmbFluktuation.Name = "lbl_cmbFluktuation"
         lbl_cmbFluktuation.Size = New System.Drawing.Size(72, 13)
-        lbl_cmbFluktuation.TabIndex = 0
+        lbl_cmbFluktuation.TabIndex = 1
         lbl_cmbFluktuation.Text = "Fluktuation"
         '
         'cmbFluktuation
         '
-        Me.cmbFluktuation.Location = New System.Drawing.Point(78, 2)
+        Me.cmbFluktuation.Location = New System.Drawing.Point(78, 19)
         Me.cmbFluktuation.Name = "cmbFluktuation"
         Me.cmbFluktuation.Size = New System.Drawing.Size(120, 21)
-        Me.cmbFluktuation.TabIndex = 1
+        Me.cmbFluktuation.TabIndex = 2
         '
         'cmbRgFluktESTG
         '
-        Me.cmbRgFluktESTG.Location = New System.Drawing.Point(204, 2)
+        Me.cmbRgFluktESTG.Location = New System.Drawing.Point(204, 19)
         Me.cmbRgFluktESTG.Name = "cmbRgFluktESTG"
         Me.cmbRgFluktESTG.Size = New System.Drawing.Size(120, 21)
-        Me.cmbRgFluktESTG.TabIndex = 2
+        Me.cmbRgFluktESTG.TabIndex = 3
         '
         'lbl_txtRgFlukWahrscheinlichkeit
         '
         lbl_txtRgFlukWahrscheinlichkeit.AutoSize = True
-        lbl_txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(0, 32)
+        lbl_txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(0, 49)
         lbl_txtRgFlukWahrscheinlichkeit.Name = "lbl_txtRgFlukWahrscheinlichkeit"
         lbl_txtRgFlukWahrscheinlichkeit.Size = New System.Drawing.Size(104, 13)
-        lbl_txtRgFlukWahrscheinlichkeit.TabIndex = 3
+        lbl_txtRgFlukWahrscheinlichkeit.TabIndex = 4
         lbl_txtRgFlukWahrscheinlichkeit.Text = "Fluktuationswert"
         '
         'txtRgFlukWahrscheinlichkeit
         '
-        Me.txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(110, 29)
+        Me.txtRgFlukWahrscheinlichkeit.Location = New System.Drawing.Point(110, 46)
         Me.txtRgFlukWahrscheinlichkeit.Name = "txtRgFlukWahrscheinlichkeit"
         Me.txtRgFlukWahrscheinlichkeit.Size = New System.Drawing.Size(60, 20)
-        Me.txtRgFlukWahrscheinlichkeit.TabIndex = 4
+        Me.txtRgFlukWahrscheinlichkeit.TabIndex = 5
         '
         'lbl_txtRgFLukEndAlter
         '
         lbl_txtRgFLukEndAlter.AutoSize = True
-        lbl_txtRgFLukEndAlter.Location = New System.Drawing.Point(182, 32)
+        lbl_txtRgFLukEndAlter.Location = New System.Drawing.Point(182, 49)
         lbl_txtRgFLukEndAlter.Name = "lbl_txtRgFLukEndAlter"
         lbl_txtRgFLukEndAlter.Size = New System.Drawing.Size(182, 13)
-        lbl_txtRgFLukEndAlter.TabIndex = 5
+        lbl_txtRgFLukEndAlter.TabIndex = 6
         lbl_txtRgFLukEndAlter.Text = "Endalter für die Fluktuation"
         '
         'txtRgFLukEndAlter
         '
-        Me.txtRgFLukEndAlter.Location = New System.Drawing.Point(370, 29)
+        Me.txtRgFLukEndAlter.Location = New System.Drawing.Point(370, 46)
         Me.txtRgFLukEndAlter.Name = "txtRgFLukEndAlter"
         Me.txtRgFLukEndAlter.Size = New System.Drawing.Size(60, 20)
-        Me.txtRgFLukEndAlter.TabIndex = 6
+        Me.txtRgFLukEndAlter.TabIndex = 7
         '
         'chkRGFlukJubi
         '
         Me.chkRGFlukJubi.AutoSize = True
-        Me.chkRGFlukJubi.Location = New System.Drawing.Point(0, 55)
+        Me.chkRGFlukJubi.Location = New System.Drawing.Point(0, 72)
         Me.chkRGFlukJubi.Name = "chkRGFlukJubi"
         Me.chkRGFlukJubi.Size = New System.Drawing.Size(152, 17)
-        Me.chkRGFlukJubi.TabIndex = 7
+        Me.chkRGFlukJubi.TabIndex = 8
         Me.chkRGFlukJubi.Text = "Fluktuation Jubiläum"
         '
         'chkRGFlukBeih
         '
         Me.chkRGFlukBeih.AutoSize = True
-        Me.chkRGFlukBeih.Location = New System.Drawing.Point(158, 55)
+        Me.chkRGFlukBeih.Location = New System.Drawing.Point(158, 72)
         Me.chkRGFlukBeih.Name = "chkRGFlukBeih"
         Me.chkRGFlukBeih.Size = New System.Drawing.Size(152, 17)
-        Me.chkRGFlukBeih.TabIndex = 8
+        Me.chkRGFlukBeih.TabIndex = 9
         Me.chkRGFlukBeih.Text = "Fluktuation Beihilfe"
         '
         'pnlRgBilmog
         '
+        Me.pnlRgBilmog.Controls.Add(lblTrends)
         Me.pnlRgBilmog.Controls.Add(lbl_txtRGBilmogGehaltstrend)
         Me.pnlRgBilmog.Controls.Add(Me.txtRGBilmogGehaltstrend)
         Me.pnlRgBilmog.Controls.Add(Me.lblRGRentenTrend)
@@ -3816,95 +3834,105 @@ Partial Friend Class FrmBestand
         Me.pnlRgBilmog.Controls.Add(Me.chkRgGHKapital)
         Me.pnlRgBilmog.Controls.Add(Me.chkTrendBeih)
         Me.pnlRgBilmog.Controls.Add(Me.Panel7)
-        Me.pnlRgBilmog.Location = New System.Drawing.Point(6, 477)
+        Me.pnlRgBilmog.Location = New System.Drawing.Point(6, 494)
         Me.pnlRgBilmog.Name = "pnlRgBilmog"
-        Me.pnlRgBilmog.Size = New System.Drawing.Size(633, 107)
+        Me.pnlRgBilmog.Size = New System.Drawing.Size(633, 124)
         Me.pnlRgBilmog.TabIndex = 3
+        '
+        'lblTrends
+        '
+        lblTrends.AutoSize = True
+        lblTrends.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblTrends.Location = New System.Drawing.Point(0, 2)
+        lblTrends.Name = "lblTrends"
+        lblTrends.Size = New System.Drawing.Size(42, 13)
+        lblTrends.TabIndex = 0
+        lblTrends.Text = "Trends"
         '
         'lbl_txtRGBilmogGehaltstrend
         '
         lbl_txtRGBilmogGehaltstrend.AutoSize = True
-        lbl_txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(0, 5)
+        lbl_txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(0, 22)
         lbl_txtRGBilmogGehaltstrend.Name = "lbl_txtRGBilmogGehaltstrend"
         lbl_txtRGBilmogGehaltstrend.Size = New System.Drawing.Size(111, 13)
-        lbl_txtRGBilmogGehaltstrend.TabIndex = 0
+        lbl_txtRGBilmogGehaltstrend.TabIndex = 1
         lbl_txtRGBilmogGehaltstrend.Text = "Gehaltstrend in %"
         '
         'txtRGBilmogGehaltstrend
         '
-        Me.txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(117, 2)
+        Me.txtRGBilmogGehaltstrend.Location = New System.Drawing.Point(117, 19)
         Me.txtRGBilmogGehaltstrend.Name = "txtRGBilmogGehaltstrend"
         Me.txtRGBilmogGehaltstrend.Size = New System.Drawing.Size(60, 20)
-        Me.txtRGBilmogGehaltstrend.TabIndex = 1
+        Me.txtRGBilmogGehaltstrend.TabIndex = 2
         '
         'lblRGRentenTrend
         '
         Me.lblRGRentenTrend.AutoSize = True
-        Me.lblRGRentenTrend.Location = New System.Drawing.Point(189, 5)
+        Me.lblRGRentenTrend.Location = New System.Drawing.Point(189, 22)
         Me.lblRGRentenTrend.Name = "lblRGRentenTrend"
         Me.lblRGRentenTrend.Size = New System.Drawing.Size(163, 13)
-        Me.lblRGRentenTrend.TabIndex = 2
+        Me.lblRGRentenTrend.TabIndex = 3
         Me.lblRGRentenTrend.Text = "Rententrend/Rentendynamik"
         '
         'txtRGBilmogRententrend
         '
-        Me.txtRGBilmogRententrend.Location = New System.Drawing.Point(358, 2)
+        Me.txtRGBilmogRententrend.Location = New System.Drawing.Point(358, 19)
         Me.txtRGBilmogRententrend.Name = "txtRGBilmogRententrend"
         Me.txtRGBilmogRententrend.Size = New System.Drawing.Size(60, 20)
-        Me.txtRGBilmogRententrend.TabIndex = 3
+        Me.txtRGBilmogRententrend.TabIndex = 4
         '
         'chkGehaltstrendATZ
         '
         Me.chkGehaltstrendATZ.AutoSize = True
-        Me.chkGehaltstrendATZ.Location = New System.Drawing.Point(0, 28)
+        Me.chkGehaltstrendATZ.Location = New System.Drawing.Point(0, 45)
         Me.chkGehaltstrendATZ.Name = "chkGehaltstrendATZ"
         Me.chkGehaltstrendATZ.Size = New System.Drawing.Size(126, 17)
-        Me.chkGehaltstrendATZ.TabIndex = 4
+        Me.chkGehaltstrendATZ.TabIndex = 5
         Me.chkGehaltstrendATZ.Text = "Gehaltstrend ATZ"
         '
         'chkGehaltsTrendJubi
         '
         Me.chkGehaltsTrendJubi.AutoSize = True
-        Me.chkGehaltsTrendJubi.Location = New System.Drawing.Point(132, 28)
+        Me.chkGehaltsTrendJubi.Location = New System.Drawing.Point(132, 45)
         Me.chkGehaltsTrendJubi.Name = "chkGehaltsTrendJubi"
         Me.chkGehaltsTrendJubi.Size = New System.Drawing.Size(159, 17)
-        Me.chkGehaltsTrendJubi.TabIndex = 5
+        Me.chkGehaltsTrendJubi.TabIndex = 6
         Me.chkGehaltsTrendJubi.Text = "Gehaltstrend Jubiläum"
         '
         'chkRgGhEhAktive
         '
         Me.chkRgGhEhAktive.AutoSize = True
-        Me.chkRgGhEhAktive.Location = New System.Drawing.Point(297, 28)
+        Me.chkRgGhEhAktive.Location = New System.Drawing.Point(297, 45)
         Me.chkRgGhEhAktive.Name = "chkRgGhEhAktive"
         Me.chkRgGhEhAktive.Size = New System.Drawing.Size(185, 17)
-        Me.chkRgGhEhAktive.TabIndex = 6
+        Me.chkRgGhEhAktive.TabIndex = 7
         Me.chkRgGhEhAktive.Text = "Gehaltstrend ehem. Aktive"
         '
         'chkRgGhTechRentner
         '
         Me.chkRgGhTechRentner.AutoSize = True
-        Me.chkRgGhTechRentner.Location = New System.Drawing.Point(0, 51)
+        Me.chkRgGhTechRentner.Location = New System.Drawing.Point(0, 68)
         Me.chkRgGhTechRentner.Name = "chkRgGhTechRentner"
         Me.chkRgGhTechRentner.Size = New System.Drawing.Size(198, 17)
-        Me.chkRgGhTechRentner.TabIndex = 7
+        Me.chkRgGhTechRentner.TabIndex = 8
         Me.chkRgGhTechRentner.Text = "Gehaltstrend techn. Rentner"
         '
         'chkRgGHKapital
         '
         Me.chkRgGHKapital.AutoSize = True
-        Me.chkRgGHKapital.Location = New System.Drawing.Point(204, 51)
+        Me.chkRgGHKapital.Location = New System.Drawing.Point(204, 68)
         Me.chkRgGHKapital.Name = "chkRgGHKapital"
         Me.chkRgGHKapital.Size = New System.Drawing.Size(152, 17)
-        Me.chkRgGHKapital.TabIndex = 8
+        Me.chkRgGHKapital.TabIndex = 9
         Me.chkRgGHKapital.Text = "Gehaltstrend Kapital"
         '
         'chkTrendBeih
         '
         Me.chkTrendBeih.AutoSize = True
-        Me.chkTrendBeih.Location = New System.Drawing.Point(362, 51)
+        Me.chkTrendBeih.Location = New System.Drawing.Point(362, 68)
         Me.chkTrendBeih.Name = "chkTrendBeih"
         Me.chkTrendBeih.Size = New System.Drawing.Size(113, 17)
-        Me.chkTrendBeih.TabIndex = 9
+        Me.chkTrendBeih.TabIndex = 10
         Me.chkTrendBeih.Text = "Trend Beihilfe"
         '
         'Panel7
@@ -3912,10 +3940,10 @@ Partial Friend Class FrmBestand
         Me.Panel7.Controls.Add(lbl_cmbMntelVersorgung)
         Me.Panel7.Controls.Add(Me.cmbMntelVersorgung)
         Me.Panel7.Controls.Add(Me.chkRgmntelBeih)
-        Me.Panel7.Location = New System.Drawing.Point(0, 74)
+        Me.Panel7.Location = New System.Drawing.Point(0, 91)
         Me.Panel7.Name = "Panel7"
         Me.Panel7.Size = New System.Drawing.Size(633, 27)
-        Me.Panel7.TabIndex = 10
+        Me.Panel7.TabIndex = 11
         '
         'lbl_cmbMntelVersorgung
         '
@@ -3944,6 +3972,7 @@ Partial Friend Class FrmBestand
         '
         'pnlRechenGrundLageBeamten
         '
+        Me.pnlRechenGrundLageBeamten.Controls.Add(lblBeamte)
         Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_cmbRGBundesLand)
         Me.pnlRechenGrundLageBeamten.Controls.Add(Me.cmbRGBundesLand)
         Me.pnlRechenGrundLageBeamten.Controls.Add(lbl_cmbBesTabelle)
@@ -3963,165 +3992,175 @@ Partial Friend Class FrmBestand
         Me.pnlRechenGrundLageBeamten.Controls.Add(Me.chkRentenEinIR)
         Me.pnlRechenGrundLageBeamten.Controls.Add(Me.chkRG45Dienstjahre)
         Me.pnlRechenGrundLageBeamten.Controls.Add(Me.cmbRG45Dienstjahre)
-        Me.pnlRechenGrundLageBeamten.Location = New System.Drawing.Point(6, 590)
+        Me.pnlRechenGrundLageBeamten.Location = New System.Drawing.Point(6, 624)
         Me.pnlRechenGrundLageBeamten.Name = "pnlRechenGrundLageBeamten"
-        Me.pnlRechenGrundLageBeamten.Size = New System.Drawing.Size(871, 158)
+        Me.pnlRechenGrundLageBeamten.Size = New System.Drawing.Size(871, 175)
         Me.pnlRechenGrundLageBeamten.TabIndex = 4
+        '
+        'lblBeamte
+        '
+        lblBeamte.AutoSize = True
+        lblBeamte.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        lblBeamte.Location = New System.Drawing.Point(0, 2)
+        lblBeamte.Name = "lblBeamte"
+        lblBeamte.Size = New System.Drawing.Size(42, 13)
+        lblBeamte.TabIndex = 0
+        lblBeamte.Text = "Beamte"
         '
         'lbl_cmbRGBundesLand
         '
         lbl_cmbRGBundesLand.AutoSize = True
-        lbl_cmbRGBundesLand.Location = New System.Drawing.Point(0, 5)
+        lbl_cmbRGBundesLand.Location = New System.Drawing.Point(0, 22)
         lbl_cmbRGBundesLand.Name = "lbl_cmbRGBundesLand"
         lbl_cmbRGBundesLand.Size = New System.Drawing.Size(65, 13)
-        lbl_cmbRGBundesLand.TabIndex = 0
+        lbl_cmbRGBundesLand.TabIndex = 1
         lbl_cmbRGBundesLand.Text = "Bundesland"
         '
         'cmbRGBundesLand
         '
-        Me.cmbRGBundesLand.Location = New System.Drawing.Point(175, 2)
+        Me.cmbRGBundesLand.Location = New System.Drawing.Point(175, 19)
         Me.cmbRGBundesLand.Name = "cmbRGBundesLand"
         Me.cmbRGBundesLand.Size = New System.Drawing.Size(150, 21)
-        Me.cmbRGBundesLand.TabIndex = 1
+        Me.cmbRGBundesLand.TabIndex = 2
         '
         'lbl_cmbBesTabelle
         '
         lbl_cmbBesTabelle.AutoSize = True
-        lbl_cmbBesTabelle.Location = New System.Drawing.Point(437, 5)
+        lbl_cmbBesTabelle.Location = New System.Drawing.Point(437, 22)
         lbl_cmbBesTabelle.Name = "lbl_cmbBesTabelle"
         lbl_cmbBesTabelle.Size = New System.Drawing.Size(111, 13)
-        lbl_cmbBesTabelle.TabIndex = 2
+        lbl_cmbBesTabelle.TabIndex = 3
         lbl_cmbBesTabelle.Text = "Besoldungstabelle"
         '
         'cmbBesTabelle
         '
-        Me.cmbBesTabelle.Location = New System.Drawing.Point(645, 2)
+        Me.cmbBesTabelle.Location = New System.Drawing.Point(645, 19)
         Me.cmbBesTabelle.Name = "cmbBesTabelle"
         Me.cmbBesTabelle.Size = New System.Drawing.Size(220, 21)
-        Me.cmbBesTabelle.TabIndex = 3
+        Me.cmbBesTabelle.TabIndex = 4
         '
         'lbl_Berech_MaxAnrRente_EUR
         '
         lbl_Berech_MaxAnrRente_EUR.AutoSize = True
-        lbl_Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(0, 32)
+        lbl_Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(0, 49)
         lbl_Berech_MaxAnrRente_EUR.Name = "lbl_Berech_MaxAnrRente_EUR"
         lbl_Berech_MaxAnrRente_EUR.Size = New System.Drawing.Size(137, 13)
-        lbl_Berech_MaxAnrRente_EUR.TabIndex = 4
+        lbl_Berech_MaxAnrRente_EUR.TabIndex = 5
         lbl_Berech_MaxAnrRente_EUR.Text = "Maximalanrechnung EUR"
         '
         'Berech_MaxAnrRente_EUR
         '
-        Me.Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(175, 29)
+        Me.Berech_MaxAnrRente_EUR.Location = New System.Drawing.Point(175, 46)
         Me.Berech_MaxAnrRente_EUR.Name = "Berech_MaxAnrRente_EUR"
         Me.Berech_MaxAnrRente_EUR.Size = New System.Drawing.Size(80, 20)
-        Me.Berech_MaxAnrRente_EUR.TabIndex = 5
+        Me.Berech_MaxAnrRente_EUR.TabIndex = 6
         '
         'lbl_Berech_AnrSV
         '
         lbl_Berech_AnrSV.AutoSize = True
-        lbl_Berech_AnrSV.Location = New System.Drawing.Point(437, 32)
+        lbl_Berech_AnrSV.Location = New System.Drawing.Point(437, 49)
         lbl_Berech_AnrSV.Name = "lbl_Berech_AnrSV"
         lbl_Berech_AnrSV.Size = New System.Drawing.Size(169, 13)
-        lbl_Berech_AnrSV.TabIndex = 6
+        lbl_Berech_AnrSV.TabIndex = 7
         lbl_Berech_AnrSV.Text = "Anrechnung ges. Rente in %"
         '
         'Berech_AnrSV
         '
-        Me.Berech_AnrSV.Location = New System.Drawing.Point(645, 29)
+        Me.Berech_AnrSV.Location = New System.Drawing.Point(645, 46)
         Me.Berech_AnrSV.Name = "Berech_AnrSV"
         Me.Berech_AnrSV.Size = New System.Drawing.Size(60, 20)
-        Me.Berech_AnrSV.TabIndex = 7
+        Me.Berech_AnrSV.TabIndex = 8
         '
         'lbl_berech_hblproz
         '
         lbl_berech_hblproz.AutoSize = True
-        lbl_berech_hblproz.Location = New System.Drawing.Point(0, 58)
+        lbl_berech_hblproz.Location = New System.Drawing.Point(0, 75)
         lbl_berech_hblproz.Name = "lbl_berech_hblproz"
         lbl_berech_hblproz.Size = New System.Drawing.Size(169, 13)
-        lbl_berech_hblproz.TabIndex = 8
+        lbl_berech_hblproz.TabIndex = 9
         lbl_berech_hblproz.Text = "Höhe der HBL-Leistung in %"
         '
         'berech_hblproz
         '
-        Me.berech_hblproz.Location = New System.Drawing.Point(175, 55)
+        Me.berech_hblproz.Location = New System.Drawing.Point(175, 72)
         Me.berech_hblproz.Name = "berech_hblproz"
         Me.berech_hblproz.Size = New System.Drawing.Size(60, 20)
-        Me.berech_hblproz.TabIndex = 9
+        Me.berech_hblproz.TabIndex = 10
         '
         'lbl_txtRgEndalterFWB
         '
         lbl_txtRgEndalterFWB.AutoSize = True
-        lbl_txtRgEndalterFWB.Location = New System.Drawing.Point(437, 58)
+        lbl_txtRgEndalterFWB.Location = New System.Drawing.Point(437, 75)
         lbl_txtRgEndalterFWB.Name = "lbl_txtRgEndalterFWB"
         lbl_txtRgEndalterFWB.Size = New System.Drawing.Size(202, 13)
-        lbl_txtRgEndalterFWB.TabIndex = 10
+        lbl_txtRgEndalterFWB.TabIndex = 11
         lbl_txtRgEndalterFWB.Text = "Aktivenendalter Feuerwehrbeamte"
         '
         'txtRgEndalterFWB
         '
-        Me.txtRgEndalterFWB.Location = New System.Drawing.Point(645, 55)
+        Me.txtRgEndalterFWB.Location = New System.Drawing.Point(645, 72)
         Me.txtRgEndalterFWB.Name = "txtRgEndalterFWB"
         Me.txtRgEndalterFWB.Size = New System.Drawing.Size(60, 20)
-        Me.txtRgEndalterFWB.TabIndex = 11
+        Me.txtRgEndalterFWB.TabIndex = 12
         '
         'lbl_cmbErmittlungGRV
         '
         lbl_cmbErmittlungGRV.AutoSize = True
-        lbl_cmbErmittlungGRV.Location = New System.Drawing.Point(0, 84)
+        lbl_cmbErmittlungGRV.Location = New System.Drawing.Point(0, 101)
         lbl_cmbErmittlungGRV.Name = "lbl_cmbErmittlungGRV"
         lbl_cmbErmittlungGRV.Size = New System.Drawing.Size(156, 13)
-        lbl_cmbErmittlungGRV.TabIndex = 12
+        lbl_cmbErmittlungGRV.TabIndex = 13
         lbl_cmbErmittlungGRV.Text = "Ermittlungsverfahren GRV"
         '
         'cmbErmittlungGRV
         '
-        Me.cmbErmittlungGRV.Location = New System.Drawing.Point(175, 81)
+        Me.cmbErmittlungGRV.Location = New System.Drawing.Point(175, 98)
         Me.cmbErmittlungGRV.Name = "cmbErmittlungGRV"
         Me.cmbErmittlungGRV.Size = New System.Drawing.Size(250, 21)
-        Me.cmbErmittlungGRV.TabIndex = 13
+        Me.cmbErmittlungGRV.TabIndex = 14
         '
         'chkMindestversorgung
         '
         Me.chkMindestversorgung.AutoSize = True
-        Me.chkMindestversorgung.Location = New System.Drawing.Point(437, 81)
+        Me.chkMindestversorgung.Location = New System.Drawing.Point(437, 98)
         Me.chkMindestversorgung.Name = "chkMindestversorgung"
         Me.chkMindestversorgung.Size = New System.Drawing.Size(191, 17)
-        Me.chkMindestversorgung.TabIndex = 14
+        Me.chkMindestversorgung.TabIndex = 15
         Me.chkMindestversorgung.Text = "Mindestversorgung beachten"
         '
         'chkRGAmtszeitBeachten
         '
         Me.chkRGAmtszeitBeachten.AutoSize = True
-        Me.chkRGAmtszeitBeachten.Location = New System.Drawing.Point(0, 108)
+        Me.chkRGAmtszeitBeachten.Location = New System.Drawing.Point(0, 125)
         Me.chkRGAmtszeitBeachten.Name = "chkRGAmtszeitBeachten"
         Me.chkRGAmtszeitBeachten.Size = New System.Drawing.Size(133, 17)
-        Me.chkRGAmtszeitBeachten.TabIndex = 15
+        Me.chkRGAmtszeitBeachten.TabIndex = 16
         Me.chkRGAmtszeitBeachten.Text = "Amtszeit beachten"
         '
         'chkRentenEinIR
         '
         Me.chkRentenEinIR.AutoSize = True
-        Me.chkRentenEinIR.Location = New System.Drawing.Point(139, 108)
+        Me.chkRentenEinIR.Location = New System.Drawing.Point(139, 125)
         Me.chkRentenEinIR.Name = "chkRentenEinIR"
         Me.chkRentenEinIR.Size = New System.Drawing.Size(152, 17)
-        Me.chkRentenEinIR.TabIndex = 16
+        Me.chkRentenEinIR.TabIndex = 17
         Me.chkRentenEinIR.Text = "Renteneintritt in IR"
         '
         'chkRG45Dienstjahre
         '
         Me.chkRG45Dienstjahre.AutoSize = True
-        Me.chkRG45Dienstjahre.Location = New System.Drawing.Point(0, 131)
+        Me.chkRG45Dienstjahre.Location = New System.Drawing.Point(0, 148)
         Me.chkRG45Dienstjahre.Name = "chkRG45Dienstjahre"
         Me.chkRG45Dienstjahre.Size = New System.Drawing.Size(113, 17)
-        Me.chkRG45Dienstjahre.TabIndex = 17
+        Me.chkRG45Dienstjahre.TabIndex = 18
         Me.chkRG45Dienstjahre.Text = "45 Dienstjahre"
         '
         'cmbRG45Dienstjahre
         '
-        Me.cmbRG45Dienstjahre.Location = New System.Drawing.Point(119, 131)
+        Me.cmbRG45Dienstjahre.Location = New System.Drawing.Point(119, 148)
         Me.cmbRG45Dienstjahre.Name = "cmbRG45Dienstjahre"
         Me.cmbRG45Dienstjahre.Size = New System.Drawing.Size(200, 21)
-        Me.cmbRG45Dienstjahre.TabIndex = 18
+        Me.cmbRG45Dienstjahre.TabIndex = 19
         '
         'pnlRGAltersVerschiebung
         '
@@ -4129,7 +4168,7 @@ Partial Friend Class FrmBestand
         Me.pnlRGAltersVerschiebung.Controls.Add(Me.txtRgAltersVerschiebung)
         Me.pnlRGAltersVerschiebung.Controls.Add(Me.lblRgRisiko2)
         Me.pnlRGAltersVerschiebung.Controls.Add(Me.cmdRGZinsVektor)
-        Me.pnlRGAltersVerschiebung.Location = New System.Drawing.Point(6, 754)
+        Me.pnlRGAltersVerschiebung.Location = New System.Drawing.Point(6, 805)
         Me.pnlRGAltersVerschiebung.Name = "pnlRGAltersVerschiebung"
         Me.pnlRGAltersVerschiebung.Size = New System.Drawing.Size(326, 31)
         Me.pnlRGAltersVerschiebung.TabIndex = 5
@@ -6985,7 +7024,7 @@ Partial Friend Class FrmBestand
         Me.grpDynVektoren.Name = "grpDynVektoren"
         Me.grpDynVektoren.Size = New System.Drawing.Size(300, 117)
         Me.grpDynVektoren.TabIndex = 3
-        Me.grpDynVektoren.Text = "Dynamisierung"
+        Me.grpDynVektoren.Text = "Vektoren"
         '
         'grdVektoren
         '
