@@ -8263,41 +8263,41 @@ Partial Friend Class FrmBestand
         Me.lblStatus.AutoSize = False
         Me.lblStatus.Location = New System.Drawing.Point(6, 16)
         Me.lblStatus.Name = "lblStatus"
-        Me.lblStatus.Size = New System.Drawing.Size(120, 17)
+        Me.lblStatus.Size = New System.Drawing.Size(120, 18)
         Me.lblStatus.TabIndex = 0
         Me.lblStatus.Text = ""
         '
         'Label203
         '
         Me.Label203.AutoSize = False
-        Me.Label203.Location = New System.Drawing.Point(132, 16)
+        Me.Label203.Location = New System.Drawing.Point(6, 56)
         Me.Label203.Name = "Label203"
-        Me.Label203.Size = New System.Drawing.Size(95, 17)
+        Me.Label203.Size = New System.Drawing.Size(95, 18)
         Me.Label203.TabIndex = 1
         Me.Label203.Text = "Rechenergebnis:"
         '
         'lblRechenergebnis
         '
         Me.lblRechenergebnis.AutoSize = False
-        Me.lblRechenergebnis.Location = New System.Drawing.Point(233, 16)
+        Me.lblRechenergebnis.Location = New System.Drawing.Point(101, 56)
         Me.lblRechenergebnis.Name = "lblRechenergebnis"
-        Me.lblRechenergebnis.Size = New System.Drawing.Size(150, 17)
+        Me.lblRechenergebnis.Size = New System.Drawing.Size(265, 32)
         Me.lblRechenergebnis.TabIndex = 2
         Me.lblRechenergebnis.Text = ""
         '
         'lblErgebnisDatum
         '
         Me.lblErgebnisDatum.AutoSize = False
-        Me.lblErgebnisDatum.Location = New System.Drawing.Point(6, 35)
+        Me.lblErgebnisDatum.Location = New System.Drawing.Point(6, 36)
         Me.lblErgebnisDatum.Name = "lblErgebnisDatum"
-        Me.lblErgebnisDatum.Size = New System.Drawing.Size(120, 17)
+        Me.lblErgebnisDatum.Size = New System.Drawing.Size(120, 18)
         Me.lblErgebnisDatum.TabIndex = 3
         Me.lblErgebnisDatum.Text = ""
         '
         'chkPrognoseZumStichtag
         '
         Me.chkPrognoseZumStichtag.AutoSize = True
-        Me.chkPrognoseZumStichtag.Location = New System.Drawing.Point(132, 35)
+        Me.chkPrognoseZumStichtag.Location = New System.Drawing.Point(132, 36)
         Me.chkPrognoseZumStichtag.Name = "chkPrognoseZumStichtag"
         Me.chkPrognoseZumStichtag.Size = New System.Drawing.Size(159, 17)
         Me.chkPrognoseZumStichtag.TabIndex = 4
@@ -8306,9 +8306,9 @@ Partial Friend Class FrmBestand
         'txtRechengrundlagen
         '
         Me.txtRechengrundlagen.AutoSize = False
-        Me.txtRechengrundlagen.Location = New System.Drawing.Point(6, 54)
+        Me.txtRechengrundlagen.Location = New System.Drawing.Point(6, 92)
         Me.txtRechengrundlagen.Name = "txtRechengrundlagen"
-        Me.txtRechengrundlagen.Size = New System.Drawing.Size(360, 140)
+        Me.txtRechengrundlagen.Size = New System.Drawing.Size(360, 98)
         Me.txtRechengrundlagen.TabIndex = 5
         Me.txtRechengrundlagen.Text = ""
         '
@@ -8318,7 +8318,7 @@ Partial Friend Class FrmBestand
         Me.lblFehlertext.ForeColor = System.Drawing.Color.Red
         Me.lblFehlertext.Location = New System.Drawing.Point(132, 16)
         Me.lblFehlertext.Name = "lblFehlertext"
-        Me.lblFehlertext.Size = New System.Drawing.Size(95, 17)
+        Me.lblFehlertext.Size = New System.Drawing.Size(234, 18)
         Me.lblFehlertext.TabIndex = 6
         Me.lblFehlertext.Text = ""
         '
