@@ -276,7 +276,7 @@ Module deckblatt
     ''' </summary>
     Friend Function setLogonInfo(reportDocument As Object) As Object
 
-        Dim myConnectionInfo As Object = New Object
+        Dim myConnectionInfo As Object = New CrystalDecisions.Shared.TableLogOnInfo
         Dim oSection
         Dim Subreport
 
