@@ -27,7 +27,6 @@ Module gutachten
                 ' The tick count of the time of day keeps names distinct between runs.
                 tempfile = CType(SpecialDirectories.CurrentUserApplicationData & "\" & Now.TimeOfDay.Ticks & "guta.pdf", String)
                 rv.exportToPdf(report.Trim(), frageLaufendenVorgang, mid, artVorgang, tempfile)
-                rv.dispose()
                 If Not IO.File.Exists(tempfile) Then
                     MsgBox("Datei " & tempfile & " konnte nicht erstellt werden", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "HPR Pensionsrückstellung")
                 End If
