@@ -2780,6 +2780,7 @@ Partial Friend Class FrmBestand
         '
         'cmbMnuPrint
         '
+        Me.cmbMnuPrint.Items.AddRange(New Object() {"Druckvorschau", "Drucken"})
         Me.cmbMnuPrint.Location = New System.Drawing.Point(73, 37)
         Me.cmbMnuPrint.Name = "cmbMnuPrint"
         Me.cmbMnuPrint.Size = New System.Drawing.Size(150, 21)

@@ -45,9 +45,25 @@ Public Class clsMultiDS
         Try
             da.Fill(privDS, tableName)
             privSQL(tableName) = sql
+            If Not isSP Then setDefaults(privDS.Tables(tableName))
         Finally
             closeUnless(leaveOpen)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Neue Zeilen (NewRow) tragen die Vorgabewerte, die die Datenbank für die gleichnamigen Spalten der
+    ''' Tabelle angibt (Access: Ja/Nein ist Nein), wie sie ein INSERT ohne diese Spalten bekäme.
+    ''' </summary>
+    Private Sub setDefaults(ByVal dt As Data.DataTable)
+        For Each s As DataRow In DirectCast(privConn.Conn, Common.DbConnection).GetSchema("Columns", {Nothing, Nothing, dt.TableName, Nothing}).Rows
+            Dim col As DataColumn = dt.Columns(CStr(s("COLUMN_NAME")))
+            If col Is Nothing OrElse IsDBNull(s("COLUMN_DEFAULT")) Then Continue For
+            ' Access und SQL Server geben den Ausdruck, z.B. 0, ((0)), '%' oder ('%')
+            Dim v As String = CStr(s("COLUMN_DEFAULT")).Trim("("c, ")"c)
+            If v.StartsWith("'") Then v = v.Substring(1, v.Length - 2).Replace("''", "'")
+            col.DefaultValue = If(col.DataType Is GetType(Boolean), CBool(v), CObj(v))
+        Next
     End Sub
 
     Public Function DataTable(ByVal tableName As String) As Data.DataTable

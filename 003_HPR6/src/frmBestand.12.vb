@@ -314,7 +314,7 @@ Partial Friend Class FrmBestand
 
 
                 If rowPerson("Geschlecht") & "" = "" Then
-                    cmbGeschlecht.Text = ""
+                    cmbGeschlecht.SelectedIndex = -1
                 ElseIf IsNumeric(rowPerson("Geschlecht") & "") Then
                     ' A numeric Geschlecht is stored 1-based, so 1 selects index 0. Zulage,
                     ' Familienzuschlag and Laufbahn below are used as 0-based indexes.

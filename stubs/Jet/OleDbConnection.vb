@@ -178,6 +178,26 @@ Namespace Global.System.Data.OleDb
             Return dt
         End Function
 
+        ''' <summary>
+        ''' Columns: TABLE_NAME, COLUMN_NAME und COLUMN_DEFAULT (der Vorgabeausdruck, sonst Null)
+        ''' der Spalten der Tabelle restrictionValues(2).
+        ''' </summary>
+        Public Overrides Function GetSchema(ByVal collectionName As String, ByVal restrictionValues As String()) As DataTable
+            If Not String.Equals(collectionName, "Columns", StringComparison.OrdinalIgnoreCase) Then Return MyBase.GetSchema(collectionName, restrictionValues)
+            Dim dt As New DataTable("Columns")
+            For Each c As String In {"TABLE_NAME", "COLUMN_NAME", "COLUMN_DEFAULT"}
+                dt.Columns.Add(c)
+            Next
+            ' Die Spalten einer Excel-Mappe haben keine Vorgaben
+            If Excel IsNot Nothing Then Return dt
+            Using cmd As New SqliteCommand("PRAGMA table_info([" & restrictionValues(2) & "])", Sqlite), rd As SqliteDataReader = cmd.ExecuteReader()
+                While rd.Read()
+                    dt.Rows.Add(restrictionValues(2), rd("name"), rd("dflt_value"))
+                End While
+            End Using
+            Return dt
+        End Function
+
     End Class
 
     Friend NotInheritable Class OleDbSchemaGuid

@@ -9,7 +9,7 @@ Imports HPR6
 <Collection("GlobalVars")>
 Public Class FensterSeitenTests
 
-    Private Shared Function feld(ByVal frm As FrmBestand, ByVal name As String) As Control
+    Friend Shared Function feld(ByVal frm As FrmBestand, ByVal name As String) As Control
         Return frm.Controls.Find(name, True).Single()
     End Function
 
