@@ -459,6 +459,20 @@ Partial Friend Class FrmBestand
     ''' overwrites, while Add with an existing key throws ArgumentException.
     ''' </summary>
     Private tbcErweiterungenIndex As New Dictionary(Of String, Integer)
+    ''' <summary>
+    ''' 512 Byte ohne Verweise am Ende des Fensterobjekts. Mit über 8000 Byte liegt es unter Mono (6.8, SGen) bei den
+    ''' großen Objekten; beginnt es nicht an einer 512-Byte-Karte, prüft eine kleine Sammlung die letzte Karte des Objekts
+    ''' nicht, und ein dort nur in ihr gesetzter Verweis (z. B. tbcErweiterungenIndex aus dem Konstruktor) zeigt danach
+    ''' ins Leere: der Prozess stürzt zufällig ab. Mono legt die Verweisfelder vor die übrigen, dieser Platz hält sie aus
+    ''' der letzten Karte.
+    ''' </summary>
+    Private kartenPolster As Polster512
+    Private Structure Polster64
+        Dim a, b, c, d, e, f, g, h As Long
+    End Structure
+    Private Structure Polster512
+        Dim a, b, c, d, e, f, g, h As Polster64
+    End Structure
     Private reactOnChanges As Boolean 'steuerung, ob reaktion von controls ausgelöst werden soll
     Private viewer As ReportViewer
     Friend mdsPersonen As clsMultiDS
