@@ -24,6 +24,7 @@ Partial Public Class dsTechnRentnerZuVersEmpfänger
         Me.tableVersEmpfaenger.Columns.Add("Teilwert", GetType(Double))
         Me.tableVersEmpfaenger.Columns.Add("Barwert", GetType(Double))
         Me.tableVersEmpfaenger.Columns.Add("Stichtag", GetType(Date))
+        Me.tableVersEmpfaenger.Columns.Add("Sterbewahrscheinlichkeit", GetType(Double))
         MyBase.Tables.Add(Me.tableVersEmpfaenger)
         Me.tableStichtag = New Global.System.Data.DataTable("Stichtag")
         Me.tableStichtag.Columns.Add("Stichtag", GetType(Date))

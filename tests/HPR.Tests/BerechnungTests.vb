@@ -186,6 +186,8 @@ Public Class BerechnungTests
         Try
             Dim start As New ProcessStartInfo("mono", "HPR6.exe ""BERECHNE|" & bestand & """") With {
                 .WorkingDirectory = DatenbankTests.hpr6Ausgabe(), .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+            ' Der Fernlauf merkt sich den Bestand in seinen Einstellungen: die liegen in einem eigenen Ordner, nicht beim Anwender.
+            start.EnvironmentVariables("XDG_DATA_HOME") = bestand & ".einstellungen"
             Using p As Process = Process.Start(start)
                 Dim ausgabe As Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
                 p.StandardOutput.ReadToEndAsync()
@@ -195,6 +197,7 @@ Public Class BerechnungTests
             End Using
         Finally
             File.Delete(bestand)
+            If Directory.Exists(bestand & ".einstellungen") Then Directory.Delete(bestand & ".einstellungen", True)
         End Try
     End Sub
 
