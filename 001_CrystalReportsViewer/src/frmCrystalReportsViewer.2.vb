@@ -103,9 +103,12 @@ Partial Public Class frmCrystalReportsViewer
         Call sysparFNC.initSysPar(id, General.hpr5conn)
     End Sub
 
+    ''' <summary>
+    ''' HPR6 hands several clients as "(3,7)"; the viewer reads them as "3;7", like LetzteMandanten.
+    ''' </summary>
     Public Sub setMandant(id As String)
-        mid = id
-        My.Settings.LetzteMandanten = id
+        mid = id.Trim("("c, ")"c).Replace(","c, ";"c)
+        My.Settings.LetzteMandanten = mid
     End Sub
 
     Public Sub setPerson(id As String)

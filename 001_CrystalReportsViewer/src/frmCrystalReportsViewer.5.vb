@@ -168,8 +168,10 @@ Partial Public Class frmCrystalReportsViewer
 
             hprVersion = hprVersion 'Merken der Daten
 
-            ' This matches "Person", "DirtyPerson" and "NewPerson" regardless of case.
-            If kategorie.ToLower.Contains("person") Then
+            ' This matches "Person", "DirtyPerson" and "NewPerson" regardless of case. The person
+            ' data is also loaded for any other category when a person was handed in, because the
+            ' category list offers Person whatever category the viewer opened with.
+            If kategorie.ToLower.Contains("person") OrElse Val(personenIDs) > 0 Then
 
                 Try
                     'DataTable Person
@@ -207,12 +209,13 @@ Partial Public Class frmCrystalReportsViewer
 
                     End Try
                     'DataTable Mandant
-                    mid = mdsPersonen.DataTable("Person").Rows(0).Item("MID")
+                    Dim persMid As String = mdsPersonen.DataTable("Person").Rows(0).Item("MID")
+                    If kategorie.ToLower.Contains("person") Then mid = persMid
 
                     ' The mandant id is read from the first Person row only. If no person is
                     ' found, Rows(0) throws, and the catch below skips the Mandant table and
-                    ' leaves mid unset.
-                    mdsPersonen.Add("Select id,BilMon,RenteAb,Bundesland,WaisenEndAlter,ZinsGrundLage,RechnungsZins,AnrSVProzent,AnzZahlungen,HrWert,RechnungsZinsATZ,RechnungsZinsBH,finBeg,bewertungsverfahren,mandantname from Mandant where Id=" + mid, "Mandant", , , True)
+                    ' leaves mid unset. The client handed in stays for the other categories.
+                    mdsPersonen.Add("Select id,BilMon,RenteAb,Bundesland,WaisenEndAlter,ZinsGrundLage,RechnungsZins,AnrSVProzent,AnzZahlungen,HrWert,RechnungsZinsATZ,RechnungsZinsBH,finBeg,bewertungsverfahren,mandantname from Mandant where Id=" + persMid, "Mandant", , , True)
                 Catch ex As Exception
 
                 End Try
