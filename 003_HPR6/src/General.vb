@@ -70,6 +70,8 @@ Friend Module General
         copyIfNotExists("ReportsDBV", benutzerdaten)
         ' The data definition for new SQL Server databases (sqlServer.doNewDatabase) lies in the folder itself.
         If Not IO.File.Exists(benutzerdaten & "/HPRSQLServer.sql") AndAlso IO.File.Exists("HPRSQLServer.sql") Then IO.File.Copy("HPRSQLServer.sql", benutzerdaten & "/HPRSQLServer.sql")
+        ' Ebenso die F1-Hilfe, die changeCHMPath und initHelp dort erwarten.
+        If Not IO.File.Exists(benutzerdaten & "/HPR 6.chm") AndAlso IO.File.Exists("HPR 6.chm") Then IO.File.Copy("HPR 6.chm", benutzerdaten & "/HPR 6.chm")
 
         ' A second pass covers the files just copied, which may carry read-only attributes from
         ' the source.
