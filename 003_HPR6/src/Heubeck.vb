@@ -22,9 +22,8 @@ Public Class Heubeck
         Me.geschlecht = geschlecht
         Me.gebJahr = gebJahr
 
-        ' The cache is filled only once, for both sexes and birth years 1900 to the current year,
-        ' using the richttafel of the first instance.
-        If hData.Count = 0 Then
+        ' The cache is filled once per richttafel, for both sexes and birth years 1900 to the current year.
+        If Not hData.ContainsKey(richttafel & "männlich" & 1900 & RENTNER_STERBLICHKEIT & 0) Then
             For Each g As String In New String() {"männlich", "weiblich"}
                 For y As Integer = 1900 To Date.Now.Year
                     init(g, y, richttafel)
