@@ -169,7 +169,9 @@ CREATE TABLE IESchemas (id INTEGER PRIMARY KEY AUTOINCREMENT, schName VARCHAR(25
  schPersAnlegen BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
 CREATE TABLE schema_conv (ID INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT, nummer INT NOT NULL, import_field TEXT);
 
--- Felder fuer Import/Export und Massenaenderungen; dieselbe Liste steht in hpr5system.mdb
+-- Felder fuer Import/Export und Massenaenderungen; dieselbe Liste steht in hpr5system.mdb. Die Universalschnittstelle
+-- hakt beim Einlesen je Name der Kopfzeile das erste Feld dieses Namens an (ImpExp.ReadFileFields) und schreibt nur
+-- Personenfelder zurueck: Mandantenfelder, deren Name auch Person, PersDyn oder PersErg2 hat, stehen deshalb hinter diesen.
 CREATE TABLE FldInfo (id INTEGER PRIMARY KEY AUTOINCREMENT, lfdnr INT, FldName VARCHAR(50), FldDescription VARCHAR(255), TableName VARCHAR(50),
  FldExcluded BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, DatenTyp VARCHAR(20));
 INSERT INTO FldInfo (FldName, FldDescription, TableName, FldExcluded, DatenTyp)
@@ -177,7 +179,9 @@ INSERT INTO FldInfo (FldName, FldDescription, TableName, FldExcluded, DatenTyp)
   CASE WHEN c.type = 'BIT' THEN 'Boolean' WHEN c.type IN ('INT', 'SMALLINT', 'TINYINT') THEN 'Integer'
    WHEN c.type IN ('REAL', 'DOUBLE') THEN 'Single' WHEN c.type = 'DATETIME' THEN 'Date' ELSE '' END
  FROM (SELECT 1 AS n, 'Mandant' AS name UNION ALL SELECT 2, 'Person' UNION ALL SELECT 3, 'PersDyn' UNION ALL SELECT 4, 'PersErg2') t,
-  pragma_table_info(t.name) c ORDER BY t.n, c.cid;
+  pragma_table_info(t.name) c
+ ORDER BY t.n = 1 AND lower(c.name) IN (SELECT lower(p.name) FROM pragma_table_info('Person') p UNION SELECT lower(d.name)
+  FROM pragma_table_info('PersDyn') d UNION SELECT lower(e.name) FROM pragma_table_info('PersErg2') e), t.n, c.cid;
 INSERT INTO FldInfo (FldName, FldDescription, TableName, FldExcluded, DatenTyp) VALUES ('jubilaeum', 'Jubiläum', 'PersJub', 0, ''),
  ('vektoren', 'Vektoren', 'PersVek', 0, ''), ('Teilzeit', 'Teilzeit', 'PersTZ', 0, '');
 UPDATE FldInfo SET lfdnr = id;
