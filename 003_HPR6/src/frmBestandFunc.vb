@@ -1120,8 +1120,9 @@ Err_Behandlung:
     End Function
 
     ''' <summary>
-    ''' Writes a copy of DATA_MDB to komprimierteDB, deleting an existing file there first. Returns
-    ''' False after showing a message on any failure.
+    ''' Writes a copy of dataSource (the stock DATA_MDB or the tables database DATA_MDB_RT) to
+    ''' komprimierteDB, deleting an existing file there first. Returns False after showing a message
+    ''' on any failure.
     ''' </summary>
     Private Function komprimieren(ByVal komprimierteDB As String, ByVal dataSource As String) As Boolean
         Dim strText As String
@@ -1141,20 +1142,21 @@ Err_Behandlung:
 
         On Error GoTo Err_Behandlung
 
-        ' CompactDatabase needs the source file closed, so the shared connection is closed here.
-        ' This function does not reopen it.
-        If Not GlobalVars.hpr5Conn.isClosed Then
-            GlobalVars.hpr5Conn.CloseConn()
+        ' CompactDatabase needs the source file closed, so the shared connection of dataSource is
+        ' closed here. This function does not reopen it.
+        Dim quelle As clsConn = If(dataSource = DATA_MDB, GlobalVars.hpr5Conn, GlobalVars.hpr5db2Conn)
+        If Not quelle.isClosed Then
+            quelle.CloseConn()
             GC.Collect()
         End If
         ' Only names ending in lowercase ".mdb" are compacted through JRO. Any other name,
-        ' including ".accdb" or ".MDB", gets a plain copy of DATA_MDB with no compaction.
+        ' including ".accdb" or ".MDB", gets a plain copy of dataSource with no compaction.
         If komprimierteDB.EndsWith(".mdb") Then
-            ' The target connection string is the current one with the database path replaced, so
+            ' The target connection string is the source's with the database path replaced, so
             ' provider and password carry over to the compacted copy.
-            jetEngine.CompactDatabase(GlobalVars.hpr5Conn.ConnStr, GlobalVars.hpr5Conn.ConnStr.Replace(DATA_MDB, komprimierteDB))
+            jetEngine.CompactDatabase(quelle.ConnStr, quelle.ConnStr.Replace(dataSource, komprimierteDB))
         Else
-            IO.File.Copy(DATA_MDB, komprimierteDB)
+            IO.File.Copy(dataSource, komprimierteDB)
         End If
 
         Exit Function
