@@ -1354,9 +1354,11 @@ Module Konvert
                             dtRichtafelView.Rows.Add(drR1)
                             mds_new.Update("Richttafeln")
 
-                            ' SELECT INTO creates the new table with Muster's columns, along with
-                            ' any rows Muster holds.
+                            ' SELECT INTO creates the new table with Muster's columns. Muster's rows
+                            ' (one per age, which the editor shows when no table exists) are
+                            ' deleted, as the editor does before saving, so the imported rows stand alone.
                             GlobalVars.hpr5db2Conn.CallSQL("SELECT Muster.* INTO [" & pname & "] FROM Muster;", True, False)
+                            GlobalVars.hpr5db2Conn.CallSQL("Delete from [" & pname & "]", True, False)
 
 
                             log("Importiere Tabelle '" & pname, "")
