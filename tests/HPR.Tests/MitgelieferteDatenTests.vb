@@ -1,0 +1,115 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports HPR6
+
+''' <summary>
+''' Die mitgelieferten Daten, wie die Aufgaben des Programms sie lesen: Spalten der Personenliste, Felder der
+''' Universalschnittstelle, Sichern und Import der individuellen Richttafeln. Start wie StartTests, Meldungsfenster
+''' werden bestätigt.
+''' </summary>
+Public Class MitgelieferteDatenTests
+    Implements IDisposable
+
+    Private ReadOnly ordner As String = Path.Combine(Path.GetTempPath(), "hpr6md_" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(ordner)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(ordner, True)
+    End Sub
+
+    <Fact>
+    Public Sub Personenliste_zeigt_jede_angebotene_Spalte_ohne_Meldung()
+        Dim angeboten, gezeigt As List(Of String)
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                Dim spalten As ToolStripMenuItem = frm.lstPersonen.ContextMenuStrip.Items("ctxPersonSpalten")
+                angeboten = spalten.DropDownItems.Cast(Of ToolStripItem).Where(Function(i) i.Available).Select(Function(i) i.Name).ToList
+                ' Rechtsklick › Spalten: jede Spalte ab- und wieder anwählen
+                For Each name As String In angeboten
+                    spalten.DropDownItems(name).PerformClick()
+                    spalten.DropDownItems(name).PerformClick()
+                Next
+                gezeigt = frm.lstPersonen.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Name).ToList
+            End Sub, True)
+        Assert.Empty(meldungen)
+        Assert.Superset(New HashSet(Of String)(angeboten), New HashSet(Of String)(gezeigt))
+    End Sub
+
+    ''' <summary>Wie ein Klick auf einen Knopf einer Seite.</summary>
+    Private Shared Sub klicke(ByVal ctl As Object)
+        ctl.GetType.GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub Universalschnittstelle_liest_ihren_Export_mit_Versorgungsart_und_Personengruppe()
+        Dim datei As String = Path.Combine(ordner, "prexp.txt")
+        Dim gelesen As New List(Of String)
+        Try
+            StartTests.imHauptfenster(
+                Sub(frm)
+                    ' Bestand › Import/Export › Universalschnittstelle: die Demolizenz sperrt den Eintrag beim Start, eine
+                    ' Lizenz über der Standardedition (glob_standard aus) nicht
+                    GlobalVars.glob_standard = False
+                    GetType(FrmBestand).GetMethod("mnuUniversalschnittstelleToolStripMenuItem_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+                    For Each z As DataGridViewRow In DirectCast(FensterSeitenTests.feld(frm, "grdIEFelder"), DataGridView).Rows
+                        If CStr(z.Cells(3).Value) = "Person" AndAlso {"Versorgungsart", "Personengruppe"}.Contains(CStr(z.Cells(2).Value)) Then z.Cells(0).Value = True
+                    Next
+                    FensterSeitenTests.feld(frm, "txtTextDatei").Text = datei
+                    klicke(FensterSeitenTests.feld(frm, "btnIEExport"))
+                    GlobalVars.hpr5Conn.CallSQL("UPDATE Person SET Versorgungsart='', Personengruppe=''", True, False)
+                    klicke(FensterSeitenTests.feld(frm, "btnIEImport"))
+                    For Each id As Integer In {1, 2}
+                        gelesen.Add(CStr(GlobalVars.hpr5Conn.CallSQL("SELECT Versorgungsart & '/' & Personengruppe FROM Person WHERE id=" & id, True, False)))
+                    Next
+                End Sub, True)
+        Finally
+            GlobalVars.glob_standard = True
+        End Try
+        Assert.Equal({"Dynamik/Aktive(r)", "Dynamik/Rentner(in)"}, gelesen)
+    End Sub
+
+    <Fact>
+    Public Sub Richttafeln_sichern_schreibt_die_Richttafeldatenbank()
+        Dim sicherung As String = Path.Combine(ordner, "HPR5db2_sicherung.mdb")
+        StartTests.imHauptfenster(
+            Sub(frm)
+                ' wie backupRichttafel nach dem Dateidialog
+                Assert.True(CBool(GetType(frmBestandFunc).GetMethod("komprimieren", BindingFlags.Static Or BindingFlags.NonPublic).
+                    Invoke(Nothing, {sicherung, GlobalVars.DATA_MDB_RT})))
+            End Sub, True)
+        ' die Prüfung der Wiederherstellung: eine lesbare Tabelle Richttafeln
+        Dim conn As clsConn = HPRDB.getAccessConn(sicherung)
+        Assert.NotNull(New clsMultiDS("Select * from Richttafeln", "Richttafeln", conn, False, Nothing, False).DataTable("Richttafeln"))
+        Assert.Equal(121, CInt(conn.CallSQL("SELECT count(*) FROM Muster", True)))
+    End Sub
+
+    <Fact>
+    Public Sub Import_von_HPR4_Richttafeln_gibt_jeder_Tafel_eine_Zeile_je_Alter()
+        ' eine data2.mdb von HPR 4: Muster und zwei Tafeln in dessen Spalten, eine Zeile je Alter
+        Dim data2 As String = Path.Combine(ordner, "data2.mdb")
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & data2)
+            conn.Open()
+            Using cmd As IDbCommand = conn.CreateCommand
+                cmd.CommandText = "ATTACH '" & Path.Combine(DatenbankTests.hpr6Ausgabe(), "Daten", "hpr5db2.accdb") & "' AS q;
+                    CREATE TABLE Muster AS SELECT * FROM q.Muster; CREATE TABLE TafelA AS SELECT * FROM q.Muster;
+                    UPDATE TafelA SET qxaa = Jahr / 1000.0; CREATE TABLE TafelB AS SELECT * FROM TafelA;"
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim zeilen As New List(Of String)
+        StartTests.imHauptfenster(
+            Sub(frm)
+                ' wie System › Richttafeln › Import nach dem Dateidialog
+                GlobalVars.glob_break = False
+                Konvert.importV4Richttafeln(data2)
+                For Each tafel As String In {"TafelA", "TafelB"}
+                    zeilen.Add(CStr(GlobalVars.hpr5db2Conn.CallSQL("SELECT count(*) & '/' & sum(qxaa = Jahr / 1000.0) FROM " & tafel, True, False)))
+                Next
+            End Sub, True)
+        Assert.Equal({"121/121", "121/121"}, zeilen)
+    End Sub
+
+End Class
