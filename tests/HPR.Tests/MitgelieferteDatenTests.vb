@@ -53,6 +53,8 @@ Public Class MitgelieferteDatenTests
                     ' Bestand › Import/Export › Universalschnittstelle: die Demolizenz sperrt den Eintrag beim Start, eine
                     ' Lizenz über der Standardedition (glob_standard aus) nicht
                     GlobalVars.glob_standard = False
+                    ' wie in einem neuen Programmlauf holt ImpExp.init die Steuerelemente aus diesem Hauptfenster
+                    GetType(ImpExp).GetProperty("toolSave", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
                     GetType(FrmBestand).GetMethod("mnuUniversalschnittstelleToolStripMenuItem_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
                     For Each z As DataGridViewRow In DirectCast(FensterSeitenTests.feld(frm, "grdIEFelder"), DataGridView).Rows
                         If CStr(z.Cells(3).Value) = "Person" AndAlso {"Versorgungsart", "Personengruppe"}.Contains(CStr(z.Cells(2).Value)) Then z.Cells(0).Value = True
