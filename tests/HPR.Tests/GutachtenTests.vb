@@ -1,0 +1,44 @@
+Imports System.Reflection
+Imports HPR6
+Imports UglyToad.PdfPig
+
+''' <summary>
+''' Das Gutachten eines Mandanten als PDF, wie „Gutachten erstellen“ es je Mandant für die elektronische Akte macht
+''' (gutachten.archiviereEakteUndDrucke über ReportViewer.exportToPdf).
+''' </summary>
+Public Class GutachtenTests
+
+    <Fact>
+    Public Sub Gutachten_mit_FastReport_liest_den_Standardbestand_des_Programms()
+        Dim ordner As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hprgu" & Guid.NewGuid.ToString("N"))).FullName
+        Dim pdf As String = Path.Combine(ordner, "guta.pdf")
+        Dim meldungen = StartTests.imHauptfenster(
+            Sub(frm)
+                ' Die Vorlage nennt den Programmdatenordner von HPR6; der Testprozess hat seinen eigenen.
+                Dim programm As Assembly = GetType(FrmBestand).Assembly
+                Dim hpr6Daten As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData),
+                    programm.GetCustomAttribute(Of AssemblyCompanyAttribute).Company, programm.GetCustomAttribute(Of AssemblyProductAttribute).Product, "6.5")
+                Dim vorlage As String = Path.Combine(ordner, "Gutachten.frx")
+                File.WriteAllText(vorlage, File.ReadAllText(Path.Combine(General.getProgramData(), "Reports", "Gutachten.frx")).Replace(hpr6Daten, General.getProgramData()))
+                GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersErg (PersId, ErgStichtag, ErgTeilwertVorsorge, ErgBarwertVorsorge) VALUES (1, '2024-12-31 00:00:00', 41234.5, 52345.5)")
+                HPR6.My.Settings.fr = True
+                Try
+                    Dim rv As New ReportViewer(HPR6.My.Application.Info.Version.ToString, "1.0.4", "1.0.9", GlobalVars.hpr5Conn.GetConnStr, GlobalVars.hpr5Conn)
+                    rv.setGutachten(vorlage)
+                    rv.exportToPdf(vorlage, "Mandant", 1, "Gutachten", pdf)
+                    rv.dispose()
+                Finally
+                    HPR6.My.Settings.fr = False
+                End Try
+            End Sub, True)
+
+        Using doc = PdfDocument.Open(pdf)
+            Assert.Equal("Gutachten 1 Beispiel GmbH Musterweg 1 10115 Berlin PersNr Name Gruppe Stichtag Teilwert Barwert " &
+                         "1002 Beispiel, Erika Rentner(in) 1001 Muster, Max Aktive(r) 31.12.2024 41234,5 52345,5",
+                         String.Join(" ", doc.GetPages().Select(Function(p) String.Join(" ", p.GetWords().Select(Function(w) w.Text)))))
+        End Using
+        Assert.Empty(meldungen)
+        Directory.Delete(ordner, True)
+    End Sub
+
+End Class
