@@ -80,7 +80,10 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public Sub Load(filename As String)
             If Not IO.File.Exists(filename) Then Throw New IO.FileNotFoundException("Die Berichtsdatei wurde nicht gefunden.", filename)
             Using s As IO.Stream = IO.File.OpenRead(filename)
-                Vorlage.lesen(Me, Xml.Linq.XElement.Load(s))
+                Dim x As Xml.Linq.XElement = Xml.Linq.XElement.Load(s)
+                ' Eine Datei ohne Zusammenfassung, etwa eine FastReport-Vorlage (.frx), ist kein Bericht der Laufzeit.
+                If x.Name.LocalName <> "Report" OrElse x.Element("SummaryInfo") Is Nothing Then Throw New IO.InvalidDataException("Laden des Berichts fehlgeschlagen: " & filename)
+                Vorlage.lesen(Me, x)
             End Using
             _fileName = filename
         End Sub
