@@ -1564,6 +1564,7 @@ Partial Friend Class FrmBestand
         '
         'lstMandanten
         '
+        Me.lstMandanten.AllowDrop = True
         Me.lstMandanten.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lstMandanten.FullRowSelect = True
         Me.lstMandanten.HideSelection = False

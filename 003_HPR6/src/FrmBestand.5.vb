@@ -574,10 +574,6 @@ Partial Friend Class FrmBestand
 
             alllowTabControlDeselect = True
             tabControl1.SelectTab(tabPageKennwortEingabe)
-            ' The tab control is moved into the form's first control so that the password tab can
-            ' be seen.
-            Controls(0).Controls.Add(tabControl1)
-            tabControl1.Parent = Controls(0)
             alllowTabControlDeselect = False
             txtKennWortName.Text = HPRSettings.angemeldeterBenutzer
             txtKennWortName.Enabled = True

@@ -28,11 +28,11 @@ Partial Class FrmBestand
 
     Private Sub Berech_RentEnd_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles Berech_RentEnd.Validating
         ' The end age is capped at 115. Otherwise it must be above Berech_AktEnd, e.g. AktEnd 65
-        ' and RentEnd 60 gives 66.
+        ' and RentEnd 60 gives 66; without an active end age (page not filled) there is nothing to compare.
         If IsNumeric(Berech_RentEnd.Text) AndAlso CDbl(Berech_RentEnd.Text) > 115 Then
             Beep()
             Berech_RentEnd.Text = 115
-        ElseIf Val("0" & Berech_RentEnd.Text) <= Val("0" & Berech_AktEnd.Text) Then
+        ElseIf IsNumeric(Berech_AktEnd.Text) AndAlso Val("0" & Berech_RentEnd.Text) <= Val("0" & Berech_AktEnd.Text) Then
             Beep()
             Berech_RentEnd.Text = CDbl(Berech_AktEnd.Text) + 1
         End If
@@ -1108,6 +1108,80 @@ Partial Class FrmBestand
         Catch ex As Exception
         End Try
         Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub mnuTORLALINCheckIR_Click(sender As System.Object, e As System.EventArgs) Handles mnuTORLALINCheckIR.Click
+        Dim alterImAktJahr As Single
+        Dim ruhestandsRestlaufzeit As Single
+        Dim werte As Collection
+        Dim endBaustein As Single
+        Dim anpassungsfaktor As Single
+        Dim zusageJahr As Integer
+
+        Try
+            ' The retirement age is read from the calculation settings and falls back to 65 when
+            ' none is stored.
+            vmb.rgRenteAb = getDrRGa("RenteAb", 65) 'alterGrenze = 65
+            bssTORLALIN.openBausteineMDS(hpr5Conn)
+            ' The summed units are keyed by the person id text; keys read below are "aktjahr",
+            ' "jahresBausteinAG" and "erworben".
+            werte = bssTORLALIN.getSummBausteine(txtPersonId.Text)
+
+            ' Only active persons are processed; for any other group the handler does nothing.
+            If cmbPersonenGruppe.Text = "Aktive(r)" Then
+                ' Age is the difference of calendar years only, so birth month and day are
+                ' ignored.
+                alterImAktJahr = werte("aktjahr") - CDate(txtGebDat.Text).Year
+                anpassungsfaktor = TORLALIN.getRentenFaktor(alterImAktJahr)
+                ' A zero factor would divide by zero, so the unit is then only scaled by 100.
+                ' Example: jahresBausteinAG 500 and factor 125 give 500 * 100 / 125 = 400.
+                If anpassungsfaktor <> 0 Then
+                    endBaustein = werte("jahresBausteinAG") * 100 / anpassungsfaktor
+                Else
+                    endBaustein = werte("jahresBausteinAG") * 100
+                End If
+
+
+                ' In the year of first entry the unit covers only part of the year and is scaled
+                ' up to twelve months. The remaining term is 13 minus the entry month, less half a
+                ' month for entry after the 10th. Example: entry on 15 April gives 13 - 4 - 0.5 =
+                ' 8.5 months, and 400 / 8.5 * 12 ≈ 564.7. The divisor is at least 0.5, because the
+                ' month is at most 12.
+                If werte("aktjahr") = CDate(txtDatumErstZugang.Text).Year Then
+                    ruhestandsRestlaufzeit = 13 - CDate(txtDatumErstZugang.Text).Month
+                    If CDate(txtDatumErstZugang.Text).Day > 10 Then
+                        ruhestandsRestlaufzeit = ruhestandsRestlaufzeit - 0.5
+                    End If
+                    endBaustein = (endBaustein / ruhestandsRestlaufzeit) * 12
+                End If
+
+                ' Commitments dated after 31.12.2003 count from their own year; earlier ones count
+                ' from the year of first entry.
+                If CDate(txtDatumZusage.Text) > DateSerial(2003, 12, 31) Then
+                    zusageJahr = CDate(txtDatumZusage.Text).Year
+                Else
+                    zusageJahr = CDate(txtDatumErstZugang.Text).Year
+                End If
+
+
+                ' When the units report -1 as the current year, the commitment year is passed in
+                ' its place.
+                If werte("aktjahr") = -1 Then
+                    bssTORLALIN.getIrWert(CDate(txtGebDat.Text),
+                                      rentenEintritt.getRenteAbmitAnhebung("G", "", txtGebDat.Text, cmbPersonenGruppe.Text, "", "", "", Nothing, False, New cache(), False),
+                                      zusageJahr, werte("erworben"), endBaustein, zusageJahr, alterImAktJahr, True)
+                Else
+                    bssTORLALIN.getIrWert(CDate(txtGebDat.Text),
+                                  rentenEintritt.getRenteAbmitAnhebung("G", "", txtGebDat.Text, cmbPersonenGruppe.Text, "", "", "", Nothing, False, New cache(), False),
+                                  zusageJahr, werte("erworben"), endBaustein, werte("aktjahr"), alterImAktJahr, True)
+                End If
+
+            End If
+
+        Catch ex As Exception
+            ' Any date text that cannot be converted also ends here, so nothing is calculated.
+            MsgBox("Fehler in Zeile 17944: " & ex.Message, vbInformation, "HPR Pensionsrückstellung")
+        End Try
     End Sub
 
 End Class

@@ -252,7 +252,7 @@ Public Class BerechnungTests
                 End Try
             End Sub)
 
-        Assert.DoesNotContain(meldungen, Function(m) m <> "Daten werden gelesen.")
+        Assert.Empty(meldungen)
         Dim zeile = Function(nr As String) erg.Rows.Cast(Of DataRow).First(Function(r) CStr(r("PersNr")) = nr)
         For Each r As DataRow In erg.Rows
             Assert.Equal("OK", CStr(r("Status")))

@@ -80,4 +80,146 @@ Public Class HauptfensterEreignisTests
         End Using
     End Sub
 
+    Private Shared Sub rufe(ByVal ctl As Object, ByVal methode As String, ByVal e As EventArgs)
+        Dim m As MethodInfo = ctl.GetType.GetMethod(methode, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance)
+        m.Invoke(ctl, If(m.GetParameters.Length = 0, Nothing, {e}))
+    End Sub
+
+    Private Shared Sub waehlePerson(ByVal frm As FrmBestand, ByVal nr As String)
+        frm.lstPersonen.Items.Cast(Of ListViewItem).First(Function(i) i.Text = nr).Selected = True
+        rufe(frm, "showPerson", Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Programm › Beenden gleich nach dem Start: Mono prüft beim Schließen jedes Feld, auch das leere Endalter der
+    ''' Rechengrundlagen; danach speichert FrmBestand_FormClosing die Systemparameter.
+    ''' </summary>
+    <Fact>
+    Public Sub Beenden_nach_dem_Start_speichert_die_Systemparameter()
+        Dim bestand As String = ""
+        Dim beendet As Boolean
+        Dim fehler As Exception = Nothing
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                bestand = GlobalVars.DATA_MDB
+                sysparFNC.setSysPar("JubiAllg", "I")
+                ' Ausnahmen im Nachrichtenweg des Fensters fängt Mono und meldet sie hier
+                Dim melde As Threading.ThreadExceptionEventHandler = Sub(s, e) fehler = e.Exception
+                AddHandler Application.ThreadException, melde
+                frm.mnuProgrammBeenden.PerformClick()
+                RemoveHandler Application.ThreadException, melde
+                beendet = frmBestandFunc.globFrmBestand Is Nothing
+            End Sub, True)
+        Assert.Empty(meldungen)
+        Assert.Null(fehler)
+        Assert.True(beendet)
+        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & bestand), cmd As Mono.Data.Sqlite.SqliteCommand = cn.CreateCommand
+            cn.Open()
+            cmd.CommandText = "SELECT Wert FROM syspar WHERE Code='JubiAllg'"
+            Assert.Equal("I", CStr(cmd.ExecuteScalar()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Endalter_unter_dem_Aktivenendalter_wird_korrigiert()
+        Using frm As New FrmBestand
+            Dim rentEnd As Control = frm.Controls.Find("Berech_RentEnd", True).Single()
+            frm.Controls.Find("Berech_AktEnd", True).Single().Text = "65"
+            rentEnd.Text = "60"
+            rufe(rentEnd, "OnValidating", New System.ComponentModel.CancelEventArgs)
+            Assert.Equal("66", rentEnd.Text)
+        End Using
+    End Sub
+
+    ''' <summary>Die Bestandsberechnung (hinter der Editionsprüfung) zeigt „Daten werden gelesen.“ im Meldungsfeld, ohne Fenster.</summary>
+    <Fact>
+    Public Sub Bestandsberechnung_meldet_das_Lesen_im_Meldungsfeld()
+        Dim texte As New List(Of String)
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                AddHandler frm.StatusStripInfo.TextChanged, Sub() texte.Add(frm.StatusStripInfo.Text)
+                GlobalVars.glob_standard = False
+                Try
+                    frm.mnuBestandBerechnen.PerformClick()
+                Finally
+                    GlobalVars.glob_standard = True
+                End Try
+            End Sub, True)
+        Assert.Empty(meldungen)
+        Dim i As Integer = texte.IndexOf("Daten werden gelesen.")
+        Assert.True(i >= 0 AndAlso texte(i + 1) = "", String.Join("|", texte))
+    End Sub
+
+    ''' <summary>Mit einem Benutzer der Benutzerverwaltung zeigt der Start die Anmeldeseite; nur das richtige Kennwort öffnet.</summary>
+    <Fact>
+    Public Sub Benutzeranmeldung_zeigt_die_Anmeldeseite_und_prueft_das_Kennwort()
+        Dim sichtbar, nachFalschem, angemeldet As Boolean
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.hpr5Conn.CallSQL("INSERT INTO ktab (kn, kk, admin, rechnen, verwaltung) VALUES ('anna', 'geheim', True, True, True)")
+                frm.buildStartScreen()
+                sichtbar = frm.txtKennWort.Visible AndAlso frm.btnKennwortEingabeOk.Visible
+                frm.Controls.Find("txtKennWortName", True).Single().Text = "anna"
+                frm.txtKennWort.Text = "falsch"
+                frm.btnKennwortEingabeOk.PerformClick()
+                nachFalschem = frm.txtKennWort.Visible
+                frm.txtKennWort.Text = "geheim"
+                frm.btnKennwortEingabeOk.PerformClick()
+                angemeldet = frm.SplitContainer1.Visible AndAlso frm.lstPersonen.Visible AndAlso Not frm.txtKennWort.Visible
+            End Sub, True)
+        Assert.True(sichtbar)
+        Assert.True(nachFalschem)
+        Assert.True(angemeldet)
+        Assert.Equal({"Falsches Kennwort eingegeben."}, meldungen)
+    End Sub
+
+    ''' <summary>Eine Person aus der Personenliste auf einen Mandanten gezogen bietet dessen Menü zum Einfügen an.</summary>
+    <Fact>
+    Public Sub Person_auf_Mandant_ziehen_bietet_sie_zum_Einfuegen_an()
+        Dim angebot As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                waehlePerson(frm, "1001")
+                ' was lstPersonen.DoDragDrop mitgibt; Ziehen und Ablegen bekommt nur ein Steuerelement mit AllowDrop
+                Dim e As New DragEventArgs(New DataObject(frm.lstPersonen.SelectedItems), 1, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+                If frm.lstMandanten.AllowDrop Then rufe(frm.lstMandanten, "OnDragEnter", e)
+                If e.Effect = DragDropEffects.Copy Then rufe(frm.lstMandanten, "OnDragDrop", e)
+                frm.lstMandanten.Items(0).Selected = True
+                rufe(frm, "mandantenContextBerechtigungen", Nothing)
+                angebot = frm.mnuMandantPersonenInsert.Text
+            End Sub)
+        Assert.Equal("Eine Person einfügen", angebot)
+    End Sub
+
+    ''' <summary>
+    ''' Extras › Prüfung IR der TORLALIN-Variante (Flag, wie die Lizenz es setzt): die Bausteine der Person bis neun Jahre
+    ''' nach der Zusage, mit den Verrentungsfaktoren des Bestands.
+    ''' </summary>
+    <Fact>
+    Public Sub Pruefung_IR_zeigt_die_Bausteine_bis_neun_Jahre_nach_der_Zusage()
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                Dim sql = Sub(s As String) GlobalVars.hpr5Conn.CallSQL(s)
+                sql("CREATE TABLE verrentungsfaktoren (age long, faktor single)")
+                For alter As Integer = 50 To 70
+                    sql("INSERT INTO verrentungsfaktoren (age, faktor) VALUES (" & alter & ", 100)")
+                Next
+                sql("CREATE TABLE bausteineTORLALIN (id counter primary key not null, persid long, datum varchar(10), baustein single, isMon bit, isAG bit, isPlanung bit)")
+                sql("INSERT INTO bausteineTORLALIN (persid, datum, baustein, isMon, isAG, isPlanung) VALUES (1, '2023', 500, False, True, False)")
+                sql("INSERT INTO bausteineTORLALIN (persid, datum, baustein, isMon, isAG, isPlanung) VALUES (1, '2024', 520, False, True, False)")
+                PrConst.TORLALINVersion = True
+                Try
+                    waehlePerson(frm, "1001")
+                    frm.Controls.Find("txtDatumZusage", True).Single().Text = "01.04.2020"
+                    frm.mnuTORLALINCheckIR.PerformClick()
+                Finally
+                    PrConst.TORLALINVersion = False
+                    TORLALIN.closeDIHKberechnung()
+                End Try
+            End Sub, True)
+        ' erworben 1020, dazu 2025 bis 2029 je der Baustein von 2024 (Faktor 100)
+        Dim erwartet As String = "Startwert: 1020" & Environment.NewLine & String.Concat(Enumerable.Range(2025, 5).Select(Function(j) " " & j & "   520" & Environment.NewLine)) & " = 3620"
+        Assert.Equal(erwartet, Assert.Single(meldungen).TrimEnd)
+    End Sub
+
 End Class
