@@ -130,18 +130,75 @@ Public Class clsMultiDS
 
     ''' <summary>
     ''' Schreibt die geänderten, neuen und gelöschten Zeilen der Tabelle über den CommandBuilder
-    ''' in die Datenbank und gibt die Anzahl der geschriebenen Zeilen zurück.
+    ''' in die Datenbank und gibt die Anzahl der geschriebenen Zeilen zurück. Bei einem SELECT über
+    ''' mehrere Tabellen (JOIN) schreibt updateJoin die geänderten Spalten in ihre Tabellen.
     ''' </summary>
     Public Function Update(ByVal tableName As String) As Integer
         Dim da As Common.DbDataAdapter = providerFactory.GetDataAdapter(privConn.Provider)
         da.SelectCommand = getCommand(privSQL(tableName))
-        Dim cb As Common.DbCommandBuilder = providerFactory.GetCommandBuilder(privConn.Provider)
-        cb.DataAdapter = da
         Try
+            Dim schema As Data.DataTable
+            Using rd As IDataReader = da.SelectCommand.ExecuteReader(CommandBehavior.SchemaOnly Or CommandBehavior.KeyInfo)
+                schema = rd.GetSchemaTable()
+            End Using
+            If schema.Rows.Cast(Of DataRow).Select(Function(s) s("BaseTableName").ToString).Where(Function(t) t <> "").Distinct(StringComparer.OrdinalIgnoreCase).Count > 1 Then
+                Return updateJoin(privDS.Tables(tableName), da.SelectCommand, schema)
+            End If
+            Dim cb As Common.DbCommandBuilder = providerFactory.GetCommandBuilder(privConn.Provider)
+            cb.DataAdapter = da
             Return da.Update(privDS.Tables(tableName))
         Finally
             closeUnless(False)
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Die geänderten Zeilen eines SELECT über mehrere Tabellen: jede geänderte Spalte wird in ihre
+    ''' Tabelle geschrieben, dort in die Zeile mit deren Schlüssel. Das SELECT wird dazu noch einmal
+    ''' mit den Schlüsseln der Tabellen vorne (KeyInfo nennt auch die, die es nicht liest) gelesen;
+    ''' eine geänderte Zeile gehört zu einer gelesenen Zeile mit ihren ursprünglichen Werten.
+    ''' </summary>
+    Private Function updateJoin(ByVal dt As Data.DataTable, ByVal sel As IDbCommand, ByVal schema As Data.DataTable) As Integer
+        If dt.Select("", "", DataViewRowState.Added Or DataViewRowState.Deleted).Length > 0 Then Throw New NotSupportedException("Zeilen eines SELECT über mehrere Tabellen können nur geändert werden.")
+        Dim zeilenText = Function(werte As IEnumerable(Of Object)) String.Join(ChrW(0), werte.Select(Function(v) If(IsDBNull(v), "", v.GetType.Name & ":" & Convert.ToString(v, Globalization.CultureInfo.InvariantCulture))))
+        Dim basis = Function(i As Integer) schema.Rows(i)("BaseTableName").ToString
+        Dim schluessel As List(Of DataRow) = schema.Rows.Cast(Of DataRow).Where(Function(s) True.Equals(s("IsKey")) AndAlso s("BaseTableName").ToString <> "").ToList
+        Dim gelesen As New Dictionary(Of String, Queue(Of Object()))
+        Dim mitSchluesseln As IDbCommand = getCommand(Text.RegularExpressions.Regex.Replace(sel.CommandText, "^\s*SELECT\s+(DISTINCT\s+|TOP\s+\d+\s+)?",
+            "$0" & String.Join("", schluessel.Select(Function(s) "[" & s("BaseTableName").ToString & "].[" & s("BaseColumnName").ToString & "], ")), Text.RegularExpressions.RegexOptions.IgnoreCase))
+        Using rd As IDataReader = mitSchluesseln.ExecuteReader()
+            While rd.Read()
+                Dim werte(schluessel.Count + dt.Columns.Count - 1) As Object
+                rd.GetValues(werte)
+                Dim k As String = zeilenText(werte.Skip(schluessel.Count))
+                If Not gelesen.ContainsKey(k) Then gelesen(k) = New Queue(Of Object())
+                gelesen(k).Enqueue(werte)
+            End While
+        End Using
+        Dim anzahl As Integer = 0
+        For Each dr As DataRow In dt.Select("", "", DataViewRowState.ModifiedCurrent)
+            Dim werte As Object() = gelesen(zeilenText(dt.Columns.Cast(Of DataColumn).Select(Function(c) dr(c, DataRowVersion.Original)))).Dequeue()
+            Dim geaendert As List(Of DataColumn) = dt.Columns.Cast(Of DataColumn).Where(Function(c) Not dr(c, DataRowVersion.Original).Equals(dr(c)) AndAlso basis(c.Ordinal) <> "").ToList
+            For Each tabelle As String In geaendert.Select(Function(c) basis(c.Ordinal)).Distinct(StringComparer.OrdinalIgnoreCase)
+                Dim cmd As IDbCommand = getCommand("")
+                Dim setzen As New List(Of String)
+                For Each c As DataColumn In geaendert.Where(Function(x) String.Equals(basis(x.Ordinal), tabelle, StringComparison.OrdinalIgnoreCase))
+                    setzen.Add("[" & schema.Rows(c.Ordinal)("BaseColumnName").ToString & "]=" & addParameter(cmd, dr(c)))
+                Next
+                Dim wo As New List(Of String)
+                For i As Integer = 0 To schluessel.Count - 1
+                    If String.Equals(schluessel(i)("BaseTableName").ToString, tabelle, StringComparison.OrdinalIgnoreCase) Then
+                        wo.Add("[" & schluessel(i)("BaseColumnName").ToString & "]=" & addParameter(cmd, werte(i)))
+                    End If
+                Next
+                If wo.Count = 0 Then Throw New NotSupportedException("Die Tabelle " & tabelle & " hat keinen Schlüssel.")
+                cmd.CommandText = "UPDATE [" & tabelle & "] SET " & String.Join(", ", setzen) & " WHERE " & String.Join(" AND ", wo)
+                cmd.ExecuteNonQuery()
+            Next
+            dr.AcceptChanges()
+            anzahl += 1
+        Next
+        Return anzahl
     End Function
 
     ''' <summary>
