@@ -80,10 +80,10 @@ Namespace Global.System.Data.OleDb
                     ' bleiben geschlossene Verbindungen im Pool (ReleaseObjectPool gibt sie frei).
                     JetSql.registerFunctions()
                     Sqlite = New SqliteConnection("Data Source=" & file & ";FailIfMissing=True;Pooling=True")
-                    ' Der Finalizer einer nicht geschlossenen SqliteConnection gäbe ihre Datei-Verbindung in
-                    ' den Pool zurück, während der Finalizer dieser Verbindung sie schließt: das nächste
-                    ' Open nähme sie und stürzte in sqlite3_create_function ab. Ohne ihn schließt der
-                    ' Finalizer der Verbindung allein die Datei.
+                    ' Bleibt die Verbindung offen liegen, legte der Finalizer der SqliteConnection ihr Handle
+                    ' in den Pool, während der Finalizer des Handles die Datei schließt: das nächste Open
+                    ' derselben Datei nähme das geschlossene Handle und stürzte in sqlite3_create_function
+                    ' ab. Ohne ihn schließt allein der Finalizer des Handles die Datei.
                     GC.SuppressFinalize(Sqlite)
                     Sqlite.Open()
                     ' Access setzt die Beziehungen der Datei durch (ON DELETE CASCADE), SQLite nur auf Wunsch
