@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports HPR6
 
 ''' <summary>
-''' Die Datenschicht unter Jobs des Hauptfensters (Start wie StartTests): Richttafeln aus einer data2.mdb importieren, auch
-''' wenn eine nicht geschlossene Verbindung eines früheren Laufs inzwischen eingesammelt ist, und Massen-Änderungen, deren
-''' SELECT über Person und PersDyn geht.
+''' Die Datenschicht unter Jobs des Hauptfensters (Start wie StartTests): Richttafeln aus einer data2.mdb importieren, den
+''' Verbindungspool, wenn eine offen liegen gebliebene Verbindung eingesammelt ist, und Massen-Änderungen, deren SELECT über
+''' Person und PersDyn geht.
 ''' </summary>
 Public Class DatenschichtTests
     Implements IDisposable
