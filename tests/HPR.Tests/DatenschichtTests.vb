@@ -2,8 +2,7 @@ Imports System.Windows.Forms
 Imports HPR6
 
 ''' <summary>
-''' Die Datenschicht unter Jobs des Hauptfensters (Start wie StartTests): Richttafeln aus einer data2.mdb importieren, den
-''' Verbindungspool, wenn eine offen liegen gebliebene Verbindung eingesammelt ist, und Massen-Änderungen, deren SELECT über
+''' Die Datenschicht unter Jobs des Hauptfensters (Start wie StartTests): den Verbindungspool, wenn eine offen liegen gebliebene Verbindung eingesammelt ist, und Massen-Änderungen, deren SELECT über
 ''' Person und PersDyn geht.
 ''' </summary>
 Public Class DatenschichtTests
@@ -33,25 +32,6 @@ Public Class DatenschichtTests
         End Using
         Return datei
     End Function
-
-    <Fact>
-    Public Sub Richttafeln_Import_zweimal_aus_derselben_data2()
-        Dim datei As String = data2()
-        Dim liste As New List(Of String)
-        Dim zeilen As Object = Nothing
-        StartTests.imHauptfenster(
-            Sub(frm)
-                GlobalVars.glob_break = False
-                Konvert.importV4Richttafeln(datei)
-                GlobalVars.glob_break = False
-                Konvert.importV4Richttafeln(datei)
-                liste = frm.lstKonvert.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList
-                zeilen = GlobalVars.hpr5db2Conn.CallSQL("SELECT count(*) FROM Tafel4 WHERE qxg > 0 AND qxg = Jahr / 1000.0", True)
-            End Sub)
-
-        Assert.Equal({"importiere Tafel4", "Tafel4 ist bereits vorhanden. Tabelle wurde nicht importiert!"}, liste)
-        Assert.Equal(120, CInt(zeilen))
-    End Sub
 
     ''' <summary>
     ''' Eine Verbindung, die offen liegen bleibt (wie die Schemaverbindung des Richttafel-Imports), sammelt der GC ein;

@@ -91,6 +91,8 @@ Public Class FensterSeitenTests
     Public Sub Universalschnittstelle_findet_ihre_Felder()
         mitBestand(
             Sub(frm, ordner)
+                ' wie in einem neuen Programmlauf holt ImpExp.init die Steuerelemente aus diesem Hauptfenster
+                GetType(ImpExp).GetProperty("toolSave", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, Nothing)
                 ImpExp.init("Zusatzinformation1", "Zusatzinformation2")
                 Dim felder As DataGridView = feld(frm, "grdIEFelder")
                 Assert.True(felder.RowCount > 10)
