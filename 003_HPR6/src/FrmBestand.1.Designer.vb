@@ -10728,6 +10728,7 @@ Partial Friend Class FrmBestand
         'FrmBestand
         '
         Me.ClientSize = New System.Drawing.Size(1200, 800)
+        Me.KeyPreview = True
         Me.Controls.Add(Me.SplitContainer1)
         Me.Controls.Add(Me.ToolStrip1)
         Me.Controls.Add(Me.MenuStrip1)

@@ -320,6 +320,12 @@ Partial Friend Class FrmBestand
     End Sub
 
     Private Sub FrmBestand_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
+        ' F1 opens the help file of HelpProvider1. Mono does not pass the help request of a control
+        ' without help of its own on to the window, so the key is taken here.
+        If e.KeyCode = Keys.F1 Then
+            Help.ShowHelp(Me, HelpProvider1.HelpNamespace)
+            e.Handled = True
+        End If
         ' Without save permission, every key press is swallowed except on the license tab.
         If berechtigungSpeichern = False Then
             If Not tabControl1.SelectedTab Is tabPageLizenz Then e.SuppressKeyPress = True

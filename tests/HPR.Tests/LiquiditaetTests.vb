@@ -68,32 +68,40 @@ Public Class LiquiditaetTests
     End Sub
 
     ''' <summary>
-    ''' Hilfe › Suchen in der Hilfe öffnet den Hilfebetrachter (MONO_HELP_VIEWER) mit der Hilfedatei im Programmdatenordner;
-    ''' die Installationsprüfung findet sie.
+    ''' Hilfe › Suchen in der Hilfe und F1 in einem Steuerelement des Hauptfensters öffnen den Hilfebetrachter
+    ''' (MONO_HELP_VIEWER) mit der Hilfedatei im Programmdatenordner; die Installationsprüfung findet sie.
     ''' </summary>
     <Fact>
-    Public Sub Suchen_in_der_Hilfe_oeffnet_die_Hilfedatei()
+    Public Sub Suchen_in_der_Hilfe_und_F1_oeffnen_die_Hilfedatei()
         Dim datei As String = ""
         Dim pruefung As String = Nothing
-        Dim aufruf As String = ""
+        Dim aufrufe As New List(Of String)
         Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", "xchm")
         StartTests.imHauptfenster(
             Sub(frm)
                 datei = Path.Combine(General.getProgramData(), "HPR 6.chm")
-                Dim vorher As Integer() = Process.GetProcessesByName("xchm").Select(Function(p) p.Id).ToArray
-                frm.SuchenInDerHilfeToolStripMenuItem.PerformClick()
                 pruefung = modInstallationCheck.checkContextHelp()
-                Dim bis As Date = Now.AddSeconds(20)
-                Do Until aufruf <> "" OrElse Now > bis
-                    Threading.Thread.Sleep(200)
-                    For Each p As Process In Process.GetProcessesByName("xchm").Where(Function(x) Not vorher.Contains(x.Id))
-                        aufruf = File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(vbNullChar, " ")
-                        p.Kill()
-                    Next
-                Loop
+                ' F1 kommt als Tastennachricht an das Steuerelement mit dem Fokus (hier die Personenliste)
+                Dim f1 As New Windows.Forms.Message With {.HWnd = frm.lstPersonen.Handle, .Msg = &H100, .WParam = CType(Keys.F1, IntPtr)}
+                For Each hilfe As Action In {Sub() frm.SuchenInDerHilfeToolStripMenuItem.PerformClick(),
+                                            Sub() GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.lstPersonen, {f1})}
+                    Dim vorher As Integer() = Process.GetProcessesByName("xchm").Select(Function(p) p.Id).ToArray
+                    Dim aufruf As String = ""
+                    hilfe()
+                    Dim bis As Date = Now.AddSeconds(20)
+                    Do Until aufruf <> "" OrElse Now > bis
+                        Threading.Thread.Sleep(200)
+                        For Each p As Process In Process.GetProcessesByName("xchm").Where(Function(x) Not vorher.Contains(x.Id))
+                            aufruf = File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(vbNullChar, " ")
+                            p.Kill()
+                        Next
+                    Loop
+                    aufrufe.Add(aufruf)
+                Next
             End Sub)
 
-        Assert.Contains(datei, aufruf)
+        Assert.Equal(2, aufrufe.Count)
+        Assert.All(aufrufe, Sub(a) Assert.Contains(datei, a))
         Assert.Equal("ITSF", Text.Encoding.ASCII.GetString(File.ReadAllBytes(datei), 0, 4))
         Assert.Equal("", pruefung)
     End Sub

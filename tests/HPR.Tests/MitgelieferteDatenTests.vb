@@ -107,6 +107,7 @@ Public Class MitgelieferteDatenTests
                 ' wie System › Richttafeln › Import nach dem Dateidialog
                 GlobalVars.glob_break = False
                 Konvert.importV4Richttafeln(data2)
+                GlobalVars.glob_break = True
                 For Each tafel As String In {"TafelA", "TafelB"}
                     zeilen.Add(CStr(GlobalVars.hpr5db2Conn.CallSQL("SELECT count(*) & '/' & sum(qxaa = Jahr / 1000.0) FROM " & tafel, True, False)))
                 Next
