@@ -64,34 +64,38 @@ Public Class DatenschichtTests
     Public Sub Massenaenderung_schreibt_Leistungsfeld_und_Personenfeld_der_Aktiven()
         Dim meldung As String = ""
         Dim werte As New List(Of String)
-        StartTests.imHauptfenster(
-            Sub(frm)
-                GlobalVars.stufe = "Professional"
-                Dim menue As ToolStripMenuItem = DirectCast(frm.MainMenuStrip.Items("mnuBestand"), ToolStripMenuItem)
-                menue.ShowDropDown()
-                menue.DropDownItems("menBestandMassenAenderungen").PerformClick()
-                menue.HideDropDown()
-                Dim f As frmMassenAenderungen = Application.OpenForms.OfType(Of frmMassenAenderungen).First
-                f.grdConditions.Rows.Add("Personengruppe", "gleich", "Aktive(r)")
-                f.grdValues.Rows.Add("ArWert", "+10")
-                f.grdValues.Rows.Add("Bemerkungen", "geändert")
-                ' Die Rückfrage beantwortet ein Zeitgeber mit Ja.
-                Dim ja As New Timer With {.Interval = 200, .Enabled = True}
-                AddHandler ja.Tick,
-                    Sub()
-                        For Each m As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToList
-                            m.DialogResult = DialogResult.Yes
-                        Next
-                    End Sub
-                f.cmdAusfuehren.PerformClick()
-                ja.Dispose()
-                meldung = f.lblSuccess.Text
-                f.Close()
-                For Each sql As String In {"SELECT ArWert FROM PersDyn WHERE PersId=1", "SELECT ArWert FROM PersDyn WHERE PersId=2",
-                                           "SELECT Bemerkungen FROM Person WHERE id=1", "SELECT Bemerkungen FROM Person WHERE id=2"}
-                    werte.Add("" & GlobalVars.hpr5Conn.CallSQL(sql, True).ToString)
-                Next
-            End Sub)
+        Try
+            StartTests.imHauptfenster(
+                Sub(frm)
+                    GlobalVars.stufe = "Professional"
+                    Dim menue As ToolStripMenuItem = DirectCast(frm.MainMenuStrip.Items("mnuBestand"), ToolStripMenuItem)
+                    menue.ShowDropDown()
+                    menue.DropDownItems("menBestandMassenAenderungen").PerformClick()
+                    menue.HideDropDown()
+                    Dim f As frmMassenAenderungen = Application.OpenForms.OfType(Of frmMassenAenderungen).First
+                    f.grdConditions.Rows.Add("Personengruppe", "gleich", "Aktive(r)")
+                    f.grdValues.Rows.Add("ArWert", "+10")
+                    f.grdValues.Rows.Add("Bemerkungen", "geändert")
+                    ' Die Rückfrage beantwortet ein Zeitgeber mit Ja.
+                    Dim ja As New Timer With {.Interval = 200, .Enabled = True}
+                    AddHandler ja.Tick,
+                        Sub()
+                            For Each m As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToList
+                                m.DialogResult = DialogResult.Yes
+                            Next
+                        End Sub
+                    f.cmdAusfuehren.PerformClick()
+                    ja.Dispose()
+                    meldung = f.lblSuccess.Text
+                    f.Close()
+                    For Each sql As String In {"SELECT ArWert FROM PersDyn WHERE PersId=1", "SELECT ArWert FROM PersDyn WHERE PersId=2",
+                                               "SELECT Bemerkungen FROM Person WHERE id=1", "SELECT Bemerkungen FROM Person WHERE id=2"}
+                        werte.Add("" & GlobalVars.hpr5Conn.CallSQL(sql, True).ToString)
+                    Next
+                End Sub)
+        Finally
+            GlobalVars.stufe = "Standard"
+        End Try
 
         Assert.Equal("1 Datensätze wurden erfolgreich geändert", meldung)
         Assert.Equal({"510", "800", "geändert", ""}, werte)
