@@ -15,6 +15,7 @@ Partial Friend Class FrmBestand
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmBestand))
         Dim btnIEAbbrechen As System.Windows.Forms.Button
         Dim btnTextDatei As System.Windows.Forms.Button
         Dim btnBSSAbbrechen As System.Windows.Forms.Button
@@ -779,6 +780,7 @@ Partial Friend Class FrmBestand
         Me.toolImpExpDelete = New System.Windows.Forms.ToolStripButton()
         Me.tlEakteAbbrechen = New System.Windows.Forms.ToolStripButton()
         Me.StatusStripInfo = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.StatusStripMeldung = New System.Windows.Forms.ToolStripStatusLabel()
         Me.mnuGutachtenErstellen = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuProgrammBeenden = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuBestand = New System.Windows.Forms.ToolStripMenuItem()
@@ -9409,17 +9411,22 @@ Partial Friend Class FrmBestand
         'StatusStripInfo
         '
         Me.StatusStripInfo.Name = "StatusStripInfo"
-        Me.StatusStripInfo.Text = "Status Strip Info"
+        Me.StatusStripInfo.Text = ""
+        '
+        'StatusStripMeldung
+        '
+        Me.StatusStripMeldung.Name = "StatusStripMeldung"
+        Me.StatusStripMeldung.Text = ""
         '
         'StatusStripDatenbank
         '
         Me.StatusStripDatenbank.Name = "StatusStripDatenbank"
-        Me.StatusStripDatenbank.Text = "Status Strip Datenbank"
+        Me.StatusStripDatenbank.Text = ""
         '
         'txtListenDaten
         '
         Me.txtListenDaten.Name = "txtListenDaten"
-        Me.txtListenDaten.Text = "Listen Daten"
+        Me.txtListenDaten.Text = ""
         '
         'BottomToolStripPanel
         '
@@ -9444,22 +9451,24 @@ Partial Friend Class FrmBestand
         'lblApi
         '
         Me.lblApi.Name = "lblApi"
-        Me.lblApi.Text = "Api"
+        Me.lblApi.Text = ""
         '
         'StatusStrip1
         '
         Me.StatusStrip1.Name = "StatusStrip1"
-        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusStripInfo, Me.StatusStripDatenbank, Me.txtListenDaten, Me.lblApi, Me.StatusStripLockedIcon, Me.StatusStripUnlockedIcon, Me.ToolStripProgressBar1})
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusStripInfo, Me.StatusStripMeldung, Me.StatusStripDatenbank, Me.txtListenDaten, Me.lblApi, Me.StatusStripLockedIcon, Me.StatusStripUnlockedIcon, Me.ToolStripProgressBar1})
         '
         'StatusStripLockedIcon
         '
+        Me.StatusStripLockedIcon.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.StatusStripLockedIcon.Image = CType(resources.GetObject("StatusStripLockedIcon.Image"), System.Drawing.Image)
         Me.StatusStripLockedIcon.Name = "StatusStripLockedIcon"
-        Me.StatusStripLockedIcon.Text = "Status Strip Locked Icon"
         '
         'StatusStripUnlockedIcon
         '
+        Me.StatusStripUnlockedIcon.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.StatusStripUnlockedIcon.Image = CType(resources.GetObject("StatusStripUnlockedIcon.Image"), System.Drawing.Image)
         Me.StatusStripUnlockedIcon.Name = "StatusStripUnlockedIcon"
-        Me.StatusStripUnlockedIcon.Text = "Status Strip Unlocked Icon"
         '
         'ToolStripProgressBar1
         '
@@ -9985,6 +9994,7 @@ Partial Friend Class FrmBestand
         '
         Me.mnuSQLServer.Name = "mnuSQLServer"
         Me.mnuSQLServer.Text = "SQL-Server"
+        Me.mnuSQLServer.Visible = False
         Me.mnuSQLServer.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSQLServerLogin, Me.mnuSQLBestandOpen, Me.mnuNeuerSQLServerBestand, Me.mnuSQLServerDBAnlegen, Me.mnuSQLDatenAusACC, Me.mnuSQLServerChangePWD, Me.mnuSQLKillDB})
         '
         'mnuSQLServerLogin
@@ -10966,5 +10976,6 @@ Partial Friend Class FrmBestand
     Friend WithEvents mnuNeuerSQLServerBestand As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SuchenInDerHilfeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuGrdErgebnisReset As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusStripMeldung As System.Windows.Forms.ToolStripStatusLabel
 
 End Class

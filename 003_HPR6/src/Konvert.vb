@@ -1399,7 +1399,7 @@ Module Konvert
             If Not Richtconn Is Nothing AndAlso Not Richtconn.isClosed Then Richtconn.CloseConn()
         Catch ex As Exception
         End Try
-        frmBestandFunc.globFrmBestand.StatusStripInfo.Text = "Individuelle Richttafeln wurde importiert."
+        PrAllg.show_msg("Individuelle Richttafeln wurde importiert.")
         btnAbbruch.Enabled = True
         log("---------Ende Import von Individuellen Richttafeln von " & data2FileName, logFileName)
     End Sub

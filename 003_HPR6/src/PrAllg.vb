@@ -41,13 +41,14 @@ Public Module PrAllg
     End Function
 
     ''' <summary>
-    ''' Writes msg into the message field of the main window (StatusStripInfo; "" clears it) and
-    ''' returns False, so a check can end with "Return show_msg(...)". With fokus a control passed
-    ''' as ctl gets the focus and its text is selected; anything else in ctl is ignored.
+    ''' Writes msg into the message field of the main window (StatusStripMeldung, beside the status
+    ''' text of ScreenWait; it stays until the next call, "" clears it) and returns False, so a check
+    ''' can end with "Return show_msg(...)". With fokus a control passed as ctl gets the focus and its
+    ''' text is selected; anything else in ctl is ignored.
     ''' </summary>
     Friend Function show_msg(ByVal msg As String, Optional ByVal ctl As Object = Nothing, Optional ByVal fokus As Boolean = True,
                              Optional ByVal style As MsgBoxStyle = MsgBoxStyle.Exclamation) As Boolean
-        If frmBestandFunc.globFrmBestand IsNot Nothing Then frmBestandFunc.globFrmBestand.StatusStripInfo.Text = msg
+        If frmBestandFunc.globFrmBestand IsNot Nothing Then frmBestandFunc.globFrmBestand.StatusStripMeldung.Text = msg
         Dim feld As Control = TryCast(ctl, Control)
         If fokus AndAlso feld IsNot Nothing Then
             Try

@@ -137,7 +137,7 @@ Public Class HauptfensterEreignisTests
         Dim texte As New List(Of String)
         Dim meldungen As List(Of String) = StartTests.imHauptfenster(
             Sub(frm)
-                AddHandler frm.StatusStripInfo.TextChanged, Sub() texte.Add(frm.StatusStripInfo.Text)
+                AddHandler frm.StatusStripMeldung.TextChanged, Sub() texte.Add(frm.StatusStripMeldung.Text)
                 GlobalVars.glob_standard = False
                 Try
                     frm.mnuBestandBerechnen.PerformClick()
@@ -220,6 +220,70 @@ Public Class HauptfensterEreignisTests
         ' erworben 1020, dazu 2025 bis 2029 je der Baustein von 2024 (Faktor 100)
         Dim erwartet As String = "Startwert: 1020" & Environment.NewLine & String.Concat(Enumerable.Range(2025, 5).Select(Function(j) " " & j & "   520" & Environment.NewLine)) & " = 3620"
         Assert.Equal(erwartet, Assert.Single(meldungen).TrimEnd)
+    End Sub
+
+    ''' <summary>
+    ''' Ein Mandant ohne Namen wird beim Speichern abgelehnt: die Meldung bleibt im Meldungsfeld neben dem Statustext stehen,
+    ''' auch nachdem ScreenWait(False) den Statustext geleert hat.
+    ''' </summary>
+    <Fact>
+    Public Sub Meldung_der_Pruefung_bleibt_nach_dem_Speichern_stehen()
+        Dim meldung As String = Nothing, status As String = Nothing
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                frm.tabControl1.SelectTab("tabMandant")
+                frm.Controls.Find("txt_mp_Name", True).Single().Text = ""
+                frm.save()
+                meldung = frm.StatusStripMeldung.Text
+                status = frm.StatusStripInfo.Text
+            End Sub, True)
+        Assert.Empty(meldungen)
+        Assert.Equal("Bitte geben Sie einen Namen ein.", meldung)
+        Assert.Equal("", status)
+    End Sub
+
+    ''' <summary>
+    ''' Neustart mit Datenbank-Kennwort (Demo): die Kennwortseite zeigt kein Menü SQL-Server; nach dem Kennwort folgt es
+    ''' der Lizenz (Schalter glob_SQLSERVER, wie die Lizenzprüfung ihn setzt).
+    ''' </summary>
+    <Fact>
+    Public Sub Kennwortseite_zeigt_das_Menue_SQL_Server_erst_nach_der_Lizenz()
+        Dim seite As String = "", vorher As Boolean = True, nachher As Boolean
+        StartTests.imHauptfenster(
+            Sub(frm)
+                HPRSettings.datenBankKennWort = "geheim"
+                Try
+                    Using neu As New FrmBestand
+                        neu.Show()
+                        seite = neu.tabControl1.SelectedTab.Name
+                        vorher = neu.MenuStrip1.Items("mnuSQLServer").Available
+                        GlobalVars.glob_SQLSERVER = True
+                        neu.txtKennWort.Text = "geheim"
+                        neu.btnKennwortEingabeOk.PerformClick()
+                        nachher = neu.MenuStrip1.Items("mnuSQLServer").Available
+                    End Using
+                Finally
+                    GlobalVars.glob_SQLSERVER = False
+                    HPRSettings.datenBankKennWort = ""
+                    frmBestandFunc.globFrmBestand = frm
+                End Try
+            End Sub)
+        Assert.Equal("tabPageKennwortEingabe", seite)
+        Assert.False(vorher)
+        Assert.True(nachher)
+    End Sub
+
+    ''' <summary>Die Sperrsymbole der Statusleiste sind Bilder, ohne ihren Namen als Text.</summary>
+    <Fact>
+    Public Sub Sperrsymbole_der_Statusleiste_zeigen_ein_Bild_ohne_Namen()
+        Using frm As New FrmBestand
+            For Each name As String In {"StatusStripLockedIcon", "StatusStripUnlockedIcon"}
+                Dim symbol As ToolStripItem = frm.StatusStrip1.Items(name)
+                Assert.NotNull(symbol.Image)
+                Assert.Equal(ToolStripItemDisplayStyle.Image, symbol.DisplayStyle)
+                Assert.Equal("", symbol.Text)
+            Next
+        End Using
     End Sub
 
 End Class
