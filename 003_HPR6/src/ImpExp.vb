@@ -1521,8 +1521,8 @@ Module ImpExp
 
     ''' <summary>
     ''' Creates a mandant whose name equals its Mitglied. The id is read back from the database as
-    ''' the highest id with that Mitglied, or -1 if the in-memory table does not hold exactly one
-    ''' such row.
+    ''' the highest id with that Mitglied and put into the new row, where getMandantId finds it for
+    ''' the next lines; -1 if the in-memory table does not hold exactly one such row.
     ''' </summary>
     Friend Function createMandant(ByVal mitglied As String, mds As clsMultiDS) As Int64
         Dim dr As DataRow
@@ -1534,7 +1534,8 @@ Module ImpExp
         Dim dv As DataView = mds.get_DataTable("Mandant").DefaultView
         dv.RowFilter = "Mitglied='" & mitglied & "'"
         If dv.Count = 1 Then
-            Return CType(hpr5Conn.CallSQL("SELECT top 1 id from Mandant where Mitglied='" & mitglied.Replace("'", "''") & "' order by id desc", True, False), Int64)
+            dr("ID") = hpr5Conn.CallSQL("SELECT top 1 id from Mandant where Mitglied='" & mitglied.Replace("'", "''") & "' order by id desc", True, False)
+            Return CType(dr("ID"), Int64)
         End If
         Return -1
     End Function

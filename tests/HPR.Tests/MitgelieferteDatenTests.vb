@@ -43,6 +43,20 @@ Public Class MitgelieferteDatenTests
         ctl.GetType.GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ctl, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>Bestand › Import/Export › Universalschnittstelle: exportiert mit den gewählten Feldern in datei.</summary>
+    Private Shared Sub exportiere(ByVal frm As FrmBestand, ByVal datei As String, ByVal ParamArray felder As String())
+        ' die Demolizenz sperrt den Eintrag beim Start, eine Lizenz über der Standardedition (glob_standard aus) nicht
+        GlobalVars.glob_standard = False
+        ' wie in einem neuen Programmlauf holt ImpExp.init die Steuerelemente aus diesem Hauptfenster
+        GetType(ImpExp).GetProperty("toolSave", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
+        GetType(FrmBestand).GetMethod("mnuUniversalschnittstelleToolStripMenuItem_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+        For Each z As DataGridViewRow In DirectCast(FensterSeitenTests.feld(frm, "grdIEFelder"), DataGridView).Rows
+            If {"Person", "PersDyn"}.Contains(CStr(z.Cells(3).Value)) AndAlso felder.Contains(CStr(z.Cells(2).Value)) Then z.Cells(0).Value = True
+        Next
+        FensterSeitenTests.feld(frm, "txtTextDatei").Text = datei
+        klicke(FensterSeitenTests.feld(frm, "btnIEExport"))
+    End Sub
+
     <Fact>
     Public Sub Universalschnittstelle_liest_ihren_Export_mit_Versorgungsart_und_Personengruppe()
         Dim datei As String = Path.Combine(ordner, "prexp.txt")
@@ -50,17 +64,7 @@ Public Class MitgelieferteDatenTests
         Try
             StartTests.imHauptfenster(
                 Sub(frm)
-                    ' Bestand › Import/Export › Universalschnittstelle: die Demolizenz sperrt den Eintrag beim Start, eine
-                    ' Lizenz über der Standardedition (glob_standard aus) nicht
-                    GlobalVars.glob_standard = False
-                    ' wie in einem neuen Programmlauf holt ImpExp.init die Steuerelemente aus diesem Hauptfenster
-                    GetType(ImpExp).GetProperty("toolSave", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
-                    GetType(FrmBestand).GetMethod("mnuUniversalschnittstelleToolStripMenuItem_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
-                    For Each z As DataGridViewRow In DirectCast(FensterSeitenTests.feld(frm, "grdIEFelder"), DataGridView).Rows
-                        If CStr(z.Cells(3).Value) = "Person" AndAlso {"Versorgungsart", "Personengruppe"}.Contains(CStr(z.Cells(2).Value)) Then z.Cells(0).Value = True
-                    Next
-                    FensterSeitenTests.feld(frm, "txtTextDatei").Text = datei
-                    klicke(FensterSeitenTests.feld(frm, "btnIEExport"))
+                    exportiere(frm, datei, "Versorgungsart", "Personengruppe")
                     GlobalVars.hpr5Conn.CallSQL("UPDATE Person SET Versorgungsart='', Personengruppe=''", True, False)
                     klicke(FensterSeitenTests.feld(frm, "btnIEImport"))
                     For Each id As Integer In {1, 2}
@@ -71,6 +75,36 @@ Public Class MitgelieferteDatenTests
             GlobalVars.glob_standard = True
         End Try
         Assert.Equal({"Dynamik/Aktive(r)", "Dynamik/Rentner(in)"}, gelesen)
+    End Sub
+
+    <Fact>
+    Public Sub Universalschnittstelle_legt_jede_Person_in_ihren_neuen_Mandanten()
+        Dim datei As String = Path.Combine(ordner, "prexp.txt")
+        Dim gelesen As New List(Of String)
+        Try
+            StartTests.imHauptfenster(
+                Sub(frm)
+                    exportiere(frm, datei, "Versorgungsart", "Personengruppe", "GebDat", "ArWert")
+                    ' Mitglied der zwei Personen: ein neuer Mandant N1; die erste Person noch einmal für einen neuen Mandanten N2
+                    Dim zeilen As List(Of String) = File.ReadAllLines(datei, Text.Encoding.Default).ToList
+                    Dim spalte As Integer = Array.IndexOf(zeilen(1).Split(CChar(vbTab)), "Mitglied")
+                    Dim neu = Function(z As String, mitglied As String) String.Join(vbTab, z.Split(CChar(vbTab)).Select(Function(w, i) If(i = spalte, mitglied, w)))
+                    Dim daten As Integer = zeilen.IndexOf("[Data]") + 1
+                    zeilen.Add(neu(zeilen(daten), "N2"))
+                    zeilen(daten) = neu(zeilen(daten), "N1")
+                    zeilen(daten + 1) = neu(zeilen(daten + 1), "N1")
+                    File.WriteAllLines(datei, zeilen, Text.Encoding.Default)
+                    DirectCast(FensterSeitenTests.feld(frm, "chkIEMandantenAnlegen"), CheckBox).Checked = True
+                    DirectCast(FensterSeitenTests.feld(frm, "chkIEPersonenAnlegen"), CheckBox).Checked = True
+                    klicke(FensterSeitenTests.feld(frm, "btnIEImport"))
+                    For Each mitglied As String In {"N1", "N2"}
+                        gelesen.Add(CStr(GlobalVars.hpr5Conn.CallSQL("SELECT count(*) & '/' & count(d.id) FROM (Person p INNER JOIN Mandant m ON p.MID = m.id) LEFT JOIN PersDyn d ON d.PersId = p.id WHERE m.Mitglied='" & mitglied & "'", True, False)))
+                    Next
+                End Sub, True)
+        Finally
+            GlobalVars.glob_standard = True
+        End Try
+        Assert.Equal({"2/2", "1/1"}, gelesen)
     End Sub
 
     <Fact>
