@@ -616,7 +616,7 @@ Partial Friend Class FrmBestand
     End Sub
 
     Private Sub btnBhtSave_Click(sender As Object, e As EventArgs) Handles btnBhtSave.Click
-        saveBeihilfe()
+        If saveBeihilfe() Then lookForCachingDaten()
     End Sub
     Private Sub deleteBeihilfeTarif()
         Try

@@ -472,6 +472,8 @@ Partial Friend Class FrmBestand
 
     Private Sub closeDB()
         If hpr5Conn Is Nothing Then Exit Sub
+        ' Both callers asked lookForDirtyPanelOrCancel already; the page switch below must not ask again.
+        personIsDirty = False
         alllowTabControlDeselect = True
         tabControl1.SelectTab(tabStart)
         alllowTabControlDeselect = False
@@ -482,7 +484,6 @@ Partial Friend Class FrmBestand
         closeDBInfo()
 
         handle_sperre(-1, -1)
-        personIsDirty = False
 
         If datenCacheMP IsNot Nothing Then
             datenCacheMP.Clear()

@@ -29,12 +29,42 @@ Partial Class FrmBestand
     Private Sub Berech_RentEnd_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles Berech_RentEnd.Validating
         ' The end age is capped at 115. Otherwise it must be above Berech_AktEnd, e.g. AktEnd 65
         ' and RentEnd 60 gives 66; without an active end age (page not filled) there is nothing to compare.
+        ' The box is shown, filled and stored only with showRentnerEndalter; Mono validates the hidden one at close too.
+        If Not showRentnerEndalter Then Exit Sub
         If IsNumeric(Berech_RentEnd.Text) AndAlso CDbl(Berech_RentEnd.Text) > 115 Then
             Beep()
             Berech_RentEnd.Text = 115
         ElseIf IsNumeric(Berech_AktEnd.Text) AndAlso Val("0" & Berech_RentEnd.Text) <= Val("0" & Berech_AktEnd.Text) Then
             Beep()
             Berech_RentEnd.Text = CDbl(Berech_AktEnd.Text) + 1
+        End If
+    End Sub
+
+    Private Sub TabControl1_Deselecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles tabControl1.Deselecting
+        If Not (alllowTabControlDeselect) Then
+            e.Cancel = True
+            Exit Sub
+        End If
+        If lookForDirtyPanelOrCancel() Then
+            e.Cancel = True
+        Else
+            Select Case e.TabPage.Name
+                Case TabPageEAkte.Name
+                    toolBarEakte.Dock = DockStyle.None
+                    ToolStrip1.Dock = DockStyle.Top
+                    toolBarEakte.SendToBack()
+                Case TabPageImpExp.Name
+                    If txtTextDatei.Text.Trim <> "" Then
+                        My.Settings.fileUni = txtTextDatei.Text.Trim
+                    End If
+
+                    toolBarImpExp.Dock = DockStyle.None
+                    ToolStrip1.Dock = DockStyle.Top
+                    toolBarImpExp.SendToBack()
+                Case tabStart.Name
+                Case TabPageBeamtenSchnittstelle.Name
+                    BSS.closeBSS()
+            End Select
         End If
     End Sub
 

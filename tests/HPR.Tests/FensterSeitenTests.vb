@@ -113,4 +113,134 @@ Public Class FensterSeitenTests
             End Sub)
     End Sub
 
+    Private Const alle As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+
+    ''' <summary>Ein Klick auf einen Menüeintrag oder Knopf des Hauptfensters.</summary>
+    Private Shared Sub klicke(ByVal frm As FrmBestand, ByVal name As String)
+        Dim ctl As Object = GetType(FrmBestand).GetProperty(name, alle).GetValue(frm)
+        ctl.GetType.GetMethod("OnClick", alle).Invoke(ctl, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Ein Klick auf die Person in der Personenliste.</summary>
+    Private Shared Sub waehlePerson(ByVal frm As FrmBestand, ByVal nr As String)
+        frm.lstPersonen.SelectedItems.Clear()
+        frm.lstPersonen.Items.Cast(Of ListViewItem).First(Function(i) i.Text = nr).Selected = True
+        GetType(Control).GetMethod("OnMouseClick", alle).Invoke(frm.lstPersonen, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+    End Sub
+
+    ''' <summary>Führt aktion aus; ein Zeitgeber beantwortet die n-te Rückfrage mit antworten(n), danach mit der letzten. Ergebnis: ihre Texte.</summary>
+    Private Shared Function fragen(ByVal aktion As Action, ByVal ParamArray antworten() As DialogResult) As List(Of String)
+        Dim texte As New List(Of String)
+        Dim zeitgeber As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler zeitgeber.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToList
+                    texte.Add(CStr(f.GetType.GetField("msgbox_text", alle).GetValue(f)))
+                    f.DialogResult = antworten(Math.Min(texte.Count, antworten.Length) - 1)
+                Next
+            End Sub
+        aktion()
+        zeitgeber.Dispose()
+        Return texte
+    End Function
+
+    ''' <summary>
+    ''' Rechengrundlagen, Beihilfetarife (mit dem Knopf der Seite gespeichert) und Personen ansehen, ohne etwas einzugeben:
+    ''' keine Rückfrage beim Verlassen, auch nicht bei Programm › Beenden (Mono prüft dabei jedes Feld, auch das verborgene
+    ''' Rentnerendalter).
+    ''' </summary>
+    <Fact>
+    Public Sub Seiten_ohne_Eingabe_fragen_beim_Verlassen_nicht()
+        Dim texte As List(Of String) = Nothing
+        Dim beendet As Boolean
+        StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.glob_beih = True
+                Try
+                    GetType(FrmBestand).GetMethod("buildStartBerechtigungen", alle).Invoke(frm, Nothing)
+                    texte = fragen(
+                        Sub()
+                            klicke(frm, "mnuRechenGrundLagen")
+                            klicke(frm, "mnuBeihilfe")
+                            klicke(frm, "btnBhtSave")
+                            waehlePerson(frm, "1001")
+                            waehlePerson(frm, "1002")
+                            klicke(frm, "mnuRechenGrundLagen")
+                            frm.mnuProgrammBeenden.PerformClick()
+                        End Sub, DialogResult.Cancel)
+                    beendet = frmBestandFunc.globFrmBestand Is Nothing
+                Finally
+                    GlobalVars.glob_beih = False
+                End Try
+            End Sub)
+        Assert.Empty(texte)
+        Assert.True(beendet)
+    End Sub
+
+    ''' <summary>
+    ''' Eine geänderte Rechengrundlage fragt beim Klick auf eine Person einmal (der Klick fragt, der Seitenwechsel danach nicht
+    ''' noch einmal) und Ja speichert sie; ebenso fragt das Öffnen eines Bestands nach einer Berechnung einmal nach der Person.
+    ''' </summary>
+    <Fact>
+    Public Sub Geaenderte_Seite_fragt_einmal_und_Ja_speichert()
+        Dim texte As List(Of String) = Nothing
+        Dim bestand As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                bestand = GlobalVars.DATA_MDB
+                texte = fragen(
+                    Sub()
+                        klicke(frm, "mnuRechenGrundLagen")
+                        feld(frm, "Berech_WaiEnd").Text = "26"
+                        waehlePerson(frm, "1001")
+                        klicke(frm, "mnuPersonBerechnen")
+                        GetType(FrmBestand).GetMethod("changeDb", alle).Invoke(frm, {bestand})
+                    End Sub, DialogResult.Yes, DialogResult.No)
+            End Sub)
+        Assert.Equal({"Wollen Sie die Änderungen an den Rechengrundlagen speichern?", "Wollen Sie die Änderungen an der Person 'Muster, Max' speichern?"}, texte)
+        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & bestand), cmd As Mono.Data.Sqlite.SqliteCommand = cn.CreateCommand
+            cn.Open()
+            cmd.CommandText = "SELECT WaisenEndAlter FROM RechengrundlagenAllgemein"
+            Assert.Equal(26, CInt(cmd.ExecuteScalar()))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Nur das Programm wechselt die Seite. Wer die Universalschnittstelle verlässt, behält ihre Datei (auch nach dem Beenden);
+    ''' wer die Beamtenschnittstelle verlässt, schließt sie (ihre Eingaben stehen in den Einstellungen).
+    ''' </summary>
+    <Fact>
+    Public Sub Seitenwechsel_nur_durch_das_Programm_Schnittstellen_beim_Verlassen()
+        Dim verweigert As Boolean
+        Dim anrechnung As String = ""
+        Dim datei As String = Path.Combine(Path.GetTempPath(), "uni.txt")
+        StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.glob_standard = False
+                ' wie in einem neuen Programmlauf holen ImpExp und BSS die Steuerelemente aus diesem Hauptfenster
+                GetType(ImpExp).GetProperty("toolSave", alle).SetValue(Nothing, Nothing)
+                GetType(BSS).GetField("txtimppfad", alle).SetValue(Nothing, Nothing)
+                Try
+                    GetType(FrmBestand).GetMethod("buildStartBerechtigungen", alle).Invoke(frm, Nothing)
+                    ' der Eintrag blieb seit dem Start mit der Standardedition gesperrt: sein Handler
+                    GetType(FrmBestand).GetMethod("mnuUniversalschnittstelleToolStripMenuItem_Click", alle).Invoke(frm, {Nothing, EventArgs.Empty})
+                    feld(frm, "txtTextDatei").Text = datei
+                    frm.tabControl1.SelectedTab = frm.tabPageInfo
+                    verweigert = frm.tabControl1.SelectedTab.Name = "TabPageImpExp"
+                    klicke(frm, "mnuBSS")
+                    feld(frm, "txtfeu_svanr").Text = "7"
+                    klicke(frm, "mnuRechenGrundLagen")
+                    anrechnung = HPR6.My.Settings.BSSAnrGRV
+                    frm.mnuProgrammBeenden.PerformClick()
+                Finally
+                    GlobalVars.glob_standard = True
+                    GetType(BSS).GetField("txtimppfad", alle).SetValue(Nothing, Nothing)
+                End Try
+            End Sub, True)
+        HPR6.My.Settings.Reload()
+        Assert.True(verweigert)
+        Assert.Equal("7", anrechnung)
+        Assert.Equal(datei, HPR6.My.Settings.fileUni)
+    End Sub
+
 End Class

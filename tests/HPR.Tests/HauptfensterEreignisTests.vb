@@ -126,7 +126,13 @@ Public Class HauptfensterEreignisTests
             Dim rentEnd As Control = frm.Controls.Find("Berech_RentEnd", True).Single()
             frm.Controls.Find("Berech_AktEnd", True).Single().Text = "65"
             rentEnd.Text = "60"
-            rufe(rentEnd, "OnValidating", New System.ComponentModel.CancelEventArgs)
+            ' Das Rentnerendalter zeigt nur eine Version mit showRentnerEndalter (Lizenz).
+            PrConst.showRentnerEndalter = True
+            Try
+                rufe(rentEnd, "OnValidating", New System.ComponentModel.CancelEventArgs)
+            Finally
+                PrConst.showRentnerEndalter = False
+            End Try
             Assert.Equal("66", rentEnd.Text)
         End Using
     End Sub
