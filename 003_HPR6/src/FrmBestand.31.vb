@@ -700,6 +700,7 @@ naechsteStufe:
                     If noLic4Landesbesoldung.Length > 0 AndAlso noLic4Landesbesoldung <> "X" AndAlso glob_NurAtz = False Then
                         Dim f As New frmLandesBesoldungFehlt
                         f.ShowDialog()
+                        f.Dispose()
                         noLic4Landesbesoldung = "X"
                     End If
                     ' The building blocks opened at the start of a TORLALIN run are released here.

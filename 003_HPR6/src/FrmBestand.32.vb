@@ -622,12 +622,14 @@ Partial Friend Class FrmBestand
         Dim kf As New frmKontakt
         kf.init(mdsPersonen)
         kf.ShowDialog()
+        kf.Dispose()
     End Sub
 
     Private Sub mnuInfo_Click_1(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuInfo.Click
         Dim frm As New FrmHprInfo
         frm.Text = "Info über HPR Pensionsrückstellung"
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     ''' <summary>

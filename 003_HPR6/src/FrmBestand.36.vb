@@ -106,6 +106,7 @@ Partial Friend Class FrmBestand
             Dim frmVerrentung As New frmVerrentungsFaktoren()
 
             frmVerrentung.ShowDialog()
+            frmVerrentung.Dispose()
 
 
         Catch eX As Exception
@@ -446,6 +447,7 @@ Partial Friend Class FrmBestand
     Private Sub mnuBerechnungZA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBerechnungZA.Click
         Dim frmZinsausweis As New frmZinsausweis
         frmZinsausweis.ShowDialog()
+        frmZinsausweis.Dispose()
     End Sub
 
     Private Sub mnuDrucken_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDrucken.DropDownOpening

@@ -242,6 +242,7 @@ Partial Friend Class FrmBestand
         ' current culture.
         Zinskurve.init(CDate(txtRgBerech_STG.Text).Year)
         Zinskurve.ShowDialog()
+        Zinskurve.Dispose()
 
     End Sub
 

@@ -494,6 +494,7 @@ Partial Friend Class FrmBestand
 
         Dim frmStats As New frmStatistics(-1, lstPersonen.SelectedItems.Item(0).Tag)
         frmStats.ShowDialog()
+        frmStats.Dispose()
     End Sub
 
     Private Sub ctxMandantStatistiken_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctxMandantStatistiken.Click
@@ -502,12 +503,14 @@ Partial Friend Class FrmBestand
         End If
         Dim frmStats As New frmStatistics(lstMandanten.SelectedItems.Item(0).Tag, -1)
         frmStats.ShowDialog()
+        frmStats.Dispose()
     End Sub
 
 
     Private Sub menParameter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menParameter.Click
         Dim frmParams As New frmParameter
         frmParams.ShowDialog()
+        frmParams.Dispose()
     End Sub
 
 
@@ -545,12 +548,14 @@ Partial Friend Class FrmBestand
         'frmBenutzerverwaltung aufmachen.
         Dim frmBenutzerverwaltung As New frmBenutzerverwaltung
         frmBenutzerverwaltung.ShowDialog()
+        frmBenutzerverwaltung.Dispose()
     End Sub
 
     Private Sub menStatistics_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menStatistics.Click
         'Statistik aufrufen
         Dim frmStats As New frmStatistics(-1, -1)
         frmStats.ShowDialog()
+        frmStats.Dispose()
     End Sub
 
     Private Sub menSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menSend.Click
@@ -558,6 +563,7 @@ Partial Friend Class FrmBestand
         Dim frmSenden As New frmUebertragung(frmUebertragung.Modus.Send, "", -1, -1)
         frmSenden.setLabel(lblApi)
         frmSenden.ShowDialog()
+        frmSenden.Dispose()
     End Sub
 
 
@@ -566,6 +572,7 @@ Partial Friend Class FrmBestand
         Dim frmEmpfangen As New frmUebertragung(frmUebertragung.Modus.Receive, "", -1, -1)
         frmEmpfangen.setLabel(lblApi)
         frmEmpfangen.ShowDialog()
+        frmEmpfangen.Dispose()
     End Sub
 
     Private Sub menStartAutomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menStartAutomation.Click
@@ -630,6 +637,7 @@ Partial Friend Class FrmBestand
             Dim frmSenden As New frmUebertragung(frmUebertragung.Modus.Send, "", lstMandanten.SelectedItems(0).Tag, lstPersonen.SelectedItems(0).Tag)
             frmSenden.setLabel(lblApi)
             frmSenden.ShowDialog()
+            frmSenden.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -641,6 +649,7 @@ Partial Friend Class FrmBestand
             Dim frmSenden As New frmUebertragung(frmUebertragung.Modus.Send, "", lstMandanten.SelectedItems(0).Tag, -1)
             frmSenden.setLabel(lblApi)
             frmSenden.ShowDialog()
+            frmSenden.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

@@ -117,6 +117,7 @@ Partial Friend Class FrmBestand
     Private Sub ToolStripMenuItem18_Click(sender As Object, e As EventArgs) Handles mnuRentenDynamisieren.Click
         Dim dynFRM As New frmRentenDynamisierung
         dynFRM.ShowDialog()
+        dynFRM.Dispose()
 
         'dynamischer mandant Neuaufbau
         mandantAnzeigen(True)
@@ -277,13 +278,14 @@ Partial Friend Class FrmBestand
         If lstPersonen.SelectedItems.Count = 1 Then
             Dim historieFrm As New frmHistorie(CInt(lstPersonen.SelectedItems(0).Tag))
             historieFrm.ShowDialog()
+            historieFrm.Dispose()
             ' The detail panel is reloaded for the same person after the history dialog closes.
             fillPnlPerson(lstPersonen.SelectedItems(0).Tag)
         End If
     End Sub
 
-    Private Sub lstPersonen_MouseLeave(sender As Object, e As EventArgs) Handles lstPersonen.MouseLeave
-        ' The drag starts as soon as the pointer leaves the list and carries the currently
+    Private Sub lstPersonen_ItemDrag(sender As Object, e As ItemDragEventArgs) Handles lstPersonen.ItemDrag
+        ' The drag starts when a person is dragged with a mouse button held and carries the currently
         ' selected items, and DoDragDrop returns only when the drag has ended.
         lstPersonen.DoDragDrop(lstPersonen.SelectedItems, DragDropEffects.Copy)
     End Sub

@@ -1,9 +1,11 @@
+Imports System.Reflection
 Imports HPR6
 
 ''' <summary>
 ''' Teile, die das Hauptfenster aus anderen Dateien bezieht: die Aktualisierungsprüfung liest
 ''' update.xml in die Klassen Version und Message (modUpdate), und LateBinding lädt den
-''' CrystalReportsViewer so, wie ReportViewer es tut.
+''' CrystalReportsViewer so, wie ReportViewer es tut; dazu das Ziehen aus der Personenliste und die Freigabe eines Dialogs des
+''' Hauptfensters nach dem Schließen.
 ''' </summary>
 Public Class HauptfensterTests
 
@@ -43,6 +45,51 @@ Public Class HauptfensterTests
         Dim version As Object = lb.LoadClass("CrystalReportsViewer.HPRVersion", "6.5.0", "1.0.4", "1.0.9")
         Assert.NotNull(version)
         Assert.Equal("1.0.4", lb.LoadMethod("CrystalReportsViewer.HPRVersion", version, "getKern"))
+    End Sub
+
+    ''' <summary>
+    ''' Der Zeiger verlässt die Personenliste ohne gedrückte Taste: das beginnt kein Ziehen, das unter Mono bis zum nächsten
+    ''' Klick bliebe und ihn schluckte. Ein Ziehen beginnt, wenn der Anwender eine Person mit gedrückter Taste zieht (ItemDrag).
+    ''' </summary>
+    <Fact>
+    Public Sub Verlassen_der_Personenliste_beginnt_kein_Ziehen()
+        Dim verlassen As New Threading.Thread(
+            Sub()
+                Using frm As New FrmBestand
+                    ' Ziehen kann nur eine angelegte Liste.
+                    If frm.lstPersonen.Handle <> IntPtr.Zero Then
+                        GetType(Windows.Forms.Control).GetMethod("OnMouseLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.lstPersonen, {EventArgs.Empty})
+                    End If
+                End Using
+            End Sub)
+        verlassen.IsBackground = True
+        verlassen.SetApartmentState(Threading.ApartmentState.STA)
+        verlassen.Start()
+        Assert.True(verlassen.Join(TimeSpan.FromSeconds(10)), "Das Verlassen der Liste beginnt ein Ziehen")
+    End Sub
+
+    ''' <summary>
+    ''' Bestand › Ermittlung Zinsanteil Variante Vorjahr: nach dem Schließen ist der Dialog freigegeben. Sonst baut ihn unter
+    ''' Mono der Finalizer-Thread ab, beim Beenden (GC.Collect im FormClosing) neben dem Schließen des Hauptfensters.
+    ''' </summary>
+    <Fact>
+    Public Sub Zinsanteil_Dialog_ist_nach_dem_Schliessen_freigegeben()
+        Dim dialog As Windows.Forms.Form = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim schliessen As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
+                AddHandler schliessen.Tick,
+                    Sub()
+                        For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.OfType(Of frmZinsausweis).ToList
+                            dialog = f
+                            f.Close()
+                        Next
+                    End Sub
+                GetType(FrmBestand).GetMethod("mnuBerechnungZA_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {Nothing, EventArgs.Empty})
+                schliessen.Dispose()
+            End Sub)
+        Assert.NotNull(dialog)
+        Assert.True(dialog.IsDisposed)
     End Sub
 
 End Class
