@@ -284,7 +284,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub lstPersonen_ItemDrag(sender As Object, e As ItemDragEventArgs) Handles lstPersonen.ItemDrag
+    Private Sub lstPersonen_MouseLeave(sender As Object, e As EventArgs) Handles lstPersonen.ItemDrag
         ' The drag starts when a person is dragged with a mouse button held and carries the currently
         ' selected items, and DoDragDrop returns only when the drag has ended.
         lstPersonen.DoDragDrop(lstPersonen.SelectedItems, DragDropEffects.Copy)
