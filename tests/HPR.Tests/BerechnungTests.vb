@@ -18,7 +18,7 @@ Public Class BerechnungTests
         Return If(p IsNot Nothing, p.GetValue(frm), GetType(FrmBestand).GetField(name, alle).GetValue(frm))
     End Function
 
-    Private Shared Sub klicke(frm As FrmBestand, name As String)
+    Friend Shared Sub klicke(frm As FrmBestand, name As String)
         Dim ctl As Object = teil(frm, name)
         ' wie ein Klick, auch wenn die Seite mit dem Knopf gerade nicht sichtbar ist
         ctl.GetType.GetMethod("OnClick", alle).Invoke(ctl, {EventArgs.Empty})

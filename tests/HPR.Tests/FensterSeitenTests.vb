@@ -115,12 +115,6 @@ Public Class FensterSeitenTests
 
     Private Const alle As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
-    ''' <summary>Ein Klick auf einen Menüeintrag oder Knopf des Hauptfensters.</summary>
-    Private Shared Sub klicke(ByVal frm As FrmBestand, ByVal name As String)
-        Dim ctl As Object = GetType(FrmBestand).GetProperty(name, alle).GetValue(frm)
-        ctl.GetType.GetMethod("OnClick", alle).Invoke(ctl, {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Ein Klick auf die Person in der Personenliste.</summary>
     Private Shared Sub waehlePerson(ByVal frm As FrmBestand, ByVal nr As String)
         frm.lstPersonen.SelectedItems.Clear()
@@ -160,12 +154,12 @@ Public Class FensterSeitenTests
                     GetType(FrmBestand).GetMethod("buildStartBerechtigungen", alle).Invoke(frm, Nothing)
                     texte = fragen(
                         Sub()
-                            klicke(frm, "mnuRechenGrundLagen")
-                            klicke(frm, "mnuBeihilfe")
-                            klicke(frm, "btnBhtSave")
+                            BerechnungTests.klicke(frm, "mnuRechenGrundLagen")
+                            BerechnungTests.klicke(frm, "mnuBeihilfe")
+                            BerechnungTests.klicke(frm, "btnBhtSave")
                             waehlePerson(frm, "1001")
                             waehlePerson(frm, "1002")
-                            klicke(frm, "mnuRechenGrundLagen")
+                            BerechnungTests.klicke(frm, "mnuRechenGrundLagen")
                             frm.mnuProgrammBeenden.PerformClick()
                         End Sub, DialogResult.Cancel)
                     beendet = frmBestandFunc.globFrmBestand Is Nothing
@@ -190,10 +184,10 @@ Public Class FensterSeitenTests
                 bestand = GlobalVars.DATA_MDB
                 texte = fragen(
                     Sub()
-                        klicke(frm, "mnuRechenGrundLagen")
+                        BerechnungTests.klicke(frm, "mnuRechenGrundLagen")
                         feld(frm, "Berech_WaiEnd").Text = "26"
                         waehlePerson(frm, "1001")
-                        klicke(frm, "mnuPersonBerechnen")
+                        BerechnungTests.klicke(frm, "mnuPersonBerechnen")
                         GetType(FrmBestand).GetMethod("changeDb", alle).Invoke(frm, {bestand})
                     End Sub, DialogResult.Yes, DialogResult.No)
             End Sub)
@@ -227,9 +221,9 @@ Public Class FensterSeitenTests
                     feld(frm, "txtTextDatei").Text = datei
                     frm.tabControl1.SelectedTab = frm.tabPageInfo
                     verweigert = frm.tabControl1.SelectedTab.Name = "TabPageImpExp"
-                    klicke(frm, "mnuBSS")
+                    BerechnungTests.klicke(frm, "mnuBSS")
                     feld(frm, "txtfeu_svanr").Text = "7"
-                    klicke(frm, "mnuRechenGrundLagen")
+                    BerechnungTests.klicke(frm, "mnuRechenGrundLagen")
                     anrechnung = HPR6.My.Settings.BSSAnrGRV
                     frm.mnuProgrammBeenden.PerformClick()
                 Finally
