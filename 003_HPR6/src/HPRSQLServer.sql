@@ -17,7 +17,7 @@ CREATE TABLE Mandant (id int IDENTITY(1,1) NOT NULL PRIMARY KEY, Mitglied varcha
  WaisenEndAlter smallint, ZinsGrundLage varchar(50), RechnungsZins real, RechnungsZinsATZ real, RechnungsZinsBH real, AnrSVProzent real,
  AnzZahlungen real, HrWert real, textnr int, Hinweis text, Ansicht text, isPlanungsMandant bit, finBeg varchar(20),
  bewertungsverfahren varchar(100), archiviert bit NOT NULL DEFAULT 0, versorgungsart varchar(50) DEFAULT '',
- personengruppe varchar(50) DEFAULT '', SQLBestand int NULL)
+ personengruppe varchar(50) DEFAULT '', SQLBestand int NULL, CONSTRAINT IX_Mandant UNIQUE (Mitglied, SQLBestand))
 GO
 CREATE TABLE Person (id int NOT NULL PRIMARY KEY, MID int, PersNr varchar(50), Name varchar(255), GebDat datetime, Geschlecht varchar(10),
  GebDatPartner datetime, Versorgungsart varchar(50), Personengruppe varchar(50), Status varchar(50), Fehlertext text, Datum datetime,

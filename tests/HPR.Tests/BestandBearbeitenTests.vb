@@ -61,6 +61,24 @@ Public Class BestandBearbeitenTests
     End Sub
 
     ''' <summary>
+    ''' Die Kopie bekommt ihre eigene Nummer; wird sie zu der des ersten Mandanten geändert, weist der Bestand das
+    ''' Speichern ab, und nichts wird geschrieben.
+    ''' </summary>
+    <Fact>
+    Public Sub Nummer_eines_anderen_Mandanten_wird_nicht_gespeichert()
+        StartTests.imHauptfenster(
+            Sub(frm)
+                DirectCast(frm.MainMenuStrip.Items("mnuMandant"), ToolStripMenuItem).DropDownItems("mnuMandantKopieren").PerformClick()
+                frm.Controls.Find("txt_mp_Mitglied", True)(0).Text = "1"
+                BerechnungTests.klicke(frm, "btnMandantBearbeitenOk")
+
+                Assert.Equal("Mandantennummer bereits vergeben", frm.StatusStripMeldung.Text)
+                Assert.Equal(1, anzahl(GlobalVars.hpr5Conn, "SELECT count(*) FROM Mandant WHERE Mitglied='1'"))
+                Assert.Equal(1, anzahl(GlobalVars.hpr5Conn, "SELECT count(*) FROM Mandant WHERE Mitglied='1 (Kopie)'"))
+            End Sub, True)
+    End Sub
+
+    ''' <summary>
     ''' Eine neu gespeicherte Person, deren Ja/Nein-Felder die Maske nicht setzt, und eine Spalte,
     ''' die die Aktualisierung einem alten Bestand hinzufügt, lesen sich als Nein.
     ''' </summary>

@@ -23,7 +23,7 @@ INSERT INTO syspar (Code, Wert) VALUES ('Release', '158'), ('aktVorlage', 'EStG 
 -- nur noch Kennzeichen eines Bestandes ab HPR5 (HPRDB.isHPR6ValidDB)
 CREATE TABLE vektoren (id INTEGER PRIMARY KEY AUTOINCREMENT, Mitglied VARCHAR(50), PersNr VARCHAR(50));
 
-CREATE TABLE Mandant (id INTEGER PRIMARY KEY AUTOINCREMENT, Mitglied VARCHAR(50), MandantName VARCHAR(255), MandantStrasse VARCHAR(50),
+CREATE TABLE Mandant (id INTEGER PRIMARY KEY AUTOINCREMENT, Mitglied VARCHAR(50) UNIQUE, MandantName VARCHAR(255), MandantStrasse VARCHAR(50),
  MandantPLZ VARCHAR(10), MandantOrt VARCHAR(50), Orgeinheit VARCHAR(50), Bundesland VARCHAR(50), BilMon SMALLINT, RenteAb VARCHAR(10),
  WaisenEndAlter SMALLINT, ZinsGrundLage VARCHAR(50), RechnungsZins REAL, RechnungsZinsATZ REAL, RechnungsZinsBH REAL, AnrSVProzent REAL,
  AnzZahlungen REAL, HrWert REAL, textnr INT, Hinweis TEXT, Ansicht TEXT, isPlanungsMandant BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, finBeg VARCHAR(20),
