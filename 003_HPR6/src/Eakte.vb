@@ -726,7 +726,7 @@ Module Eakte
             loadEakteParams()
             ' Scanned pages are archived only while the viewer is visible with pages in the
             ' buffer. Otherwise the file named in txtEakteDatei is validated and copied.
-            If Not dynamicDotNetTwain Is Nothing AndAlso (dynamicDotNetTwain.HowManyImagesInBuffer > 1 And dynamicDotNetTwain.Visible) Then
+            If Not dynamicDotNetTwain Is Nothing AndAlso (dynamicDotNetTwain.HowManyImagesInBuffer > 0 And dynamicDotNetTwain.Visible) Then
                 If Not eaNeueDateiScanned(mnr, txtMpMandantId.Text, txtEakteInhalt.Text, eakteDat) Then
                     Return False
                 End If

@@ -186,6 +186,7 @@ Partial Friend Class FrmBestand
                     'Infoliste
                     createGrdInfo(lstInfo)
                     lstInfo.Items.Clear()
+                    listenstatus = "personsuchen"
                     Dim mdsPerson As New clsMultiDS(tSQL, "Person", hpr5Conn, False, Nothing, False)
                     For Each rowIL As DataRow In mdsPerson.DataTable("Person").Rows
 

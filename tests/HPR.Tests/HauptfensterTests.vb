@@ -5,9 +5,11 @@ Imports HPR6
 ''' Teile, die das Hauptfenster aus anderen Dateien bezieht: die Aktualisierungsprüfung liest
 ''' update.xml in die Klassen Version und Message (modUpdate), und LateBinding lädt den
 ''' CrystalReportsViewer so, wie ReportViewer es tut; dazu das Ziehen aus der Personenliste und die Freigabe eines Dialogs des
-''' Hauptfensters nach dem Schließen.
+''' Hauptfensters nach dem Schließen, die E-Akte mit einer gescannten Seite und die Personensuche in der Infoliste.
 ''' </summary>
 Public Class HauptfensterTests
+
+    Private Const privat As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
     <Fact>
     Public Sub Updatedatei_liefert_Version_und_Nachricht_zum_Schluessel()
@@ -90,6 +92,60 @@ Public Class HauptfensterTests
             End Sub)
         Assert.NotNull(dialog)
         Assert.True(dialog.IsDisposed)
+    End Sub
+
+    ''' <summary>
+    ''' Mandant › E-Akte (hinter der Lizenzprüfung: option_eakte, wie eine Lizenz mit el. Akte es setzt), eine Seite scannen
+    ''' und speichern: die Seite kommt als PDF in den Archivordner und als Zeile in elAkte.
+    ''' </summary>
+    <Fact>
+    Public Sub Eine_gescannte_Seite_wird_archiviert()
+        Dim archiv As String = Path.Combine(Path.GetTempPath(), "hprea" & Guid.NewGuid.ToString("N"))
+        Dim zeilen As DataTable = Nothing
+        Dim meldung As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.option_eakte = True
+                Produkt.bausteinBerechtigung("")
+                frm.lstMandanten.Items(0).Selected = True
+                GetType(FrmBestand).GetMethod("setBerechtigungen", privat).Invoke(frm, Nothing)
+                Eakte.archiveWurzel = archiv
+                BerechnungTests.klicke(frm, "mnuMandantEAkte")
+                BerechnungTests.klicke(frm, "tlEakteScannen")
+                CType(GetType(FrmBestand).GetProperty("txtEakteInhalt", privat).GetValue(frm), Windows.Forms.TextBox).Text = "Eine Seite"
+                BerechnungTests.klicke(frm, "tlEakteSave")
+                meldung = frm.StatusStripMeldung.Text
+                zeilen = New clsMultiDS("SELECT Pfad, Datei FROM elAkte WHERE Inhalt='Eine Seite'", "t", GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t")
+                GlobalVars.option_eakte = False
+            End Sub, True)
+
+        Assert.Equal("elektronische Akte wurde gespeichert.", meldung)
+        Assert.Equal(1, zeilen.Rows.Count)
+        Assert.True(File.Exists((zeilen.Rows(0)("Pfad") & zeilen.Rows(0)("Datei")).Replace("\", "/")))
+        Directory.Delete(archiv, True)
+    End Sub
+
+    ''' <summary>Person › Suchen „Muster“, dann Person › „Suche: zur Liste“: die Infoliste zeigt den Treffer.</summary>
+    <Fact>
+    Public Sub Personensuche_fuehrt_zur_Liste_mit_dem_Treffer()
+        Dim freigegeben As Boolean
+        Dim seite As String = ""
+        Dim treffer As List(Of String) = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                BerechnungTests.klicke(frm, "mnuPersonSuchen")
+                CType(GetType(FrmBestand).GetProperty("txtSuchenPerson", privat).GetValue(frm), Windows.Forms.TextBox).Text = "Muster"
+                BerechnungTests.klicke(frm, "cmdSuchenPerson")
+                BerechnungTests.klicke(frm, "mnuPerson")
+                freigegeben = CType(GetType(FrmBestand).GetProperty("mnuPersonSuchenZurListe", privat).GetValue(frm), Windows.Forms.ToolStripMenuItem).Enabled
+                BerechnungTests.klicke(frm, "mnuPersonSuchenZurListe")
+                seite = frm.tabControl1.SelectedTab.Name
+                treffer = frm.lstInfo.Items.Cast(Of Windows.Forms.ListViewItem).Select(Function(i) i.SubItems("Namen").Text).ToList
+            End Sub, True)
+
+        Assert.True(freigegeben)
+        Assert.Equal("tabPageInfo", seite)
+        Assert.Equal({"Muster, Max"}, treffer)
     End Sub
 
 End Class
