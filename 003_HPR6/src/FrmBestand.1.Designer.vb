@@ -10107,6 +10107,7 @@ Partial Friend Class FrmBestand
         'ToolStrip1
         '
         Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.Location = New System.Drawing.Point(0, 24)
         Me.ToolStrip1.Dock = System.Windows.Forms.DockStyle.Top
         Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolMandantNeu, Me.toolPersonNeu, Me.toolNeuePersonKopieren, Me.toolSave, Me.toolDelete, Me.toolAbbrechen, Me.tlSeparatorDBACCESS, Me.toolDrucken, Me.toolBerechnen, Me.tlSeparatorKennwort, Me.tlRechengrundlagen, Me.cmdPersonenSuchen, Me.ToolStripSeparator38, Me.strBewertung, Me.lblUsers, Me.statusBundesland, Me.statusBesTab})
         '

@@ -56,8 +56,7 @@ Partial Friend Class FrmBestand
                                   Or isDatenCacheChanged(pnlOptionenBeschrZusatzinfo) _
                                   Or isDatenCacheChanged(pnlOptionenEMailAdresse) _
                                   Or isDatenCacheChanged(pnlOptionenGutachten) _
-                                  Or isDatenCacheChanged(pnlAnsichtErgebnis) _
-                                  Or isDatenCacheChanged(pnlEinstellungenEakte) Then
+                                  Or isDatenCacheChanged(pnlAnsichtErgebnis) Then
 
                                     ' AbortRetryIgnore (2) Or OkCancel (1) gives 3, which is
                                     ' YesNoCancel. The box therefore offers Yes, No and Cancel,

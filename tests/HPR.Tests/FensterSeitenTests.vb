@@ -237,4 +237,47 @@ Public Class FensterSeitenTests
         Assert.Equal(datei, HPR6.My.Settings.fileUni)
     End Sub
 
+    ''' <summary>
+    ''' Auf der Universalschnittstelle und der E-Akte trifft ein Klick in die Menüleiste das Menü, darunter die Symbolleiste
+    ''' der Seite; wer die Seite verlässt, hat die Hauptsymbolleiste wieder.
+    ''' </summary>
+    <Fact>
+    Public Sub Seiten_mit_eigener_Symbolleiste_lassen_die_Menueleiste_frei()
+        Dim treffer As New List(Of String)
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim menue As Control = feld(frm, "MenuStrip1")
+                Dim klick As Action = Sub() treffer.Add(frm.GetChildAtPoint(New Drawing.Point(150, menue.Height \ 2)).Name & " " & frm.GetChildAtPoint(New Drawing.Point(150, menue.Bottom + 5)).Name)
+                GetType(ImpExp).GetProperty("toolSave", alle).SetValue(Nothing, Nothing)
+                ' beide Einträge sind in der Demo gesperrt: ihre Handler, wie nach der Sperre
+                GetType(FrmBestand).GetMethod("mnuUniversalschnittstelleToolStripMenuItem_Click", alle).Invoke(frm, {Nothing, EventArgs.Empty})
+                klick()
+                GetType(FrmBestand).GetMethod("mnuElAkte_Click", alle).Invoke(frm, {Nothing, EventArgs.Empty})
+                klick()
+                BerechnungTests.klicke(frm, "mnuRechenGrundLagen")
+                klick()
+            End Sub)
+        Assert.Equal({"MenuStrip1 toolBarImpExp", "MenuStrip1 toolBarEakte", "MenuStrip1 ToolStrip1"}, treffer)
+    End Sub
+
+    ''' <summary>
+    ''' Von den Optionen zu den Einstellungen: ohne Eingabe keine Rückfrage, mit einem geänderten Feld der Optionen die Rückfrage.
+    ''' </summary>
+    <Fact>
+    Public Sub Optionen_fragen_auf_dem_Weg_zu_den_Einstellungen_nur_nach_Eingabe()
+        Dim texte As List(Of String) = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                texte = fragen(
+                    Sub()
+                        BerechnungTests.klicke(frm, "mnuOptionen")
+                        BerechnungTests.klicke(frm, "mnuEinstellungen")
+                        BerechnungTests.klicke(frm, "mnuOptionen")
+                        feld(frm, "txtOptionenAnzJahre").Text = "7"
+                        BerechnungTests.klicke(frm, "mnuEinstellungen")
+                    End Sub, DialogResult.No)
+            End Sub)
+        Assert.Equal({"Wollen Sie die Änderungen an den Optionen speichern?"}, texte)
+    End Sub
+
 End Class
