@@ -26,7 +26,7 @@ Friend Class frmInhalt
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Me.txtInhaltEAkte.TextLength > 0 Then
             ok = True
-            Me.Hide()
+            Me.DialogResult = DialogResult.OK
         Else
             MsgBox("Bitte geben Sie noch eine Individuelle Bezeichnung an.", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
             Me.txtInhaltEAkte.Focus()

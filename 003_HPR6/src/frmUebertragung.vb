@@ -172,6 +172,7 @@ Public Class frmUebertragung
 
 
     Private Sub cmdIntoBackground_Click(sender As Object, e As EventArgs) Handles cmdIntoBackground.Click
+        Me.DialogResult = DialogResult.Cancel
         Me.Hide()
         frmBestandFunc.globFrmBestand.Hide()
         notifyIcon.Visible = True

@@ -41,4 +41,24 @@ Public Class GutachtenTests
         Directory.Delete(ordner, True)
     End Sub
 
+    ''' <summary>
+    ''' Die Inhaltsangabe, nach der der Berichtsdialog archiviert (frmCrystalRp.btnArchive_Click): nach OK liest der Aufrufer
+    ''' ok und den Text, und das Fenster darunter ist wieder bedienbar (unter Mono ließ Hide es gesperrt).
+    ''' </summary>
+    <Fact>
+    Public Sub Inhaltsangabe_OK_gibt_das_Fenster_darunter_frei()
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim fInhalt As New frmInhalt
+                AddHandler fInhalt.Shown,
+                    Sub()
+                        fInhalt.txtInhaltEAkte.Text = "Jahresbericht"
+                        DirectCast(fInhalt.Controls("btnOk"), Windows.Forms.Button).PerformClick()
+                    End Sub
+                fInhalt.ShowDialog()
+                Assert.Equal({"True", "Jahresbericht", "True"}, {CStr(fInhalt.ok), fInhalt.txtInhaltEAkte.Text, CStr(frm.Enabled)})
+                fInhalt.Dispose()
+            End Sub)
+    End Sub
+
 End Class

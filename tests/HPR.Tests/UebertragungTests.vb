@@ -134,4 +134,29 @@ Public Class UebertragungTests
         Assert.All(statistik, Sub(s) Assert.NotEqual(Date.MinValue, s.deleted_date))
     End Sub
 
+    ''' <summary>
+    ''' Automatisierung › In den Hintergrund, dann „HPR öffnen“ im Menü des Symbols im Infobereich: der Dialog endet, ohne das
+    ''' Hauptfenster gesperrt zu lassen (unter Mono ließ Hide es gesperrt), und beide Fenster kommen bedienbar zurück.
+    ''' </summary>
+    <Fact>
+    Public Sub Hintergrund_und_HPR_oeffnen_lassen_beide_Fenster_bedienbar()
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim dlg As New frmUebertragung(frmUebertragung.Modus.Automatic)
+                AddHandler dlg.Shown,
+                    Sub()
+                        dlg.cmdIntoBackground.Enabled = True   ' wie nach „Prozess Starten“
+                        dlg.cmdIntoBackground.PerformClick()
+                    End Sub
+                dlg.ShowDialog()
+                dlg.menOpenHPR.PerformClick()
+                Application.DoEvents()
+                Assert.Equal({True, True, True}, {frm.Enabled, frm.Visible, dlg.Visible})
+                ' wieder in den Hintergrund, nun aus dem offenen, nicht modalen Dialog
+                dlg.cmdIntoBackground.PerformClick()
+                Assert.Equal({False, False}, {frm.Visible, dlg.Visible})
+                dlg.Dispose()
+            End Sub)
+    End Sub
+
 End Class
