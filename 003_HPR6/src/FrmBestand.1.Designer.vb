@@ -1599,6 +1599,12 @@ Partial Friend Class FrmBestand
         Me.grdEakte.UseCompatibleStateImageBehavior = False
         Me.grdEakte.View = System.Windows.Forms.View.Details
         Me.grdEakte.Visible = False
+        Me.Datum.Text = "Datum"
+        Me.Datum.Width = 150
+        Me.Inhalt.Text = "Inhalt"
+        Me.Inhalt.Width = 250
+        Me.Ersteller.Text = "Ersteller"
+        Me.Ersteller.Width = 120
         '
         'tabControl1
         '
@@ -4489,6 +4495,7 @@ Partial Friend Class FrmBestand
         '
         Me.TabPageImpExp.Controls.Add(Me.pnlImpExp)
         Me.TabPageImpExp.Controls.Add(Me.toolBarImpExp)
+        Me.TabPageImpExp.AutoScroll = True
         Me.TabPageImpExp.Location = New System.Drawing.Point(4, 22)
         Me.TabPageImpExp.Name = "TabPageImpExp"
         Me.TabPageImpExp.Size = New System.Drawing.Size(1150, 480)

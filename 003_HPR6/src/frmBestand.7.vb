@@ -203,6 +203,7 @@ Partial Friend Class FrmBestand
         toolBarImpExp.Visible = True
         toolBarImpExp.Dock = DockStyle.Top
         toolBarImpExp.BringToFront()
+        SplitContainer1.BringToFront()
 
         ToolStrip1.Dock = DockStyle.None
 
@@ -230,11 +231,13 @@ Partial Friend Class FrmBestand
         grdEakte.Dock = DockStyle.Fill
 
         ' The toolbar is docked into ToolStrip1's container, and ToolStrip1 is undocked so the two
-        ' do not stack.
+        ' do not stack. Docking lays out from the back: SplitContainer1 in front fills what is left
+        ' below the toolbar.
         toolBarEakte.Parent = ToolStrip1.Parent
         toolBarEakte.Visible = True
         toolBarEakte.Dock = DockStyle.Top
         toolBarEakte.BringToFront()
+        SplitContainer1.BringToFront()
         toolBarEakte.Enabled = berechtigungEakteSpeichern
 
         ToolStrip1.Dock = DockStyle.None

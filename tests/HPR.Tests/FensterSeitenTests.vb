@@ -239,7 +239,7 @@ Public Class FensterSeitenTests
 
     ''' <summary>
     ''' Auf der Universalschnittstelle und der E-Akte trifft ein Klick in die Menüleiste das Menü, darunter die Symbolleiste
-    ''' der Seite; wer die Seite verlässt, hat die Hauptsymbolleiste wieder.
+    ''' der Seite, unter der die Listen mit ihren Kopfzeilen beginnen; wer die Seite verlässt, hat die Hauptsymbolleiste wieder.
     ''' </summary>
     <Fact>
     Public Sub Seiten_mit_eigener_Symbolleiste_lassen_die_Menueleiste_frei()
@@ -247,7 +247,12 @@ Public Class FensterSeitenTests
         StartTests.imHauptfenster(
             Sub(frm)
                 Dim menue As Control = feld(frm, "MenuStrip1")
-                Dim klick As Action = Sub() treffer.Add(frm.GetChildAtPoint(New Drawing.Point(150, menue.Height \ 2)).Name & " " & frm.GetChildAtPoint(New Drawing.Point(150, menue.Bottom + 5)).Name)
+                Dim klick As Action =
+                    Sub()
+                        Dim leiste As Control = frm.GetChildAtPoint(New Drawing.Point(150, menue.Bottom + 5))
+                        Dim listen As Drawing.Rectangle = frm.RectangleToClient(frm.lstMandanten.RectangleToScreen(frm.lstMandanten.ClientRectangle))
+                        treffer.Add(frm.GetChildAtPoint(New Drawing.Point(150, menue.Height \ 2)).Name & " " & leiste.Name & " " & (listen.Top >= leiste.Bottom))
+                    End Sub
                 GetType(ImpExp).GetProperty("toolSave", alle).SetValue(Nothing, Nothing)
                 ' beide Einträge sind in der Demo gesperrt: ihre Handler, wie nach der Sperre
                 GetType(FrmBestand).GetMethod("mnuUniversalschnittstelleToolStripMenuItem_Click", alle).Invoke(frm, {Nothing, EventArgs.Empty})
@@ -257,7 +262,7 @@ Public Class FensterSeitenTests
                 BerechnungTests.klicke(frm, "mnuRechenGrundLagen")
                 klick()
             End Sub)
-        Assert.Equal({"MenuStrip1 toolBarImpExp", "MenuStrip1 toolBarEakte", "MenuStrip1 ToolStrip1"}, treffer)
+        Assert.Equal({"MenuStrip1 toolBarImpExp True", "MenuStrip1 toolBarEakte True", "MenuStrip1 ToolStrip1 True"}, treffer)
     End Sub
 
     ''' <summary>
