@@ -756,6 +756,10 @@ Partial Class FrmBestand
         alllowTabControlDeselect = False
     End Sub
 
+    Private Sub mnuMandant_DropDownOpening(sender As System.Object, e As System.EventArgs) Handles mnuMandant.DropDownOpening
+        setMnuInfolist()
+    End Sub
+
     Private Sub setMnuInfolist()
         ' Every entry is disabled first; only the current list state enables one again. The two
         ' "anzeigen" states leave all three disabled.

@@ -45,4 +45,23 @@ Public Class MenueTests
         frmBestandFunc.globFrmBestand = vorher
     End Sub
 
+    ''' <summary>
+    ''' Das Menü Mandant gibt „Berechnung: zur Liste“ beim Öffnen den Stand der Infoliste (listenstatus), wie die Menüs
+    ''' Bestand und Person: frei nach Mandant berechnen, gesperrt nach einer Personensuche.
+    ''' </summary>
+    <Fact>
+    Public Sub Mandantmenue_gibt_zur_Liste_den_Stand_der_Infoliste()
+        Dim vorher As FrmBestand = frmBestandFunc.globFrmBestand
+        Using frm As New FrmBestand()
+            Dim zurListe As ToolStripItem = frm.mnuMandant.DropDownItems("mnuMandantBerechnZurListe")
+            For Each stand As String In {"mandantberechnen", "personsuchen"}
+                frm.listenstatus = stand
+                frm.mnuMandant.ShowDropDown()
+                Assert.Equal(stand = "mandantberechnen", zurListe.Enabled)
+                frm.mnuMandant.HideDropDown()
+            Next
+        End Using
+        frmBestandFunc.globFrmBestand = vorher
+    End Sub
+
 End Class
