@@ -142,7 +142,7 @@ Module frmBestandFunc
             lstItem = New ListViewItem(value)
             With lstItem
                 .Tag = CStr(dr.Item("id"))
-                .Name = "Mitglied"
+                .SubItems(0).Name = "Mitglied"
             End With
             'Beginning with sec col
 

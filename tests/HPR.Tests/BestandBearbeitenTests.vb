@@ -79,6 +79,20 @@ Public Class BestandBearbeitenTests
     End Sub
 
     ''' <summary>
+    ''' Die geänderte Nummer des Mandanten, den der Start zeigt, steht nach dem Speichern gleich in der Mandantenliste.
+    ''' </summary>
+    <Fact>
+    Public Sub Geaenderte_Nummer_steht_gleich_in_der_Mandantenliste()
+        StartTests.imHauptfenster(
+            Sub(frm)
+                frm.Controls.Find("txt_mp_Mitglied", True)(0).Text = "3"
+                BerechnungTests.klicke(frm, "btnMandantBearbeitenOk")
+                Assert.Equal(1, anzahl(GlobalVars.hpr5Conn, "SELECT count(*) FROM Mandant WHERE Mitglied='3'"))
+                Assert.Equal({"3"}, frm.lstMandanten.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+            End Sub, True)
+    End Sub
+
+    ''' <summary>
     ''' Eine neu gespeicherte Person, deren Ja/Nein-Felder die Maske nicht setzt, und eine Spalte,
     ''' die die Aktualisierung einem alten Bestand hinzufügt, lesen sich als Nein.
     ''' </summary>
