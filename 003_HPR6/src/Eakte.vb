@@ -242,6 +242,13 @@ Module Eakte
 
 
     Friend Function removePage() As Boolean
+        ' Removes the page shown. With no page left there is nothing to show, and the caller resets
+        ' the viewer.
+        If dynamicDotNetTwain Is Nothing OrElse dynamicDotNetTwain.HowManyImagesInBuffer = 0 Then Return False
+        dynamicDotNetTwain.RemoveImage(dynamicDotNetTwain.CurrentImageIndexInBuffer)
+        privRemovedPages += 1
+        checkImageCount()
+        Return dynamicDotNetTwain.HowManyImagesInBuffer > 0
     End Function
 
     Friend Sub eakteMoveLast()

@@ -266,6 +266,7 @@ Partial Friend Class FrmBestand
                 Me.tlEakteRotateRight.Enabled = True
                 Me.tlEakteZoomIn.Enabled = True
                 Me.tlEakteZoomOut.Enabled = True
+                Me.tlEakteSeiteLoeschen.Enabled = True
 
             Case "openFile" 'bei neuem Vorgang
 

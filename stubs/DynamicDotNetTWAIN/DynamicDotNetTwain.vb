@@ -127,6 +127,16 @@ Namespace Dynamsoft.DotNet.TWAIN
             Invalidate()
         End Sub
 
+        ''' <summary>Entfernt die Seite mit dem Index aus dem Puffer; die aktuelle Seite bleibt an ihrer Stelle, höchstens die letzte.</summary>
+        Public Function RemoveImage(ByVal index As Short) As Boolean
+            If index < 0 OrElse index >= seiten.Count Then Return False
+            seiten(index).Dispose()
+            seiten.RemoveAt(index)
+            aktuell = Math.Min(aktuell, seiten.Count - 1)
+            Invalidate()
+            Return True
+        End Function
+
         Public Sub RotateLeft(ByVal index As Integer)
             seiten(index).RotateFlip(RotateFlipType.Rotate270FlipNone)
             Invalidate()

@@ -5,7 +5,7 @@ Imports HPR6
 ''' Teile, die das Hauptfenster aus anderen Dateien bezieht: die Aktualisierungsprüfung liest
 ''' update.xml in die Klassen Version und Message (modUpdate), und LateBinding lädt den
 ''' CrystalReportsViewer so, wie ReportViewer es tut; dazu das Ziehen aus der Personenliste und die Freigabe eines Dialogs des
-''' Hauptfensters nach dem Schließen, die E-Akte mit einer gescannten Seite und die Personensuche in der Infoliste.
+''' Hauptfensters nach dem Schließen, die E-Akte (Scannen und Archivieren, Seite löschen) und die Personensuche in der Infoliste.
 ''' </summary>
 Public Class HauptfensterTests
 
@@ -95,9 +95,22 @@ Public Class HauptfensterTests
     End Sub
 
     ''' <summary>
-    ''' Mandant › E-Akte (hinter der Lizenzprüfung: option_eakte, wie eine Lizenz mit el. Akte es setzt), eine Seite scannen
-    ''' und speichern: die Seite kommt als PDF in den Archivordner und als Zeile in elAkte.
+    ''' Mandant › E-Akte hinter der Lizenzprüfung (option_eakte, wie eine Lizenz mit el. Akte es setzt), Archivordner archiv.
+    ''' Jeder Test ist ein neuer Programmstart: die E-Akte bindet Scanner und Felder neu an dieses Fenster.
     ''' </summary>
+    Private Shared Sub eakteOeffnen(frm As FrmBestand, archiv As String)
+        For Each feld As String In {"dynamicDotNetTwain", "lblSeiten"}
+            GetType(Eakte).GetField(feld, BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
+        Next
+        GlobalVars.option_eakte = True
+        Produkt.bausteinBerechtigung("")
+        frm.lstMandanten.Items(0).Selected = True
+        GetType(FrmBestand).GetMethod("setBerechtigungen", privat).Invoke(frm, Nothing)
+        Eakte.archiveWurzel = archiv
+        BerechnungTests.klicke(frm, "mnuMandantEAkte")
+    End Sub
+
+    ''' <summary>E-Akte: eine Seite scannen und speichern: die Seite kommt als PDF in den Archivordner und als Zeile in elAkte.</summary>
     <Fact>
     Public Sub Eine_gescannte_Seite_wird_archiviert()
         Dim archiv As String = Path.Combine(Path.GetTempPath(), "hprea" & Guid.NewGuid.ToString("N"))
@@ -105,12 +118,7 @@ Public Class HauptfensterTests
         Dim meldung As String = ""
         StartTests.imHauptfenster(
             Sub(frm)
-                GlobalVars.option_eakte = True
-                Produkt.bausteinBerechtigung("")
-                frm.lstMandanten.Items(0).Selected = True
-                GetType(FrmBestand).GetMethod("setBerechtigungen", privat).Invoke(frm, Nothing)
-                Eakte.archiveWurzel = archiv
-                BerechnungTests.klicke(frm, "mnuMandantEAkte")
+                eakteOeffnen(frm, archiv)
                 BerechnungTests.klicke(frm, "tlEakteScannen")
                 CType(GetType(FrmBestand).GetProperty("txtEakteInhalt", privat).GetValue(frm), Windows.Forms.TextBox).Text = "Eine Seite"
                 BerechnungTests.klicke(frm, "tlEakteSave")
@@ -123,6 +131,29 @@ Public Class HauptfensterTests
         Assert.Equal(1, zeilen.Rows.Count)
         Assert.True(File.Exists((zeilen.Rows(0)("Pfad") & zeilen.Rows(0)("Datei")).Replace("\", "/")))
         Directory.Delete(archiv, True)
+    End Sub
+
+    ''' <summary>E-Akte: drei Seiten scannen, zur zweiten blättern, „Seite löschen“: zwei Seiten bleiben, die zweite wird gezeigt.</summary>
+    <Fact>
+    Public Sub Seite_loeschen_nimmt_die_gezeigte_Seite_heraus()
+        Dim frei As Boolean
+        Dim seite As String = "", seiten As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                eakteOeffnen(frm, Path.GetTempPath())
+                For i As Integer = 1 To 3
+                    BerechnungTests.klicke(frm, "tlEakteScannen")
+                Next
+                BerechnungTests.klicke(frm, "tlEakteNext")
+                frei = CType(GetType(FrmBestand).GetProperty("tlEakteSeiteLoeschen", privat).GetValue(frm), Windows.Forms.ToolStripButton).Enabled
+                BerechnungTests.klicke(frm, "tlEakteSeiteLoeschen")
+                seite = frm.tbxCurrentImageIndex.Text
+                seiten = frm.tbxTotalImageNum.Text
+                GlobalVars.option_eakte = False
+            End Sub)
+
+        Assert.True(frei)
+        Assert.Equal({"2", "2"}, {seite, seiten})
     End Sub
 
     ''' <summary>Person › Suchen „Muster“, dann Person › „Suche: zur Liste“: die Infoliste zeigt den Treffer.</summary>
