@@ -227,6 +227,9 @@ Module Eakte
         ' The wait cursor is set only when no scanner dialog will be shown.
         If Not My.Settings.ShowScannerDialog Then Cursor.Current = Cursors.WaitCursor
         Try
+            ' The first scan after imageManClear begins a new document; further scans add pages.
+            If bFirst Then dynamicDotNetTwain.RemoveAllImages()
+            bFirst = False
             If doScan(My.Settings.ShowScannerDialog) Then
                 eakteFitToHeight()
                 eakteMoveFirst()

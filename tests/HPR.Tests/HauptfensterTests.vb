@@ -5,7 +5,7 @@ Imports HPR6
 ''' Teile, die das Hauptfenster aus anderen Dateien bezieht: die Aktualisierungsprüfung liest
 ''' update.xml in die Klassen Version und Message (modUpdate), und LateBinding lädt den
 ''' CrystalReportsViewer so, wie ReportViewer es tut; dazu das Ziehen aus der Personenliste und die Freigabe eines Dialogs des
-''' Hauptfensters nach dem Schließen, die E-Akte (Scannen und Archivieren, Seite löschen) und die Personensuche in der Infoliste.
+''' Hauptfensters nach dem Schließen, die E-Akte (Scannen und Archivieren, Seite löschen, neues Dokument nach Abbrechen) und die Personensuche in der Infoliste.
 ''' </summary>
 Public Class HauptfensterTests
 
@@ -154,6 +154,23 @@ Public Class HauptfensterTests
 
         Assert.True(frei)
         Assert.Equal({"2", "2"}, {seite, seiten})
+    End Sub
+
+    ''' <summary>E-Akte: scannen, Abbrechen, scannen: der zweite Scan beginnt ein neues Dokument.</summary>
+    <Fact>
+    Public Sub Scan_nach_Abbrechen_beginnt_ein_neues_Dokument()
+        Dim seiten As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                eakteOeffnen(frm, Path.GetTempPath())
+                BerechnungTests.klicke(frm, "tlEakteScannen")
+                BerechnungTests.klicke(frm, "tlEakteAbbrechen")
+                BerechnungTests.klicke(frm, "tlEakteScannen")
+                seiten = frm.tbxTotalImageNum.Text
+                GlobalVars.option_eakte = False
+            End Sub)
+
+        Assert.Equal("1", seiten)
     End Sub
 
     ''' <summary>Person › Suchen „Muster“, dann Person › „Suche: zur Liste“: die Infoliste zeigt den Treffer.</summary>
