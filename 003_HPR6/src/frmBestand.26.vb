@@ -75,7 +75,7 @@ Partial Friend Class FrmBestand
                         Me.txtEakteInhalt.Focus()
                         ' Remembers the folder of the chosen file for the next dialog, e.g.
                         ' "C:\Scans\a.pdf" gives "C:\Scans".
-                        My.Settings.initialDirEakte = openDialog.FileName.Substring(0, openDialog.FileName.LastIndexOf("\"))
+                        My.Settings.initialDirEakte = Path.GetDirectoryName(openDialog.FileName)
 
                     Case False
                         Exit Sub

@@ -5,7 +5,7 @@ Imports HPR6
 ''' Teile, die das Hauptfenster aus anderen Dateien bezieht: die Aktualisierungsprüfung liest
 ''' update.xml in die Klassen Version und Message (modUpdate), und LateBinding lädt den
 ''' CrystalReportsViewer so, wie ReportViewer es tut; dazu das Ziehen aus der Personenliste und die Freigabe eines Dialogs des
-''' Hauptfensters nach dem Schließen, die E-Akte (Scannen und Archivieren, Seite löschen, neues Dokument nach Abbrechen) und die Personensuche in der Infoliste.
+''' Hauptfensters nach dem Schließen, die E-Akte (Scannen und Archivieren, Seite löschen, neues Dokument nach Abbrechen, Datei öffnen) und die Personensuche in der Infoliste.
 ''' </summary>
 Public Class HauptfensterTests
 
@@ -171,6 +171,44 @@ Public Class HauptfensterTests
             End Sub)
 
         Assert.Equal("1", seiten)
+    End Sub
+
+    ''' <summary>
+    ''' E-Akte › Datei öffnen, im Dialog den Pfad einer PDF eingeben und öffnen: keine Meldung, der Ordner der Datei ist für
+    ''' den nächsten Dialog gemerkt.
+    ''' </summary>
+    <Fact>
+    Public Sub Datei_oeffnen_merkt_den_Ordner_der_Datei()
+        Dim ordner As String = Path.Combine(Path.GetTempPath(), "hprea" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(ordner)
+        File.WriteAllText(Path.Combine(ordner, "brief.pdf"), "%PDF-1.4")
+        Dim meldungen As New List(Of String)
+        Dim gemerkt As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                eakteOeffnen(frm, Path.GetTempPath())
+                Dim anwender As New Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+                AddHandler anwender.Tick,
+                    Sub()
+                        For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToList
+                            If f.GetType.Name = "MessageBoxForm" Then
+                                meldungen.Add(CStr(f.GetType.GetField("msgbox_text", privat).GetValue(f)))
+                                f.Close()
+                            Else
+                                f.ActiveControl.Text = Path.Combine(ordner, "brief.pdf")
+                                f.AcceptButton.PerformClick()
+                            End If
+                        Next
+                    End Sub
+                BerechnungTests.klicke(frm, "tlEakteOpenFile")
+                anwender.Dispose()
+                gemerkt = HPR6.My.Settings.initialDirEakte
+                GlobalVars.option_eakte = False
+            End Sub)
+
+        Assert.Empty(meldungen)
+        Assert.Equal(ordner, gemerkt)
+        Directory.Delete(ordner, True)
     End Sub
 
     ''' <summary>Person › Suchen „Muster“, dann Person › „Suche: zur Liste“: die Infoliste zeigt den Treffer.</summary>
