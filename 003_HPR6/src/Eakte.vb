@@ -227,6 +227,9 @@ Module Eakte
         ' The wait cursor is set only when no scanner dialog will be shown.
         If Not My.Settings.ShowScannerDialog Then Cursor.Current = Cursors.WaitCursor
         Try
+            ' The first scan after imageManClear begins a new document; further scans add pages.
+            If bFirst Then dynamicDotNetTwain.RemoveAllImages()
+            bFirst = False
             If doScan(My.Settings.ShowScannerDialog) Then
                 eakteFitToHeight()
                 eakteMoveFirst()
@@ -242,6 +245,13 @@ Module Eakte
 
 
     Friend Function removePage() As Boolean
+        ' Removes the page shown. With no page left there is nothing to show, and the caller resets
+        ' the viewer.
+        If dynamicDotNetTwain Is Nothing OrElse dynamicDotNetTwain.HowManyImagesInBuffer = 0 Then Return False
+        dynamicDotNetTwain.RemoveImage(dynamicDotNetTwain.CurrentImageIndexInBuffer)
+        privRemovedPages += 1
+        checkImageCount()
+        Return dynamicDotNetTwain.HowManyImagesInBuffer > 0
     End Function
 
     Friend Sub eakteMoveLast()

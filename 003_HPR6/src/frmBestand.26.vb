@@ -75,7 +75,7 @@ Partial Friend Class FrmBestand
                         Me.txtEakteInhalt.Focus()
                         ' Remembers the folder of the chosen file for the next dialog, e.g.
                         ' "C:\Scans\a.pdf" gives "C:\Scans".
-                        My.Settings.initialDirEakte = openDialog.FileName.Substring(0, openDialog.FileName.LastIndexOf("\"))
+                        My.Settings.initialDirEakte = Path.GetDirectoryName(openDialog.FileName)
 
                     Case False
                         Exit Sub
@@ -266,6 +266,7 @@ Partial Friend Class FrmBestand
                 Me.tlEakteRotateRight.Enabled = True
                 Me.tlEakteZoomIn.Enabled = True
                 Me.tlEakteZoomOut.Enabled = True
+                Me.tlEakteSeiteLoeschen.Enabled = True
 
             Case "openFile" 'bei neuem Vorgang
 
