@@ -80,6 +80,7 @@ Partial Friend Class frmCrystalRp
                     fInhalt.ShowDialog()
                     repTypDesc = (fInhalt.txtInhaltEAkte.Text)
                     editOK = fInhalt.ok
+                    fInhalt.Dispose()
                 Else
                     editOK = True
                 End If
@@ -130,6 +131,7 @@ Partial Friend Class frmCrystalRp
                     fInhalt.ShowDialog()
                     repTypDesc = (fInhalt.txtInhaltEAkte.Text)
                     editOK = fInhalt.ok
+                    fInhalt.Dispose()
                 Else
                     editOK = True
                 End If

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports HPR6
 Imports UglyToad.PdfPig
 
@@ -59,6 +60,51 @@ Public Class GutachtenTests
                 Assert.Equal({"True", "Jahresbericht", "True"}, {CStr(fInhalt.ok), fInhalt.txtInhaltEAkte.Text, CStr(frm.Enabled)})
                 fInhalt.Dispose()
             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Mandant › Drucken, Druckvorschau, Archivieren mit neuer Inhaltsangabe (hinter der Lizenzprüfung: option_eakte): die
+    ''' Akte hat den Eintrag, und die Inhaltsangabe ist freigegeben (sonst gab Mono sie erst beim Beenden im Finalizer frei).
+    ''' </summary>
+    <Fact>
+    Public Sub Archivieren_gibt_die_Inhaltsangabe_frei()
+        Dim archiv As String = Path.Combine(Path.GetTempPath(), "hprar" & Guid.NewGuid.ToString("N"))
+        Dim fInhalt As frmInhalt = Nothing
+        Dim zeilen As Integer
+        StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.option_eakte = True
+                Produkt.bausteinBerechtigung("")
+                Eakte.archiveWurzel = archiv
+                Dim schritt As Integer = 0
+                Dim bediener As New Windows.Forms.Timer With {.Interval = 300, .Enabled = True}
+                AddHandler bediener.Tick,
+                    Sub()
+                        Dim offen = Application.OpenForms.Cast(Of Form).ToList
+                        Dim inhalt = offen.OfType(Of frmInhalt).FirstOrDefault(Function(f) f.Visible)
+                        Dim rp = offen.OfType(Of frmCrystalRp).FirstOrDefault
+                        If inhalt IsNot Nothing Then
+                            fInhalt = inhalt
+                            inhalt.txtInhaltEAkte.Text = "Stammdaten"
+                            DirectCast(inhalt.Controls("btnOk"), Button).PerformClick()
+                        ElseIf rp IsNot Nothing Then
+                            schritt += 1
+                            Select Case schritt
+                                Case 1 : DirectCast(rp.Controls.Find("cmdVorschau", True)(0), Button).PerformClick()
+                                Case 2 : rp.BeginInvoke(New Action(AddressOf DirectCast(rp.Controls.Find("cmdArchive", True)(0), Button).PerformClick))
+                                Case Else : If fInhalt IsNot Nothing Then rp.Close()
+                            End Select
+                        End If
+                    End Sub
+                BerechnungTests.klicke(frm, "toolDrucken")
+                bediener.Dispose()
+                zeilen = New clsMultiDS("SELECT id FROM elAkte WHERE Inhalt='Stammdaten'", "t", GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t").Rows.Count
+                GlobalVars.option_eakte = False
+            End Sub)
+
+        Assert.Equal(1, zeilen)
+        Assert.True(fInhalt.IsDisposed)
+        Directory.Delete(archiv, True)
     End Sub
 
 End Class
