@@ -333,6 +333,7 @@ Friend Class frmVektor
                 Call setTextMatrix(start + 1, 2, numToText(resulta(start, 1), "JJ4J", 1))
                 Call setTextMatrix(start + 1, 3, numToText(resulta(start, 2), "JJ2J", 1))
             Next start
+            vekGrid.AutoResizeColumns()
         End If
         isDirty = True
         doComputeBasisvektor = True
@@ -714,6 +715,7 @@ Fehler:
             Call setTextMatrix(start, 2, "" & persVekView(start - 1)("Wert"))
             Call setTextMatrix(start, 3, CStr(wert))
         Next start
+        vekGrid.AutoResizeColumns()
     End Sub
 
     Private Sub personToDataRow()

@@ -271,4 +271,39 @@ Public Class BerechnungTests
         Assert.True(renten.Rows.Cast(Of DataRow).Sum(Function(r) CDbl(r(1))) > 0)
     End Sub
 
+    ''' <summary>
+    ''' Person › Altersrente „…“ (frmVektor), „Steigerung (Prozent)“ 2 %, Berechnen: jede sichtbare Spalte des Vektors ist
+    ''' so breit wie ihr Jahr (Monos DataGridView passt die im Code gefüllten Spalten nicht selbst an).
+    ''' </summary>
+    <Fact>
+    Public Sub Leistungsvektor_zeigt_Jahre_und_Werte_lesbar()
+        Dim zuSchmal As List(Of String) = Nothing
+        Dim sichtbar As Integer
+        StartTests.imHauptfenster(
+            Sub(frm)
+                waehle(frm, "Muster, Max")
+                Dim bediener As New Windows.Forms.Timer With {.Interval = 300, .Enabled = True}
+                AddHandler bediener.Tick,
+                    Sub()
+                        Dim vek As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f Is frmVektor)
+                        If vek Is Nothing Then Return
+                        bediener.Stop()
+                        DirectCast(vek, frmVektor).cmbDynArt.Text = "Steigerung (Prozent)"
+                        vek.Controls.Find("txtDynBetrag", True)(0).Text = "2"
+                        DirectCast(vek.Controls.Find("cmdBerechnen", True)(0), Button).PerformClick()
+                        Dim grid = DirectCast(vek.Controls.Find("vekGrid", True)(0), DataGridView)
+                        Dim spalten = grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).ToList
+                        sichtbar = spalten.Count
+                        zuSchmal = spalten.Where(Function(c) c.Width < TextRenderer.MeasureText(CStr(grid.Rows(0).Cells(c.Index).Value), grid.Font).Width).
+                            Select(Function(c) CStr(grid.Rows(0).Cells(c.Index).Value)).ToList
+                        vek.Close()
+                    End Sub
+                klicke(frm, "btnAltersRente")
+                bediener.Dispose()
+            End Sub)
+
+        Assert.True(sichtbar > 40)
+        Assert.Empty(zuSchmal)
+    End Sub
+
 End Class
