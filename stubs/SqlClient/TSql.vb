@@ -6,7 +6,7 @@
 ' nachdem die T-SQL-Eigenheiten übersetzt sind: dbo., N'..', @Parameter nach Namen, SERVERPROPERTY,
 ' SUSER_NAME(), CURRENT_USER, IS_SRVROLEMEMBER, IS_ROLEMEMBER, @@ROWCOUNT, Text für Datumsspalten
 ' (der Server wandelt '31.12.2025' selbst in ein Datum) und in CREATE/ALTER die Typen in [ ],
-' (max), smallmoney, IDENTITY, CLUSTERED, WITH (...) und ON [PRIMARY]. Gespeicherte Prozeduren
+' (max), smallmoney, IDENTITY, CLUSTERED, WITH (...), ON [PRIMARY] und UNIQUE (NULL gleich NULL). Gespeicherte Prozeduren
 ' (CREATE PROCEDURE) stehen in der Tabelle sysprocedures der Datenbank und laufen Anweisung für
 ' Anweisung mit ihren Parametern als Variablen (SELECT @v = ..., SET @v = ...).
 Imports System.Data.Common
@@ -387,6 +387,14 @@ Namespace Global.System.Data.SqlClient
                 sql = sql.Substring(0, m.Index) & m.Groups("s").Value & " INTEGER PRIMARY KEY AUTOINCREMENT" & Regex.Replace(m.Groups("r").Value, "\bPRIMARY\s+KEY\b", "", Optionen) & sql.Substring(m.Index + m.Length)
                 sql = Regex.Replace(sql, ",\s*CONSTRAINT\s+[\[\w\]]+\s+PRIMARY\s+KEY\s*\([^()]*\)", "", Optionen)
             End If
+            ' UNIQUE: beim Server gleicht NULL dem NULL, SQLite hält NULLs für verschieden. Auslöser weisen daher
+            ' eine Zeile ab, deren Spalten (mit IS verglichen, NULL IS NULL) eine andere Zeile schon hat.
+            Dim tabelle As String = passt(sql, "CREATE\s+(?:TABLE|UNIQUE\s+INDEX\s+\S+\s+ON)\s+(?<t>[\[\w\]]+)").Groups("t").Value
+            For Each u As Match In Regex.Matches(If(tabelle = "", "", sql), "(?:CONSTRAINT|UNIQUE\s+INDEX)\s+(?<n>[\[\w\]]+)\s+(?:UNIQUE|ON\s+[\[\w\]]+)\s*\((?<s>[^()]*)\)", Optionen)
+                Dim n As String = ohneKlammern(u.Groups("n").Value)
+                Dim wann As String = " ON " & tabelle & " WHEN (SELECT count(*) FROM " & tabelle & " WHERE " & String.Join(" AND ", Regex.Matches(u.Groups("s").Value, "(\[[^\]]*\]|\w+)(\s*\b(?:ASC|DESC)\b)?", Optionen).Cast(Of Match).Select(Function(c) c.Groups(1).Value & " IS NEW." & c.Groups(1).Value)) & ") > 1 BEGIN SELECT RAISE(ABORT, 'UNIQUE constraint failed: " & n & "'); END"
+                sql &= "; CREATE TRIGGER [" & n & "_ins] AFTER INSERT" & wann & "; CREATE TRIGGER [" & n & "_upd] AFTER UPDATE" & wann
+            Next
             Return sql
         End Function
 

@@ -112,4 +112,31 @@ Public Class SqlServerTests
         Assert.Equal(1L, verbindung(db, name, "neu").CallSQL("select 1", True))
     End Sub
 
+    ''' <summary>
+    ''' Neue Datenbank: im Bestand ohne Namen (SQLBestand NULL) weist der Server die Nummer eines anderen Mandanten
+    ''' ab (mandantSaveChanges meldet sie als vergeben, nichts wird geschrieben); zwei benannte Bestände dürfen dieselbe
+    ''' Nummer haben.
+    ''' </summary>
+    <Fact>
+    Public Sub Mandantennummer_im_Bestand_ohne_Namen_nur_einmal()
+        datendefinition()
+        GlobalVars.hpr5Conn = conn
+        conn.CallSQL("INSERT INTO Mandant (Mitglied, MandantName) VALUES ('1', 'Erster')", True)
+        conn.CallSQL("INSERT INTO Mandant (Mitglied, MandantName) VALUES ('2', 'Zweiter')", True)
+        Assert.Null(conn.CallSQL("INSERT INTO Mandant (Mitglied, MandantName, SQLBestand) VALUES ('1', 'A', 1)", True))
+        Assert.Null(conn.CallSQL("INSERT INTO Mandant (Mitglied, MandantName, SQLBestand) VALUES ('1', 'B', 2)", True))
+
+        Dim meldung As Object
+        ' nach Datenbank anlegen ist der Bestand ohne Namen offen
+        sqlServer.SQLBestand = -1
+        Using frm As New FrmBestand
+            frm.Controls.Find("txt_mp_MandantId", True)(0).Text = CStr(conn.CallSQL("SELECT id FROM Mandant WHERE Mitglied='2'", True))
+            frm.Controls.Find("txt_mp_Mitglied", True)(0).Text = "1"
+            frm.Controls.Find("txt_mp_Name", True)(0).Text = "Zweiter"
+            meldung = GetType(FrmBestand).GetMethod("mandantSaveChanges", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, Nothing)
+        End Using
+        Assert.Equal("Mandantennummer bereits vergeben", meldung)
+        Assert.Equal(1L, conn.CallSQL("SELECT count(*) FROM Mandant WHERE Mitglied='1' AND SQLBestand IS NULL", True))
+    End Sub
+
 End Class
