@@ -273,7 +273,6 @@ Partial Friend Class FrmBestand
                 Me.tlEakteSave.Enabled = True
                 Me.tlEakteSaveRemove.Enabled = True
                 Me.txtEakteDatei.Enabled = False
-                Me.txtEakteInhalt.Enabled = False
                 Dim i As Integer
                 For i = 5 To Me.toolBarEakte.Items.Count - 1
 

@@ -175,7 +175,7 @@ Public Class HauptfensterTests
 
     ''' <summary>
     ''' E-Akte › Datei öffnen, im Dialog den Pfad einer PDF eingeben und öffnen: keine Meldung, der Ordner der Datei ist für
-    ''' den nächsten Dialog gemerkt.
+    ''' den nächsten Dialog gemerkt, und der Inhalt lässt sich eingeben.
     ''' </summary>
     <Fact>
     Public Sub Datei_oeffnen_merkt_den_Ordner_der_Datei()
@@ -184,6 +184,7 @@ Public Class HauptfensterTests
         File.WriteAllText(Path.Combine(ordner, "brief.pdf"), "%PDF-1.4")
         Dim meldungen As New List(Of String)
         Dim gemerkt As String = ""
+        Dim inhaltFrei As Boolean
         StartTests.imHauptfenster(
             Sub(frm)
                 eakteOeffnen(frm, Path.GetTempPath())
@@ -200,14 +201,17 @@ Public Class HauptfensterTests
                             End If
                         Next
                     End Sub
+                HPR6.My.Settings.initialDirEakte = Path.GetTempPath()
                 BerechnungTests.klicke(frm, "tlEakteOpenFile")
                 anwender.Dispose()
                 gemerkt = HPR6.My.Settings.initialDirEakte
+                inhaltFrei = CType(GetType(FrmBestand).GetProperty("txtEakteInhalt", privat).GetValue(frm), Windows.Forms.TextBox).Enabled
                 GlobalVars.option_eakte = False
             End Sub)
 
         Assert.Empty(meldungen)
         Assert.Equal(ordner, gemerkt)
+        Assert.True(inhaltFrei)
         Directory.Delete(ordner, True)
     End Sub
 
