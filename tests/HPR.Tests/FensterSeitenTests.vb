@@ -285,4 +285,44 @@ Public Class FensterSeitenTests
         Assert.Equal({"Wollen Sie die Änderungen an den Optionen speichern?"}, texte)
     End Sub
 
+    ''' <summary>
+    ''' Personenliste und E-Akte sortieren ihre Datumsspalte nach dem Datum (Datentyp aus ListViewProperties): ein Klick auf
+    ''' den Kopf sortiert, ein zweiter kehrt um; die E-Akte öffnet nach der gemerkten Spalte sortiert.
+    ''' </summary>
+    <Fact>
+    Public Sub Datumsspalten_sortieren_nach_dem_Datum()
+        Dim reihen As New List(Of String)
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & GlobalVars.DATA_MDB), cmd As Mono.Data.Sqlite.SqliteCommand = cn.CreateCommand
+                    cn.Open()
+                    cmd.CommandText = "UPDATE Person SET Datum = @datum WHERE PersNr = @nr; INSERT INTO ElAkte (mid, Inhalt, Datum) VALUES (@mid, @nr, @datum)"
+                    For Each z As String() In {({"1001", "2025-03-20 10:00:00"}), ({"1002", "2026-12-15 09:24:43"}), ({"1003", "2026-02-01 08:00:00"})}
+                        cmd.Parameters.Clear()
+                        cmd.Parameters.AddWithValue("@datum", z(1))
+                        cmd.Parameters.AddWithValue("@nr", z(0))
+                        cmd.Parameters.AddWithValue("@mid", CInt(frm.lstMandanten.SelectedItems(0).Tag))
+                        cmd.ExecuteNonQuery()
+                    Next
+                End Using
+                Dim liste = Sub(lst As ListView, spalte As Integer) reihen.Add(String.Join(" ", lst.Items.Cast(Of ListViewItem).Select(Function(i) Left(i.SubItems(spalte).Text, 10))))
+                Dim klick = Sub(lst As ListView, spalte As Integer)
+                                GetType(ListView).GetMethod("OnColumnClick", alle).Invoke(lst, {New ColumnClickEventArgs(spalte)})
+                                liste(lst, spalte)
+                            End Sub
+                GetType(FrmBestand).GetMethod("personenFillLstVw", alle).Invoke(frm, {False, "", False, False})
+                Dim datum As Integer = frm.lstPersonen.Columns("Datum").Index
+                klick(frm.lstPersonen, datum)
+                klick(frm.lstPersonen, datum)
+                ' in der Demo gesperrt: der Handler, wie nach der Sperre
+                GetType(FrmBestand).GetMethod("mnuElAkte_Click", alle).Invoke(frm, {Nothing, EventArgs.Empty})
+                Dim eakte As ListView = feld(frm, "grdEakte")
+                liste(eakte, 0)
+                klick(eakte, 0)
+                klick(eakte, 0)
+            End Sub)
+        Assert.Equal({"20.03.2025 15.12.2026", "15.12.2026 20.03.2025",
+                      "20.03.2025 01.02.2026 15.12.2026", "15.12.2026 01.02.2026 20.03.2025", "20.03.2025 01.02.2026 15.12.2026"}, reihen)
+    End Sub
+
 End Class

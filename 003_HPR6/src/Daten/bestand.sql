@@ -154,8 +154,10 @@ INSERT INTO ListViewProperties (Tabelle, Feld, Beschriftung, Breite) VALUES ('Ma
  ('Mandant', 'MandantName', 'Name', 138), ('Mandant', 'MandantStraße', 'Straße', 141), ('Mandant', 'MandantPLZ', 'PLZ', 135),
  ('Mandant', 'MandantOrt', 'Ort', 220), ('Person', 'PersNr', 'PersNr', 86), ('Person', 'Name', 'Name', 170),
  ('Person', 'Personengruppe', 'Personengruppe', 145), ('Person', 'Bemerkungen', 'Hinweis', 200), ('Person', 'Status', 'Status', 46),
- ('Person', 'Datum', 'Datum', 114), ('Person', 'Fehlertext', 'Fehlertext', 62);
+ ('Person', 'Datum', 'Datum', 130), ('Person', 'Fehlertext', 'Fehlertext', 62);
 UPDATE ListViewProperties SET Ausrichtung = 'rechts' WHERE Feld IN ('PersNr', 'Datum');
+UPDATE ListViewProperties SET Datentyp = 'Datum' WHERE Feld = 'Datum';
+INSERT INTO ListViewProperties (Tabelle, Feld, Beschriftung, Datentyp) VALUES ('eAkte', 'Datum', 'Datum', 'Datum');
 
 -- letzte vergebene id je Tabelle (ImportExport.updateSequence)
 CREATE TABLE Sequences (id INTEGER PRIMARY KEY AUTOINCREMENT, tabelle VARCHAR(50), lastid INT);
