@@ -382,7 +382,7 @@ Friend Module HPRSettings
                 If getListViewSetting.Trim = "" Then getListViewSetting = "Mitglied,134;MandantName,138;MandantStraße,141;MandantPLZ,135;MandantOrt,220"
             Case "lstPersonen"
                 getListViewSetting = My.Settings.lstPersonen
-                If getListViewSetting.Trim = "" Then getListViewSetting = "PersNr,86;Name,170;Personengruppe,145;Bemerkungen,145;Status,46;Datum,114;Fehlertext,62"
+                If getListViewSetting.Trim = "" Then getListViewSetting = "PersNr,86;Name,170;Personengruppe,145;Bemerkungen,145;Status,46;Datum,130;Fehlertext,62"
             Case Else
                 getListViewSetting = ""
         End Select
