@@ -86,7 +86,14 @@ Partial Friend Class frmCrystalRp
                 End If
 
                 If editOK Then
-                    Dim rptDoc As ReportDocument = fill_report(My.Settings.LetzteMandanten, cmbReports.Text, kategorie, Nothing)
+                    ' Only the first client row is filed. When fetched by fetchMandant, rows are
+                    ' sorted by Mitglied then MandantName, so with several ids in LetzteMandanten
+                    ' the entry goes to the one that sorts first. It is read before fill_report,
+                    ' which clears mdsReport for every category but Mandant.
+                    Dim row As DataRow = mdsReport.DataTable("Mandant").Rows(0)
+                    Dim mandantenId As Long = CLng(row("id"))
+                    Dim mandantenNr As String = CStr(row("Mitglied"))
+                    Dim rptDoc As ReportDocument = fill_report(My.Settings.LetzteMandanten, cmbReports.Text, kategorie, mdsPersonen)
 
                     ' Time-of-day ticks give a new file name on each click within a day. A
                     ' leftover file with the same name is deleted first; if that fails, the error
@@ -105,12 +112,6 @@ Partial Friend Class frmCrystalRp
                         Return
                     End If
 
-                    ' Only the first client row is filed. When fetched by fetchMandant, rows are
-                    ' sorted by Mitglied then MandantName, so with several ids in LetzteMandanten
-                    ' the entry goes to the one that sorts first.
-                    Dim row As DataRow = mdsReport.DataTable("Mandant").Rows(0)
-                    Dim mandantenId As Long = CLng(row("id"))
-                    Dim mandantenNr As String = CStr(row("Mitglied"))
                     'datei archivieren:
                     Call vorgang_to_akte( _
                         True, mandantenId, mandantenNr, _

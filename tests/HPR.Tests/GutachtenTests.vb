@@ -70,7 +70,43 @@ Public Class GutachtenTests
     Public Sub Archivieren_gibt_die_Inhaltsangabe_frei()
         Dim archiv As String = Path.Combine(Path.GetTempPath(), "hprar" & Guid.NewGuid.ToString("N"))
         Dim fInhalt As frmInhalt = Nothing
-        Dim zeilen As Integer
+        Dim zeilen As Integer = archiviere(Sub(frm) BerechnungTests.klicke(frm, "toolDrucken"), archiv, fInhalt).Rows.Count
+
+        Assert.Equal(1, zeilen)
+        Assert.True(fInhalt.IsDisposed)
+        Directory.Delete(archiv, True)
+    End Sub
+
+    ''' <summary>
+    ''' Person › Person drucken, Druckvorschau, Archivieren: der Personenbericht mit der Person kommt in die Akte ihres
+    ''' Mandanten, die PDF in dessen Archivordner (fill_report verwarf für die Kategorie Person den Mandanten, den das
+    ''' Archivieren danach lesen wollte, und bekam dort die Person des Dialogs nicht).
+    ''' </summary>
+    <Fact>
+    Public Sub Archivieren_legt_den_Personenbericht_beim_Mandanten_ab()
+        Dim archiv As String = Path.Combine(Path.GetTempPath(), "hprar" & Guid.NewGuid.ToString("N"))
+        Dim akte As DataTable = archiviere(
+            Sub(frm)
+                ' die erste Person gewählt wie mit einem Klick in der Personenliste
+                frm.lstPersonen.Items(0).Selected = True
+                GetType(FrmBestand).GetMethod("showPerson", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
+                BerechnungTests.klicke(frm, "mnuPersonDrucken")
+            End Sub, archiv, Nothing)
+
+        Assert.Equal({"1"}, akte.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("mid"))))
+        Using doc = PdfDocument.Open(CStr(akte.Rows(0)("Pfad")) & CStr(akte.Rows(0)("Datei")))
+            Assert.Contains("1001 Muster, Max", String.Join(" ", doc.GetPages().Select(Function(p) String.Join(" ", p.GetWords().Select(Function(w) w.Text)))))
+        End Using
+        Directory.Delete(archiv, True)
+    End Sub
+
+    ''' <summary>
+    ''' Öffnet den Berichtsdialog mit oeffnen (hinter der Lizenzprüfung: option_eakte), Druckvorschau, Archivieren mit
+    ''' der Inhaltsangabe „Stammdaten“, OK; gibt die Einträge der Akte mit dieser Inhaltsangabe zurück.
+    ''' </summary>
+    Private Shared Function archiviere(oeffnen As Action(Of FrmBestand), archiv As String, ByRef fInhalt As frmInhalt) As DataTable
+        Dim inhaltsangabe As frmInhalt = Nothing
+        Dim akte As DataTable = Nothing
         StartTests.imHauptfenster(
             Sub(frm)
                 GlobalVars.option_eakte = True
@@ -84,7 +120,7 @@ Public Class GutachtenTests
                         Dim inhalt = offen.OfType(Of frmInhalt).FirstOrDefault(Function(f) f.Visible)
                         Dim rp = offen.OfType(Of frmCrystalRp).FirstOrDefault
                         If inhalt IsNot Nothing Then
-                            fInhalt = inhalt
+                            inhaltsangabe = inhalt
                             inhalt.txtInhaltEAkte.Text = "Stammdaten"
                             DirectCast(inhalt.Controls("btnOk"), Button).PerformClick()
                         ElseIf rp IsNot Nothing Then
@@ -92,19 +128,17 @@ Public Class GutachtenTests
                             Select Case schritt
                                 Case 1 : DirectCast(rp.Controls.Find("cmdVorschau", True)(0), Button).PerformClick()
                                 Case 2 : rp.BeginInvoke(New Action(AddressOf DirectCast(rp.Controls.Find("cmdArchive", True)(0), Button).PerformClick))
-                                Case Else : If fInhalt IsNot Nothing Then rp.Close()
+                                Case Else : If inhaltsangabe IsNot Nothing Then rp.Close()
                             End Select
                         End If
                     End Sub
-                BerechnungTests.klicke(frm, "toolDrucken")
+                oeffnen(frm)
                 bediener.Dispose()
-                zeilen = New clsMultiDS("SELECT id FROM elAkte WHERE Inhalt='Stammdaten'", "t", GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t").Rows.Count
+                akte = New clsMultiDS("SELECT * FROM elAkte WHERE Inhalt='Stammdaten'", "t", GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t")
                 GlobalVars.option_eakte = False
             End Sub)
-
-        Assert.Equal(1, zeilen)
-        Assert.True(fInhalt.IsDisposed)
-        Directory.Delete(archiv, True)
-    End Sub
+        fInhalt = inhaltsangabe
+        Return akte
+    End Function
 
 End Class
