@@ -382,6 +382,8 @@ Module impRG
                                 ' field still passes through screenToDb.
                                 rowHPR(col.Caption) = PrAllg.screenToDb(rowHPRAccess(col.Caption) & "")
                             End If
+                        Case "sqlbestand"
+                            ' The stock tag is the target's, set below.
                         Case Else
                             ' Target columns missing in the source keep their default; source
                             ' columns missing in the target are ignored.
@@ -391,8 +393,9 @@ Module impRG
                     End Select
                 Next
                 If skipRow Then Continue For
-                ' Only Mandant gets the SQLBestand tag; persons and results belong to a stock
-                ' through mid.
+                ' Only Mandant gets the SQLBestand tag of a named stock; without one it keeps the
+                ' target's default (NULL on SQL Server, as for clients made there). Persons and
+                ' results belong to a stock through mid.
                 If tabelle = "Mandant" AndAlso SQLBestand > -1 Then
                     rowHPR("SQLBestand") = SQLBestand
                 End If

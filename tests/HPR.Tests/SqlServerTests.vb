@@ -139,4 +139,37 @@ Public Class SqlServerTests
         Assert.Equal(1L, conn.CallSQL("SELECT count(*) FROM Mandant WHERE Mitglied='1' AND SQLBestand IS NULL", True))
     End Sub
 
+    ''' <summary>
+    ''' Neue Datenbank ohne benannten Bestand (SQLBestand -1): SQL-Server › Daten aus Access übernehmen (alle) aus einer
+    ''' Kopie des Beispielbestands; der Mandant gehört zum Bestand ohne Namen (SQLBestand NULL) und steht in der Liste.
+    ''' </summary>
+    <Fact>
+    Public Sub Uebernahme_aus_Access_in_den_Bestand_ohne_Namen()
+        datendefinition()
+        Dim quelle As String = Path.Combine(Path.GetTempPath(), db & ".hpr")
+        File.Copy(Path.Combine(DatenbankTests.hpr6Ausgabe(), "Daten", "bestand.hpr"), quelle)
+        Dim mandanten As New List(Of String)
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                ' hinter der Lizenz: der Schalter, den die Lizenzprüfung setzt
+                GlobalVars.glob_SQLSERVER = True
+                Try
+                    GlobalVars.hpr5Conn = conn
+                    sqlServer.SQLBestand = -1
+                    CType(frm.MenuStrip1.Items("mnuSQLServer"), Windows.Forms.ToolStripMenuItem).DropDownItems("mnuSQLDatenAusACC").PerformClick()
+                    frm.txtImpRGDatei.Text = quelle
+                    frm.optAll.Checked = True
+                    frm.chkImpBestand.Checked = True
+                    frm.cmdImport.PerformClick()
+                    mandanten = frm.lstMandanten.Items.Cast(Of Windows.Forms.ListViewItem).Select(Function(i) i.SubItems(1).Text).ToList
+                Finally
+                    GlobalVars.glob_SQLSERVER = False
+                End Try
+            End Sub, True)
+        File.Delete(quelle)
+        Assert.StartsWith("Datenübernahme beendet", meldungen.Last)
+        Assert.Equal({"Beispiel GmbH"}, mandanten)
+        Assert.Equal(1L, conn.CallSQL("SELECT count(*) FROM Mandant WHERE SQLBestand IS NULL", True))
+    End Sub
+
 End Class
