@@ -4406,7 +4406,6 @@ Partial Friend Class FrmBestand
         '
         'WebBrowser1
         '
-        Me.WebBrowser1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.WebBrowser1.Name = "WebBrowser1"
         Me.WebBrowser1.Size = New System.Drawing.Size(500, 300)
         Me.WebBrowser1.TabIndex = 0
@@ -4423,6 +4422,7 @@ Partial Friend Class FrmBestand
         Me.pnlEakte.Controls.Add(Me.lblImageControl)
         Me.pnlEakte.Dock = System.Windows.Forms.DockStyle.Top
         Me.pnlEakte.Name = "pnlEakte"
+        Me.pnlEakte.Padding = New System.Windows.Forms.Padding(3, 44, 3, 3)
         Me.pnlEakte.Size = New System.Drawing.Size(1015, 32)
         Me.pnlEakte.TabIndex = 1
         '
@@ -4485,6 +4485,7 @@ Partial Friend Class FrmBestand
         '
         'lblImageControl
         '
+        Me.lblImageControl.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lblImageControl.Location = New System.Drawing.Point(861, 5)
         Me.lblImageControl.Name = "lblImageControl"
         Me.lblImageControl.Size = New System.Drawing.Size(150, 17)

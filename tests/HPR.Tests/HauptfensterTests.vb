@@ -5,7 +5,7 @@ Imports HPR6
 ''' Teile, die das Hauptfenster aus anderen Dateien bezieht: die Aktualisierungsprüfung liest
 ''' update.xml in die Klassen Version und Message (modUpdate), und LateBinding lädt den
 ''' CrystalReportsViewer so, wie ReportViewer es tut; dazu das Ziehen aus der Personenliste und die Freigabe eines Dialogs des
-''' Hauptfensters nach dem Schließen, die E-Akte (Scannen und Archivieren, Seite löschen, neues Dokument nach Abbrechen, Datei öffnen) und die Personensuche in der Infoliste.
+''' Hauptfensters nach dem Schließen, die E-Akte (Scannen und Archivieren, Seite löschen, Ansicht der gescannten Seite, neues Dokument nach Abbrechen, Datei öffnen) und die Personensuche in der Infoliste.
 ''' </summary>
 Public Class HauptfensterTests
 
@@ -171,6 +171,28 @@ Public Class HauptfensterTests
             End Sub)
 
         Assert.Equal("1", seiten)
+    End Sub
+
+    ''' <summary>E-Akte: nach dem Scannen liegt die Ansicht der Seite unter den Feldern Datum, Inhalt und Datei und nimmt die freie Fläche der Seite ein.</summary>
+    <Fact>
+    Public Sub Gescannte_Seite_wird_unter_den_Feldern_gross_gezeigt()
+        Dim ansicht As Drawing.Rectangle
+        Dim flaeche As Drawing.Size
+        Dim felderUnten As Integer
+        StartTests.imHauptfenster(
+            Sub(frm)
+                eakteOeffnen(frm, Path.GetTempPath())
+                BerechnungTests.klicke(frm, "tlEakteScannen")
+                Dim scanner As Windows.Forms.Control = Eakte.getTwain()
+                ansicht = scanner.Bounds
+                flaeche = scanner.Parent.ClientSize
+                felderUnten = CType(GetType(FrmBestand).GetProperty("txtEakteDatei", privat).GetValue(frm), Windows.Forms.Control).Bottom
+                GlobalVars.option_eakte = False
+            End Sub)
+
+        Assert.InRange(ansicht.Top, felderUnten, flaeche.Height \ 4)
+        Assert.InRange(ansicht.Bottom, flaeche.Height * 3 \ 4, flaeche.Height)
+        Assert.InRange(ansicht.Width, flaeche.Width \ 2, flaeche.Width)
     End Sub
 
     ''' <summary>
