@@ -120,7 +120,7 @@ Public Class HauptfensterTests
             Sub(frm)
                 eakteOeffnen(frm, archiv)
                 BerechnungTests.klicke(frm, "tlEakteScannen")
-                CType(GetType(FrmBestand).GetProperty("txtEakteInhalt", privat).GetValue(frm), Windows.Forms.TextBox).Text = "Eine Seite"
+                FensterSeitenTests.feld(frm, "txtEakteInhalt").Text = "Eine Seite"
                 BerechnungTests.klicke(frm, "tlEakteSave")
                 meldung = frm.StatusStripMeldung.Text
                 zeilen = New clsMultiDS("SELECT Pfad, Datei FROM elAkte WHERE Inhalt='Eine Seite'", "t", GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t")
@@ -186,7 +186,7 @@ Public Class HauptfensterTests
                 Dim scanner As Windows.Forms.Control = Eakte.getTwain()
                 ansicht = scanner.Bounds
                 flaeche = scanner.Parent.ClientSize
-                felderUnten = CType(GetType(FrmBestand).GetProperty("txtEakteDatei", privat).GetValue(frm), Windows.Forms.Control).Bottom
+                felderUnten = FensterSeitenTests.feld(frm, "txtEakteDatei").Bottom
                 GlobalVars.option_eakte = False
             End Sub)
 
@@ -227,7 +227,7 @@ Public Class HauptfensterTests
                 BerechnungTests.klicke(frm, "tlEakteOpenFile")
                 anwender.Dispose()
                 gemerkt = HPR6.My.Settings.initialDirEakte
-                inhaltFrei = CType(GetType(FrmBestand).GetProperty("txtEakteInhalt", privat).GetValue(frm), Windows.Forms.TextBox).Enabled
+                inhaltFrei = FensterSeitenTests.feld(frm, "txtEakteInhalt").Enabled
                 GlobalVars.option_eakte = False
             End Sub)
 
@@ -246,7 +246,7 @@ Public Class HauptfensterTests
         StartTests.imHauptfenster(
             Sub(frm)
                 BerechnungTests.klicke(frm, "mnuPersonSuchen")
-                CType(GetType(FrmBestand).GetProperty("txtSuchenPerson", privat).GetValue(frm), Windows.Forms.TextBox).Text = "Muster"
+                FensterSeitenTests.feld(frm, "txtSuchenPerson").Text = "Muster"
                 BerechnungTests.klicke(frm, "cmdSuchenPerson")
                 BerechnungTests.klicke(frm, "mnuPerson")
                 freigegeben = CType(GetType(FrmBestand).GetProperty("mnuPersonSuchenZurListe", privat).GetValue(frm), Windows.Forms.ToolStripMenuItem).Enabled
