@@ -128,7 +128,7 @@ Public Class BadenWuerttemberg
             getJahreEAFWB = 60
             Exit Function
         End If
-        getJahreEAFWB = 61
+        getJahreEAFWB = If(gebjahr < 1964, 61, 62)
     End Function
 
     Private Function getMonateEAFWB(ByVal gebdat As System.DateTime) As Integer
@@ -145,7 +145,7 @@ Public Class BadenWuerttemberg
         End If
 
         ' 1952 is split by birth month: January to May add 1 to 5 months, and June onward adds 6.
-        ' 1958 and years from 1964 add nothing, which leaves a flat 61.
+        ' 1958 and years from 1964 add nothing, which leaves a flat 61 or 62.
         Select Case gebjahr
             Case 1952
                 Select Case gebdat.Month

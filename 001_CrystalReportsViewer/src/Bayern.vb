@@ -123,7 +123,7 @@ Public Class Bayern
             getJahreEAFWB = 60
             Exit Function
         End If
-        getJahreEAFWB = 61
+        getJahreEAFWB = If(gebjahr < 1964, 61, 62)
     End Function
 
     Private Function getMonateEAFWB(ByVal gebdat As System.DateTime) As Integer

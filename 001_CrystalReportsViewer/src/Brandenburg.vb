@@ -95,15 +95,17 @@ Public Class Brandenburg
     Private Function getJahreEAFWB(ByVal gebjahr As Integer) As Integer
         If gebjahr < 1958 Then
             Return 60
-        Else
+        ElseIf gebjahr < 1964 Then
             Return 61
+        Else
+            Return 62
         End If
 
     End Function
 
     ''' <summary>
     ''' Only 1952 splits by birth month. 1958 and years outside 1952–1963 add no months, so 1964
-    ''' gives 61 years flat.
+    ''' gives 62 years flat.
     ''' </summary>
     Private Function getMonateEAFWB(ByVal gebdat As Date) As Integer
         Dim jahr As Integer = gebdat.Year

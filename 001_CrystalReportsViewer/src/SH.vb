@@ -79,6 +79,7 @@ Public Class SH : Implements Bundesland
     End Function
 
     Private Function getJahreEAFWB(gebjahr As Integer) As Integer
+        If gebjahr > 1963 Then Return 62
         If gebjahr < 1958 Then Return 60 Else Return 61
     End Function
 

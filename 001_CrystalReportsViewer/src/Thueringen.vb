@@ -79,13 +79,14 @@ Public Class Thueringen : Implements Bundesland
     End Function
 
     Private Function getJahreEAFWB(gebjahr As Integer) As Integer
+        If gebjahr > 1963 Then Return 62
         If gebjahr < 1958 Then Return 60 Else Return 61
     End Function
 
     Private Function getMonateEAFWB(gebdat As Date) As Integer
         Select Case gebdat.Year
             ' Firefighters: before 1952 get 60 years flat. In 1952 the birth month sets 1 to 6
-            ' months. 1958 and from 1964 on get exactly 61 years.
+            ' months. 1958 gets exactly 61 years, from 1964 on 62.
             Case Is < 1952 : Return 0
             Case 1952
                 Select Case gebdat.Month

@@ -311,13 +311,14 @@ Public MustInherit Class _allgBundesland
         If gebjahr < 1958 Then
             Return 60
         End If
+        If gebjahr > 1963 Then Return 62
         Return 61
     End Function
 
     Protected Overridable Function getMonateEAFWB(gebdat As Date) As Integer
         Select Case gebdat.Year
             ' Together with getJahreEAFWB: 1952 depends on the birth month, from June on 6 months.
-            ' 1957 gives 60 years 11 months, 1958 gives 61 years 0 months, and 1964 on gives 61
+            ' 1957 gives 60 years 11 months, 1958 gives 61 years 0 months, and 1964 on gives 62
             ' years with no months.
             Case Is < 1952 : Return 0
             Case 1952
