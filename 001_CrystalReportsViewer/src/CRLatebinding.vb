@@ -189,18 +189,20 @@ Public Class CRLatebinding
             ' The first subkey whose DisplayName contains the runtime name, ignoring case,
             ' decides. Subkeys without InstallProperties throw and are skipped.
             For Each skey As String In key.GetSubKeyNames()
-                Dim temp As Microsoft.Win32.RegistryKey = key.OpenSubKey(skey)
+                Using temp As Microsoft.Win32.RegistryKey = key.OpenSubKey(skey)
                 Try
-                    Dim sub2 As Microsoft.Win32.RegistryKey = temp.OpenSubKey("InstallProperties")
+                    Using sub2 As Microsoft.Win32.RegistryKey = temp.OpenSubKey("InstallProperties")
                     If sub2.GetValue("DisplayName") <> Nothing Then
                         If sub2.GetValue("DisplayName").ToString().ToLower().Contains("sap crystal reports runtime engine") Then
                             ' A missing InstallLocation value yields "".
-                            Return "" & temp.GetValue("InstallLocation")
+                            Return "" & sub2.GetValue("InstallLocation")
 
                         End If
                     End If
+                    End Using
                 Catch ex As Exception
                 End Try
+                End Using
             Next
         End Using
         Return ""
