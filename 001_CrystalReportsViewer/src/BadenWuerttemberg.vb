@@ -227,6 +227,6 @@ Public Class BadenWuerttemberg
     End Function
 
     Public Function mindestAlter45() As Integer Implements Bundesland.mindestAlter45
-        Return 45
+        Return 65
     End Function
 End Class

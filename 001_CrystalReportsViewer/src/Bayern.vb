@@ -223,6 +223,6 @@ Public Class Bayern
     End Function
 
     Public Function mindestAlter45() As Integer Implements Bundesland.mindestAlter45
-        Return 45
+        Return 65
     End Function
 End Class

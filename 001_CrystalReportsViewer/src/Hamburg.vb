@@ -164,7 +164,7 @@ Public Class Hamburg
     End Function
 
     Public Function mindestAlter45() As Integer Implements Bundesland.mindestAlter45
-        Return 45
+        Return 65
     End Function
 
 End Class

@@ -173,7 +173,7 @@ Public Class MeckPom
     End Function
 
     Public Function mindestAlter45() As Integer Implements Bundesland.mindestAlter45
-        Return 45
+        Return 65
     End Function
 
 End Class

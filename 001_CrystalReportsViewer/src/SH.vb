@@ -138,6 +138,6 @@ Public Class SH : Implements Bundesland
     End Function
 
     Public Function mindestAlter45() As Integer Implements Bundesland.mindestAlter45
-        Return 45
+        Return 65
     End Function
 End Class
