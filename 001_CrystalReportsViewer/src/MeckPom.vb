@@ -98,8 +98,10 @@ Public Class MeckPom
     Private Function getJahreEAFWB(ByVal gebjahr As Integer) As Integer
         If gebjahr < 1958 Then
             Return 60
-        Else
+        ElseIf gebjahr < 1964 Then
             Return 61
+        Else
+            Return 62
         End If
 
     End Function
