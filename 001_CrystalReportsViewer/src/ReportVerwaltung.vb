@@ -83,7 +83,7 @@ Partial Public Module ReportVerwaltung
          path = GetDefaultReportsFolder()
       End If
 
-      For Each r In getReports(path, "HPR", True)
+      For Each r In getReports(path, filter, True)
          ' Concatenating with "" turns a Nothing headline into "".
          If r.Name.Trim = title.Trim Then Return "" & r.Headline
       Next
