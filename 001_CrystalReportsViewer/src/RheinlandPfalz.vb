@@ -191,7 +191,7 @@ Public Class RheinlandPfalz
     End Function
 
     Function mindestAlter45() As Integer Implements Bundesland.mindestAlter45
-        Return 45
+        Return 65
     End Function
 
 #End Region
