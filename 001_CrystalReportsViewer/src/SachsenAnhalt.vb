@@ -104,11 +104,12 @@ Public Class SachsenAnhalt
 
 
     ''' <summary>
-    ''' The firefighter base age is 60 up to 1957 and 61 from 1958. Births in 1958 and from 1964 get
-    ''' no extra months.
+    ''' The firefighter base age is 60 up to 1957, 61 from 1958 to 1963 and 62 from 1964. Births in
+    ''' 1958 and from 1964 get no extra months.
     ''' </summary>
     Private Function getJahreEAFWB(ByVal gebjahr As Integer) As Integer
         If (gebjahr < 1958) Then Return 60
+        If (gebjahr > 1963) Then Return 62
         Return 61
     End Function
 
