@@ -355,7 +355,7 @@ Partial Public Class frmCrystalReportsViewer
                                         End If
                                     End If
 
-                                Case crlb.getEnumValue("CrystalDecisions.Shared.ParameterValueKind", "DateTimeParameter"), crlb.getEnumValue("CrystalDecisions.Shared.ParameterValueKind", "DateTimeParameter")
+                                Case crlb.getEnumValue("CrystalDecisions.Shared.ParameterValueKind", "DateTimeParameter"), crlb.getEnumValue("CrystalDecisions.Shared.ParameterValueKind", "DateParameter")
                                     If pf.ParameterFieldName.IndexOf("_") = -1 Then
                                         pf.CurrentValues.AddValue(Nothing)
                                     Else
