@@ -71,9 +71,12 @@ Partial Public Class frmCrystalReportsViewer
                     End Try
                     ' The enum value is resolved through crlb at run time, so this form needs no
                     ' compile-time reference to the Crystal Reports assemblies.
-                    rep.ExportToDisk(crlb.getEnumValue("CrystalDecisions.Shared.ExportFormatType", "PortableDocFormat"), dokName)
-                    rep.Close()
-                    rep.Dispose()
+                    Try
+                        rep.ExportToDisk(crlb.getEnumValue("CrystalDecisions.Shared.ExportFormatType", "PortableDocFormat"), dokName)
+                    Finally
+                        rep.Close()
+                        rep.Dispose()
+                    End Try
 
                     ' The export can finish without leaving a file, so the file is checked before
                     ' anything is filed in the record.
@@ -214,9 +217,13 @@ Partial Public Class frmCrystalReportsViewer
                     ' The report is opened only so handlevisibility can read it, and it is closed
                     ' right after.
                     Dim rep As Object = crlb.newObject("CrystalDecisions.CrystalReports.Engine.ReportDocument", Nothing)
-                    rep.FileName = cf
-                    handlevisibility(rep, cf)
-                    rep.Close()
+                    Try
+                        rep.FileName = cf
+                        handlevisibility(rep, cf)
+                    Finally
+                        rep.Close()
+                        rep.Dispose()
+                    End Try
                 End If
             End If
 
