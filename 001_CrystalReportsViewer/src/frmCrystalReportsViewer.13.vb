@@ -138,11 +138,11 @@ Partial Public Class frmCrystalReportsViewer
                             End If
 
                             gewinnzerlegungrow("mid") = mid2
-                            If perserg.Item(0).Item("ergRichttafel") = "Heubeck2018G" Then
+                            If perserg.Item(0).Item("ergRichttafel") & "" = "Heubeck2018G" Then
                                 gewinnzerlegungrow("2018G") = 1
-                            ElseIf perserg.Item(0).Item("ergRichttafel") = "Heubeck2005G" Then
+                            ElseIf perserg.Item(0).Item("ergRichttafel") & "" = "Heubeck2005G" Then
                                 gewinnzerlegungrow("2005G") = 1
-                            ElseIf perserg.Item(0).Item("ergRichttafel") = "Heubeck1998" Then
+                            ElseIf perserg.Item(0).Item("ergRichttafel") & "" = "Heubeck1998" Then
                                 gewinnzerlegungrow("1998") = 1
                             End If
 

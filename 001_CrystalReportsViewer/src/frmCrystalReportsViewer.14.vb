@@ -94,13 +94,13 @@ Partial Public Class frmCrystalReportsViewer
                             bere("mid") = hs
                             ' The table flags start at 0 for a new year and are only ever set to
                             ' 1. A year that mixes tables ends with several flags set.
-                            If dv1(0)("ergRichttafel") = "Heubeck2005G" Then
+                            If dv1(0)("ergRichttafel") & "" = "Heubeck2005G" Then
                                 bere("2005G") = 1
                             End If
-                            If dv1(0)("ergRichttafel") = "Heubeck1998" Then
+                            If dv1(0)("ergRichttafel") & "" = "Heubeck1998" Then
                                 bere("1998") = 1
                             End If
-                            If dv1(0)("ergRichttafel") = "Heubeck2018G" Then
+                            If dv1(0)("ergRichttafel") & "" = "Heubeck2018G" Then
                                 bere("2018G") = 1
                             End If
                             Select Case pe("personengruppe").ToString

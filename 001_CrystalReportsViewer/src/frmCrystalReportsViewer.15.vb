@@ -197,11 +197,11 @@ Partial Public Class frmCrystalReportsViewer
                     End Select
                     ' These flags record whether any row of this client uses each mortality table.
                     ' They are written unchanged onto all five year rows.
-                    If drPerstw("ergRichttafel") = "Heubeck2005G" Then
+                    If drPerstw("ergRichttafel") & "" = "Heubeck2005G" Then
                         exRS = True
-                    ElseIf drPerstw("ergRichttafel") = "Heubeck1998" Then
+                    ElseIf drPerstw("ergRichttafel") & "" = "Heubeck1998" Then
                         laRS = True
-                    ElseIf drPerstw("ergRichttafel") = "Heubeck2018G" Then
+                    ElseIf drPerstw("ergRichttafel") & "" = "Heubeck2018G" Then
                         rs2018G = True
                     End If
                 Next

@@ -764,11 +764,11 @@ Module DSToFRX
 
                                 rowDIHKTW.Item("mid") = mid1
 
-                                If dvErg(0)("ergRichttafel") = "Heubeck2018G" Then
+                                If dvErg(0)("ergRichttafel") & "" = "Heubeck2018G" Then
                                     rowDIHKTW("2018G") = 1
-                                ElseIf dvErg(0)("ergRichttafel") = "Heubeck2005G" Then
+                                ElseIf dvErg(0)("ergRichttafel") & "" = "Heubeck2005G" Then
                                     rowDIHKTW("2005G") = 1
-                                ElseIf dvErg(0)("ergRichttafel") = "Heubeck1998" Then
+                                ElseIf dvErg(0)("ergRichttafel") & "" = "Heubeck1998" Then
                                     rowDIHKTW("1998") = 1
                                 End If
 
@@ -1067,15 +1067,15 @@ Module DSToFRX
 
                                 ' These are independent checks: each table name found sets its own
                                 ' flag.
-                                If dvErg(0)("ergRichttafel") = "Heubeck2005G" Then
+                                If dvErg(0)("ergRichttafel") & "" = "Heubeck2005G" Then
                                     rowDIHKTW("2005G") = 1
                                 End If
 
-                                If dvErg(0)("ergRichttafel") = "Heubeck1998" Then
+                                If dvErg(0)("ergRichttafel") & "" = "Heubeck1998" Then
                                     rowDIHKTW("1998") = 1
                                 End If
 
-                                If dvErg(0)("ergRichttafel") = "Heubeck2018G" Then
+                                If dvErg(0)("ergRichttafel") & "" = "Heubeck2018G" Then
                                     rowDIHKTW("2018G") = 1
                                 End If
 

@@ -348,9 +348,9 @@ Module TORLALIN
                         drResult("mid") = mandantennummer
                         ' The table flags only ever change from 0 to 1, so a year can show several
                         ' mortality tables.
-                        If dvErg.Item(0)("ergRichttafel") = "Heubeck2005G" Then drResult("2005G") = 1
-                        If dvErg.Item(0)("ergRichttafel") = "Heubeck1998" Then drResult("1998") = 1
-                        If dvErg.Item(0)("ergRichttafel") = "Heubeck2018G" Then drResult("2018G") = 1
+                        If dvErg.Item(0)("ergRichttafel") & "" = "Heubeck2005G" Then drResult("2005G") = 1
+                        If dvErg.Item(0)("ergRichttafel") & "" = "Heubeck1998" Then drResult("1998") = 1
+                        If dvErg.Item(0)("ergRichttafel") & "" = "Heubeck2018G" Then drResult("2018G") = 1
                         Select Case drPers("personengruppe").ToString
                             Case "Aktive(r)", "Beamte auf Zeit"
                                 ' From the pension start date onwards, an active person is counted

@@ -119,15 +119,15 @@ Partial Friend Class frmCrystalRp
                             routDR("mid") = var_mid
                             ' The table flags start at 0 and are only ever set to 1. A year row
                             ' shows every mortality table used by any person summed into it.
-                            If perggrDv(0)("ergRichttafel") = "Heubeck2005G" Then
+                            If perggrDv(0)("ergRichttafel") & "" = "Heubeck2005G" Then
                                 routDR("2005G") = 1
                             End If
 							
-                            If perggrDv(0)("ergRichttafel") = "Heubeck1998" Then
+                            If perggrDv(0)("ergRichttafel") & "" = "Heubeck1998" Then
                                 routDR("1998") = 1
                             End If
 							
-                            If perggrDv(0)("ergRichttafel") = "Heubeck2018G" Then
+                            If perggrDv(0)("ergRichttafel") & "" = "Heubeck2018G" Then
                                 routDR("2018G") = 1
                             End If
 									

@@ -246,14 +246,14 @@ Partial Friend Class frmCrystalRp
 
                 ' Each flag becomes true if any row of this client uses that mortality table. The
                 ' flag is then copied onto all five rows.
-                If perstwRow("ergRichttafel") = "Heubeck2005G" Then
+                If perstwRow("ergRichttafel") & "" = "Heubeck2005G" Then
                     h2005G = True
                 End If
 
-                If perstwRow("ergRichttafel") = "Heubeck1998" Then
+                If perstwRow("ergRichttafel") & "" = "Heubeck1998" Then
                     h1998 = True
                 End If
-                If perstwRow("ergRichttafel") = "Heubeck2018G" Then
+                If perstwRow("ergRichttafel") & "" = "Heubeck2018G" Then
                     h2018G = True
                 End If
 

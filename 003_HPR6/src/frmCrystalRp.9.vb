@@ -130,11 +130,11 @@ Partial Friend Class frmCrystalRp
                                 newJTRw = SatzZeilen(0)
                             End If
                             newJTRw.Item("mid") = lautMandant
-                            If persErgdv.Item(0).Item("ergRichttafel") = "Heubeck2018G" Then
+                            If persErgdv.Item(0).Item("ergRichttafel") & "" = "Heubeck2018G" Then
                                 newJTRw.Item("2018G") = 1
-                            ElseIf persErgdv.Item(0).Item("ergRichttafel") = "Heubeck2005G" Then
+                            ElseIf persErgdv.Item(0).Item("ergRichttafel") & "" = "Heubeck2005G" Then
                                 newJTRw.Item("2005G") = 1
-                            ElseIf persErgdv.Item(0).Item("ergRichttafel") = "Heubeck1998" Then
+                            ElseIf persErgdv.Item(0).Item("ergRichttafel") & "" = "Heubeck1998" Then
                                 newJTRw.Item("1998") = 1
                             End If
 
