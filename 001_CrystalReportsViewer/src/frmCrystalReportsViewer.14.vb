@@ -69,7 +69,7 @@ Partial Public Class frmCrystalReportsViewer
                             ' = 5, the last row that counts is dated before 31.12.2025.
                             If twf("stichtag") > DatumErgStTo AndAlso
                            twf("stichtag") < DateAdd(DateInterval.Year, i, DatumErgStTo) AndAlso
-                           "0" & twf("bhv") + "0" & twf("bhh") > 0 Then
+                           CSng("0" & twf("bhv")) + CSng("0" & twf("bhh")) > 0 Then
                             Else
                                 Continue For
                             End If
@@ -174,14 +174,14 @@ Partial Public Class frmCrystalReportsViewer
                                         If dv.Count = 1 Then
                                             If CBool(dv(0)("arjn")) Then
                                                 If twf("Stichtag") < RentenEintritt Then
-                                                    If twf("bht") = 0 Then
+                                                    If CSng("0" & twf("bht")) = 0 Then
                                                         bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                                     Else
                                                         bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bht"))
                                                     End If
                                                     bere("anzIR") = CSng("0" & bere("anzIR")) + 1
                                                 Else
-                                                    If twf("bht") = 0 Then
+                                                    If CSng("0" & twf("bht")) = 0 Then
                                                         bere("rentner") = CSng("0" & bere("rentner")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                                     Else
                                                         bere("rentner") = CSng("0" & bere("rentner")) + CSng("0" & twf("bht"))
