@@ -8,7 +8,7 @@ Partial Public Class frmCrystalReportsViewer
             repDocExpo = fill_report(mandant, reportName, kategorie, mdsPersonen)
             repDocExpo.PrintToPrinter(0, False, 0, 0)
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "")
         End Try
     End Sub
 
@@ -231,9 +231,9 @@ Partial Public Class frmCrystalReportsViewer
     End Function
 
     Private Sub txtAnzJahre_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAnzJahre.KeyPress
-        ' Lets through digits, backspace, the Ctrl+V and Ctrl+C control characters and the letters
-        ' v, c and x. Every other key is discarded.
-        If ("1234567890" & vbBack & Chr(22) & Chr(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
+        ' Lets through digits, backspace and the Ctrl+V, Ctrl+C and Ctrl+X control characters.
+        ' Every other key is discarded.
+        If ("1234567890" & vbBack & Chr(22) & Chr(3) & Chr(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
