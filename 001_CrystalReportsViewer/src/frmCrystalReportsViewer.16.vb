@@ -58,7 +58,7 @@ Partial Public Class frmCrystalReportsViewer
             Next
             ' The Vektoren query is built from persvek and only runs when PersVek is listed, so a
             ' report that uses Vektoren also gets PersVek in the Person case.
-            If ReportTableNames.Contains("Vektoren") Then ReportTableNames.Add("PersVek", "PersVek")
+            If ReportTableNames.Contains("Vektoren") AndAlso Not ReportTableNames.Contains("PersVek") Then ReportTableNames.Add("PersVek", "PersVek")
             Dim sortby As String
 
             ' PersSort "N" sorts persons by PersNr. Any other value, including the default "A",
@@ -116,15 +116,15 @@ Partial Public Class frmCrystalReportsViewer
                             mds.Add("Select * from PersTW where Persid in (" & (strpids) & ") order by Stichtag", "PersTW")
                             dt = mds.DataTable("Perstw")
                             ' Without PersTW rows, one row is added that takes its Stichtag from
-                            ' the first PersErg row, so the report still has a date. This relies
-                            ' on PersErg having been loaded above.
+                            ' the first PersErg row, so the report still has a date. Without a
+                            ' loaded PersErg table no row is added.
                             If dt.Rows.Count = 0 Then
-                                If mds.DataTable("PersErg").Rows.Count > 0 Then
+                                If mds.DataTable("PersErg") IsNot Nothing AndAlso mds.DataTable("PersErg").Rows.Count > 0 Then
                                     Dim datarow As DataRow
                                     datarow = dt.NewRow
                                     ' With a single selected person this string is that person's
                                     ' id.
-                                    datarow.Item("Persid") = personenIDs
+                                    If strpids.IndexOf(",") > -1 Then datarow.Item("Persid") = pid Else datarow.Item("Persid") = personenIDs
                                     datarow.Item("Stichtag") = mds.DataTable("PersErg").Rows(0).Item("ErgStichtag")
                                     dt.Rows.Add(datarow)
                                 End If

@@ -382,7 +382,7 @@ Partial Friend Class frmCrystalRp
             Next
             ' The Vektoren query is built from persvek, so PersVek has to be loaded whenever a
             ' report uses Vektoren.
-            If subTabNames.Contains("Vektoren") Then
+            If subTabNames.Contains("Vektoren") AndAlso Not subTabNames.Contains("PersVek") Then
                 subTabNames.Add("PersVek", "PersVek")
             End If
 
@@ -443,9 +443,9 @@ Partial Friend Class frmCrystalRp
                         If subTabNames.Contains("PersTW") Then
                             mdsBestand.Add("Select * from PersTW where Persid in (" & mandantIDs & ") order by Stichtag", "PersTW", False, Nothing, True)
                             ' 4.9.7 keine Techwerte vorhanden aber berechnet
-                            If mdsBestand.DataTable("Perstw").Rows.Count = 0 AndAlso mdsBestand.DataTable("PersErg").Rows.Count > 0 Then
+                            If mdsBestand.DataTable("Perstw").Rows.Count = 0 AndAlso mdsBestand.DataTable("PersErg") IsNot Nothing AndAlso mdsBestand.DataTable("PersErg").Rows.Count > 0 Then
                                 dtRow = mdsBestand.DataTable("Perstw").NewRow
-                                dtRow("Persid") = personenIDs
+                                If mandantIDs.IndexOf(",") > -1 Then dtRow("Persid") = personIDN Else dtRow("Persid") = personenIDs
                                 dtRow("Stichtag") = mdsBestand.DataTable("PersErg").Rows(0)("ErgStichtag")
                                 mdsBestand.DataTable("Perstw").Rows.Add(dtRow)
                             End If
