@@ -42,9 +42,10 @@ Partial Public Class frmCrystalReportsViewer
 
             tableLogInInfo.ConnectionInfo.Type = crlb.getEnumValue("CrystalDecisions.Shared.ConnectionInfoType", "CRQE")
 
-            ' Only an empty result selects SQL authentication; any other value, even one meaning
-            ' false, selects Windows.
-            If getIniStrKey(hpr5conn.ConnStr, "Integrated Security", "") = "" Then
+            ' An empty result or a value meaning false selects SQL authentication; any other
+            ' value selects Windows.
+            Dim intSecurity As String = LCase(Trim(getIniStrKey(hpr5conn.ConnStr, "Integrated Security", "")))
+            If intSecurity = "" OrElse intSecurity = "false" OrElse intSecurity = "no" Then
                 sqlAuthMode = "S"
             Else
                 sqlAuthMode = "W"

@@ -405,10 +405,10 @@ Public Class clsLogin
             privConn.pw = getIniStrKey(pConnStr, "pwd", "")
             privConn.source = getIniStrKey(pConnStr, "Data Source", "")
             privConn.db = getIniStrKey(pConnStr, "Initial Catalog", "")
-            Auth = getIniStrKey(pConnStr, "Integrated Security", "")
-            ' Any non-empty Integrated Security value selects Windows mode "W". Only its absence
-            ' gives "S".
-            If Auth = "" Then sqlAuthMode = "S" Else sqlAuthMode = "W"
+            Auth = LCase(Trim(getIniStrKey(pConnStr, "Integrated Security", "")))
+            ' An empty Integrated Security value or one meaning false gives SQL mode "S"; any
+            ' other value selects Windows mode "W".
+            If Auth = "" OrElse Auth = "false" OrElse Auth = "no" Then sqlAuthMode = "S" Else sqlAuthMode = "W"
         End If
 
     End Sub
