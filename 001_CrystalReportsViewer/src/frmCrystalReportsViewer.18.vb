@@ -67,7 +67,7 @@ Partial Public Class frmCrystalReportsViewer
                     Case "SSO Enabled"
                         oldParm.Value = False
                     Case Else
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                 End Select
 
             Next counter

@@ -112,10 +112,10 @@ Partial Friend Class frmCrystalRp
                         item.Value = True
                     Case "SSO Enabled"
                         item.Value = False
-                    ' Any attribute name not listed here reaches Stop, which breaks into the
-                    ' debugger.
+                    ' Any attribute name not listed here reaches Stop, which breaks into an
+                    ' attached debugger; without one it is skipped.
                     Case Else
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then Stop
                 End Select
             Next i
 
