@@ -251,7 +251,7 @@ Partial Public Class frmCrystalReportsViewer
         cmbFavorisiert.Text = ""
         ' Setting Checked below raises CheckedChanged, and the flag makes the handler ignore that
         ' event.
-        dontChange = True
+        dontChange = chkFavorisiert.Checked
         chkFavorisiert.Checked = False
 
         favies = My.Settings.crxFavoriten.Split(","c)
@@ -305,9 +305,7 @@ Partial Public Class frmCrystalReportsViewer
         If SaveFile.FileName <> "" Then
             With rptViewer.ReportSource
                 .ExportToDisk(crlb.getEnumValue("CrystalDecisions.Shared.ExportFormatType", "PortableDocFormat"), SaveFile.FileName)
-                ' After the export, the report source is closed and disposed.
-                .Close()
-                .Dispose()
+                ' The report source stays open for the viewer; clearMe closes and disposes it.
             End With
 
         End If
