@@ -193,18 +193,20 @@ Partial Public Class frmCrystalReportsViewer
 
         ' CStr(mid) reads the Integer parameter, not the field.
         repOBJ = fill_report(CStr(mid), title, kategorie, Nothing)
-        putReportParams(repOBJ, fileName, "", title)
+        Try
+            putReportParams(repOBJ, fileName, "", title)
 
-        ' Writes the PDF to exportName; fileName is only the report template that was loaded.
-        repOBJ.ExportToDisk(crlb.getEnumValue("CrystalDecisions.Shared.ExportFormatType", "PortableDocFormat"), exportName)
-
-        repOBJ.Close()
-        repOBJ.Clone()
-        repOBJ.Dispose()
-        repOBJ = Nothing
-        ' Releases the exported document before returning, in the same way as the first one.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
+            ' Writes the PDF to exportName; fileName is only the report template that was loaded.
+            repOBJ.ExportToDisk(crlb.getEnumValue("CrystalDecisions.Shared.ExportFormatType", "PortableDocFormat"), exportName)
+        Finally
+            repOBJ.Close()
+            repOBJ.Clone()
+            repOBJ.Dispose()
+            repOBJ = Nothing
+            ' Releases the exported document before returning, in the same way as the first one.
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
+        End Try
     End Sub
 
     Public Sub closeData()
