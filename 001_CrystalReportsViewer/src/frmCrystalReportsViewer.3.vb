@@ -50,17 +50,24 @@ Partial Public Class frmCrystalReportsViewer
 
         ' The object returned by fill_report replaces the loaded document, and that returned
         ' object is what gets printed.
+        Dim loadedDocument As Object = reportDocument
         reportDocument = fill_report(mid, title, kategorie, Nothing)
 
         Dim pdocument As New System.Drawing.Printing.PrinterSettings
         pdocument.PrinterName = drucker
         ' Without duplex, the printer settings keep the Duplex value they were created with.
         If duplex Then
-            pdocument.Duplex = Printing.Duplex.Default
+            pdocument.Duplex = Printing.Duplex.Vertical
         End If
         Dim pageSettings As New System.Drawing.Printing.PageSettings
 
         reportDocument.PrintToPrinter(pdocument, pageSettings, False)
+        reportDocument.Close()
+        reportDocument.Dispose()
+        If loadedDocument IsNot reportDocument Then
+            loadedDocument.Close()
+            loadedDocument.Dispose()
+        End If
 
     End Sub
 
