@@ -239,7 +239,7 @@ Partial Public Class frmCrystalReportsViewer
                     End If
                     Try
                         If fields.Contains("persanrgrv") Then
-                            mds.Add("Select * from persanrgrv", "persanrgrv")
+                            mds.Add("Select * from persanrgrv where persid in(select id from person where mid in (" & mandantenIDs & "))", "persanrgrv")
                         End If
                     Catch ex As Exception
 
@@ -385,6 +385,13 @@ Partial Public Class frmCrystalReportsViewer
                     ' For a bracketed list actPersID is -1, so the view shows only rows with
                     ' Persid -1.
                     tmpTableViewPersTZ.RowFilter = "Persid=" & actPersID
+                    For Each srow As DataRow In mdsPersonen.DataTable("PersTZ").Rows
+                        If srow.RowState <> DataRowState.Deleted Then
+                            Dim targrow As DataRow = mds.DataTable("PersTZ").NewRow
+                            targrow.ItemArray = srow.ItemArray
+                            mds.DataTable("PersTZ").Rows.Add(targrow)
+                        End If
+                    Next
                 End If
                 'PersErg
                 If fields.Contains("PersErg") Then
