@@ -275,7 +275,7 @@ Partial Public Class frmCrystalReportsViewer
                     For jahr As Integer = 0 To anzTWproPerson
                         Dim stichtag As Date = datStichtag.AddYears(jahr)
                         Dim ids As List(Of Integer)
-                        ids = TechnRentnerZuVersorgungsempfaenger.technRentnerToVersEmpfaenger(stichtag, TechnRentnerZuVersorgungsempfaenger.stringToBundesland(TechnRentnerZuVersorgungsempfaenger.getBundesland(hpr5conn)), -1)
+                        ids = TechnRentnerZuVersorgungsempfaenger.technRentnerToVersEmpfaenger(stichtag, TechnRentnerZuVersorgungsempfaenger.stringToBundesland(TechnRentnerZuVersorgungsempfaenger.getBundesland(hpr5conn)), aID)
                         For Each id As Integer In ids
                             Dim gibtEs As Boolean = False
                             ' A person returned in several years is kept only once, with the first
@@ -287,11 +287,11 @@ Partial Public Class frmCrystalReportsViewer
                             If gibtEs = False Then
                                 Dim newrow As DataRow = teilwert.Tables(0).NewRow
                                 views.RowFilter = "ID=" & CStr(id)
-                                ' The date in this filter is CStr(stichtag), so the match depends
-                                ' on the current culture's date text. If no PersTw row matches
-                                ' that person and date, viewT(0) throws and the outer Catch aborts
-                                ' the whole report.
-                                viewT.RowFilter = "PersId=" & CStr(id) & " AND Stichtag='" & CStr(stichtag) & "'"
+                                ' The date in this filter is written in the invariant format, so
+                                ' the match does not depend on the current culture. If no PersTw
+                                ' row matches that person and date, viewT(0) throws and the outer
+                                ' Catch aborts the whole report.
+                                viewT.RowFilter = "PersId=" & CStr(id) & " AND Stichtag=#" & stichtag.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
                                 viewM.RowFilter = "ID=" & views(0)("MID")
                                 newrow.Item("ID") = id
                                 newrow.Item("PersNr") = views(0)("PersNr")
