@@ -135,9 +135,9 @@ Partial Public Class frmCrystalReportsViewer
                     Dim _CrNewText = _CrText.Clone(True)
                     For Each _CrParagraphs In _CrNewText.Paragraphs
                         For Each _CrParagraph In _CrParagraphs.ParagraphElements
-                            ' The element type must equal the class type resolved by name, so only
-                            ' that exact type is checked for a data source.
-                            If _CrParagraph.GetType = crlb.getClassType("CrystalDecisions.ReportAppServer.ReportDefModel.ISCRParagraphFieldElement") Then
+                            ' The element type must implement the interface resolved by name, so only
+                            ' such elements are checked for a data source.
+                            If crlb.getClassType("CrystalDecisions.ReportAppServer.ReportDefModel.ISCRParagraphFieldElement").IsAssignableFrom(_CrParagraph.GetType) Then
                                 Dim _CrParagraphField = _CrParagraph
                                 ' Elements without a data source are skipped here, because ToLower
                                 ' on Nothing would throw.
@@ -166,11 +166,11 @@ Partial Public Class frmCrystalReportsViewer
                                             _CrNewParagraphElement.DataSource = "{Person.Name}"
                                             _CrParagraphs.ParagraphElements.Insert(elementIndex + 1, _CrNewParagraphElement)
                                         End If
-                                        _CrParagraphs.ParagraphElements.Remove(elementIndex)
+                                        _CrParagraphs.ParagraphElements.Remove(elementIndex + 2)
                                     End If
                                 End If
                             End If
-                            If _CrParagraph.GetType = crlb.getClassType("CrystalDecisions.ReportAppServer.ReportDefModel.ISCRParagraphTextElement") Then
+                            If crlb.getClassType("CrystalDecisions.ReportAppServer.ReportDefModel.ISCRParagraphTextElement").IsAssignableFrom(_CrParagraph.GetType) Then
                                 Dim _CrParagraphField = _CrParagraph
                                 ' Elements without text are skipped for the same reason, before
                                 ' ToLower and Contains run.
@@ -197,7 +197,7 @@ Partial Public Class frmCrystalReportsViewer
                                             _CrNewParagraphElement.DataSource = "{Person.Name}"
                                             _CrParagraphs.ParagraphElements.Insert(elementIndex + 1, _CrNewParagraphElement)
                                         End If
-                                        _CrParagraphs.ParagraphElements.Remove(elementIndex)
+                                        _CrParagraphs.ParagraphElements.Remove(elementIndex + 2)
                                     End If
                                 End If
                             End If
