@@ -14,6 +14,7 @@ Module gutachten 'Reaktion auf den gleichnamigen Knopf in frmBriefkopf
         Try
 
             'Hier muss die Logik so bleiben. CrViewer muss "Person" als Zusatztabelle bkekommen, sonst geht's nicht
+            oCRep.Close()
             oCRep = viewer.fill_report(CStr(mid), reportname, t, Nothing)
 
             ' fill_report returns Nothing when it fails; exiting here still runs Finally, where
@@ -47,6 +48,7 @@ Module gutachten 'Reaktion auf den gleichnamigen Knopf in frmBriefkopf
                 oCRep.ExportToDisk(oCrystal.getEnumValue("CrystalDecisions.Shared.ExportFormatType", "PortableDocFormat"), fPath)
                 If Not System.IO.File.Exists(fPath) Then
                     MsgBox("Datei " & fPath & " konnte nicht erstellt werden", MsgBoxStyle.Critical, header)
+                    Exit Sub
                 End If
                 Eakte.eaNeueDatei(mnr, mid, inhalt, fPath, eakteDat)
             End If
