@@ -44,6 +44,7 @@ Public Class LateBinding
                 Dim ver() As String = Split(vers, "|")
                 'Assembly.Load() must have the full strong name
                 _assembly = Assembly.Load(library & ", Version=" & ver(0) & ", Culture=neutral, PublicKeyToken=" & ver(1))
+                Exit For
             Catch ex As Exception
                 'we'll keep trying till we exhaust all possibilities
             End Try
