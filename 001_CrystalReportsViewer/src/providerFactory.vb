@@ -217,15 +217,15 @@ Public Module providerFactory
 
             Case AdoNetProvider.JET, AdoNetProvider.OLEDB
 
-                Return New OleDbParameter(iName, _
+                Return New OleDbParameter(iName, CType( _
                     GetOleDbTypeFromSqlDbType( _
-                                CType(type, SqlDbType), prov))
+                                CType(type, SqlDbType), prov), OleDbType))
 
             Case AdoNetProvider.SQLClient
-                Return New SqlParameter(iName, type)
+                Return New SqlParameter(iName, CType(type, SqlDbType))
 
             Case Else
-                Return New SqlParameter(iName, type)
+                Return New SqlParameter(iName, CType(type, SqlDbType))
 
         End Select
 

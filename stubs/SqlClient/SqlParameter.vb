@@ -14,6 +14,11 @@ Namespace Global.System.Data.SqlClient
             MyBase.New(name, value)
         End Sub
 
+        Public Sub New(ByVal name As String, ByVal dataType As SqlDbType)
+            ParameterName = name
+            SqlDbType = dataType
+        End Sub
+
         Public Sub New(ByVal name As String, ByVal dataType As SqlDbType, ByVal size As Integer)
             ParameterName = name
             SqlDbType = dataType
