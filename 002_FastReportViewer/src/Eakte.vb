@@ -70,6 +70,7 @@ Module Eakte
             dynamicDotNetTwain.RemoveAllImages()
             dynamicDotNetTwain.Dispose()
             dynamicDotNetTwain.Parent = Nothing
+            dynamicDotNetTwain = Nothing
         End If
         Windows.Forms.Application.DoEvents()
         Windows.Forms.Application.DoEvents()
@@ -90,6 +91,7 @@ Module Eakte
                 MsgBox(filesToDelete(i).ToString + " konnte nicht gelöscht werden: " + ex.Message, MsgBoxStyle.Information, "")
             End Try
         Next
+        filesToDelete = Nothing
     End Sub
 
     ''' <summary>
@@ -385,7 +387,7 @@ Module Eakte
         Dim letzerSeparator As Integer
 
         Try
-            If dateiFullName.IndexOf("\") > 0 Then
+            If dateiFullName.IndexOf("\") > -1 Then
                 letzerSeparator = dateiFullName.LastIndexOf("\") + 1
             Else
                 letzerSeparator = dateiFullName.LastIndexOf("/") + 1
@@ -405,9 +407,14 @@ Module Eakte
             neuerDateiName = get_outfilename(datei)
             If Not quellPfad.EndsWith("\") AndAlso Not quellPfad.EndsWith("/") Then quellPfad = quellPfad & "\"
             Try
-                ' A file that already lies under the archive root is not moved. A failed move is
-                ' only reported, and saveNewEntry below still runs with the target name.
-                If quellPfad.IndexOf(archiveWurzel) = -1 Then System.IO.File.Move(quellPfad & datei, outPfad & neuerDateiName)
+                ' A file that already lies under the archive root is not moved, and its record keeps
+                ' its current path and name. A failed move is reported and no record is written.
+                If quellPfad.IndexOf(archiveWurzel) = -1 Then
+                    System.IO.File.Move(quellPfad & datei, outPfad & neuerDateiName)
+                Else
+                    outPfad = quellPfad
+                    neuerDateiName = datei
+                End If
                 Windows.Forms.Application.DoEvents()
                 If Not (System.IO.File.Exists(outPfad & neuerDateiName)) Then
                     MsgBox("Datei " & outPfad & neuerDateiName & " konnte nicht erstellt werden", MsgBoxStyle.Critical, "")
@@ -416,6 +423,7 @@ Module Eakte
                 MsgBox("Probleme beim Übertragen der Datei in das Archivverzeichnis." + _
                                "Vorgang kann nicht angelegt werden." + _
                                "Err: " & Err.Number & " = " & Err.Description)
+                Return False
             End Try
 
         Catch ex As Exception
@@ -694,7 +702,7 @@ Module Eakte
     End Property
     ''' <summary>
     ''' Saves the current entry. A scanned document is stored when the viewer is visible and holds
-    ''' more than one page. In every other case the file named in txtEakteDatei is moved into the
+    ''' at least one page. In every other case the file named in txtEakteDatei is moved into the
     ''' archive. An empty date becomes the current date and time. Returns True only after a record
     ''' was written.
     ''' </summary>
@@ -721,9 +729,8 @@ Module Eakte
             End If
 
 
-            ' The page count must be above 1, so a visible viewer with a single page still goes
-            ' down the file path below.
-            If Not (dynamicDotNetTwain Is Nothing) AndAlso (dynamicDotNetTwain.HowManyImagesInBuffer > 1 And dynamicDotNetTwain.Visible) Then
+            ' Any page in a visible viewer sends the save down the scan path.
+            If Not (dynamicDotNetTwain Is Nothing) AndAlso (dynamicDotNetTwain.HowManyImagesInBuffer > 0 And dynamicDotNetTwain.Visible) Then
 
                 rc1 = eaNeueDateiScanned(mitgliedNummer, CLng(txtMpMandantId.Text), txtEakteInhalt.Text, CDate(eakteDat))
                 If rc1 Then GoTo goAhead
@@ -731,14 +738,15 @@ Module Eakte
             End If
 
             If eaktePlausi(txtEakteDatei, txtEakteInhalt) = False Then Return False
+            rc1 = eaNeueDatei(mitgliedNummer, CLng(txtMpMandantId.Text), txtEakteInhalt.Text, txtEakteDatei.Text, CDate(eakteDat))
+            If Not rc1 Then Return False
             ' deleteOriginal depends on which toolbar button was clicked last. The queued paths
-            ' are deleted only in closeEA, never during the save.
-            If deleteOriginal Then
+            ' are deleted only in closeEA, never during the save. Moved files and files under the
+            ' archive root are not queued.
+            If deleteOriginal AndAlso System.IO.File.Exists(txtEakteDatei.Text) AndAlso txtEakteDatei.Text.IndexOf(archiveWurzel) = -1 Then
                 If filesToDelete Is Nothing Then filesToDelete = New Collection
                 filesToDelete.Add(txtEakteDatei.Text)
             End If
-            rc1 = eaNeueDatei(mitgliedNummer, CLng(txtMpMandantId.Text), txtEakteInhalt.Text, txtEakteDatei.Text, CDate(eakteDat))
-            If Not rc1 Then Return False
 goAhead:
             MsgBox("elektronische Akte wurde gespeichert.")
             Return True

@@ -56,6 +56,7 @@ Module Eakte
             dynamicDotNetTwain.RemoveAllImages()
             dynamicDotNetTwain.Dispose()
             dynamicDotNetTwain.Parent = Nothing
+            dynamicDotNetTwain = Nothing
         End If
         ' The browser is stopped and moved to an empty page, and messages are pumped, before
         ' killFiles runs. This order lets deletion reach files the browser had open.
@@ -84,6 +85,7 @@ Module Eakte
                 MsgBox(filesToDelete.Item(i).ToString + " konnte nicht gelöscht werden: " + ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
             End Try
         Next
+        filesToDelete = Nothing
         frmBestandFunc.globFrmBestand.StatusStripInfo.Text = ""
     End Sub
 
@@ -408,10 +410,9 @@ Module Eakte
         Dim dateipfad As String
         Dim idx As Integer
         Try
-            ' idx points just past the last separator. Backslash is used when it appears after the
-            ' first character, otherwise slash. With no separator, idx is 0 and the whole string
-            ' is the file name.
-            If dateiFullName.IndexOf("\") > 0 Then
+            ' idx points just past the last separator. Backslash is used when it appears anywhere,
+            ' otherwise slash. With no separator, idx is 0 and the whole string is the file name.
+            If dateiFullName.IndexOf("\") > -1 Then
                 idx = dateiFullName.LastIndexOf("\") + 1
             Else
                 idx = dateiFullName.LastIndexOf("/") + 1
@@ -429,9 +430,12 @@ Module Eakte
 
             If Not dateipfad.EndsWith("\") AndAlso Not dateipfad.EndsWith("/") Then dateipfad = dateipfad + "\"
             Try
-                'copy original
+                'copy original; a file under the archive root keeps its path and name
                 If dateipfad.IndexOf(archiveWurzel) = -1 Then
                     FileCopy(dateipfad & dateiName, outPfad & neuerDateiName)
+                Else
+                    outPfad = dateipfad
+                    neuerDateiName = dateiName
                 End If
                 ' Lets pending UI messages run before the copy result is checked.
                 System.Windows.Forms.Application.DoEvents()
@@ -742,14 +746,15 @@ Module Eakte
                 End If
             Else
                 If Not eaktePlausi(txtEakteDatei, txtEakteInhalt) Then Return False
-                ' The source file is only queued here. killFiles deletes it when closeEA runs,
-                ' after the viewer and browser have been released.
-                If deleteOriginal Then
-                    If filesToDelete Is Nothing Then filesToDelete = New Collection
-                    filesToDelete.Add(txtEakteDatei.Text)
-                End If
                 If Not eaNeueDatei(mnr, txtMpMandantId.Text, txtEakteInhalt.Text, txtEakteDatei.Text, eakteDat) Then
                     Return False
+                End If
+                ' The source file is queued only after it was archived, and never when it lies under
+                ' the archive root. killFiles deletes it when closeEA runs, after the viewer and
+                ' browser have been released.
+                If deleteOriginal AndAlso txtEakteDatei.Text.IndexOf(archiveWurzel) = -1 Then
+                    If filesToDelete Is Nothing Then filesToDelete = New Collection
+                    filesToDelete.Add(txtEakteDatei.Text)
                 End If
             End If
             frmBestandFunc.globFrmBestand.fillPnlEakte()
