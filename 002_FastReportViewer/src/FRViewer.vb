@@ -26,6 +26,9 @@ Public Partial Class FRViewer
     ''' Must run before every other member; each call replaces the current report.
     ''' </summary>
     Public Sub loadReport(path As String)
+        If report IsNot Nothing Then
+            report.Dispose()
+        End If
         report = New Report
         report.Load(path)
     End Sub
@@ -94,7 +97,7 @@ Public Partial Class FRViewer
 
         ' Duplex is requested only if both the caller and the printer allow it.
         If (printerSettings.CanDuplex And duplex) Then
-            printerSettings.Duplex = System.Drawing.Printing.Duplex.Default
+            printerSettings.Duplex = System.Drawing.Printing.Duplex.Vertical
         End If
 
         ' Prints the pages already prepared, not a fresh run.
