@@ -311,8 +311,8 @@ Public Module General
 
     ''' <summary>
     ''' Entries are separated by ";" and matched by case-insensitive prefix, so key "Pers" also
-    ''' matches "PersSort=...". A leading blank after ";" prevents a match. The text between the
-    ''' first and second "=" is returned, untrimmed. Example: ("PersSort=Name;AnzTeilwertZeilen=5",
+    ''' matches "PersSort=...". A leading blank after ";" prevents a match. All the text after the
+    ''' first "=" is returned, untrimmed. Example: ("PersSort=Name;AnzTeilwertZeilen=5",
     ''' "AnzTeilwertZeilen") gives "5". An entry without "=" is returned whole.
     ''' </summary>
     Friend Function getIniStrKey(ByVal iniStr$, ByVal key$, Optional ByVal defaultStr$ = "") As String
@@ -322,7 +322,7 @@ Public Module General
         For i = 0 To lines.Length - 1      'max. last object
             If lines(i).StartsWith(key, StringComparison.CurrentCultureIgnoreCase) Then
                 If lines(i).IndexOf("=") > -1 Then
-                    Return lines(i).Split(CType("=", Char))(1)
+                    Return lines(i).Substring(lines(i).IndexOf("=") + 1)
                 Else
                     Return lines(i)
                 End If

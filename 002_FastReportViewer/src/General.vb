@@ -342,9 +342,9 @@ Public Module General
         For zvs = 0 To Keywords.Length - 1
             If Keywords(zvs).StartsWith(key, StringComparison.CurrentCultureIgnoreCase) Then
                 If Keywords(zvs).IndexOf("=") > -1 Then
-                    ' The value is only the text between the first and second "=". For example,
-                    ' "Pwd=a=b" gives "a", and an entry without "=" is returned whole.
-                    Return Keywords(zvs).Split("="c)(1)
+                    ' The value is all the text after the first "=". For example,
+                    ' "Pwd=a=b" gives "a=b", and an entry without "=" is returned whole.
+                    Return Keywords(zvs).Substring(Keywords(zvs).IndexOf("=") + 1)
                 End If
                 Return Keywords(zvs)
             End If

@@ -14,8 +14,8 @@ Friend Module General
     End Property
     ''' <summary>
     ''' Splits on ";" and takes the first segment that starts with key, ignoring case. Because this
-    ''' is a prefix match, key "Pfad" also matches "Pfad2=x". With "=" the text between the first
-    ''' and second "=" is returned, so "a=1;b=2" with key "b" gives "2". Without "=" the whole
+    ''' is a prefix match, key "Pfad" also matches "Pfad2=x". With "=" all the text after the first
+    ''' "=" is returned, so "a=1;b=2" with key "b" gives "2". Without "=" the whole
     ''' segment is returned, key included. With no match, defaultStr is returned.
     ''' </summary>
     Friend Function getIniStrKey(ByVal iniStr As String, ByVal key As String, Optional ByVal defaultStr As String = "") As String
@@ -25,8 +25,7 @@ Friend Module General
         For i As Integer = 0 To s.Length - 1
             If s(i).StartsWith(key, StringComparison.CurrentCultureIgnoreCase) Then
                 If s(i).IndexOf("=") > -1 Then
-                    Dim str2() As String = s(i).Split(New Char() {"="c})
-                    Return (str2(1))
+                    Return (s(i).Substring(s(i).IndexOf("=") + 1))
                 End If
                 Return (s(i))
             End If
