@@ -29,22 +29,24 @@ Public Class MultiAutoCompleteTextBox
             If source.Keys.Contains(lst.SelectedItem) Then
                 Dim lastpart As String = GetLastPart()
                 If lastpart <> "" Then
-                    txt.Text = txt.Text.Replace(GetLastPart(), lst.SelectedItem)
+                    Dim partIndex As Integer = txt.Text.LastIndexOf(lastpart, StringComparison.Ordinal)
+                    txt.Text = txt.Text.Remove(partIndex, lastpart.Length).Insert(partIndex, CStr(lst.SelectedItem))
                 Else
-                    txt.Text = lst.SelectedItem & ", "
+                    txt.Text = txt.Text & lst.SelectedItem & ", "
                 End If
 
             Else
                 For Each key In source.Keys
                     For Each elem In source(key)
-                        ' The first key in dictionary order with an alias containing the selection
+                        ' The first key in dictionary order with an alias equal to the selection
                         ' wins.
-                        If elem.Contains(lst.SelectedItem) Then
+                        If elem = CStr(lst.SelectedItem) Then
                             Dim lastpart As String = GetLastPart()
                             If lastpart <> "" Then
-                                txt.Text = txt.Text.Replace(GetLastPart(), key)
+                                Dim partIndex As Integer = txt.Text.LastIndexOf(lastpart, StringComparison.Ordinal)
+                                txt.Text = txt.Text.Remove(partIndex, lastpart.Length).Insert(partIndex, key)
                             Else
-                                txt.Text = key
+                                txt.Text = txt.Text & key
                             End If
                             showOrHideByState(False)
 
@@ -87,13 +89,13 @@ Public Class MultiAutoCompleteTextBox
         Next
     End Sub
     Sub setSource(source As List(Of String))
-        ' Clears in place, so a dictionary passed earlier to the other overload is emptied too; a
-        ' repeated string makes Add throw.
-        Me.source.Clear()
+        ' Builds a new dictionary, so a dictionary passed earlier to the other overload is left as it
+        ' is; a repeated string is suggested twice.
+        Me.source = New Dictionary(Of String, String())()
         keywords.Clear()
         For Each key As String In source
             keywords.Add(key)
-            Me.source.Add(key, {})
+            Me.source(key) = {}
         Next
     End Sub
     Private Sub showOrHide()
