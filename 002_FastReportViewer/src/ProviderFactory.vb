@@ -148,11 +148,11 @@ Public Module providerFactory
 		' No size is given here, unlike the overload that also takes a value.
 		Select Case prov
             Case AdoNetProvider.OLEDB, AdoNetProvider.JET
-                Return New OleDbParameter(iName, GetOleDbTypeFromSqlDbType(CType(type, SqlDbType), prov))
+                Return New OleDbParameter(iName, CType(GetOleDbTypeFromSqlDbType(CType(type, SqlDbType), prov), OleDbType))
             Case AdoNetProvider.SQLClient
-                Return New SqlClient.SqlParameter(iName, type)
+                Return New SqlClient.SqlParameter(iName, CType(type, SqlDbType))
             Case Else
-                Return New SqlClient.SqlParameter(iName, type)
+                Return New SqlClient.SqlParameter(iName, CType(type, SqlDbType))
 		End Select
 	End Function
 

@@ -118,11 +118,11 @@ Public Module providerFactory
     Friend Function GetParameter(ByVal prov As AdoNetProvider, ByVal iName As String, ByVal type As Integer) As System.Data.IDataParameter
         Select Case prov
             Case providerFactory.AdoNetProvider.OLEDB, providerFactory.AdoNetProvider.JET
-                Return (New System.Data.OleDb.OleDbParameter(iName, GetOleDbTypeFromSqlDbType(CType(type, SqlDbType), prov)))
+                Return (New System.Data.OleDb.OleDbParameter(iName, CType(GetOleDbTypeFromSqlDbType(CType(type, SqlDbType), prov), System.Data.OleDb.OleDbType)))
             Case providerFactory.AdoNetProvider.SQLClient
-                Return (New System.Data.SqlClient.SqlParameter(iName, type))
+                Return (New System.Data.SqlClient.SqlParameter(iName, CType(type, System.Data.SqlDbType)))
             Case Else
-                Return (New System.Data.SqlClient.SqlParameter(iName, type))
+                Return (New System.Data.SqlClient.SqlParameter(iName, CType(type, System.Data.SqlDbType)))
         End Select
     End Function
     ''' <summary>
