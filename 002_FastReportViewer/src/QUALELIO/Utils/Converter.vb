@@ -24,7 +24,7 @@ Public Module Converter
     End Function
 
     Public Function ToDate(convertValue As Object, format As String, Optional defaultValue As Date? = Nothing) As Date?
-        Dim dateValue As Date?
+        Dim dateValue As Date
         ' Date values pass through; text must match format exactly under invariant culture, e.g.
         ' "31.12.2020" with "dd.MM.yyyy".
         If TypeOf (convertValue) Is Date Then
