@@ -24,6 +24,8 @@ Public Class frmFastReportsViewer
     Private selectedReport As ReportElement
 
     Private gutachten As String
+    ' Set when the form is closed during Prepare; bw_RunWorkerCompleted closes it then.
+    Private schliessenNachVorschau As Boolean
 
     Private ano_persnr As Boolean = True
     Private ano_name As Boolean = True
@@ -422,15 +424,15 @@ Public Class frmFastReportsViewer
     ''' </summary>
     Private Sub cmbReports_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbReports.SelectedIndexChanged
         report = cmbReports.SelectedItem
-        If selectedReport IsNot Nothing Then
+        If selectedReport IsNot Nothing AndAlso report IsNot Nothing Then
 
 
             If report.Name <> selectedReport.Name Then
 
                 cmbReports.SelectedItem = selectedReport
                 report = cmbReports.SelectedItem
-                selectedReport = Nothing
             End If
+            selectedReport = Nothing
         End If
 
 
@@ -456,8 +458,8 @@ Public Class frmFastReportsViewer
     End Sub
 
     ''' <summary>
-    ''' Controls are disabled here and re-enabled only in bw_RunWorkerCompleted, once the background
-    ''' Prepare has finished.
+    ''' Controls are disabled here and re-enabled in bw_RunWorkerCompleted, once the background
+    ''' Prepare has finished, or at once when the preview fails before the worker starts.
     ''' </summary>
     Private Sub cmdPreview_Click(sender As Object, e As EventArgs) Handles cmdPreview.Click
         Try
@@ -486,6 +488,8 @@ Public Class frmFastReportsViewer
 
         Catch ex As Exception
             MsgBox(ex.StackTrace)
+            enDisControls(True)
+            Me.Cursor = Cursors.Default
         End Try
     End Sub
 
@@ -505,6 +509,12 @@ Public Class frmFastReportsViewer
     ''' report is disposed. The second Collect frees objects released by finalizers.
     ''' </summary>
     Private Sub frmFastReportsViewer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        If bw.IsBusy Then
+            e.Cancel = True
+            schliessenNachVorschau = True
+            Exit Sub
+        End If
+
         If onClose IsNot Nothing Then
             onClose()
         End If
@@ -604,7 +614,7 @@ Public Class frmFastReportsViewer
         End If
 
         Dim tempPath As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "tmp.frx")
-        Dim writer As New FileStream(tempPath, FileMode.OpenOrCreate)
+        Dim writer As New FileStream(tempPath, FileMode.Create)
         reader.Save(writer)
         writer.Close()
 
@@ -736,6 +746,8 @@ Public Class frmFastReportsViewer
 
         Catch ex As Exception
             MsgBox(ex.ToString())
+            enDisControls(True)
+            Me.Cursor = Cursors.Default
         End Try
     End Sub
 
@@ -986,7 +998,7 @@ Public Class frmFastReportsViewer
 
                     Dim arr() As Object
                     'get data to array
-                    ReDim arr(openReport.Dictionary.Connections(0).Tables.Count)
+                    ReDim arr(openReport.Dictionary.Connections(0).Tables.Count - 1)
                     openReport.Dictionary.Connections(0).Tables.ToArray().CopyTo(arr, 0)
 
                     For Each obj In arr
@@ -1025,10 +1037,10 @@ Public Class frmFastReportsViewer
                         Dim sel As String = conn.Tables(i).SelectCommand.ToLower
                         If sel.Contains("where") Then
                             ' Split removes empty entries, so part1 is the text before the first
-                            ' "where" and part2 the text after it. Anything after a second "where"
-                            ' is not in part2.
-                            Dim part1 As String = sel.Split(New String() {"where"}, StringSplitOptions.RemoveEmptyEntries)(0)
-                            Dim part2 As String = sel.Split(New String() {"where"}, StringSplitOptions.RemoveEmptyEntries)(1)
+                            ' "where" and part2 the text after it. A second "where" stays in
+                            ' part2.
+                            Dim part1 As String = sel.Split(New String() {"where"}, 2, StringSplitOptions.RemoveEmptyEntries)(0)
+                            Dim part2 As String = sel.Split(New String() {"where"}, 2, StringSplitOptions.RemoveEmptyEntries)(1)
                             Dim part3 As String = part2.Split(New String() {"order by"}, StringSplitOptions.RemoveEmptyEntries)(0)
 
                             Dim orderBy As String = ""
@@ -1061,8 +1073,8 @@ Public Class frmFastReportsViewer
                     If bid And mid And bsid Then
                         Dim sel As String = conn.Tables(i).SelectCommand.ToLower
                         If sel.Contains("where") Then
-                            Dim part1 As String = sel.Split(New String() {"where"}, StringSplitOptions.RemoveEmptyEntries)(0)
-                            Dim part2 As String = sel.Split(New String() {"where"}, StringSplitOptions.RemoveEmptyEntries)(1)
+                            Dim part1 As String = sel.Split(New String() {"where"}, 2, StringSplitOptions.RemoveEmptyEntries)(0)
+                            Dim part2 As String = sel.Split(New String() {"where"}, 2, StringSplitOptions.RemoveEmptyEntries)(1)
                             Dim part3 As String = part2.Split(New String() {"order by"}, StringSplitOptions.RemoveEmptyEntries)(0)
                             Dim orderBy As String = ""
                             Try
@@ -1309,6 +1321,10 @@ Public Class frmFastReportsViewer
                     findByName.Value = outParams(key)
                 Else
                     findByName.Value = value
+
+                    If key = P_SEITEN_ANZAHL Then
+                        openReport.DoublePass = findByName.Value
+                    End If
                 End If
             End If
         End If
@@ -1890,6 +1906,7 @@ Public Class frmFastReportsViewer
 
                     If Not File.Exists(filename) Then
                         MsgBox("Datei " & filename & " konnte nicht erstellt werden", MsgBoxStyle.Critical, "")
+                        Exit Sub
                     End If
 
                     'hier muss nach dem Tablecontrol gefragt werden
@@ -1932,8 +1949,7 @@ Public Class frmFastReportsViewer
 
     Private Sub bw_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
         Try
-            ' The worker can finish after FormClosing has disposed the report and set it to
-            ' Nothing.
+            ' Nothing is shown when no report is loaded.
             If openReport Is Nothing Then
                 Exit Sub
             End If
@@ -1951,6 +1967,7 @@ Public Class frmFastReportsViewer
             Me.Cursor = Cursors.Default
             Application.DoEvents()
         End Try
+        If schliessenNachVorschau Then Me.Close()
 
     End Sub
 
