@@ -36,8 +36,8 @@ Friend Class frmInhaltsbeschreibung
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' TextLength counts spaces, so blank input passes and Inhaltsbeschreibung then returns "".
-        If txtInhaltsbeschreibung.TextLength = 0 Then
+        ' Inhaltsbeschreibung is trimmed, so input of only spaces counts as empty.
+        If Me.Inhaltsbeschreibung.Length = 0 Then
             MessageBox.Show("Bitte geben Sie eine Inhaltsbeschreibung für die Elektronische Akte an.", Utils.Application.GetTitleShort(DEFAULT_FORM_TITLE), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             txtInhaltsbeschreibung.Focus()
             ' Cancels the button's OK result and keeps the dialog open.

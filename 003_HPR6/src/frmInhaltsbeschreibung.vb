@@ -34,7 +34,7 @@ Friend Class frmInhaltsbeschreibung
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        If txtInhaltsbeschreibung.TextLength = 0 Then
+        If Inhaltsbeschreibung.Length = 0 Then
             MessageBox.Show("Bitte geben Sie eine Inhaltsbeschreibung für die Elektronische Akte an.", GetTitleShort(DEFAULT_FORM_TITLE), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             txtInhaltsbeschreibung.Focus()
             ' btnOK carries DialogResult.OK, so without resetting to None the dialog would close
