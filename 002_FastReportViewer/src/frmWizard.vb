@@ -44,12 +44,12 @@ Public Class frmWizard
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
         'Ersteinmal die Antwort abgreiefen!
         If takeAnswer() Then
-            ' Stepping back, showing, then stepping forward again leaves the panel on the previous
-            ' reachable step while element is back on the last one, which is the element onFinish
-            ' receives.
+            ' Stepping back, showing, then stepping forward again and showing puts the panel back
+            ' on the last step, which is the element onFinish receives.
             PreviousElement()
             showElement()
             NextElement()
+            showElement()
             onFinish.Invoke(element)
         End If
     End Sub
@@ -160,6 +160,8 @@ Public Class frmWizard
                     Else
                         Dim checkBox As New CheckBox
                         checkBox.Name = possibilities(0)
+                        checkBox.Text = possibilities(0)
+                        checkBox.Checked = (element.Answer = possibilities(0))
                         pnlField.Controls.Add(checkBox)
                         checkBox.Dock = DockStyle.Fill
                     End If
@@ -193,9 +195,11 @@ Public Class frmWizard
     Private Function takeAnswer() As Boolean
         ' Validation sees the raw field text before it is stored, so an invalid entry blocks
         ' Previous and Finish as well as Next.
-        If element.validate Is Nothing OrElse element.validate.Invoke(pnlField.Controls(0).Text) Then
+        Dim checkBox = TryCast(pnlField.Controls(0), CheckBox)
+        Dim fieldText = If(checkBox Is Nothing OrElse checkBox.Checked, pnlField.Controls(0).Text, "")
+        If element.validate Is Nothing OrElse element.validate.Invoke(fieldText) Then
             If Not element.MultiSelection Then
-                element.Answer = pnlField.Controls(0).Text
+                element.Answer = fieldText
                 Application.DoEvents()
             Else
                 Dim listBox = DirectCast(DirectCast(pnlField.Controls(0), ListBox), CheckedListBox)
