@@ -196,6 +196,7 @@ Friend Module rechengrundlagen
     ''' </summary>
     Friend Sub setSettedRG(name As String, wert As String)
         If (dtRGa.Columns.Contains(name)) Then
+            drRGa = getDrRGa()
             If wert = "" Then
                 drRGa(name) = DBNull.Value
             Else
@@ -203,6 +204,7 @@ Friend Module rechengrundlagen
             End If
         Else
             If (dtRG.Columns.Contains(name)) Then
+                drRG = getDrRg(privbewertungsverfahren)
                 If General.isEntwUmgebung = True AndAlso privbewertungsverfahren = "" Then
                     Stop
                 End If
