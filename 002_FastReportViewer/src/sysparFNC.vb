@@ -123,10 +123,10 @@ Module sysparFNC
 
             If String.IsNullOrWhiteSpace(kvp.Key) Then Continue For
             If dtRG IsNot Nothing Then
-                If dtRG.Columns.Contains(kvp.Key) Then Stop
+                If dtRG.Columns.Contains(kvp.Key) AndAlso isEntwUmgebung Then Stop
             End If
             If dtRGa IsNot Nothing Then
-                If dtRGa.Columns.Contains(kvp.Key) Then Stop
+                If dtRGa.Columns.Contains(kvp.Key) AndAlso isEntwUmgebung Then Stop
             End If
             Dim drarr As DataRow() = dtSysPar.Select("Code = '" & kvp.Key & "'")
 
@@ -166,10 +166,10 @@ Module sysparFNC
     Friend Sub setSysPar(ByVal name As String, ByVal param As String)
         Try
             If dtRG IsNot Nothing Then
-                If dtRG.Columns.Contains(name) Then Stop
+                If dtRG.Columns.Contains(name) AndAlso isEntwUmgebung Then Stop
             End If
             If dtRGa IsNot Nothing Then
-                If dtRGa.Columns.Contains(name) Then Stop
+                If dtRGa.Columns.Contains(name) AndAlso isEntwUmgebung Then Stop
             End If
             If dtSysPar Is Nothing Then
                 If hpr5conn Is Nothing Then
@@ -225,6 +225,7 @@ Module sysparFNC
                 dv.RowFilter = ""
             End If
         Catch ex As Exception
+            MsgBox("Fehler beim Speichern von " & name & ": " & ex.Message, MsgBoxStyle.Information, header)
         End Try
     End Sub
     Friend Sub closeSysPar()
@@ -254,8 +255,10 @@ Module sysparFNC
                 ' initSysPar, and the in-memory values are merged into those rows.
                 If rechengrundlagen.SQLBestand > -1 Then
                     stmp = "select * from syspar WHERE SQLBestand=" & rechengrundlagen.SQLBestand
-                Else
+                ElseIf General.hpr5conn.server = serverTyp.ACCESS Then
                     stmp = "select * from syspar"
+                Else
+                    stmp = "select * from syspar WHERE SQLBestand is Null"
                 End If
                 Dim mds As New clsMultiDS(stmp, "syspar", General.hpr5conn, False, Nothing, False)
                 Dim dt As DataTable = mds.DataTable("syspar")
@@ -272,11 +275,12 @@ Module sysparFNC
                     End If
                     Select Case dr("code").ToString
                         ' Release is only ever raised. The stored value is replaced only when the
-                        ' in-memory one compares greater, so an older client cannot lower it.
+                        ' in-memory one compares greater or none is stored, so an older client cannot lower it.
                         Case "Release"
                             'neuester Wert gewinnt: Kein Überschreiben mit alten Kunden ...
-                            If dr("wert") > drTarget("wert") Then
+                            If IsDBNull(drTarget("wert")) OrElse dr("wert") > drTarget("wert") Then
                                 drTarget("wert") = dr("wert")
+                                drTarget("code") = dr("code")
                             End If
                         Case Else
                             drTarget("wert") = dr("wert")
