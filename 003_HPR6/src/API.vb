@@ -355,6 +355,7 @@ Module API
     End Sub
 
     Private Sub cmdImpExpAktionStarten_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdImpExpAktionStarten.Click
+        If bwImpExp.IsBusy Then Exit Sub
         txtImpExpErgebnis.Text = ""
         ' Kept in the module field so RunWorkerCompleted can read the result of the logic that was
         ' started. Nothing means no schema was picked; every other message goes into the returned
@@ -363,6 +364,8 @@ Module API
         If basis Is Nothing Then
             txtImpExpErgebnis.ForeColor = Color.Red
             txtImpExpErgebnis.Text = "Es wurde kein Schema ausgewählt!"
+        ElseIf Not bwImpExp.IsBusy Then
+            txtImpExpErgebnis.Text = basis.Ergebnis
         End If
     End Sub
 
