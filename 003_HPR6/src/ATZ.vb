@@ -1122,7 +1122,7 @@ Friend Module ATZ
                     restmonate = CInt(get_mondiff(stichtag, beg_rente))
                 End If
 
-                barwert_f = betrag_fm * aphase * -1
+                barwert_f = betrag_fm * aphase
                 If phase = "F" Then
                     barwert_fa = barwert_f
                 Else
@@ -1156,7 +1156,7 @@ Friend Module ATZ
                         restmonate = CInt(get_mondiff(stichtag, beg_rente))
                 End Select
 
-                barwert_f = betrag_fm * aphase * -1
+                barwert_f = betrag_fm * aphase
                 If phase = "F" Then
                     barwert_fa = barwert_f
                 Else
@@ -1190,7 +1190,7 @@ Friend Module ATZ
                         restmonate = CInt(get_mondiff(stichtag, beg_rente))
                 End Select
 
-                barwert_f = betrag_fm * aphase * -1
+                barwert_f = betrag_fm * aphase
                 If phase = "F" Then
                     barwert_fa = barwert_f
                 Else
@@ -1259,7 +1259,7 @@ Friend Module ATZ
 
             Case Else
                 'Monat
-                GetRechenZinsSatzATZ = ((1 + (coll("zins"))) ^ (1 / 12) - 1) / 100
+                GetRechenZinsSatzATZ = (1 + (coll("zins") / 100)) ^ (1 / 12) - 1
 
         End Select
 
@@ -1321,7 +1321,11 @@ Friend Module ATZ
         Select Case bufATZBerArt
 
             Case atzIAbfindung, atzIEntlohnung
-                bufATZVertragsDatum = drperson.Item("VertragsDatum")
+                If IsDate(drperson.Item("VertragsDatum")) Then
+                    bufATZVertragsDatum = drperson.Item("VertragsDatum")
+                Else
+                    bufATZVertragsDatum = Date.MinValue
+                End If
             ' ermittle_atz values "I" like atzIAbfindung.
             Case "I", "IDW"
                 bufATZVertragsDatum = drperson.Item("VertragsDatum")
