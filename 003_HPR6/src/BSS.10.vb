@@ -19,6 +19,7 @@ Partial Module BSS
         atz_atzaufstockung = 0
         atz_atzgrvzusatzbeitrag = "0"
         atz_atzeinmal = 0
+        atzAnzZahlungen = 0
         atzJn = False
         atzVorhanden = False
         If UBound(varr) >= 40 Then
@@ -245,7 +246,7 @@ fehler15:
                     If beihV.Trim.Length > 0 Then
                         beihV = CDbl(beihV) / 100
                     End If
-                    beihP = varr(52)
+                    If UBound(varr) > 51 Then beihP = varr(52)
                     If beihP.Trim.Length > 0 Then
                         beihP = CDbl(beihP) / 100
                     End If
