@@ -127,9 +127,16 @@ Partial Module BSS
             Loop
             Do While IsNumeric(WS_HB.Cells(xlZeile, 1).Value)
                 ' On this sheet the value is in column 15 instead of 18.
-                qresult = WS_HB.Cells(xlZeile, 15).Value   'Anwartschaftsbarwert
                 personennr = WS_HB.Cells(xlZeile, 1).Value
                 publicname = WS_HB.Cells(xlZeile, 2).Value
+                If Not IsNumeric(WS_HB.Cells(xlZeile, 15).Value & "") Then
+                    Call schreibe_fehler(TextFehler, "Anwartschaftsbarwert falsch: " & personennr & " - " & publicname)
+                    FehlerVorhanden = process_fehler(FehlerVorhanden)
+                ElseIf Not IsDate(WS_HB.Cells(xlZeile, 5).Value & "") Then
+                    Call schreibe_fehler(TextFehler, "Geburtsdatum falsch: " & personennr & " - " & publicname)
+                    FehlerVorhanden = process_fehler(FehlerVorhanden)
+                Else
+                qresult = WS_HB.Cells(xlZeile, 15).Value   'Anwartschaftsbarwert
                 geburtsdatum = WS_HB.Cells(xlZeile, 5).Value
                 da_percv3.RowFilter = "PersNr=" & personennr & " AND gebdat='" & geburtsdatum & "'"
 
@@ -160,6 +167,7 @@ Partial Module BSS
                 Else
                     Call schreibe_fehler(TextFehler, "Person nicht gefunden: " & personennr & " - " & publicname)
                 End If
+                End If
                 xlZeile = xlZeile + 1
                 If GlobalVars.glob_break Then GoTo ExitSub
                 System.Windows.Forms.Application.DoEvents()
@@ -168,6 +176,7 @@ ExitSub:
             ' All PersDyn changes from both sheets are saved in one call. An exception earlier
             ' skips this, and nothing is saved.
             mdperc.Update("PersDyn")
+            Return True
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
