@@ -87,6 +87,8 @@ Partial Module BSS
 
         Catch ex As Exception
             show_msg("Fehler in Zeile 4348: " & ex.Message, Nothing, True, 48)
+            importSolvezaVersLuecke2 = False
+            Exit Function
         Finally
             If (oConnection IsNot Nothing) Then
                 oConnection.Close()
@@ -247,6 +249,7 @@ Partial Module BSS
 
 
         dsMult.Update("PersDyn")
+        importSolvezaVersLuecke2 = True
 
     End Function
 
@@ -475,11 +478,13 @@ Partial Module BSS
             'Existiert der Table?
             If (dtExcel(0) Is Nothing) Then
                 show_msg("Arbeitsblatt wurde nicht gefunden!", Nothing, True, 48)
+                Exit Sub
             End If
 
 
         Catch ex As Exception
             show_msg("Fehler in Zeile 4348: " & ex.Message, Nothing, True, 48)
+            Exit Sub
         Finally
             If (oConnection IsNot Nothing) Then
                 oConnection.Close()
@@ -515,6 +520,7 @@ Partial Module BSS
                     pnr = dr(0)
                     Vorname = dr(1)
                     geb = dr(2)
+                    gebjahr = geb.Year
                     stress = dr(1) & ""
 
 
