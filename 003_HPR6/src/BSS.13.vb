@@ -152,9 +152,9 @@ Partial Module BSS
 #End Region
 
     Private Function getMimevex(zeile As Integer) As Boolean
-        ' Any failing step is skipped and the next one still runs. Only a failed person number
-        ' makes the row count as not read.
-        On Error Resume Next
+        ' A failing step is reported and the row counts as not read, as does a failed person
+        ' number.
+        On Error GoTo fehler
         getMimevex = False
         get_anspruchsart(zeile)
         If Not get_pnr(zeile) Then
@@ -168,6 +168,9 @@ Partial Module BSS
         get_geschlecht(zeile)
         getMimevexJubiBetrag(zeile)
         Return True
+fehler:
+        schreibe_fehler(zeile, Err.Description)
+        Return False
     End Function
 
 #Region "Parametrierung"
@@ -206,7 +209,7 @@ Partial Module BSS
             datumRenteneintritt = DateAdd("d", 1 + datumRenteneintritt.Day * -1, datumRenteneintritt)
             ' The 45-year step only gets ten times the base when 50 years of service are not
             ' reached before that retirement date.
-            If DateAdd(DateInterval.Year, 50, CDate(eindatum)) > datumRenteneintritt Then
+            If DateAdd(DateInterval.Year, 50, CDate(eindatum)) <= datumRenteneintritt Then
                 jubi = 3 * bezug + jubiBasis
                 jubiDatenArr(2) = "45" & "|" & (jubi + (jubi * (agAnteilSV / 100)))
             Else
