@@ -59,7 +59,7 @@ Partial Module BSS
                 Dim m = getSysPar("BSSMandant", "")
                 If m.Length > 0 Then
                     cmbFehlendeMandanten.Text = m
-                Else
+                ElseIf cmbFehlendeMandanten.Items.Count > 0 Then
                     cmbFehlendeMandanten.SelectedIndex = 0
                 End If
         End Select
@@ -215,7 +215,7 @@ Partial Module BSS
             Else
 
                 .Filter = "HPR Importdateien (*.txt;*.xls;*.csv;*.xlsx)|*.txt;*.xls;*.csv;*.xlsx|" &
-                    "Microsoft Excel(*.xls)|*.xls|Textdateien(*.txt)|*txt|Character Separated Value(*.csv)|*.csv"
+                    "Microsoft Excel(*.xls)|*.xls|Textdateien(*.txt)|*.txt|Character Separated Value(*.csv)|*.csv"
             End If
 
             .Multiselect = False
