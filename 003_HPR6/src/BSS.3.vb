@@ -165,6 +165,7 @@ Partial Friend Module BSS
                                 fTW.cTabellen = cTabellen
                                 fTW.ShowDialog()
                                 tabelle = fTW.tabelleName
+                                fTW.Dispose()
                             Else
                                 MsgBox("Es wurde kein Tabellenblatt gefunden" & vbNewLine & "Benennen Sie das Tabellenblatt mit den Daten in 'Tabelle1' um", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
 
@@ -193,6 +194,7 @@ open_inpdata_excel_err:
             show_msg("Fehler bei Tabelle " & tabelle & Err.Description, Nothing, True, MsgBoxStyle.Exclamation)
             open_inpdata = False
             On Error Resume Next
+            If objXLConn IsNot Nothing Then objXLConn.Close()
             For i = 0 To HPR6.bssTALVONIA.dtanz - 1
                 dtExcel(i) = Nothing
             Next
@@ -342,7 +344,7 @@ open_inpdata_text_err:
             glob_break = False
             pfad = txtimppfad.Text
             ' TALVONIA always counts as Excel, whatever the path.
-            If pfad.ToLower.EndsWith(".xls") Or cmbUmsetzungsLogik.Text = bssTALVONIA Or pfad.ToLower.EndsWith(".xlsx") Then
+            If pfad.ToLower.EndsWith(".xls") Or cmbUmsetzungsLogik.Text = bssTALVONIA Or pfad.ToLower.EndsWith(".xlsx") Or pfad.ToLower.EndsWith(".xlsm") Or pfad.ToLower.EndsWith(".xlsb") Then
                 isExcel = True
                 isText = False
                 Select Case cmbUmsetzungsLogik.Text
@@ -358,6 +360,7 @@ open_inpdata_text_err:
             t1 = Now
             do_import()
         Catch ex As Exception
+            show_msg(ex.Message, Nothing, True, MsgBoxStyle.Exclamation)
         Finally
             frmBestandFunc.globFrmBestand.ScreenWait(False, "")
         End Try
