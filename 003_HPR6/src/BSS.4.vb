@@ -28,7 +28,7 @@ Partial Module BSS
             ' pnr and mnr are set this early so that error lines for this row carry its numbers.
             ' With TORLALINVersion set they keep the values of the previous row.
             If varr.Length > 6 And Not PrConst.TORLALINVersion Then
-                pnr = varr(7)
+                If varr.Length > 7 Then pnr = varr(7)
                 mnr = varr(0)
             End If
 
@@ -158,7 +158,7 @@ Partial Module BSS
     ''' </summary>
     Friend Function dataufbe(ByVal indat As String) As String
         If indat.Trim = "" Then Return ""
-        If IsDate(indat) And indat.Length <> 10 Then
+        If IsDate(indat) And (indat.Length <> 10 Or Mid(indat, 3, 1) <> "." Or Mid(indat, 6, 1) <> ".") Then
             Return Format(CDate(indat), "dd.MM.yyyy")
         End If
         ' A value with dots at positions 3 and 6 is returned unchanged.
@@ -404,9 +404,9 @@ L3:
                         dtM.Rows.Add(drneu)
                         mds.Update(bssMandantIL)
                     End If
-                    ' Cached as present even when the insert was skipped, so a later row with this
+                    ' Cached as missing when the insert was skipped, so a later row with this
                     ' member is not offered for creation again.
-                    notMandantExists.Add(False, mnr)
+                    notMandantExists.Add(mandantExists, mnr)
                 Else
                     ' Any combo box text other than "anlegen" leaves the member missing and the
                     ' row is reported as not importable.
