@@ -355,7 +355,7 @@ Partial Module BSS
                 ' outcome replaces the flag.
                 If Not result Then result = plausi_aktivendaten(zeile)
 
-            Case 3, 4, 5, 6, 7, 8, 9
+            Case 3, 4, 5, 6, 7, 8, 9, 10
                 ' feubea is module-level and is reset here for each pensioner row.
                 feubea = False
                 If Not get_pens(zeile) Then result = True 'Feld Jahresrente
@@ -576,7 +576,7 @@ L1:
                     feld = HPR6.bssTALVONIA.dFeldName(0, 9)
                     anspruchsart_kz = dtExcel(0).Rows(zeile).Item(feld).ToString
                     ' Only the person codes 0, 2 and 3 are accepted for TalvoNia.
-                    If InStr("0|2|3", anspruchsart_kz) = 0 Then
+                    If anspruchsart_kz = "" OrElse InStr("0|2|3", anspruchsart_kz) = 0 Then
                         schreibe_fehler(zeile, "ungültige Anspruchsart (Spalte " & feld & "): " & anspruchsart_kz)
                         result = False
                         GoTo L1
@@ -647,6 +647,8 @@ L1:
                             GoTo L1
 
                         Case Else
+                            schreibe_fehler(zeile, "ungültige Anspruchsart: '" & anspruchsart_kz & "'")
+                            result = False 'ungültige Anspruchsart -Prozess abbrechen
                             GoTo L0
                     End Select
 
