@@ -288,7 +288,7 @@ fehler:
                     ' Only 2, 4, A131 and A9Z3 qualify. The listed codes and all others give
                     ' False.
                     Select Case varr(19) '            14
-                        Case 2, 4, "A131", "A9Z3"
+                        Case "2", "4", "A131", "A9Z3"
                             herr = True
                         Case "A63", "A122", "A141", "A9S3", "A92", "A73", "A102", "A83", "A112", "A13S2",
                             "A151", "A161", "B31", "B51", "A13Z2"
@@ -366,8 +366,9 @@ fehler:
                             tb = AltersgrenzeFeuerwehr.AGFberlin(Tab_LBS(laufbahn))
                             dtZulage = getRentenEintrittsDatum(tb, gebdatum)
                             ' Column 20 must hold at least two characters, or Substring raises.
-                            ' Only two characters are compared, so A10 to A16 also match "A1".
-                            grenz = varr(20).Substring(0, 2) '         18
+                            ' A10 to A16 keep their second digit, so they do not match "A1"; in
+                            ' A63 or A92 the third digit is a suffix.
+                            grenz = varr(20).Substring(0, If(varr(20).Length > 2 AndAlso varr(20).Chars(1) = "1"c AndAlso Char.IsDigit(varr(20).Chars(2)), 3, 2)) '         18
 
                             Select Case grenz
                                 Case "A1", "A2", "A3", "A4", "A5", "A6", "A7", "A8", "A9"
