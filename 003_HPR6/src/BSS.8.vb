@@ -61,9 +61,9 @@ Partial Module BSS
 
             Case "A1", "A2", "A3", "A4", "A5", "V01", "V02", "V03", "V04", "V05", "V013", "V023", "V033", "V043", "V053", "V1", "V2", "V3", "V4", "V5"
                 laufbahn = 1
-                ' Only the second character is kept, padded with a zero. For example "A3" gives
-                ' "A03" and "V4" gives "A04".
-                besoldungsgruppe = "A0" & Mid(Besoldungsgruppe_AG, 2, 1)
+                ' Zeros are dropped, then the second character is kept, padded with a zero. For
+                ' example "A3" gives "A03", "V4" gives "A04" and "V01" gives "A01".
+                besoldungsgruppe = "A0" & Mid(Besoldungsgruppe_AG.Replace("0", ""), 2, 1)
                 ok = True
 
             Case "A6", "A7", "A8", "A9", "A9 M.D.", "A9S3", "A83", "A73", "A9Z3", "A63", "V063", "V073", "V083", "V093", "V6", "V7", "V8", "V9", "V06", "V07", "V08", "V09"
@@ -74,7 +74,7 @@ Partial Module BSS
                     verbeamid = False
                 End If
                 laufbahn = 2
-                besoldungsgruppe = "A0" & Mid(Besoldungsgruppe_AG, 2, 1)
+                besoldungsgruppe = "A0" & Mid(Besoldungsgruppe_AG.Replace("0", ""), 2, 1)
                 ok = True
                 ' When get_amtszulage returned True, A09 in the middle track moves to track 5.
                 If besoldungsgruppe = "A09" Then
@@ -109,7 +109,7 @@ Partial Module BSS
             Case "A13 H.D.", "A14", "A15", "A16", "A141", "A151", "A131", "A161", "V131"
                 laufbahn = 4
                 ' For example "A13 H.D." gives "A13" and "A141" gives "A14".
-                besoldungsgruppe = Left(Besoldungsgruppe_AG, 3)
+                besoldungsgruppe = "A" & Mid(Besoldungsgruppe_AG, 2, 2)
                 ok = True
 
             Case "B1", "B2", "B3", "B4", "B5", "B6", "B7", "B8", "B9", "B31", "B51"
@@ -215,6 +215,9 @@ Partial Module BSS
                         ' varr(19) is compared as a number and mapped to tracks 1 to 7. Any other
                         ' value writes the error and makes the result False.
                         Select Case varr(19)
+                            Case ""
+                                schreibe_fehler(zeile, "ungültige/fehlende Laufbahninformation")
+                                ok = False
                             Case 0
                                 laufbahn = 1
                             Case 1
@@ -310,15 +313,15 @@ Partial Module BSS
                             familienzuschlag = "unbekannt"
                             ok = True
 
-                        Case 0
+                        Case "0"
                             familienzuschlag = "ledig"
                             ok = True
 
-                        Case 1
+                        Case "1"
                             familienzuschlag = "verheiratet"
                             ok = True
 
-                        Case 2
+                        Case "2"
                             familienzuschlag = "verh. beide im öff. Dienst"
                             ok = True
 
