@@ -230,8 +230,9 @@ err_svjfehler:
                             Return False
                         End If
                     End If
+                    teilzeitinfo.Add(tzstring, Trim(Split(tzstring, "|")(0)))
                 Catch ex As Exception
-                    schreibe_fehler(zeile, "Fehler in den Teilzeitdaten: das Jahr " & arr(i).Substring(0, 4) & " ist mehrfach vorhanden")
+                    schreibe_fehler(zeile, "Fehler in den Teilzeitdaten: das Jahr " & Trim(Split(arr(i), "|")(0)) & " ist mehrfach vorhanden")
                     Return False
                 End Try
             End If
@@ -423,7 +424,7 @@ err_vmfehler:
                 dv.RowFilter = "BuKr = '" & Replace(dtExcel(0).Rows(zeile).Item("BuKr") & "", "'", "''") & "' and PersNr = '" & Replace(dtExcel(0).Rows(zeile).Item("PersNr") & "", "'", "''") & "'"
                 If dv.Count = 0 Then
                 Else
-                    betragstring = dv(0)(2)("Betrag")
+                    betragstring = dv(0)("Betrag")
                 End If
             Case bssVelnoto
                 If UBound(varr) > 24 Then

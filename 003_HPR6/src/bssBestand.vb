@@ -1654,7 +1654,7 @@ Friend Class bssBestand
                         fehlertext = fehlertext & "Fehler in den Teilzeitdaten: Format nicht richtig '(Jahr1|Faktor1)(Jahr2|Faktor2) ...'" & vbCrLf
                         Return False
                     End If
-
+                    col.Add(H, Trim(Split(H, "|")(0)))
                 End If
             Next
         Catch ex As Exception
