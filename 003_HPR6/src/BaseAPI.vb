@@ -50,8 +50,8 @@ Public Class BaseAPI
                 End If
             End Using
         Catch ex As Exception
-            ' Only HTTP error statuses leave as an exception carrying the JSON "error" field;
-            ' timeouts, connection failures and the exception thrown above end in Return Nothing.
+            ' HTTP error statuses leave as an exception carrying the JSON "error" field;
+            ' timeouts, connection failures and the exception thrown above are rethrown.
             If (TypeOf ex Is WebException) AndAlso DirectCast(ex, WebException).Status = WebExceptionStatus.ProtocolError Then
                 Dim webResponse As WebResponse = CType(ex, WebException).Response
                 Using reader As StreamReader = New StreamReader(webResponse.GetResponseStream)
@@ -60,6 +60,7 @@ Public Class BaseAPI
                     Throw New Exception(responseObject("error"))
                 End Using
             End If
+            Throw
         End Try
 
         Return Nothing
@@ -81,13 +82,15 @@ Public Class BaseAPI
         request.Method = "POST"
         request.ContentType = "application/json"
 
-        ' ASCIIEncoding turns every non-ASCII character in the body, such as ä, into "?".
-        Dim encoding As ASCIIEncoding = New ASCIIEncoding()
+        ' The body is encoded as UTF-8, so non-ASCII characters such as ä are kept.
+        Dim encoding As UTF8Encoding = New UTF8Encoding(False)
         Dim data As Byte() = encoding.GetBytes(lb.LoadMethod("Newtonsoft.Json.JsonConvert", Nothing, "SerializeObject", New Object(0) {obj}))
         ' ContentLength must be set before the request stream is opened; sending happens outside
         ' the Try, so send failures propagate as exceptions.
         request.ContentLength = data.Length
-        request.GetRequestStream().Write(data, 0, data.Length)
+        Using requestStream As Stream = request.GetRequestStream()
+            requestStream.Write(data, 0, data.Length)
+        End Using
 
         Try
             Dim response As Object = request.GetResponse
@@ -110,6 +113,7 @@ Public Class BaseAPI
                     Throw New Exception(responseObject("error"))
                 End Using
             End If
+            Throw
         End Try
 
         Return Nothing
