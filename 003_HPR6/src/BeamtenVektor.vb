@@ -191,7 +191,8 @@ Module BeamtenVektor
                             w = PrAllg.minimum2(maxBAZ, Vekaktiv(i - 1) + bazSteigerung)
                             Vekaktiv(i) = w
                         Case Else
-                            Vekaktiv(i) = 35
+                            w = 35
+                            Vekaktiv(i) = w
                     End Select
 
                     iEndeAmtszeit = iEndeAmtszeit + 1
@@ -334,7 +335,7 @@ Module BeamtenVektor
             If (tzvariante = 1) Then
                 If (yatj > 75) Then yatj = 75
             Else
-                yatj = runden(yatj * fK_TZ(i), 2)
+                yatj = runden(yatj * fK_TZ(CInt(GZ(buf_alterEnde1991))), 2)
                 If (yatj > 75) Then yatj = 75
             End If
         End If
@@ -818,7 +819,10 @@ Module BeamtenVektor
                             Vekaktiv(i) = w
 
                         Case Is > 10
-                            w = Vekaktiv(i - 1) + bazSteigerung
+                            w = PrAllg.minimum2(bazEndstufe, Vekaktiv(i - 1) + bazSteigerung)
+                            Vekaktiv(i) = w
+                        Case Else
+                            w = 35
                             Vekaktiv(i) = w
                     End Select
 
@@ -907,6 +911,7 @@ Module BeamtenVektor
             Next
         Next
         Vekaktiv = FNN_PKBea(XArB, xm, stichtag, anrbeg, geb17, ktab, buf_kuerzungsfaktor, buf_kuerzErrechnen, systemTabellen.rgBesTab, leaveOpen, rgMindestVersorgungBeachten)
+        vergleichBis = Vekaktiv.Length - 1
 
 
         For i = 0 To vergleichBis
@@ -948,7 +953,7 @@ Module BeamtenVektor
         For i = anrbeg.Year - buf_gebdat.Year To 115
             For ii = 0 To 5
                 If Vektor(ii, i) > 0 Then
-                    If Vektor(ii, i) * buf_arbasiswert / 100 < geamt Then
+                    If buf_arbasiswert > 0 AndAlso Vektor(ii, i) * buf_arbasiswert / 100 < geamt Then
                         Vektor(ii, i) = geamt * 100 / buf_arbasiswert
                         mindAngehoben = True
                     End If
