@@ -169,9 +169,13 @@ Module BerechnungsAutomatisierung
                 ' after a cancel.
                 api.putInputs(inputs)
 
-                ' Every loaded Person row gets the same lastSent, taken at the start of the
+                ' Every Person row that was sent gets the same lastSent, taken at the start of the
                 ' upload. ApiStatus then compares later receipts against that moment.
+                Dim sentCount As Integer = If(IS_CANCELLED, prPos, br)
+                Dim stampPos As Integer = 0
                 For Each rowPerson As DataRow In mds.DataTable("Person").Rows
+                    If stampPos >= sentCount Then Exit For
+                    stampPos += 1
                     rowPerson("lastSent") = nowTime
                     rowPerson("apiStatus") = ApiStatus(rowPerson)
                 Next
@@ -298,9 +302,13 @@ Module BerechnungsAutomatisierung
                 Next
 
                 api.putOutputs(outputs, icon, lblState)
+                Dim sentCount As Integer = If(IS_CANCELLED, prPos, br)
+                Dim stampPos As Integer = 0
                 For Each rowPerson As DataRow In mds.DataTable("Person").Rows
-                    ' As in sendInputData, every loaded Person row is stamped with the start time
+                    ' As in sendInputData, every sent Person row is stamped with the start time
                     ' of this upload.
+                    If stampPos >= sentCount Then Exit For
+                    stampPos += 1
                     rowPerson("lastSent") = timestamp1
                     rowPerson("apiStatus") = ApiStatus(rowPerson)
                 Next
@@ -986,8 +994,8 @@ Module BerechnungsAutomatisierung
                     hpr5Conn.CallSQL("DELETE FROM PersTZ where persid in " & personInList, False, False)
                     hpr5Conn.CallSQL("DELETE FROM PersVek where persid in " & personInList, False, False)
                     hpr5Conn.CallSQL("DELETE FROM Person where id in " & personInList, False, False)
-                    hpr5Conn.CallSQL("DELETE FROM Mandant where id in " & mandantInList, False, False)
                 End If
+                hpr5Conn.CallSQL("DELETE FROM Mandant where id in " & mandantInList, False, False)
             End If
         Catch ex As Exception
             frmUebertragung.printMessage(ex, icon, lblState)
@@ -1265,9 +1273,8 @@ Module BerechnungsAutomatisierung
                     If token.ToString().Trim() = "" Then
                         Return column.DefaultValue
                     Else
-                        ' The "0" prefix keeps plain numbers unchanged, e.g. "12" becomes "012",
-                        ' i.e. 12.
-                        Return CDbl("0" & token.ToString())
+                        ' The text is converted as received, so signed values such as "-12" work.
+                        Return CDbl(token.ToString())
                     End If
                 Case Else
                     Return token.ToString()
