@@ -304,11 +304,11 @@ Module BestandsEntwicklung
                             gebJ = maxGebJahrHPRHN
                         End If
                         Try
-                            ' Collection keys ignore case, so the lowercase first letter of
-                            ' "männlich" finds the "2018M" entry. If the lookup throws, wert is
+                            ' The key takes M for "männlich" and W otherwise, as ladeRichttafel
+                            ' does. If the lookup throws, wert is
                             ' carried into the next year unchanged. Example: 1 × (1 − 0.02 × 1) =
                             ' 0.98.
-                            wert *= (1 - gebJahr("2018" & geschlecht.Substring(0, 1) & gebJ & richttafel)(a) * korrFaktor)
+                            wert *= (1 - gebJahr("2018" & IIf(geschlecht = "männlich", "M", "W") & gebJ & richttafel)(a) * korrFaktor)
                         Catch ex As Exception
                         End Try
                     Case "Heubeck2005G".ToLower
@@ -317,7 +317,7 @@ Module BestandsEntwicklung
                             gebJ = maxGebJahrHPRHN
                         End If
                         Try
-                            wert *= (1 - gebJahr(geschlecht.Substring(0, 1) & gebJ & richttafel)(a) * korrFaktor)
+                            wert *= (1 - gebJahr(IIf(geschlecht = "männlich", "M", "W") & gebJ & richttafel)(a) * korrFaktor)
                         Catch ex As Exception
                         End Try
                     Case "Heubeck1998".ToLower
@@ -365,7 +365,7 @@ Module BestandsEntwicklung
                             gebJ = maxGebJahrHPRHN
                         End If
                         Try
-                            wert *= (1 - gebJahr("2018" & geschlecht.Substring(0, 1) & gebJ & richttafel)(a) * korrFaktor)
+                            wert *= (1 - gebJahr("2018" & IIf(geschlecht = "männlich", "M", "W") & gebJ & richttafel)(a) * korrFaktor)
                         Catch ex As Exception
                         End Try
                     Case "Heubeck2005G".ToLower
@@ -374,7 +374,7 @@ Module BestandsEntwicklung
                             gebJ = maxGebJahrHPRHN
                         End If
                         Try
-                            wert *= (1 - gebJahr(geschlecht.Substring(0, 1) & gebJ & richttafel)(a) * korrFaktor)
+                            wert *= (1 - gebJahr(IIf(geschlecht = "männlich", "M", "W") & gebJ & richttafel)(a) * korrFaktor)
                         Catch ex As Exception
                         End Try
                     Case "Heubeck1998".ToLower
