@@ -168,6 +168,10 @@ Module BssVKDa
 
             ' Vector value times salary over 100; e.g. 71.75 and 4000 give 2870.
             Dim abfindung As Double = versorgung * rgf / 100
+            If abfindung = 0 Then
+                BSS.schreibe_fehler(zeile, "Abfindung ist 0")
+                Return "F"
+            End If
 
             ' Stores one minus the imported amount over the computed settlement, to two places;
             ' e.g. 100 against 500 gives 0.8.
