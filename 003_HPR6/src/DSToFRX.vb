@@ -220,7 +220,7 @@ Module DSToFRX
                    " persvek as ir on (ir.persid = i2.persid and ir.jahr = i2.jahr and ir.vektorart = 'Ir') ) i3 left outer join " &
                    "persvek as irh on (irh.persid = i3.persid and irh.jahr = i3.jahr and irh.vektorart = 'Irh') ) as i4 left outer join" &
                    " persvek as hr on ( hr.persid = i4.persid and hr.jahr = i4.jahr and hr.vektorart = 'Hr') ) as i5 left outer join" &
-                   " persvek as sg on ( sg.persid = i5.persid and sg.jahr = i5.jahr and sg.vektorart = 'Sg') ORDER BY l.persid, l.Jahr"
+                   " persvek as sg on ( sg.persid = i5.persid and sg.jahr = i5.jahr and sg.vektorart = 'Sg') ORDER BY i5.persid, i5.Jahr"
         mdsVek.Add(vekSQL, "Vektoren", False)
 
         ' Present values are loaded for all persons regardless of the filter, and matched per year
@@ -1086,17 +1086,17 @@ Module DSToFRX
                                         If rowTWSingle.Item("Stichtag") < dtePersErgVerrentenung Then
                                             'TW Anwärter
                                             If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                                rowDIHKTW("aktive") = CSng("0" & rowDIHKTW("aktive")) + rowTWSingle.Item("bhv") + rowTWSingle.Item("bhh")
+                                                rowDIHKTW("aktive") = CSng("0" & rowDIHKTW("aktive")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("aktive") = CSng("0" & rowDIHKTW("aktive")) + rowTWSingle.Item("bht")
+                                                rowDIHKTW("aktive") = CSng("0" & rowDIHKTW("aktive")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
                                             rowDIHKTW("anzaktive") = CSng("0" & rowDIHKTW("anzaktive")) + 1
                                         Else
                                             'TW Rentner
                                             If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + rowTWSingle.Item("bhv") + rowTWSingle.Item("bhh")
+                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + rowTWSingle.Item("bht")
+                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
                                             rowDIHKTW("anzrentnerNEu") = CSng("0" & rowDIHKTW("anzrentnerNEu")) + 1
                                         End If
@@ -1106,17 +1106,17 @@ Module DSToFRX
                                         If rowTWSingle.Item("Stichtag") < dtePersErgVerrentenung Then
                                             'TW Anwärter
                                             If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                                rowDIHKTW("unverfallbar") = CSng("0" & rowDIHKTW("unverfallbar")) + rowTWSingle.Item("bhv") + rowTWSingle.Item("bhh")
+                                                rowDIHKTW("unverfallbar") = CSng("0" & rowDIHKTW("unverfallbar")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("unverfallbar") = CSng("0" & rowDIHKTW("unverfallbar")) + rowTWSingle.Item("bht")
+                                                rowDIHKTW("unverfallbar") = CSng("0" & rowDIHKTW("unverfallbar")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
 
                                             rowDIHKTW("anzunverfallbar") = CSng("0" & rowDIHKTW("anzunverfallbar")) + 1
                                         Else
                                             If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + rowTWSingle.Item("bhv") + rowTWSingle.Item("bhh")
+                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + rowTWSingle.Item("bht")
+                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
                                             rowDIHKTW("anzrentnerNEu") = CSng("0" & rowDIHKTW("anzrentnerNEu")) + 1
                                         End If
@@ -1144,7 +1144,7 @@ Module DSToFRX
                                         rowDIHKTW("anzwitwen") = CSng("0" & rowDIHKTW("anzwitwen")) + 1
 
                                     Case "Invalide"
-                                        If rowPerson.Item("versorgungsart") = "Dynamik" Then
+                                        If ("" & rowPerson.Item("versorgungsart")) = "Dynamik" Then
 
                                             dvDyn.RowFilter = "persid=" & rowPerson("id")
                                             If dvDyn.Count = 1 Then
@@ -1152,14 +1152,14 @@ Module DSToFRX
                                                     If rowTWSingle.Item("Stichtag") < dtePersErgVerrentenung Then
                                                         ' For invalids, the method is ignored: a zero bht
                                                         ' falls back to bhv plus bhh.
-                                                        If rowTWSingle.Item("bht") = 0 Then
+                                                        If CSng("0" & rowTWSingle.Item("bht")) = 0 Then
                                                             rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                                         Else
                                                             rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
                                                         End If
                                                         rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                                     Else
-                                                        If rowTWSingle.Item("bht") = 0 Then
+                                                        If CSng("0" & rowTWSingle.Item("bht")) = 0 Then
                                                             rowDIHKTW("rentner") = CSng("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                                         Else
                                                             rowDIHKTW("rentner") = CSng("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bht"))
