@@ -123,7 +123,7 @@ Module EigeneSchemas
                             addFieldToGrid(dr, True, grdFelder)
 
                         Case "ZusatzInfo2"
-                            dr("FldDescription") = sysparFNC.getSysPar("BeschriftungZusatz1", "Zusatzinformation2")
+                            dr("FldDescription") = sysparFNC.getSysPar("BeschriftungZusatz2", "Zusatzinformation2")
                             addFieldToGrid(dr, True, grdFelder)
 
                         Case "ATZJN", "VertragsDatum", "BeginnArbeitsphase", "BeginnFreistellungsPhase", "BruttoTeilzeitGehalt",
