@@ -35,11 +35,11 @@ Public Class EvtenorExcel
     Public Sub New(template As String, conn As clsConn, bg As System.ComponentModel.BackgroundWorker, barwert As Boolean, mandanten As String, mc As Dictionary(Of Integer, String))
 
         Try
+            Me.bg = bg
             app = CreateObject("Excel.Application")
             templateExcel = app.Workbooks.Open(template)
             aktConn = hpr5Conn
             bw = barwert
-            Me.bg = bg
             aktConn = conn
             Me.mandanten = mandanten
             Me.mc = mc
