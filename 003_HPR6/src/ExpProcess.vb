@@ -99,9 +99,8 @@ Public Class ExpProcess
         End If
 
         Dim header As String = buildHeader(tables)
-        ' CChar keeps only the first character of Separator, and writeLine splits the same
-        ' way.
-        Dim splitHeader() As String = header.Split(CChar(schema.Separator))
+        ' Table.Field names in header order, independent of aliases.
+        Dim splitHeader() As String = headerNames(tables)
         writeLine(header)
 
 
@@ -116,9 +115,10 @@ Public Class ExpProcess
             Try
                 Dim columns(splitHeader.Length - 1) As String
                 ' Only a Person-based query selects the ID column explicitly.
-                Dim id As Integer = CInt(r("ID"))
+                Dim id As Integer = 0
+                If key = "Person" Then id = CInt(r("ID"))
                 ' Called with this row's ID before the process* calls below.
-                processor.getDB(id)
+                If key = "Person" Then processor.getDB(id)
                 Dim vals() As Object = r.ItemArray
                 Dim indexFld As Integer = 0 'Fieldindex
 
@@ -153,7 +153,10 @@ Public Class ExpProcess
                             columns(index) = value
                         End If
                     Else
-                        Dim value As String = CStr("" & vals(index))
+                        ' The ID column is read but never written. indexFld counts the data
+                        ' columns and skips it.
+                        If key = "Person" AndAlso ds.DataTable(key).Columns.Item(indexFld).ColumnName.ToUpper = "ID" Then indexFld += 1
+                        Dim value As String = CStr("" & vals(indexFld))
                         For Each feld As ImpExpFeld In tables(tbl)
                             If feld.Name = fld Then
                                 ' FeldWerteIgnorieren always writes the default. Otherwise the
@@ -169,14 +172,10 @@ Public Class ExpProcess
                                 End If
                             End If
                         Next
-                        ' The ID column is read but never written. indexFld counts only the
-                        ' columns that are written.
-                        If ds.DataTable(key).Columns.Item(index).ColumnName <> "ID" Then
-                            ' Escaping keeps a value from breaking the line or shifting the
-                            ' columns.
-                            columns(indexFld) = "" & value.Replace(vbNewLine, "[nl]").Replace(schema.Separator, "[sep]")
-                            indexFld += 1
-                        End If
+                        ' Escaping keeps a value from breaking the line or shifting the
+                        ' columns.
+                        columns(index) = "" & value.Replace(vbNewLine, "[nl]").Replace(schema.Separator, "[sep]")
+                        indexFld += 1
                     End If
                 Next
 
@@ -229,10 +228,10 @@ Public Class ExpProcess
 
     Protected Sub finish(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MyBase.RunWorkerCompleted
         Try
-            Dim res As Result = CType(e.Result, Result)
             ' The file is saved or closed before the form is updated.
             closeFile()
             frm.enDis(True)
+            Dim res As Result = CType(e.Result, Result)
             frm.txtImpExpGelesen.Text = CStr(res.gelesen)
             frm.txtImpExpFehlerfrei.Text = CStr(res.fehlerfrei)
             frm.txtImpExpFehlerhaft.Text = CStr(res.fehlerhaft)
@@ -291,6 +290,16 @@ Public Class ExpProcess
         Next
         Return reVal
     End Function
+
+    Private Function headerNames(tables As Dictionary(Of String, List(Of ImpExpFeld))) As String()
+        Dim names As New List(Of String)
+        For Each name In tables.Keys
+            For Each feld As ImpExpFeld In tables(name)
+                If Not (name = "PersErg" And feld.Name = "ErgEndalter") Then names.Add(name & "." & feld.Name)
+            Next
+        Next
+        Return names.ToArray
+    End Function
     ''' <summary>
     ''' Each join is wrapped in its own parentheses, the nesting Access SQL requires for
     ''' multiple joins. Without Person, only Mandant is queried.
@@ -316,6 +325,9 @@ Public Class ExpProcess
 
                 End If
             Next
+            If hpr5Conn.server <> serverTyp.ACCESS AndAlso Not tableFields.ContainsKey("Mandant") Then
+                reVal = "(" & reVal & " INNER JOIN Mandant " & keys.Item("Mandant") & " ON " & keys.Item("Mandant") & ".ID=" & keys.Item("Person") & ".MID)"
+            End If
         End If
         Return reVal
     End Function

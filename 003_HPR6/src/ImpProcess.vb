@@ -224,8 +224,8 @@ Public Class ImpProcess
             ' Vectors are computed before the counts are shown, even after a cancelled or failed
             ' run.
             berechneVektoren()
-            Dim res As Result = e.Result
             frm.enDis(True)
+            Dim res As Result = e.Result
             frm.txtImpExpGelesen.Text = res.gelesen
             frm.txtImpExpFehlerfrei.Text = res.fehlerfrei
             frm.txtImpExpFehlerhaft.Text = res.fehlerhaft
