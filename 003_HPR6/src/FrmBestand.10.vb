@@ -81,7 +81,7 @@ Partial Friend Class FrmBestand
             If tabControl1.SelectedTab.Name = tabPerson.Name Then
                 toolBerechnen.Enabled = HPRSettings.berechtigungBerechnung And Not (archiviert)
                 ctxPersonBerechnen.Enabled = HPRSettings.berechtigungBerechnung And Not (archiviert)
-                mnuPersonBerechnen.Enabled = Not (archiviert)
+                mnuPersonBerechnen.Enabled = HPRSettings.berechtigungBerechnung And Not (archiviert)
             Else
                 toolBerechnen.Enabled = False
                 ctxPersonBerechnen.Enabled = False
@@ -100,6 +100,7 @@ Partial Friend Class FrmBestand
                     toolBerechnen.Enabled = HPRSettings.berechtigungBerechnung And Not (archiviert)
                     ctxPersonBerechnen.Enabled = HPRSettings.berechtigungBerechnung And Not (archiviert)
                     mnuPersonBerechnen.Enabled = HPRSettings.berechtigungBerechnung And Not (archiviert)
+                    ctxMandantBerechnen.Enabled = False
                     mnuMandantBerechnen.Enabled = False
                 Else
                     mnuPersonBerechnen.Enabled = False

@@ -101,6 +101,7 @@ Partial Friend Class FrmBestandNewLook
                     toolBerechnen.Enabled = berechtigungBerechnung And Not isArchived
                     ctxPersonBerechnen.Enabled = berechtigungBerechnung And Not isArchived
                     mnuPersonBerechnen.Enabled = berechtigungBerechnung And Not isArchived
+                    ctxMandantBerechnen.Enabled = False
                     mnuMandantBerechnen.Enabled = False
 
                 Else
