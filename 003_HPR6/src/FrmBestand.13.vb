@@ -250,10 +250,12 @@ Partial Friend Class FrmBestand
             End If
 
             If Not txtZinsFuss.Text.StartsWith("(") AndAlso txtZinsFuss.Text.Trim <> "" Then
-                ' A non-numeric rate only shows a message. ZinsATZ keeps its old value and the
-                ' save still returns True.
+                ' A non-numeric rate shows a message. ZinsATZ keeps its old value and the
+                ' save returns False.
                 If IsNumeric(txtZinsFuss.Text) = False Then
                     MsgBox("Zahl erwartet", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+                    txtZinsFuss.Focus()
+                    Return False
                 Else
                     drPerson("ZinsATZ") = txtZinsFuss.Text
                 End If
@@ -263,8 +265,9 @@ Partial Friend Class FrmBestand
 
             Return True
         Catch e As Exception
+            MsgBox("Fehler beim Speichern der Daten: " & e.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         End Try
-        ' Any exception during saving ends here without a message.
+        ' Any exception during saving ends here after its message is shown.
         Return False
     End Function
 
@@ -353,10 +356,10 @@ Partial Friend Class FrmBestand
                 txtPersonName.Focus()
                 grdKuerzungsFaktor.EndEdit()
                 Application.DoEvents()
-                ' Not on a Boolean gives True or False, and CInt turns these into -1 and 0. So a
-                ' successful save returns 0 and a failed one returns -1, neither of which is a
-                ' MsgBoxResult member.
-                Return CType(CInt(Not savePerson()), MsgBoxResult)
+                ' A failed save is returned as Cancel, a successful one as Yes.
+                If savePerson() = False Then
+                    Return MsgBoxResult.Cancel
+                End If
             End If
         Else
             Return MsgBoxResult.No

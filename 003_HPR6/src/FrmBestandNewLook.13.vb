@@ -135,9 +135,10 @@ Partial Friend Class FrmBestandNewLook
                     grdKuerzungsFaktor.EndEdit()
                     Application.DoEvents()
 
-                    ' Not True is False, giving 0; Not False is True, giving -1. A successful save
-                    ' returns 0 and a failed save returns -1; neither is a named MsgBoxResult.
-                    Return CType(CInt(Not savePerson()), MsgBoxResult)
+                    ' A failed save is returned as Cancel, a successful one as Yes.
+                    If savePerson() = False Then
+                        Return MsgBoxResult.Cancel
+                    End If
             End Select
 
             Return askPersonSavingOrCancel

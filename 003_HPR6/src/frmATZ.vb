@@ -158,11 +158,13 @@ Friend Class frmATZ
                 drPerson.Item("ATZRentenEintritt") = System.DBNull.Value
             End If
 
-            ' A non-numeric rate only shows a message. The function still returns True and leaves
-            ' the stored ZinsATZ unchanged.
+            ' A non-numeric rate shows a message. The function returns False and leaves the
+            ' stored ZinsATZ unchanged.
             If (Me.txtZinsFuss.Text.StartsWith("(") = False) AndAlso CStr(Me.txtZinsFuss.Text.Trim) <> "" Then
                 If IsNumeric(Me.txtZinsFuss.Text) = False Then
                     MsgBox("Zahl erwartet", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+                    Me.txtZinsFuss.Focus()
+                    Return False
                 Else
                     drPerson.Item("ZinsATZ") = Me.txtZinsFuss.Text
                 End If
