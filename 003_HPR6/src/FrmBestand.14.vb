@@ -291,12 +291,12 @@ Partial Friend Class FrmBestand
                                         txtMandantZinsVers.Text = "(" & rechengrundlagen.getSettetRG("RechnungsZinsVers", "6") & ")"
 
                                     End If
-                                    If rechengrundlagen.getSettetRG("RechnungsZinsVers", "6") = "" Then
+                                    If rechengrundlagen.getSettetRG("RechnungsZinsBH", "5,5") = "" Then
                                         txtMandantZinsBH.Text = "(5,5)"
                                     Else
                                         txtMandantZinsBH.Text = "(" & rechengrundlagen.getSettetRG("RechnungsZinsBH", "5,5") & ")"
                                     End If
-                                    If rechengrundlagen.getSettetRG("RechnungsZinsVers", "6") = "" Then
+                                    If rechengrundlagen.getSettetRG("RechnungsZinsATZ", "5,5") = "" Then
                                         txtMandantZinsATZ.Text = "(5,5)"
                                     Else
                                         txtMandantZinsATZ.Text = "(" & rechengrundlagen.getSettetRG("RechnungsZinsATZ", "5,5") & ")"
