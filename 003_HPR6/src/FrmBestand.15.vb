@@ -92,8 +92,8 @@ Partial Friend Class FrmBestand
             ' When BeihAlternativ is set, this replaces whatever the branches above wrote into
             ' both boxes.
             If sysparFNC.getSysPar("BeihAlternativ", "False") Then
-                txtBeihilfePBetrag.Text = "(" & getBhtAlternativ("Versicherter").ToString("0.00") & ")"
-                txtBeihilfeVBetrag.Text = "(" & getBhtAlternativ("Partner").ToString("0.00") & ")"
+                txtBeihilfePBetrag.Text = "(" & getBhtAlternativ("Partner").ToString("0.00") & ")"
+                txtBeihilfeVBetrag.Text = "(" & getBhtAlternativ("Versicherter").ToString("0.00") & ")"
             End If
         Else
             txtBeihilfeVBetrag.Text = ""
