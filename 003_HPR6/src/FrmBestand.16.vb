@@ -672,8 +672,8 @@ Partial Friend Class FrmBestand
 
             If PrConst.VDWBVersion Then
 
-                ' Errors here are swallowed. Fields before the failing one are kept and the rest
-                ' are skipped.
+                ' Errors here are passed on to the outer handler, so the call returns error text
+                ' instead of success.
                 Try
                     ' Only an exactly empty text becomes null. Any other text is stored as typed,
                     ' without going through screenToDb.
@@ -703,7 +703,7 @@ Partial Friend Class FrmBestand
                         dr.Item("unverfallbar") = txtVDWUnverfallbar.Text
                     End If
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             End If

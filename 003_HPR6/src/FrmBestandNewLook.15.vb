@@ -690,8 +690,8 @@ Partial Friend Class FrmBestandNewLook
                 lofFrmATZ.saveATZ(dr)
             End If
 
-            ' Any exception here is swallowed, so a failure never produces an error text. Values
-            ' assigned before it stay in dr.
+            ' Any exception here is passed on to the outer handler, so the call returns error
+            ' text instead of success.
             If PrConst.VDWBVersion Then
                 Try
                     ' Only an exactly empty text becomes DBNull; whitespace is stored as text. The
@@ -715,7 +715,7 @@ Partial Friend Class FrmBestandNewLook
                         dr("unverfallbar") = Me.txtTORROMEXUnverfallbar.Text
                     End If
                 Catch ex As Exception
-                    'evtl. keine Anpassungen für HPR6 geplant
+                    Throw
                 End Try
 
 
