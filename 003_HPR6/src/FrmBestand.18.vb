@@ -379,6 +379,7 @@ Partial Friend Class FrmBestand
             mnuMandantDelete.Enabled = False
         Else
             ctxMandantenDelete.Enabled = True
+            mnuMandantDelete.Enabled = HPRSettings.berechtigungDelete
 
             If lstMandanten.SelectedItems.Count = 1 Then
                 mnuMandantDelete.Text = "Mandant löschen"

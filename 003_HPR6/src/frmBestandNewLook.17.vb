@@ -353,6 +353,7 @@ Partial Friend Class FrmBestandNewLook
       mnuMandantDelete.Enabled = False
     Else
       ctxMandantenDelete.Enabled = True
+      mnuMandantDelete.Enabled = HPRSettings.berechtigungDelete
       If lstMandanten.SelectedItems.Count = 1 Then
         mnuMandantDelete.Text = "Mandant löschen"
       Else
