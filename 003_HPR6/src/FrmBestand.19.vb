@@ -3,6 +3,7 @@ Imports FastReport
 Imports FastReport.Data
 Imports FastReport.Design
 Imports FastReport.Utils
+Imports System.Linq
 Imports System.Net.Mail
 Imports System.Drawing.SystemIcons
 Partial Friend Class FrmBestand
@@ -30,6 +31,10 @@ Partial Friend Class FrmBestand
         Dim grpATZ As HPRGroupBox
         Dim grpJubi As HPRGroupBox
         If glob_NurAtz Then
+            If flwPnl.Controls.ContainsKey("grpATZ") Then
+                resizeATZBildschirm()
+                Exit Sub
+            End If
             For Each c As Control In flwPnl.Controls
                 c.Visible = False
             Next
@@ -48,7 +53,7 @@ Partial Friend Class FrmBestand
             ' flow panel at Y 20 gives a height of 370.
             grpATZ.Height = splData.Location.Y - flwPnl.Location.Y - 10
             addTab(tabATZ)
-            For Each c As Control In tabATZ.Controls
+            For Each c As Control In tabATZ.Controls.Cast(Of Control)().ToList()
                 c.Parent = grpATZ
             Next
             flwPnl.Controls.Add(grpATZ)
@@ -56,11 +61,11 @@ Partial Friend Class FrmBestand
                 grpJubi = New HPRGroupBox
                 grpJubi.Name = "grpJubi"
                 grpJubi.Text = tabJubilaeum.Text
-                grpATZ.Anchor = AnchorStyles.Top Or AnchorStyles.Right
+                grpJubi.Anchor = AnchorStyles.Top Or AnchorStyles.Right
                 grpJubi.Width = 350
                 grpJubi.Height = splData.Location.Y - flwPnl.Location.Y - 10
                 addTab(tabJubilaeum)
-                For Each c As Control In tabJubilaeum.Controls
+                For Each c As Control In tabJubilaeum.Controls.Cast(Of Control)().ToList()
                     c.Parent = grpJubi
                     For Each d As Control In c.Controls
                         d.Visible = True
@@ -74,7 +79,7 @@ Partial Friend Class FrmBestand
             ' The group boxes only exist after an ATZ-only pass, so without them this branch
             ' changes no parenting.
             If flwPnl.Controls.ContainsKey("grpATZ") Then
-                For Each c As Control In flwPnl.Controls("grpATZ").Controls
+                For Each c As Control In flwPnl.Controls("grpATZ").Controls.Cast(Of Control)().ToList()
                     c.Parent = tabATZ
                 Next
 
@@ -83,7 +88,7 @@ Partial Friend Class FrmBestand
             End If
 
             If flwPnl.Controls.ContainsKey("grpJubi") Then
-                For Each c As Control In flwPnl.Controls("grpJubi").Controls
+                For Each c As Control In flwPnl.Controls("grpJubi").Controls.Cast(Of Control)().ToList()
                     c.Parent = tabJubilaeum
                 Next
 
@@ -543,7 +548,7 @@ Partial Friend Class FrmBestand
     Private Function isBeihilfeVVisible() As Boolean
         Dim Ansicht As String = getVersorgungsArt(Me.cmbVersorgungsart.Text, Me.cmbPersonenGruppe.Text)
         Select Case Ansicht
-            Case "B-AK", "D-AK", "B-RE", "D-RE", "D-IN", "B-IN"
+            Case "B-AK", "B-AZ", "D-AK", "B-RE", "D-RE", "D-IN", "B-IN"
                 isBeihilfeVVisible = True
             Case "B-WI", "D-WI"
                 isBeihilfeVVisible = True
@@ -563,7 +568,7 @@ Partial Friend Class FrmBestand
     Private Function isBeihilfePVisible() As Boolean
         Dim Ansicht As String = getVersorgungsArt(Me.cmbVersorgungsart.Text, Me.cmbPersonenGruppe.Text)
         Select Case Ansicht
-            Case "B-AK", "D-AK"
+            Case "B-AK", "B-AZ", "D-AK"
                 isBeihilfePVisible = True
             Case "B-RE", "D-RE", "D-IN", "B-IN"
                 isBeihilfePVisible = True
