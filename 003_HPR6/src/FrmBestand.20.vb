@@ -13,6 +13,7 @@ Partial Friend Class FrmBestand
     Private WithEvents txtOptionenZusatz1 As System.Windows.Forms.TextBox
     Private WithEvents tabJubi As System.Windows.Forms.TabPage
     Private WithEvents tabEinstellungen As System.Windows.Forms.TabPage
+    Private prognoseSpeichernFehler As Boolean
 
     Friend Function save() As Boolean
 
@@ -150,6 +151,7 @@ Partial Friend Class FrmBestand
                     Return True
                 Case tabPrognose.Name
                     savePrognoseTabelle()
+                    If prognoseSpeichernFehler Then Return False
 
                     ' Both branches reload the forecast panel, so the grid is refreshed from the
                     ' database either way.
@@ -204,6 +206,7 @@ Partial Friend Class FrmBestand
     ''' updates, all sent in one Update call.
     ''' </summary>
     Private Sub savePrognoseTabelle()
+        prognoseSpeichernFehler = False
         Try
             Dim ds As clsMultiDS
 
@@ -251,7 +254,7 @@ Partial Friend Class FrmBestand
                     Next
                     ' A table row whose id is in no grid row has been removed by the user and is
                     ' deleted.
-                    If Not checkId Then dataRow.Delete()
+                    If Not checkId AndAlso dataRow.RowState <> DataRowState.Deleted Then dataRow.Delete()
                 End If
             Next
             'Jetzt Zeilen aus der Gridview einfügen oder aktualisieren
@@ -338,6 +341,7 @@ Partial Friend Class FrmBestand
             setSysPar("PrognoseHinweis", txtHinweisPrognose.Text)
         Catch ex As Exception
             MsgBox("Fehler in Zeile 8949: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+            prognoseSpeichernFehler = True
             Exit Sub
         End Try
     End Sub

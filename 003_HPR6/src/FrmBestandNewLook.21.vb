@@ -8,6 +8,7 @@ Partial Friend Class FrmBestandNewLook
     Inherits System.Windows.Forms.Form
 
 #Region " Save Deleted "
+    Private prognoseSpeichernFehler As Boolean
 
 
     ''' <summary>
@@ -132,10 +133,10 @@ Partial Friend Class FrmBestandNewLook
                     Else : Return False
                     End If
                 ' This tab returns True right away, so the cache is not cleared and goBack is not
-                ' called here. savePrognoseTabelle reports its own errors and never rethrows, so
-                ' this branch returns True even after a failed save.
+                ' called here. A failed save returns False.
                 Case tabPrognose.Name
                     savePrognoseTabelle()
+                    If prognoseSpeichernFehler Then Return False
                     If mdsPersonen Is Nothing OrElse mdsPersonen.DataTable("mandant") Is Nothing Then
                         fillpnlPrognose()
                     Else
@@ -213,6 +214,7 @@ Partial Friend Class FrmBestandNewLook
     ''' parameter.
     ''' </summary>
     Private Sub savePrognoseTabelle()
+        prognoseSpeichernFehler = False
         Try
             ' Ending the edit and moving the focus commits the last cell being edited into the
             ' grid before it is read.
@@ -254,7 +256,7 @@ Partial Friend Class FrmBestandNewLook
                             End If
                         End If
                     Next
-                    If Not hitRow Then datRow.Delete()
+                    If Not hitRow AndAlso datRow.RowState <> DataRowState.Deleted Then datRow.Delete()
                 End If
             Next
             For Each prRow In dgrPrognose.Rows
@@ -321,6 +323,7 @@ Partial Friend Class FrmBestandNewLook
 
         Catch ex As Exception
             MsgBox("Fehler in Zeile 8949: " & ex.Message, MsgBoxStyle.Information + MsgBoxStyle.DefaultButton1, "HPR Pensionsrückstellung")
+            prognoseSpeichernFehler = True
         End Try
     End Sub
 
