@@ -30,11 +30,11 @@ Partial Friend Class FrmBestand
 
             If txtBeteiligungsfaktor.TextLength > 0 Then
                 If IsNumeric(txtBeteiligungsfaktor.Text) = False Then
-                    show_msg("Beteiligungsfaktor muss eine Zahl zwischen 0 und 1 sein.", txtBeteiligungsfaktor)
+                    Return -show_msg("Beteiligungsfaktor muss eine Zahl zwischen 0 und 1 sein.", txtBeteiligungsfaktor)
                 End If
 
                 If CDbl(txtBeteiligungsfaktor.Text) < 0 Or CDbl(txtBeteiligungsfaktor.Text) > 1 Then
-                    show_msg("Beteiligungsfaktor muss eine Zahl zwischen 0 und 1 sein.", txtBeteiligungsfaktor)
+                    Return -show_msg("Beteiligungsfaktor muss eine Zahl zwischen 0 und 1 sein.", txtBeteiligungsfaktor)
                 End If
             End If
 
@@ -50,7 +50,7 @@ Partial Friend Class FrmBestand
                 ' entry date.
                 For Each z As DataGridViewRow In grdJubi.Rows
                     If Not z.Cells(0).Value Is Nothing Then
-                        If z.Cells(0).Value.ToString.Length > 0 OrElse z.Cells(1).Value.ToString.Length > 0 Then
+                        If z.Cells(0).Value.ToString.Length > 0 OrElse (z.Cells(1).Value IsNot Nothing AndAlso z.Cells(1).Value.ToString.Length > 0) Then
                             If txtDatumErstZugang.TextLength = 0 Then
                                 show_msg("Bitte geben Sie das Eintrittsdatum für die " &
                                                 "Jubiläumsrückstellung an.", txtDatumErstZugang)
