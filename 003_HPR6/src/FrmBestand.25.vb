@@ -366,7 +366,7 @@ Partial Class FrmBestand
             Eakte.fillGridEAkteReports(grdEAkteParam)
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden der Parameter elektronische Akte: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -420,12 +420,13 @@ Partial Class FrmBestand
 
 
     Private Sub btnEakteParamPfad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEakteParamPfad.Click
-        Dim fd As New FolderBrowserDialog
-        fd.SelectedPath = txtpfad.Text
-        ' Any result other than Cancel accepts the chosen folder.
-        If fd.ShowDialog <> Windows.Forms.DialogResult.Cancel Then
-            txtpfad.Text = fd.SelectedPath
-        End If
+        Using fd As New FolderBrowserDialog
+            fd.SelectedPath = txtpfad.Text
+            ' Any result other than Cancel accepts the chosen folder.
+            If fd.ShowDialog <> Windows.Forms.DialogResult.Cancel Then
+                txtpfad.Text = fd.SelectedPath
+            End If
+        End Using
 
         Me.Cursor = Cursors.Default
     End Sub

@@ -393,11 +393,12 @@ Partial Friend Class FrmBestandNewLook
     End Function
 
     Private Sub btnEakteParamPfad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim myFolderBrowserDialog As New FolderBrowserDialog
-        myFolderBrowserDialog.SelectedPath = txtpfad.Text
-        If myFolderBrowserDialog.ShowDialog <> DialogResult.Cancel Then
-            txtpfad.Text = myFolderBrowserDialog.SelectedPath
-        End If
+        Using myFolderBrowserDialog As New FolderBrowserDialog
+            myFolderBrowserDialog.SelectedPath = txtpfad.Text
+            If myFolderBrowserDialog.ShowDialog <> DialogResult.Cancel Then
+                txtpfad.Text = myFolderBrowserDialog.SelectedPath
+            End If
+        End Using
         Me.Cursor = Cursors.Default
     End Sub
 
