@@ -268,6 +268,7 @@ Partial Friend Class FrmBestand
 
             'Display OpenFileDialog by calling ShowDialog method
             Dim dioRes As DialogResult = myOpenFileDialog.ShowDialog
+            If dioRes = Windows.Forms.DialogResult.Cancel Then Exit Sub
 
             ' Dir returns an empty string when no file matches the name.
             If Dir(myOpenFileDialog.FileName) = "" Then
@@ -390,6 +391,7 @@ Partial Friend Class FrmBestand
             grdLiquiditaet.RowCount = 0
             Exit Sub
         End If
+        grdLiquiditaet.Rows.Clear()
         grdLiquiditaet.RowCount = rowCount
         i = -1
         enu = ZusageDS.Rows.GetEnumerator
