@@ -37,7 +37,7 @@ Partial Friend Class FrmBestand
             grdErgebnis.RowCount = 0
             Return
         End If
-        grdErgebnis.RowCount = 116
+        grdErgebnis.RowCount = dt.Rows.Count
         i = -1
 
         Dim iStichtag As Boolean
@@ -504,7 +504,7 @@ Partial Friend Class FrmBestand
         If dtv.Rows.Count = 0 Then
             For i = 1 To 3
                 neueDr = dtv.NewRow()
-                neueDr("Jahr") = CDate(rechengrundlagen.getSettetRG("Stichtag", "")).Year - i
+                neueDr("Jahr") = CDate(rechengrundlagen.getSettetRG("Stichtag", Now)).Year - i
                 dtv.Rows.Add(neueDr)
             Next
         End If

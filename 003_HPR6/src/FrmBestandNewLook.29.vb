@@ -140,7 +140,7 @@ Partial Friend Class FrmBestandNewLook
                 For i = 1 To 3
                     Dim r As DataRow
                     r = .NewRow
-                    r("Jahr") = CDate(getSettetRG("Stichtag", "")).Year - i
+                    r("Jahr") = CDate(getSettetRG("Stichtag", Now)).Year - i
                     .Rows.Add(r)
                 Next
             End If
