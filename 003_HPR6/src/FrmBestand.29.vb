@@ -86,6 +86,7 @@ Partial Friend Class FrmBestand
                     If reintritt = 0 Then
                         reintritt = dRow("RentenEintrittsalter")
                         resetBhtGrid(reintritt)
+                        reintritt = grdBht.Rows(0).Cells(0).Value
                     End If
                     ' A row's grid index is its age minus the first row's age. For example, with a
                     ' first age of 58 the grid holds 58 to 67, and age 62 lands in row 4. An age
@@ -110,7 +111,7 @@ Partial Friend Class FrmBestand
 #End Region
 
         Catch ex As Exception
-
+            show_msg("Fehler beim Laden der Beihilfetabelle: " & ex.Message, Nothing, True, MsgBoxStyle.Exclamation)
         Finally
             Me.Cursor = Cursors.Default
         End Try
