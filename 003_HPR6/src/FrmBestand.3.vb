@@ -386,7 +386,7 @@ Partial Friend Class FrmBestand
                         ' newly selected row is loaded the same way as after a mouse click.
                         Dim eventArgs2 As New MouseEventArgs(MouseButtons.Left, 1, Cursor.Position.X, Cursor.Position.Y, 1)
                         lstMandanten_MouseClick(sender, eventArgs2)
-                    ElseIf tabControl1.SelectedTab.Name = tabPerson.Name And lstMandanten.SelectedItems.Count = 1 Then
+                    ElseIf tabControl1.SelectedTab.Name = tabPerson.Name And lstPersonen.SelectedItems.Count = 1 Then
                         Dim iTop = lstPersonen.SelectedItems(0).Index
                         Call lstPersonen.SelectedItems().Clear()
                         lstPersonen.Items(iTop + 1).Selected = True
@@ -401,7 +401,7 @@ Partial Friend Class FrmBestand
                         lstMandanten.Items(iTop - 1).Selected = True
                         Dim eventArgs2 As New MouseEventArgs(MouseButtons.Left, 1, Cursor.Position.X, Cursor.Position.Y, 1)
                         lstMandanten_MouseClick(sender, eventArgs2)
-                    ElseIf tabControl1.SelectedTab.Name = tabPerson.Name And lstMandanten.SelectedItems.Count = 1 Then
+                    ElseIf tabControl1.SelectedTab.Name = tabPerson.Name And lstPersonen.SelectedItems.Count = 1 Then
                         Dim iTop = lstPersonen.SelectedItems(0).Index
                         Call lstPersonen.SelectedItems().Clear()
                         lstPersonen.Items(iTop - 1).Selected = True
