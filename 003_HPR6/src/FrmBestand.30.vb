@@ -172,6 +172,7 @@ Partial Class FrmBestand
         ' "3, 7, " becomes "3, 7".
         getNummernFromMitglieder = getNummernFromMitglieder & ")"
         getNummernFromMitglieder = getNummernFromMitglieder.Replace(", )", "")
+        If getNummernFromMitglieder = ")" Then getNummernFromMitglieder = "NULL"
 
 
     End Function
