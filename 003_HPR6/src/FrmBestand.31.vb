@@ -296,6 +296,7 @@ Partial Friend Class FrmBestand
                     End If
 
                     buf_sd_fehler = ""
+                    tATzZuBerechnen = False
 
                     infoBC = lstInfo.Items(Index)
                     itmLVItem2 = infoBC.SubItems("Status")
