@@ -76,12 +76,13 @@ Partial Friend Class FrmBestand
         Catch ex As Exception
             MsgBox("Fehler in Zeile 14960: " + ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         Finally
-            If GlobalVars.hpr5Conn.isClosed = False Then
+            If GlobalVars.hpr5Conn IsNot Nothing AndAlso GlobalVars.hpr5Conn.isClosed = False Then
                 GlobalVars.hpr5Conn.CloseConn()
             End If
             Me.ScreenWait(False)
             GlobalVars.glob_break = True
             btnKonvertAbbrechen.Enabled = True
+            Me.Cursor = Cursors.Default
         End Try
     End Sub
 
@@ -120,9 +121,9 @@ Partial Friend Class FrmBestand
             Call importV4Richttafeln(oFD.FileName)
 
         Catch ex As Exception
-
+            MsgBox("Fehler: " + ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         End Try
-        ' The empty Catch lets every error fall through to this cleanup, so it always runs.
+        ' The Catch handles every error and then falls through to this cleanup, so it always runs.
         Me.ScreenWait(False)
         GlobalVars.glob_break = True
         btnInfoAbbrechen.Enabled = True
@@ -351,8 +352,8 @@ Partial Friend Class FrmBestand
 
             Select Case tabControl1.SelectedTab.Name
                 Case tabPerson.Name
-                    ' CLng throws on an empty or non-numeric ID; the empty Catch then ends the
-                    ' call with nothing deleted.
+                    ' CLng throws on an empty or non-numeric ID; the Catch then shows the error
+                    ' and ends the call with nothing deleted.
                     strSQL = "Delete from Sperren where PersNr=" & CLng(txtPersonId.Text)
                     GlobalVars.hpr5Conn.CallSQL(strSQL)
                     Call fillPnlPerson(CLng(txtPersonId.Text))
@@ -370,7 +371,7 @@ Partial Friend Class FrmBestand
             End Select
 
         Catch ex As Exception
-
+            MsgBox("Fehler: " + ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         Finally
             Me.ScreenWait(False)
 
