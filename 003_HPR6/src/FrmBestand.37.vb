@@ -333,9 +333,11 @@ Partial Friend Class FrmBestand
                             SQLBestand = getSQLBestand()
                         Else
                             newSQLBestand = result
+                            SQLBestand = CInt(newSQLBestand)
                         End If
+                    Else
+                        SQLBestand = CInt(newSQLBestand)
                     End If
-                    SQLBestand = CInt(newSQLBestand)
                 Else
                     SQLBestand = getSQLBestand()
                 End If
