@@ -240,7 +240,12 @@ Partial Friend Class FrmBestand
         Dim Zinskurve As New frmZinskurve
         ' Only the year of the date in txtRgBerech_STG is passed. CDate parses the text with the
         ' current culture.
-        Zinskurve.init(CDate(txtRgBerech_STG.Text).Year)
+        Try
+            Zinskurve.init(CDate(txtRgBerech_STG.Text).Year)
+        Catch ex As System.Exception
+            MsgBox(ex.Message, MsgBoxStyle.ApplicationModal + MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+            Exit Sub
+        End Try
         Zinskurve.ShowDialog()
         Zinskurve.Dispose()
 

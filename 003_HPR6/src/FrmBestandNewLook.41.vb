@@ -124,7 +124,12 @@ Partial Friend Class FrmBestandNewLook
         frm = New frmZinskurve
         ' The curve is initialised with the year of the date in txtRgBerech_STG. That text must
         ' convert with CDate.
-        frm.init(CDate(Me.txtRgBerech_STG.Text).Year)
+        Try
+            frm.init(CDate(Me.txtRgBerech_STG.Text).Year)
+        Catch ex As System.Exception
+            MsgBox(ex.Message, MsgBoxStyle.ApplicationModal + MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+            Exit Sub
+        End Try
         frm.ShowDialog()
     End Sub
 
