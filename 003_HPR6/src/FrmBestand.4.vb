@@ -509,6 +509,7 @@ Partial Friend Class FrmBestand
                 Me.Text = Me.Text & "  --DEBUG--"
             Else
                 isDebugMode = False
+                toggleDebugMode()
             End If
         End If
     End Sub

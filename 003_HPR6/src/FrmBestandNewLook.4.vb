@@ -560,7 +560,7 @@ Partial Friend Class FrmBestandNewLook
 
                 Call hideModules(Me.tbcModules, Me.tabDebug, True)
                 Me.Text = Me.Text & "  --DEBUG--"
-            Else : isDebugMode = False
+            Else : isDebugMode = False : toggleDebugMode()
             End If
 
         End If
