@@ -31,6 +31,7 @@ Partial Friend Class FrmBestand
                 rentDatum = RentenEintritt.getRentenEintrittsDatum(renteAb, CDate(gebdat))
             Catch ex As Exception
                 'Konvertierung fehlgeschlagen!
+                grdVektoren.Visible = True
                 Exit Sub
             End Try
             Dim hSpalte As New DataGridViewTextBoxColumn()    'erste Spalte
@@ -46,9 +47,9 @@ Partial Friend Class FrmBestand
                 ' year, with at most 61 of them. For example, cut-off 2024 and start 2030 give
                 ' columns 2024 to 2030, plus the label column.
                 If rentDatum.Year < vekDatum.Year + jahr Then Exit For
-                ' A 29 February cut-off date throws here for a non-leap year. The catch below
-                ' reports it, and the year columns from that year on are not added.
-                Dim dtNeuNeu As New Date(vekDatum.Year + jahr, vekDatum.Month, vekDatum.Day)
+                ' A 29 February cut-off date falls back to the last day of February in a non-leap
+                ' year.
+                Dim dtNeuNeu As New Date(vekDatum.Year + jahr, vekDatum.Month, Math.Min(vekDatum.Day, Date.DaysInMonth(vekDatum.Year + jahr, vekDatum.Month)))
                 Dim hhSpalte As New DataGridViewTextBoxColumn 'weitere Spalten
                 hhSpalte.HeaderText = dtNeuNeu.ToString("yyyy")
                 hhSpalte.Width = 100
@@ -93,13 +94,12 @@ Partial Friend Class FrmBestand
                 'Zeilen und Spalten können nicht einfach durchitteriert werden, da Spalten versetzt auf die Zeilen verteilt sind 
 
                 If Not (Vek.ToLower = "ar") Then
+                    ' "Sg", "ArSg" and "IrSg" are renamed so that isActiveVektor has a case for
+                    ' them, whether or not drDyn is set.
+                    If Vek.ToLower = "sg" Then Vek = "Stg"
+                    If Vek.ToLower = "arsg" Then Vek = "ArStg"
+                    If Vek.ToLower = "irsg" Then Vek = "IrStg"
                     If Not drDyn Is Nothing Then
-                        ' These renames happen only when drDyn is set. With drDyn Nothing, "Sg",
-                        ' "ArSg" and "IrSg" keep their names, isActiveVektor has no case for them,
-                        ' and so their rows are never shown.
-                        If Vek.ToLower = "sg" Then Vek = "Stg"
-                        If Vek.ToLower = "arsg" Then Vek = "ArStg"
-                        If Vek.ToLower = "irsg" Then Vek = "IrStg"
                         Dim WertArt As String = "" & drDyn.Item(Vek & "WertArt")
                         If WertArt.Trim = "%" Then
                         End If
@@ -613,6 +613,7 @@ Partial Friend Class FrmBestand
         ' When My.Settings.fr is False, the menu closes and no report entries are built.
         If My.Settings.fr = False Then
             'Hier gibt es noch keine CR-Module
+            e.Cancel = True
             ContextMenuDrucken.Close()
             Exit Sub
         End If
