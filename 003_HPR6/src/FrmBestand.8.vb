@@ -240,7 +240,7 @@ Partial Friend Class FrmBestand
                     ' banner stays hidden.
                     If dt.Rows.Count >= anzahlPersonenLimiter Then
                         Try
-                            lblMandantInfo.Text = anzahlPersonenLimiter & " Personen von " & hpr5Conn.CallSQL("SELECT Count(*)FROM Person WHERE MID in (" & MIDListe & ")", True, False) & " werden angezeigt"
+                            lblMandantInfo.Text = anzahlPersonenLimiter & " Personen von " & hpr5Conn.CallSQL("SELECT Count(*)FROM Person WHERE MID in (" & MIDListe & ")" & Split(where, "ORDER BY")(0), True, False) & " werden angezeigt"
                             lblMandantInfo.Visible = True
                             pnlMandantInfo.Visible = True
                         Catch ex As Exception
@@ -260,16 +260,17 @@ Partial Friend Class FrmBestand
             If where = "" Then
                 Try
                     'refill
+                    Dim gruppen As List(Of String) = getPersGr()
                     ctxPersonFiltern.DropDownItems.Clear()
                     Dim s As String
-                    For Each s In getPersGr()
+                    For Each s In gruppen
                         Dim ts As New ToolStripMenuItem
                         ts.Text = s
                         ts.Checked = True
                         ctxPersonFiltern.DropDownItems.Add(ts)
                     Next
                 Catch ex As Exception
-
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
                 End Try
             End If
 
@@ -289,7 +290,7 @@ Partial Friend Class FrmBestand
         ' Groups come only from the first selected client, even when several clients are selected.
         dt = (New clsMultiDS("SELECT Personengruppe FROM Person WHERE mid=" & lstMandanten.SelectedItems(0).Tag & " GROUP BY Personengruppe", "Person", hpr5Conn, False, Nothing, False)).DataTable("Person")
         For Each dr In dt.Rows
-            lResult.Add(dr("Personengruppe"))
+            lResult.Add("" & dr("Personengruppe"))
         Next
 
         Return lResult
@@ -316,8 +317,8 @@ Partial Friend Class FrmBestand
             If (glob_ErfassungsClient Or glob_BerechnungsAutomatisierung) And Not sysparFNC.getSysPar("AUTOVersion", "") = "" Then
                 frmUebertragung.extendDatabase()
 
-                sVal = "" & dr("apiStatus")
                 Try
+                    sVal = "" & dr("apiStatus")
                     Dim tmp As Integer = sVal
                     ' Concatenation gives a string such as "03" for apiStatus 3, which converts
                     ' back to index 3. An empty or non-numeric apiStatus fails the Integer

@@ -151,12 +151,12 @@ Partial Friend Class FrmBestandNewLook
                     addPersonenLstvItem(aPersCols, row)
                 Next
                 If Not showAll Then
-                    ' Reaching the cap means more rows may exist. The total counts all persons of
-                    ' the selected clients and ignores where, e.g. "1500 Personen von 4200 werden
+                    ' Reaching the cap means more rows may exist. The total counts the persons of
+                    ' the selected clients that match where, e.g. "1500 Personen von 4200 werden
                     ' angezeigt". A failing count query only leaves the label hidden.
                     If tbl.Rows.Count >= anzGelesen Then
                         Try
-                            Me.lblMandantInfo.Text = anzGelesen & " Personen von " & hpr5Conn.CallSQL("SELECT Count(*)FROM Person WHERE MID in (" & sql & ")", True, False) & " werden angezeigt"
+                            Me.lblMandantInfo.Text = anzGelesen & " Personen von " & hpr5Conn.CallSQL("SELECT Count(*)FROM Person WHERE MID in (" & sql & ")" & Split(where, "ORDER BY")(0), True, False) & " werden angezeigt"
                             Me.lblMandantInfo.Visible = True
                             Me.pnlMandantInfo.Visible = True
                         Catch ex As Exception
