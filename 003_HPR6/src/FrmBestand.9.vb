@@ -161,7 +161,7 @@ Partial Friend Class FrmBestand
             End If
 
             mnuBeihilfe.Enabled = GlobalVars.glob_beih
-            pnlRgBhT.Enabled = GlobalVars.glob_beih
+            pnlRgBhT.Enabled = GlobalVars.glob_beih AndAlso HPRSettings.berechtigungBHTAendern
             cmbRgBeihilfetarif.Enabled = GlobalVars.glob_beih
             ' This sets the tick, not just availability. With subsidies licensed the box starts
             ' ticked, and without them it starts unticked.
@@ -421,7 +421,7 @@ Partial Friend Class FrmBestand
         'vektoren berechnen
         mnuVektorenBerechnen.Enabled = HPRSettings.berechtigungSpeichern
 
-        mnuACCNeuerBestand.Enabled = HPRSettings.berechtigungBestandOpen
+        mnuACCNeuerBestand.Enabled = mnuACCNeuerBestand.Enabled AndAlso HPRSettings.berechtigungBestandOpen
 
         mnuVekBerMandant.Enabled = HPRSettings.berechtigungSpeichern
         ctxMandantVektorenBerechnen.Enabled = HPRSettings.berechtigungSpeichern
