@@ -84,7 +84,7 @@ Partial Friend Class FrmBestandNewLook
             If tbcRG.SelectedTab.Name = tabPersonenDaten.Name Then
                 toolBerechnen.Enabled = berechtigungBerechnung And Not isArchived
                 ctxPersonBerechnen.Enabled = berechtigungBerechnung And Not isArchived
-                mnuPersonBerechnen.Enabled = Not isArchived
+                mnuPersonBerechnen.Enabled = berechtigungBerechnung And Not isArchived
             Else
                 toolBerechnen.Enabled = False
                 ctxPersonBerechnen.Enabled = False
