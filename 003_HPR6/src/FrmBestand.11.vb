@@ -97,9 +97,9 @@ Partial Friend Class FrmBestand
         dsx.Add("Select * from PersErgLiq where PersId in (" & persNrString & ")", "PersErgLiq", False, Nothing, True)
       End If
       Dim dtPersonen = dsx.DataTable("Person")
-      ' First free person number in the target client, counted up locally. Copied rows are only
-      ' added to dtPersonen after the loop, so each clash gets the next number: 100, then 101 and
-      ' so on.
+      ' First free person number in the target client, counted up locally. Copied and moved rows
+      ' are only saved after the loop, so each clash gets the next number: 100, then 101 and so
+      ' on.
       Dim newNrIncrement As Integer = CInt(get_new_persnr(mId, False))
       Dim personNeueId As Integer
       For Each dr In dtPersonen.Rows
@@ -114,7 +114,8 @@ Partial Friend Class FrmBestand
             If MsgBox("Es gibt schon eine Person " & dr("PersNr") & " im Mandant " & mId & "." & vbCrLf & "Soll die Personennummer geändert werden?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "HPR Pensionsrückstellung") <> MsgBoxResult.Yes Then
               Continue For
             End If
-            dr("PersNr") = get_new_persnr(mId, False)
+            dr("PersNr") = newNrIncrement
+            newNrIncrement = newNrIncrement + 1
           End If
           ' Changing MID is the move itself. Id stays the same, so dependent rows keep their
           ' PersId and are not copied.
@@ -252,6 +253,7 @@ Partial Friend Class FrmBestand
         MsgBox("Fehler beim Kopieren von Person " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
       End Try
     Catch ex As Exception
+      MsgBox("Fehler beim Kopieren von Person " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
     Finally
       ' Runs on every path, including the early exit, so the connection is always released.
       If hpr5Conn.isClosed = False Then hpr5Conn.CloseConn()

@@ -89,7 +89,8 @@ Partial Friend Class FrmBestandNewLook
                         End If
                         ' The dependent rows of a moved person keep their PersId, so only MID and
                         ' maybe PersNr change.
-                        r("PersNr") = jub.get_new_persnr(newMID, False)
+                        r("PersNr") = newPersNr
+                        newPersNr = newPersNr + 1
                     End If
                     r("MID") = newMID
                     i = CInt(r("id"))
@@ -204,7 +205,7 @@ Partial Friend Class FrmBestandNewLook
                 MsgBox("Fehler beim Kopieren von Person " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
             End Try
         Catch ex As Exception
-
+            MsgBox("Fehler beim Kopieren von Person " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
         Finally
             If Not hpr5Conn.isClosed Then
                 hpr5Conn.CloseConn()
@@ -357,7 +358,7 @@ Partial Friend Class FrmBestandNewLook
 
         mdsFelder = New clsMultiDS(sql, "felder", hpr5Conn, False, Nothing, False)
 
-        With grdFelder
+        With grdEigeneFelder
             .AllowUserToAddRows = False
             .Columns.Clear()
 
