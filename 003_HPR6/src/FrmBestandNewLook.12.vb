@@ -13,8 +13,8 @@ Partial Friend Class FrmBestandNewLook
 
     ''' <summary>
     ''' Loads person id, or a new person for an unknown id or -1, into the record form and derives
-    ''' the retirement age. Returns False only when a new person has no selected client; every
-    ''' exception is caught, so otherwise True.
+    ''' the retirement age. Returns False when a new person has no selected client or the person
+    ''' data cannot be loaded; every other exception is caught, so otherwise True.
     ''' </summary>
     Private Function fillPnlPerson(ByVal id As Long) As Boolean
         Dim mid As Long
@@ -112,7 +112,9 @@ Partial Friend Class FrmBestandNewLook
                             Me.txtPersonId.Text = id
                         End If
                     Catch exP As Exception
-
+                        show_msg("Fehler beim Laden der Person: " & exP.Message, , True)
+                        doNothing = False
+                        Return False
                     Finally
                         ' Closes the connection even after the early exit at 71 or an exception.
                         If Not hpr5Conn.isClosed Then
@@ -754,10 +756,9 @@ Partial Friend Class FrmBestandNewLook
                     Me.doNothing = False 'Jetzt kann eine Person geaendert werden !
 
                     If Not glob_NurAtz And Not glob_NurJubi Then
-                        ' AndAlso binds tighter than Or, so this reads as (Beamtenversorgung
-                        ' AndAlso Aktive(r)) Or ehem. Aktive(r) Or Beamte auf Zeit. The last two
-                        ' groups qualify whatever the Versorgungsart is.
-                        If (Me.cmbVersorgungsart.Text = "Beamtenversorgung" AndAlso Me.cmbPersonenGruppe.Text = "Aktive(r)" Or Me.cmbPersonenGruppe.Text = "ehem. Aktive(r)" Or Me.cmbPersonenGruppe.Text = "Beamte auf Zeit") Then
+                        ' Only Beamtenversorgung qualifies, and only for the groups Aktive(r),
+                        ' ehem. Aktive(r) and Beamte auf Zeit.
+                        If (Me.cmbVersorgungsart.Text = "Beamtenversorgung" AndAlso (Me.cmbPersonenGruppe.Text = "Aktive(r)" Or Me.cmbPersonenGruppe.Text = "ehem. Aktive(r)" Or Me.cmbPersonenGruppe.Text = "Beamte auf Zeit")) Then
                             ' txtRechnerisch was cleared at 133, so the salary is normally
                             ' recalculated on each load.
                             If Not IsNumeric(txtRechnerisch.Text) Then
@@ -912,7 +913,7 @@ Partial Friend Class FrmBestandNewLook
         End Try
 
         ' Runs after the Finally as well, so the reset is applied on all paths except the early
-        ' exit at 71.
+        ' returns with False.
         Call resetBewertungsverfahren()
         Return True
     End Function
