@@ -108,31 +108,38 @@ Partial Friend Class FrmBestandNewLook
 				Try
 					' Custom fields are replaced as a whole: all rows for the person are deleted,
 					' then only non-blank grid values are inserted again, so blanking a value
-					' removes that field. Errors in this block are not reported.
+					' removes that field. A failed insert is reported and the remaining fields are
+					' still inserted.
 					Dim persId As Long = mdsPersonen.get_DataTable("Person").Rows(0).Item("id")
 					GlobalVars.hpr5Conn.CallSQL("DELETE FROM felder_person WHERE persId=" & persId, False, False)
 					
 					For Each gridRow As DataGridViewRow In Me.grdEigeneFelder.Rows
-						If Not gridRow.Cells(2).Value.ToString.Trim = "" Then
-							' WHERE 1=2 loads the table's columns without rows. The positional
-							' indexes 1 to 3 depend on the column order of felder_person.
-							Dim FelderMng As New clsMultiDS("SELECT * FROM felder_person WHERE 1=2", "felder_person", GlobalVars.hpr5Conn, False, Nothing, False)
-							Dim r As DataRow = FelderMng.get_DataTable("felder_person").NewRow
-							r(1) = persId
-							r(2) = gridRow.Cells(0).Value
-							r(3) = gridRow.Cells(2).Value
-							FelderMng.get_DataTable("felder_person").Rows.Add(r)
-							FelderMng.Update("felder_person")
-							FelderMng.DeleteTable("felder_person")
+						If gridRow.Cells(2).Value IsNot Nothing AndAlso Not gridRow.Cells(2).Value.ToString.Trim = "" Then
+							Try
+								' WHERE 1=2 loads the table's columns without rows. The positional
+								' indexes 1 to 3 depend on the column order of felder_person.
+								Dim FelderMng As New clsMultiDS("SELECT * FROM felder_person WHERE 1=2", "felder_person", GlobalVars.hpr5Conn, False, Nothing, False)
+								Dim r As DataRow = FelderMng.get_DataTable("felder_person").NewRow
+								r(1) = persId
+								r(2) = gridRow.Cells(0).Value
+								r(3) = gridRow.Cells(2).Value
+								FelderMng.get_DataTable("felder_person").Rows.Add(r)
+								FelderMng.Update("felder_person")
+								FelderMng.DeleteTable("felder_person")
+							Catch exFeld As Exception
+								MsgBox("Fehler beim Schreiben von eigenen Feldern. " & exFeld.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
+							End Try
 						End If
 					Next gridRow
 				Catch ex As Exception
 				End Try
 			Catch excp As Exception
 				MsgBox("Fehler beim Speichern der Person. " & excp.Message & vbCrLf & "Tabelle: " & tblName, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
+				savePerson = False
+				Exit Function
 			End Try
-			' True is also returned when a table update failed and was reported above. Only a
-			' failed check, a duplicate number or a personSaveChanges message return False.
+			' A failed table update, a failed check, a duplicate number or a personSaveChanges
+			' message return False.
 			savePerson = True
 			
 			personIsDirty = False
@@ -328,10 +335,13 @@ Partial Friend Class FrmBestandNewLook
 						End If
 						If Not mandChanged Then
 							For Each li In lstMandanten.Items
-								If li.Tag = txt_mp_MandantId.Text Then Exit For
+								If li.Tag = txt_mp_MandantId.Text Then
+									mandChanged = True
+									Exit For
+								End If
 							Next 
 						End If
-						If li Is Nothing Then Exit Try
+						If li Is Nothing OrElse Not mandChanged Then Exit Try
 						
 						For Each lis In li.SubItems
 							Try
@@ -369,6 +379,7 @@ Partial Friend Class FrmBestandNewLook
 							frmBestandFunc.mandantenAddLstItem(lvers, dr)
 							
 							lstMandanten.SelectedItems.Clear()
+							mitglKolonne = lstMandanten.Columns.Item("mitglied").Index
 							For Each li In lstMandanten.Items
 								If li.SubItems(mitglKolonne).Text = txt_mp_Mitglied.Text Then
 									li.Selected = True
@@ -491,6 +502,9 @@ Partial Friend Class FrmBestandNewLook
 			Try
 				dr = dt.NewRow
 				meldung = mandantToDataRow(dr)
+				If meldung.Length > 0 Then
+					Return meldung
+				End If
 				dt.Rows.Add(dr)
 				md.Update("Mandant")
 			Catch excp As Exception

@@ -132,9 +132,10 @@ Partial Friend Class FrmBestand
 
 
             Catch ex As Exception
-                ' After this message execution falls through and the method still returns True.
-                ' Tables earlier in the sequence have already been written by then.
+                ' After this message the method returns False. Tables earlier in the sequence have
+                ' already been written by then.
                 MsgBox("Fehler beim Speichern der Person. " + ex.Message + vbCrLf + "Tabelle: " + tabelle, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "HPR Pensionsrückstellung")
+                Exit Function
             End Try
 
             savePerson = True
@@ -362,11 +363,14 @@ Partial Friend Class FrmBestand
 
                     If Not isSelected Then
                         For Each lstv_Item In Me.lstMandanten.Items
-                            If lstv_Item.Tag = Me.txt_mp_MandantId.Text Then Exit For
+                            If lstv_Item.Tag = Me.txt_mp_MandantId.Text Then
+                                isSelected = True
+                                Exit For
+                            End If
                         Next
                     End If
 
-                    If lstv_Item IsNot Nothing Then
+                    If lstv_Item IsNot Nothing AndAlso isSelected Then
 
                         For Each lstvSubItem In lstv_Item.SubItems
 
@@ -404,6 +408,7 @@ Partial Friend Class FrmBestand
                         mandantenAddLstItem(MandantListViewItems, dr)
 
                         Me.lstMandanten.SelectedItems.Clear()
+                        index = Me.lstMandanten.Columns("mitglied").Index
                         For Each lstv_Item In Me.lstMandanten.Items
                             If lstv_Item.SubItems(index).Text = Me.txt_mp_Mitglied.Text Then
                                 lstv_Item.Selected = True
