@@ -183,6 +183,13 @@ Partial Class FrmBestandNewLook
 
             ' Every call creates a new frmATZ. Adding its pnlAtz to the tab takes the panel out of
             ' its previous parent.
+            If Not (Me.lofFrmATZ Is Nothing) Then
+                If Me.lofFrmATZ.pnlAtz.Parent Is Me.tabAltersteilzeit Then
+                    Me.tabAltersteilzeit.Controls.Remove(Me.lofFrmATZ.pnlAtz)
+                    Me.lofFrmATZ.pnlAtz.Dispose()
+                    Me.lofFrmATZ.Dispose()
+                End If
+            End If
             Me.lofFrmATZ = New frmATZ
             Me.tabAltersteilzeit.Controls.Add(Me.lofFrmATZ.pnlAtz)
             ' The panel starts 30 pixels down and is 30 pixels shorter than the tab, so it fills
@@ -377,9 +384,9 @@ Partial Class FrmBestandNewLook
         End Select
 
         ' This runs after buildPnlATZ, so for every view that reaches it, the Altersteilzeit tab
-        ' follows the "-AK" suffix and not glob_atz. The K- and EAK cases return above and keep
-        ' buildPnlATZ's choice.
-        If Ansicht.EndsWith("-AK") Then
+        ' is shown only when glob_atz is set and the view ends in "-AK". The K- and EAK cases
+        ' return above and keep buildPnlATZ's choice.
+        If glob_atz And Ansicht.EndsWith("-AK") Then
             Me.hideModules(Me.tbcModules, Me.tabAltersteilzeit, True)
         Else
             Me.hideModules(Me.tbcModules, Me.tabAltersteilzeit, False)
