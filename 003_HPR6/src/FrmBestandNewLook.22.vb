@@ -81,12 +81,12 @@ Weiter1:
                 rgRenteAb = getDrRGa("RenteAb", 65)
                 fn_buf_ktab(cmbVersorgungsart.Text, mdsPersonen.DataTable("person").Rows(0), mdsPersonen.DataTable("PersTZ").Select("persid>-1"), txtGebDat.Text)
                 buf_Altersrente_ab = RentenEintritt.getRenteAbmitAnhebung("" & dr("RenteAb"), "" & dr("MID"), "" & dr("gebdat"), "" & dr("Personengruppe"), "" & dr("zulage"), "" & dr("DatumErstZugang"), "" & dr("laufbahn"), buf_ktab, dr("KuerzErrechnen"), New HPR6.cache, isBeamtenVersorgung)
-                ' Only fields still showing a parenthesised default are overwritten. A value the
-                ' user typed is kept.
-                If txtRenteAb.Text.StartsWith("(") Then
+                ' Only fields still showing a parenthesised default, or empty, are overwritten. A
+                ' value the user typed is kept.
+                If txtRenteAb.Text.StartsWith("(") Or txtRenteAb.Text.Trim = "" Then
                     txtRenteAb.Text = "(" & buf_Altersrente_ab & ")"
                 End If
-                If txtBezRenteAb.Text.StartsWith("(") Then
+                If txtBezRenteAb.Text.StartsWith("(") Or txtBezRenteAb.Text.Trim = "" Then
                     txtBezRenteAb.Text = "(" & buf_Altersrente_ab & ")"
                 End If
             Else
@@ -412,7 +412,7 @@ Beihilfe:
         setSettedRG("RentenEinIR", chkRentenEinIR.Checked)
 
         setAktVorlage(cmbBewertungsVerfahren.Text)
-        ' Errors from the federal-state and 45-service-year initialisation are swallowed. Finally
+        ' Errors from the federal-state and 45-service-year initialisation are reported. Finally
         ' still saves Verteilung, and the database save still runs.
         Try
             If glob_beamt Then
@@ -421,7 +421,7 @@ Beihilfe:
             End If
 
         Catch ex As Exception
-
+            MsgBox("Fehler in Zeile: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         Finally
             setSettedRG("Verteilung", chkRGVerteilung.Checked)
         End Try

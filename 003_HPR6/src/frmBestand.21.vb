@@ -74,11 +74,11 @@ Partial Class FrmBestand
                 vma.fn_buf_ktab(cmbVersorgungsart.Text, mdsPersonen.dataTable("person").Rows(0), mdsPersonen.dataTable("PersTZ").Select("persid>-1"), txtGebDat.Text)
 
                 vmb.buf_Altersrente_ab = RentenEintritt.getRenteAbmitAnhebung(drPers("RenteAb") & "", drPers("MID") & "", drPers("gebdat") & "", drPers("Personengruppe") & "", drPers("zulage") & "", drPers("DatumErstZugang") & "", drPers("laufbahn") & "", vmb.buf_ktab, drPers("KuerzErrechnen"), New cache, vmb.isBeamtenVersorgung)
-                ' Only fields still showing a derived default are overwritten.
-                If txtRenteAb.Text.StartsWith("(") Then
+                ' Only fields still showing a derived default, or empty, are overwritten.
+                If txtRenteAb.Text.StartsWith("(") Or txtRenteAb.Text.Trim = "" Then
                     txtRenteAb.Text = "(" & vmb.buf_Altersrente_ab & ")"
                 End If
-                If txtBezRenteAb.Text.StartsWith("(") Then
+                If txtBezRenteAb.Text.StartsWith("(") Or txtBezRenteAb.Text.Trim = "" Then
                     txtBezRenteAb.Text = "(" & vmb.buf_Altersrente_ab & ")"
                 End If
             Else
@@ -403,14 +403,14 @@ Partial Class FrmBestand
 
         Try
 
-            ' Errors from the date conversion or the state init are caught without a message. The
-            ' Finally block still stores Verteilung.
+            ' Errors from the date conversion or the state init are reported. The Finally block
+            ' still stores Verteilung.
             If glob_beamt Then
                 _modBundesland.init(cmbRGBundesLand.Text, CDate(txtRgBerech_STG.Text))
                 _45Dienstjahre.init45Dienstjahre()
             End If
         Catch ex As Exception
-
+            MsgBox("Fehler in Zeile: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         Finally
             rechengrundlagen.setSettedRG("Verteilung", chkRGVerteilung.Checked)
         End Try
