@@ -75,6 +75,7 @@ Partial Friend Class FrmBestandNewLook
 
         Dim geburtsJahr As Integer
         geburtsJahr = Year(CDate(txtGebDat.Text))
+        result = True
 
         Try
             If Connect_hprDB(ConnStr_dbPath) Then
@@ -244,6 +245,7 @@ Partial Friend Class FrmBestandNewLook
                 End If
             End If
         Catch ex As Exception
+            MsgBox("Fehler bei der Vektorprüfung: " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
         Finally
             ' The filter is set on the table's shared DefaultView. It is reset here so that other
             ' users of that view see all vector types again, and the cursor is restored on every
@@ -492,6 +494,7 @@ Partial Friend Class FrmBestandNewLook
 
             End If
         Catch ex As Exception
+            MsgBox("Fehler beim Kopieren der Person: " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
         Finally
             ' The connection is closed even when the copy fails partway.
             If hpr5Conn.isClosed = False Then
@@ -525,7 +528,7 @@ Partial Friend Class FrmBestandNewLook
     ''' types listed below are accepted; any other type shows an error and opens nothing.
     ''' </summary>
     Private Sub showVektorFrm(ByVal vektorArt As String)
-        Dim vektFrm As frmVektor
+        Dim vektFrm As frmVektor = Nothing
 
         Dim vektValue As String
         Try
@@ -594,6 +597,8 @@ Partial Friend Class FrmBestandNewLook
 
         Catch ex As Exception
             MsgBox("Fehler in Zeile 10179: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+        Finally
+            If vektFrm IsNot Nothing Then vektFrm.Dispose()
         End Try
     End Sub
 

@@ -442,7 +442,7 @@ Partial Friend Class FrmBestand
             setBerechtigungen()
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Kopieren der Person: " & ex.Message, 16, "HPR Pensionsrückstellung")
         Finally
             ' The shared connection is closed whether or not the copy succeeded.
             If Not GlobalVars.hpr5Conn.isClosed Then GlobalVars.hpr5Conn.CloseConn()
@@ -472,7 +472,7 @@ Partial Friend Class FrmBestand
     Private Sub showVektorFrm(ByVal vektorArt As String)
 
         Dim alterInZ As String
-        Dim eFrmVek As frmVektor
+        Dim eFrmVek As frmVektor = Nothing
 
 
         Try
@@ -555,6 +555,8 @@ Partial Friend Class FrmBestand
 
         Catch ex As Exception
             MsgBox("Fehler in Zeile 10179: " & ex.Message, 64, "HPR Pensionsrückstellung")
+        Finally
+            If eFrmVek IsNot Nothing Then eFrmVek.Dispose()
         End Try
 
     End Sub
