@@ -62,7 +62,7 @@ Partial Friend Class FrmBestandNewLook
                     For Each row In grdJubi.Rows
                         If row.Cells(0).Value IsNot Nothing Then
                             If row.Cells(0).Value.ToString.Length > 0 OrElse
-                               row.Cells(1).Value.ToString.Length > 0 Then
+                               (row.Cells(1).Value IsNot Nothing AndAlso row.Cells(1).Value.ToString.Length > 0) Then
                                 If txtDatumErstZugang.TextLength = 0 Then
                                     PrAllg.show_msg("Bitte geben Sie das Eintrittsdatum für die Jubiläumsrückstellung an.",
                                                     txtDatumErstZugang, True, MsgBoxStyle.Exclamation)
