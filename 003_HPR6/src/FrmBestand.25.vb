@@ -399,6 +399,7 @@ Partial Class FrmBestand
             ' Reached only when every step succeeded. Any exception leaves the result False.
             saveEakteParams = True
         Catch ex As Exception
+            MsgBox("Fehler beim Speichern der Parameter elektronische Akte: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         End Try
         Me.Cursor = Cursors.Default
     End Function

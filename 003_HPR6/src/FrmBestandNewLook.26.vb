@@ -352,6 +352,7 @@ Partial Friend Class FrmBestandNewLook
             Eakte.fillGridEAkteReports(grdEAkteParam)
 
         Catch ex As Exception
+            MsgBox("Fehler beim Laden der Parameter el. Akte: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -385,7 +386,7 @@ Partial Friend Class FrmBestandNewLook
             show_msg("Parameter elektronische Akte gespeichert.", Nothing, False, MsgBoxStyle.Exclamation)
             saveEakteParams = True
         Catch ex As Exception
-
+            MsgBox("Fehler beim Speichern der Parameter el. Akte: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         End Try
         ' Sits after the Try, so it runs on both the success and the error path. The result stays
         ' False if anything fails.
