@@ -164,6 +164,7 @@ Partial Friend Class FrmBestandNewLook
             Dim ext As String = fileName.Split(CChar("."))(fileName.Split(CChar(".")).Length - 1)
             ' Hides the browser and removes scanned images before the new document is shown.
             clearEakte("show")
+            txtEakteInhalt.Text = grdEakte.SelectedItems(0).SubItems(1).Text
             Select Case ext.ToLower
                 Case "pdf"
                     WebBrowser1.SetBounds(3, 44, lblImageControl.Width, lblImageControl.Height)
@@ -354,6 +355,9 @@ Partial Friend Class FrmBestandNewLook
                         Else
                             vecmed = build_beamtenvektorenBAZ(buf_arbasiswert, f_anrbeg, AntrgZeitraeume, False, False)
                         End If
+                        If vecmed Is Nothing Then
+                            Return
+                        End If
                         vec = New Double(116) {}   'arbasis * vec() / 100
                         For i As Integer = 0 To 116
                             ' Row 1 of the two-dimensional result is the percentage vector shown
@@ -441,6 +445,7 @@ Partial Friend Class FrmBestandNewLook
                 MsgBox("Fehler in Zeile 12086: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
             End Try
         End If
+        frmSterbe.Dispose()
     End Sub
 
     Private Sub menuRichtTafelnSichern_Click(sender As Object, e As EventArgs) Handles mnuRichtTafelnSichern.Click

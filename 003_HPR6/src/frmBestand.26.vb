@@ -343,6 +343,7 @@ Partial Friend Class FrmBestand
                 ' dot yields the whole path and ends in Case Else.
                 Dim typ As String = (Split(eakteDateiname, ".")(Split(eakteDateiname, ".").Length - 1))
                 Call clearEakte("show")
+                Me.txtEakteInhalt.Text = .SubItems(1).Text
 
 
                 Select Case typ.ToLower
@@ -575,6 +576,8 @@ Partial Friend Class FrmBestand
                     vektoren = BeamtenVektor.build_beamtenvektorenBAZ(buf_arbasiswert, BeamtenVektor.f_anrbeg(), nachtraegliche, False, False)
                 End If
 
+                If vektoren Is Nothing Then Exit Sub
+
                 ' Row 1 of the result is taken as the final-salary vector, 117 entries (0 to 116).
                 ReDim vEndgehalt(116)
                 For zeile = 0 To 116
@@ -685,6 +688,7 @@ Partial Friend Class FrmBestand
         Catch ex As Exception
             MsgBox("Fehler in Zeile 12086: " + ex.Message, 64, "HPR Pensionsrückstellung")
         End Try
+        formRichtaufeln.Dispose()
 
     End Sub
 
