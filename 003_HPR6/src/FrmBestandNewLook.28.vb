@@ -147,9 +147,11 @@ Partial Friend Class FrmBestandNewLook
             dlg.DefaultExt = "mdb"
             dlg.Title = "Datenwiederherstellung Individuelle Richttafeln"
             dlg.Filter = " (*.mdb)|*.mdb"
-            dlg.ShowDialog()
-            ' The ShowDialog result is not checked, so only the existence test on FileName decides
-            ' whether to continue.
+            If dlg.ShowDialog() <> DialogResult.OK Then
+                Exit Sub
+            End If
+            ' After a confirmed choice, the existence test on FileName decides whether to
+            ' continue.
             If Dir(dlg.FileName, FileAttribute.Normal) = "" Then
                 antwort = MsgBox("Datei existiert nicht! Keine Rücksicherung durchgeführt.", MsgBoxStyle.Critical, dlg.Title)
                 Exit Sub
@@ -236,6 +238,7 @@ Partial Friend Class FrmBestandNewLook
         End If
         ' Table row zeile is written to grid row zeile, so PersTW must not have more rows than
         ' this fixed count.
+        grid.Rows.Clear()
         grid.RowCount = 116
         zeile = -1
         stichtagRow = Nothing
@@ -360,7 +363,9 @@ Partial Friend Class FrmBestandNewLook
         If nurStichtag Then
             ' In nurStichtag mode the grid keeps only the matched row.
             grid.Rows.Clear()
-            grid.Rows.Add(stichtagRow)
+            If stichtagRow IsNot Nothing Then
+                grid.Rows.Add(stichtagRow)
+            End If
         End If
         Try
             grid.FirstDisplayedScrollingRowIndex = stichtagZeile
