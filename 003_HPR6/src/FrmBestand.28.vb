@@ -333,6 +333,8 @@ Partial Friend Class FrmBestand
             If vzNr > -1 Or persNr > -1 Then
                 s = "Delete from Sperren where Mitglied = " & vzNr & " and PersNr = " & persNr
                 hpr5Conn.CallSQL(s, True, True)
+                vzNr = -1
+                persNr = -1
 
             End If
             ' Passing -1, -1 only releases. The statics are reset so the next call has nothing to
@@ -349,7 +351,7 @@ Partial Friend Class FrmBestand
             msD = New clsMultiDS(s, "Sperren", hpr5Conn, False, Nothing, True)
             dt = msD.DataTable("Sperren")
             ' Any row found belongs to another user, since our own row was deleted above. The
-            ' statics are left as they were.
+            ' statics stay at -1.
             If dt.Rows.Count > 0 Then
                 StatusStripUnlockedIcon.Visible = False
 
@@ -384,8 +386,8 @@ Partial Friend Class FrmBestand
                     dr("anwender") = dr("anwender").ToString.Substring(0, 50)
                 End If
                 dt.Rows.Add(dr)
-                ' The statics are set only after Update. If Update throws, they keep the old key
-                ' and the function returns its default, False.
+                ' The statics are set only after Update. If Update throws, they stay at -1 and
+                ' the function returns its default, False.
                 msD.Update("Sperren")
                 vzNr = mnr
                 persNr = pnr
@@ -403,7 +405,7 @@ Partial Friend Class FrmBestand
 
             End If
         Catch ex As Exception
-
+            show_msg("Fehler beim Sperren: " & ex.Message, Nothing, True, MsgBoxStyle.Exclamation)
         Finally
 
         End Try

@@ -89,11 +89,15 @@ Partial Friend Class FrmBestand
                         reintritt = grdBht.Rows(0).Cells(0).Value
                     End If
                     ' A row's grid index is its age minus the first row's age. For example, with a
-                    ' first age of 58 the grid holds 58 to 67, and age 62 lands in row 4. An age
-                    ' above 67 has no row, so the outer Catch ends the fill early.
+                    ' first age of 58 the grid holds 58 to 67, and age 62 lands in row 4. Rows
+                    ' are added for ages above 67.
                     rowNr = dRow("RentenEintrittsalter") - reintritt
 
                     If rowNr > -1 Then
+                        Do While rowNr >= grdBht.Rows.Count
+                            Dim k = grdBht.Rows.Add()
+                            grdBht.Rows(k).Cells(0).Value = reintritt + k
+                        Loop
                         gRow = grdBht.Rows(rowNr)
                         gRow.Cells(1).Value = Format(dRow("tarif_m"), "#,##0.00")
                         gRow.Cells(2).Value = Format(dRow("tarif_w"), "#,##0.00")

@@ -23,6 +23,8 @@ Partial Friend Class FrmBestandNewLook
                 Dim s As String
                 s = "Delete from Sperren where Mitglied = " & dbsperreMnr & " and PersNr = " & dbsperrePnr
                 hpr5Conn.CallSQL(s, True, True)
+                dbsperreMnr = -1
+                dbsperrePnr = -1
             End If
             ' Passing -1 for both only releases the held lock and takes no new one.
             If (mnr = -1 And pnr = -1) Then
@@ -75,7 +77,7 @@ Partial Friend Class FrmBestandNewLook
                 Return True
             End If
         Catch ex As Exception
-
+            show_msg("Fehler beim Sperren: " & ex.Message, Nothing, True, MsgBoxStyle.Exclamation)
         Finally
 
         End Try
@@ -213,8 +215,8 @@ Partial Friend Class FrmBestandNewLook
                 If tbl.Rows.Count > 0 Then
                     For Each r As DataRow In tbl.Rows
                         ' The first value row sets the grid's start age, capped at 60. If that row
-                        ' has age 63, the grid covers 60 to 67 and the row lands at index 3. The
-                        ' grid only reaches age 67.
+                        ' has age 63, the grid covers 60 to 67 and the row lands at index 3. Rows
+                        ' are added for ages above 67.
                         If RentenEintrittsAlter = 0 Then
                             RentenEintrittsAlter = CInt(r.Item("RentenEintrittsalter"))
                             If RentenEintrittsAlter > 60 Then RentenEintrittsAlter = 60
@@ -229,6 +231,10 @@ Partial Friend Class FrmBestandNewLook
                         ' Rows whose age is below the start age are skipped. So the row order of
                         ' the table decides which ages show.
                         If rowIndex > -1 Then
+                            Do While rowIndex >= grdBht.Rows.Count
+                                Dim k = grdBht.Rows.Add()
+                                grdBht.Rows(k).Cells(0).Value = RentenEintrittsAlter + k
+                            Loop
                             row = grdBht.Rows(rowIndex)
                             row.Cells(1).Value = Format(r.Item("tarif_m"), "#,##0.00")
                             row.Cells(2).Value = Format(r.Item("tarif_w"), "#,##0.00")
@@ -247,6 +253,7 @@ Partial Friend Class FrmBestandNewLook
             Next
         Catch ex As Exception
             ' Any error leaves the grid as far as it got; Finally still resets the cursor.
+            show_msg("Fehler beim Laden der Beihilfetabelle: " & ex.Message, Nothing, True, MsgBoxStyle.Exclamation)
             Exit Sub
         Finally
             Me.Cursor = Cursors.Default
@@ -385,8 +392,8 @@ Partial Friend Class FrmBestandNewLook
                 tblBhts.Rows.Add(bhtRow)
             Next
             msds.Update("BhtWerte")
-            ' saveBeihAlternativ handles its own errors, so a failure there does not stop the rest
-            ' of the save.
+            ' saveBeihAlternativ passes its errors on, so a failure there stops the rest of the
+            ' save.
             saveBeihAlternativ()
             setSysPar("Beihilfeausgaben", txtRgBeihilfeausgaben.Text)
             setSysPar("BeihAllgemein", CStr(chkBeihAllgemein.Checked))
@@ -434,7 +441,7 @@ Partial Friend Class FrmBestandNewLook
             End With
             mds.Update("BhtAlternativ")
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -486,9 +493,12 @@ Partial Friend Class FrmBestandNewLook
                 personIsDirty = True
                 lblStatus.Text = "Geändert"
             End If
+            f.Dispose()
             f = Nothing
         Catch ex As Exception
             MsgBox("Fehler in Zeile 13241: " & ex.Message, vbInformation, "HPR Pensionsrückstellung")
+        Finally
+            If f IsNot Nothing Then f.Dispose()
         End Try
 
 
