@@ -33,7 +33,7 @@ Partial Friend Class FrmBestand
         On Error Resume Next
         ' The VB And evaluates both operands; neither one has side effects here.
         If Not planungsDingsStarted And frmDeactiveated Then
-            frmDeactiveated = True
+            frmDeactiveated = False
 
             If hpr5Conn Is Nothing Then Exit Sub
 

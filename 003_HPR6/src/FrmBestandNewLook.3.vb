@@ -66,10 +66,10 @@ Partial Class FrmBestandNewLook
         On Error Resume Next
 
 
-        ' Runs only after the form has been deactivated at least once. The flag is never reset
-        ' here, so every later activation repeats the refresh.
+        ' Runs only after the form has been deactivated at least once. The flag is reset
+        ' here, so the refresh runs once per deactivation.
         If planungsDingsStarted And frmDeactiveated Then
-            frmDeactiveated = True
+            frmDeactiveated = False
 
             If hpr5Conn Is Nothing Then
                 Exit Sub
