@@ -13,7 +13,7 @@ Partial Friend Class FrmBestand
         Dim JubTab As DataTable
         Dim tATzZuBerechnen As Boolean
         Dim stPersVek() As DataRow
-        Dim Index As Integer
+        Dim Index As Integer = letzteBerechnetePerson
         Dim pid As String
         Dim infoBC As ListViewItem
         Dim w1 As Boolean
@@ -266,9 +266,9 @@ Partial Friend Class FrmBestand
                 bigCalc = False
             End If
 
-            ' The format "hh" is the 12-hour clock, so a start at 14:05:09 shows as 02:05:09.
+            ' The format "HH" is the 24-hour clock, so a start at 14:05:09 shows as 14:05:09.
             Dim start_time As DateTime = Now
-            lblDauer.Text = "Start: " & Format(start_time, "hh:mm:ss")
+            lblDauer.Text = "Start: " & Format(start_time, "HH:mm:ss")
 
             'Berechnen
             If w1 = True Then

@@ -30,7 +30,7 @@ Partial Friend Class FrmBestandNewLook
         Dim oPersTW As DataTable = Nothing
         Dim oPersErgZinsen As DataTable = Nothing
 
-        Dim i As Integer
+        Dim i As Integer = letzteBerechnetePerson
         Dim Verstrichen As Integer
         Dim sql As String
         Dim lvItem As ListViewItem
@@ -305,8 +305,8 @@ Partial Friend Class FrmBestandNewLook
 
             dtStart = Now
 
-            ' "hh" is the 12-hour clock, so 14:05:00 shows as 02:05:00.
-            lblDauer.Text = "Start: " & Format(dtStart, "hh:mm:ss")
+            ' "HH" is the 24-hour clock, so 14:05:00 shows as 14:05:00.
+            lblDauer.Text = "Start: " & Format(dtStart, "HH:mm:ss")
 
             ' PersTZ and PersJub are read once for all persons. Each person's rows are then
             ' filtered in memory with Select instead of running one query per person.
@@ -416,6 +416,7 @@ Partial Friend Class FrmBestandNewLook
 
 
                                 mdsPers.Add("Select " & sql & " from PersTW where PersId =" & PersID, "PersTW", False, Nothing, True)
+                                HasTWPersonengruppe = False
 
                                 ' Only one existing result row per person is loaded.
                                 mdsPers.Add("Select TOP 1 * from PersErg where PersId =" & PersID, "PersErg", False, Nothing, True)
