@@ -644,6 +644,7 @@ Partial Friend Class FrmBestand
             tabControl1.SelectTab(tabOptionen)
             alllowTabControlDeselect = False
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         End Try
         ScreenWait(False, "")
     End Sub

@@ -387,7 +387,7 @@ Partial Friend Class FrmBestandNewLook
             tbcRG.SelectTab(tabOptionen)
             alllowTabControlDeselect = False
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ScreenWait(False, "")
     End Sub
@@ -488,6 +488,7 @@ Partial Friend Class FrmBestandNewLook
             ScreenWait(False, "")
             glob_break = True
             btnKonvertAbbrechen.Enabled = True
+            Me.Cursor = Cursors.Default
         End Try
 
     End Sub
@@ -527,6 +528,7 @@ Partial Friend Class FrmBestandNewLook
             glob_break = False
             Konvert.importV4Richttafeln(ofd.FileName)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         End Try
 
         ScreenWait(False, "")
