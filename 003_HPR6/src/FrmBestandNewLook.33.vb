@@ -58,6 +58,7 @@ Partial Friend Class FrmBestandNewLook
                     fillPnlMandant(txt_mp_MandantId.Text)
             End Select
         Catch ex As Exception
+            MsgBox("Fehler beim Löschen der Sperrung: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         Finally
             ' Runs even after a failure, so the wait state never stays on.
             ScreenWait(False)
@@ -434,7 +435,7 @@ Partial Friend Class FrmBestandNewLook
         sqlOrder = "ORDER BY " & suchFieldOrder
         If suchText.Contains("|") Then
             ' Quotes are doubled so the search text stays inside the SQL string literal.
-            sqlCrit = " " & suchField & " LIKE '%" & Join(suchText.Replace("'", "''").Split("|"), "%' OR PersNr LIKE '%") & "%'"
+            sqlCrit = " (" & suchField & " LIKE '%" & Join(suchText.Replace("'", "''").Split("|"), "%' OR " & suchField & " LIKE '%") & "%')"
         ElseIf suchText.Contains(ControlChars.NewLine) Then
             Dim strNeu As String
             strNeu = ""
@@ -446,7 +447,7 @@ Partial Friend Class FrmBestandNewLook
             ' Appending ")" and then removing "|)" drops only the final separator. For example,
             ' "A|B|" becomes "A|B|)" and then "A|B".
             suchText = (strNeu & ")").Replace("|)", "").Trim
-            sqlCrit = " " & suchField & " LIKE '%" & Join(suchText.Replace("'", "''").Split("|"), "%' OR PersNr LIKE '%") & "%'"
+            sqlCrit = " (" & suchField & " LIKE '%" & Join(suchText.Replace("'", "''").Split("|"), "%' OR " & suchField & " LIKE '%") & "%')"
         Else
             sqlCrit = " " & suchField & " LIKE '%" & suchText.Replace("'", "''") & "%'"
         End If
@@ -520,7 +521,7 @@ Partial Friend Class FrmBestandNewLook
             End If
             personenFillLstVw(False, filterForOnePerson, True, chkSuchenGanzerBestand.Checked)
         Catch ex As Exception
-
+            MsgBox("Fehler bei der Suche: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         Finally
             Me.Cursor = Cursors.Default
         End Try

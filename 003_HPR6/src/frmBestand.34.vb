@@ -112,9 +112,9 @@ Partial Friend Class FrmBestand
             appendWhere = " " & orderBy & " <> ''"
         ElseIf suchBegriff.Contains("|") Then
             ' Each "|"-separated term becomes its own LIKE on the search column, joined by OR,
-            ' with single quotes doubled. Example: "Meier|O'Neil" on Name gives " Name LIKE
-            ' '%Meier%' OR Name LIKE '%O''Neil%'".
-            appendWhere = " " & orderBy & " LIKE '%" & Join(suchBegriff.Replace("'", "''").Split("|"), "%' OR " & orderBy & " LIKE '%") & "%'"
+            ' with single quotes doubled and put in brackets. Example: "Meier|O'Neil" on Name gives
+            ' " (Name LIKE '%Meier%' OR Name LIKE '%O''Neil%')".
+            appendWhere = " (" & orderBy & " LIKE '%" & Join(suchBegriff.Replace("'", "''").Split("|"), "%' OR " & orderBy & " LIKE '%") & "%')"
         ElseIf suchBegriff.Contains(vbCrLf) Then
             Dim strLine As String = ""
             Dim strNew As String = ""
@@ -127,7 +127,7 @@ Partial Friend Class FrmBestand
             ' Appending ")" and replacing "|)" drops only the trailing separator. Example: lines
             ' "Meier" and "Schulz" give "Meier|Schulz|", which becomes "Meier|Schulz".
             suchBegriff = (strNew & ")").Replace("|)", "").Trim
-            appendWhere = " " & orderBy & " LIKE '%" & Join(suchBegriff.Replace("'", "''").Split("|"), "%' OR " & orderBy & " LIKE '%") & "%'"
+            appendWhere = " (" & orderBy & " LIKE '%" & Join(suchBegriff.Replace("'", "''").Split("|"), "%' OR " & orderBy & " LIKE '%") & "%')"
         Else
             appendWhere = " " & orderBy & " LIKE '%" & suchBegriff.Replace("'", "''") & "%'"
         End If
@@ -205,6 +205,7 @@ Partial Friend Class FrmBestand
                 personenFillLstVw(False, tSQLWhereOnly, True, chkSuchenGanzerBestand.Checked)
             End If
         Catch ex As Exception
+            MsgBox("Fehler bei der Suche: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         Finally
             Cursor = Cursors.Default
         End Try
