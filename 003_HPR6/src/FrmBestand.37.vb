@@ -267,7 +267,10 @@ Partial Friend Class FrmBestand
                     frmLogin.do_login("", "", serverName, db, "Anmelden", authMode, False, False)
                 Else
                     frmLogin.ShowDialog()
-                    If frmLogin.cancelAction Then Return False
+                    If frmLogin.cancelAction Then
+                        frmLogin.Dispose()
+                        Return False
+                    End If
                 End If
 
             Catch ex As Exception
@@ -393,6 +396,7 @@ Partial Friend Class FrmBestand
                 buildScreenSQLSERVER()
                 Return True
             End If
+            frmLogin.Dispose()
             Return False
 
         Catch ex As Exception

@@ -200,6 +200,7 @@ Partial Friend Class FrmBestandNewLook
                 Else
                     myForm.ShowDialog()
                     If myForm.cancelAction Then
+                        myForm.Dispose()
                         Return False
                     End If
                 End If
@@ -257,7 +258,7 @@ Partial Friend Class FrmBestandNewLook
                                                               bestand.Replace("'", "''") & "'", True, False)
                         If TypeOf (help) Is Exception Then
                             MsgBox(help.ToString)
-                            SQLBestand = getSQLBestand()
+                            newSQLBestand = getSQLBestand()
                         Else
                             newSQLBestand = help
                         End If
@@ -313,6 +314,7 @@ Partial Friend Class FrmBestandNewLook
 
                 Return True
             End If
+            myForm.Dispose()
             Return False
         Catch ex As Exception
             MsgBox("Fehler in Zeile 19300:" & ex.Message,
