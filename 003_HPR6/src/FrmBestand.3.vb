@@ -102,7 +102,10 @@ Partial Friend Class FrmBestand
 
                         End Select
                     Catch ex As Exception
-
+                        If Not tabControl1.SelectedTab Is Nothing Then
+                            MsgBox("Fehler beim Speichern: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
+                            resp = MsgBoxResult.Cancel
+                        End If
                     End Try
                 End If
                 ' Only Cancel stops here. No, and Yes after a successful save, fall through and

@@ -16,7 +16,7 @@ Partial Friend Class FrmBestandNewLook
     ''' <remarks></remarks>
     Private Function lookForDirtyPanelOrCancel() As Boolean
         ' The default is Yes, so closing goes ahead when the user has no save permission, when
-        ' nothing changed, when the EAkte tab is selected, or when the inner check throws.
+        ' nothing changed, when the EAkte tab is selected, or when no tab is selected.
         Dim result = MsgBoxResult.Yes
         Try
             If berechtigungSpeichern = False Then
@@ -92,7 +92,10 @@ Partial Friend Class FrmBestandNewLook
 
                     End Select
                 Catch ex As Exception
-
+                    If Not Me.tbcRG.SelectedTab Is Nothing Then
+                        MsgBox("Fehler beim Speichern: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
+                        result = MsgBoxResult.Cancel
+                    End If
                 End Try
 
 
