@@ -411,7 +411,7 @@ enddbList:
                                                 "[Betrag] single NULL," & _
                                                 "[Zins] single NULL," & _
                                                 "[Urlaub] single NULL, " & _
-                                                "[SELECT] SQLBestand int " & _
+                                                "[SQLBestand] int NULL " & _
                                                   " )"
             hpr5Conn.CallSQL(jubcrt, True, False)
             jubcrt = "CREATE NONCLUSTERED INDEX [IX_PersjubAllgemein_SQLBestand] ON [PersjubAllgemein] ([SQLBestand] Asc)" & _

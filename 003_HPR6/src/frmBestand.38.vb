@@ -306,7 +306,7 @@ Partial Friend Class FrmBestand
             End If
             ds = New clsMultiDS(sql, "persjubAllgemein", hpr5Conn, False, Nothing, False)
         Catch ex As Exception
-            comm = "CREATE TABLE PersjubAllgemein ([id] counter primary key NOT NULL,[Jahr] smallint NULL,[Betrag] single NULL,[Zins] single NULL,[Urlaub] single NULL, [SELECT] SQLBestand int  )"
+            comm = "CREATE TABLE PersjubAllgemein ([id] counter primary key NOT NULL,[Jahr] smallint NULL,[Betrag] single NULL,[Zins] single NULL,[Urlaub] single NULL, [SQLBestand] int NULL )"
             hpr5Conn.CallSQL(comm, True, False)
             comm = "CREATE NONCLUSTERED INDEX [IX_PersjubAllgemein_SQLBestand] ON [PersjubAllgemein] ([SQLBestand] Asc)WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, SORT_IN_TEMPDB = OFF, DROP_EXISTING = OFF, ONLINE = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON)"
             hpr5Conn.CallSQL(comm, True, False)
