@@ -194,7 +194,7 @@ Partial Friend Class FrmBestandNewLook
         Else
             ' Apart from "G", only digits, backspace and the copy and paste control characters
             ' pass.
-            If "1234567890".IndexOf(e.KeyChar) = -1 AndAlso "G".IndexOf(e.KeyChar) = -1 AndAlso e.KeyChar <> Chr(8) AndAlso e.KeyChar <> Chr(3) AndAlso e.KeyChar <> Chr(22) AndAlso e.KeyChar <> Chr(118) AndAlso e.KeyChar <> Chr(99) AndAlso e.KeyChar <> Chr(120) Then
+            If "1234567890".IndexOf(e.KeyChar) = -1 AndAlso "G".IndexOf(e.KeyChar) = -1 AndAlso e.KeyChar <> Chr(8) AndAlso e.KeyChar <> Chr(3) AndAlso e.KeyChar <> Chr(22) Then
                 e.Handled = True
             End If
         End If
@@ -528,8 +528,8 @@ Partial Friend Class FrmBestandNewLook
     End Sub
 
     Private Sub handleBAZBeginn()
-        Me.lblBAZWahl.Visible = True
-        Me.txtBAZWahl.Visible = True
+        Me.lblBAZWahl.Visible = Me.chkIsBeamterAufZeit.Checked
+        Me.txtBAZWahl.Visible = Me.chkIsBeamterAufZeit.Checked
     End Sub
 
     Private Sub ctxMandantsuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMandantsuchen.Click
@@ -610,7 +610,11 @@ Partial Friend Class FrmBestandNewLook
                 str = str & "'" & Replace(itm.Text, "'", "''") & "', "
             End If
         Next
-        personenFillLstVw(True, chkTxt & str.Substring(0, str.Length - 2) & ")", False, False)
+        If str.Length = 0 Then
+            personenFillLstVw(True, "", False, False)
+        Else
+            personenFillLstVw(True, chkTxt & str.Substring(0, str.Length - 2) & ")", False, False)
+        End If
     End Sub
 
     Private Sub NeuAufbauenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NeuAufbauenToolStripMenuItem.Click

@@ -50,8 +50,8 @@ Partial Friend Class FrmBestand
     End Sub
 
     Private Sub handleBAZBeginn()
-        lblBAZWahl.Visible = True
-        txtBAZWahl.Visible = True
+        lblBAZWahl.Visible = chkIsBeamterAufZeit.Checked
+        txtBAZWahl.Visible = chkIsBeamterAufZeit.Checked
     End Sub
 
     Private Sub ctxMandantsuchen_Click(sender As Object, e As EventArgs) Handles ctxMandantsuchen.Click
@@ -74,9 +74,9 @@ Partial Friend Class FrmBestand
             e.Handled = True
             Exit Sub
         End If
-        ' Allowed are digits, backspace (Chr 8), Ctrl+V (Chr 22), Ctrl+C (Chr 3) and the letters
-        ' v, c and x; every other key is swallowed.
-        If ("1234567890" & Chr(08) & Chr(22) & Chr(03) & "vcx").IndexOf(e.KeyChar) = -1 Then
+        ' Allowed are digits, backspace (Chr 8), Ctrl+V (Chr 22) and Ctrl+C (Chr 3); every other
+        ' key is swallowed.
+        If ("1234567890" & Chr(08) & Chr(22) & Chr(03)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
@@ -143,7 +143,11 @@ Partial Friend Class FrmBestand
         Next
         ' Substring drops the trailing ", " of the last entry: with "Aktive(r)" and "Waise"
         ' checked this gives "AND Personengruppe in ('Aktive(r)', 'Waise')".
-        personenFillLstVw(True, filterBed & filtervalue.Substring(0, filtervalue.Length - 2) & ")", False, False)
+        If filtervalue.Length = 0 Then
+            personenFillLstVw(True, "", False, False)
+        Else
+            personenFillLstVw(True, filterBed & filtervalue.Substring(0, filtervalue.Length - 2) & ")", False, False)
+        End If
     End Sub
 
     Private Sub NeuAufbauenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NeuAufbauenToolStripMenuItem.Click
@@ -513,14 +517,14 @@ Partial Friend Class FrmBestand
     Private Sub ATZDateKeys_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtBeginnFreistellungsPhase.KeyPress, txtBeginnArbeitsPhase.KeyPress, txtVertragsDatum.KeyPress, txtRentenEintritt.KeyPress
 
         ' As with the other key filters, plus "." as the date separator.
-        If ("1234567890." & Chr(08) & Chr(22) & Chr(03) & "vcx").IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890." & Chr(08) & Chr(22) & Chr(03)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
     End Sub
     Private Sub ATZDecimalKeys_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtATZAnzZahlungen.KeyPress, txtAufstockungsBetrag.KeyPress, txtEinmalAufwand.KeyPress, txtSVBeitraege.KeyPress, txtZinsFuss.KeyPress, txtBruttoTz.KeyPress, txtZusatzBeitragGRV.KeyPress
 
-        If ("1234567890,." & Chr(08) & Chr(22) & Chr(03) & "vcx").IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & Chr(08) & Chr(22) & Chr(03)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
         ' At most one comma is accepted; a second one is dropped.

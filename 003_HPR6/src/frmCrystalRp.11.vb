@@ -286,8 +286,8 @@ Partial Friend Class frmCrystalRp
 
     Private Sub txtAnzJahre_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAnzJahre.KeyPress
         ' Chr(8) is backspace, and Chr(3) and Chr(22) are the Ctrl+C and Ctrl+V characters. Digits
-        ' and the letters v, c and x also pass; every other key is swallowed.
-        If ("1234567890" & Chr(8) & Chr(22) & Chr(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
+        ' also pass; every other key is swallowed.
+        If ("1234567890" & Chr(8) & Chr(22) & Chr(3)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub

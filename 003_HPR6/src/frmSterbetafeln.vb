@@ -275,7 +275,7 @@ Friend Class frmSterbetafeln
     Private Sub DBG_RT_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DBG_RT.KeyPress
         ' Only digits, comma, period and backspace pass, plus Chr(22) and Chr(3), the characters
         ' produced by Ctrl+V and Ctrl+C. A minus sign cannot be typed.
-        If ("1234567890,." & ControlChars.Back & Chr(22) & Chr(3) & "vcx").IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & ControlChars.Back & Chr(22) & Chr(3)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
