@@ -144,6 +144,7 @@ Kennworteingabe_Falsch:
             If hpr5Conn.server = HPRDB.serverTyp.ACCESS Then
                 If Not setBenutzerKennwort(txtNeuesKennwort.Text, txtKennwortBisher.Text) Then
                     show_msg("Das Setzen des neuen Kennwortes ist fehlgeschlagen!", MsgBoxStyle.Critical)
+                    Return False
                 Else
                     show_msg("Das neue Kennwortes ist übernommen worden!", MsgBoxStyle.Information)
                 End If
@@ -357,7 +358,7 @@ Kennworteingabe_Falsch:
         Dim i As Integer
         Dim col As Collection = getSysParAllItems()
 
-        If My.Settings.Ansicht.Length > 0 Then
+        If My.Settings.Ansicht IsNot Nothing Then
             Try
                 Select Case My.Settings.Ansicht
                     Case "Ansicht1", ""
@@ -430,7 +431,7 @@ Kennworteingabe_Falsch:
 
 
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
             End Try
 
             txtOptDefSqlServer.Text = My.Settings.defaultNewSQLDB

@@ -211,6 +211,7 @@ BADKENNWORT:
                     show_msg("Das neue Kennwortes ist übernommen worden!", MsgBoxStyle.Information)
                 Else
                     show_msg("Das Setzen des neuen Kennwortes ist fehlgeschlagen!", MsgBoxStyle.Critical)
+                    Return False
                 End If
             End If
             Return True
@@ -395,7 +396,7 @@ BADKENNWORT:
 
         liste = getSysParAllItems()
 
-        If My.Settings.Ansicht.Length > 0 Then
+        If My.Settings.Ansicht IsNot Nothing Then
             Try
 
                 Select Case My.Settings.Ansicht
@@ -489,7 +490,7 @@ BADKENNWORT:
                 Panel20.BackColor = My.Settings.FarbeHevorhebung
 
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
             End Try
         End If
 
