@@ -102,6 +102,7 @@ Partial Friend Class FrmBestandNewLook
                             cmbSuchenPerson.Items.Add("Status")
                             cmbSuchenPerson.Items.Add("Hinweis")
                             cmbSuchenPerson.SelectedIndex = 1
+                            cmbSuchenMandant.Items.Clear()
                             cmbSuchenMandant.Items.Add("Nummer")
                             cmbSuchenMandant.Items.Add("Name")
                             cmbSuchenMandant.Items.Add("Org-Einheit")

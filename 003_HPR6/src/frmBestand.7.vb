@@ -146,6 +146,7 @@ Partial Friend Class FrmBestand
                             ' Index 1 selects "Name".
                             cmbSuchenPerson.SelectedIndex = 1
 
+                            cmbSuchenMandant.Items.Clear()
                             cmbSuchenMandant.Items.Add("Nummer")
                             cmbSuchenMandant.Items.Add("Name")
                             cmbSuchenMandant.Items.Add("Org-Einheit")
