@@ -234,7 +234,7 @@ Partial Friend Class FrmBestand
                         addPersonenLstvItem(cols, DataRow)
                     End If
                 Next DataRow
-                If showAll = False Then
+                If showAll = False And Not showReallyAll Then
                     ' Reaching the limit means rows were probably cut off. The banner reads e.g.
                     ' "1500 Personen von 4200 werden angezeigt". If the count query fails, the
                     ' banner stays hidden.
@@ -340,7 +340,7 @@ Partial Friend Class FrmBestand
             ' subitems in the same order as the settings. Only the name before the first comma is
             ' used.
             col = colenn.Current.ToString.Split(",")(0)
-            itemText = dr(col).ToString
+            If col.Length > 0 Then itemText = dr(col).ToString Else itemText = ""
 
             lstviewPers.Text = itemText.ToString
             lstviewPers.Name = dr("id")

@@ -150,7 +150,7 @@ Partial Friend Class FrmBestandNewLook
                 For Each row In tbl.Rows
                     addPersonenLstvItem(aPersCols, row)
                 Next
-                If Not showAll Then
+                If Not showAll AndAlso Not showReallyAll Then
                     ' Reaching the cap means more rows may exist. The total counts the persons of
                     ' the selected clients that match where, e.g. "1500 Personen von 4200 werden
                     ' angezeigt". A failing count query only leaves the label hidden.
@@ -229,7 +229,7 @@ Partial Friend Class FrmBestandNewLook
             e.MoveNext()
             colinfo = e.Current.ToString.Split(separator)
             currCol = colinfo(0)
-            x = dr(currCol)
+            If currCol.Length > 0 Then x = dr(currCol) Else x = ""
             ' The item text is taken from the first entry again and replaces the value set above.
             ' DBNull yields an empty text.
             itemPerson.Text = x.ToString
