@@ -226,7 +226,7 @@ Partial Friend Class FrmBestand
             mnuLizenz.Visible = HPRSettings.berechtigungLizenz Or GlobalVars.glob_Revision
 
             'DB-Pflege Menü
-            mnuImportExport.Enabled = HPRSettings.berechtigungUniSS
+            mnuUniversalschnittstelleToolStripMenuItem.Enabled = HPRSettings.berechtigungUniSS AndAlso Not GlobalVars.glob_standard
             mnuDBKomprimieren.Enabled = HPRSettings.berechtigungDBPflege
             mnuDBSichern.Enabled = HPRSettings.berechtigungDBPflege
             mnuDBWiederherstellen.Enabled = HPRSettings.berechtigungDBPflege

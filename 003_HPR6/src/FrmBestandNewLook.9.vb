@@ -94,7 +94,7 @@ Partial Friend Class FrmBestandNewLook
 			End If
 			If GlobalVars.glob_beih = True Then pnlRgBhT.Enabled = HPRSettings.berechtigungBHTAendern
 			mnuBeihilfe.Enabled = GlobalVars.glob_beih
-			pnlRgBhT.Enabled = GlobalVars.glob_beih
+			pnlRgBhT.Enabled = GlobalVars.glob_beih AndAlso HPRSettings.berechtigungBHTAendern
 			cmbRgBeihilfetarif.Enabled = GlobalVars.glob_beih
 			' The checked state mirrors the Beihilfe licence, so it resets on every call.
 			chkRgmntelBeih.Checked = GlobalVars.glob_beih
@@ -151,7 +151,7 @@ Partial Friend Class FrmBestandNewLook
 			' The licence menu is also shown in revision mode, regardless of the licence
 			' permission.
 			mnuLizenz.Visible = HPRSettings.berechtigungLizenz Or GlobalVars.glob_Revision
-			mnuImportExport.Enabled = HPRSettings.berechtigungUniSS
+			mnuUniversalschnittstelleToolStripMenuItem.Enabled = HPRSettings.berechtigungUniSS AndAlso Not GlobalVars.glob_standard
 
 			mnuDBKomprimieren.Enabled = HPRSettings.berechtigungDBPflege
 			mnuDBSichern.Enabled = HPRSettings.berechtigungDBPflege
@@ -340,7 +340,7 @@ Partial Friend Class FrmBestandNewLook
 		chkImpRGjubi.Enabled = GlobalVars.glob_Jubilaeum
 		chkImpRGPrognose.Enabled = GlobalVars.glob_prognose
 		mnuVektorenBerechnen.Enabled = HPRSettings.berechtigungSpeichern
-		mnuACCNeuerBestand.Enabled = HPRSettings.berechtigungBestandOpen
+		mnuACCNeuerBestand.Enabled = mnuACCNeuerBestand.Enabled AndAlso HPRSettings.berechtigungBestandOpen
 		mnuVekBerMandant.Enabled = HPRSettings.berechtigungSpeichern
 		ctxMandantVektorenBerechnen.Enabled = HPRSettings.berechtigungSpeichern
 		mnuBerechnungZA.Enabled = HPRSettings.berechtigungSpeichern
