@@ -3,8 +3,8 @@ Imports Microsoft.VisualBasic.FileIO
 Module gutachten
     ''' <summary>
     ''' Does nothing when no report is configured. With option_eakte the report is exported to a
-    ''' temporary PDF, filed, and deleted in Finally. On any exception a message appears and the
-    ''' whole routine calls itself again with the same arguments.
+    ''' temporary PDF, filed, and deleted in Finally. On any exception a message appears and, if
+    ''' the user chooses Retry, the whole routine calls itself again with the same arguments.
     ''' </summary>
     Friend Sub archiviereEakteUndDrucke(ByVal mid As Long, ByVal mnr As String, ByVal drucker As String, ByVal inhalt As String, ByVal nichtDrucken As Boolean, ByVal eakteDat As Date, ByVal gutaDuplex As Boolean)
         Dim tempfile As String = ""
@@ -13,8 +13,9 @@ Module gutachten
         Dim report As String = sysparFNC.getSysPar("GutaReport", "")
 
         If report.Trim = "" Then Exit Sub
+        Dim rv As ReportViewer = Nothing
         Try
-        Dim rv As New ReportViewer(My.Application.Info.Version.ToString, "1.0.4", _
+        rv = New ReportViewer(My.Application.Info.Version.ToString, "1.0.4", _
                                          "1.0.9", GlobalVars.hpr5Conn.GetConnStr, GlobalVars.hpr5Conn)
             rv.setGutachten(sysparFNC.getSysPar("GutaReport", ""))
             ' Appending "" turns Nothing into an empty string, so a missing printer means no
@@ -29,15 +30,19 @@ Module gutachten
                 rv.exportToPdf(report.Trim(), frageLaufendenVorgang, mid, artVorgang, tempfile)
                 If Not IO.File.Exists(tempfile) Then
                     MsgBox("Datei " & tempfile & " konnte nicht erstellt werden", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "HPR Pensionsrückstellung")
+                Else
+                    eakte.vorgang_to_akte(True, mid, mnr, tempfile, inhalt, eakteDat)
                 End If
-                eakte.vorgang_to_akte(True, mid, mnr, tempfile, inhalt, eakteDat)
             End If
             rv.dispose()
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly)
+            If rv IsNot Nothing Then rv.dispose()
+            Dim antwort As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.RetryCancel)
             GC.Collect()
             GC.WaitForPendingFinalizers()
-            archiviereEakteUndDrucke(mid, mnr, drucker, inhalt, nichtDrucken, eakteDat, gutaDuplex)
+            If antwort = MsgBoxResult.Retry Then
+                archiviereEakteUndDrucke(mid, mnr, drucker, inhalt, nichtDrucken, eakteDat, gutaDuplex)
+            End If
         Finally
             Try
                 ' Dir is checked first so Kill never runs on a missing file; remaining errors are
