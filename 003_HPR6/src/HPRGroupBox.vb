@@ -138,7 +138,9 @@ Public Class HPRGroupBox
             rectBack.Y = CInt(rectBack.Y + StringSize.Height / 2)
 
             ' draw back area
-            e.Graphics.FillRectangle(New SolidBrush(_backColor), rectBack)
+            Using backBrush As New SolidBrush(_backColor)
+                e.Graphics.FillRectangle(backBrush, rectBack)
+            End Using
 
             ' draw the borders
             ControlPaint.DrawBorder(e.Graphics, rectBack, _
@@ -172,8 +174,10 @@ Public Class HPRGroupBox
                 .TextRenderingHint = TextRenderingHint.ClearTypeGridFit
 
                 ' draw backcolor and text of the caption
-                .FillRectangle(New SolidBrush(_textBackColor), RectText)
-                .DrawString(Text, Font, New SolidBrush(ForeColor), RectText)
+                Using textBackBrush As New SolidBrush(_textBackColor), textBrush As New SolidBrush(ForeColor)
+                    .FillRectangle(textBackBrush, RectText)
+                    .DrawString(Text, Font, textBrush, RectText)
+                End Using
             End With
         End With
     End Sub
