@@ -8,6 +8,8 @@ Public Class HPRListView
 
     Private _items As HPRListViewItemCollection
     Private _alternateColor As Color
+    Private _regularFont As Font
+    Private _boldFont As Font
 
     Public Sub New()
         MyBase.New()
@@ -16,8 +18,8 @@ Public Class HPRListView
         InitializeComponent()
         ' Color is a structure, so the collection keeps its own copy. Later changes to
         ' _alternateColor reach it only through setColor.
-        _items = New HPRListViewItemCollection(Me, _alternateColor)
         _alternateColor = Color.White
+        _items = New HPRListViewItemCollection(Me, _alternateColor)
         Me.FullRowSelect = True
     End Sub
 
@@ -42,6 +44,9 @@ Public Class HPRListView
     End Sub
 
     Private Function getFont(ByVal bold As Boolean) As Font
+        If bold AndAlso _boldFont IsNot Nothing Then Return _boldFont
+        If Not bold AndAlso _regularFont IsNot Nothing Then Return _regularFont
+        ' The family is not disposed: under Mono the font keeps using it.
         Dim FontFamily As New FontFamily("Tahoma")
         Dim FontStile As FontStyle
         If bold Then
@@ -49,7 +54,13 @@ Public Class HPRListView
         Else
             FontStile = FontStyle.Regular
         End If
-        Return New Font(FontFamily, 8.25, FontStile)
+        Dim result As New Font(FontFamily, 8.25, FontStile)
+        If bold Then
+            _boldFont = result
+        Else
+            _regularFont = result
+        End If
+        Return result
     End Function
 
     Public Overloads Property ListViewItemSorter() As System.Collections.IComparer
