@@ -45,7 +45,7 @@ Friend Module HPRSettings
         Dim ds As clsMultiDS
 
         Try
-            If neuesKennWort.Length = 0 Or neuesKennWort.Length = 0 Then
+            If neuesKennWort.Length = 0 Or altesKennWort.Length = 0 Then
                 Return False
             End If
             ds = New clsMultiDS("Select * from ktab where kn='" & Replace(angemeldeterBenutzer, "'", "''") & "' and kk='" & Replace(altesKennWort, "'", "''") & "'", "ktab", GlobalVars.hpr5Conn, False, Nothing, False)
@@ -200,6 +200,9 @@ Friend Module HPRSettings
                             li = GlobalVars.hpr5Conn.CallSQL("select IS_ROLEMEMBER ('db_datareader')", True, True)
                             If li = 1 Then
                                 readBenutzerBerechtigungen = True
+                            Else
+                                setBerechtigung()
+                                Return False
                             End If
                         End If
                     End If
@@ -271,6 +274,8 @@ Friend Module HPRSettings
             kennwortAktiv = True
             Return True
         Catch ex As Exception
+            MsgBox(ex.Message, 48, "HPR Pensionsrückstellung")
+            Return True
         End Try
         Return False
     End Function
