@@ -48,7 +48,7 @@ Module Historie
     ''' </summary>
     Function unterschiedeAnzeigen(ByVal id As Integer) As Dictionary(Of Integer, Dictionary(Of String, String))
         Dim Unterschiede As New Dictionary(Of Integer, Dictionary(Of String, String))
-        Dim histMDS As New clsMultiDS("SELECT pos, inhalt FROM historie WHERE persId=" & id, "historie", GlobalVars.hpr5Conn, False, Nothing, False)
+        Dim histMDS As New clsMultiDS("SELECT pos, inhalt FROM historie WHERE persId=" & id & " ORDER BY pos", "historie", GlobalVars.hpr5Conn, False, Nothing, False)
         Dim akt As String = getSaveString(id, histMDS)
 
         'Speichert alle Veränderungen
@@ -123,6 +123,17 @@ Module Historie
             Next
         Next
 
+        ' Current rows beyond the archived ones are deleted.
+        For Each tabelle As String In New String() {"PersVek", "PersTZ", "PersJub"}
+            Dim anzahl As Integer = 0
+            While restmap.ContainsKey(tabelle & (anzahl + 1)) AndAlso restmap(tabelle & (anzahl + 1)).Count > 0
+                anzahl += 1
+            End While
+            For i As Integer = histMDS.DataTable(tabelle).Rows.Count - 1 To anzahl Step -1
+                histMDS.DataTable(tabelle).Rows(i).Delete()
+            Next
+        Next
+
         'Datensätze aktualisieren:
         histMDS.Update("Person")
         histMDS.Update("PersDyn")
@@ -154,20 +165,24 @@ Module Historie
     End Sub
 
     ''' <summary>
-    ''' Writes Table{[col:value,col:value,]}. All rows go into one block, one after another, and
+    ''' Writes Table{[col:value,col:value,]}. Each row goes into its own block, a table without rows
+    ''' writes one empty block, and
     ''' null is written as an empty value. The format has no escaping, so a comma or "]}" in a value
     ''' splits it when read back.
     ''' </summary>
     Private Sub dtToString(ByVal table As String, ByVal mds As clsMultiDS, ByRef content As StringBuilder)
-        content.Append(table).Append("{[")
+        If mds.DataTable(table).Rows.Count = 0 Then
+            content.Append(table).Append("{[").Append("]}")
+        End If
         Dim row As DataRow
         For Each row In mds.DataTable(table).Rows
+            content.Append(table).Append("{[")
             Dim col As DataColumn
             For Each col In mds.DataTable(table).Columns
                 content.Append(col.ColumnName).Append(":").Append(row(col.ColumnName)).Append(",")
             Next
+            content.Append("]}")
         Next
-        content.Append("]}")
     End Sub
 
     ''' <summary>
@@ -254,7 +269,7 @@ Module Historie
 
     ''' <summary>
     ''' mds is passed ByVal, so a clsMultiDS created here for Nothing is not seen by the caller. A
-    ''' failure loading Person is ignored and the other four tables are still added.
+    ''' failure loading Person is passed on to the caller.
     ''' </summary>
     Private Sub loadData(ByVal id As Integer, ByVal mds As clsMultiDS)
         Try
@@ -264,7 +279,7 @@ Module Historie
                 mds.Add("SELECT * FROM Person WHERE ID=" & id, "Person", False, Nothing, False)
             End If
         Catch ex As Exception
-
+            Throw
         End Try
         mds.Add("SELECT * FROM PersDyn WHERE PersId=" & id, "PersDyn", False, Nothing, False)
         mds.Add("SELECT * FROM PersJub WHERE PersId=" & id, "PersJub", False, Nothing, False)
