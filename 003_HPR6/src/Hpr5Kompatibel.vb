@@ -32,7 +32,7 @@ Module Hpr5Kompatibel
                 aVorlage = "HGB modifiziertes Teilwertverfahren nach Engbroks"
             Case "HGB Anwartschaftsbarwertverfahren (PUC)", vorlagePUCSAVE
                 aVorlage = "HGB Anwartschaftsbarwertverfahren (PUC)"
-            Case vorlageIFRSSAVE
+            Case "IFRS (IAS 19) Anwartschaftsbarwertverfahren", vorlageIFRSSAVE
                 aVorlage = "IFRS (IAS 19) Anwartschaftsbarwertverfahren"
             Case "" : aVorlage = vorlageESTGSAVE
             Case Else : aVorlage = vorlageESTGSAVE
