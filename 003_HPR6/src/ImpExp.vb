@@ -67,6 +67,7 @@ Module ImpExp
         Else
             logLib = GlobalVars.data_lib
         End If
+        If My.Settings.IELogDatei.Trim <> "" Then logLib = My.Settings.IELogDatei.Trim
         ' Control lookups and event wiring only happen on the first call.
         If toolSave IsNot Nothing Then Exit Sub
         BeschriftungZusatz1 = z1
@@ -94,7 +95,6 @@ Module ImpExp
         btnLogDatei = DirectCast(globFrmBestand.pnlImpExpKopf.Controls("btnLogDatei"), Button)
         txtLogDatei = DirectCast(globFrmBestand.pnlImpExpKopf.Controls("txtLogDatei"), TextBox)
         protokollVorhanden = Dir(logLib & "\HPRimportLog.txt") <> ""
-        If My.Settings.IELogDatei.Trim <> "" Then logLib = My.Settings.IELogDatei.Trim
         txtLogDatei.Text = logLib
         cmbIEUmsetzung = DirectCast(globFrmBestand.pnlImpExpKopf.Controls("cmbIEKVBWUmsetzung"), ComboBox)
         txtIeGebJahr = DirectCast(globFrmBestand.pnlImpExpKopf.Controls("txtIEKVBWGebJahr"), TextBox)
@@ -427,6 +427,7 @@ Module ImpExp
             mds.Update("IESchemas")
             fillCmb()
         Catch ex As Exception
+            show_msg("Fehler beim Speichern des Schemas " & cmbSchemaName.Text & ex.Message, Nothing, True, MsgBoxStyle.Exclamation)
 
         End Try
         Cursor.Current = Cursors.Default
@@ -751,10 +752,10 @@ Module ImpExp
                     Else
                         mitglied = sql.Substring(mitgliedMid, mitgliedEnd - mitgliedMid).Trim
                     End If
-                    sql = sql.Replace(mitglied, "xxx")
+                    sql = sql.Remove(mitgliedMid, If(mitgliedEnd = -1, sql.Length, mitgliedEnd) - mitgliedMid).Insert(mitgliedMid, "xxx")
                     If Not (mitglied.StartsWith("'") Or mitglied.StartsWith("""")) Then mitglied = "'" & mitglied
                     If Not (mitglied.EndsWith("'") Or mitglied.EndsWith("""")) Then mitglied &= "'"
-                    sql = sql.Replace("xxx", mitglied.Trim & ")")
+                    sql = sql.Remove(mitgliedMid, 3).Insert(mitgliedMid, mitglied.Trim & ")")
                     ' The search continues after the current condition, so "mitglied='a1' or
                     ' mitglied='b2'" gets two subselects.
                     mitgliedStart = sql.IndexOf("Mitglied=", mitgliedMid)
@@ -814,7 +815,13 @@ Module ImpExp
                 ' Personengruppe <> 'x'". This runs before wrap lowercases the text.
                 thisSQL = thisSQL.Replace("WHERE AND", "WHERE")
             Else
-                thisSQL &= addSQL
+                Dim orderPos As Int32 = thisSQL.IndexOf("ORDER BY", StringComparison.CurrentCultureIgnoreCase)
+                If orderPos = -1 Then
+                    thisSQL &= addSQL
+                Else
+                    If thisSQL.Substring(0, orderPos).IndexOf("WHERE", StringComparison.CurrentCultureIgnoreCase) = -1 Then addSQL = " WHERE" & addSQL.Substring(4)
+                    thisSQL = thisSQL.Insert(orderPos, addSQL & " ")
+                End If
             End If
         End If
         thisSQL = wrap(thisSQL)
@@ -837,8 +844,7 @@ Module ImpExp
 
 
             Dim fi As New System.IO.FileInfo(textFileName)
-            ' This writes and deletes a file test.txt in the target folder, so an existing file of
-            ' that name there is overwritten and removed.
+            ' This writes and deletes a temporary file with a unique name in the target folder.
             If Not canWriteDir(fi.DirectoryName) Then Exit Sub
 
             ' Encoding.Default is the system ANSI code page, which is also what the import reads
@@ -887,7 +893,7 @@ Module ImpExp
                     If PersErg2IsNeeded AndAlso inhaltM IsNot Nothing Then inhaltM.RowFilter = "Persid=" & persid
                     If PersDynIsNeeded AndAlso inhaltE IsNot Nothing Then inhaltE.RowFilter = "Persid=" & persid
                     If PersJubIsNeeded AndAlso inhaltT IsNot Nothing Then inhaltT.RowFilter = "Persid=" & persid
-                    If mandantIsNeeded AndAlso Not IsDBNull(dr("mid")) AndAlso inhaltB IsNot Nothing Then inhaltB.RowFilter = "id=" & dr("mid")
+                    If mandantIsNeeded AndAlso inhaltB IsNot Nothing Then inhaltB.RowFilter = If(IsDBNull(dr("mid")), "id IS NULL", "id=" & dr("mid"))
                     datensatz = ""
                     For ColCount = 1 To fieldNames.Count
                         inhalt = ""
@@ -913,7 +919,7 @@ Module ImpExp
                                     End If
                                 End If
                             Case "Mandant"
-                                If inhaltB IsNot Nothing Then
+                                If inhaltB IsNot Nothing AndAlso inhaltB.Count > 0 Then
                                     inhalt = inhaltB(0)(CStr(fieldNames(ColCount))) & ""
                                 End If
                             Case "PersTZ"
@@ -973,8 +979,9 @@ Module ImpExp
 
     Private Function canWriteDir(ByVal directoryName As String) As Boolean
         Try
-            Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(directoryName & "/test.txt", "test", False)
-            Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(directoryName & "/test.txt")
+            Dim testFile As String = Path.Combine(directoryName, Guid.NewGuid.ToString("N") & ".tmp")
+            Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(testFile, "test", False)
+            Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(testFile)
             Return True
         Catch ex As Exception
             MsgBox("Verzeichnis nicht schreibbar!")
@@ -1200,7 +1207,7 @@ Module ImpExp
                                 Case constIEUmsKVBW
                                     ' drDyn is only assigned when a PersDyn field is selected, so
                                     ' this block needs that selection.
-                                    If IsDate(drPerson("gebdat")) Then
+                                    If PersDynIsNeeded AndAlso IsDate(drPerson("gebdat")) Then
                                         Dim gebDat = CType(drPerson("gebdat"), Date).Year
                                         ' CDbl throws if the birth-year text is not numeric. The
                                         ' exception leaves the line loop and ends the whole import
@@ -1281,8 +1288,8 @@ Module ImpExp
                             Exit For
                         End If
                     Next
-                    If i = 100 Then
-                        ausgabeDatei &= "0.txt"
+                    If i > 100 Then
+                        ausgabeDatei &= "_" & Now.ToString("yyyyMMddHHmmss") & ".txt"
                     End If
                     objStreamWriterTest.WriteLine("Bitte korigieren Sie die Fehler in der Datei '" & ausgabeDatei & "' und nehmen diese auch zum erneuten Importlauf")
                 End If
@@ -1479,11 +1486,13 @@ Module ImpExp
                     ' for the loop below.
                     sortNr()
                     Application.DoEvents()
+                    Dim checkedPos As Int32 = 0
                     For i = 0 To grdFelder.Rows.Count - 1
                         If grdFelder.Rows(CInt(i)).Cells(0).Value Then
                             dataTypes = dataTypes & privDelim & grdFelder.Rows(CInt(i)).Cells(2).Value
-                            If grdFelder.Rows(CInt(i)).Cells(2).Value = "Mitglied" Then posMitglied = CInt(i)
-                            If grdFelder.Rows(CInt(i)).Cells(2).Value = "PersNr" Then posPersNr = CInt(i)
+                            If grdFelder.Rows(CInt(i)).Cells(2).Value = "Mitglied" Then posMitglied = checkedPos
+                            If grdFelder.Rows(CInt(i)).Cells(2).Value = "PersNr" Then posPersNr = checkedPos
+                            checkedPos += 1
                         End If
                     Next
                     If dataTypes.Length < 17 Then
@@ -1532,7 +1541,7 @@ Module ImpExp
         mds.get_DataTable("Mandant").Rows.Add(dr)
         mds.Update("Mandant")
         Dim dv As DataView = mds.get_DataTable("Mandant").DefaultView
-        dv.RowFilter = "Mitglied='" & mitglied & "'"
+        dv.RowFilter = "Mitglied='" & mitglied.Replace("'", "''") & "'"
         If dv.Count = 1 Then
             dr("ID") = hpr5Conn.CallSQL("SELECT top 1 id from Mandant where Mitglied='" & mitglied.Replace("'", "''") & "' order by id desc", True, False)
             Return CType(dr("ID"), Int64)
@@ -1559,8 +1568,8 @@ Module ImpExp
             MID = createMandant(mitglied, mds)
         End If
         ' The key joins the mandant id and the personnel number, e.g. MID 12 and PersNr "345" give
-        ' "i12345".
-        key = "i" & MID & PersNr
+        ' "i12|345".
+        key = "i" & MID & "|" & PersNr
         ' Keys are only recorded for persons created in this run. A second new line with the same
         ' mandant and PersNr is rejected, but an existing person matched below can be updated by
         ' several lines.
@@ -1572,7 +1581,7 @@ Module ImpExp
         dv = mds.get_DataTable("Person").DefaultView
         ' The Person table was loaded without a filter at import start and also holds rows added
         ' during this run. Only exactly one match counts as an update of an existing person.
-        dv.RowFilter = "MID=" & MID & " And  PersNr='" & PersNr & "'"
+        dv.RowFilter = "MID=" & MID & " And  PersNr='" & PersNr.Replace("'", "''") & "'"
 
         If dv.Count = 1 Then
             streamer.WriteLine("SATZ Änderung: PersNr = " & PersNr & " Mitglied = " & mitglied)
@@ -1586,7 +1595,7 @@ Module ImpExp
                 Return Nothing
             Else
                 streamer.WriteLine("SATZ Neu: PersNr = " & PersNr & " Mitglied = " & mitglied)
-                key = "i" & MID & PersNr
+                key = "i" & MID & "|" & PersNr
                 If cImportedKeys.Contains(key) Then
                     streamer.WriteLine("Fehler:PersNr = " & PersNr & " für Mandant " & mitglied & " wurde doppelt vergeben")
                     Return Nothing

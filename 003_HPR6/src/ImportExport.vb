@@ -424,9 +424,9 @@ Module ImportExport
         mitglied = fields.getItem(row, "Mandant.Mitglied")
         dv = mds.DataTable("Mandant").DefaultView
         If hpr5Conn.server = HPRDB.serverTyp.ACCESS Then
-            dv.RowFilter = "Mitglied='" & mitglied.Trim() & "'"
+            dv.RowFilter = "Mitglied='" & mitglied.Trim().Replace("'", "''") & "'"
         Else
-            dv.RowFilter = "Mitglied='" & mitglied.Trim() & "' AND SQLBestand=" & sqlServer.SQLBestand
+            dv.RowFilter = "Mitglied='" & mitglied.Trim().Replace("'", "''") & "' AND SQLBestand=" & sqlServer.SQLBestand
         End If
         If dv.Count <> 0 Then
             dataRow = dv(0).Row
@@ -546,7 +546,7 @@ Module ImportExport
         dv.AllowEdit = True
         ' A person is identified by client and trimmed PersNr together, so the same PersNr under
         ' another client is a different person.
-        dv.RowFilter = "MID=" & mid & " AND PersNr='" & nummer.Trim() & "'"
+        dv.RowFilter = "MID=" & mid & " AND PersNr='" & nummer.Trim().Replace("'", "''") & "'"
 
         If dv.Count = 0 And Not schema.PersonenAnlegen Then
             result.ungueltig += 1

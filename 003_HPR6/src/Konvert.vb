@@ -1238,7 +1238,7 @@ Module Konvert
             Try
                 ' A record is imported only when exactly one client matches. No match or several
                 ' matches are logged, and the record is dropped.
-                dtHPRMandantView.RowFilter = "Mitglied='" & drEAkte1("mitglied") & "'"
+                dtHPRMandantView.RowFilter = "Mitglied='" & Replace("" & drEAkte1("mitglied"), "'", "''") & "'"
                 If dtHPRMandantView.Count = 1 Then
                     drEAkte2("mid") = dtHPRMandantView(0)("id")
                     drEAkte2("Datum") = drEAkte1("datum")
