@@ -132,18 +132,26 @@ Public MustInherit Class ImpExpBasis
                     For Each g As Integer In filter.Gruppen
                         lstGrp.Add(g.ToString)
                     Next
-                    Dim dat As clsMultiDS = New clsMultiDS("SELECT id FROM Person WHERE mid in (" & Join(lstGrp.ToArray, ",") & ")", "Person", hpr5conn, False, Nothing, False)
-                    For Each dr As DataRow In dat.DataTable("Person").Rows
-                        lstPers.Add(CStr(dr.Item("id")))
-                    Next
-                    dat = Nothing
+                    If lstGrp.Count > 0 Then
+                        Dim dat As clsMultiDS = New clsMultiDS("SELECT id FROM Person WHERE mid in (" & Join(lstGrp.ToArray, ",") & ")", "Person", hpr5conn, False, Nothing, False)
+                        For Each dr As DataRow In dat.DataTable("Person").Rows
+                            lstPers.Add(CStr(dr.Item("id")))
+                        Next
+                        dat = Nothing
+                    Else
+                        lstPers = Nothing
+                    End If
                 Else
                     lstPers = Nothing
                 End If
             End If
 
             If lstPers IsNot Nothing Then
-                strReturn &= "id in (" & Join(lstPers.ToArray, ",") & ") "
+                If lstPers.Count > 0 Then
+                    strReturn &= "id in (" & Join(lstPers.ToArray, ",") & ") "
+                Else
+                    strReturn &= "1=0 "
+                End If
             End If
             If filter.Personengruppen.Trim <> "" Then
                 If strReturn.EndsWith("WHERE ") Then
