@@ -43,6 +43,37 @@ Public Class GutachtenTests
     End Sub
 
     ''' <summary>
+    ''' Gutachten erstellen mit einer Vorlage, die es nicht gibt (el. Akte, FastReport): eine Fehlermeldung, nach Abbrechen
+    ''' ist Schluss (sonst rief sich der Ablauf nach jeder Meldung mit denselben Werten wieder auf; ab der dritten Meldung
+    ''' nimmt der Test ihm die Vorlage, damit er endet).
+    ''' </summary>
+    <Fact>
+    Public Sub Gutachten_mit_fehlender_Vorlage_meldet_den_Fehler_einmal()
+        Dim meldungen = StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.option_eakte = True
+                HPR6.My.Settings.fr = True
+                sysparFNC.setSysPar("GutaReport", Path.Combine(Path.GetTempPath(), "fehlt.frx"))
+                Dim gesehen As New List(Of Form)
+                Dim zaehler As New Windows.Forms.Timer With {.Interval = 50, .Enabled = True}
+                AddHandler zaehler.Tick,
+                    Sub()
+                        gesehen.AddRange(Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso Not gesehen.Contains(f)).ToList)
+                        If gesehen.Count >= 3 Then sysparFNC.setSysPar("GutaReport", "")
+                    End Sub
+                Try
+                    gutachten.archiviereEakteUndDrucke(1, "1", "", "Gutachten", True, Now, False)
+                Finally
+                    zaehler.Dispose()
+                    HPR6.My.Settings.fr = False
+                    GlobalVars.option_eakte = False
+                End Try
+            End Sub, True)
+
+        Assert.Single(meldungen)
+    End Sub
+
+    ''' <summary>
     ''' Die Inhaltsangabe, nach der der Berichtsdialog archiviert (frmCrystalRp.btnArchive_Click): nach OK liest der Aufrufer
     ''' ok und den Text, und das Fenster darunter ist wieder bedienbar (unter Mono ließ Hide es gesperrt).
     ''' </summary>
