@@ -87,6 +87,34 @@ Public Class FastReportViewerTests
         Assert.True(General.DateTimeEquals(rp.LastChangeTimeUTC.Value, kopie.LastChangeTimeUTC.Value))
     End Sub
 
+    ''' <summary>
+    ''' Archivieren in die elektronische Akte (Eakte.eaNeueDatei) mit einer Datei, die schon unter dem Archivordner liegt:
+    ''' sie bleibt, wo sie ist, und der Akteneintrag nennt sie (nicht einen neuen Namen, unter dem es keine Datei gibt).
+    ''' </summary>
+    <Fact>
+    Public Sub Akteneintrag_einer_Datei_im_Archiv_nennt_die_Datei()
+        Dim archiv As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hprea" & Guid.NewGuid.ToString("N").Substring(0, 8))).FullName & Path.DirectorySeparatorChar
+        Dim datei As String = archiv & "brief.pdf"
+        File.WriteAllText(datei, "Brief")
+        Dim akte As DataTable = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                HPR6.My.Settings.fr = True
+                Try
+                    Dim rv As New HPR6.ReportViewer(HPR6.My.Application.Info.Version.ToString, "1.0.4", "1.0.9", HPR6.GlobalVars.hpr5Conn.GetConnStr, HPR6.GlobalVars.hpr5Conn)
+                    Eakte.archiveWurzel = archiv
+                    Eakte.eaNeueDatei("1", 1, "Brief", datei, Now)
+                    rv.dispose()
+                Finally
+                    HPR6.My.Settings.fr = False
+                End Try
+                akte = New HPR6.clsMultiDS("SELECT * FROM elAkte WHERE Inhalt='Brief'", "t", HPR6.GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t")
+            End Sub, True)
+
+        Assert.True(File.Exists(CStr(akte.Rows(0)("Pfad")) & CStr(akte.Rows(0)("Datei"))))
+        Directory.Delete(archiv, True)
+    End Sub
+
     <Fact>
     Public Sub Bericht_mit_Parametern_und_Daten_als_PDF()
         Dim personen As New DataSet
