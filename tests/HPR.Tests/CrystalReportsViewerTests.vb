@@ -120,4 +120,42 @@ Public Class CrystalReportsViewerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Technische_Rentner_des_Mandanten_mit_Feuerwehrzulage()
+        Dim db = Path.Combine(ordner, "bestand.hpr")
+        File.Copy(Path.Combine(DatenbankTests.hpr6Ausgabe(), "Daten", "bestand.hpr"), db)
+        Using con As New SqliteConnection("Data Source=" & db), cmd = con.CreateCommand
+            con.Open()
+            ' Bund; Stichtag 31.12.2024. Ein Feuerwehrbeamter von 1964 bei Mandant 1, ein Aktiver von 1955 bei Mandant 2.
+            cmd.CommandText =
+                "INSERT INTO Mandant (id, Mitglied, MandantName) VALUES (2, '200', 'Zweckverband');" &
+                "INSERT INTO Person (id, MID, PersNr, Name, gebdat, zulage, personengruppe) VALUES (3, 1, '1003', 'Brand, Paul', '1964-01-01 00:00:00', 'Feuerwehrzulage', 'Aktive(r)'), (4, 2, '2001', 'Fremd, Otto', '1955-01-01 00:00:00', '', 'Aktive(r)');" &
+                "WITH RECURSIVE j(n) AS (SELECT 0 UNION ALL SELECT n + 1 FROM j WHERE n < 5) " &
+                "INSERT INTO PersTW (PersId, Stichtag, twg, bwg) SELECT p.id, date('2024-12-31', '+' || n || ' years') || ' 00:00:00', 1000 + n, 2000 + n FROM j, Person p WHERE p.id IN (3, 4)"
+            cmd.ExecuteNonQuery()
+        End Using
+        Dim berichte = Path.Combine(CStr(crv.GetType("CrystalReportsViewer.General").GetMethod("getProgramData", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)), "Reports")
+        Directory.CreateDirectory(berichte)
+        Dim vorlage = Path.Combine(berichte, "HPR699.rpt")
+        File.Copy(Path.Combine(DatenbankTests.hpr6Ausgabe(), "Reports", "HPR699.rpt"), vorlage, True)
+        Dim pdf = Path.Combine(ordner, "bericht.pdf")
+
+        Dim version As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.HPRVersion"), "6.5", "1.0.4", "1.0.9")
+        Dim frm As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.frmCrystalReportsViewer"),
+                                                     version, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, "JET", db, "", "admin", "")
+        Dim kultur = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            frm.exportToPDF(vorlage, "Mandant", 1, "Technische Rentner zu Versorgungsempfängern", pdf)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = kultur
+        End Try
+
+        ' Nur Personen des Mandanten 1; der Feuerwehrbeamte von 1964 geht mit 62 in den Ruhestand (01.01.2026).
+        Using doc = PdfDocument.Open(pdf)
+            Dim text = String.Join(" ", doc.GetPages().Select(Function(p) String.Join(" ", p.GetWords().Select(Function(w) w.Text))))
+            Assert.Equal("Technische Rentner zu Versorgungsempfängern Stichtag 31.12.2024 PersNr Name Mandant Stichtag Teilwert Barwert Sterbewahrscheinlichkeit 1003 Brand, Paul Beispiel GmbH 31.12.2026 1.002,00 2.002,00", text)
+        End Using
+    End Sub
+
 End Class
