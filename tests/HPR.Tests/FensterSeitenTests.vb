@@ -172,6 +172,34 @@ Public Class FensterSeitenTests
     End Sub
 
     ''' <summary>
+    ''' Ein Beihilfetarif, dessen erste Zeile das Alter 63 hat: die Seite (ab Alter 60) zeigt jeden Satz beim Alter seiner
+    ''' Zeile, und ihr Knopf speichert ihn dort wieder.
+    ''' </summary>
+    <Fact>
+    Public Sub Beihilfetarif_ab_63_bleibt_beim_Alter_seiner_Saetze()
+        Dim gespeichert As DataTable = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & GlobalVars.DATA_MDB), cmd As Mono.Data.Sqlite.SqliteCommand = cn.CreateCommand
+                    cn.Open()
+                    cmd.CommandText = "INSERT INTO BhTarif (id, Name, WaM, WaW, IrM, IrW) VALUES (1, 'Beispieltarif', 0, 0, 0, 0);" &
+                        "INSERT INTO BhtWerte (BhtId, RentenEintrittsAlter, tarif_m, tarif_w) VALUES (1, 63, 630, 631), (1, 64, 640, 641), (1, 65, 650, 651), (1, 66, 660, 661), (1, 67, 670, 671)"
+                    cmd.ExecuteNonQuery()
+                End Using
+                GlobalVars.glob_beih = True
+                Try
+                    GetType(FrmBestand).GetMethod("buildStartBerechtigungen", alle).Invoke(frm, Nothing)
+                    BerechnungTests.klicke(frm, "mnuBeihilfe")
+                    BerechnungTests.klicke(frm, "btnBhtSave")
+                Finally
+                    GlobalVars.glob_beih = False
+                End Try
+                gespeichert = New clsMultiDS("SELECT RentenEintrittsAlter, tarif_m FROM BhtWerte WHERE BhtId=1 AND tarif_m>0 ORDER BY RentenEintrittsAlter", "t", GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t")
+            End Sub, True)
+        Assert.Equal({"63:630", "64:640", "65:650", "66:660", "67:670"}, gespeichert.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & ":" & CDbl(r(1))))
+    End Sub
+
+    ''' <summary>
     ''' Eine geänderte Rechengrundlage fragt beim Klick auf eine Person einmal (der Klick fragt, der Seitenwechsel danach nicht
     ''' noch einmal) und Ja speichert sie; ebenso fragt das Öffnen eines Bestands nach einer Berechnung einmal nach der Person.
     ''' </summary>
