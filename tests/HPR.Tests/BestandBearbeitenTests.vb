@@ -79,6 +79,38 @@ Public Class BestandBearbeitenTests
     End Sub
 
     ''' <summary>
+    ''' Beide Personen des ersten Mandanten werden in seine Kopie verschoben, die ihre Nummern schon hat; der
+    ''' Anwender lässt die Nummern ändern (Ja), und jede bekommt eine eigene neue Nummer.
+    ''' </summary>
+    <Fact>
+    Public Sub Verschobene_Personen_bekommen_verschiedene_neue_Nummern()
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim ja As New Timer With {.Interval = 200, .Enabled = True}
+                AddHandler ja.Tick,
+                    Sub()
+                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToList
+                            f.DialogResult = DialogResult.Yes
+                        Next
+                    End Sub
+                DirectCast(frm.MainMenuStrip.Items("mnuMandant"), ToolStripMenuItem).DropDownItems("mnuMandantKopieren").PerformClick()
+                Dim conn As clsConn = GlobalVars.hpr5Conn
+                Dim kopie As Integer = anzahl(conn, "SELECT id FROM Mandant WHERE Mitglied='1 (Kopie)'")
+                frm.lstMandanten.SelectedItems.Clear()
+                frm.lstMandanten.Items.Cast(Of ListViewItem).First(Function(i) CInt(i.Tag) = kopie).Selected = True
+
+                Dim alle As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                GetType(FrmBestand).GetField("selectedPersonen", alle).SetValue(frm, "1;2")
+                GetType(FrmBestand).GetField("selectedPersonen4move", alle).SetValue(frm, True)
+                GetType(FrmBestand).GetMethod("personenEinfügen", alle).Invoke(frm, Nothing)
+                ja.Dispose()
+
+                Assert.Equal(4, anzahl(conn, "SELECT count(*) FROM Person WHERE MID=" & kopie))
+                Assert.Equal(4, anzahl(conn, "SELECT count(DISTINCT PersNr) FROM Person WHERE MID=" & kopie))
+            End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Die geänderte Nummer des Mandanten, den der Start zeigt, steht nach dem Speichern gleich in der Mandantenliste.
     ''' </summary>
     <Fact>
