@@ -27,6 +27,18 @@ Public Class BestandBearbeitenTests
         Return CInt(conn.CallSQL(sql, True))
     End Function
 
+    ''' <summary>Ein Zeitgeber, der jedes Meldungsfenster mit Ja beantwortet, wie ein Anwender.</summary>
+    Private Shared Function jaAufFragen() As Timer
+        Dim ja As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler ja.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToList
+                    f.DialogResult = DialogResult.Yes
+                Next
+            End Sub
+        Return ja
+    End Function
+
     ''' <summary>
     ''' Rechtsklick auf die Personenliste, bevor Personen ausgeschnitten oder kopiert wurden; das
     ''' Verfahren des Mandanten wählt seine Rechengrundlagen, ohne eine Zeile nach der Beschriftung
@@ -86,13 +98,7 @@ Public Class BestandBearbeitenTests
     Public Sub Verschobene_Personen_bekommen_verschiedene_neue_Nummern()
         StartTests.imHauptfenster(
             Sub(frm)
-                Dim ja As New Timer With {.Interval = 200, .Enabled = True}
-                AddHandler ja.Tick,
-                    Sub()
-                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToList
-                            f.DialogResult = DialogResult.Yes
-                        Next
-                    End Sub
+                Dim ja As Timer = jaAufFragen()
                 DirectCast(frm.MainMenuStrip.Items("mnuMandant"), ToolStripMenuItem).DropDownItems("mnuMandantKopieren").PerformClick()
                 Dim conn As clsConn = GlobalVars.hpr5Conn
                 Dim kopie As Integer = anzahl(conn, "SELECT id FROM Mandant WHERE Mitglied='1 (Kopie)'")
@@ -108,6 +114,28 @@ Public Class BestandBearbeitenTests
                 Assert.Equal(4, anzahl(conn, "SELECT count(*) FROM Person WHERE MID=" & kopie))
                 Assert.Equal(4, anzahl(conn, "SELECT count(DISTINCT PersNr) FROM Person WHERE MID=" & kopie))
             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Bekommt eine Person die Nummer der anderen und wird die Frage nach dem Speichern mit Ja beantwortet,
+    ''' scheitert das Speichern; die Frage gibt dann Abbrechen zurück, so dass der Aufrufer die Eingabe nicht verwirft.
+    ''' </summary>
+    <Fact>
+    Public Sub Gescheitertes_Speichern_der_Person_gibt_Abbrechen()
+        Dim antwort As MsgBoxResult
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim ja As Timer = jaAufFragen()
+                Dim alle As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                frm.lstPersonen.SelectedItems.Clear()
+                frm.lstPersonen.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = "Muster, Max").Selected = True
+                GetType(FrmBestand).GetMethod("showPerson", alle).Invoke(frm, Nothing)
+                frm.Controls.Find("txtPersonNummer", True)(0).Text = "1002"
+                antwort = CType(GetType(FrmBestand).GetMethod("askPersonSavingOrCancel", alle).Invoke(frm, Nothing), MsgBoxResult)
+                ja.Dispose()
+            End Sub)
+
+        Assert.Equal(MsgBoxResult.Cancel, antwort)
     End Sub
 
     ''' <summary>
