@@ -292,4 +292,46 @@ Public Class HauptfensterEreignisTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' E-Akte › Datei öffnen, eine PDF, die schon im Archivordner liegt, mit „Speichern und entfernen“ archivieren: die
+    ''' Zeile in elAkte nennt diese Datei, und das Schließen der Akte löscht sie nicht.
+    ''' </summary>
+    <Fact>
+    Public Sub Datei_im_Archivordner_bleibt_die_archivierte_Datei()
+        Dim archiv As String = Path.Combine(Path.GetTempPath(), "hprea" & Guid.NewGuid.ToString("N"))
+        Dim datei As String = Path.Combine(archiv, "brief.pdf")
+        Directory.CreateDirectory(archiv)
+        File.WriteAllText(datei, "%PDF-1.4")
+        Dim zeilen As DataTable = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                HauptfensterTests.eakteOeffnen(frm, archiv & "/")
+                ' Der Anwender gibt im Dialog den Pfad ein und bestätigt jede Meldung.
+                Dim anwender As New Timer With {.Interval = 100, .Enabled = True}
+                AddHandler anwender.Tick,
+                    Sub()
+                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                            If f.GetType.Name = "MessageBoxForm" Then
+                                f.Close()
+                            Else
+                                f.ActiveControl.Text = datei
+                                f.AcceptButton.PerformClick()
+                            End If
+                        Next
+                    End Sub
+                BerechnungTests.klicke(frm, "tlEakteOpenFile")
+                FensterSeitenTests.feld(frm, "txtEakteInhalt").Text = "Im Archiv"
+                BerechnungTests.klicke(frm, "tlEakteSaveRemove")
+                Eakte.closeEA()
+                anwender.Dispose()
+                zeilen = New clsMultiDS("SELECT Pfad, Datei FROM elAkte WHERE Inhalt='Im Archiv'", "t", GlobalVars.hpr5Conn, False, Nothing, True).DataTable("t")
+                GlobalVars.option_eakte = False
+            End Sub)
+
+        Assert.Equal(1, zeilen.Rows.Count)
+        Assert.Equal(datei, (zeilen.Rows(0)("Pfad") & zeilen.Rows(0)("Datei")).Replace("\", "/"))
+        Assert.True(File.Exists(datei))
+        Directory.Delete(archiv, True)
+    End Sub
+
 End Class

@@ -98,7 +98,7 @@ Public Class HauptfensterTests
     ''' Mandant › E-Akte hinter der Lizenzprüfung (option_eakte, wie eine Lizenz mit el. Akte es setzt), Archivordner archiv.
     ''' Jeder Test ist ein neuer Programmstart: die E-Akte bindet Scanner und Felder neu an dieses Fenster.
     ''' </summary>
-    Private Shared Sub eakteOeffnen(frm As FrmBestand, archiv As String)
+    Friend Shared Sub eakteOeffnen(frm As FrmBestand, archiv As String)
         For Each feld As String In {"dynamicDotNetTwain", "lblSeiten"}
             GetType(Eakte).GetField(feld, BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
         Next
