@@ -108,6 +108,30 @@ Public Class MitgelieferteDatenTests
     End Sub
 
     <Fact>
+    Public Sub Eigenes_Schema_exportiert_jeden_Wert_unter_seinem_Kopf()
+        Dim datei As String = Path.Combine(ordner, "eigen.txt")
+        Dim erwartet As New List(Of String) From {"Person.PersNr;Nachname"}
+        StartTests.imHauptfenster(
+            Sub(frm)
+                ' Import/Export › Neu: ein Schema mit PersNr und Name, der Name mit Alias
+                Dim schema As New ImpExpSchema With {.Name = "Eigen", .Separator = ";", .Pfad = datei, .Log = "", .SQLAbfrage = ""}
+                schema.Felder.Add(New ImpExpFeld("PersNr", "PersNr", "Person", "", 1) With {.DefaultValue = "", .AliasName = ""})
+                schema.Felder.Add(New ImpExpFeld("Name", "Name", "Person", "", 2) With {.DefaultValue = "", .AliasName = "Nachname"})
+                ' Exportieren: Arbeit und Abschluss des Hintergrundprozesses nacheinander in diesem Thread
+                Using f As New frmImpExp
+                    Dim proc As New ExpProcess(schema, f)
+                    Dim arbeit As New System.ComponentModel.DoWorkEventArgs(Nothing)
+                    GetType(ExpProcess).GetMethod("export", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(proc, {proc, arbeit})
+                    GetType(ExpProcess).GetMethod("finish", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(proc, {proc, New System.ComponentModel.RunWorkerCompletedEventArgs(arbeit.Result, Nothing, False)})
+                End Using
+                For Each dr As DataRow In New clsMultiDS("SELECT PersNr, Name FROM Person", "Person", GlobalVars.hpr5Conn, False, Nothing, False).DataTable("Person").Rows
+                    erwartet.Add(dr("PersNr") & ";" & dr("Name"))
+                Next
+            End Sub, True)
+        Assert.Equal(erwartet, File.ReadAllLines(datei))
+    End Sub
+
+    <Fact>
     Public Sub Richttafeln_sichern_schreibt_die_Richttafeldatenbank()
         Dim sicherung As String = Path.Combine(ordner, "HPR5db2_sicherung.mdb")
         StartTests.imHauptfenster(
