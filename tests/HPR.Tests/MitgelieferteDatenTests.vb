@@ -108,6 +108,32 @@ Public Class MitgelieferteDatenTests
     End Sub
 
     <Fact>
+    Public Sub Universalschnittstelle_legt_PersNr_23_in_Mandant_1_und_PersNr_3_in_Mandant_12_an()
+        Dim datei As String = Path.Combine(ordner, "prexp.txt")
+        Dim angelegt As Integer
+        Try
+            StartTests.imHauptfenster(
+                Sub(frm)
+                    GlobalVars.hpr5Conn.CallSQL("INSERT INTO Mandant (id, Mitglied, MandantName) VALUES (12, '12', 'Zwölf')", True, False)
+                    exportiere(frm, datei, "Versorgungsart", "Personengruppe")
+                    ' die erste Person als neue PersNr 23 in Mandant 1 und als neue PersNr 3 in Mandant 12
+                    Dim zeilen As List(Of String) = File.ReadAllLines(datei, Text.Encoding.Default).ToList
+                    Dim kopf As String() = zeilen(1).Split(CChar(vbTab))
+                    Dim neu = Function(z As String, mitglied As String, persNr As String) String.Join(vbTab, z.Split(CChar(vbTab)).Select(Function(w, i) If(kopf(i) = "Mitglied", mitglied, If(kopf(i) = "PersNr", persNr, w))))
+                    Dim daten As Integer = zeilen.IndexOf("[Data]") + 1
+                    zeilen = zeilen.Take(daten).Concat({neu(zeilen(daten), "1", "23"), neu(zeilen(daten), "12", "3")}).ToList
+                    File.WriteAllLines(datei, zeilen, Text.Encoding.Default)
+                    DirectCast(FensterSeitenTests.feld(frm, "chkIEPersonenAnlegen"), CheckBox).Checked = True
+                    klicke(FensterSeitenTests.feld(frm, "btnIEImport"))
+                    angelegt = CInt(GlobalVars.hpr5Conn.CallSQL("SELECT count(*) FROM Person WHERE (MID=1 AND PersNr='23') OR (MID=12 AND PersNr='3')", True, False))
+                End Sub, True)
+        Finally
+            GlobalVars.glob_standard = True
+        End Try
+        Assert.Equal(2, angelegt)
+    End Sub
+
+    <Fact>
     Public Sub Eigenes_Schema_exportiert_jeden_Wert_unter_seinem_Kopf()
         Dim datei As String = Path.Combine(ordner, "eigen.txt")
         Dim erwartet As New List(Of String) From {"Person.PersNr;Nachname"}
