@@ -187,10 +187,21 @@ Public Class ImpExpGenerell
                                 End If
                             Next
                         Else
-                            ' Other tables are read at the Person row index i, so their rows must
-                            ' line up with the Person rows. Double quotes become single quotes so
-                            ' the field quoting stays intact.
-                            strZeile.Add("""" & mds.DataTable(col.Table).Rows(i).Item(col.fi).ToString().Replace("""", "'").Replace(Separator, "*sep*") & """")
+                            ' Mandant rows are matched by the person's mid, other tables by persId.
+                            ' A missing row gives an empty value. Double quotes become single quotes
+                            ' so the field quoting stays intact.
+                            Dim drPerson As DataRow = mds.DataTable("Person").Rows(i)
+                            Dim treffer() As DataRow
+                            If col.Table.Trim = "Person" Then
+                                treffer = New DataRow() {drPerson}
+                            ElseIf col.Table.Trim = "Mandant" Then
+                                treffer = mds.DataTable(col.Table).Select("id=" & drPerson("mid").ToString)
+                            Else
+                                treffer = mds.DataTable(col.Table).Select("persId=" & drPerson("id").ToString)
+                            End If
+                            Dim strWert As String = ""
+                            If treffer.Length > 0 Then strWert = treffer(0).Item(col.fi).ToString()
+                            strZeile.Add("""" & strWert.Replace("""", "'").Replace(Separator, "*sep*") & """")
                         End If
                     Next
 
@@ -259,7 +270,7 @@ Public Class ImpExpGenerell
                 If value Is Nothing OrElse value.Trim = "" Then
                     tmpvalue = 0
                 Else
-                    tmpvalue = CInt(value)
+                    tmpvalue = CLng(value)
                 End If
                 Return tmpvalue
             ElseIf column.DataType.Name.ToLower.Trim = "boolean" Then
@@ -365,11 +376,13 @@ Public Class ImpExpGenerell
             persId.Add(dr("id").ToString)
         Next
         'Danach Mandant draufziehen
+        If mid.Count = 0 Then mid.Add("NULL")
+        If persId.Count = 0 Then persId.Add("NULL")
         mds.Add("SELECT id, " + Join(tables("Mandant").ToArray, ", ") + " FROM Mandant WHERE id in (" + Join(mid.ToArray, ",") + ")", "Mandant", False)
         tables.Remove("Mandant")
         'und nun alle übrigen Tabellen der Import Spalten für alle Personen draufziehen
         For Each tbl As String In tables.Keys
-            mds.Add("SELECT id, " + Join(tables(tbl).ToArray, ", ") + " FROM " + tbl + " WHERE persId in (" + Join(persId.ToArray, ",") + ")", tbl, False)
+            mds.Add("SELECT id, persId, " + Join(tables(tbl).ToArray, ", ") + " FROM " + tbl + " WHERE persId in (" + Join(persId.ToArray, ",") + ")", tbl, False)
         Next
         Return mds
 
@@ -394,7 +407,9 @@ Public Class ImpExpGenerell
         mds.Add("SELECT * FROM Person WHERE PersNr='" + Replace(persNr, "'", "''") + "' and MID=" + CStr(mid), "Person", False)
         If mds.DataTable("Person").Rows.Count = 0 Then
             If PersonenAnlegen Then
-                mds.DataTable("Person").Rows.Add(mds.DataTable("Person").NewRow)
+                Dim drNeu As DataRow = mds.DataTable("Person").NewRow
+                drNeu("MID") = mid
+                mds.DataTable("Person").Rows.Add(drNeu)
                 Return mds.DataTable("Person")
             Else
                 Return Nothing
@@ -417,7 +432,9 @@ Public Class ImpExpGenerell
         For Each table In tables
             mds.Add("SELECT * FROM " + table + " WHERE PersId=" + CStr(pid), table, False)
             If mds.DataTable(table).Rows.Count = 0 Then
-                mds.DataTable(table).Rows.Add(mds.DataTable(table).NewRow)
+                Dim drNeu As DataRow = mds.DataTable(table).NewRow
+                drNeu("PersId") = pid
+                mds.DataTable(table).Rows.Add(drNeu)
             End If
         Next
     End Sub
