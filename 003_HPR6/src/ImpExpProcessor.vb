@@ -193,7 +193,7 @@ Public Class ImpExpProcessor
                 Dim split = input.Split(New String() {"]["}, StringSplitOptions.None)
                 Dim writeVektor As Dictionary(Of String, List(Of String())) = New Dictionary(Of String, List(Of String()))
                 For Each x As String In split
-                    Dim internalSplits = x.Split(New String() {"||"}, StringSplitOptions.None)
+                    Dim internalSplits = x.Split(New String() {"||"}, 2, StringSplitOptions.None)
                     ' A block without "||" or with no rows is skipped, so that vector type ends up
                     ' with no rows.
                     If internalSplits.Length > 1 Then
@@ -218,9 +218,10 @@ Public Class ImpExpProcessor
                         drNew.Item("PersId") = persId
                         drNew.Item("VektorArt") = vektorArt
                         ' Each row needs at least three parts, or indexing throws. Values are
-                        ' assigned as text and converted by the column type.
+                        ' assigned as text and converted by the column type; an empty Wert is
+                        ' stored as DBNull.
                         drNew.Item("Jahr") = data(0).Trim()
-                        drNew.Item("Wert") = data(1).Trim()
+                        drNew.Item("Wert") = dbnullDef(data(1))
                         drNew.Item("Datum") = data(2).Trim()
                     Next
                 Next

@@ -158,6 +158,23 @@ Public Class MitgelieferteDatenTests
     End Sub
 
     <Fact>
+    Public Sub Vektor_mit_leerem_Wert_kommt_aus_dem_Import_wie_exportiert()
+        Dim gelesen As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersVek (PersId, VektorArt, Jahr, Wert, Datum) VALUES (1, 'Ar', 2019, NULL, #2019-01-01#)", True, False)
+                GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersVek (PersId, VektorArt, Jahr, Wert, Datum) VALUES (1, 'Ar', 2020, 2, #2020-01-01#)", True, False)
+                ' Feld 230 (Vektoren) wie im Export geschrieben und im Import wieder gelesen
+                Dim processor As New ImpExpProcessor
+                processor.getDB(1)
+                processor.updateVek(230, processor.processVek(230))
+                processor.save()
+                gelesen = CStr(GlobalVars.hpr5Conn.CallSQL("SELECT count(*) & '/' & count(Wert) FROM PersVek WHERE PersId=1 AND (Wert IS NULL OR Wert=2)", True, False))
+            End Sub, True)
+        Assert.Equal("2/1", gelesen)
+    End Sub
+
+    <Fact>
     Public Sub Richttafeln_sichern_schreibt_die_Richttafeldatenbank()
         Dim sicherung As String = Path.Combine(ordner, "HPR5db2_sicherung.mdb")
         StartTests.imHauptfenster(
