@@ -75,14 +75,15 @@ Public Class ImpProcess
         Dim res As New Result(0, 0, 0, 0, 0, 0)
         data = New List(Of Dictionary(Of String, String))
 
-        ' A file that cannot be opened ends the run before any database work, and e.Result is left
-        ' unset.
+        ' A file that cannot be opened ends the run before any database work, and e.Result holds
+        ' the empty counts.
         Try
             openFile()
         Catch ex As Exception
             msgs.Add(1, ex.Message)
             writeLog(ex.Message, True, ToolTipIcon.Error)
             ReportProgress(100, ex.Message)
+            e.Result = res
             Exit Sub
         End Try
 
@@ -134,7 +135,6 @@ Public Class ImpProcess
                 If Not saveData.has(i, "Mandant.Mitglied") Then
                     msgs.Add(count, "Mitglied fehlt!")
                     res.ungueltig += 1
-                    count += 1
                     Continue For
                 End If
 
@@ -164,7 +164,6 @@ Public Class ImpProcess
                     If Not saveData.has(i, "Person.PersNr") Then
                         msgs.Add(count, "Personendaten fehlerhaft!")
                         res.ungueltig += 1
-                        count += 1
                         Continue For
                     End If
                 End If
@@ -173,8 +172,7 @@ Public Class ImpProcess
                 writeLog(ex.Message, False, ToolTipIcon.Error)
                 res.ungueltig += 1
             Finally
-                ' Finally also runs after Continue For, so skipped rows advance count here as well
-                ' as above.
+                ' Finally also runs after Continue For, so skipped rows advance count here too.
                 count += 1
                 If diff <> 0 Then
                     If count Mod diff = 0 Then ReportProgress(0, res)
@@ -288,7 +286,8 @@ Public Class ImpProcess
             cn.Close()
             Return ds1
         Catch ex As Exception
-            msgs.Add(-1, ex.Message)
+            msgs(-1) = ex.Message
+            Throw
         End Try
         Return Nothing
     End Function
@@ -331,7 +330,7 @@ Public Class ImpProcess
                             Catch ex2 As Exception
                             End Try
 
-                        Loop Until .Rows(0).Item(col - 1) & "" = ""
+                        Loop Until col >= .Columns.Count OrElse .Rows(0).Item(col - 1) & "" = ""
                         If isCustom Then zeile = customSchema.ModifyDataToImport(zeile, hpr5Conn)
                         data.Add(zeile)
                         res.fehlerfrei += 1
@@ -341,7 +340,7 @@ Public Class ImpProcess
                     Finally
                         res.gelesen += 1
                     End Try
-                Loop Until .Rows(row - 1).Item(0) & "" = ""
+                Loop Until row >= .Rows.Count OrElse .Rows(row - 1).Item(0) & "" = ""
             End With
         Else
             Dim ueber As String = stream.ReadLine

@@ -157,6 +157,37 @@ Public Class MitgelieferteDatenTests
         Assert.Equal(erwartet, File.ReadAllLines(datei))
     End Sub
 
+    ''' <summary>Arbeit und Abschluss eines Hintergrundprozesses nacheinander in diesem Thread.</summary>
+    Private Shared Sub arbeite(ByVal proc As System.ComponentModel.BackgroundWorker, ByVal arbeit As String)
+        Dim e As New System.ComponentModel.DoWorkEventArgs(Nothing)
+        proc.GetType.GetMethod(arbeit, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(proc, {proc, e})
+        proc.GetType.GetMethod("finish", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(proc, {proc, New System.ComponentModel.RunWorkerCompletedEventArgs(e.Result, Nothing, False)})
+    End Sub
+
+    <Fact>
+    Public Sub Eigenes_Schema_liest_seinen_Excel_Export()
+        Dim datei As String = Path.Combine(ordner, "eigen.xlsx")
+        Dim vorher, nachher As New List(Of String)
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim schema As New ImpExpSchema With {.Name = "Eigen", .Separator = ";", .Pfad = datei, .Log = "", .SQLAbfrage = ""}
+                schema.Felder.Add(New ImpExpFeld("Mitglied", "Mitglied", "Mandant", "", 1) With {.DefaultValue = "", .AliasName = ""})
+                schema.Felder.Add(New ImpExpFeld("PersNr", "PersNr", "Person", "", 2) With {.DefaultValue = "", .AliasName = ""})
+                schema.Felder.Add(New ImpExpFeld("Name", "Name", "Person", "", 3) With {.DefaultValue = "", .AliasName = ""})
+                Dim namen = Function() New clsMultiDS("SELECT Name FROM Person ORDER BY id", "Person", GlobalVars.hpr5Conn, False, Nothing, False).DataTable("Person").Rows.Cast(Of DataRow).Select(Function(dr) CStr(dr("Name") & "")).ToList
+                vorher = namen()
+                ' Export in die Mappe, Namen leeren, die Mappe wieder importieren
+                Using f As New frmImpExp
+                    f.txtImpExpTime.Text = "0"
+                    arbeite(New ExpProcess(schema, f), "export")
+                    GlobalVars.hpr5Conn.CallSQL("UPDATE Person SET Name=''", True, False)
+                    arbeite(New ImpProcess(schema, f), "import")
+                End Using
+                nachher = namen()
+            End Sub, True)
+        Assert.Equal(vorher, nachher)
+    End Sub
+
     <Fact>
     Public Sub Vektor_mit_leerem_Wert_kommt_aus_dem_Import_wie_exportiert()
         Dim gelesen As String = ""
