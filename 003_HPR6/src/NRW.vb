@@ -162,6 +162,7 @@ Public Class NRW
 
             Catch ex As Exception
                 MsgBox("Fehler in Zeile 88: " & ex.Message, vbCritical, "HPR Pensionsrückstellung")
+                Return 0
             End Try
         End If
 
