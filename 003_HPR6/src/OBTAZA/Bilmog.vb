@@ -55,8 +55,8 @@ Module Bilmog
                     isValSet = True
                     minVal = CDec(vek(0, ct1))
                     ' diff stays 0 when the first positive entry sits at buf_Altersrente_ab
-                    ' itself.
-                    If buf_Altersrente_ab <> ct1 Then diff = CDec((mxVal - minVal) / (buf_Altersrente_ab - ct1 - 1))
+                    ' itself or one slot before it.
+                    If buf_Altersrente_ab - ct1 > 1 Then diff = CDec((mxVal - minVal) / (buf_Altersrente_ab - ct1 - 1))
                 End If
                 ' ct2 counts only positive entries, so a zero inside the ramp gives 0 in that slot
                 ' and the ramp resumes at the next step.
@@ -95,7 +95,7 @@ Module Bilmog
                 If isValSet = False Then
                     isValSet = True
                     minVal = CDec(vek(0, ct1))
-                    If buf_Altersrente_ab <> ct1 Then diff = CDec((mxVal - minVal) / (buf_Altersrente_ab - ct1 - 1))
+                    If buf_Altersrente_ab - ct1 > 1 Then diff = CDec((mxVal - minVal) / (buf_Altersrente_ab - ct1 - 1))
                 End If
                 retVek(ct1) = minVal + diff * ct2
                 ct2 += 1
