@@ -199,6 +199,9 @@ Public Class ConvProcess
 
                         num = num + 1
                     Next
+                    If line.EndsWith(schema.Separator) Then
+                        line = line.Substring(0, line.Length - schema.Separator.Length)
+                    End If
                     line = line & vbCrLf
                 End If
             Next
@@ -1263,7 +1266,7 @@ Public Class ConvProcess
         If fields.Length <> 0 Then
             Dim i As Integer
 
-            For Each key As String In fields(0).Keys
+            For Each key As String In fields.First(Function(f) f IsNot Nothing).Keys
                 line.Append(key).Append(schema.Separator)
             Next
             ' This removes the trailing separator, e.g. "a;b;" becomes "a;b", using the
@@ -1794,9 +1797,9 @@ Public Class ConvProcess
 
             Return ds
         Catch ex As Exception
-            ' On any error the message is logged under -1, and Nothing is returned instead of
-            ' throwing.
-            msgs.Add(-1, ex.Message)
+            ' The error is passed on, so that readText asks for another sheet name, and a second
+            ' failure is logged under -1 by the converter.
+            Throw
         End Try
 
         Return Nothing
