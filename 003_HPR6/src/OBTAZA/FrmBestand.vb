@@ -300,14 +300,14 @@ Partial Class FrmBestand
 
         End Select
 
+        ' This packs the enabled fields into consecutive rows so hidden fields leave no gaps.
+        setPosition()
+
         ' Tab order follows each control's Top at this moment. Two controls with the same Top get
         ' the same TabIndex.
         For Each ctrl In tabAbweichungen.Controls
             ctrl.TabIndex = ctrl.Top
         Next
-
-        ' This packs the enabled fields into consecutive rows so hidden fields leave no gaps.
-        setPosition()
 
         ' Only D-AK and D-EAK build the employer-concept part. Every other view disables both
         ' deviation checkboxes and removes the commitments tab. Höhe and Top are still 0 when they
