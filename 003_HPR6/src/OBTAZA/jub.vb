@@ -241,6 +241,7 @@ Friend Module jub
                             End If
 
                             jubiBetrag = persKonto.Item("Betrag")
+                            UrlaubVerg = 0
 
                             'mit Urlaubsvergütung erhoehen. 
                             If isBeamtenVersorgung Then
