@@ -152,20 +152,23 @@ Friend Module Projektion
             'laden
             For Each zeile In dt.Rows
                 Dim tmpx As Integer = zeile("flds")
+                Dim qsi As Single = If(zeile("fldqsi") Is DBNull.Value, 0, zeile("fldqsi"))
+                Dim qsa As Single = If(zeile("fldqsa") Is DBNull.Value, 0, zeile("fldqsa"))
+                Dim isx As Single = If(zeile("fldis") Is DBNull.Value, 0, zeile("fldis"))
                 ' Below 65, fldqsgrPA is a copy of the stored fldqsgr. Qxg is still calculated
                 ' only to advance lxa and lxg.
                 If tmpx < 65 Then
-                    Qxg(tmpx) = getFLDQSG(mordw, nextG, zeile("flds"), zeile("fldqsi"), zeile("fldqsa"), zeile("fldis"), -1, 64)
+                    Qxg(tmpx) = getFLDQSG(mordw, nextG, zeile("flds"), qsi, qsa, isx, -1, 64)
                     zeile("fldqsgrPA") = zeile("fldqsgr")
                     lxg(tmpx + 1) = Math.Round(lxg(tmpx) * (1 - Qxg(tmpx)), 1)
-                    lxa(tmpx + 1) = Math.Round(lxa(tmpx) * (1 - zeile("fldqsa") - zeile("fldis")), 1)
+                    lxa(tmpx + 1) = Math.Round(lxa(tmpx) * (1 - qsa - isx), 1)
                 Else
                     If tmpx > 74 Then
                         zeile("fldqsgrPA") = zeile("fldqsgr")
                     Else
                         ' With WAlter 64, ages 65 to 74 take the trend-scaled base qxg branch,
                         ' which needs no lx values.
-                        Qxg(tmpx) = getFLDQSG(mordw, nextG, zeile("flds"), zeile("fldqsi"), zeile("fldqsa"), zeile("fldis"), -1, 64)
+                        Qxg(tmpx) = getFLDQSG(mordw, nextG, zeile("flds"), qsi, qsa, isx, -1, 64)
                         zeile("fldqsgrPA") = Math.Round(Qxg(tmpx), 6)
                     End If
                 End If
