@@ -95,7 +95,7 @@ Module Projektion2018
                     End If
                 End If
                 qsw(x) = getFLDQSW(geschl, G, dr("flds"))
-                If Not check(dr("fldqsw"), qsw(x)) Then Stop
+                If dr("fldqsw") IsNot DBNull.Value AndAlso Not check(dr("fldqsw"), qsw(x)) Then Stop
             Next
         Next
 
