@@ -35,8 +35,8 @@ Module ReportDesc
     ''' without a title and for any load error.
     ''' </summary>
     Private Function fillReport(ByVal path As String) As reportsDesc
+        Dim rpt As New ReportDocument
         Try
-            Dim rpt As New ReportDocument
             rpt.Load(path)
             Dim summaryInfo As CrystalDecisions.CrystalReports.Engine.SummaryInfo
             summaryInfo = rpt.SummaryInfo
@@ -66,6 +66,9 @@ Module ReportDesc
             End If
             summaryInfo = Nothing
         Catch ex As Exception
+        Finally
+            rpt.Close()
+            rpt.Dispose()
         End Try
         Return Nothing
     End Function
@@ -83,7 +86,16 @@ Module ReportDesc
         If gutachtenReport <> "" Then
             Dim newReportDesc As reportsDesc = fillReport(gutachtenReport)
             If Not newReportDesc Is Nothing Then
-                colReports.Add(newReportDesc)
+                Dim alreadyListed As Boolean = False
+                For Each known As reportsDesc In colReports
+                    If String.Compare(known.fileName, newReportDesc.fileName, ignoreCase:=True) = 0 AndAlso known.Beschreibung = newReportDesc.Beschreibung Then
+                        alreadyListed = True
+                        Exit For
+                    End If
+                Next
+                If Not alreadyListed Then
+                    colReports.Add(newReportDesc)
+                End If
             End If
         End If
 
@@ -353,7 +365,7 @@ Module ReportDesc
                             Catch ex As Exception
                             End Try
                         End If
-                        Select Case desc.fileName.ToUpper
+                        Select Case If(desc.fileName.ToUpper.StartsWith("HPR"), "hpr" & desc.fileName.ToUpper.Substring(3), desc.fileName.ToUpper)
                             Case "hpr603BW2.RPT"
                                 desc.visible = False
                             Case "hpr601.RPT"

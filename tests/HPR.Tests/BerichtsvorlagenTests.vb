@@ -93,4 +93,24 @@ Public Class BerichtsvorlagenTests
         Assert.Equal({"1 2024 500 450", "1 2025 510 0"}, ds.Tables("Vektoren").Rows.Cast(Of DataRow).Select(Function(r) r("PersId") & " " & r("Jahr") & " " & r("VektorAR") & " " & r("VektorIR")))
     End Sub
 
+    ''' <summary>
+    ''' Die gespeicherte Liste der Crystal-Vorlagen beim nächsten Start (ReportDesc): die Demolizenz hat kein Modul
+    ''' Beihilfe, also bleibt 611 verborgen, ebenso 609, das die Liste nie zeigt.
+    ''' </summary>
+    <Fact>
+    Public Sub Gespeicherte_Vorlagenliste_nach_Modul_und_Vorlage_sichtbar()
+        Dim sichtbar As New Dictionary(Of String, Boolean)
+        StartTests.imHauptfenster(
+            Sub(frm)
+                HPR6.My.Settings.ReportsDesc = "HPR601.rpt|Übersicht|True|Bestand||True|;HPR609.rpt|Teilwertentwicklung getrennt|True|Bestand||True|;HPR611.rpt|Beihilfe|True|Bestand||True|;"
+                ReportDesc.colReports = Nothing
+                For Each desc As ReportDesc.reportsDesc In ReportDesc.getColReports()
+                    sichtbar(desc.fileName) = desc.visible
+                Next
+                ReportDesc.colReports = Nothing
+            End Sub, True)
+
+        Assert.Equal({True, False, False}, {sichtbar("HPR601.rpt"), sichtbar("HPR609.rpt"), sichtbar("HPR611.rpt")})
+    End Sub
+
 End Class
