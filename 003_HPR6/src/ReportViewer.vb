@@ -403,9 +403,9 @@ Public Class ReportViewer
         ' For Mandant, id is matched against mid, so every person of the client counts. Otherwise
         ' id selects one person.
         If kategorie = "Mandant" Then
-            value = "SELECT Person.ID, ATZJN, BeihilfeVJN, BeihilfePJN, count(PersJUB.Jahr) as Jub1, count(SELECT count(Jahr) FROM PersJubAllgemein) as Jub2 FROM (Person LEFT JOIN PersJUB ON PersJUB.PersId=Person.ID) WHERE mid=" & id & " GROUP BY ATZJN, BeihilfeVJN, BeihilfePJN, Person.ID"
+            value = "SELECT Person.ID, ATZJN, BeihilfeVJN, BeihilfePJN, count(PersJUB.Jahr) as Jub1, (SELECT count(Jahr) FROM PersJubAllgemein) as Jub2 FROM (Person LEFT JOIN PersJUB ON PersJUB.PersId=Person.ID) WHERE mid=" & id & " GROUP BY ATZJN, BeihilfeVJN, BeihilfePJN, Person.ID"
         Else
-            value = "SELECT Person.ID, ATZJN, BeihilfeVJN, BeihilfePJN, count(PersJUB.Jahr) as Jub1, count(SELECT count(Jahr) FROM PersJubAllgemein) as Jub2 FROM (Person LEFT JOIN PersJUB ON PersJUB.PersId=Person.ID) WHERE id = " & id & " GROUP BY ATZJN, BeihilfeVJN, BeihilfePJN, Person.ID"
+            value = "SELECT Person.ID, ATZJN, BeihilfeVJN, BeihilfePJN, count(PersJUB.Jahr) as Jub1, (SELECT count(Jahr) FROM PersJubAllgemein) as Jub2 FROM (Person LEFT JOIN PersJUB ON PersJUB.PersId=Person.ID) WHERE id = " & id & " GROUP BY ATZJN, BeihilfeVJN, BeihilfePJN, Person.ID"
         End If
         Dim ds As clsMultiDS = New clsMultiDS(value, "Person", hpr5Conn, False, Nothing, False)
         For Each dr As DataRow In ds.DataTable("Person").Rows
@@ -550,15 +550,17 @@ Public Class ReportViewer
         If frmBestandFunc.globFrmBestand.lstPersonen.SelectedItems.Count Then
             ip = CInt(frmBestandFunc.globFrmBestand.lstPersonen.SelectedItems.Item(0).Tag)
         End If
+        Dim eakteId As String = If(gd.StartsWith("("), CStr(frmBestandFunc.globFrmBestand.lstMandanten.SelectedItems.Item(0).Tag), gd)
         Dim connstring As String = hpr5Conn.ConnStr
         ' Access connection strings are used as they are. For other servers the password is
         ' appended as ";password=...".
         If hpr5Conn.server <> HPRDB.serverTyp.ACCESS Then connstring &= ";password=" & hpr5Conn.pw
         If beforeOpen IsNot Nothing Then beforeOpen()
         Dim reporter As New HPR6.ReportViewer(My.Application.Info.Version.ToString, "1.0.4", "1.0.9", connstring, hpr5Conn)
-        ' When the viewer closes, grdEakte is refilled through Eakte.fillGridEakte for gd.
+        ' When the viewer closes, grdEakte is refilled through Eakte.fillGridEakte for the
+        ' selected client.
         reporter.setOnClose(Function()
-                                Eakte.fillGridEakte(frmBestandFunc.globFrmBestand.grdEakte, CLng(gd))
+                                Eakte.fillGridEakte(frmBestandFunc.globFrmBestand.grdEakte, CLng(eakteId))
                             End Function)
         ' The viewer sorts by personnel number only when the PersSort parameter is "N".
         reporter.setNachPNRSortieren(sysparFNC.getSysPar("PersSort", "") = "N")
