@@ -57,7 +57,7 @@ Module ReportsVerwaltung
 
 
                 Catch ex As Exception
-                    MsgBox("Fehler beim Hinzufügen von " & col(i))
+                    MsgBox("Fehler beim Hinzufügen von Report " & (i + 1) & ": " & ex.Message)
 
                 End Try
 
@@ -101,7 +101,7 @@ Module ReportsVerwaltung
                         rep.aktiv = CType(rv.Cells(0).Value, Boolean)
                         rep.Beschreibung = CStr(rv.Cells(1).Value)
                         ' Keeps the text after the first "|"; text after a second "|" is lost.
-                        ' Without "|" this throws, and the Catch ends the save without a message.
+                        ' Without "|" this throws, and the Catch ends the save with a message.
                         rep.Beschreibung = rep.Beschreibung.Replace(";", " ").Split("|"c)(1).Trim
                         rep.headLine = CStr(rv.Cells(3).Value)
                         Exit For
@@ -116,7 +116,7 @@ Module ReportsVerwaltung
             fillPnlReports()
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Speichern: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
 
         End Try
 
