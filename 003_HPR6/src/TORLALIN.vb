@@ -144,6 +144,7 @@ Module TORLALIN
     End Function
     Friend Sub initPersonTORLALIN(ByVal persid As Long, ByRef drPerson As DataRow, ByRef drPersDyn As DataRow, ByVal cache As cache)
         torlalinPersid = persid
+        ghTrendVektor = Nothing
         If dvBausteine Is Nothing Then
             ' The data is loaded once per run. maxJahr is the latest non-planning, non-monthly
             ' datum, and only that year's rows plus the planning rows are kept. With no rows,
