@@ -51,7 +51,7 @@ Module Upload
         ' second row with the same key makes Add throw and stops reading.
         Dim erg As New Dictionary(Of String, String)
         Try
-            Dim ds As New clsMultiDS($"SELECT key, data FROM PersonAttachments WHERE PersId={id}", "PersonAttachments", hpr5Conn)
+            Dim ds As New clsMultiDS($"SELECT [key], [data] FROM PersonAttachments WHERE [persId]={id}", "PersonAttachments", hpr5Conn)
             For Each row As DataRow In ds.DataTable("PersonAttachments").Rows
                 erg.Add(row("key"), row("data"))
             Next
@@ -71,7 +71,7 @@ Module Upload
         Try
             ' Quotes in key are doubled so it stays one SQL string literal; id is a Long and goes
             ' in as a plain number.
-            erg = hpr5Conn.CallSQL($"SELECT count(id) FROM PersonAttachments WHERE key='{Replace(key, "'", "''")}' and persId={id}", True)
+            erg = hpr5Conn.CallSQL($"SELECT count(id) FROM PersonAttachments WHERE [key]='{Replace(key, "'", "''")}' and [persId]={id}", True)
         Catch ex As Exception
             erg = -1
         End Try
@@ -89,14 +89,11 @@ Module Upload
         Try
             ' A count of -1 means the count failed; it is handled like 0 and leads to an INSERT.
             Dim count = countData(id, key)
-            Dim strEncoded = My.Computer.FileSystem.ReadAllText(path)
-            ' The file must hold Base64 text; otherwise FromBase64String throws, the message box
-            ' shows the error and nothing is written.
-            Dim ByteInfos = Convert.FromBase64String(strEncoded)
-            Dim strDecoded = System.Text.Encoding.UTF8.GetString(ByteInfos)
+            Dim ByteInfos = My.Computer.FileSystem.ReadAllBytes(path)
+            ' The binary file content is stored as Base64 text.
+            Dim strDecoded = Convert.ToBase64String(ByteInfos)
             If count = -1 Or count = 0 Then
-                ' Click reads this value back with FromBase64String, so the decoded file content
-                ' must itself be Base64 for the document to open.
+                ' Click reads this value back with FromBase64String.
                 Dim stmt As String = "INSERT INTO PersonAttachments([persId], [key], [data]) VALUES(" & id & ", '" & Replace(key, "'", "''") & "', '" & Replace(strDecoded, "'", "''") & "')"
                 Dim errcode = hpr5Conn.CallSQL(stmt)
                 Console.WriteLine(errcode)
@@ -127,8 +124,8 @@ Module Upload
         ' Dictionary.Add throws if the same key is registered twice.
         dict.Add(key, func)
         Dim id = dict(key).Invoke
-        ' The click handler is attached only if a record exists at setup; a later drop does not
-        ' attach it.
+        ' The click handler is attached here if a record exists at setup; DragDrop attaches it
+        ' after a later upload.
         If countData(id, key) <> 0 And countData(id, key) <> -1 Then
             lbl.Text = "Die Versorgungsordnung ist vorhanden."
             AddHandler lbl.Click, AddressOf Click
@@ -148,9 +145,11 @@ Module Upload
             Dim data = Convert.FromBase64String(tmp)
             Dim filename As String
 
-            ' GetTempFileName creates its own empty file; the .pdf suffix gives a new path so the
-            ' shell opens it with the PDF handler.
-            filename = My.Computer.FileSystem.GetTempFileName & ".pdf"
+            ' GetTempFileName creates its own empty file, which is removed again; the .pdf suffix
+            ' gives a new path so the shell opens it with the PDF handler.
+            Dim tmpName = My.Computer.FileSystem.GetTempFileName
+            My.Computer.FileSystem.DeleteFile(tmpName)
+            filename = tmpName & ".pdf"
             My.Computer.FileSystem.WriteAllBytes(filename, data, True)
             Process.Start(filename)
         End If
@@ -170,6 +169,12 @@ Module Upload
         If e.Data.GetDataPresent("FileDrop") Then
             ' Only the first of several dropped files is stored.
             insertData(id, key, e.Data.GetData("FileDrop")(0))
+            If getDataOfPerson(id).ContainsKey(key) Then
+                Dim lbl = CType(sender, Label)
+                lbl.Text = "Die Versorgungsordnung ist vorhanden."
+                RemoveHandler lbl.Click, AddressOf Click
+                AddHandler lbl.Click, AddressOf Click
+            End If
         End If
     End Sub
 End Module
