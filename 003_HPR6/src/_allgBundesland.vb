@@ -203,6 +203,7 @@ Public MustInherit Class _allgBundesland
                 cacheFeuerwehrZulage.Add(f, s)
             Catch ex As Exception
                 MsgBox("Fehler in Zeile 88: " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
+                Return 0
             End Try
         End If
         Return cacheFeuerwehrZulage(s)
@@ -575,6 +576,7 @@ Public Class _Bund
                 End If
             Catch ex As Exception
                 MsgBox("Fehler in Zeile 88: " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
+                Return 0
             End Try
         End If
         Return cacheFeuerwehrZulage(s)
