@@ -33,7 +33,7 @@ Friend Module beihilfe
     ''' <summary>
     ''' Three sources: allgemein uses one system setting for all four multipliers, alternativ the
     ''' two FrmBestand values, otherwise the tariff found by bhtId or, when bhtId is below 0, by
-    ''' name. Returns Nothing when no name is given or no tariff matches.
+    ''' name. Unless alternativ is set, returns Nothing when no name is given or no tariff matches.
     ''' </summary>
     Friend Function getBeihilfeTarif(bhtId As Long, name As String, allgemein As Boolean, alternativ As Boolean) As beihilfeTarif
         Dim multiDS As clsMultiDS = Nothing
@@ -71,7 +71,7 @@ Friend Module beihilfe
                 End If
                 multiDS = New clsMultiDS(sql, "Bhtarif", hpr5Conn, False, Nothing, True)
                 If multiDS.DataTable("bhTarif").Rows.Count = 0 Then
-                    If allgemein Then
+                    If allgemein Or alternativ Then
                         GoTo sectionWirkungsTarif
                     Else
                         Return Nothing
