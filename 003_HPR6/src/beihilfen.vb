@@ -28,9 +28,9 @@ Friend Module beihilfen
         If MsgBox("Wollen Sie den Beihilfetarif '" & cmbBhtTabellen.Text & "' löschen?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "HPR Pensionsrückstellung") = MsgBoxResult.Yes Then
             Try
                 hpr5Conn.CallSQL("Delete from BhTarif where Name='" & cmbBhtTabellen.Text.Replace("'", "''") & "'", True, False)
-                ' The first entry is selected before its text is stored as the tariff being
-                ' edited.
-                cmbBhtTabellen.SelectedIndex = 0
+                ' The first remaining entry is selected before its text is stored as the tariff
+                ' being edited; the list is bound, so the deleted entry is still in it.
+                cmbBhtTabellen.SelectedIndex = If(cmbBhtTabellen.FindStringExact(cmbBhtTabellen.Text) = 0, 1, 0)
                 sysparFNC.setSysPar("Beih-TarifBearb", cmbBhtTabellen.Text)
                 allesOK = True
             Catch exc As Exception
