@@ -448,6 +448,8 @@ Module bssBRIVOFEN
             Return "N"
 
         Catch ex As Exception
+            If drPersDyn IsNot Nothing AndAlso drPersDyn.RowState <> DataRowState.Detached Then dtPersDyn.Rows.Remove(drPersDyn)
+            If drPers IsNot Nothing AndAlso drPers.RowState <> DataRowState.Detached Then dtPers.Rows.Remove(drPers)
             schreibe_fehler(zeile, ex.Message)
             Return "F"
         End Try
@@ -755,7 +757,7 @@ Module bssBRIVOFEN
                     If zusatzInfo1 = "" Then Continue For
                     ' The filter leaves out the extra disability and survivor persons when picking
                     ' the rate and month values.
-                    dvPers.RowFilter = "ZusatzInfo1='" & zusatzInfo1 & "' AND Persnr<>'" & zusatzInfo1 & " BU Rentner' AND Persnr<>'" & zusatzInfo1 & " HBL Rentner'"
+                    dvPers.RowFilter = "ZusatzInfo1='" & zusatzInfo1 & "' AND Persnr<>'" & zusatzInfo1 & " " & mandantBURentner & "' AND Persnr<>'" & zusatzInfo1 & " " & mandantHBLRentner & "'"
                     drPers = Nothing
                     ' Later persons overwrite earlier ones, so the values come from the last
                     ' matching person that has exactly one result row.
@@ -770,9 +772,9 @@ Module bssBRIVOFEN
                                 bilmon = dvPersErg(0)("ergBilanzMonat")
                             End If
                             If Not dvPersErg(0)("ergIsESTG") Then
-                                ' A "7" anywhere in Persnr sends the rate to the HB_ZIN_BILMOG_7
+                                ' A Persnr ending in "7" sends the rate to the HB_ZIN_BILMOG_7
                                 ' column; otherwise it goes to HB_ZIN_BILMOG.
-                                If drPers("persnr").ToString.IndexOf("7") = -1 Then
+                                If Not drPers("persnr").ToString.EndsWith("7") Then
                                     bw7_ir = dvPersErg(0)("ergZinsvorsorge")
                                 Else
                                     bw7_hr = dvPersErg(0)("ergZinsvorsorge")
@@ -834,7 +836,7 @@ Module bssBRIVOFEN
         Catch ex As Exception
             ' Reached when any person lacks a result row or a PersTW row, or when an ID has no
             ' matching person. Lines written before that point remain in the file.
-            MsgBox("Mindestens ein Fall wurde nicht berechnet", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+            MsgBox("Mindestens ein Fall wurde nicht berechnet" & vbCrLf & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         End Try
 
     End Sub
