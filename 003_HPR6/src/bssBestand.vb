@@ -550,7 +550,7 @@ Friend Class bssBestand
         End If
         ' The accepted age range is 0 to 115 inclusive.
         If CDbl(value) > 115 Or CDbl(value) < 0 Then
-            fehlertext = fehlertext & "Ungültiger Wert in 'Altersrente ab':" & renteAb() & vbCrLf
+            fehlertext = fehlertext & "Ungültiger Wert in 'Altersrente ab':" & value & vbCrLf
             Exit Sub
         End If
         privRenteAb = value
