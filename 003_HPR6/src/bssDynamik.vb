@@ -119,8 +119,8 @@ Module bssDynamik
                                          "Bundesland" & ";" & _
                                          "Rechenzins" & ";" & _
                                          "Sterbegeld Rentner" & ";" & _
-                                         "Sterbegeld Invalide" & ";" & _
                                          "Wertart Sterbegeld Rentner" & ";" & _
+                                         "Sterbegeld Invalide" & ";" & _
                                          "Wertart Sterbegeld Invalide" & ";" & _
                                          "Aweichende Sterbegeldzusagen" & ";" & _
                                          "übernommene Vermögenswerte" & ";" & _
@@ -500,7 +500,7 @@ Module bssDynamik
                         .arJN = (IsNumeric(.arWert) AndAlso CDbl(.arWert) > 0)
                         .irJN = False
                         .hrJN = (IsNumeric(.hrWert) AndAlso CDbl(.hrWert) > 0)
-                        .stgJN = IsNumeric(.stgWert)
+                        .stgJN = (IsNumeric(.stgWert) AndAlso CDbl(.stgWert) > 0)
                     Case "Versorgungsempfänger"
                         .arJN = (IsNumeric(.arWert) AndAlso CDbl(.arWert) > 0)
                         .irJN = False

@@ -594,8 +594,7 @@ Module bssEVTAVIK
 
 
             ' Benefit flags depend on the person group. Invalidity, survivor and death-grant flags
-            ' are set only for strictly positive amounts, except death grant for Rentner(in),
-            ' where any numeric value counts.
+            ' are set only for strictly positive amounts.
             Select Case bssItem.anspruchsArt
                 Case "Aktive(r)", "Beamte auf Zeit"
                     bssItem.arJN = True
@@ -620,7 +619,7 @@ Module bssEVTAVIK
                     bssItem.irJN = False
                     bssItem.hrJN = If(IsNumeric(bssItem.hrWert) AndAlso CDbl(bssItem.hrWert) > 0, True, False)
 
-                    bssItem.stgJN = IsNumeric(bssItem.stgWert)
+                    bssItem.stgJN = If(IsNumeric(bssItem.stgWert) AndAlso CDbl(bssItem.stgWert) > 0, True, False)
                 Case "Versorgungsempfänger"
                     bssItem.arJN = True
                     bssItem.irJN = False
