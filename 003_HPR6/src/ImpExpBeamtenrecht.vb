@@ -515,7 +515,8 @@ Public Class ImpExpBeamtenrecht
             ' where loadData loads PersJub.
             If Not bssItem.jubiDaten.ToString = "" Then
                 pid = drPerson("id")
-                ImpExpJubilaeum.putJubi2Table(dtJub, bssItem.jubiDaten, pid)
+                Dim jubiFehler As String = ImpExpJubilaeum.putJubi2Table(dtJub, bssItem.jubiDaten, pid)
+                If jubiFehler <> "" Then bssItem.fehlertext &= jubiFehler & vbCrLf
             End If
         End If
 

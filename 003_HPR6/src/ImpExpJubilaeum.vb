@@ -42,7 +42,7 @@ Public Class ImpExpJubilaeum
                     Dim addThisItem As Boolean = True
                     aryJubiItem = aryJubiLine(i).Split(CType("|", Char))
 
-                    If IsNumeric(aryJubiItem(0)) And IsNumeric(aryJubiItem(1)) Then
+                    If aryJubiItem.Length > 1 AndAlso (IsNumeric(aryJubiItem(0)) And IsNumeric(aryJubiItem(1))) Then
                         ' Entries with a year or amount of zero or less are skipped.
                         If Single.Parse(aryJubiItem(0)) > 0 And Single.Parse(aryJubiItem(1)) > 0 Then
                             ' An entry whose anniversary, counted from eintrittDat, falls after a

@@ -918,7 +918,8 @@ Module bssBeamtenrecht
 
             If Not bssItem.jubiDaten.ToString = "" Then
                 persId = CLng(drPerson("id"))
-                putJubi2Table(dtJub, bssItem.jubiDaten, persId)
+                Dim jubiFehler As String = putJubi2Table(dtJub, bssItem.jubiDaten, persId)
+                If jubiFehler <> "" Then bssItem.fehlertext &= jubiFehler & vbCrLf
             End If
         End If
 

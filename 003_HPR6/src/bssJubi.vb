@@ -165,7 +165,8 @@ Module bssJubi
             ' Awards are written only when glob_Jubilaeum is set.
             If glob_Jubilaeum Then
                 If bssItem.jubiDaten.ToString <> "" Then
-                    putJubi2Table(dtPersJ, bssItem.jubiDaten, pid)
+                    Dim jubiFehler As String = putJubi2Table(dtPersJ, bssItem.jubiDaten, pid)
+                    If jubiFehler <> "" Then bssItem.fehlertext &= jubiFehler & vbCrLf
                 End If
             End If
             dr.Item("AendDatum") = Now
@@ -232,7 +233,7 @@ Module bssJubi
                     If arr(i).Length > 1 Then
                         ok = True
                         arrDaten = arr(i).Split("|")
-                        If IsNumeric(arrDaten(0)) And IsNumeric(arrDaten(1)) Then
+                        If arrDaten.Length > 1 AndAlso (IsNumeric(arrDaten(0)) And IsNumeric(arrDaten(1))) Then
                             ' A year or amount of zero or below drops the group silently.
                             If Single.Parse(arrDaten(0)) > 0 And Single.Parse(arrDaten(1)) > 0 Then
                                 ' An award falls due at the entry date plus its years; if that
