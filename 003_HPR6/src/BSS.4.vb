@@ -375,7 +375,7 @@ L3:
                                     'neu: Bundesland eintragen
                                     If varr.Length > 47 Then
                                         varr(47) = HPRSettings.korrigiereSachsen(varr(47))
-                                        For ib As Integer = 0 To 16
+                                        For ib As Integer = 0 To 17
                                             If PrConst.bundesLand(ib).ToLower = varr(47).Trim.ToLower Then
                                                 .Item("Bundesland") = PrConst.bundesLand(ib)
                                                 Exit For

@@ -458,14 +458,13 @@ Module bssBeamtenrecht
             !BilMon = screenToDb(CStr(varr(colReihenfolge("bilanzmonat")) & "").Trim)
             !Orgeinheit = screenToDb(CStr(varr(colReihenfolge("orgeinheit")) & "").Trim)   '11.05.2022
 
-            ' The Bundesland is matched without regard to case against entries 0 to 16 of
-            ' PrConst.bundesLand, after korrigiereSachsen. When nothing matches, the Bundesland
-            ' column is left unchanged.
+            ' The Bundesland is matched without regard to case against PrConst.bundesLand, after
+            ' korrigiereSachsen. When nothing matches, the Bundesland column is left unchanged.
             BlString = varr(colReihenfolge("mbl")).Trim.ToLower()      '13.05.2023
             If BlString.Length() > 0 Then
 
                 BlString = HPRSettings.korrigiereSachsen(BlString)
-                For i = 0 To 16  '28.05.2023 Begrenzung auf Bundesland 0 bis 16
+                For i = 0 To 17
                     If PrConst.bundesLand(i).ToLower() = BlString Then
                         !Bundesland = PrConst.bundesLand(i)
                         Exit For

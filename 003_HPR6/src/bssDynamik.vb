@@ -934,10 +934,9 @@ Module bssDynamik
             Dim datEingabe As String = varr(colReihenfolge("mbl")).Trim.ToLower
             If datEingabe.Length > 0 Then
                 Dim i As Integer
-                ' The comparison ignores case, and only entries 0 to 16 are searched. Without a
-                ' match, Bundesland stays unset.
+                ' The comparison ignores case. Without a match, Bundesland stays unset.
                 datEingabe = korrigiereSachsen(datEingabe)
-                For i = 0 To 16
+                For i = 0 To 17
                     If PrConst.bundesLand(i).ToLower = datEingabe Then
                         .Item("Bundesland") = PrConst.bundesLand(i)
                         Exit For

@@ -800,12 +800,12 @@ Module bssEVTAVIK
             .Item("MandantOrt") = screenToDb((varr(colReihenfolge("mOrt")) & "").Trim)
             .Item("BilMon") = screenToDb((varr(colReihenfolge("bilanzmonat")) & "").Trim)
             .Item("Orgeinheit") = screenToDb((varr(colReihenfolge("orgeinheit")) & "").Trim)
-            ' The state is matched case-insensitively against the 17 entries of bundesLand after
+            ' The state is matched case-insensitively against the 18 entries of bundesLand after
             ' korrigiereSachsen. If nothing matches, Bundesland is left unchanged.
             tmp = varr(colReihenfolge("mbl")).Trim.ToLower
             If tmp.Length > 0 Then
                 tmp = korrigiereSachsen(tmp)
-                For x = 0 To 16
+                For x = 0 To 17
                     If bundesLand(x).ToLower = tmp Then
                         .Item("Bundesland") = bundesLand(x)
                         Exit For

@@ -175,9 +175,13 @@ Module bssKapitalzusage
             End If
         End If
 
-        If Not varr(colReihenfolge("rechenzins")).Trim = "" Then
-            If Not IsNumeric(varr(colReihenfolge("rechenzins"))) Then
-                schreibe_fehler(zeile, "Rechenzins muss nummerisch sein: " & varr(colReihenfolge("rechenzins")))
+        Dim incZ As Integer = 0
+        If IsNumeric(varr(45)) OrElse (Not IsNumeric(varr(46)) AndAlso varr(46).Trim.Length > 2) OrElse IsNumeric(varr(47)) Then
+            incZ = -1
+        End If
+        If Not varr(colReihenfolge("rechenzins") + incZ).Trim = "" Then
+            If Not IsNumeric(varr(colReihenfolge("rechenzins") + incZ)) Then
+                schreibe_fehler(zeile, "Rechenzins muss nummerisch sein: " & varr(colReihenfolge("rechenzins") + incZ))
                 Return "False"
             End If
         End If
@@ -529,10 +533,9 @@ Module bssKapitalzusage
             & "Hinterbliebenenrente aus Invalidenrente;Hinterbliebenenrente;Sterbegeld;Geburtsdatum Ehepartner;Rentendynamik;" _
             & "abgek. Invalidenrente;nur als Aktiver;Rentenzahl;Waisenendalter;Rente ab;Beihilfe JN;" _
             & "Finanzierungsbeginn;Vektor Altersrente;Vektor ARH;Vektor Invalidenrente ;Vektor IRH;Vektor Hinterbliebenenrente;" _
-            & "Vektor Sterbegeld;" & ";Wertart ARH;" _
-            & "Wertart Invalidenrente;Wertart IRH;Wertart Hinterbliebenenrente;Wertart Sterbegeld;" _
-            & "Beteiligungsfaktor;Bundesland;Rechenzins;Sterbegeld Rentner;Sterbegeld Invalide;Wertart Sterbegeld Rentner;Wertart Sterbegeld Invalide;" _
-            & "Aweichende Sterbegeldzusagen;übernommene Vermögenswerte;Hinweis"
+            & "Vektor Sterbegeld;Wertart ARH;" _
+            & "Wertart Invalidenrente;Wertart IRH;Wertart Hinterbliebenenrente;Wertart Sterbegeld;;" _
+            & "Beteiligungsfaktor;Bundesland;Rechenzins;Hinweis"
 
 
         vmb.rgRenteAb = rechengrundlagen.getDrRGa("RenteAb", 65)
@@ -595,7 +598,7 @@ Module bssKapitalzusage
             Dim s As String = varr(colReihenfolge("mbl")).Trim.ToLower
             If s.Length > 0 Then
                 s = HPRSettings.korrigiereSachsen(s)
-                For i As Integer = 0 To 16
+                For i As Integer = 0 To 17
                     If PrConst.bundesLand(i).ToLower = s Then
                         .Item("Bundesland") = PrConst.bundesLand(i)
                         Exit For

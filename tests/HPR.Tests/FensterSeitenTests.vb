@@ -113,6 +113,19 @@ Public Class FensterSeitenTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Kapitalzusage im Aufbau ohne die leere Spalte nach „Wertart Sterbegeld“: Beteiligungsfaktor, Bundesland und
+    ''' Rechenzins stehen eine Spalte weiter links, wie getDataKapitalzusage sie liest; der Hinweis dahinter ist kein Rechenzins.
+    ''' </summary>
+    <Fact>
+    Public Sub Kapitalzusage_ohne_Leerspalte_mit_Hinweis_ist_gueltig()
+        bssKapitalzusage.initKapitalzusage()
+        Dim zeile As String() = Enumerable.Repeat("", 50).ToArray
+        zeile(0) = "4711" : zeile(7) = "1" : zeile(8) = "1970-01-01" : zeile(9) = "M" : zeile(15) = "A" : zeile(16) = "2000-01-01" : zeile(19) = "1000"
+        zeile(45) = "1" : zeile(46) = "Bayern" : zeile(47) = "3" : zeile(48) = "Umzug geplant"
+        Assert.Equal("True", bssKapitalzusage.testGueltigKapitalzusage(zeile, 0))
+    End Sub
+
     Private Const alle As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
     ''' <summary>Ein Klick auf die Person in der Personenliste.</summary>
