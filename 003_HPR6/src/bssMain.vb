@@ -68,10 +68,11 @@ gueltig:        ' nichts
                 End If
                 ' The year is taken from the first "20" anywhere in the full path, directories
                 ' included. For example, "...\Bestand2023.txt" gives 01.01.2023. If no "20" is
-                ' found, 01.01.1000 is used.
+                ' found, or it does not start four digits, 01.01.1000 is used.
                 Dim i As Integer = txtimppfad.Text.IndexOf("20")
-                If i > -1 Then
-                    HPR6.bssTORLALIN.bssDIHKdatenAusJahr = DateSerial(CInt(txtimppfad.Text.Substring(i, 4)), 1, 1)
+                Dim jahr As Integer
+                If i > -1 AndAlso i + 4 <= txtimppfad.Text.Length AndAlso Integer.TryParse(txtimppfad.Text.Substring(i, 4), Globalization.NumberStyles.None, Globalization.CultureInfo.InvariantCulture, jahr) Then
+                    HPR6.bssTORLALIN.bssDIHKdatenAusJahr = DateSerial(jahr, 1, 1)
                 Else
                     HPR6.bssTORLALIN.bssDIHKdatenAusJahr = "01.01.1000"
                 End If
@@ -153,7 +154,8 @@ gueltig:        ' nichts
                     Try
                         bssDBisEmpty = False
                         ' Access, or SQLBestand = -1, loads the whole tables. Otherwise every
-                        ' table is limited to persons whose Mandant row carries this SQLBestand.
+                        ' table except PersAnrGRV is limited to persons whose Mandant row carries
+                        ' this SQLBestand.
                         If hpr5Conn.server = HPRDB.serverTyp.ACCESS Or SQLBestand = -1 Then
                             Select Case cmbUmsetzungsLogik.Text
                                 Case bssVektor
@@ -189,7 +191,7 @@ gueltig:        ' nichts
                                     End If
                             End Select
 
-                            ' Only this branch fills dtAnrGRV. Everywhere else put_data receives
+                            ' Only EVTAVIK fills dtAnrGRV. For every other logic put_data receives
                             ' Nothing.
                             If cmbUmsetzungsLogik.Text = bssEvtaVik Then
                                 mds.Add("Select * from PersAnrGRV", "PersAnrGRV", False, Nothing, True)
@@ -208,6 +210,7 @@ gueltig:        ' nichts
                                     mds = New clsMultiDS(selectPerson, "Person", hpr5Conn)
                                     mds.Add(selectPersdyn, "PersDyn", False, Nothing, True)
                                     mds.Add(selectMandant, bssMandantIL, False, Nothing, True)
+                                    mds.Add(selectPersVek, "PersVek", False, Nothing, True)
 
                                 Case bssMandantIL
                                     mds = New clsMultiDS(selectMandant, bssMandantIL, hpr5Conn)
@@ -236,6 +239,11 @@ gueltig:        ' nichts
                                         mds.Add(selectPersJub, "PersJub", False, Nothing, True)
                                     End If
                             End Select
+
+                            If cmbUmsetzungsLogik.Text = bssEvtaVik Then
+                                mds.Add("Select * from PersAnrGRV", "PersAnrGRV", False, Nothing, True)
+                                dtAnrGRV = mds.get_DataTable("PersAnrGRV")
+                            End If
                         End If
                     Catch exc As Exception
                         MsgBox("Fehler in Zeile 1108: " & exc.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
