@@ -143,9 +143,7 @@ Module bssMandant
 
             If Not found Then
                 row = mandantDt.NewRow
-                ' The row is in the table from here on, so a failure further down leaves it
-                ' holding only the fields set so far.
-                mandantDt.Rows.Add(row)
+                ' The new row is added to the table only after all fields are written and checked.
                 putDataMandant = "N"
             Else
                 putDataMandant = "U"
@@ -192,6 +190,7 @@ Module bssMandant
                 putDataMandant = "F"
                 Exit Function
             End If
+            If Not found Then mandantDt.Rows.Add(row)
         Catch ex As Exception
             schreibe_fehler(zeile, ex.Message)
             putDataMandant = "F"

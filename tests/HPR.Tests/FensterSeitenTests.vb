@@ -126,6 +126,29 @@ Public Class FensterSeitenTests
         Assert.Equal("True", bssKapitalzusage.testGueltigKapitalzusage(zeile, 0))
     End Sub
 
+    ''' <summary>
+    ''' Ein neuer Mandant, dessen Zeile einen ungültigen Wert hat (Altersrente ab 200), zählt als Fehler und liegt nicht halb
+    ''' gefüllt in der Mandantentabelle, die der Import am Ende speichert.
+    ''' </summary>
+    <Fact>
+    Public Sub Fehlerhafter_neuer_Mandant_kommt_nicht_in_die_Tabelle()
+        mitBestand(
+            Sub(frm, ordner)
+                Dim vorher As String = BSS.vgArab
+                Try
+                    BSS.vgArab = "G"
+                    Dim mds As New clsMultiDS("Select * from Mandant", "Mandant", GlobalVars.hpr5Conn)
+                    BSS.bssItem = New bssBestand
+                    BSS.bssItem.mnr("99999", "J")
+                    BSS.bssItem.renteAb("200", "")
+                    Assert.Equal("F", bssMandant.putDataMandant(mds, 0))
+                    Assert.Empty(mds.DataTable("Mandant").Select("Mitglied = '99999'"))
+                Finally
+                    BSS.vgArab = vorher
+                End Try
+            End Sub)
+    End Sub
+
     Private Const alle As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
     ''' <summary>Ein Klick auf die Person in der Personenliste.</summary>
