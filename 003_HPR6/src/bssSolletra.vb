@@ -59,7 +59,7 @@ Module bssSolletra
             Return
         End If
 
-        ' From here on, any error ends the sub silently, with no message and possibly no
+        ' From here on, any error ends the sub with a message and possibly no
         ' Update.
         On Error GoTo err_ausstieg
 
@@ -71,6 +71,7 @@ Module bssSolletra
         If dvPerson.Count = 0 Then
             schon_vorhanden = Nothing
             dr = objDt.NewRow
+            dr("id") = mds.GetNextSequence("Person", True)
         Else
             dvPerson.RowFilter = "Mitglied = " & mnr_str & " AND PersNr = " & RngText
             If dvPerson.Count = 0 Then
@@ -146,6 +147,7 @@ Module bssSolletra
         Exit Sub
 
 err_ausstieg:
+        show_msg("Fehler beim Import der Person '" & RngText & "': " & Err.Description, Nothing, True, MsgBoxStyle.Exclamation)
     End Sub
 
 
