@@ -25,8 +25,8 @@ Module bssTALVONIA
     Private Function talvoniaXLSDateiOK(ByVal pfad As String, ByVal datei As String) As Boolean
         ' ermittelt Verfügbarkeit von pfad+datei
         ' Aktion: prüfen der Existenz
-        If Dir(pfad, FileAttribute.Normal) = "" Then
-            PrAllg.show_msg("Datei '" & pfad & "' fehlt", Nothing, True, MsgBoxStyle.Exclamation)
+        If Dir(pfad & datei, FileAttribute.Normal) = "" Then
+            PrAllg.show_msg("Datei '" & pfad & datei & "' fehlt", Nothing, True, MsgBoxStyle.Exclamation)
             talvoniaXLSDateiOK = False
         Else
             talvoniaXLSDateiOK = talvoniaXLSTabelleOK(pfad, datei)
@@ -131,8 +131,9 @@ Module bssTALVONIA
         ' Definition was in Zusatzdaten-Excel erwartet wird
         Dim i As Integer
         Dim j As Integer
-        ' This runs only once. Later calls keep the arrays from the first call.
-        If Not dFeldName Is Nothing Then Exit Sub
+        ' The definitions are filled only once. Later calls keep the arrays from the first call
+        ' and only clear the found flags.
+        If Not dFeldName Is Nothing Then Array.Clear(dffound, 0, dffound.Length) : Exit Sub
         dtanz = 7
         ' ReDim gives upper bounds, so each table has room for 101 names. Only indices 0 to 99 are
         ' cleared below.
