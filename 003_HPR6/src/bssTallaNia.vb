@@ -93,7 +93,7 @@ Module bssTallaNia
             End If
 
         Catch ex As Exception
-
+            buf = Nothing
         End Try
         Return buf
     End Function
