@@ -49,7 +49,7 @@ Module bssVektoren
                 'nichts zu prüfen
             Case "Gehaltsabhängig (Steigerung %)".ToLower
                 varr(colReihenfolge("Vektor")) = "Gehaltsabhängig (Steigerung %)"
-                plausiParameter(varr, zeile)
+                If Not plausiParameter(varr, zeile) Then Return "False"
             Case "m/n-tel bis 65 + Steigerung %".ToLower
                 varr(colReihenfolge("Vektor")) = "m/n-tel bis 65 + Steigerung %"
                 If Not IsNumeric(varr(colReihenfolge("ArAnwDynBetrag"))) Then
