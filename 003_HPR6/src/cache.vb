@@ -142,9 +142,10 @@ Public Class cache
     End Function
 
     Friend Function getVorsorgeZinsFussOhneBerechnung(mid As Long, zinsPerson As Single, art As String, vonPerson As Boolean) As Collection
+        Dim savedVorsorgeZins As Collection = colVorsorgeZins
         Try
-            ' A fresh collection keeps this result out of the shared cache, and Finally leaves
-            ' colVorsorgeZins as Nothing. The isRechtEStG flag set here stays set after return.
+            ' A fresh collection keeps this result out of the shared cache, and Finally puts
+            ' the previous colVorsorgeZins back. The isRechtEStG flag set here stays set after return.
             colVorsorgeZins = New Collection()
 
             'Hier kein Fehler, da fussberechnung ausserhalb der MA-Logik ausgeführt wird
@@ -161,7 +162,7 @@ Public Class cache
             MsgBox("Fehler in Zeile 2053: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
             Return Nothing
         Finally
-            colVorsorgeZins = Nothing
+            colVorsorgeZins = savedVorsorgeZins
         End Try
 
     End Function
@@ -198,7 +199,7 @@ Public Class cache
         End If
 
         ' Reaching this lookup needs colVorsorgeZins to be a collection, and the OhneBerechnung
-        ' wrapper leaves it Nothing.
+        ' wrapper puts the previous one back.
         If Not colVorsorgeZins.Contains("i" & mid) Then
 
             Try
@@ -496,6 +497,7 @@ Public Class cache
     ''' Jahresernussfuss für die einzelnen Arten
     ''' </summary>
     Friend Function getJahresZinsFussOhneBerechnung(mid As Long, art As Vart, zinsPerson As Single, Optional jubiDat As Date = Nothing) As Collection
+        Dim savedJahresZins As Collection = colJahresZins
         Try
             Dim rechnungsZinsLoc As String = getAktVorlageMandant(mid)
 
@@ -505,14 +507,14 @@ Public Class cache
                 vmb.isRechtEStG = False
             End If
             ' As with the pension rate, a fresh collection keeps the result out of the shared
-            ' cache, and Finally leaves colJahresZins as Nothing.
+            ' cache, and Finally puts the previous colJahresZins back.
             colJahresZins = New Collection()
             getJahresZinsFussOhneBerechnung = getJahresZinsFuss(mid, art, zinsPerson, jubiDat)
         Catch ex As Exception
             MsgBox("Fehler in Zeile 2681: " & ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
             Return Nothing
         Finally
-            colJahresZins = Nothing
+            colJahresZins = savedJahresZins
         End Try
     End Function
     ''' <summary>
