@@ -217,12 +217,14 @@ Module convertToHPR6
                                 ' it is.
                                 If Not colSysparRG.Contains("beih-tarif") Then Continue For
                                 drRg(rgCol.Caption) = colSysparRG.Item("beih-tarif")
+                            Case "rente45dj"
+                                If colSysparRG.Contains("45Dienstjahre") Then drRg(rgCol.Caption) = colSysparRG.Item("45Dienstjahre")
                             Case Else
                                 If colSysparRG.Contains(rgCol.Caption) Then
                                     Try
                                         If colSysparRG.Item(rgCol.Caption) <> "" Then drRg(rgCol.Caption) = colSysparRG.Item(rgCol.Caption)
                                     Catch ex As Exception
-                                        Stop
+                                        Throw
                                     End Try
                                 End If
                         End Select
@@ -356,6 +358,7 @@ Module convertToHPR6
             ' The system parameters and the current portfolio number are switched before this
             ' portfolio's templates are read.
             sqlBestand = CInt(dr("id"))
+            colSysparRG = Nothing
             initSysPar(CStr(sqlBestand), Nothing)
             sqlServer.SQLBestand = sqlBestand
 
@@ -370,8 +373,9 @@ Module convertToHPR6
                 Dim VorlageNeu As String :VorlageNeu = Nothing
                 For Each drVorlagenNeu As DataRow In dtRo.Rows
 
-                    ' A NULL Vorlage makes CStr throw here, and the outer Catch then returns
-                    ' False.
+                    ' A NULL Vorlage cannot be mapped to a valuation method and is skipped.
+                    If drVorlagenNeu("Vorlage") Is DBNull.Value Then Continue For
+
                     VorlageNeu = CStr(drVorlagenNeu("Vorlage"))
                     colSysparRG = getSysParRGAllItems(VorlageNeu, coll, dtRgVorlagen)
 
@@ -439,13 +443,15 @@ Module convertToHPR6
                                 Case "beihtarif"
                                     If Not colSysparRG.Contains("beih-tarif") Then Continue For
                                     drRg(rgCol.Caption) = colSysparRG.Item("beih-tarif")
+                                Case "rente45dj"
+                                    If colSysparRG.Contains("45Dienstjahre") Then drRg(rgCol.Caption) = colSysparRG.Item("45Dienstjahre")
 
                                 Case Else
                                     If colSysparRG.Contains(rgCol.Caption) Then
                                         Try
                                             If colSysparRG.Item(rgCol.Caption) <> "" Then drRg(rgCol.Caption) = colSysparRG.Item(rgCol.Caption)
                                         Catch ex As Exception
-                                            Stop
+                                            Throw
                                         End Try
                                     End If
                             End Select
@@ -561,7 +567,7 @@ Module convertToHPR6
         ' prognoseLaDyn is inserted unquoted into the SQL text, so it must be a numeric literal
         ' the database accepts.
         If getSysPar("PrognoseLaDyn", "") <> "" Then
-            Dim prognoseLaDyn As String = getSysPar("PrognoseLaDyn", "")
+            Dim prognoseLaDyn As String = Replace(getSysPar("PrognoseLaDyn", ""), ",", ".")
             ' The SQLBestand column is written only when a portfolio number of 0 or more is set;
             ' otherwise it is left out.
             If sqlServer.SQLBestand > -1 Then
