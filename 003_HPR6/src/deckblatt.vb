@@ -531,7 +531,7 @@ Module deckblatt
                 ' them exactly as they are laid out in the source.
                 Return "§ 14 BeamtVG
 (1) Das Ruhegehalt beträgt für jedes Jahr ruhegehaltfähiger Dienstzeit 1,79375 vom Hundert der ruhegehaltfähigen Dienstbezüge (§ 5), insgesamt jedoch höchstens 71,75 vom Hundert.
-(3)Das Ruhegehalt vermindert sich um 3,6 vom Hundert für jedes Jahr, um das der Beamte vor Ablauf des Monats, in dem er das 65. Lebensjahr vollendet, wegen Dienstunfähigkeit, die nicht auf einem Dienstunfall beruht, in den Ruhestand versetzt wird; die Minderung des Ruhegehalts darf 10,8 vom Hundert übersteigen."
+(3)Das Ruhegehalt vermindert sich um 3,6 vom Hundert für jedes Jahr, um das der Beamte vor Ablauf des Monats, in dem er das 65. Lebensjahr vollendet, wegen Dienstunfähigkeit, die nicht auf einem Dienstunfall beruht, in den Ruhestand versetzt wird; die Minderung des Ruhegehalts darf 10,8 vom Hundert nicht übersteigen."
             Case PrConst.bundesLand(1)
                 Return "§ 27  LBeamtVGBW
 (1) Das Ruhegehalt beträgt für jedes Jahr ruhegehaltfähiger Dienstzeit 1,79375 Prozent der ruhegehaltfähigen Dienstbezüge (§ 19), insgesamt jedoch höchstens 71,75 Prozent. 
