@@ -969,7 +969,7 @@ Partial Public Class dsPrintServer
             Me.Constraints.Add(New Global.System.Data.UniqueConstraint("Constraint2", New Global.System.Data.DataColumn() {Me.columnmid}, false))
             Me.Constraints.Add(New Global.System.Data.UniqueConstraint("Constraint3", New Global.System.Data.DataColumn() {Me.columnid}, false))
             Me.columnmid.AllowDBNull = false
-            Me.columnmid.Unique = true
+            Me.columnmid.Unique = false
             Me.columnid.AutoIncrement = true
             Me.columnid.AllowDBNull = false
             Me.columnid.Unique = true
