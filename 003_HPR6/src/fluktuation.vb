@@ -39,6 +39,7 @@ Module fluktuation
             Next
             Return True
         Catch ex As Exception
+            flukTabelle = Nothing
             MsgBox("Fehler in Zeile 43: " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
             Return False
         End Try
@@ -46,8 +47,8 @@ Module fluktuation
 
     Friend Function F_FlukDachwerte() As Boolean
         Try
-            ' A zero in this cell is taken to mean the table has not been loaded yet.
-            If flukTabelle(0, 30, 1) = 0 Then
+            ' A missing table or a zero in this cell is taken to mean the table has not been loaded yet.
+            If flukTabelle Is Nothing OrElse flukTabelle(0, 30, 1) = 0 Then
                 If Not loadFluktuation() Then Return False
             End If
             Dim I As Integer, twert, Pwert, qxaa2, IX2 As Double
