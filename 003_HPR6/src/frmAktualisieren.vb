@@ -68,7 +68,7 @@ Friend Class frmAktualisieren
 
     Private Sub SetText(version As General.Produktversion)
 
-        ' Any version other than HPR_60 gets the HPR 6.5 texts.
+        ' Any version other than HPR_60 and HPR_BW gets the HPR 6.5 texts.
         Select Case version
             Case General.Produktversion.HPR_60
 
@@ -77,6 +77,11 @@ Friend Class frmAktualisieren
                 ' is gone, so a second call changes nothing.
                 lblDescription2.Text = lblDescription2.Text.Replace("[HPRV]", "HPR 6.0").Replace("[UPDFILE]", "update60.exe")
                 lblDescription3.Text = hpr6Text.Replace("[HPRV]", "HPR 6.0").Replace("[UPDFILE]", "update60.exe")
+
+            Case General.Produktversion.HPR_BW
+                lblDescription1.Text = hpr6Self.Replace("[HPRV]", "HPR BW").Replace("[UPDFILE]", "updateBW.exe")
+                lblDescription2.Text = lblDescription2.Text.Replace("[HPRV]", "HPR BW").Replace("[UPDFILE]", "updateBW.exe")
+                lblDescription3.Text = hpr6Text.Replace("[HPRV]", "HPR BW").Replace("[UPDFILE]", "updateBW.exe")
 
             Case Else
                 lblDescription1.Text = hpr65Self.Replace("[HPRV]", "HPR 6.5").Replace("[UPDFILE]", "Update65.zip")
