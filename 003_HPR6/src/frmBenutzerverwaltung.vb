@@ -65,7 +65,10 @@ Public Class frmBenutzerverwaltung
     Private Sub copyToken_Click(sender As Object, e As EventArgs) Handles copyToken.Click
         If grdUsers.SelectedRows.Count > 0 Then
             ' Only the first selected row is copied; Cells(0) is the hidden token column.
-            Clipboard.SetText(grdUsers.SelectedRows(0).Cells(0).Value)
+            Dim token As String = "" & grdUsers.SelectedRows(0).Cells(0).Value
+            If token <> "" Then
+                Clipboard.SetText(token)
+            End If
         End If
     End Sub
 
