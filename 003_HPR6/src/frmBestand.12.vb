@@ -169,7 +169,7 @@ Partial Friend Class FrmBestand
 
 
                 Catch ex As Exception
-
+                    Throw
                 Finally
                     If Not hpr5Conn.isClosed Then hpr5Conn.CloseConn()
 
@@ -218,11 +218,15 @@ Partial Friend Class FrmBestand
                 ansichtNicht = True
 
 
-                ' When no Mandant row exists, the function returns False here. The Finally blocks
-                ' still close the connection, reset the Bewertungsverfahren, close systemTabellen
-                ' and end the wait screen. The steps after the outer Try are skipped, so
+                ' When no Mandant row exists, the function returns False here. It first resets the
+                ' Bewertungsverfahren and closes systemTabellen; the Finally blocks close the
+                ' connection and end the wait screen. The steps after the outer Try are skipped, so
                 ' reactOnChanges stays False and doNothing stays True.
-                If mdsPersonen.DataTable("Mandant").Rows.Count = 0 Then Return False
+                If mdsPersonen.DataTable("Mandant").Rows.Count = 0 Then
+                    rechengrundlagen.resetBewertungsverfahren()
+                    systemTabellen.closeConn()
+                    Return False
+                End If
 
                 rowMandant = mdsPersonen.DataTable("Mandant").Rows(0)
 
