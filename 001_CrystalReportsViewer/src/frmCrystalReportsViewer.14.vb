@@ -112,9 +112,9 @@ Partial Public Class frmCrystalReportsViewer
                                             ' The "0" & value pattern turns DBNull into "0", which
                                             ' gives 0. A value of 12.5 becomes "012.5", which
                                             ' converts back to 12.5.
-                                            bere("aktive") = CSng("0" & bere("aktive")) + twf("bhv") + twf("bhh")
+                                            bere("aktive") = CDbl("0" & bere("aktive")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                         Else
-                                            bere("aktive") = CSng("0" & bere("aktive")) + twf("bht")
+                                            bere("aktive") = CDbl("0" & bere("aktive")) + CSng("0" & twf("bht"))
                                         End If
                                         ' Head counts rise by one per qualifying perstw row, not
                                         ' per person. A person with rows in two years counts once
@@ -122,45 +122,45 @@ Partial Public Class frmCrystalReportsViewer
                                         bere("anzaktive") = CSng("0" & bere("anzaktive")) + 1
                                     Else
                                         If dv1(0)("berechnungsvariante") <> lblBerechnungsVariante Then
-                                            bere("rentnerNEu") = CSng("0" & bere("rentnerNEu")) + twf("bhv") + twf("bhh")
+                                            bere("rentnerNEu") = CDbl("0" & bere("rentnerNEu")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                         Else
-                                            bere("rentnerNEu") = CSng("0" & bere("rentnerNEu")) + twf("bht")
+                                            bere("rentnerNEu") = CDbl("0" & bere("rentnerNEu")) + CSng("0" & twf("bht"))
                                         End If
                                         bere("anzrentnerNEu") = CSng("0" & bere("anzrentnerNEu")) + 1
                                     End If
                                 Case "ehem. Aktive(r)"
                                     If twf("Stichtag") < RentenEintritt Then
                                         If dv1(0)("berechnungsvariante") <> lblBerechnungsVariante Then
-                                            bere("unverfallbar") = CSng("0" & bere("unverfallbar")) + twf("bhv") + twf("bhh")
+                                            bere("unverfallbar") = CDbl("0" & bere("unverfallbar")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                         Else
-                                            bere("unverfallbar") = CSng("0" & bere("unverfallbar")) + twf("bht")
+                                            bere("unverfallbar") = CDbl("0" & bere("unverfallbar")) + CSng("0" & twf("bht"))
                                         End If
                                         bere("anzunverfallbar") = CSng("0" & bere("anzunverfallbar")) + 1
                                     Else
                                         If dv1(0)("berechnungsvariante") <> lblBerechnungsVariante Then
-                                            bere("rentnerNEu") = CSng("0" & bere("rentnerNEu")) + twf("bhv") + twf("bhh")
+                                            bere("rentnerNEu") = CDbl("0" & bere("rentnerNEu")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                         Else
-                                            bere("rentnerNEu") = CSng("0" & bere("rentnerNEu")) + twf("bht")
+                                            bere("rentnerNEu") = CDbl("0" & bere("rentnerNEu")) + CSng("0" & twf("bht"))
                                         End If
                                         bere("anzrentnerNEu") = CSng("0" & bere("anzrentnerNEu")) + 1
                                     End If
 
                                 Case "Rentner(in)", "Versorgungsempfänger"
                                     If dv1(0)("berechnungsvariante") <> lblBerechnungsVariante Then
-                                        bere("rentner") = CSng("0" & bere("rentner")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
+                                        bere("rentner") = CDbl("0" & bere("rentner")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                     Else
-                                        bere("rentner") = CSng("0" & bere("rentner")) + CSng("0" & twf("bht"))
+                                        bere("rentner") = CDbl("0" & bere("rentner")) + CSng("0" & twf("bht"))
                                     End If
                                     bere("anzrentner") = CSng("0" & bere("anzrentner")) + 1
                                 Case "Witwe(r)"
                                     If dv1(0)("berechnungsvariante") <> lblBerechnungsVariante Then
                                         If twf("bhh") Is DBNull.Value Then
-                                            bere("witwen") = CSng("0" & bere("witwen")) + CSng("0" & twf("bhv"))
+                                            bere("witwen") = CDbl("0" & bere("witwen")) + CSng("0" & twf("bhv"))
                                         Else
-                                            bere("witwen") = CSng("0" & bere("witwen")) + CSng("0" & twf("bhv")) + twf("bhh")
+                                            bere("witwen") = CDbl("0" & bere("witwen")) + CSng("0" & twf("bhv")) + twf("bhh")
                                         End If
                                     Else
-                                        bere("witwen") = CSng("0" & bere("witwen")) + CSng("0" & twf("bht"))
+                                        bere("witwen") = CDbl("0" & bere("witwen")) + CSng("0" & twf("bht"))
                                     End If
                                     bere("anzwitwen") = CSng("0" & bere("anzwitwen")) + 1
                                 Case "Invalide"
@@ -175,52 +175,52 @@ Partial Public Class frmCrystalReportsViewer
                                             If CBool(dv(0)("arjn")) Then
                                                 If twf("Stichtag") < RentenEintritt Then
                                                     If CSng("0" & twf("bht")) = 0 Then
-                                                        bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
+                                                        bere("IR") = CDbl("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                                     Else
-                                                        bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bht"))
+                                                        bere("IR") = CDbl("0" & bere("IR")) + CSng("0" & twf("bht"))
                                                     End If
                                                     bere("anzIR") = CSng("0" & bere("anzIR")) + 1
                                                 Else
                                                     If CSng("0" & twf("bht")) = 0 Then
-                                                        bere("rentner") = CSng("0" & bere("rentner")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
+                                                        bere("rentner") = CDbl("0" & bere("rentner")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                                     Else
-                                                        bere("rentner") = CSng("0" & bere("rentner")) + CSng("0" & twf("bht"))
+                                                        bere("rentner") = CDbl("0" & bere("rentner")) + CSng("0" & twf("bht"))
                                                     End If
                                                     bere("anzrentner") = CSng("0" & bere("anzrentner")) + 1
                                                 End If
                                             Else
                                                 If CSng("0" & twf("bht")) = 0 Then
-                                                    bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
+                                                    bere("IR") = CDbl("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                                 Else
-                                                    bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bht"))
+                                                    bere("IR") = CDbl("0" & bere("IR")) + CSng("0" & twf("bht"))
                                                 End If
                                                 bere("anzIR") = CSng("0" & bere("anzIR")) + 1
                                             End If
                                         Else
                                             If CSng("0" & twf("bht")) = 0 Then
-                                                bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
+                                                bere("IR") = CDbl("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                             Else
-                                                bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bht"))
+                                                bere("IR") = CDbl("0" & bere("IR")) + CSng("0" & twf("bht"))
                                             End If
                                             bere("anzIR") = CSng("0" & bere("anzIR")) + 1
                                         End If
                                     Else
                                         If CSng("0" & twf("bht")) = 0 Then
-                                            bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
+                                            bere("IR") = CDbl("0" & bere("IR")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                         Else
-                                            bere("IR") = CSng("0" & bere("IR")) + CSng("0" & twf("bht"))
+                                            bere("IR") = CDbl("0" & bere("IR")) + CSng("0" & twf("bht"))
                                         End If
                                         bere("anzIR") = CSng("0" & bere("anzIR")) + 1
                                     End If
                                 Case "Waise", "Waise (lebensl. Zahlung)"
                                     If dv1(0)("berechnungsvariante") <> lblBerechnungsVariante Then
                                         If twf("bhh") Is DBNull.Value Then
-                                            bere("WA") = CSng("0" & bere("WA")) + CSng("0" & twf("bhv")) + 0
+                                            bere("WA") = CDbl("0" & bere("WA")) + CSng("0" & twf("bhv")) + 0
                                         Else
-                                            bere("WA") = CSng("0" & bere("WA")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
+                                            bere("WA") = CDbl("0" & bere("WA")) + CSng("0" & twf("bhv")) + CSng("0" & twf("bhh"))
                                         End If
                                     Else
-                                        bere("WA") = CSng("0" & bere("WA")) + CSng("0" & twf("bht"))
+                                        bere("WA") = CDbl("0" & bere("WA")) + CSng("0" & twf("bht"))
                                     End If
                                     bere("anzwa") = CSng("0" & bere("anzwa")) + 1
                             End Select

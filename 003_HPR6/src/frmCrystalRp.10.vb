@@ -93,7 +93,7 @@ Partial Friend Class frmCrystalRp
                         ' qualify.
                         If drTeilW("stichtag") > stichtagDate AndAlso _
                         drTeilW("stichtag") < DateAdd(DateInterval.Year, AnzTeilwertZeilen, stichtagDate) AndAlso _
-                        "0" & (drTeilW("bhv") + "0") & drTeilW("bhh") > 0 Then
+                        If(IsDBNull(drTeilW("bhv")), 0, CSng(drTeilW("bhv"))) + If(IsDBNull(drTeilW("bhh")), 0, CSng(drTeilW("bhh"))) > 0 Then
                             var_mid = rowRohmdt("mid")
 									
                             If jeMandant Then
@@ -137,55 +137,55 @@ Partial Friend Class frmCrystalRp
                                         ' The Teilwertverfahren variant sums bht. Every other
                                         ' variant sums bhv plus bhh.
                                         If perggrDv(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                            ' CSng("0" & x) turns a DBNull or empty column into 0,
-                                            ' so the first addition to a fresh row works. A value
-                                            ' of 12.5 becomes "012.5", which is still 12.5.
-                                            routDR("aktive") = CSng("0" & routDR("aktive")) + drTeilW("bhv") + drTeilW("bhh")
+                                            ' "0" & x turns a DBNull or empty column into 0, so the
+                                            ' first addition to a fresh row works and a missing
+                                            ' amount counts as 0. A value of 12.5 becomes "012.5",
+                                            ' which is still 12.5.
+                                            routDR("aktive") = CDbl("0" & routDR("aktive")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                         Else
-                                            routDR("aktive") = CSng("0" & routDR("aktive")) + drTeilW("bht")
+                                            routDR("aktive") = CDbl("0" & routDR("aktive")) + CSng("0" & drTeilW("bht"))
                                         End If
                                         routDR("anzaktive") = CSng("0" & routDR("anzaktive")) + 1
                                     Else
                                         If perggrDv(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                            routDR("rentnerNEu") = CSng("0" & routDR("rentnerNEu")) + drTeilW("bhv") + drTeilW("bhh")
+                                            routDR("rentnerNEu") = CDbl("0" & routDR("rentnerNEu")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                         Else
-                                            routDR("rentnerNEu") = CSng("0" & routDR("rentnerNEu")) + drTeilW("bht")
+                                            routDR("rentnerNEu") = CDbl("0" & routDR("rentnerNEu")) + CSng("0" & drTeilW("bht"))
                                         End If
                                         routDR("anzrentnerNEu") = CSng("0" & routDR("anzrentnerNEu")) + 1
                                     End If
                                 Case "ehem. Aktive(r)" 'Unverfallbare Anfänger:
                                     If drTeilW("Stichtag") < datRentenEintritt Then
                                         If perggrDv(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                            routDR("unverfallbar") = CSng("0" & routDR("unverfallbar")) + drTeilW("bhv") + drTeilW("bhh")
+                                            routDR("unverfallbar") = CDbl("0" & routDR("unverfallbar")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                         Else
-                                            routDR("unverfallbar") = CSng("0" & routDR("unverfallbar")) + drTeilW("bht")
+                                            routDR("unverfallbar") = CDbl("0" & routDR("unverfallbar")) + CSng("0" & drTeilW("bht"))
                                         End If
                                         routDR("anzunverfallbar") = CSng("0" & routDR("anzunverfallbar")) + 1
                                     Else
                                         If perggrDv(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                            routDR("rentnerNEu") = CSng("0" & routDR("rentnerNEu")) + drTeilW("bhv") + drTeilW("bhh")
+                                            routDR("rentnerNEu") = CDbl("0" & routDR("rentnerNEu")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                         Else
-                                            routDR("rentnerNEu") = CSng("0" & routDR("rentnerNEu")) + drTeilW("bht")
+                                            routDR("rentnerNEu") = CDbl("0" & routDR("rentnerNEu")) + CSng("0" & drTeilW("bht"))
                                         End If
                                         routDR("anzrentnerNEu") = CSng("0" & routDR("anzrentnerNEu")) + 1
                                     End If
                                 Case "Rentner(in)", "Versorgungsempfänger"
                                     If perggrDv(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                        ' For pensioners, missing bhv or bhh count as 0.
-                                        routDR("rentner") = CSng("0" & routDR("rentner")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
+                                        routDR("rentner") = CDbl("0" & routDR("rentner")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                     Else
-                                        routDR("rentner") = CSng("0" & routDR("rentner")) + CSng("0" & drTeilW("bht"))
+                                        routDR("rentner") = CDbl("0" & routDR("rentner")) + CSng("0" & drTeilW("bht"))
                                     End If
                                     routDR("anzrentner") = CSng("0" & routDR("anzrentner")) + 1
                                 Case "Witwe(r)"
                                     If perggrDv(0)("berechnungsvariante") <> "Teilwertverfahren" Then
                                         If Not drTeilW("bhh") Is System.DBNull.Value Then
-                                            routDR("witwen") = CSng("0" & routDR("witwen")) + CSng("0" & drTeilW("bhv")) + drTeilW("bhh")
+                                            routDR("witwen") = CDbl("0" & routDR("witwen")) + CSng("0" & drTeilW("bhv")) + drTeilW("bhh")
                                         Else
-                                            routDR("witwen") = CSng("0" & routDR("witwen")) + CSng("0" & drTeilW("bhv"))
+                                            routDR("witwen") = CDbl("0" & routDR("witwen")) + CSng("0" & drTeilW("bhv"))
                                         End If
                                     Else
-                                        routDR("witwen") = CSng("0" & routDR("witwen")) + CSng("0" & drTeilW("bht"))
+                                        routDR("witwen") = CDbl("0" & routDR("witwen")) + CSng("0" & drTeilW("bht"))
                                     End If
                                     routDR("anzwitwen") = CSng("0" & routDR("anzwitwen")) + 1
                                 Case "Invalide"
@@ -198,51 +198,52 @@ Partial Friend Class frmCrystalRp
                                             If drTeilW("Stichtag") < datRentenEintritt Then
                                                 ' A bht of 0 means the bhv plus bhh sum is used
                                                 ' instead, whatever the calculation variant.
-                                                If drTeilW("bht") = 0 Then
-                                                    routDR("IR") = CSng("0" & routDR("IR")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
+                                                If CSng("0" & drTeilW("bht")) = 0 Then
+                                                    routDR("IR") = CDbl("0" & routDR("IR")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                                 Else
-                                                    routDR("IR") = CSng("0" & routDR("IR")) + CSng("0" & drTeilW("bht"))
+                                                    routDR("IR") = CDbl("0" & routDR("IR")) + CSng("0" & drTeilW("bht"))
                                                 End If
                                                 routDR("anzIR") = CSng("0" & routDR("anzIR")) + 1
                                             Else
-                                                If drTeilW("bht") = 0 Then
-                                                    routDR("rentner") = CSng("0" & routDR("rentner")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
+                                                If CSng("0" & drTeilW("bht")) = 0 Then
+                                                    routDR("rentner") = CDbl("0" & routDR("rentner")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                                 Else
-                                                    routDR("rentner") = CSng("0" & routDR("rentner")) + CSng("0" & drTeilW("bht"))
+                                                    routDR("rentner") = CDbl("0" & routDR("rentner")) + CSng("0" & drTeilW("bht"))
                                                 End If
                                                 routDR("anzrentner") = CSng("0" & routDR("anzrentner")) + 1
                                             End If
                                         Else
                                             If CSng("0" & drTeilW("bht")) = 0 Then
-                                                routDR("IR") = CSng("0" & routDR("IR")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
+                                                routDR("IR") = CDbl("0" & routDR("IR")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                             Else
-                                                routDR("IR") = CSng("0" & routDR("IR")) + CSng("0" & drTeilW("bht"))
+                                                routDR("IR") = CDbl("0" & routDR("IR")) + CSng("0" & drTeilW("bht"))
                                             End If
                                             routDR("anzIR") = CSng("0" & routDR("anzIR")) + 1
                                         End If
                                     Else
                                         If CSng("0" & drTeilW("bht")) = 0 Then
-                                            routDR("IR") = CSng("0" & routDR("IR")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
+                                            routDR("IR") = CDbl("0" & routDR("IR")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                         Else
-                                            routDR("IR") = CSng("0" & routDR("IR")) + CSng("0" & drTeilW("bht"))
+                                            routDR("IR") = CDbl("0" & routDR("IR")) + CSng("0" & drTeilW("bht"))
                                         End If
                                         routDR("anzIR") = CSng("0" & routDR("anzIR")) + 1
                                     End If
                                 Case "Waise", "Waise (lebensl. Zahlung)"
                                     If perggrDv(0)("berechnungsvariante") <> "Teilwertverfahren" Then
                                         If Not drTeilW("bhh") Is System.DBNull.Value Then
-                                            routDR("WA") = CSng("0" & routDR("WA")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
+                                            routDR("WA") = CDbl("0" & routDR("WA")) + CSng("0" & drTeilW("bhv")) + CSng("0" & drTeilW("bhh"))
                                         Else
-                                            routDR("WA") = CSng("0" & routDR("WA")) + CSng("0" & drTeilW("bhv")) + 0
+                                            routDR("WA") = CDbl("0" & routDR("WA")) + CSng("0" & drTeilW("bhv")) + 0
                                         End If
                                     Else
-                                        routDR("WA") = CSng("0" & routDR("WA")) + CSng("0" & drTeilW("bht"))
+                                        routDR("WA") = CDbl("0" & routDR("WA")) + CSng("0" & drTeilW("bht"))
                                     End If
                                     routDR("anzwa") = CSng("0" & routDR("anzwa")) + 1
                             End Select
                         End If
                     Next
                 Catch ex As Exception
+                    MsgBox("Fehler bei Person " & rowRohmdt("id").ToString & ": " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
                 End Try
             Next
 			
@@ -290,12 +291,12 @@ Partial Friend Class frmCrystalRp
             If kategorie = "DirtyPerson" Then kategorie = "Person"
             repDocExpo = fill_report(mandant, reportName, kategorie, mdsPersonen)
 
-            ' Any error while filling or printing is swallowed, so nothing is printed and no
-            ' message appears.
+            ' Any error while filling or printing is shown in a message, and nothing is
+            ' printed.
             repDocExpo.PrintToPrinter(0, False, 0, 0)
 
         Catch e As Exception
-
+            MsgBox("Fehler beim Drucken: " & e.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
         End Try
     End Sub
 	

@@ -113,4 +113,26 @@ Public Class BerichtsvorlagenTests
         Assert.Equal({True, False, False}, {sichtbar("HPR601.rpt"), sichtbar("HPR609.rpt"), sichtbar("HPR611.rpt")})
     End Sub
 
+    ''' <summary>
+    ''' Teilwertentwicklung Beihilfe (frmCrystalRp, Berichte 618/619): ein Betrag 0 steht in PersTW leer; er zählt als 0,
+    ''' die Person bleibt in den Summen.
+    ''' </summary>
+    <Fact>
+    Public Sub Teilwertentwicklung_Beihilfe_mit_leerem_Betrag()
+        Dim zeilen As List(Of String) = Nothing
+        Dim meldungen = StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersErg (PersId, ErgStichtag, berechnungsvariante) VALUES (1, '2024-12-31 00:00:00', 'Barwertverfahren')")
+                GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersTW (persid, stichtag, bhv, bhh) VALUES (1, '2025-12-31 00:00:00', 1000, NULL)")
+                GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersTW (persid, stichtag, bhv, bhh) VALUES (1, '2026-12-31 00:00:00', 1000, 500)")
+                Using rp As New frmCrystalRp
+                    Dim ds As DataSet = GetType(frmCrystalRp).GetMethod("getTeilwertEntwicklungBeihMDS", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(rp, {-1L, False})
+                    zeilen = ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("jahr").ToString & " " & r("rentnerNeu").ToString).ToList
+                End Using
+            End Sub, True)
+
+        Assert.Equal({"2025 1000", "2026 1500"}, zeilen)
+        Assert.Empty(meldungen)
+    End Sub
+
 End Class
