@@ -603,6 +603,7 @@ Partial Friend Class frmCrystalRp
 
                 If reportfields.Contains("PersErg") Then
                     For Each dtaPersRow In mdsPersonen.DataTable("PersErg").Rows
+                        If dtaPersRow.RowState() = DataRowState.Deleted Then Continue For
                         dtaRowDyn = mdsRP.DataTable("PersErg").NewRow
                         dtaRowDyn.ItemArray = dtaPersRow.ItemArray
                         ' nicht tatsächlicher DataAdapter, nur um update zu erhalten
@@ -611,6 +612,7 @@ Partial Friend Class frmCrystalRp
                 End If
                 If reportfields.Contains("PersErg2") Then
                     For Each dtaPersRow In mdsPersonen.DataTable("PersErg2").Rows
+                        If dtaPersRow.RowState() = DataRowState.Deleted Then Continue For
                         dtaRowDyn = mdsRP.DataTable("PersErg2").NewRow
                         dtaRowDyn.ItemArray = dtaPersRow.ItemArray
                         ' nicht tatsächlicher DataAdapter, nur um update zu erhalten
