@@ -303,6 +303,8 @@ Partial Friend Class frmCrystalRp
                 Return reportDoc
             ElseIf repName.ToLower = "hpr5k03.rpt" OrElse repName.ToLower = "hpr5k02.rpt" Then
                 ' These reports are never produced here.
+                reportDoc.Close()
+                reportDoc.Dispose()
                 Return Nothing
             Else
 
@@ -370,6 +372,9 @@ Partial Friend Class frmCrystalRp
 
                                 Catch ex As Exception
                                     MsgBox(ex.Message)
+                                    reportDoc.Close()
+                                    reportDoc.Dispose()
+                                    Return Nothing
                                 End Try
                             Else
                                 logonServerRep(reportDoc)
@@ -457,6 +462,8 @@ Partial Friend Class frmCrystalRp
             End If
         Catch ex As Exception
             show_msg("Fehler beim Öffnen des Reports: " & ex.Message, Nothing, True, MsgBoxStyle.Exclamation)
+            reportDoc.Close()
+            reportDoc.Dispose()
             Return Nothing
         End Try
 
