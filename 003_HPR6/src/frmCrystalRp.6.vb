@@ -31,7 +31,7 @@ Partial Friend Class frmCrystalRp
             r.PName = CStr(rMan("PName"))
             r.PNummer = CStr(rMan("PNummer"))
             r.MName = CStr(rMan("MName"))
-            r.PNummer = CStr(rMan("MNummer"))
+            r.MNummer = CStr(rMan("MNummer"))
             ds.Person.Rows.Add(r)
 
             Dim dvVek As DataView = mds.DataTable("PersVek").DefaultView
@@ -133,7 +133,7 @@ Partial Friend Class frmCrystalRp
 
 
     ''' <summary>
-    ''' The tab stays disabled while the report list reloads; errors are swallowed so the tab and
+    ''' The tab stays disabled while the report list reloads; errors are reported and the tab and
     ''' cursor are always restored.
     ''' </summary>
     Private Sub cmbKategorie_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbKategorie.SelectedIndexChanged
@@ -150,6 +150,7 @@ Partial Friend Class frmCrystalRp
                     pnlFilter.Enabled = False
             End Select
         Catch ex As Exception
+            MsgBox("Fehler: " & ex.Message & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
         End Try
         tabCrx.Enabled = True
         Me.Cursor = Cursors.Default

@@ -135,4 +135,18 @@ Public Class BerichtsvorlagenTests
         Assert.Empty(meldungen)
     End Sub
 
+    <Fact>
+    Public Sub Vektoren_der_Crystal_Vorlage_605e_mit_Personal_und_Mandantennummer()
+        ' frmCrystalRp.fill_report füllt HPR605E.rpt mit fillDSVektoren des Mandanten
+        PrConst.init()
+        GlobalVars.hpr5Conn = HPRDB.getAccessConn(bestand)
+        sysparFNC.initSysPar(-1)
+
+        Using rp As New frmCrystalRp
+            Dim ds As DataSet = GetType(frmCrystalRp).GetMethod("fillDSVektoren", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(rp, {1, -1})
+
+            Assert.Equal({"1001 Muster, Max 1", "1002 Beispiel, Erika 1"}, ds.Tables("Person").Rows.Cast(Of DataRow).Select(Function(r) r("PNummer") & " " & r("PName") & " " & r("MNummer")).OrderBy(Function(t) t))
+        End Using
+    End Sub
+
 End Class
