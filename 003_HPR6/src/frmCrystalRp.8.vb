@@ -155,6 +155,7 @@ Partial Friend Class frmCrystalRp
 
                 Else
                     MsgBox("Vorgang abgebrochen", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+                    Me.Cursor = Cursors.Default
                     Return
                 End If
 
