@@ -162,34 +162,34 @@ Partial Public Class frmCrystalReportsViewer
                                             If "0" & perstwrow("bwg") = 0 Then Continue For
                                             ' The "0" prefix turns a null into zero. Totals are
                                             ' kept as Single.
-                                            gewinnzerlegungrow("aktive") = CSng("0" & gewinnzerlegungrow("aktive")) + ("0" & perstwrow("bwg"))
+                                            gewinnzerlegungrow("aktive") = CDbl("0" & gewinnzerlegungrow("aktive")) + ("0" & perstwrow("bwg"))
                                         Else
                                             If "0" & perstwrow("twg") = 0 Then Continue For
-                                            gewinnzerlegungrow("aktive") = CSng("0" & gewinnzerlegungrow("aktive")) + ("0" & perstwrow("twg"))
+                                            gewinnzerlegungrow("aktive") = CDbl("0" & gewinnzerlegungrow("aktive")) + ("0" & perstwrow("twg"))
                                         End If
                                         gewinnzerlegungrow("anzaktive") = CSng("0" & gewinnzerlegungrow("anzaktive")) + 1
                                     Else
-                                        gewinnzerlegungrow("rentnerNeu") = CSng("0" & gewinnzerlegungrow("rentnerNEu")) + ("0" & perstwrow("bwg"))
+                                        gewinnzerlegungrow("rentnerNeu") = CDbl("0" & gewinnzerlegungrow("rentnerNEu")) + ("0" & perstwrow("bwg"))
                                         gewinnzerlegungrow("anzrentnerNEu") = CSng("0" & gewinnzerlegungrow("anzrentnerNEu")) + 1
                                     End If
                                 Case "ehem. Aktive(r)"
                                     If perstwrow("Stichtag") < rentenEintrittsdatum Then
                                         If Not berechnungsvariante = lblBerechnungsVariante Or useBarwerte Then
-                                            gewinnzerlegungrow("unverfallbar") = CSng("0" & gewinnzerlegungrow("unverfallbar")) + ("0" & perstwrow("bwg"))
+                                            gewinnzerlegungrow("unverfallbar") = CDbl("0" & gewinnzerlegungrow("unverfallbar")) + ("0" & perstwrow("bwg"))
                                         Else
-                                            gewinnzerlegungrow("unverfallbar") = CSng("0" & gewinnzerlegungrow("unverfallbar")) + ("0" & perstwrow("twg"))
+                                            gewinnzerlegungrow("unverfallbar") = CDbl("0" & gewinnzerlegungrow("unverfallbar")) + ("0" & perstwrow("twg"))
                                         End If
                                         gewinnzerlegungrow("anzunverfallbar") = CSng("0" & gewinnzerlegungrow("anzunverfallbar")) + 1
                                     Else
-                                        gewinnzerlegungrow("rentnerNEu") = CSng("0" & gewinnzerlegungrow("rentnerNEu")) + ("0" & perstwrow("bwg"))
+                                        gewinnzerlegungrow("rentnerNEu") = CDbl("0" & gewinnzerlegungrow("rentnerNEu")) + ("0" & perstwrow("bwg"))
                                         gewinnzerlegungrow("anzrentnerNEu") = CSng("0" & gewinnzerlegungrow("anzrentnerNEu")) + 1
                                     End If
                                 Case "Rentner(in)", "Versorgungsempfänger"
-                                    gewinnzerlegungrow("rentner") = CSng("0" & gewinnzerlegungrow("rentner")) + ("0" & perstwrow("bwg"))
+                                    gewinnzerlegungrow("rentner") = CDbl("0" & gewinnzerlegungrow("rentner")) + ("0" & perstwrow("bwg"))
                                     gewinnzerlegungrow("anzrentner") = CSng("0" & gewinnzerlegungrow("anzrentner")) + 1
 
                                 Case "Witwe(r)"
-                                    gewinnzerlegungrow("witwen") = CSng("0" & gewinnzerlegungrow("witwen")) + ("0" & perstwrow("bwg"))
+                                    gewinnzerlegungrow("witwen") = CDbl("0" & gewinnzerlegungrow("witwen")) + ("0" & perstwrow("bwg"))
                                     gewinnzerlegungrow("anzwitwen") = CSng("0" & gewinnzerlegungrow("anzwitwen")) + 1
 
                                 Case "Invalide"
@@ -202,27 +202,27 @@ Partial Public Class frmCrystalReportsViewer
                                         If persdyn.Count = 1 Then
                                             If CBool(persdyn(0)("arjn")) Then
                                                 If perstwrow("Stichtag") < rentenEintrittsdatum Then
-                                                    gewinnzerlegungrow("IR") = CSng("0" & gewinnzerlegungrow("IR")) + ("0" & perstwrow("bwg"))
+                                                    gewinnzerlegungrow("IR") = CDbl("0" & gewinnzerlegungrow("IR")) + ("0" & perstwrow("bwg"))
                                                     gewinnzerlegungrow("anzIR") = CSng("0" & gewinnzerlegungrow("anzIR")) + 1
                                                 Else
-                                                    gewinnzerlegungrow("rentner") = CSng("0" & gewinnzerlegungrow("rentner")) + ("0" & perstwrow("bwg"))
+                                                    gewinnzerlegungrow("rentner") = CDbl("0" & gewinnzerlegungrow("rentner")) + ("0" & perstwrow("bwg"))
                                                     gewinnzerlegungrow("anzrentner") = CSng("0" & gewinnzerlegungrow("anzrentner")) + 1
                                                 End If
                                             Else
-                                                gewinnzerlegungrow("IR") = CSng("0" & gewinnzerlegungrow("IR")) + ("0" & perstwrow("bwg"))
+                                                gewinnzerlegungrow("IR") = CDbl("0" & gewinnzerlegungrow("IR")) + ("0" & perstwrow("bwg"))
                                                 gewinnzerlegungrow("anzIR") = CSng("0" & gewinnzerlegungrow("anzIR")) + 1
                                             End If
                                         Else
-                                            gewinnzerlegungrow("IR") = CSng("0" & gewinnzerlegungrow("IR")) + ("0" & perstwrow("bwg"))
+                                            gewinnzerlegungrow("IR") = CDbl("0" & gewinnzerlegungrow("IR")) + ("0" & perstwrow("bwg"))
                                             gewinnzerlegungrow("anzIR") = CSng("0" & gewinnzerlegungrow("anzIR")) + 1
                                         End If
                                     Else
-                                        gewinnzerlegungrow("IR") = CSng("0" & gewinnzerlegungrow("IR")) + ("0" & perstwrow("bwg"))
+                                        gewinnzerlegungrow("IR") = CDbl("0" & gewinnzerlegungrow("IR")) + ("0" & perstwrow("bwg"))
                                         gewinnzerlegungrow("anzIR") = CSng("0" & gewinnzerlegungrow("anzIR")) + 1
                                     End If
 
                                 Case "Waise", "Waise (lebensl. Zahlung)"
-                                    gewinnzerlegungrow("WA") = CSng("0" & gewinnzerlegungrow("WA")) + ("0" & perstwrow("bwg"))
+                                    gewinnzerlegungrow("WA") = CDbl("0" & gewinnzerlegungrow("WA")) + ("0" & perstwrow("bwg"))
                                     gewinnzerlegungrow("anzwa") = CSng("0" & gewinnzerlegungrow("anzwa")) + 1
                             End Select
 

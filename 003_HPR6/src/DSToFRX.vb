@@ -786,14 +786,14 @@ Module DSToFRX
                                                 If ("0" & rowTWSingle("bwg")) = 0 Then
                                                     Continue For
                                                 End If
-                                                ' CSng("0" & ...) reads a still empty total as 0 on
+                                                ' CDbl("0" & ...) reads a still empty total as 0 on
                                                 ' the first addition.
-                                                rowDIHKTW("aktive") = CSng("0" & rowDIHKTW("aktive")) + ("0" & rowTWSingle("bwg"))
+                                                rowDIHKTW("aktive") = CDbl("0" & rowDIHKTW("aktive")) + ("0" & rowTWSingle("bwg"))
                                             Else
                                                 If ("0" & rowTWSingle("twg")) = 0 Then
                                                     Continue For
                                                 End If
-                                                rowDIHKTW("aktive") = CSng("0" & rowDIHKTW("aktive")) + ("0" & rowTWSingle("twg"))
+                                                rowDIHKTW("aktive") = CDbl("0" & rowDIHKTW("aktive")) + ("0" & rowTWSingle("twg"))
                                             End If
 
                                             rowDIHKTW("anzaktive") = CSng("0" & rowDIHKTW("anzaktive")) + 1
@@ -802,7 +802,7 @@ Module DSToFRX
                                             ' From the retirement date on, an active person is
                                             ' counted among the new pensioners, with the present
                                             ' value.
-                                            rowDIHKTW("rentnerNeu") = CSng("0" & rowDIHKTW("rentnerNEu")) + ("0" & rowTWSingle("bwg"))
+                                            rowDIHKTW("rentnerNeu") = CDbl("0" & rowDIHKTW("rentnerNEu")) + ("0" & rowTWSingle("bwg"))
 
                                             rowDIHKTW("anzrentnerNEu") = CSng("0" & rowDIHKTW("anzrentnerNEu")) + 1
 
@@ -811,26 +811,26 @@ Module DSToFRX
                                     Case "ehem. Aktive(r)"
                                         If rowTWSingle.Item("Stichtag") < dtePersErgRenteab Then
                                             If useBarwerte Or Not richttafel = "Teilwertverfahren" Then
-                                                rowDIHKTW("unverfallbar") = CSng("0" & rowDIHKTW("unverfallbar")) + ("0" & rowTWSingle("bwg"))
+                                                rowDIHKTW("unverfallbar") = CDbl("0" & rowDIHKTW("unverfallbar")) + ("0" & rowTWSingle("bwg"))
                                             Else
-                                                rowDIHKTW("unverfallbar") = CSng("0" & rowDIHKTW("unverfallbar")) + ("0" & rowTWSingle("twg"))
+                                                rowDIHKTW("unverfallbar") = CDbl("0" & rowDIHKTW("unverfallbar")) + ("0" & rowTWSingle("twg"))
                                             End If
 
                                             rowDIHKTW("anzunverfallbar") = CSng("0" & rowDIHKTW("anzunverfallbar")) + 1
 
                                         Else
-                                            rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + ("0" & rowTWSingle("bwg"))
+                                            rowDIHKTW("rentnerNEu") = CDbl("0" & rowDIHKTW("rentnerNEu")) + ("0" & rowTWSingle("bwg"))
                                             rowDIHKTW("anzrentnerNEu") = CSng("0" & rowDIHKTW("anzrentnerNEu")) + 1
 
                                         End If
 
                                     Case "Rentner(in)", "Versorgungsempfänger"
-                                        rowDIHKTW("rentner") = CSng("0" & rowDIHKTW("rentner")) + ("0" & rowTWSingle("bwg"))
+                                        rowDIHKTW("rentner") = CDbl("0" & rowDIHKTW("rentner")) + ("0" & rowTWSingle("bwg"))
                                         rowDIHKTW("anzrentner") = CSng("0" & rowDIHKTW("anzrentner")) + 1
 
                                     Case "Witwe(r)"
 
-                                        rowDIHKTW("witwen") = CSng("0" & rowDIHKTW("witwen")) + ("0" & rowTWSingle("bwg"))
+                                        rowDIHKTW("witwen") = CDbl("0" & rowDIHKTW("witwen")) + ("0" & rowTWSingle("bwg"))
                                         rowDIHKTW("anzwitwen") = CSng("0" & rowDIHKTW("anzwitwen")) + 1
 
                                     Case "Invalide"
@@ -843,27 +843,27 @@ Module DSToFRX
                                             If dvDyn.Count = 1 Then
                                                 If CBool(dvDyn(0)("arjn")) = True Then
                                                     If rowTWSingle.Item("Stichtag") < dtePersErgRenteab Then
-                                                        rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + ("0" & rowTWSingle("bwg"))
+                                                        rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + ("0" & rowTWSingle("bwg"))
                                                         rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                                     Else
-                                                        rowDIHKTW("rentner") = CSng("0" & rowDIHKTW("rentner")) + ("0" & rowTWSingle("bwg"))
+                                                        rowDIHKTW("rentner") = CDbl("0" & rowDIHKTW("rentner")) + ("0" & rowTWSingle("bwg"))
                                                         rowDIHKTW("anzrentner") = CSng("0" & rowDIHKTW("anzrentner")) + 1
                                                     End If
                                                 Else
-                                                    rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + ("0" & rowTWSingle("bwg"))
+                                                    rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + ("0" & rowTWSingle("bwg"))
                                                     rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                                 End If
                                             Else
-                                                rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + ("0" & rowTWSingle("bwg"))
+                                                rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + ("0" & rowTWSingle("bwg"))
                                                 rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                             End If
                                         Else
-                                            rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + ("0" & rowTWSingle("bwg"))
+                                            rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + ("0" & rowTWSingle("bwg"))
                                             rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                         End If
 
                                     Case "Waise", "Waise (lebensl. Zahlung)"
-                                        rowDIHKTW("WA") = CSng("0" & rowDIHKTW("WA")) + ("0" & rowTWSingle("bwg"))
+                                        rowDIHKTW("WA") = CDbl("0" & rowDIHKTW("WA")) + ("0" & rowTWSingle("bwg"))
                                         rowDIHKTW("anzwa") = CSng("0" & rowDIHKTW("anzwa")) + 1
 
                                 End Select
@@ -1086,17 +1086,17 @@ Module DSToFRX
                                         If rowTWSingle.Item("Stichtag") < dtePersErgVerrentenung Then
                                             'TW Anwärter
                                             If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                                rowDIHKTW("aktive") = CSng("0" & rowDIHKTW("aktive")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                rowDIHKTW("aktive") = CDbl("0" & rowDIHKTW("aktive")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("aktive") = CSng("0" & rowDIHKTW("aktive")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                rowDIHKTW("aktive") = CDbl("0" & rowDIHKTW("aktive")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
                                             rowDIHKTW("anzaktive") = CSng("0" & rowDIHKTW("anzaktive")) + 1
                                         Else
                                             'TW Rentner
                                             If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                rowDIHKTW("rentnerNEu") = CDbl("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                rowDIHKTW("rentnerNEu") = CDbl("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
                                             rowDIHKTW("anzrentnerNEu") = CSng("0" & rowDIHKTW("anzrentnerNEu")) + 1
                                         End If
@@ -1106,17 +1106,17 @@ Module DSToFRX
                                         If rowTWSingle.Item("Stichtag") < dtePersErgVerrentenung Then
                                             'TW Anwärter
                                             If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                                rowDIHKTW("unverfallbar") = CSng("0" & rowDIHKTW("unverfallbar")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                rowDIHKTW("unverfallbar") = CDbl("0" & rowDIHKTW("unverfallbar")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("unverfallbar") = CSng("0" & rowDIHKTW("unverfallbar")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                rowDIHKTW("unverfallbar") = CDbl("0" & rowDIHKTW("unverfallbar")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
 
                                             rowDIHKTW("anzunverfallbar") = CSng("0" & rowDIHKTW("anzunverfallbar")) + 1
                                         Else
                                             If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
-                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                rowDIHKTW("rentnerNEu") = CDbl("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("rentnerNEu") = CSng("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                rowDIHKTW("rentnerNEu") = CDbl("0" & rowDIHKTW("rentnerNEu")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
                                             rowDIHKTW("anzrentnerNEu") = CSng("0" & rowDIHKTW("anzrentnerNEu")) + 1
                                         End If
@@ -1124,9 +1124,9 @@ Module DSToFRX
                                     Case "Rentner(in)", "Versorgungsempfänger"
                                         If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
 
-                                            rowDIHKTW("rentner") = CSng("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                            rowDIHKTW("rentner") = CDbl("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                         Else
-                                            rowDIHKTW("rentner") = CSng("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bht"))
+                                            rowDIHKTW("rentner") = CDbl("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bht"))
                                         End If
                                         rowDIHKTW("anzrentner") = CSng("0" & rowDIHKTW("anzrentner")) + 1
 
@@ -1134,12 +1134,12 @@ Module DSToFRX
                                         If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
                                             ' A null bhh is left out rather than added.
                                             If Not rowTWSingle("bhh") Is DBNull.Value Then
-                                                rowDIHKTW("witwen") = CSng("0" & rowDIHKTW("witwen")) + CSng("0" & rowTWSingle.Item("bhv")) + rowTWSingle.Item("bhh")
+                                                rowDIHKTW("witwen") = CDbl("0" & rowDIHKTW("witwen")) + CSng("0" & rowTWSingle.Item("bhv")) + rowTWSingle.Item("bhh")
                                             Else
-                                                rowDIHKTW("witwen") = CSng("0" & rowDIHKTW("witwen")) + CSng("0" & rowTWSingle.Item("bhv"))
+                                                rowDIHKTW("witwen") = CDbl("0" & rowDIHKTW("witwen")) + CSng("0" & rowTWSingle.Item("bhv"))
                                             End If
                                         Else
-                                            rowDIHKTW("witwen") = CSng("0" & rowDIHKTW("witwen")) + CSng("0" & rowTWSingle.Item("bht"))
+                                            rowDIHKTW("witwen") = CDbl("0" & rowDIHKTW("witwen")) + CSng("0" & rowTWSingle.Item("bht"))
                                         End If
                                         rowDIHKTW("anzwitwen") = CSng("0" & rowDIHKTW("anzwitwen")) + 1
 
@@ -1153,40 +1153,40 @@ Module DSToFRX
                                                         ' For invalids, the method is ignored: a zero bht
                                                         ' falls back to bhv plus bhh.
                                                         If CSng("0" & rowTWSingle.Item("bht")) = 0 Then
-                                                            rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                            rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                                         Else
-                                                            rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                            rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
                                                         End If
                                                         rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                                     Else
                                                         If CSng("0" & rowTWSingle.Item("bht")) = 0 Then
-                                                            rowDIHKTW("rentner") = CSng("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                            rowDIHKTW("rentner") = CDbl("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                                         Else
-                                                            rowDIHKTW("rentner") = CSng("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                            rowDIHKTW("rentner") = CDbl("0" & rowDIHKTW("rentner")) + CSng("0" & rowTWSingle.Item("bht"))
                                                         End If
                                                         rowDIHKTW("anzrentner") = CSng("0" & rowDIHKTW("anzrentner")) + 1
                                                     End If
                                                 Else
                                                     If CSng("0" & rowTWSingle.Item("bht")) = 0 Then
-                                                        rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                        rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                                     Else
-                                                        rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                        rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
                                                     End If
                                                     rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                                 End If
                                             Else
                                                 If CSng("0" & rowTWSingle.Item("bht")) = 0 Then
-                                                    rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                    rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                                 Else
-                                                    rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                    rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
                                                 End If
                                                 rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                             End If
                                         Else
                                             If CSng("0" & rowTWSingle.Item("bht")) = 0 Then
-                                                rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("IR") = CSng("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
+                                                rowDIHKTW("IR") = CDbl("0" & rowDIHKTW("IR")) + CSng("0" & rowTWSingle.Item("bht"))
                                             End If
                                             rowDIHKTW("anzIR") = CSng("0" & rowDIHKTW("anzIR")) + 1
                                         End If
@@ -1194,12 +1194,12 @@ Module DSToFRX
                                     Case "Waise", "Waise (lebensl. Zahlung)"
                                         If dvErg(0)("berechnungsvariante") <> "Teilwertverfahren" Then
                                             If Not rowTWSingle("bhh") Is DBNull.Value Then
-                                                rowDIHKTW("WA") = CSng("0" & rowDIHKTW("WA")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
+                                                rowDIHKTW("WA") = CDbl("0" & rowDIHKTW("WA")) + CSng("0" & rowTWSingle.Item("bhv")) + CSng("0" & rowTWSingle.Item("bhh"))
                                             Else
-                                                rowDIHKTW("WA") = CSng("0" & rowDIHKTW("WA")) + CSng("0" & rowTWSingle.Item("bhv")) + 0
+                                                rowDIHKTW("WA") = CDbl("0" & rowDIHKTW("WA")) + CSng("0" & rowTWSingle.Item("bhv")) + 0
                                             End If
                                         Else
-                                            rowDIHKTW("WA") = CSng("0" & rowDIHKTW("WA")) + CSng("0" & rowTWSingle.Item("bht"))
+                                            rowDIHKTW("WA") = CDbl("0" & rowDIHKTW("WA")) + CSng("0" & rowTWSingle.Item("bht"))
                                         End If
                                         rowDIHKTW("anzwa") = CSng("0" & rowDIHKTW("anzwa")) + 1
                                 End Select

@@ -94,7 +94,7 @@ Partial Friend Class frmCrystalRp
                     If chklebensErwartung.Checked Then
                         Dim maxAlterStichtag As Double = _
                         mittlLebensErwartungOhneBerechnung(az, "0", persRw("gebdat")) + _
-                        persErgdv.Item(0).Item("ErgAlterStichtag")
+                        az
                         ' The expectancy bound may carry a decimal comma, but DataTable.Select
                         ' needs a point.
                         JahresZeilen = PersTWDt.Select("persid=" & persRw("id") & " AND alteramst >=" & _
@@ -152,33 +152,33 @@ Partial Friend Class frmCrystalRp
                                             If "0" & twRw("bwg") = 0 Then Continue For
                                             ' Concatenating "0" makes an empty value count as 0
                                             ' before the numeric addition.
-                                            newJTRw.Item("aktive") = CSng("0" & newJTRw.Item("aktive")) + ("0" & twRw("bwg"))
+                                            newJTRw.Item("aktive") = CDbl("0" & newJTRw.Item("aktive")) + ("0" & twRw("bwg"))
                                         Else
                                             If "0" & twRw("twg") = 0 Then Continue For
-                                            newJTRw.Item("aktive") = CSng("0" & newJTRw.Item("aktive")) + ("0" & twRw("twg"))
+                                            newJTRw.Item("aktive") = CDbl("0" & newJTRw.Item("aktive")) + ("0" & twRw("twg"))
                                         End If
                                         newJTRw.Item("anzaktive") = CSng("0" & newJTRw.Item("anzaktive")) + 1
                                     Else ' Rentempfang
-                                        newJTRw.Item("rentnerNeu") = CSng("0" & newJTRw.Item("rentnerNEu")) + ("0" & twRw("bwg"))
+                                        newJTRw.Item("rentnerNeu") = CDbl("0" & newJTRw.Item("rentnerNEu")) + ("0" & twRw("bwg"))
                                         newJTRw.Item("anzrentnerNEu") = CSng("0" & newJTRw.Item("anzrentnerNEu")) + 1
                                     End If
                                 Case "ehem. Aktive(r)"
                                     If twRw("Stichtag") < persEnd Then
                                         If Not BerechnungVariante = "Teilwertverfahren" Or useBarwerte Then
-                                            newJTRw.Item("unverfallbar") = CSng("0" & newJTRw.Item("unverfallbar")) + ("0" & twRw("bwg"))
+                                            newJTRw.Item("unverfallbar") = CDbl("0" & newJTRw.Item("unverfallbar")) + ("0" & twRw("bwg"))
                                         Else
-                                            newJTRw.Item("unverfallbar") = CSng("0" & newJTRw.Item("unverfallbar")) + ("0" & twRw("twg"))
+                                            newJTRw.Item("unverfallbar") = CDbl("0" & newJTRw.Item("unverfallbar")) + ("0" & twRw("twg"))
                                         End If
                                         newJTRw.Item("anzunverfallbar") = CSng("0" & newJTRw.Item("anzunverfallbar")) + 1
                                     Else  'Rentenempfang
-                                        newJTRw.Item("rentnerNEu") = CSng("0" & newJTRw.Item("rentnerNEu")) + ("0" & twRw("bwg"))
+                                        newJTRw.Item("rentnerNEu") = CDbl("0" & newJTRw.Item("rentnerNEu")) + ("0" & twRw("bwg"))
                                         newJTRw.Item("anzrentnerNEu") = CSng("0" & newJTRw.Item("anzrentnerNEu")) + 1
                                     End If
                                 Case "Rentner(in)", "Versorgungsempfänger"
-                                    newJTRw.Item("rentner") = CSng("0" & newJTRw.Item("rentner")) + ("0" & twRw("bwg"))
+                                    newJTRw.Item("rentner") = CDbl("0" & newJTRw.Item("rentner")) + ("0" & twRw("bwg"))
                                     newJTRw.Item("anzrentner") = CSng("0" & newJTRw.Item("anzrentner")) + 1
                                 Case "Witwe(r)"
-                                    newJTRw.Item("witwen") = CSng("0" & newJTRw.Item("witwen")) + ("0" & twRw("bwg"))
+                                    newJTRw.Item("witwen") = CDbl("0" & newJTRw.Item("witwen")) + ("0" & twRw("bwg"))
                                     newJTRw.Item("anzwitwen") = CSng("0" & newJTRw.Item("anzwitwen")) + 1
                                 Case "Invalide"
                                     If persRw("versorgungsart") = "Dynamik" Then
@@ -189,26 +189,26 @@ Partial Friend Class frmCrystalRp
                                         If persDyndv.Count = 1 Then
                                             If persDyndv.Item(0).Item("arjn") Then
                                                 If twRw("Stichtag") < persEnd Then
-                                                    newJTRw.Item("IR") = CSng("0" & newJTRw.Item("IR")) + ("0" & twRw("bwg"))
+                                                    newJTRw.Item("IR") = CDbl("0" & newJTRw.Item("IR")) + ("0" & twRw("bwg"))
                                                     newJTRw.Item("anzIR") = CSng("0" & newJTRw.Item("anzIR")) + 1
                                                 Else
-                                                    newJTRw.Item("rentner") = CSng("0" & newJTRw.Item("rentner")) + ("0" & twRw("bwg"))
+                                                    newJTRw.Item("rentner") = CDbl("0" & newJTRw.Item("rentner")) + ("0" & twRw("bwg"))
                                                     newJTRw.Item("anzrentner") = CSng("0" & newJTRw.Item("anzrentner")) + 1
                                                 End If
                                             Else
-                                                newJTRw.Item("IR") = CSng("0" & newJTRw.Item("IR")) + ("0" & twRw("bwg"))
+                                                newJTRw.Item("IR") = CDbl("0" & newJTRw.Item("IR")) + ("0" & twRw("bwg"))
                                                 newJTRw.Item("anzIR") = CSng("0" & newJTRw.Item("anzIR")) + 1
                                             End If
                                         Else
-                                            newJTRw.Item("IR") = CSng("0" & newJTRw.Item("IR")) + ("0" & twRw("bwg"))
+                                            newJTRw.Item("IR") = CDbl("0" & newJTRw.Item("IR")) + ("0" & twRw("bwg"))
                                             newJTRw.Item("anzIR") = CSng("0" & newJTRw.Item("anzIR")) + 1
                                         End If
                                     Else
-                                        newJTRw.Item("IR") = CSng("0" & newJTRw.Item("IR")) + ("0" & twRw("bwg"))
+                                        newJTRw.Item("IR") = CDbl("0" & newJTRw.Item("IR")) + ("0" & twRw("bwg"))
                                         newJTRw.Item("anzIR") = CSng("0" & newJTRw.Item("anzIR")) + 1
                                     End If
                                 Case "Waise", "Waise (lebensl. Zahlung)"
-                                    newJTRw.Item("WA") = CSng("0" & newJTRw.Item("WA")) + ("0" & twRw("bwg"))
+                                    newJTRw.Item("WA") = CDbl("0" & newJTRw.Item("WA")) + ("0" & twRw("bwg"))
                                     newJTRw.Item("anzwa") = CSng("0" & newJTRw.Item("anzwa")) + 1
                             End Select
                         End If

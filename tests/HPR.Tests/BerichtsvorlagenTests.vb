@@ -149,4 +149,30 @@ Public Class BerichtsvorlagenTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Teilwertentwicklung (frmCrystalRp, Berichte 608/609) des Beispielbestandes mit zwei weiteren Rentnern: die Barwerte
+    ''' eines Jahres summieren sich über 16,7 Millionen genau.
+    ''' </summary>
+    <Fact>
+    Public Sub Teilwertentwicklung_summiert_Barwerte_in_Millionen_genau()
+        Dim rentner As Double
+        Dim meldungen = StartTests.imHauptfenster(
+            Sub(frm)
+                For Each p In {"3, 1, '1003', 'Beispiel, Otto'", "4, 1, '1004', 'Beispiel, Paul'"}
+                    GlobalVars.hpr5Conn.CallSQL("INSERT INTO Person (id, MID, PersNr, Name, GebDat, Versorgungsart, Personengruppe) VALUES (" & p & ", '1955-01-01 00:00:00', 'Dynamik', 'Rentner(in)')")
+                Next
+                For Each p In {"2, 9000001", "3, 8000000", "4, 1000000"}
+                    GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersErg (PersId, ErgStichtag, ErgAlterStichtag) VALUES (" & p.Split(","c)(0) & ", '2024-12-31 00:00:00', 69)")
+                    GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersTW (persid, bwg, stichtag, alteramst) VALUES (" & p & ", '2025-12-31 00:00:00', 70)")
+                Next
+                Using rp As New frmCrystalRp
+                    Dim ds As DataSet = GetType(frmCrystalRp).GetMethod("getTeilwertEntwicklungMDS", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(rp, {"-1", False, False})
+                    rentner = CDbl(ds.Tables(0).Rows.Cast(Of DataRow).Single(Function(r) CInt(r("jahr")) = 2025)("rentner"))
+                End Using
+            End Sub, True)
+
+        Assert.Empty(meldungen)
+        Assert.Equal(18000001.0, rentner)
+    End Sub
+
 End Class
