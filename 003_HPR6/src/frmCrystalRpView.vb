@@ -481,7 +481,7 @@ Partial Friend Class frmCrystalRp
         cmbFavorisiert.Items.Add("")
         cmbFavorisiert.Text = ""
 
-        dontChange = True
+        dontChange = Me.chkFavorisiert.Checked
         Me.chkFavorisiert.Checked = False
         st = My.Settings.crxFavoriten.Split(",")
         If Not st Is Nothing Then
