@@ -45,6 +45,15 @@ Public Class frmEvtenorAnalyse
     Private Sub cmdNewPathSearch_Click(sender As Object, e As EventArgs) Handles cmdNewPathSearch.Click
 
         txtNewPath.Text = openFileDialog("Neuen Bestand öffnen", "HPR-Bestand | *.mdb;*.accdb")
+        If File.Exists(txtNewPath.Text) Then
+            aktConn = getConnection(txtNewPath.Text)
+            ' The grid lists the Mandanten of the chosen database, as bg_DoWork looks them up there.
+            grdMandanten.Rows.Clear()
+            Dim mds As New clsMultiDS("SELECT * FROM Mandant", "Mandant", aktConn, False, Nothing, False)
+            For Each row As DataRow In mds.DataTable("Mandant").Rows
+                grdMandanten.Rows.Add(True, row("Mitglied"), row("MandantName"), "")
+            Next
+        End If
     End Sub
 
     Private Sub cmdTemplatePathSearch_Click(sender As Object, e As EventArgs) Handles cmdTemplatePathSearch.Click
@@ -136,13 +145,16 @@ Public Class frmEvtenorAnalyse
         ' is built or the warning is open.
         evtenorExcel = New EvtenorExcel(txtTemplatePath.Text, aktConn, bg, rbBarwert.Checked, akt_mandantenfilter, mandantenkategorie)
         ' The Excel persons are loaded first, then the database persons for the chosen year, so
-        ' findOldPeople can compare both before anything is written. close runs only after
-        ' writeDataToExcel returns.
-        evtenorExcel.loadAvailablePersonsFromExcel(alle_mandanten)
-        evtenorExcel.loadPersonsFromDatabase(jahr, alle_mandanten)
-        evtenorExcel.findOldPeople()
-        evtenorExcel.writeDataToExcel(alle_mandanten)
-        evtenorExcel.close()
+        ' findOldPeople can compare both before anything is written. close runs after
+        ' writeDataToExcel returns or any step fails.
+        Try
+            evtenorExcel.loadAvailablePersonsFromExcel(alle_mandanten)
+            evtenorExcel.loadPersonsFromDatabase(jahr, alle_mandanten)
+            evtenorExcel.findOldPeople()
+            evtenorExcel.writeDataToExcel(alle_mandanten)
+        Finally
+            evtenorExcel.close()
+        End Try
 
     End Sub
 
@@ -159,6 +171,9 @@ Public Class frmEvtenorAnalyse
         ' warning.
         pbStatus.Value = 0
         changeUI(False)
+        If e.Error IsNot Nothing Then
+            MsgBox("Fehler bei Übertragung: " & e.Error.ToString)
+        End If
     End Sub
 
     Private Function getConnection(db As String) As clsConn
@@ -243,7 +258,7 @@ Public Class frmEvtenorAnalyse
                             "WHERE  " & _
                                 "(Person.ID IN                   " & _
                                 "(SELECT PersId FROM PersTW WHERE " & _
-                                "(format(Stichtag, 'yyyy') = 2020) AND (bwg + twg = 0)))  " & _
+                                "(format(Stichtag, 'yyyy') = " & CInt(cmbjahr.Text) & ") AND (bwg + twg = 0)))  " & _
                         "union all " & _
                             "SELECT 'allg. Fehler' AS Gruppe, " & _
                                 "Mandant.MandantName, Person.PersNr, Person.Name, " & _
