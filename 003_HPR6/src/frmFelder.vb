@@ -126,6 +126,7 @@ Public Class frmFelder
 
   Private Sub ctxSelectedLine_Click(sender As System.Object, e As System.EventArgs) Handles ctxSelectedLine.Click
     For Each r As DataGridViewRow In grdFelder.SelectedRows
+      If r.IsNewRow Then Continue For
       ' Person values of the field are deleted before the field itself.
       hpr5Conn.CallSQL("DELETE FROM felder_person WHERE feldId=" + r.Cells("ID").Value.ToString, False, False)
       hpr5Conn.CallSQL("DELETE FROM felder WHERE ID=" + r.Cells("ID").Value.ToString, False, False)
@@ -135,6 +136,7 @@ Public Class frmFelder
 
   Private Sub ctxAllLines_Click(sender As System.Object, e As System.EventArgs) Handles ctxAllLines.Click
     For Each r As DataGridViewRow In grdFelder.Rows
+      If r.IsNewRow Then Continue For
       hpr5Conn.CallSQL("DELETE FROM felder_person WHERE feldId=" + r.Cells("ID").Value.ToString, False, False)
       hpr5Conn.CallSQL("DELETE FROM felder WHERE ID=" + r.Cells("ID").Value.ToString, False, False)
     Next
