@@ -73,8 +73,6 @@ Friend Class FrmHprInfo
 
 			lblBerechnungOderErfassung.Text = input
 
-			' The system button is shown only when the close button is visible.
-			cmdSystemInfo.Visible = btnAbbrechen.Visible
 			' lblVersion.Text must already be set, because fillGridVersionen copies it into the
 			' HPR row.
 			fillGridVersionen()
@@ -84,6 +82,11 @@ Friend Class FrmHprInfo
 		Catch ex As Exception
 			MsgBox("Fehler in Zeile 63: " & ex.Message & vbCrLf & ex.StackTrace, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
 		End Try
+	End Sub
+
+	Private Sub FrmHprInfo_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
+		' The system button is shown only when the close button is visible.
+		cmdSystemInfo.Visible = btnAbbrechen.Visible
 	End Sub
 
 	Private Sub fillGridVersionen()
@@ -200,12 +203,13 @@ Friend Class FrmHprInfo
 		Me.Focus()
 	End Sub
 	Private Sub cmdSystemInfo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSystemInfo.Click
-		Dim systemIn As New frmSystemInfo
-		Try
-			systemIn.ShowDialog()
-		Catch ex As Exception
-			MsgBox("Fehler in Zeile 165: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
-		End Try
+		Using systemIn As New frmSystemInfo
+			Try
+				systemIn.ShowDialog()
+			Catch ex As Exception
+				MsgBox("Fehler in Zeile 165: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+			End Try
+		End Using
 	End Sub
 
 #Enable Warning BC42105 ' Funktion stellt nicht für alle Codepfade einen Wert bereit
