@@ -30,7 +30,7 @@ Public Class frmImpExp
     ''' <remarks>Erstellt nachträglich eine Spalte, sofern sie nicht in der Datenbank existiert</remarks>
     Public Shared Sub CreateAliasTable(conn As clsConn)
         If conn.Provider = providerFactory.AdoNetProvider.SQLClient Then
-            conn.CallSQL("ALTER TABLE schema_field ADD COLUMN Alias VARCHAR(255) DEFAULT ''", False, False)
+            conn.CallSQL("ALTER TABLE schema_field ADD Alias VARCHAR(255) DEFAULT ''", False, False)
         Else
             conn.CallSQL("ALTER TABLE schema_field ADD COLUMN Alias VARCHAR(255) DEFAULT ''", False, False)
         End If
@@ -154,7 +154,9 @@ Public Class frmImpExp
                     conv.RunWorkerAsync()
 
                     ' warten bis Konvertierung fertig ist
-                    convFinish.WaitOne()
+                    Do While Not convFinish.WaitOne(100) AndAlso conv.IsBusy
+                        Application.DoEvents()
+                    Loop
 
                     ' neuen Pfad zuweisen
                     Schema.Pfad = conv.getPath()
@@ -245,22 +247,34 @@ Public Class frmImpExp
             Next
             If pfad.EndsWith(".xlsx") Or pfad.EndsWith(".xls") Then
                 ' Excel-Datei schreiben
-                Dim xlObj As Object = CreateObject("Excel.Application")
-                Dim xlBook As Object = xlObj.Workbooks.Add()
-                Dim xlSheet As Object = xlBook.Worksheets(1)
-                For i As Integer = 1 To lstFelder.Count
-                    xlSheet.Cells(1, i) = "'" & lstFelder(i - 1).Tabelle & "." & lstFelder(i - 1).Name
-                Next
-                xlBook.SaveAs(pfad)
-                xlBook.close()
-                xlObj.Quit()
+                Dim xlObj As Object = Nothing
+                Dim xlBook As Object = Nothing
+                Try
+                    xlObj = CreateObject("Excel.Application")
+                    xlBook = xlObj.Workbooks.Add()
+                    Dim xlSheet As Object = xlBook.Worksheets(1)
+                    For i As Integer = 1 To lstFelder.Count
+                        xlSheet.Cells(1, i) = "'" & lstFelder(i - 1).Tabelle & "." & lstFelder(i - 1).Name
+                    Next
+                    xlBook.SaveAs(pfad)
+                Catch ex As Exception
+                    writeMsg(ex)
+                    Exit Sub
+                Finally
+                    If xlBook IsNot Nothing Then
+                        xlBook.close(False)
+                    End If
+                    If xlObj IsNot Nothing Then
+                        xlObj.Quit()
+                    End If
+                End Try
             Else
                 ' CSV, TXT
                 Dim txtContent As String = ""
                 For Each values As ImpExpFeld In lstFelder
                     txtContent = txtContent & values.Tabelle & "." & values.Name & seperator
                 Next
-                txtContent = txtContent & ")"
+                If txtContent <> "" Then txtContent = txtContent & ")"
                 txtContent = txtContent.Replace(seperator & ")", "")
                 ' Text ohne letzten Seperatore
                 My.Computer.FileSystem.WriteAllText(pfad, txtContent, False)
@@ -379,12 +393,15 @@ Public Class frmImpExp
         Try
             If checkSums Is Nothing Then
                 Dim xmlUrl As String = IO.Path.Combine(updateRootPath, "Schemen.xml")
-                Dim webClient As New WebClient()
-                Dim serializer As New XmlSerializer(GetType(Schemen))
-                Dim sr = New StreamReader(webClient.OpenRead(xmlUrl))
-                Dim reader As XmlReader = XmlReader.Create(sr, New XmlReaderSettings() With {.DtdProcessing = DtdProcessing.Prohibit})
-                Dim schemeList As Schemen = DirectCast(serializer.Deserialize(reader), Schemen)
-                sr.Close()
+                Dim schemeList As Schemen = Nothing
+                Using webClient As New WebClient()
+                    Dim serializer As New XmlSerializer(GetType(Schemen))
+                    Using sr = New StreamReader(webClient.OpenRead(xmlUrl))
+                        Dim reader As XmlReader = XmlReader.Create(sr, New XmlReaderSettings() With {.DtdProcessing = DtdProcessing.Prohibit})
+                        schemeList = DirectCast(serializer.Deserialize(reader), Schemen)
+                        sr.Close()
+                    End Using
+                End Using
                 If Not schemeList Is Nothing Then
                     checkSums = New Dictionary(Of String, String)
                     For Each entry As Schema In schemeList.schema
@@ -471,9 +488,11 @@ Public Class frmImpExp
             Schema.Log = txtImpExpLog.Text.Trim
             Schema.PersonenAnlegen = chkImpExpPersonenAnlegen.Checked
             Schema.LoeschLogik = cmbImpExpLoeschlogik.Text.Trim
+            Schema.Versorgungsart.Clear()
             For Each versorgungsart As String In chklsbImpExpVersorgungsart.CheckedItems
                 Schema.Versorgungsart.Add(versorgungsart.Trim)
             Next
+            Schema.Personengruppe.Clear()
             For Each gruppe As String In chklsbImpExpPersonengruppe.CheckedItems
                 Schema.Personengruppe.Add(gruppe.Trim)
             Next
@@ -519,7 +538,7 @@ Public Class frmImpExp
             Return False
         End If
         If Not ImportExport.isEingebaut(txtImpExpName.Text.Trim) _
-            AndAlso (Not grdImpExpFields.Rows(0).Cells(colImportExportSelected.Name).Value Or Not grdImpExpFields.Rows(1).Cells(colImportExportSelected.Name).Value) Then
+            AndAlso (Not isFieldSelected(lstFelder(0)) Or Not isFieldSelected(lstFelder(1))) Then
             writeMsg("Die Personennummer und Mitglied müssen angekreutzt sein!", ToolTipIcon.Warning)
             Return False
         End If
@@ -528,6 +547,15 @@ Public Class frmImpExp
         End If
 
         Return True
+    End Function
+
+    Private Function isFieldSelected(ByVal feld As ImpExpFeld) As Boolean
+        For Each row As DataGridViewRow In grdImpExpFields.Rows
+            If feld.Nummer = row.Cells(Me.colImportExportNummer.Name).Value And feld.Name = row.Cells(Me.colImportExportName.Name).Value Then
+                Return row.Cells(Me.colImportExportSelected.Name).Value
+            End If
+        Next
+        Return False
     End Function
 
     Private Function checkIsValidPath(ByVal box As TextBox, ByVal needed As Boolean) As Boolean
