@@ -124,6 +124,7 @@ Public Class frmImpExpKonvEditor
                 Dim ds As DataSet = Nothing
                 Try
                     ds = Me.excelToDT(Me.path.Trim(), "Tabelle1")
+                    If ds Is Nothing Then Throw New InvalidOperationException("Tabelle1")
                 Catch e As Exception
                     Dim eingabe As String
                     eingabe = InputBox("Tabelle mit Name 'Tabelle1' nicht gefunden. Bitte geben Sie einen anderen Tabellen-Namen ein.")
@@ -140,7 +141,7 @@ Public Class frmImpExpKonvEditor
                 Next
                 Return s
             Else
-                Dim sr As IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(Me.path)
+                Using sr As IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(Me.path)
                 Dim header As String = sr.ReadLine()
                 ' When the first line holds a [metadata] marker, the column names are taken from
                 ' the second line.
@@ -156,6 +157,7 @@ Public Class frmImpExpKonvEditor
                 Dim s1 As String() = header.Split(Me.separator)
                 sr.Close()
                 Return s1
+                End Using
             End If
         Catch ex As Exception
             Return Nothing
