@@ -95,7 +95,11 @@ Friend Class frmKontakt
     sb.Append("Altersverschiebung = " & getSettetRG("altersVerschiebung", "0") & ";" & vbCrLf)
 
     sb.Append(vbCrLf)
-    If Me.mdsPersonen Is Nothing Then Exit Sub
+    If Me.mdsPersonen Is Nothing Then
+      Me.txtDatenAktPerson.Text = sb.ToString
+      Me.Panel1.Enabled = True
+      Exit Sub
+    End If
 
     dt = Me.mdsPersonen.get_DataTable("Mandant")
     If dt IsNot Nothing Then
@@ -216,6 +220,7 @@ Friend Class frmKontakt
       If dt.Rows.Count > 0 Then
         sb.Append("Teilzeit;" & vbCrLf)
         For Each dr In dt.Rows
+          If dr.RowState = DataRowState.Deleted Then Continue For
           For i As Integer = 0 To dr.ItemArray.Length - 1
             Select Case dt.Columns(i).ColumnName.ToLower
               Case "id"
@@ -349,6 +354,7 @@ Friend Class frmKontakt
 			Me.Close()
 		Catch ex As Exception
 			MsgBox("Fehler beim Erstellen der Supportanfrage: " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
+			Return ""
 		End Try
 		' Returns the chosen path; the caller treats an empty result as no file.
 		Return fdialog.FileName
