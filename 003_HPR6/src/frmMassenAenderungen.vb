@@ -151,7 +151,7 @@ Public Class frmMassenAenderungen
                 Dim type As Column.ColumnType = schema.getColumnType
 
                 Dim colFieldCell As DataGridViewComboBoxCell = grdValues.Rows(e.RowIndex).Cells(0)
-                Dim colValueCell As DataGridViewTextBoxCell = grdValues.Rows(e.RowIndex).Cells(1)
+                Dim colValueCell As DataGridViewCell = grdValues.Rows(e.RowIndex).Cells(1)
                 Dim newCell As DataGridViewCell = Nothing
                 Select Case type
                     Case Column.ColumnType.bool
@@ -232,16 +232,16 @@ Public Class frmMassenAenderungen
             ' Only text cells are checked; checkbox and combo cells always pass.
             If TypeOf CType(sender, DataGridView).Rows(e.RowIndex).Cells(e.ColumnIndex) Is DataGridViewTextBoxCell Then
                 Dim cell As DataGridViewTextBoxCell = CType(sender, DataGridView).Rows(e.RowIndex).Cells(e.ColumnIndex)
-                If cell.Value IsNot Nothing Then
+                If e.FormattedValue IsNot Nothing AndAlso e.FormattedValue.ToString <> "" Then
                     ' A text cell whose Tag was never set throws here. The catch only reports it,
                     ' so the edit is not cancelled.
                     Select Case cell.Tag.ToString.Trim.ToLower()
                         Case "date"
-                            If Not IsDate(cell.Value.ToString()) Then
+                            If Not IsDate(e.FormattedValue.ToString()) Then
                                 e.Cancel = True
                             End If
                         Case "integer"
-                            If Not IsNumeric(cell.Value) Then
+                            If Not IsNumeric(e.FormattedValue) Then
                                 e.Cancel = True
                             Else
                                 Try
@@ -249,17 +249,17 @@ Public Class frmMassenAenderungen
                                     ' "1e10". The conversion then overflows and the edit is
                                     ' cancelled. A fraction such as "2.5" converts by rounding and
                                     ' is accepted.
-                                    Dim n As Integer = cell.Value
+                                    Dim n As Integer = e.FormattedValue
                                 Catch ex As Exception
                                     e.Cancel = True
                                 End Try
                             End If
                         Case "single"
-                            If Not IsNumeric(cell.Value) Then
+                            If Not IsNumeric(e.FormattedValue) Then
                                 e.Cancel = True
                             Else
                                 Try
-                                    Dim n As Single = cell.Value
+                                    Dim n As Single = e.FormattedValue
                                 Catch ex As Exception
                                     e.Cancel = True
                                 End Try
@@ -641,7 +641,7 @@ Public Class frmMassenAenderungen
 
     Private Sub loadData()
         Try
-            Dim rs As New clsMultiDS("SELECT fldDescription, fldName, TableName, DatenTyp FROM FldInfo WHERE TableName='Person' OR TableName='PersDyn' AND fldExcluded=0", "FldInfo", hpr5Conn, False, Nothing, False)
+            Dim rs As New clsMultiDS("SELECT fldDescription, fldName, TableName, DatenTyp FROM FldInfo WHERE (TableName='Person' OR TableName='PersDyn') AND fldExcluded=0", "FldInfo", hpr5Conn, False, Nothing, False)
 
             rs.Add("SELECT Mitglied, MandantName, id, OrgEinheit FROM Mandant", "Mandant", False, Nothing, False)
 

@@ -100,4 +100,24 @@ Public Class DatenschichtTests
         Assert.Equal("1 Datensätze wurden erfolgreich geändert", meldung)
         Assert.Equal({"510", "800", "geändert", ""}, werte)
     End Sub
+
+    ''' <summary>
+    ''' Massen-Änderungen bieten die Felder, die FldInfo ausschließt, auch bei Person nicht an (id, MID, AendDatum).
+    ''' </summary>
+    <Fact>
+    Public Sub Massenaenderung_bietet_ausgeschlossene_Personenfelder_nicht_an()
+        Dim felder As New List(Of String)
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim f As New frmMassenAenderungen("")
+                f.Show()
+                felder.AddRange(f.colField.Items.Cast(Of Object).Select(Function(x) x.ToString))
+                f.Close()
+            End Sub)
+
+        Assert.Contains("Bemerkungen", felder)
+        Assert.Contains("ArWert", felder)
+        Assert.DoesNotContain("MID", felder)
+        Assert.DoesNotContain("AendDatum", felder)
+    End Sub
 End Class
