@@ -125,8 +125,12 @@ Public Class frmParameter
             ' A non-success HTTP status throws, so any response that arrives without an error
             ' turns the field green.
             wResponse = wRequest.GetResponse
+            CType(wResponse, WebResponse).Close()
             txtUrl.BackColor = Color.Green
         Catch ex As Exception
+            If TypeOf ex Is WebException AndAlso DirectCast(ex, WebException).Response IsNot Nothing Then
+                DirectCast(ex, WebException).Response.Close()
+            End If
             txtUrl.BackColor = Color.Red
         End Try
     End Sub
