@@ -35,7 +35,7 @@ Public Class frmRentenDynamisierung
         Application.DoEvents()
     End Sub
     Private Sub doChanges()
-        Dim Personen As New clsMultiDS("SELECT * FROM Person Where Versorgungsart='Beamtenversorgung' AND Personengruppe='Versorgungsempfänger' OR Personengruppe='Invalide' OR Personengruppe='Witwe(r)' OR Personengruppe='Waise' OR Personengruppe='Waise (lebensl. Zahlung)'", "Person", hpr5Conn, False, Nothing, False)
+        Dim Personen As New clsMultiDS("SELECT * FROM Person Where Versorgungsart='Beamtenversorgung' AND (Personengruppe='Versorgungsempfänger' OR Personengruppe='Invalide' OR Personengruppe='Witwe(r)' OR Personengruppe='Waise' OR Personengruppe='Waise (lebensl. Zahlung)')", "Person", hpr5Conn, False, Nothing, False)
         pbProgress.Minimum = 0
         pbProgress.Value = 0
         pbProgress.Maximum = Personen.DataTable("Person").Rows.Count
@@ -51,11 +51,13 @@ Public Class frmRentenDynamisierung
                 Case "Waise", "Waise (lebensl. Zahlung)" : sField = "HrWert"
                 Case "Rentner(in)", "Versorgungsempfänger" : sField = "ArWert"
             End Select
-            Dim drPersDyn As DataRow = Personen.DataTable("PersDyn").Rows(0)
-            ' Scales by the percentage, e.g. wert 2.5 gives factor 1.025, so 1000 becomes 1025.
-            drPersDyn(sField) = (1.0 + wert / 100.0) * drPersDyn(sField)
-            drwPerson.Item("Status") = "Geändert"
-            Personen.Update("PersDyn")
+            If Personen.DataTable("PersDyn").Rows.Count > 0 Then
+                Dim drPersDyn As DataRow = Personen.DataTable("PersDyn").Rows(0)
+                ' Scales by the percentage, e.g. wert 2.5 gives factor 1.025, so 1000 becomes 1025.
+                drPersDyn(sField) = (1.0 + wert / 100.0) * drPersDyn(sField)
+                drwPerson.Item("Status") = "Geändert"
+                Personen.Update("PersDyn")
+            End If
             ' Dropping the table makes the next Add hold only the next person's rows, so Rows(0)
             ' belongs to that person.
             Personen.DeleteTable("PersDyn")

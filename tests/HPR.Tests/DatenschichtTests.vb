@@ -120,4 +120,30 @@ Public Class DatenschichtTests
         Assert.DoesNotContain("MID", felder)
         Assert.DoesNotContain("AendDatum", felder)
     End Sub
+
+    ''' <summary>
+    ''' Bestand › Renten dynamisieren um 10 %: die Rente des Versorgungsempfängers der Beamtenversorgung steigt und er ist
+    ''' geändert; die Hinterbliebenenrente der Witwe mit Versorgungsart Dynamik bleibt.
+    ''' </summary>
+    <Fact>
+    Public Sub Rentendynamisierung_erhoeht_nur_Renten_der_Beamtenversorgung()
+        Dim werte As New List(Of String)
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.hpr5Conn.CallSQL("UPDATE Person SET Versorgungsart='Beamtenversorgung', Personengruppe='Versorgungsempfänger' WHERE id=1")
+                GlobalVars.hpr5Conn.CallSQL("UPDATE Person SET Personengruppe='Witwe(r)' WHERE id=2")
+                Using f As New frmRentenDynamisierung
+                    f.Show()
+                    f.txtDynamik.Text = "10"
+                    f.cmdStart.PerformClick()
+                End Using
+                For Each sql As String In {"SELECT ArWert FROM PersDyn WHERE PersId=1", "SELECT HrWert FROM PersDyn WHERE PersId=2",
+                                           "SELECT Status FROM Person WHERE id=1", "SELECT Status FROM Person WHERE id=2"}
+                    werte.Add("" & GlobalVars.hpr5Conn.CallSQL(sql, True).ToString)
+                Next
+            End Sub, True)
+
+        Assert.Empty(meldungen)
+        Assert.Equal({"550", "60", "Geändert", ""}, werte)
+    End Sub
 End Class
