@@ -110,6 +110,8 @@ Friend Class frmSQLBestand
         Dim dr As DataRow = Nothing
         Dim ds As New clsMultiDS("SELECT Bestand,stichtagText FROM SQLBestand WHERE StichtagText='" & Replace(lstStichtag.Text, "'", "''") & "' ORDER BY Stichtag DESC", "SQLBestand", hpr5Conn, False, Nothing, False)
         dtSQLBestand = ds.DataTable("SQLBestand")
+        ' This runs on every date change so counts from the previous selection never stay visible.
+        leereInfoFelder()
         ' The query runs even when nothing is selected, but the list is only refilled when a date
         ' is selected.
         If lstStichtag.SelectedIndex > -1 Then
@@ -125,8 +127,6 @@ Friend Class frmSQLBestand
             Catch ex As Exception
             End Try
         End If
-        ' This runs on every date change so counts from the previous selection never stay visible.
-        leereInfoFelder()
     End Sub
 
     ''' <summary>
