@@ -55,10 +55,10 @@ Public Class frmStatistics
         For Each stat As StatisticsApi.Statistics In statlist
             Dim isRelevant As Boolean = False
             For Each row As DataRow In mds.getDataTable("Person").Rows
-                ' A statistic is shown only when the member's Mitglied ends with its member value
-                ' and the PersNr matches, so a member "42" matches Mitglied "0042"; appending ""
+                ' A statistic is shown only when the Mitglied is its member value, or "username - member"
+                ' as received in calculation automation, and the PersNr matches; appending ""
                 ' turns a null Mitglied into an empty string.
-                If (row(0) & "").ToString.EndsWith(stat.member) And row(2) = stat.person_number Then
+                If ((row(0) & "") = stat.member Or (row(0) & "") = stat.username & " - " & stat.member) And row(2) = stat.person_number Then
                     isRelevant = True
                     Exit For
                 End If

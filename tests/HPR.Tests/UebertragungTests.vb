@@ -135,6 +135,38 @@ Public Class UebertragungTests
     End Sub
 
     ''' <summary>
+    ''' Statistik-Fenster: es zeigt die Einträge der Personen eines Mitglieds, auf der Berechnungsseite unter dem Mitglied
+    ''' „Benutzer - Mitglied“, das der Empfang anlegt, aber nicht bei einem anderen Mitglied, dessen Nummer nur auf dieselbe endet.
+    ''' </summary>
+    <Fact>
+    Public Sub Statistik_zeigt_nur_Eintraege_des_eigenen_Mitglieds()
+        Dim pb As New ToolStripProgressBar
+        anmelden(berechnung, berechnungsSchluessel)
+        Dim benutzer As New UserApi(url)
+        benutzer.insertUser(Nothing, lbl, New UserApi.User With {.username = "Kunde", .email = "", .license = "", .type = "user"})
+        Dim kundenSchluessel As String = benutzer.getTokenByUserName(Nothing, lbl, "Kunde")
+        anmelden(erfassung, kundenSchluessel)
+        BerechnungsAutomatisierung.sendInputData(pb, Nothing, lbl)
+        Assert.Equal(2, statistikZeilen())
+
+        anmelden(berechnung, berechnungsSchluessel)
+        BerechnungsAutomatisierung.insertInputData(pb, Nothing, lbl)
+        Assert.Equal(2, statistikZeilen())
+
+        ' Erfassung: dieselben Personalnummern unter Mitglied 11; die Einträge gehören zu Mitglied 1.
+        anmelden(erfassung, kundenSchluessel)
+        GlobalVars.hpr5Conn.CallSQL("UPDATE Mandant SET Mitglied='11'")
+        Assert.Equal(0, statistikZeilen())
+    End Sub
+
+    Private Function statistikZeilen() As Integer
+        Using frm As New frmStatistics()
+            frm.Show()
+            Return frm.grdStatistics.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow)
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Automatisierung › In den Hintergrund, dann „HPR öffnen“ im Menü des Symbols im Infobereich: der Dialog endet, ohne das
     ''' Hauptfenster gesperrt zu lassen (unter Mono ließ Hide es gesperrt), und beide Fenster kommen bedienbar zurück.
     ''' </summary>
