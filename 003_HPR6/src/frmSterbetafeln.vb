@@ -33,6 +33,7 @@ Friend Class frmSterbetafeln
             General.changeCHMPath(Me.HelpProvider1)
 
         Catch exc As Exception
+            PrAllg.show_msg("Fehler beim Laden der Richttafeln: " & exc.Message, Nothing, True, MsgBoxStyle.Exclamation)
         End Try
 
         ' Placed after the Try block, so the cursor is reset even though load errors are
@@ -84,18 +85,9 @@ Friend Class frmSterbetafeln
         Dim iCol As Integer
 
         Try
-            Try
-                ' All rows are deleted first and then every grid row is inserted again, so the
-                ' saved table always mirrors the whole grid. A failed delete is ignored.
-                GlobalVars.hpr5db2Conn.CallSQL("Delete from [" & tabelle.Replace("]", "]]") & "]", True, False)
-            Catch exc As Exception
-                'nichts tun - kann auch schon leer sein
-                Debugger.Break()
-            End Try
-
-            ' This reads the table after the delete, so it is empty and Update inserts every row
+            ' This reads no rows, so the DataTable is empty and Update inserts every row
             ' added below.
-            Dim rtDS As New clsMultiDS("Select * from [" & tabelle.Replace("]", "]]") & "]", tabelle, GlobalVars.hpr5db2Conn, False, Nothing, False)
+            Dim rtDS As New clsMultiDS("Select * from [" & tabelle.Replace("]", "]]") & "] where 1=0", tabelle, GlobalVars.hpr5db2Conn, False, Nothing, False)
             Ftabelle = rtDS.DataTable(tabelle)
 
             For Each XRow In DBG_RT.Rows
@@ -119,6 +111,16 @@ Friend Class frmSterbetafeln
 
                 Ftabelle.Rows.Add(newRow)
             Next
+
+            Try
+                ' Once every grid row has been converted, all rows are deleted and then every grid
+                ' row is inserted again, so the saved table always mirrors the whole grid. A failed
+                ' delete is ignored.
+                GlobalVars.hpr5db2Conn.CallSQL("Delete from [" & tabelle.Replace("]", "]]") & "]", True, False)
+            Catch exc As Exception
+                'nichts tun - kann auch schon leer sein
+                If Debugger.IsAttached Then Debugger.Break()
+            End Try
 
             rtDS.Update(tabelle)
             hasChanges = False
@@ -388,6 +390,8 @@ Friend Class frmSterbetafeln
 		retLines = stxt.Split(Chr(13))
 
 		If retLines.Length < 2 Then Return
+
+		hasChanges = True
 
 		Dim i, j As Integer
 		Try
