@@ -9,7 +9,7 @@ Friend Class frmTORLALINBausteinHistory
     Private Sub frmTORLALINBausteinHistory_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Dim myRow As DataRow
         Dim myDataTable As DataTable
-        Dim frmTORLALINBausteinHistory As New frmTORLALINBausteinHistory
+        Dim frmTORLALINBausteinHistory As frmTORLALINBausteinHistory = Nothing
         Dim sql As String
         Dim myListViewItem As ListViewItem = Nothing
         Dim sb As New System.Text.StringBuilder
