@@ -139,7 +139,7 @@ Public Class frmUebertragung
             printMessage(ex, notifyIcon, If(state Is Nothing, lblState, state))
         Finally
             cmdCancel.Enabled = False
-            cmdIntoBackground.Enabled = True
+            cmdIntoBackground.Enabled = isActive
             cmdStartProcess.Enabled = True
             Me.Cursor = Cursors.Default
             ' When a label was handed in through setLabel, the form runs once for its caller and
@@ -163,7 +163,6 @@ Public Class frmUebertragung
     Private Sub bw_DoWork(sender As Object, e As DoWorkEventArgs) Handles bw.DoWork
         Try
             periodicEvent.Stop()
-            isActive = True
             bw.ReportProgress(100)
         Catch ex As Exception
             Console.WriteLine(ex.Message)
@@ -275,9 +274,8 @@ Public Class frmUebertragung
             End If
 
         Catch ex As Exception
-            printMessage(ex, notifyIcon, If(state Is Nothing, lblState, state))
-        Finally
             isActive = False
+            printMessage(ex, notifyIcon, If(state Is Nothing, lblState, state))
         End Try
     End Sub
 
@@ -327,7 +325,7 @@ Public Class frmUebertragung
             ' The delete runs only when a stored list-view entry for apiStatus exists.
             Dim result As Integer = hpr5Conn.CallSQL("SELECT count(id) FROM ListViewProperties WHERE Tabelle='Person' and Feld='apiStatus'", True)
             If result <> 0 Then
-                hpr5Conn.CallSQL("DELETE FROM ListViewProperties WHERE Feld='apiStatus'")
+                hpr5Conn.CallSQL("DELETE FROM ListViewProperties WHERE Tabelle='Person' and Feld='apiStatus'")
             End If
         Catch ex As Exception
 
