@@ -319,7 +319,9 @@ Friend Class frmVektor
         ' A non-numeric base is replaced by 0 before the calculation instead of being rejected.
         If Not IsNumeric(txtSockelbetrag.Text) Then txtSockelbetrag.Text = CStr(0)
 
-        If plausi_basisvektor() Then
+        If Not plausi_basisvektor() Then
+            Exit Function
+        Else
             Call buildGrid(DateTime.MinValue)
             resulta = vektorBerechnung.doComputeBasisVektor(txtSockelbetrag.Text, CDate(txtStartDatum.Text), privGebDat, txtWartezeit.Text, txtDynWartezeit.Text, cmbDynArt.Text, txtDynBetrag.Text, eintrittDatum, zusageDatum, cmbBegrArt.Text, txtBegrWert.Text, RentenEintrittDatum, privRenteAb, getRentenBeginn(65), grdKuerzungsFaktor)
             Dim m As Integer = resulta.GetUpperBound(0)
@@ -339,6 +341,7 @@ Friend Class frmVektor
         doComputeBasisvektor = True
         Exit Function
 Fehler:
+        MsgBox("Fehler bei der Berechnung: " & Err.Description, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
     End Function
 
     ''' <summary>
@@ -645,8 +648,6 @@ Fehler:
                         txtWartezeit.Text = "" & personDynRow("StgWartezeit")
                         txtDynWartezeit.Text = "" & personDynRow("StgDynWartezeit")
                         txtStartDatum.Text = "" & personDynRow("StgStartDatum")
-                    ' The death-benefit types read no dynamic waiting time, so txtDynWartezeit
-                    ' keeps whatever it held before.
                     Case "ArSg"
                         If "" & personDynRow("ARStgAnwDynArt") = "Keine Dynamik" Then
                             cmbDynArt.Text = "Keine"
@@ -657,6 +658,7 @@ Fehler:
                         cmbBegrArt.Text = "" & personDynRow("ArStgBegrArt")
                         txtBegrWert.Text = "" & personDynRow("ArStgBegrWert")
                         txtWartezeit.Text = "" & personDynRow("ArStgWartezeit")
+                        txtDynWartezeit.Text = "" & personDynRow("ArStgDynWartezeit")
                         txtStartDatum.Text = "" & personDynRow("ArStgStartDatum")
                     Case "IrSg"
                         If "" & personDynRow("IRStgAnwDynArt") = "Keine Dynamik" Then
@@ -668,6 +670,7 @@ Fehler:
                         cmbBegrArt.Text = "" & personDynRow("IrStgBegrArt")
                         txtBegrWert.Text = "" & personDynRow("IrStgBegrWert")
                         txtWartezeit.Text = "" & personDynRow("IrStgWartezeit")
+                        txtDynWartezeit.Text = "" & personDynRow("IrStgDynWartezeit")
                         txtStartDatum.Text = "" & personDynRow("IrStgStartDatum")
                 End Select
             Catch ex As Exception
@@ -727,6 +730,7 @@ Fehler:
                 If persDyn.Rows.Count = 0 Then
                     personDynRow = persDyn.NewRow
                     personDynRow("PersId") = personId
+                    persDyn.Rows.Add(personDynRow)
                 Else
                     personDynRow = persDyn.Rows(0)
                 End If

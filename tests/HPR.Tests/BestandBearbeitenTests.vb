@@ -194,4 +194,27 @@ Public Class BestandBearbeitenTests
         Assert.Equal(0, anzahl(conn, "SELECT count(*) FROM PersDyn"))
     End Sub
 
+    ''' <summary>
+    ''' Der Vektor Sterbegeld nach Renteneintritt, wie das Fenster ihn rechnet und in die Dynamik der Person
+    ''' zurückschreibt, behält die gespeicherte Wartezeit der Dynamik.
+    ''' </summary>
+    <Fact>
+    Public Sub Sterbegeld_nach_Renteneintritt_behaelt_seine_Wartezeit_der_Dynamik()
+        Dim wartezeit As Object = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim ds As New clsMultiDS("SELECT * FROM PersDyn WHERE PersId=1", "PersDyn", GlobalVars.hpr5Conn, False, Nothing, True)
+                ds.Add("SELECT * FROM PersVek WHERE PersId=1", "PersVek", False, Nothing, True)
+                Dim dyn As DataRow = ds.DataTable("PersDyn").Rows(0)
+                dyn("ArStgAnwDynArt") = "Individuell"
+                dyn("ArStgDynWartezeit") = 2
+                Dim tabelle As Object = ds.DataTable("PersDyn")
+                Using vek As New frmVektor
+                    vek.BerechneVektor(ds.DataTable("PersVek"), 1, tabelle, "ArSg", "01.04.1995", "100", #4/1/1995#, 65, #3/15/1970#, "Dynamik", "Aktive(r)", Nothing)
+                End Using
+                wartezeit = dyn("ArStgDynWartezeit")
+            End Sub, True)
+        Assert.Equal("2", wartezeit.ToString)
+    End Sub
+
 End Class
