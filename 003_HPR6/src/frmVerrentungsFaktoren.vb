@@ -67,7 +67,9 @@ Friend Class frmVerrentungsFaktoren
     Private Sub btnLicenceOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLicenceOk.Click
         ' Factor changes are written before BBG is checked, so they are already saved even when
         ' the check below keeps the window open.
-        Me.mds.Update("verrentungsfaktoren")
+        If Me.mds IsNot Nothing Then
+            Me.mds.Update("verrentungsfaktoren")
+        End If
         ' Only BBG must be numeric. Both trend values are stored exactly as typed, even when
         ' empty.
         If Not IsNumeric(txtBBG.Text) Then
@@ -139,7 +141,7 @@ Friend Class frmVerrentungsFaktoren
     Private Sub cmdImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdImport.Click
         Dim mOpen As New OpenFileDialog
         Dim mFilename, mExcelTable As String
-        Dim mExcelConn As System.Data.OleDb.OleDbConnection
+        Dim mExcelConn As System.Data.OleDb.OleDbConnection = Nothing
         Dim mRow, mNewRow As DataRow
         Dim mDS As DataSet
         Dim mDT, mDTExcel As DataTable
@@ -189,6 +191,10 @@ Friend Class frmVerrentungsFaktoren
 
         Catch eX As Exception
             MsgBox(eX.Message)
+        Finally
+            If mExcelConn IsNot Nothing Then
+                mExcelConn.Dispose()
+            End If
         End Try
     End Sub
 End Class
