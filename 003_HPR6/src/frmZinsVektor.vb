@@ -142,7 +142,7 @@ Friend Class frmZinsVektor
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim sb As New System.Text.StringBuilder
         Dim i As Integer
-        For i = 1 To vekGrid.Columns.Count - 1
+        For i = 0 To vekGrid.Columns.Count - 1
             sb.Append(vekGrid.Rows(0).Cells(i).Value).Append(vbTab)
             sb.Append(vekGrid.Rows(1).Cells(i).Value)
             sb.Append(vbCrLf)
