@@ -43,7 +43,7 @@ Friend Class frmZinskurve
             ' and the query is retried once; a second failure is not caught.
             ds = New clsMultiDS(sql, "zinsvektor", hpr5Conn, False, Nothing, False)
         Catch ex As Exception
-            hpr5Conn.CallSQL("CREATE table zinsVektor (id counter primary key not null,jahr smallint not null, wert single, wert2 single)", True, True)
+            hpr5Conn.CallSQL("CREATE table zinsVektor (id counter primary key not null,jahr smallint not null, wert single, wert2 single, SQLBestand int)", True, True)
             Application.DoEvents()
             sqlstr = "CREATE UNIQUE INDEX [IX_zinsVektor] ON zinsVektor([jahr] Asc)WITH DISALLOW NULL"
             hpr5Conn.CallSQL(sqlstr, True, False)
@@ -120,7 +120,7 @@ Friend Class frmZinskurve
 
         ' After this and the reload, the filter finds only rows added earlier in this loop, so the
         ' last entry for a repeated year wins.
-        hpr5Conn.CallSQL("DELETE FROM zinsvektor", False, False)
+        hpr5Conn.CallSQL("DELETE FROM zinsvektor" & If(sqlServer.SQLBestand > -1, " WHERE SQLBestand=" & sqlServer.SQLBestand, ""), False, False)
 
         Dim ds As clsMultiDS
         ds = New clsMultiDS(sql, "zinsvektor", hpr5Conn, False, Nothing, False)
