@@ -28,7 +28,7 @@ Module heub2018G
             For i = 0 To 7
                 ' Columns 0 to 6 follow the type order in Heubeck.init. Column 7 is read there
                 ' only for retiree mortality at rows 75 to 95.
-                heubtab2018(geschlecht, gebJ - startJahr, j, i) = heubTab(j, i)
+                heubtab2018(geschlecht, Math.Max(gebJ - startJahr, 0), j, i) = heubTab(j, i)
             Next
         Next
         geladeneJahre2018G.Add("", "J" & CStr(gebJ) & CStr(geschlecht))
@@ -41,8 +41,8 @@ Module heub2018G
         Dim gruppe, i As Integer
 
         If gebJahr < 1900 Then
-            ' Only the table name is raised to 1900. The year passed in stays unchanged for the
-            ' cache index.
+            ' Only the table name is raised to 1900 here. The cache key keeps the year passed
+            ' in, and the loader stores such years at index 0.
             gebJahr = 1900
         End If
 
