@@ -211,7 +211,7 @@ Module impRG
             Application.DoEvents()
             ' A link is identified by Datei and Pfad. A match is updated in place, otherwise a new
             ' row is added.
-            myDVHPR.RowFilter = "Datei='" & rowHPRAccess("datei") & "' AND Pfad='" & rowHPRAccess("Pfad") & "'"
+            myDVHPR.RowFilter = "Datei='" & Replace(rowHPRAccess("datei") & "", "'", "''") & "' AND Pfad='" & Replace(rowHPRAccess("Pfad") & "", "'", "''") & "'"
             If myDVHPR.Count > 0 Then
                 rowHPR = myDVHPR(0).Row
             Else
@@ -277,14 +277,14 @@ Module impRG
 
         ' Mandant must come first. fillColMandant then pairs the new target Mandants with source
         ' ids by Mitglied, and every later table needs that pairing to set mid.
-        importBestand(hpr5ConnAccess, "Mandant", Nothing, Nothing)
+        If Not importBestand(hpr5ConnAccess, "Mandant", Nothing, Nothing) Then Return False
         colMandant = fillColMandant(hpr5ConnAccess)
 
 
         ' The Person import fills this with key "i" & old id and value "i" & new id. Every table
         ' after Person looks persid up here, so Person must run before them.
         colPersonId = New Collection
-        importBestand(hpr5ConnAccess, "Person", colMandant, colPersonId)
+        If Not importBestand(hpr5ConnAccess, "Person", colMandant, colPersonId) Then Return False
 
         ' Any table failing stops the rest of the person data, and doImportRG then returns False.
         If Not importBestandTW(hpr5ConnAccess, "PersTW", colMandant, colPersonId) Then
@@ -323,7 +323,7 @@ Module impRG
         For Each row In dtHPR.Rows
             ' Every target Mandant in scope needs a source Mandant with the same Mitglied;
             ' otherwise indexing the empty result throws. If several match, the first is used.
-            myMandantId = dtHPRAccess.Select("mitglied='" & row("mitglied") & "'")(0)("id").ToString
+            myMandantId = dtHPRAccess.Select("mitglied='" & Replace(row("mitglied") & "", "'", "''") & "'")(0)("id").ToString
             ' Key is "i" & source id and value is the target id as text, e.g. source 12 matched to
             ' target 305 gives colMandant("i12") = "305". A second target Mandant matching the
             ' same source id makes Add throw.
@@ -666,7 +666,7 @@ Module impRG
 
                 ' Tariffs are matched by Name. A name met twice in the source reuses the first
                 ' row's ID, so both old ids point to the same tariff.
-                myDV.RowFilter = "Name='" & rowHPRAccess("Name") & "'"
+                myDV.RowFilter = "Name='" & Replace(rowHPRAccess("Name") & "", "'", "''") & "'"
                 If myDV.Count = 0 Then
                     rowHPR = myDtHPR.NewRow()
                     rowHPR("Name") = rowHPRAccess("Name")
