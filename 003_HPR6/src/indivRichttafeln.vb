@@ -4,9 +4,10 @@ Module indivRichttafeln
     ''' and later calls do not retry.
     ''' </summary>
     Private irt As Collection = Nothing
+    Private irtVollstaendig As Boolean = False
     Friend Function getIndivRichttafeln() As Collection
         Try
-            If irt Is Nothing Then
+            If irt Is Nothing OrElse Not irtVollstaendig Then
                 irt = New Collection
                 If hpr5db2Conn IsNot Nothing Then
                     Dim rtD As clsMultiDS = New clsMultiDS("Select * from Richttafeln order by Name", "Richttafeln", hpr5db2Conn, False, Nothing, False)
@@ -22,13 +23,14 @@ Module indivRichttafeln
                                 Case Else
                                     ' The four built-in tables and names containing a space are
                                     ' left out. The key is "i" plus the name.
-                                    If s1.IndexOf(" ") = -1 Then irt.Add(s1, "i" + s1)
+                                    If s1.IndexOf(" ") = -1 AndAlso Not irt.Contains("i" + s1) Then irt.Add(s1, "i" + s1)
                             End Select
                         End If
 
                     Next
 
                 End If
+                irtVollstaendig = True
             End If
         Catch ex As Exception
             MsgBox("Fehler in Zeile 30: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
@@ -54,7 +56,7 @@ Module indivRichttafeln
     Friend Sub addRTtoList(ByVal rtName As String)
         Dim e As IEnumerator = irt.GetEnumerator
         While e.MoveNext
-            If e.Current.ToString = rtName Then
+            If String.Compare(e.Current.ToString, rtName, True) = 0 Then
                 Exit Sub
             End If
         End While
