@@ -198,7 +198,7 @@ Module kuerzSVDynamik
         ElseIf rentenEintrittSoll < rentenEintrittIst Then    ' früherer Rentenbeginn als erreichter Wert
             zugSum = (rentenEintrittIst - rentenEintrittSoll) * 6
 
-            Return runden(1 - zugSum / 100, 3)
+            Return runden(1 + zugSum / 100, 3)
 
         Else                                                  ' Rentenbeginn ist gleich rentenEintrittIst
             Return 1
