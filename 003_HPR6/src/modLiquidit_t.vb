@@ -85,7 +85,7 @@ Public Module modLiquidität
     Public Sub initDatabase()
         ' All four tables are loaded once; each person's rows are selected later through RowFilter
         ' on these views.
-        Dim dsO As clsMultiDS = New clsMultiDS("SELECT pfaktor, dezalter, persid FROM PersTW where pfaktor<>null", "PersTW", hpr5Conn)
+        Dim dsO As clsMultiDS = New clsMultiDS("SELECT pfaktor, dezalter, persid FROM PersTW where pfaktor is not null", "PersTW", hpr5Conn)
         dsO.Add("SELECT * FROM Person", "Person")
         dsO.Add("SELECT * FROM PersJub", "PersJub")
         dsO.Add("SELECT * FROM PersjubAllgemein", "PersjubAllgemein")
@@ -405,7 +405,7 @@ Public Module modLiquidität
                     ' Dictionary.Add throws on a key that already exists, and this surfaces as the
                     ' generic error, so vektoren must hold no keys of this type before the call.
                     ' The "0" prefix turns a null Wert into 0.
-                    vektoren.Add(art.ToLower & "" & row("Datum"), "0" & row("wert"))
+                    vektoren.Add(art.ToLower & "" & New Date(CDate("" & row("Datum")).Year, stichtagBasis.Month, stichtagBasis.Day), "0" & row("wert"))
                     a = CDate("" & row("Datum")).Day
                     m = CDate("" & row("Datum")).Month
                 Next
@@ -413,12 +413,12 @@ Public Module modLiquidität
             If enable And hasValues Then
                 Dim letzt As Double = 0
                 ' Fills every year from the birth year to birth year plus 115, on the day and
-                ' month of the last row read. A gap takes the value of the last earlier stored
+                ' month of the base date. A gap takes the value of the last earlier stored
                 ' date, and years before the first stored date get 0, not 100. Example: rows of 80
                 ' for 2020 and 90 for 2023 give 80 for 2020 to 2022, 90 from 2023 on, and 0 before
                 ' 2020.
                 For y As Integer = gebDat.Year To gebDat.Year + 115
-                    Dim d As Date = New Date(y, m, a)
+                    Dim d As Date = New Date(y, stichtagBasis.Month, stichtagBasis.Day)
                     If Not vektoren.ContainsKey(art.ToLower() & "" & d) Then
                         vektoren.Add(art.ToLower() & "" & d, letzt)
                     Else
@@ -536,7 +536,7 @@ Public Module modLiquidität
                 Dim liq As LiqJahr = New LiqJahr()
 
                 liq.AlterAmSt = i + mo
-                liq.Stichtag = New Date(stichtagBasis.Year + Math.Round(i - alter) + rx, stichtagBasis.Month, stichtagBasis.Day)
+                liq.Stichtag = New Date(stichtagBasis.Year + Math.Floor(i - alter) + rx, stichtagBasis.Month, stichtagBasis.Day)
                 liq.LiqAR = 0
                 liq.LiqIR = 0
                 liq.LiqHR = 0
@@ -704,11 +704,11 @@ Public Module modLiquidität
     Private Sub schreibeDatenInArray(alter As Double, arWert As Double, irWert As Double, hrWert As Double, jubWert As Double, atzWert As Double) 'NEU: JUB und ATZ hinzugefügt
         Try
             For i As Integer = 0 To liqJahre.Length - 1
-                ' This check only confirms that some entry has this rounded age; the values go to
+                ' This check only confirms that some entry has this whole age; the values go to
                 ' index Floor(alter), which is the column age. Values are added to what is already
                 ' there. When no entry matches or anything throws, the year's values are dropped
                 ' without an error.
-                If Math.Round(liqJahre(i).AlterAmSt) = Math.Floor(alter) Then
+                If Math.Floor(liqJahre(i).AlterAmSt) = Math.Floor(alter) Then
                     liqJahre(Math.Floor(alter)).LiqAR += arWert
                     liqJahre(Math.Floor(alter)).LiqIR += irWert
                     liqJahre(Math.Floor(alter)).LiqHR += hrWert
