@@ -171,7 +171,7 @@ Module modRT
                 End If
             End If
 
-            If gen_qxKorr >= 1 Or flag_qxr Then flag_qxr = True : gen_qxKorr = 1
+            If gen_qxKorr >= 1 Or flag_qxr Then flag_qxr = True : gen_qxKorr = 1 : qx.qxg(x) = 1
 
             If qx.qxg(x) > 0 Then
                 If rgRichtTafel = "Heubeck2005G" Then
