@@ -2,6 +2,7 @@ Imports System.Runtime.InteropServices, System.IO
 Module modTerminalServer
     Private Declare Function WTSEnumerateSessions Lib "wtsapi32.dll" Alias "WTSEnumerateSessions" (ByVal pServer As IntPtr, <MarshalAs(UnmanagedType.U4)> ByVal iReserved As Integer, <MarshalAs(UnmanagedType.U4)> ByVal iVersion As Integer, ByRef pSessionInfo As IntPtr, <MarshalAs(UnmanagedType.U4)> ByRef iCount As Integer) As Integer
     Declare Function WTSQuerySessionInformation Lib "wtsapi32.dll" (ByVal pServer As IntPtr, ByVal iSessionID As Integer, ByVal oInfoClass As WTS_INFO_CLASS, ByRef pBuffer As IntPtr, ByRef iBytesReturned As UInteger) As Boolean
+    Private Declare Sub WTSFreeMemory Lib "wtsapi32.dll" (ByVal pMemory As IntPtr)
     Enum WTS_CONNECTSTATE_CLASS
         WTSActive
         WTSConnected
@@ -261,7 +262,7 @@ Module modTerminalServer
         Dim uIntReturn As UInteger
         Dim iCount, totalSize As Long
         Dim oStructure As WTS_SESSION_INFO
-        Dim mem, ppBuffer As IntPtr
+        Dim mem, ppBuffer, pSessionInfo As IntPtr
         Dim oClientAddress As WTS_CLIENT_ADDRESS 'ip adresse
         Dim oClientDisplay As WTS_CLIENT_DISPLAY
         Dim sessions As New List(Of Session)
@@ -280,6 +281,7 @@ Module modTerminalServer
         ' A nonzero return means success, and count then holds the number of entries in ppBuffer.
         returnVal = WTSEnumerateSessions(mem, 0, 1, ppBuffer, count)
         actual = Marshal.SizeOf(GetType(WTS_SESSION_INFO))
+        pSessionInfo = ppBuffer
         iCount = ppBuffer
 
         If returnVal <> 0 Then
@@ -298,13 +300,18 @@ Module modTerminalServer
                 If WTSQuerySessionInformation(mem, oStructure.iSessionID, WTS_INFO_CLASS.WTSClientAddress, ppBuffer, uIntReturn) Then
                     oClientAddress = Marshal.PtrToStructure(ppBuffer, oClientAddress.GetType)
                     sess.address = oClientAddress.bAddress(2) & "." & oClientAddress.bAddress(3) & "." & oClientAddress.bAddress(4) & "." & oClientAddress.bAddress(5)
+                    WTSFreeMemory(ppBuffer)
+                    ppBuffer = IntPtr.Zero
                 End If
                 If WTSQuerySessionInformation(mem, oStructure.iSessionID, WTS_INFO_CLASS.WTSUserName, ppBuffer, uIntReturn) Then
                     user = Marshal.PtrToStringAnsi(ppBuffer)
+                    WTSFreeMemory(ppBuffer)
+                    ppBuffer = IntPtr.Zero
                     sess.user = user
                 End If
                 sessions.Add(sess)
             Next
+            WTSFreeMemory(pSessionInfo)
         End If
         Return sessions
     End Function
