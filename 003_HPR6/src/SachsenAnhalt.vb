@@ -10,8 +10,8 @@ Public Class SachsenAnhalt
         initBAZ()
         initMindestversorung()
         d1 = "01.01.2008" 'Überleitungstabelle A6-A9
-        d2 = "18.12.2009" 'Überleitungstabelle B
-        d3 = "18.11.2009" 'Überleitungstabelle A
+        d2 = "18.11.2009" 'Überleitungstabelle A
+        d3 = "18.12.2009" 'Überleitungstabelle B
         d4 = "13.10.2011" 'Überleitungstabelle C
         d5 = "13.10.2011" 'Überleitungstabelle A1
         d6 = "04.07.2013" 'A3

@@ -395,8 +395,8 @@ Public Class Hamburg : Inherits _allgBundesland
         d1 = CDate("11.07.2007")
         d2 = CDate("16.06.2009")
         d3 = CDate("16.06.2009")
-        d4 = CDate("23.05.2011")
-        d5 = CDate("26.01.2010")
+        d4 = CDate("26.01.2010")
+        d5 = CDate("23.05.2011")
         d6 = CDate("03.09.2013")
     End Sub
 
