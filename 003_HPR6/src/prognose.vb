@@ -73,7 +73,7 @@ Module prognose
         Dim aktPrognose As String = ""
         labPrognose65 = 1
         Dim ignoredProgsIndex As Integer
-        Dim ignoredProgs As Dictionary(Of Integer, String) = editProgByBesTab(rgDVPrognose)
+        Dim ignoredProgs As Dictionary(Of Integer, String)
 
         Dim rgMDSVek As New clsMultiDS("SELECT * FROM PersVek where PersId=" & bufPersId & " AND VektorArt='Ar'",
                                        "PersVek", hpr5Conn, False, Nothing, False)
@@ -89,6 +89,7 @@ Module prognose
         End If
         'subsort nach Art
         rgDVPrognose.Sort = "Art"
+        ignoredProgs = editProgByBesTab(rgDVPrognose)
         aktPrognose = ""
         ignoredProgsIndex = 0
         For Each drvLfdPrognose As DataRowView In rgDVPrognose
@@ -99,14 +100,14 @@ Module prognose
                 ' gueltig.
                 stichDatum = rgBerechnungsStichTag
             ElseIf drPrognose("gueltig") Is DBNull.Value Then
+                ignoredProgsIndex += 1
                 Continue For 'gültig ist keine prognose ohne stichtag und kein acthtag
             Else
                 stichDatum = drPrognose("gueltig")
             End If
 
-            ' Keys in ignoredProgs are positions in rgDVPrognose as it stood when editProgByBesTab
-            ' ran, before the filter and sort below changed it. ignoredProgsIndex counts rows in
-            ' the current loop order.
+            ' Keys in ignoredProgs are positions in rgDVPrognose after the filter and sort above.
+            ' ignoredProgsIndex counts rows in the current loop order.
             If ignoredProgs.ContainsKey(ignoredProgsIndex) AndAlso (buf_sd_dv = "Aktive(r)" And buf_sd_versregel = "Beamtenversorgung") Then
                 'prognosen der Aktiven nicht in die Überleitungsversorgung übernehmen
                 ignoredProgsIndex += 1
@@ -232,12 +233,12 @@ Module prognose
             Basiswert = 0
         End If
         'Wenn das bestbegzuschnittyp zum 'bekannt ab' ein p war,das heißt: ein Prozentzuschl, dann pFaktor danach:
-        If "0" & drTw("pfaktor") > 0 Then
+        If "0" & drTw("pfaktor") > 0 AndAlso Basiswert * vekfaktor <> 0 Then
             'neuer Tabellenlohn
             Dim neuerTlohn As Double = Basiswert * vekfaktor * drTw("pfaktor")
             'neuer Prozentsatz
             pFaktor = 1 + drPrognose("wert") / (neuerTlohn / 100) / 100
-        ElseIf Basiswert = 0 Then 'Vergl-Prog nur Zuschl>0, 'pfaktor'
+        ElseIf Basiswert * vekfaktor = 0 Then 'Vergl-Prog nur Zuschl>0, 'pfaktor'
             ' With no base, an absolute amount cannot be converted and adds nothing.
             pFaktor = 1
         Else
