@@ -22,11 +22,11 @@ Module recentlist
 
         Dim s As String = dbPath & "|" & Join(dbArr, "|").Replace("||", "|")
 
-        dbArr = s.Split("|")
+        dbArr = s.Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
         ' Keeps at most 20 entries.
         For i = dbArr.Length - 1 To 20 Step -1
             dbArr(i) = ""
         Next
-        My.Settings.RecentList = Join(dbArr, "|").Replace("||", "|")
+        My.Settings.RecentList = Join(Array.FindAll(dbArr, Function(x) x <> ""), "|")
     End Sub
 End Module

@@ -162,9 +162,7 @@ Partial Friend Class FrmBestand
                             strList(l) = ""
                         End If
                     Next
-                    ' Replace makes one pass, so "a|||b" becomes "a||b". Empty entries can stay,
-                    ' and buildRecentlistMenu skips them.
-                    My.Settings.RecentList = (Join(strList, "|")).Replace("||", "|")
+                    My.Settings.RecentList = Join(Array.FindAll(strList, Function(x) x <> ""), "|")
                 Else
                     ' Listed before opening, so the entry stays even if changeDb throws.
                     recentlist.addRecentList(DATA_MDB, databaseFileName)
