@@ -12,6 +12,7 @@ Module rechengrundlagen
     Private drRG As DataRow
     Private drRGa As DataRow
     Private retDrRg As DataRow
+    Private privConn As clsConn
 
     ''' <summary>
     ''' Caches the last lookup. A second call with the same method, e.g. "IFRS", returns the stored
@@ -99,10 +100,13 @@ Module rechengrundlagen
         End If
         Try
             mdsVorlagen = New clsMultiDS(sqlstr, "Rechengrundlagen", conn, False, Nothing, False)
+            privConn = conn
             mdsVorlagen.Add(sqlstrAllg, "RechengrundlagenAllgemein", False, Nothing, False)
 
             dtRG = mdsVorlagen.DataTable("Rechengrundlagen")
             dtRGa = mdsVorlagen.DataTable("RechengrundlagenAllgemein")
+            If drRG IsNot Nothing AndAlso privbewertungsverfahren <> "" Then drRG = getDrRg(privbewertungsverfahren)
+            If drRGa IsNot Nothing Then drRGa = getDrRGa()
 
         Catch exc As System.Exception
         End Try
@@ -126,6 +130,7 @@ Module rechengrundlagen
                 dr.Item(code) = wert
             End If
         Catch exc As System.Exception
+            MsgBox("Der Wert " & code & " konnte nicht übernommen werden: " & exc.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         End Try
     End Sub
 
@@ -146,13 +151,13 @@ Module rechengrundlagen
     Friend Sub setBewertungsverfahren(ByVal bewertungsverfahren As String)
         Dim s As String
         s = privbewertungsverfahren
-        Select Case privbewertungsverfahren
+        Select Case bewertungsverfahren
             Case "BilMoG", "PUC", "IFRS"
-                privbewertungsverfahren = Hpr5Kompatibel.RGVorlage2HPR6Vorlage(privbewertungsverfahren)
+                privbewertungsverfahren = Hpr5Kompatibel.RGVorlage2HPR6Vorlage(bewertungsverfahren)
             Case Else
                 privbewertungsverfahren = bewertungsverfahren
         End Select
-        privbewertungsverfahren = bewertungsverfahren
+        bewertungsverfahren = privbewertungsverfahren
         drRG = getDrRg(bewertungsverfahren)
         drRGa = getDrRGa()
     End Sub
@@ -309,7 +314,7 @@ Module rechengrundlagen
                 End If
 
 
-                Dim mdsVorlage As New clsMultiDS(sSQL, "Rechengrundlagen", hpr5Conn, False, Nothing, False)
+                Dim mdsVorlage As New clsMultiDS(sSQL, "Rechengrundlagen", privConn, False, Nothing, False)
                 dtVorlage = mdsVorlage.DataTable("Rechengrundlagen")
                 dvVorlage = mdsVorlage.DataTable("Rechengrundlagen").DefaultView
                 For Each drVorlage In dtRG.Rows
@@ -348,7 +353,7 @@ Module rechengrundlagen
                     sSQL = "select * from RechengrundlagenAllgemein"
                 End If
 
-                Dim mdsVorlage As New clsMultiDS(sSQL, "RechengrundlagenAllgemein", hpr5Conn, False, Nothing, False)
+                Dim mdsVorlage As New clsMultiDS(sSQL, "RechengrundlagenAllgemein", privConn, False, Nothing, False)
                 dtVorlage = mdsVorlage.DataTable("RechengrundlagenAllgemein")
                 If dtVorlage.Rows.Count = 0 Then
                     drVorlage1 = dtVorlage.Rows.Add()

@@ -94,6 +94,23 @@ Public Class DatenbankTests
     End Sub
 
     <Fact>
+    Public Sub AlterVorlagennameLiestDieRechengrundlagenDesHPR6Verfahrens()
+        ' deckblatt und die Berechnungsautomatisierung reichen den Namen der Vorlage weiter, auch HPR5-Namen wie "BilMoG".
+        Dim alterBestand As Integer = sqlServer.SQLBestand
+        sqlServer.SQLBestand = -1
+        Try
+            rechengrundlagen.rgInit(HPRDB.getAccessConn(datei("bestand.hpr")))
+            rechengrundlagen.setBewertungsverfahren("BilMoG")
+
+            Assert.Equal("HGB Anwartschaftsbarwertverfahren", rechengrundlagen.getBewertungsverfahren())
+            Assert.Equal(CStr(1.9), rechengrundlagen.getSettetRG("RechnungsZinsVers", "6"))
+        Finally
+            rechengrundlagen.resetBewertungsverfahren()
+            sqlServer.SQLBestand = alterBestand
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RechengroessenDerRentenversicherungNachOstUndWest()
         systemTabellen.hpr5SystemConn = HPRDB.getAccessConn(datei("hpr5system.mdb"))
 
