@@ -62,7 +62,7 @@ Module releaseTest
 
                     checkBesoldung(secId, "FamilienZuschlagABundesland")
                     checkBesoldung(secId, "FamilienZuschlagBBundesland")
-                    checkBesoldung(secId, "FamilienZuschlagBBundesland")
+                    checkBesoldung(secId, "FamilienZuschlagCBundesland")
                     checkBesoldung(secId, "AmtZuBundesland")
                     checkBesoldung(secId, "TechnikerZuschlagABundesland")
                     checkBesoldung(secId, "FeuerwehrZulageBundesland")
@@ -126,7 +126,7 @@ Module releaseTest
         Dim BSGTable As clsMultiDS
         Dim idataRow As DataRow
         Dim itable As DataTable
-        Dim fehler As Single = 0
+        Dim fehler As Double = 0
 
         BSGTable = New clsMultiDS("SELECT * FROM " & table & " WHERE secid=" & secID, table, hpr5SystemConn, False, Nothing, False)
         itable = BSGTable.DataTable(table)
@@ -164,8 +164,8 @@ Module releaseTest
                             If fehler > idataRow(Column.Caption) Then
                                 Stop
                             End If
-                            ' fehler is a Single, so the remembered value keeps only about seven
-                            ' significant digits.
+                            ' fehler is a Double, so the remembered value keeps double
+                            ' precision.
                             fehler = idataRow(Column.Caption)
                         End If
                     End If
