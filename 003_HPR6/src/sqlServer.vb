@@ -162,6 +162,7 @@ Module sqlServer
     ' the result's type name is checked.
     If TypeName(callResult) = "SqlException" Then
       MsgBox("Fehler beim Anlegen der Datenbank: " & callResult.message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+      frmBestandFunc.globFrmBestand.ScreenWait(False, "")
       Return Nothing
     End If
 
@@ -185,6 +186,7 @@ Module sqlServer
     Loop While mdlDB Is Nothing
     If result = 100 Then
       MsgBox("unbekannter Fehler", MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
+      frmBestandFunc.globFrmBestand.ScreenWait(False, "")
       Return Nothing
     End If
     frmBestandFunc.globFrmBestand.ScreenWait(True, "Tabellen werden erstellt")
@@ -203,6 +205,7 @@ Module sqlServer
           callResult = checkConn.CallSQL(sqlSB.ToString, True, True)
           If TypeName(callResult) = "SqlException" Then
             MsgBox("Fehler beim Einrichten der Datenbank: " & callResult.message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
+            frmBestandFunc.globFrmBestand.ScreenWait(False, "")
             Return Nothing
           End If
           sqlSB = New System.Text.StringBuilder
@@ -468,11 +471,11 @@ Module sqlServer
       If dt.Rows(0).Item("Physicalname").ToString.EndsWith(".mdf") Then
         ' The restored files are placed at the physical paths of the current database's data and
         ' log files, taken from sys.master_files.
-        command += " MOVE N'" & sqlText(System.IO.Path.GetFileNameWithoutExtension(CStr(dt.Rows(0).Item("Physicalname")))) & "' TO N'" & sqlText(dt1.Rows(0).Item("datafile")) & "'," &
-                                 "MOVE N'" & sqlText(System.IO.Path.GetFileNameWithoutExtension(CStr(dt.Rows(1).Item("Physicalname")))) & "' TO N'" & sqlText(dt1.Rows(0).Item("logfile")) & "'"
+        command += " MOVE N'" & sqlText(dt.Rows(0).Item("LogicalName")) & "' TO N'" & sqlText(dt1.Rows(0).Item("datafile")) & "'," &
+                                 "MOVE N'" & sqlText(dt.Rows(1).Item("LogicalName")) & "' TO N'" & sqlText(dt1.Rows(0).Item("logfile")) & "'"
       Else
-        command += " MOVE N'" & sqlText(System.IO.Path.GetFileNameWithoutExtension(CStr(dt.Rows(1).Item("Physicalname")))) & "' TO N'" & sqlText(dt1.Rows(0).Item("datafile")) & "'," &
-                                 "MOVE N'" & sqlText(System.IO.Path.GetFileNameWithoutExtension(CStr(dt.Rows(0).Item("Physicalname")))) & "' TO N'" & sqlText(dt1.Rows(0).Item("logfile")) & "'"
+        command += " MOVE N'" & sqlText(dt.Rows(1).Item("LogicalName")) & "' TO N'" & sqlText(dt1.Rows(0).Item("datafile")) & "'," &
+                                 "MOVE N'" & sqlText(dt.Rows(0).Item("LogicalName")) & "' TO N'" & sqlText(dt1.Rows(0).Item("logfile")) & "'"
       End If
       ' REPLACE overwrites an existing database of that name; STATS = 5 reports progress every 5
       ' percent.
@@ -481,6 +484,7 @@ Module sqlServer
 
     Catch ex As Exception
       resultEx = ex
+      GlobalVars.hpr5Conn.SetConn(connStr)
       Return resultEx
     End Try
     GlobalVars.hpr5Conn.SetConn(connStr)
@@ -568,10 +572,18 @@ retry01:
         Else
           result = hpr5SQLConn.CallSQL("CREATE LOGIN [" & sqlName(newUserLogin.txtUser.Text) & "] FROM WINDOWS", True, False)
         End If
+        If TypeOf result Is Exception Then
+          MsgBox("Fehler beim Anlegen des Benutzers: " & DirectCast(result, Exception).Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+          Return False
+        End If
       End If
 
       ' The database user gets a default schema with the same name as the login.
       result = hpr5SQLConn.CallSQL("CREATE USER [" & sqlName(newUserLogin.txtUser.Text) & "] FOR LOGIN [" & sqlName(newUserLogin.txtUser.Text) & "] WITH DEFAULT_SCHEMA=[" & sqlName(newUserLogin.txtUser.Text) & "] ", True, False)
+      If TypeOf result Is Exception Then
+        MsgBox("Fehler beim Anlegen des Benutzers: " & DirectCast(result, Exception).Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+        Return False
+      End If
       Return True
     Catch ex As Exception
       MsgBox("Fehler in Zeile 463: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
@@ -606,6 +618,7 @@ retry01:
       result = GlobalVars.hpr5Conn.CallSQL(sqlCMD, True, False)
       If result IsNot Nothing Then
         MsgBox(result.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
+        Return False
       Else
         MsgBox("Sichern der Datenbank " & GlobalVars.hpr5Conn.db & " beendet", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
       End If
