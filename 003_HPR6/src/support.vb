@@ -39,8 +39,8 @@ Module support
     ' Die Text-Datei spielen wir in die Mdb-Datei hinein!
     Dim felder() As String
 
-    ' This is read before setAktVorlage below changes it, so the parameters are stored under the
-    ' template that was current before this import.
+    ' This is read again after setAktVorlage below changes it, so the parameters are stored under
+    ' the template set by this import.
     Dim aktVorlage As String = HPRSettings.getAktVorlage
     ofDlg.Filter = " (*.txt)|*.txt"
     ofDlg.CheckFileExists = True
@@ -80,6 +80,7 @@ Module support
       zeile = getSupportLine("Bewertungsverfahren", felder)
       If zeile <> "" Then
         HPRSettings.setAktVorlage(zeile)
+        aktVorlage = HPRSettings.getAktVorlage
         setSysParAusSupport("BilMon", getSupportLine("bilMon", felder), aktVorlage)
         setSysParAusSupport("DomiAnr", getSupportLine("domi_anr", felder), aktVorlage)
         setSysParAusSupport("Stichtag", getSupportLine("Stichtag", felder), aktVorlage)
@@ -160,7 +161,8 @@ Module support
       rowPersDyn("Persid") = rowPers("id")
 
       ' Every non-empty "name=value" field goes into each Person and PersDyn column of that name,
-      ' so one field can fill both tables. A later duplicate overwrites an earlier one.
+      ' except the keys id and PersDyn.Persid, so one field can fill both tables. A later duplicate
+      ' overwrites an earlier one.
       For i = 0 To felder.Length - 1
         If felder(i).IndexOf("=") > -1 Then
 
@@ -168,10 +170,10 @@ Module support
             Dim feldname As String = felder(i).Split("=")(0).Trim
             zeile = felder(i).Split("=")(1).Trim
 
-            If dtPersonen.Columns.Contains(feldname) Then
+            If dtPersonen.Columns.Contains(feldname) AndAlso feldname.ToLower <> "id" Then
               rowPers(feldname) = screenToDb(zeile)
             End If
-            If dtPersDyn.Columns.Contains(feldname) Then
+            If dtPersDyn.Columns.Contains(feldname) AndAlso feldname.ToLower <> "persid" AndAlso feldname.ToLower <> "id" Then
               rowPersDyn(feldname) = screenToDb(zeile)
             End If
           End If
