@@ -215,7 +215,7 @@ Module sysparFNC
         If sqlServer.SQLBestand > -1 Then
           strSQL = "select * from syspar WHERE SQLBestand=" & sqlServer.SQLBestand & " AND Code='" & Replace(name, "'", "''") & "'"
         Else
-          strSQL = "Select * from Syspar where Code='" & Replace(name, "'", "''") & "'"
+          strSQL = "Select * from Syspar where Code='" & Replace(name, "'", "''") & "'" & IIf(hpr5Conn.server = HPRDB.serverTyp.ACCESS, "", " AND SQLBestand is Null")
         End If
         Dim mds = New clsMultiDS(strSQL, "Syspar", hpr5Conn, , , True)
         If Not LANNERENVersion AndAlso param.Length > 50 Then
@@ -291,10 +291,10 @@ Module sysparFNC
       If sqlServer.SQLBestand > -1 Then
         strSQL = "select * from syspar WHERE SQLBestand=" & sqlServer.SQLBestand
       Else
-        strSQL = "select * from syspar"
+        strSQL = "select * from syspar" & IIf(hpr5Conn.server = HPRDB.serverTyp.ACCESS, "", " WHERE SQLBestand is Null")
 
       End If
-      ' With a negative SQLBestand, every row is loaded regardless of its SQLBestand.
+      ' With a negative SQLBestand, rows without SQLBestand are loaded; Access loads every row.
       Dim mdsSP = New clsMultiDS(strSQL, "syspar", hpr5Conn, , , False)
       Dim dtSP As DataTable = mdsSP.get_DataTable("syspar")
       Dim dvSP As DataView
@@ -305,6 +305,7 @@ Module sysparFNC
         Dim row As DataRow
         If dvSP.Count = 0 Then
           row = dtSP.NewRow
+          row("code") = dr("code")
           If sqlServer.SQLBestand > -1 Then
             row("SQLBestand") = sqlServer.SQLBestand
           End If
@@ -315,7 +316,7 @@ Module sysparFNC
         Select Case dr("code").ToString
           Case "Release"
             ' das Release nur, wenn das HPR größer ist als das letzte schreiben
-            If dr("wert") > row("wert") Then
+            If IsDBNull(row("wert")) OrElse dr("wert") > row("wert") Then
               row("wert") = dr("wert")
             End If
 

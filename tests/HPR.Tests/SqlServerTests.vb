@@ -113,6 +113,27 @@ Public Class SqlServerTests
     End Sub
 
     ''' <summary>
+    ''' Ohne geladene Syspar schreibt setSysPar im Bestand ohne Namen (SQLBestand -1) dessen Zeile (SQLBestand NULL);
+    ''' die gleichnamige Zeile eines benannten Bestands bleibt.
+    ''' </summary>
+    <Fact>
+    Public Sub Syspar_im_Bestand_ohne_Namen_laesst_benannten_Bestand()
+        datendefinition()
+        conn.CallSQL("INSERT INTO syspar (Code, Wert, SQLBestand) VALUES ('Stichtag', '31.12.2024', 1)", True)
+        Dim geladen As DataTable = sysparFNC.dtSysPar
+        Try
+            GlobalVars.hpr5Conn = conn
+            sqlServer.SQLBestand = -1
+            sysparFNC.dtSysPar = Nothing
+            sysparFNC.setSysPar("Stichtag", "31.12.2025")
+        Finally
+            sysparFNC.dtSysPar = geladen
+        End Try
+        Assert.Equal("31.12.2024", conn.CallSQL("SELECT Wert FROM syspar WHERE Code='Stichtag' AND SQLBestand=1", True))
+        Assert.Equal("31.12.2025", conn.CallSQL("SELECT Wert FROM syspar WHERE Code='Stichtag' AND SQLBestand IS NULL", True))
+    End Sub
+
+    ''' <summary>
     ''' Neue Datenbank: im Bestand ohne Namen (SQLBestand NULL) weist der Server die Nummer eines anderen Mandanten
     ''' ab (mandantSaveChanges meldet sie als vergeben, nichts wird geschrieben); zwei benannte Bestände dürfen dieselbe
     ''' Nummer haben.
