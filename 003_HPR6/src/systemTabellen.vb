@@ -166,6 +166,7 @@ Module systemTabellen
                 ' No row shows a message and caches nothing.
                 If prenTab.Rows.Count = 0 Then
                     MsgBox("Fehler Rentenwert")
+                    Return 0
                 Else
                     rentenw.Add(prenTab.Rows(0).Item(selectOstWest),
                                 selectOstWest & CStr(Stichtag))
@@ -296,6 +297,7 @@ Module systemTabellen
                 MsgBox("Fehler in Zeile 64: " & ex.Message, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
             End Try
         End If
+        If Not zageNach4.Contains(keyAmtz) Then Return 0
         Return zageNach4(keyAmtz)
     End Function
 
@@ -626,6 +628,7 @@ Module systemTabellen
             ' No federal row shows a message and caches nothing.
             If daTab.Rows.Count = 0 Then
                 MsgBox("Fehler H")
+                Return Nothing
             Else
                 row = daTab.Rows(0)
                 btab.datum = CDate(row("ab"))
@@ -818,6 +821,7 @@ Module systemTabellen
             End Try
 
         End If
+        If Not Tab_C.Contains(key) Then Return 0
         Return Tab_C(key)
     End Function
 
@@ -866,6 +870,7 @@ Module systemTabellen
             End Try
 
         End If
+        If Not Tab_B.Contains(key) Then Return 0
         Return Tab_B(key)
     End Function
 
@@ -916,6 +921,7 @@ Module systemTabellen
 
         End If
 
+        If Not Tab_R.Contains(key) Then Return 0
         Return Tab_R(key)
     End Function
 
@@ -963,6 +969,7 @@ Module systemTabellen
 
         End If
 
+        If Not Tab_W.Contains(key) Then Return 0
         Return Tab_W(key)
     End Function
 
@@ -1010,6 +1017,7 @@ Module systemTabellen
 
         End If
 
+        If Not Tab_V.Contains(key) Then Return 0
         Return Tab_V(key)
     End Function
 
@@ -1178,6 +1186,7 @@ Module systemTabellen
             End Try
         End If
 
+        If Not Tab_A.Contains(key) Then Return 0
         Return (Tab_A(key))
 
     End Function
@@ -1205,7 +1214,7 @@ Module systemTabellen
                     ' returned directly and not cached. An empty or "unbekannt" famzu gives 0.
                     If bTab.bundesLand = "Bayern" And bTab.zum.Year >= 2023 Then
                         ' Der familienzuschlag muss im bestand hinterlegt sein!
-                        If famzu = "" OrElse famzu = "unbekannt" Then
+                        If famzu = "" OrElse famzu = "unbekannt" OrElse famzu.Length < 17 Then
                             Return 0
                         Else
                             Dim rFeldBayern = famzu.Substring(6, 1) & famzu.Substring(16, 1)
@@ -1276,6 +1285,7 @@ Module systemTabellen
             End Try
         End If
 
+        If Not Tab_FAMzC.Contains(keyBsgFamzc) Then Return 0
         Return Tab_FAMzC(keyBsgFamzc)
 
 
@@ -1374,6 +1384,7 @@ Module systemTabellen
             End Try
 
         End If
+        If Not Tab_FAMzA.Contains(keyBsgFamza) Then Return 0
         Return Tab_FAMzA(keyBsgFamza)
     End Function
 
@@ -1400,7 +1411,7 @@ Module systemTabellen
                 If bTab.bundesLand <> "Bund" Then
                     If bTab.bundesLand = "Bayern" And bTab.zum.Year >= 2023 Then
                         ' Der familienzuschlag muss im bestand hinterlegt sein!
-                        If famzu = "" OrElse famzu = "unbekannt" Then
+                        If famzu = "" OrElse famzu = "unbekannt" OrElse famzu.Length < 17 Then
                             Return 0
                         Else
                             Dim rFeldBayern = famzu.Substring(6, 1) & famzu.Substring(16, 1)
@@ -1463,6 +1474,7 @@ Module systemTabellen
             End Try
         End If
 
+        If Not Tab_FAMzB.Contains(keyBsgFamzb) Then Return 0
         Return Tab_FAMzB(keyBsgFamzb)
 
     End Function
@@ -1520,6 +1532,7 @@ Module systemTabellen
                 bufSV(1) = 0
             End Try
         End If
+        If Not (Tab_SV.Contains(keyAmtz) AndAlso Tab_svFaktor.Contains(keyAmtz)) Then Return bufSV
         bufSV(0) = Tab_SV(keyAmtz)
         bufSV(1) = Tab_svFaktor.Item(keyAmtz)
         getSV = bufSV
