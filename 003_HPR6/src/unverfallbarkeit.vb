@@ -150,14 +150,14 @@ Module unverfallbarkeit
 
         'NEuregelung ab 10.06.2016 Mindestalter bei 21
         'Neuregelung Alter 21 ab 01.01.2018
-        If Year(erstversorgungsdatum) > 2017 Or Year(rgBerechnungsStichTag) > 2017 Then
+        If Year(erstversorgungsdatum) > 2017 Or Year(buf_sd_abgdat1) > 2017 Then
             'Notwendiges Mindestalter Erreicht? Oder 3 Jahre nach Zugang, wenn das spätere Datum ist....
             datum1 = DateAdd(DateInterval.Year, 21, buf_gebdat)
             datum2 = DateAdd(DateInterval.Year, 3, erstversorgungsdatum)
             ' The later of age 21 and three years since first provision wins. Example: first
             ' provision at age 19 reaches age 21 after two years and the three-year mark after
             ' three, so the three-year date is returned. This branch also applies to any
-            ' first-provision year once rgBerechnungsStichTag is after 2017.
+            ' first-provision year once buf_sd_abgdat1 is after 2017.
             If datum1 > datum2 Then
                 getUnverfallbarDatum = datum1
             Else
@@ -238,7 +238,9 @@ Module unverfallbarkeit
         If getUnverfallbarDatum >= DateSerial(2005, 12, 31) Then
             If buf_sd_abgdat1 >= DateSerial(2005, 12, 31) Then
                 If DateAdd("yyyy", 30, buf_gebdat) <= buf_sd_abgdat1 Then
-                    getUnverfallbarDatum = DateSerial(2005, 12, 31)
+                    datum1 = DateAdd(DateInterval.Year, 30, buf_gebdat)
+                    If datum1 < DateSerial(2005, 12, 31) Then datum1 = DateSerial(2005, 12, 31)
+                    If datum1 < getUnverfallbarDatum Then getUnverfallbarDatum = datum1
                 End If
             End If
         End If
