@@ -93,12 +93,12 @@ Module vektorBerechnung
                         ' Adds steigerung times 100 percentage points per year: a rate of 0.02
                         ' adds 2 points.
                         vektor(i, cprozent) = CDbl(vektor(i - 1, cprozent)) + (steigerung * 100)
-                        vektor(i, cbetrag) = startWert + (startWert / steigerung)
+                        vektor(i, cbetrag) = startWert * CDbl(vektor(i, cprozent)) / 100
                     Next
                     For i = Year(datumEnde) - gebJahr + 1 To 116
                         ' After the original target year the percentage stays flat.
                         vektor(i, cprozent) = vektor(i - 1, cprozent)
-                        vektor(i, cbetrag) = startWert + (startWert / steigerung)
+                        vektor(i, cbetrag) = startWert * CDbl(vektor(i, cprozent)) / 100
                     Next
                 End If
         End Select
@@ -185,6 +185,7 @@ Module vektorBerechnung
                     End If
                 End If
                 vektor(i, cprozent) = aktWert
+                vektor(i, cbetrag) = startWert * aktWert / 100
             ElseIf firstLoop Then
                 'anteilig
                 If dynamikWarteZeitTZ >= dynamikWarteZeit Then
@@ -200,6 +201,7 @@ Module vektorBerechnung
                     End If
                 End If
                 vektor(i, cprozent) = aktWert
+                vektor(i, cbetrag) = startWert * aktWert / 100
                 firstLoop = False
             Else
                 vektor(i, cprozent) = aktWert
