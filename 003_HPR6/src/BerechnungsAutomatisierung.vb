@@ -546,7 +546,7 @@ Module BerechnungsAutomatisierung
                         rgGhTechnRentner = getSettetJSON("ghTrendTechnRentner", False)
                         rgZinsVersorgung = getSettetJSON("RechnungsZinsVers", "6")
                         buf_VorsorgeZinsFuss = rgZinsVersorgung
-                        rgMitFluktuation = getSettetJSON("FluktuationVariante", "6")
+                        rgMitFluktuation = getSettetJSON("FluktuationVariante", "Keine")
 
                         ' The second rate is read only with glob_7jahreZins; otherwise it is
                         ' cleared.
@@ -573,6 +573,7 @@ Module BerechnungsAutomatisierung
                     rgGhEhAktive = getSettetJSON("ghTrendEhAktive", True)
                     rgGehaltTrendATZ = getSettetJSON("ghTrendATZ", False)
                     rgGhBeih = getSettetJSON("ghTrendBeih", False)
+                    rgGhTechnRentner = getSettetJSON("ghTrendTechnRentner", False)
                     rgMitFluktuation = "Keine"
                     rgZinsVersorgung = 6
                     buf_Zins2 = ""

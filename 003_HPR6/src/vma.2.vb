@@ -7,10 +7,11 @@ Partial Module vma
         Dim stichTag As String
         Dim sql As String
         Try
-            ' When the requested method equals the current one, nothing is re-read and the
-            ' previous run's settings stay in force. Everything below runs only on a change of
-            ' method.
-            If getBewertungsverfahren() = pvorlage Then
+            ' When the requested method equals the current one and the last initialisation
+            ' succeeded, nothing is re-read and the previous run's settings stay in force.
+            ' Everything below runs only on a change of method or after a failed initialisation.
+            Static initOk As Boolean
+            If getBewertungsverfahren() = pvorlage AndAlso initOk Then
                 ' es soll mit dem aktuellen Verfahren gerechnet werden
                 ' es soll auch das gleiche Verfahren wie in der letzen Berechnung verwendet werden
                 ' !!!!!!!!!!!!!!!!!!!!!!!!! 
@@ -23,6 +24,7 @@ Partial Module vma
             End If
             ' es soll mit einem anderen Verfahren gerechnet werden
             ' neues Verfahren setzen
+            initOk = False
             setBewertungsverfahren(pvorlage)
 
             ' Only these three names count as present-value methods. Every other name, including
@@ -59,7 +61,7 @@ Partial Module vma
 
                         rgZinsVersorgung = getSettetRG("RechnungsZinsVers", "6")
 
-                        rgMitFluktuation = getSettetRG("FluktuationVariante", "6")
+                        rgMitFluktuation = getSettetRG("FluktuationVariante", "Keine")
                         If glob_7jahreZins Then
                             buf_Zins2 = getSettetRG("RechnungsZins2", "")
                             '   einige Module für Kleingruppenbewertung benötigen anstelle des Zinses1 einen Sammelzins.
@@ -85,6 +87,7 @@ Partial Module vma
                     rgGhEhAktive = getSettetRG("ghTrendEhAktive", "True")
                     rgGehaltTrendATZ = getSettetRG("ghTrendATZ", "False")
                     rgGhBeih = getSettetRG("ghTrendBeih", "False")
+                    rgGhTechnRentner = getSettetRG("ghTrendTechnRentner", "False")
 
                     rgMitFluktuation = "Keine"
                     rgZinsVersorgung = 6
@@ -539,14 +542,16 @@ Partial Module vma
 
             If glob_atz Then
                 Try
-                    ' Errors here are shown, but the run still continues and returns True.
+                    ' Errors here are shown and the run ends with False.
                     fill_bwfak()
                 Catch ex As Exception
                     MsgBox("Fehler in Zeile 825 : " & ex.Message & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, msgHead)
+                    Return False
                 End Try
             End If
 
             rgVerteilung = getSettetRG("Verteilung", "True")
+            initOk = True
             Return True
 
         Catch ex As Exception
