@@ -215,6 +215,8 @@ Partial Friend Module vma
                             Next
                         End If
                     Catch ex As Exception
+                        If sVorsorge IsNot Nothing Then sVorsorge.Clear()
+                        zins7Vektor.Clear()
                     End Try
                 End If
 
@@ -942,10 +944,9 @@ ergebnisSchreiben:
                         dr0.Item("ErgZinsJub") = DBNull.Value
                         ' ErgZinsJub holds the one rate shared by all rows of the view and becomes
                         ' null as soon as one row differs. The "0" prefix makes a null first rate
-                        ' compare as 0. The view covers whatever RowFilter is set on the
-                        ' DefaultView at this point.
+                        ' compare as 0. The view covers only the rows of this person.
                         If dtErgZinsen IsNot Nothing Then
-                            Dim dv = dtErgZinsen.DefaultView
+                            Dim dv As New DataView(dtErgZinsen, "persid=" & persid, "", DataViewRowState.CurrentRows)
                             If dv.Count > 0 Then
                                 dr0.Item("ErgZinsJub") = dv.Item(0).Item("zins")
                             Else
@@ -1155,6 +1156,7 @@ ergebnisSchreiben:
                 dr.Item("Status") = "Fehler"
                 dr.Item("Fehlertext") = ex.Message
                 buf_sd_status = "Fehler"
+                buf_sd_fehler = ex.Message
                 ' Off screen, an exception here jumps back to ergebnisSchreiben with status
                 ' "Fehler", which ends the method there. On screen, only a message is shown and
                 ' the run continues.
@@ -1349,13 +1351,12 @@ ergebnisSchreiben:
                             '16.03.2013
                             '28.04.2021
                             If i < dtVek.Rows.Count Then
-                                ' A row already marked as deleted is not reused, and a new row is
-                                ' appended instead.
+                                ' A row already marked as deleted is restored and reused.
                                 If dtVek.Rows(i).RowState = DataRowState.Deleted Then
                                     ' dr is reused for the vector rows, so after this loop it no
                                     ' longer refers to the person row.
-                                    dr = dtVek.NewRow
-                                    dtVek.Rows.Add(dr)
+                                    dtVek.Rows(i).RejectChanges()
+                                    dr = dtVek.Rows(i)
                                 Else
                                     dr = dtVek.Rows(i)
                                 End If
@@ -1388,8 +1389,9 @@ ergebnisSchreiben:
             'Die restlichen Vektordatensätze löschen
             While i < dtVek.Rows.Count
                 ' Rows left from an earlier run with more entries are deleted.
+                Dim wasAdded As Boolean = (dtVek.Rows(i).RowState = DataRowState.Added)
                 dtVek.Rows(i).Delete()
-                i += 1
+                If Not wasAdded Then i += 1
             End While
         End If
 

@@ -202,6 +202,43 @@ Public Class BerechnungTests
     End Sub
 
     ''' <summary>
+    ''' Ein Beamter wird zweimal berechnet, ohne zu speichern, das zweite Mal mit Ruhestand ab 62 statt 67: von seinen
+    ''' Vektorzeilen bleiben nur die der zweiten Rechnung, bis ein Jahr nach dem Ruhestand (Geburtsjahr 1970).
+    ''' </summary>
+    <Fact>
+    Public Sub Beamter_zweimal_berechnet_behaelt_keine_alten_Vektorzeilen()
+        Dim vorher, nachher As Integer
+        Dim spaetestes As Integer
+        Dim meldungen As List(Of String) = imHauptfenster(
+            Sub(frm)
+                aendere("UPDATE Person SET Versorgungsart='Beamtenversorgung', Laufbahn='höherer Dienst', Besoldungsgruppe='A13'," &
+                        " Familienzuschlag='verheiratet', RgfGehaltErrechnen=-1, DatumErstZugang='1987-08-01', RenteAb=67 WHERE PersNr='1001';" &
+                        "DELETE FROM PersVek WHERE PersId=(SELECT id FROM Person WHERE PersNr='1001')")
+                GlobalVars.glob_beamt = True
+                Try
+                    rechengrundlagen.rgInit(Nothing)
+                    Produkt.bausteinBerechtigung("")
+                    _modBundesland.init(rechengrundlagen.getDrRGa("BundesLand", "Bund"), rechengrundlagen.getDrRGa("Stichtag", CStr(PrConst.defStichtag)))
+                    waehle(frm, "Muster, Max")
+                    klicke(frm, "mnuPersonBerechnen")
+                    Dim vek As DataTable = frm.mdsPersonen.DataTable("PersVek")
+                    vorher = vek.Select("", "", DataViewRowState.CurrentRows).Length
+                    CType(teil(frm, "txtRenteAb"), TextBox).Text = "62"
+                    klicke(frm, "mnuPersonBerechnen")
+                    Dim zeilen As DataRow() = vek.Select("", "", DataViewRowState.CurrentRows)
+                    nachher = zeilen.Length
+                    spaetestes = zeilen.Max(Function(r) CInt(r("Jahr")))
+                Finally
+                    GlobalVars.glob_beamt = False
+                End Try
+            End Sub)
+
+        Assert.Empty(meldungen)
+        Assert.True(nachher > 0 AndAlso nachher < vorher, vorher & " / " & nachher)
+        Assert.InRange(spaetestes, 2032, 2033)
+    End Sub
+
+    ''' <summary>
     ''' Die Bausteine auf demselben Kern, hinter ihrer Lizenz (die Flags, die die Prüfung setzte, und was der Start mit ihnen
     ''' einrichtet): ein Beamter nach der Platzhalter-Besoldung des Bundes mit 45 Dienstjahren, Altersteilzeit, Jubiläum,
     ''' Beihilfe, wahrscheinliche Verpflichtungen und der Vergleichszins (HGB) in einem Bestandslauf, danach die
