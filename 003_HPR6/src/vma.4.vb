@@ -451,6 +451,7 @@ Partial Module vma
                 If IsNumeric(auto) Then
                     buf_bilmonnum = CInt(auto)
                 Else
+                    buf_bilmonnum = 0
                     For k = 1 To 12
                         If auto = monText(k) Then
                             buf_bilmonnum = k
@@ -513,7 +514,7 @@ Partial Module vma
                 ' Clears the vector slots before loading, so values from the previous person do
                 ' not remain.
                 For k = 0 To 116
-                    For j = 0 To 5
+                    For j = 0 To 7
                         buf_vek(j, k) = 0
                         buf_vdat(j, k) = ""
                     Next j
@@ -636,7 +637,7 @@ Partial Module vma
 
                                                 Case "ArSg"
                                                     If buf_ArStgWertArtIsEUR Then
-                                                        If .Item("Jahr") - jahr_eintritt < 116 Then
+                                                        If .Item("Jahr") - jahr_eintritt < 116 And .Item("Jahr") - jahr_eintritt >= 0 Then
                                                             buf_vek(6, .Item("Jahr") - jahr_eintritt) = "0" & .Item("Wert")
                                                             If IsDBNull(.Item("Datum")) Then
                                                                 buf_vdat(6, .Item("Jahr") - jahr_eintritt) = DateSerial(.Item("Jahr"), CDate(buf_sd_zusdat).Month, CDate(buf_sd_zusdat).Day)
@@ -648,7 +649,7 @@ Partial Module vma
 
                                                 Case "IrSg"
                                                     If buf_IrStgWertArtIsEUR Then
-                                                        If .Item("Jahr") - jahr_eintritt < 116 Then
+                                                        If .Item("Jahr") - jahr_eintritt < 116 And .Item("Jahr") - jahr_eintritt >= 0 Then
                                                             buf_vek(7, .Item("Jahr") - jahr_eintritt) = "0" & .Item("Wert")
                                                             If IsDBNull(.Item("Datum")) Then
                                                                 buf_vdat(7, .Item("Jahr") - jahr_eintritt) = DateSerial(.Item("Jahr"), CDate(buf_sd_zusdat).Month, CDate(buf_sd_zusdat).Day)
@@ -813,6 +814,7 @@ Partial Module vma
 
                         If "0" & drPerson("BeihilfeVBetrag") > 0 Then
                             buf_bhlf_tarif_Vers = drPerson("BeihilfeVBetrag")
+                            buf_bhlf_tarif_EP = FrmBestand.getBhtAlternativ("Partner")
                         Else
                             buf_bhlf_tarif_Vers = FrmBestand.getBhtAlternativ("Versicherter")
                             buf_bhlf_tarif_EP = FrmBestand.getBhtAlternativ("Partner")
