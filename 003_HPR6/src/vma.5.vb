@@ -91,7 +91,7 @@ Partial Module vma
 
         Dim buf_zinsvektor(116) As Single
 
-        Dim clsZ As clsMultiDS = New clsMultiDS("Select * from zinsvektor WHERE jahr >= " & buf_gebdat.Year & " order by jahr",
+        Dim clsZ As clsMultiDS = New clsMultiDS("Select * from zinsvektor WHERE jahr >= " & (buf_gebdat.Year - 1) & " order by jahr",
                                                     "zinsvektor",
                                                     hpr5Conn, False, Nothing, False)
         Dim dtZ As DataTable = clsZ.DataTable("zinsvektor")
