@@ -479,6 +479,7 @@ Partial Module vma
         End If
     End Sub
     Private Sub jubiOhneVorsorge(ByRef drPerson As DataRow, drMandant As DataRow)
+        Dim versregelAlt As String = buf_sd_versregel
         buf_sd_versregel = "Dynamik"
         buf_FBegGrundlage = getFBegGrundlage(drPerson, drMandant)
         buf_FBegAlter = CInt(rgFBeginn)
@@ -494,7 +495,7 @@ Partial Module vma
         buf_eintritt = drPerson("DatumErstZugang") & ""
         bufjubiAb = drPerson("JubiStart") & ""   'seit 19.06.2019
 
-        If buf_sd_versregel = "Beamtenversorgung" Then
+        If versregelAlt = "Beamtenversorgung" Then
             If Not IsDBNull(drPerson("DatumZusage")) Then
                 buf_sd_zusdat = drPerson("DatumZusage")
             Else

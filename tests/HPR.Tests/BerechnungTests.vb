@@ -309,6 +309,43 @@ Public Class BerechnungTests
     End Sub
 
     ''' <summary>
+    ''' Eine Lizenz nur für Jubiläen (glob_NurJubi): ein Beamter ohne Zusagedatum bekommt sein Jubiläum ab dem ersten
+    ''' Diensteintritt berechnet, im Bestandslauf ohne Fehler.
+    ''' </summary>
+    <Fact>
+    Public Sub Nur_Jubilaeum_Beamter_ohne_Zusagedatum()
+        Dim erg As DataTable = Nothing
+        Dim meldungen As List(Of String) = imHauptfenster(
+            Sub(frm)
+                aendere("CREATE TEMP TABLE p AS SELECT * FROM Person WHERE PersNr='1001'; UPDATE p SET id=NULL, PersNr='2001', Name='Beamter, Bernd'," &
+                        " Versorgungsart='Beamtenversorgung', Laufbahn='höherer Dienst', Besoldungsgruppe='A13', Familienzuschlag='verheiratet'," &
+                        " DatumZusage=NULL, DatumErstZugang='1987-08-01', RenteAb=NULL; INSERT INTO Person SELECT * FROM p;" &
+                        "INSERT INTO PersJub (PersId, Jahr, Betrag) SELECT id, 40, 2000 FROM Person WHERE PersNr='2001';" &
+                        "CREATE TEMP TABLE d AS SELECT * FROM PersDyn WHERE PersId=1; UPDATE d SET id=NULL, PersId=(SELECT id FROM Person WHERE PersNr='2001');" &
+                        "INSERT INTO PersDyn SELECT * FROM d")
+                GlobalVars.glob_standard = False
+                GlobalVars.glob_beamt = True
+                GlobalVars.glob_Jubilaeum = True
+                GlobalVars.glob_NurJubi = True
+                Try
+                    rechengrundlagen.rgInit(Nothing)
+                    Produkt.bausteinBerechtigung("")
+                    _modBundesland.init(rechengrundlagen.getDrRGa("BundesLand", "Bund"), rechengrundlagen.getDrRGa("Stichtag", CStr(PrConst.defStichtag)))
+                    frm.mnuBestandBerechnen.PerformClick()
+                    erg = lies("SELECT p.Status, p.Fehlertext, e.ErgTeilwertJub FROM Person p JOIN PersErg e ON e.PersId=p.id WHERE p.PersNr='2001'")
+                Finally
+                    GlobalVars.glob_beamt = False
+                    GlobalVars.glob_Jubilaeum = False
+                    GlobalVars.glob_NurJubi = False
+                End Try
+            End Sub)
+
+        Assert.Empty(meldungen)
+        Assert.Equal("OK", CStr(erg.Rows(0)("Status")))
+        Assert.True(CDbl(erg.Rows(0)("ErgTeilwertJub")) > 0)
+    End Sub
+
+    ''' <summary>
     ''' Person › Altersrente „…“ (frmVektor), „Steigerung (Prozent)“ 2 %, Berechnen: jede sichtbare Spalte des Vektors ist
     ''' so breit wie ihr Jahr (Monos DataGridView passt die im Code gefüllten Spalten nicht selbst an).
     ''' </summary>
