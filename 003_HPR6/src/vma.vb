@@ -116,6 +116,7 @@ Partial Module vma
 
         locMDSMandanten = Nothing
 
+        retVal = True
         Return retVal
 
     End Function
