@@ -210,6 +210,7 @@ Partial Friend Module vmb
             buf_sd_status = "Fehler"
             buf_sd_fehler = getErrorMsg(Err)
             neuberechnung = False
+            glob_z = glob_z_save
             Return neuberechnung
         Finally
             rgEndRentner = z77
@@ -346,8 +347,8 @@ Partial Friend Module vmb
         ' value.
         altxo_aa = get_Xo()
 
-        ' The anniversary branch cuts off at buf_Altersrente_ab instead of glob_z. Its Engbroks
-        ' interpolation uses the fraction of the entry age, where the other branch uses t - GZ(t).
+        ' The anniversary branch cuts off at buf_Altersrente_ab instead of glob_z. Both Engbroks
+        ' interpolations use the fraction of the entry age.
         If berechnung = baustein.jubi And Not opt_vtalter Then
 
             For t = xogz To glob_z
@@ -449,7 +450,7 @@ Partial Friend Module vmb
 
                             tba = CDec(buf_tw(2, CInt(GZ(t))))
                             tba = CDec(tba - (buf_tw(2, CInt(GZ(t))) - buf_tw(2, CInt(GZ(t) - 1))) * DD)
-                            tba = CDec(tba + (buf_tw(2, CInt(GZ(t))) - buf_tw(2, CInt(GZ(t) - 1))) * DD * (t - GZ(t)))
+                            tba = CDec(tba + (buf_tw(2, CInt(GZ(t))) - buf_tw(2, CInt(GZ(t) - 1))) * DD * (altxo_aa - GZ(altxo_aa)))
 
                             raa = CDec((1 / (1 + rechnungsZins)) ^ (t - altxo_aa))
 

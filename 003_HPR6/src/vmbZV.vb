@@ -586,7 +586,7 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                             tmp_bez_tws = CInt(i3 - min_av)
                                             bufTempHJ = CDec(buf_tw(2, CInt(GZ(i3))))
                                             bufTempHJ -= (buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * bufkopraemie
-                                            bufTempHJ += (buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * bufkopraemie * (i3 - GZ(i3))
+                                            bufTempHJ += (buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * bufkopraemie * (min_av - GZ(min_av))
                                             ' v_arr is built on first use and reused for the
                                             ' remaining ages.
                                             If v_arr Is Nothing Then
@@ -2953,7 +2953,7 @@ errorHandling:
                             Dim bufTempHJ As Decimal
                             bufTempHJ = CDec(buf_tw(2, CInt(GZ(i3))))
                             bufTempHJ -= (buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * DD
-                            bufTempHJ += ((buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * DD) * (i3 - GZ(i3))
+                            bufTempHJ += ((buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * DD) * (min_av - GZ(min_av))
 
                             Dim BW_x_i2 As Decimal
                             BW_x_i2 = CDec((1 / (1 + rechnungsZinsSatz(CInt(xm)))) ^ (i3 - min_av))
@@ -3017,7 +3017,7 @@ errorHandling:
                             Dim bufTempHJ As Decimal
                             bufTempHJ = CDec(buf_tw(2, CInt(GZ(i3))))
                             bufTempHJ -= (buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * DD
-                            bufTempHJ += ((buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * DD) * (i3 - GZ(i3))
+                            bufTempHJ += ((buf_tw(2, CInt(GZ(i3))) - buf_tw(2, CInt(GZ(i3) - 1))) * DD) * (min_av - GZ(min_av))
 
 
                             Dim BW_x_i2 As Decimal
