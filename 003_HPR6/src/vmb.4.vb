@@ -702,8 +702,6 @@ Partial Module vmb
                                         If rgPUCBewertung = PUC.CSCEintritt Or rgPUCBewertung = PUC.CSCZusage Then
                                             buf_tw(4, i) = 0
                                         Else
-                                            If i > buf_Altersrente_ab Then rente += rente * rentnerIndex
-
                                             buf_tw(4, i) = rente * vmb.fn_axrw(i, winkr, sigma)
                                         End If
                                     Next
@@ -1235,13 +1233,13 @@ Partial Module vmb
                         sngRenteDegr = buf_hrbasiswert
                         sngRenteDegrZusatz = buf_irbasiswert / 100 * buf_hrGrundwert
                         sngRenteDegr -= DD * (sngRenteDegr * rentnerIndex)
-                        sngRenteDegrZusatz -= DD * (sngRenteDegr * rentnerIndex)
+                        sngRenteDegrZusatz -= DD * (sngRenteDegrZusatz * rentnerIndex)
                         For i = xmg - 1 To endeGesamt
 
                             If PrConst.rentenDynFJ And rentnerIndex > 0 Then
                                 If buf_tws(i).Year > rgBerechnungsStichTag.Year Then
                                     sngRenteDegr += sngRenteDegr * rentnerIndex
-                                    sngRenteDegrZusatz += sngRenteDegr * rentnerIndex
+                                    sngRenteDegrZusatz += sngRenteDegrZusatz * rentnerIndex
 
                                 End If
                             End If
