@@ -452,13 +452,13 @@ Partial Module vmb
                     Call get_Komm_BW(ds_beih_ezins, buf_beih_ezins, False)
                     Dim f_a As Double
                     ' (1 - f_a ^ (20 - h)) / (1 - f_a) is the sum of f_a ^ k for k = 0 to 19 -
-                    ' h. Example for h = 18: 1 + f_a.
-                    f_a = 1 / (1 - buf_beih_ezins)
+                    ' h. Example for h = 18: 1 + f_a. With f_a = 1 the sum is 20 - h.
+                    f_a = 1 / (1 + buf_beih_ezins)
 
                     For h = xmg To _toAge
                         If h + _DD < 20 Then
                             buf_tw(10, h) = 12 * bar_beih_tab * (fn_axi12(20, glob_z, ds_beih_ezins, buf_beih_ezins, endRen, beihilfe.glob_dynamik_Beihilfe / 100, w_sigma) +
-                                                                 (1 - f_a ^ (20 - h)) / (1 - f_a))
+                                                                 If(f_a = 1, CDbl(20 - h), (1 - f_a ^ (20 - h)) / (1 - f_a)))
                         Else
                             If h + _DD < glob_z Then
                                 buf_tw(10, h) = 12 * bar_beih_tab * fn_axi12(h, glob_z, ds_beih_ezins, buf_beih_ezins, endRen, beihilfe.glob_dynamik_Beihilfe / 100, w_sigma)
