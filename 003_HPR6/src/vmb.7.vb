@@ -572,9 +572,9 @@ Partial Module vmb
             Exit Function
         End If
 
-        help2 = F_BWx((X + DD), d.dxa(X), d.dxa(X + 1)) * f_i_sigma_t
+        help2 = F_BWx((X + DD), d.dxa(X), d.dxa(X + 1))
         If help2 = 0 Then fnn_axaiw = 0 : Exit Function
-        help2 = help1 / help2
+        help2 = help1 / help2 * f_i_sigma_t
         fnn_axaiw = help2
     End Function
     Private Function fnn_axaaw(ByVal X As Integer, ByVal DD As Double, ByVal Rx() As Double, ByVal rechnungszins As Single, ByVal ersatzzins As Double,
@@ -678,7 +678,7 @@ Partial Module vmb
             ' Interpolation needs the next age. Past the end of active service the value at that
             ' end age is used.
             If X + 1 <= getEndAktiv() Then
-                help = F_BWx(X, F_axaS(GZ(X), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r), F_axaS(CInt(X + 1), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r))
+                help = F_BWx(X, F_axaS(GZ(X), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r), F_axaS(CInt(GZ(X) + 1), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r))
             Else
                 help = F_axaS(getEndAktiv(), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r)
             End If

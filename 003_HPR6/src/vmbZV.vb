@@ -1832,7 +1832,7 @@ errorHandling:
     Private Function fnn_axaiw(X As Integer, DD As Double, Rx() As Double, Zins() As Single, ersatzzins() As Double, f_i_sigma_t As Double, invalwert As String) As Double
 
         ' The invalwert modes work as in fnn_axaiz, without the bufNr cases. The sum is then
-        ' divided by dxa at X + DD times f_i_sigma_t, and a zero divisor gives 0.
+        ' divided by dxa at X + DD and multiplied by f_i_sigma_t, and a zero divisor gives 0.
         If invalwert = "" Then
             fnn_axaiw = 0
             For i = 0 To getEndAktiv() - X - 1
@@ -1862,11 +1862,11 @@ errorHandling:
         If glob_Indxy Then
             fnn_axaiw = ((fnn_axaiw / d.dxa(X)) / (lystrich(X - glob_Diff_x_y))) * f_i_sigma_t
         Else
-            Dim v As Double = (F_BWx(X + DD, d.dxa(X), d.dxa(X + 1))) * f_i_sigma_t
+            Dim v As Double = (F_BWx(X + DD, d.dxa(X), d.dxa(X + 1)))
             If v = 0 Then
                 fnn_axaiw = 0
             Else
-                fnn_axaiw = fnn_axaiw / v
+                fnn_axaiw = fnn_axaiw / v * f_i_sigma_t
             End If
         End If
 
