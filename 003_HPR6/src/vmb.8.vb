@@ -526,8 +526,8 @@ Partial Module vmb
                             ElseIf prz < 2005 Then
                                 x10w = Projektion.cMinus(qua, q, prfx)
                             End If
-                            If x10w < qx.qxw(q) Then
-                                qx.qxw(q) = x10w
+                            If x10w < QY.qxw(q + 20) Then
+                                QY.qxw(q + 20) = x10w
                             End If
 
                         End If
