@@ -591,22 +591,22 @@ Partial Module vmb
             Case ""
                 help1 = 0
                 For I = 0 To getEndAktiv() - X - 1
-                    help1 = help1 + Rx(X + I) * fn_Dxaaw((X + I + DD), rechnungszins, ersatzzins, f_i_sigma_t)
+                    help1 = help1 + Rx(X + I) * fn_Dxaaw(CInt(Round(X + I + DD, MidpointRounding.AwayFromZero)), rechnungszins, ersatzzins, f_i_sigma_t)
                 Next I
             Case "Stichtag"
                 help1 = 0
                 For I = 0 To getEndAktiv() - X - 1
-                    help1 = help1 + Rx(X) * fn_Dxaaw((X + I + DD), rechnungszins, ersatzzins, f_i_sigma_t)
+                    help1 = help1 + Rx(X) * fn_Dxaaw(CInt(Round(X + I + DD, MidpointRounding.AwayFromZero)), rechnungszins, ersatzzins, f_i_sigma_t)
                 Next I
             Case "DEG"
                 help1 = 0
                 For I = 0 To getEndAktiv() - X - 1
-                    help1 = help1 + Rx(X + I) * fn_Dxaaw((X + I + DD), rechnungszins, ersatzzins, f_i_sigma_t)
+                    help1 = help1 + Rx(X + I) * fn_Dxaaw(CInt(Round(X + I + DD, MidpointRounding.AwayFromZero)), rechnungszins, ersatzzins, f_i_sigma_t)
                 Next I
             Case "CSC"
                 help1 = 0
                 For I = 1 To getEndAktiv() - X - 1
-                    help1 = help1 + Rx(X + I) * fn_Dxaaw((X + I + DD), rechnungszins, ersatzzins, f_i_sigma_t)
+                    help1 = help1 + Rx(X + I) * fn_Dxaaw(CInt(Round(X + I + DD, MidpointRounding.AwayFromZero)), rechnungszins, ersatzzins, f_i_sigma_t)
                 Next I
             Case Else
                 MsgBox("Unbekannter invalwert", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "HPR Pensionsrückstellung")

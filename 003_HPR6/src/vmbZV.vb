@@ -1469,9 +1469,9 @@ BarwertTab4:        For i3 = xmg To endRentner
                         ckx = fn_f_i_sigma_t(zins(CInt(xm)), min_av_tmp, i_anz_renten)
                         get_Komm_BW(zins, ers_zs)
                         Dim rv As Double
-                        ' rv is built from the substitute rate at age xm. An ers_zs(xm) of 0 makes
-                        ' rv 1, and the geometric sum below becomes 0/0.
-                        rv = 1 / (1 - ers_zs(CInt(xm)))
+                        ' rv is the discount factor of the substitute rate at age xm. An
+                        ' ers_zs(xm) of 0 makes rv 1, and the sum below is then the number of years.
+                        rv = 1 / (1 + ers_zs(CInt(xm)))
                         bufAnfangsReserve = buf_hrbasiswert
 
 
@@ -1482,9 +1482,9 @@ BarwertTab4:        For i3 = xmg To endRentner
                             End If
                             ' Below age 20 the value is the annuity from 20 plus the geometric sum
                             ' (1 - rv^n)/(1 - rv) with n = 20 - i3. For ers_zs(xm) = 0.02 and n =
-                            ' 3 the sum is about 3.06.
+                            ' 3 the sum is about 2.94.
                             If CInt(i3) + bufkopraemie < 20 Then
-                                buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * (fn_axi12(20, getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx) + (1 - rv ^ (20 - CInt(i3))) / (1 - rv))
+                                buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * (fn_axi12(20, getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx) + If(rv = 1, CDbl(20 - CInt(i3)), (1 - rv ^ (20 - CInt(i3))) / (1 - rv)))
                             Else
                                 If CInt(i3) + bufkopraemie < getEndAktiv() Then
                                     buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axi12(CInt(i3), getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
@@ -1884,22 +1884,22 @@ errorHandling:
         If invalwert = "" Then
             fnn_axaaw = 0
             For i = 0 To getEndAktiv() - X - 1
-                fnn_axaaw = fnn_axaaw + (Rx(X + i) * fn_Dxaaw(CInt(X + i + DD), rechnungszins, ersatzzins(X + i), f_i_sigma_t))
+                fnn_axaaw = fnn_axaaw + (Rx(X + i) * fn_Dxaaw(CInt(Round(X + i + DD, MidpointRounding.AwayFromZero)), rechnungszins, ersatzzins(X + i), f_i_sigma_t))
             Next i
         ElseIf invalwert = "Stichtag" Then
             fnn_axaaw = 0
             For i = 0 To getEndAktiv() - X - 1
-                fnn_axaaw = fnn_axaaw + (Rx(X) * fn_Dxaaw(CInt(X + i + DD), rechnungszins, ersatzzins(X + i), f_i_sigma_t))
+                fnn_axaaw = fnn_axaaw + (Rx(X) * fn_Dxaaw(CInt(Round(X + i + DD, MidpointRounding.AwayFromZero)), rechnungszins, ersatzzins(X + i), f_i_sigma_t))
             Next i
         ElseIf invalwert = "DEG" Then
             fnn_axaaw = 0
             For i = 0 To getEndAktiv() - X - 1
-                fnn_axaaw = fnn_axaaw + (Rx(X + i) * fn_Dxaaw(CInt(X + i + DD), rechnungszins, ersatzzins(X + i), f_i_sigma_t))
+                fnn_axaaw = fnn_axaaw + (Rx(X + i) * fn_Dxaaw(CInt(Round(X + i + DD, MidpointRounding.AwayFromZero)), rechnungszins, ersatzzins(X + i), f_i_sigma_t))
             Next i
         ElseIf invalwert = "CSC" Then
             fnn_axaaw = 0
             For i = 1 To getEndAktiv() - X - 1
-                fnn_axaaw = fnn_axaaw + (Rx(X + i) * fn_Dxaaw(CInt(X + i + DD), rechnungszins, ersatzzins(X + i), f_i_sigma_t))
+                fnn_axaaw = fnn_axaaw + (Rx(X + i) * fn_Dxaaw(CInt(Round(X + i + DD, MidpointRounding.AwayFromZero)), rechnungszins, ersatzzins(X + i), f_i_sigma_t))
             Next i
         Else
             MsgBox("Unbekannter invalwert", MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
@@ -1962,7 +1962,7 @@ errorHandling:
         If X - GZ(X) < 0.001 Then
             axas = F_axaS(CInt(GZ(X)), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r)
         ElseIf X + 1 <= getEndAktiv() Then
-            axas = F_BWx(X, F_axaS(CInt(GZ(X)), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r), F_axaS(CInt(X + 1), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r))
+            axas = F_BWx(X, F_axaS(CInt(GZ(X)), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r), F_axaS(CInt(GZ(X) + 1), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r))
         Else
             axas = F_axaS(getEndAktiv(), Zinsa, Zinsr, Sterb_Anw_aa, Sterb_Anw_ai, Sterb_Anw_r)
         End If
