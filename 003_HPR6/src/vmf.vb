@@ -844,7 +844,7 @@ Module vmf
             Else : deg = 1
             End If
             ' The ZV variants take interest and substitute rates as arrays indexed by age.
-            Dim vi = vmb.vi(zins(X))
+            Dim vi = vmb.vi(zins(xx))
             erster = rui(xx, xx) * vi ^ 0.5 * t2(xx) * fn_axai_1_2_keller(xx, ersatzZins(xx), f_i_sigma_t) * deg
             zweiter = t1(xx) * vi * fn_axai_kellerZV(xx, X, DD, rui, zins, ersatzZins, f_i_sigma_t, degVektor)
             dritter = d.dxaDach(xx) * fluktuation.s(xx) * (erster + zweiter)
