@@ -352,7 +352,7 @@ Module ImportExport
             If sqlBestand <> -1 Then
                 dv.RowFilter = "SQLBestand=" & sqlBestand
             End If
-            Dim result(dv.Count()) As Integer
+            Dim result(dv.Count() - 1) As Integer
 
             For i As Integer = 0 To dv.Count() - 1
                 result(i) = dv(i)("ID")
@@ -1179,7 +1179,6 @@ Module ImportExport
                 New String() {"StgWertArt", "PersDyn"},
                 New String() {"Beteiligung", "Person"},
                 New String() {"Bundesland", "Mandant"},
-                New String() {"Beteiligung", "Person"},
                 New String() {"ZinsVorsorge", "Person"},
                 New String() {"ArJN", "PersDyn"},
                 New String() {"ArhJN", "PersDyn"},
