@@ -25,7 +25,7 @@ Partial Friend Class frmCrystalRp
                     cmdArchive.Enabled = False
                 End If
             Catch exp As Exception
-
+                MsgBox(exp.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
             End Try
         Catch autsch As Exception
 
@@ -180,7 +180,7 @@ Partial Friend Class frmCrystalRp
         If actMandant = "-1" Then
             ds = New clsMultiDS("Select * from mandant", "mandant", hpr5Conn, False, Nothing, False)
         Else
-            ds = New clsMultiDS("Select * from mandant where id in(" & actMandant & ")", "mandant", hpr5Conn, False, Nothing, False)
+            ds = New clsMultiDS("Select * from mandant where id in(" & actMandant.Replace(";", ",") & ")", "mandant", hpr5Conn, False, Nothing, False)
         End If
         dstRS = ds.DataTable("mandant")
         zufRS = zDS.dt
@@ -302,7 +302,11 @@ Partial Friend Class frmCrystalRp
         Try
             reportFileName = deckblatt.getReportFileNameDB(Me.cmbDeckblatt.Text)
             ' No report file is stored for this cover sheet, so nothing is shown.
-            If reportFileName = "" Then Exit Sub
+            If reportFileName = "" Then
+                Me.Cursor = Cursors.Default
+                tabCrx.Enabled = True
+                Exit Sub
+            End If
             vmb.rgBerechnungsStichTag = CDate(rechengrundlagen.getDrRGa("Stichtag", PrConst.defStichtag))
             ' The federal state lookup runs only for this one cover sheet.
             If cmbDeckblatt.Text = "PR Rechengrundlagen Beamtenrecht" Then
