@@ -361,7 +361,9 @@ Public Class clsConn
             Return userid
         Else
             ' Asks the server through hpr5Conn, not through this instance.
-            Return CStr(hpr5Conn.CallSQL("SELECT Current_User", True, False))
+            Dim aName As Object = hpr5Conn.CallSQL("SELECT Current_User", True, False)
+            If TypeOf aName Is Exception Then Return userid
+            Return CStr(aName)
         End If
     End Function
 
@@ -430,10 +432,10 @@ Public Class clsLogin
         Dim buildConnStr As StringBuilder = New StringBuilder
 
         Me.privConn = New clsConn
-        ' When is64Bit is set, the provider argument is ignored and an ACE string with only the
+        ' When is64Bit is set and the provider is not SQLClient, an ACE string with only the
         ' file and password is built. Server, user, auth mode and encryption flags do not reach
         ' it.
-        If is64Bit Then
+        If is64Bit AndAlso prov <> providerFactory.AdoNetProvider.SQLClient Then
             With buildConnStr
                 .Append("Provider=Microsoft.Ace.Oledb.12.0;Data Source=")
                 .Append(sDB)
@@ -448,7 +450,7 @@ Public Class clsLogin
                     ' The suffix test ignores case. Only .accdb names get Engine Type=5.
                     If sDB.ToUpper.EndsWith("ACCDB") Then
                         With buildConnStr
-                            .Append("Provider=Microsoft.Jet.Oledb.4.0;Data Source=")
+                            .Append("Provider=Microsoft.Ace.Oledb.12.0;Data Source=")
                             .Append(sDB)
                             .Append(";Jet OLEDB:Engine Type=5") 'note semicolon as terminator for each name/value pair
                             .Append(";Jet OLEDB:Database Password=")

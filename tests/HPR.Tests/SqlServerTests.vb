@@ -71,6 +71,18 @@ Public Class SqlServerTests
         Assert.DoesNotContain(db, sqlServer.GetDatabaseList(master))
     End Sub
 
+    ''' <summary>Ein 64-Bit-Prozess (ohne Jet 4.0, FrmBestand_Load) meldet sich wie frmLogin am SQL Server an.</summary>
+    <Fact>
+    Public Sub Anmeldung_im_64_Bit_Prozess()
+        Dim vorher As Boolean = PrConst.is64Bit
+        PrConst.is64Bit = True
+        Try
+            Assert.Equal(1L, verbindung(db).CallSQL("select 1", True))
+        Finally
+            PrConst.is64Bit = vorher
+        End Try
+    End Sub
+
     ''' <summary>BACKUP wie backupSQLDB, eine Zeile ändern, restoreMSSQLDB bringt sie zurück.</summary>
     <Fact>
     Public Sub Sichern_Aendern_Wiederherstellen()
