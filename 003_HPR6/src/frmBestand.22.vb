@@ -28,7 +28,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub txtGebDat_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtBAZWahl.Validating
+    Private Sub txtGebDat_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtGebDat.Validating
         PrAllg.normalize_date(sender)
 
         If IsDate(txtGebDat.Text) Then
@@ -182,10 +182,10 @@ Partial Friend Class FrmBestand
             End If
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Neuaufbau der Vektoren: " & ex.Message, 16, "HPR Pensionsrückstellung")
         Finally
             ' DefaultView is shared with every other user of PersVek, so the filter must be
-            ' cleared even after an error. Any exception lands in the empty Catch, and the
+            ' cleared even after an error. Any exception is reported in the Catch, and the
             ' function then returns False.
             dvVek.RowFilter = ""
             Me.Cursor = Cursors.Default

@@ -334,4 +334,19 @@ Public Class HauptfensterEreignisTests
         Directory.Delete(archiv, True)
     End Sub
 
+    ''' <summary>Ein Geburtsdatum vor 1900 wird gemeldet, sobald der Anwender das Feld Geburtsdatum verlässt.</summary>
+    <Fact>
+    Public Sub Geburtsdatum_vor_1900_wird_beim_Verlassen_gemeldet()
+        Dim meldung As String = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                waehlePerson(frm, "1001")
+                Dim gebDat As Control = frm.Controls.Find("txtGebDat", True).Single()
+                gebDat.Text = "15.03.1850"
+                rufe(gebDat, "OnValidating", New System.ComponentModel.CancelEventArgs)
+                meldung = frm.StatusStripMeldung.Text
+            End Sub, True)
+        Assert.Equal("Geburtsdatum ungültig!", meldung)
+    End Sub
+
 End Class
