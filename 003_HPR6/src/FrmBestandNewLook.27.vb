@@ -286,9 +286,9 @@ Partial Friend Class FrmBestandNewLook
                     buf_Bemerk = ""
                     buildGrid(txtGebDat.Text, grdBeamtenVektor)
                     ' The index is calendar year minus birth year, e.g. born 1960, grid year 2025
-                    ' gives index 65. Entries 0 to 115 not set from the grid stay -1.
+                    ' gives index 65. Entries not set from the grid stay -1.
                     Dim AntrgZeitraeume(116) As Double
-                    For i As Integer = 0 To 115
+                    For i As Integer = 0 To 116
                         AntrgZeitraeume(i) = -1
                     Next
                     Dim gebJahr As Integer

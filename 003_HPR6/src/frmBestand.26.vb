@@ -497,8 +497,8 @@ Partial Friend Class FrmBestand
 
             frmBestandFunc.buildGrid(txtGebDat.Text, grdVektoren)
 
-            ' Years without an entry from the reduction grid keep -1. Index 116 is not preset.
-            For zeile = 0 To 115
+            ' Years without an entry from the reduction grid keep -1.
+            For zeile = 0 To 116
                 nachtraegliche(zeile) = -1
             Next
 
