@@ -18,7 +18,7 @@ Partial Friend Class FrmBestandNewLook
 			Dim PersID As Long
 
 			' Sub-item index 5 carries the person id. An empty selection or non-numeric text
-			' throws, and the empty catch ends the handler.
+			' throws, and the catch reports it and ends the handler.
 			PersID = CType(sender, System.Windows.Forms.ListView).SelectedItems(0).SubItems(5).Text
 
 			' Personenpanel füllen
@@ -67,7 +67,7 @@ Partial Friend Class FrmBestandNewLook
 			Next
 
 		Catch exp As Exception
-
+			MsgBox(exp.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
 		End Try
 	End Sub
 

@@ -258,7 +258,7 @@ Partial Friend Class FrmBestand
 
         Try
             ' Sub item 5 of the info list row is read as the person id. With no selected row the
-            ' indexing throws, and the empty Catch ends the handler silently.
+            ' indexing throws, and the Catch reports it and ends the handler.
             Dim PID As Long = CType(CType(sender, ListView).SelectedItems(0).SubItems.Item(5).Text, Long)
 
             'Zur Person wechseln
@@ -306,6 +306,7 @@ Partial Friend Class FrmBestand
             Next
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
         End Try
 
     End Sub
@@ -552,6 +553,11 @@ noVersion:
 
 normalExit:
 
+        If newVersionText <> "" Then
+            PrAllg.show_msg(newVersionText, MsgBoxStyle.Information)
+            Exit Sub
+        End If
+
         'Soll überhaupt ein Update durchgeführt werden
         If tSQL.Length = 0 Then
             PrAllg.show_msg("Keine höhere Version gefunden!", MsgBoxStyle.Information)
@@ -570,15 +576,17 @@ normalExit:
         Try
             Cursor = Cursors.WaitCursor
 
-            ' A missing HPRUpdate.exe is only reported. The start is still attempted, and its
-            ' failure is shown by the inner Catch.
+            ' A missing HPRUpdate.exe is reported and the form stays open. A failed start is
+            ' shown by the inner Catch and the form also stays open.
             If Not File.Exists(Path.Combine(applicationPath, "HPRUpdate.exe")) Then
                 MsgBox(Path.Combine(applicationPath, "HPRUpdate.exe") & " nicht vorhanden")
+                Return newVersionText
             End If
             Try
                 Dim UpdateProcessFR As Process = Process.Start(Path.Combine(applicationPath, "HPRUpdate.exe"), "FR")
             Catch ex As Exception
                 MsgBox(ex.Message)
+                Return newVersionText
             End Try
             'Beim Starten von HPRUpdate bzw. Datenbank sollen die Datenbanken geschlossen werden
             Me.Close()
