@@ -283,10 +283,10 @@ Partial Friend Class FrmBestand
 
 
     Private Sub txtRgBerech_STG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRgBerech_STG.KeyPress
-        ' ChrW(22) and ChrW(3) are the characters that Ctrl+V and Ctrl+C deliver to KeyPress, so
-        ' paste and copy still work. Pasted text raises no KeyPress per character, so it passes
+        ' ChrW(22), ChrW(3) and ChrW(24) are the characters that Ctrl+V, Ctrl+C and Ctrl+X deliver
+        ' to KeyPress, so paste, copy and cut still work. Pasted text raises no KeyPress per character, so it passes
         ' unfiltered.
-        If ("1234567890." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
@@ -304,13 +304,13 @@ Partial Friend Class FrmBestand
     End Sub
 
     Private Sub RGNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRgFLukEndAlter.KeyPress, txtRgAltersVerschiebung.KeyPress, fbeginn.KeyPress
-        If ("1234567890" & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890" & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub RGDecimalKeyx_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRGZinsVers2.KeyPress, berech_anzren.KeyPress, berech_hblproz.KeyPress, txtZinsBH.KeyPress, txtZinsATZ.KeyPress, txtRGBilmogGehaltstrend.KeyPress, txtRGBilmogRententrend.KeyPress, txtRgFlukWahrscheinlichkeit.KeyPress, Berech_MaxAnrRente_EUR.KeyPress, Berech_AnrSV.KeyPress
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -326,7 +326,7 @@ Partial Friend Class FrmBestand
     End Sub
     Private Sub RGNegativDecimalKeyx_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtZinsVers.KeyPress, txtZinsJubi.KeyPress
         ' The minus sign is accepted at any position and any number of times.
-        If ("-1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("-1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -338,13 +338,13 @@ Partial Friend Class FrmBestand
     End Sub
 
     Private Sub mandantNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMandantWaisenEA.KeyPress, txt_mp_Gutachten.KeyPress
-        If ("1234567890" & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890" & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub mandantDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMandantZinsVers.KeyPress, txtMandantZinsBH.KeyPress, txtMandantZinsATZ.KeyPress, txtMandantAnrechGesRenteProz.KeyPress, txtMandantAnzRen.KeyPress, txtMandantHRWert.KeyPress
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -357,7 +357,7 @@ Partial Friend Class FrmBestand
     End Sub
 
     Private Sub txtBezIrWert_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBezIrWert.KeyPress
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -370,13 +370,13 @@ Partial Friend Class FrmBestand
     End Sub
 
     Private Sub PersonDateKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDatumAbgang.KeyPress, txtEndeAmtszeit.KeyPress, txtDatumAnrBeg.KeyPress, txtDatumErstZugang.KeyPress
-        If ("1234567890." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub PersonDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtArWert.KeyPress, txtArhWert.KeyPress, txtIrWert.KeyPress, txtIrhWert.KeyPress, txtHrWert.KeyPress, txtStgWert.KeyPress, txtVwWert.KeyPress, txtArStg.KeyPress, txtIrStg.KeyPress, txtBezArWert.KeyPress, txtBezHrWert.KeyPress, txtBezStgWert.KeyPress, txtRgfGehaltEingabe.KeyPress, txtHrWertBeamte.KeyPress
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -391,13 +391,13 @@ Partial Friend Class FrmBestand
     ''' Despite its name, this accepts comma and dot, with no limit on either.
     ''' </summary>
     Private Sub PersonNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRenteBis.KeyPress, txtAnrSVJahre.KeyPress
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub PersonDecimalKeyx_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBeteiligungsfaktor.KeyPress, txtArRenDynProz.KeyPress, txtAnrSVProzent.KeyPress, txtAnzZahlungen.KeyPress, txtKuerzfaktor.KeyPress, txtBeihilfePBetrag.KeyPress, txtBeihilfeVBetrag.KeyPress
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -408,7 +408,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
     Private Sub PersonNegativeDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPersonZinsFuss.KeyPress
-        If ("-1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("-1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -424,12 +424,12 @@ Partial Friend Class FrmBestand
     ''' No cast to TextBox is made here, which is why the combo boxes can share this handler.
     ''' </summary>
     Private Sub BSSNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtfeu_zurech.KeyPress, txtfeu_svanr.KeyPress, txtMindestalterAnr.KeyPress, txtMindestalterEintritt.KeyPress, cmbSonstArab.KeyPress, cmbBSSHBLFaktor.KeyPress, txtBSSAGEIR.KeyPress, txtBSSAGEHR.KeyPress
-        If ("1234567890" & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890" & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
     Private Sub BSSDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBSSAGEStg.KeyPress
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -441,7 +441,7 @@ Partial Friend Class FrmBestand
     End Sub
 
     Private Sub BeihDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRgBeihilfeausgaben.KeyPress, txtRGTarifIrBeihM.KeyPress, txtRGTarifIrBeihW.KeyPress, txtRGTarifWABeihW.KeyPress, txtRGTarifWABeihM.KeyPress
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 

@@ -1,16 +1,16 @@
 Module Validator
 
     Public Sub DateValidator(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        ' ChrW(8) is backspace, ChrW(22) Ctrl+V and ChrW(3) Ctrl+C, so editing and clipboard keys
-        ' pass; any character not listed is swallowed by setting Handled.
-        If ("1234567890." & ChrW(8) & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        ' ChrW(8) is backspace, ChrW(22) Ctrl+V, ChrW(3) Ctrl+C and ChrW(24) Ctrl+X, so editing
+        ' and clipboard keys pass; any character not listed is swallowed by setting Handled.
+        If ("1234567890." & ChrW(8) & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
 
 #Region "Number validation"
     Public Sub DecimalValidator(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If ("1234567890,." & ChrW(8) & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & ChrW(8) & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
@@ -25,13 +25,13 @@ Module Validator
     End Sub
 
     Public Sub NumericValidator(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If ("1234567890" & ChrW(8) & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890" & ChrW(8) & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
 
     Public Sub NegativeDecimalValidator(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If ("-1234567890,." & ChrW(8) & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("-1234567890,." & ChrW(8) & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 

@@ -8,12 +8,12 @@ Module ValidatorModule
     ''' </summary>
     Dim tabValidateActions As New Dictionary(Of TabPage, Func(Of Boolean))
     Public Sub DateValidator(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If ("1234567890." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
     Public Sub DecimalValidator(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
         ' Only one comma is allowed, while dots are not counted: with "3,5" a second comma is
@@ -23,13 +23,13 @@ Module ValidatorModule
         End If
     End Sub
     Public Sub NumericValidator(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If ("1234567890" & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890" & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
     Public Sub NegativeDecimalValidator(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         ' The minus sign may be typed at any position and any number of times.
-        If ("-1234567890,." & vbBack & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then
+        If ("-1234567890,." & vbBack & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
         If e.KeyChar = "," AndAlso CType(sender, TextBox).Text.IndexOf(",") > -1 Then

@@ -416,7 +416,7 @@ Friend Class frmATZ
 
     Private Sub ATZDateKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBeginnFreistellungsPhase.KeyPress, txtBeginnArbeitsPhase.KeyPress, txtVertragsDatum.KeyPress, txtRentenEintritt.KeyPress
         'erlaubte Zeichen: 0-9, Punkt, backspace, strg-v, strg-x, strg-c
-        If ("1234567890." & Microsoft.VisualBasic.vbBack & Chr(22).ToString & Chr(3).ToString) _
+        If ("1234567890." & Microsoft.VisualBasic.vbBack & Chr(22).ToString & Chr(3).ToString & Chr(24).ToString) _
                                .IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
@@ -424,7 +424,7 @@ Friend Class frmATZ
 
     Private Sub ATZDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAnzZahlungen.KeyPress, txtAufstockungsBetrag.KeyPress, txtEinmalAufwand.KeyPress, txtSVBeitraege.KeyPress, txtZinsFuss.KeyPress, txtBruttoTz.KeyPress, txtZusatzBeitragGRV.KeyPress
         'erlaubte Zeichen: 0-9, Komma, Punkt, backspace, strg-v, strg-x, strg-c
-        If ("1234567890" & ",." & Microsoft.VisualBasic.vbBack & Chr(22).ToString & Chr(3).ToString) _
+        If ("1234567890" & ",." & Microsoft.VisualBasic.vbBack & Chr(22).ToString & Chr(3).ToString & Chr(24).ToString) _
                                .IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If

@@ -433,14 +433,14 @@ Partial Class FrmBestand
 
     Private Sub txtHrRenDynProz_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
         ' Allows digits, comma, period, backspace, Ctrl+V (22) and Ctrl+C (3). Any other key is suppressed.
-        If ("1234567890,." & ChrW(Keys.Back) & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then e.Handled = True
+        If ("1234567890,." & ChrW(Keys.Back) & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then e.Handled = True
 
     End Sub
 
 
     Private Sub txtATZBetrag_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
         ' Same key filter as the pension trend field.
-        If ("1234567890,." & ChrW(Keys.Back) & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then e.Handled = True
+        If ("1234567890,." & ChrW(Keys.Back) & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then e.Handled = True
     End Sub
 
 

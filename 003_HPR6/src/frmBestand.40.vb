@@ -76,7 +76,7 @@ Partial Friend Class FrmBestand
         End If
         ' Allowed are digits, backspace (Chr 8), Ctrl+V (Chr 22) and Ctrl+C (Chr 3); every other
         ' key is swallowed.
-        If ("1234567890" & Chr(08) & Chr(22) & Chr(03)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890" & Chr(08) & Chr(22) & Chr(03) & Chr(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
@@ -517,14 +517,14 @@ Partial Friend Class FrmBestand
     Private Sub ATZDateKeys_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtBeginnFreistellungsPhase.KeyPress, txtBeginnArbeitsPhase.KeyPress, txtVertragsDatum.KeyPress, txtRentenEintritt.KeyPress
 
         ' As with the other key filters, plus "." as the date separator.
-        If ("1234567890." & Chr(08) & Chr(22) & Chr(03)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890." & Chr(08) & Chr(22) & Chr(03) & Chr(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 
     End Sub
     Private Sub ATZDecimalKeys_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtATZAnzZahlungen.KeyPress, txtAufstockungsBetrag.KeyPress, txtEinmalAufwand.KeyPress, txtSVBeitraege.KeyPress, txtZinsFuss.KeyPress, txtBruttoTz.KeyPress, txtZusatzBeitragGRV.KeyPress
 
-        If ("1234567890,." & Chr(08) & Chr(22) & Chr(03)).IndexOf(e.KeyChar) = -1 Then
+        If ("1234567890,." & Chr(08) & Chr(22) & Chr(03) & Chr(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
         ' At most one comma is accepted; a second one is dropped.

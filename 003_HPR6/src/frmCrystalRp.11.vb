@@ -285,9 +285,9 @@ Partial Friend Class frmCrystalRp
     End Function
 
     Private Sub txtAnzJahre_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAnzJahre.KeyPress
-        ' Chr(8) is backspace, and Chr(3) and Chr(22) are the Ctrl+C and Ctrl+V characters. Digits
-        ' also pass; every other key is swallowed.
-        If ("1234567890" & Chr(8) & Chr(22) & Chr(3)).IndexOf(e.KeyChar) = -1 Then
+        ' Chr(8) is backspace, and Chr(3), Chr(22) and Chr(24) are the Ctrl+C, Ctrl+V and Ctrl+X
+        ' characters. Digits also pass; every other key is swallowed.
+        If ("1234567890" & Chr(8) & Chr(22) & Chr(3) & Chr(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub

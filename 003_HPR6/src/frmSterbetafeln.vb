@@ -275,9 +275,9 @@ Friend Class frmSterbetafeln
     End Sub
 
     Private Sub DBG_RT_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DBG_RT.KeyPress
-        ' Only digits, comma, period and backspace pass, plus Chr(22) and Chr(3), the characters
-        ' produced by Ctrl+V and Ctrl+C. A minus sign cannot be typed.
-        If ("1234567890,." & ControlChars.Back & Chr(22) & Chr(3)).IndexOf(e.KeyChar) = -1 Then
+        ' Only digits, comma, period and backspace pass, plus Chr(22), Chr(3) and Chr(24), the
+        ' characters produced by Ctrl+V, Ctrl+C and Ctrl+X. A minus sign cannot be typed.
+        If ("1234567890,." & ControlChars.Back & Chr(22) & Chr(3) & Chr(24)).IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
 

@@ -880,7 +880,7 @@ Fehler:
     End Function
 
     Private Sub txtRenDynProz_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Not "1234567890,.".IndexOf(CStr(e.KeyChar)) > -1 AndAlso e.KeyChar <> Chr(8) AndAlso e.KeyChar <> Chr(22) AndAlso e.KeyChar <> Chr(3) AndAlso e.KeyChar <> "v"c AndAlso e.KeyChar <> "c"c AndAlso e.KeyChar <> "x"c Then
+        If Not "1234567890,.".IndexOf(CStr(e.KeyChar)) > -1 AndAlso e.KeyChar <> Chr(8) AndAlso e.KeyChar <> Chr(22) AndAlso e.KeyChar <> Chr(3) AndAlso e.KeyChar <> Chr(24) Then
             e.Handled = True
         End If
     End Sub
@@ -1412,23 +1412,23 @@ Fehler:
     End Sub
 
     Private Sub VektorDateKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtStartDatum.KeyPress
-        ' Digits and "." pass, plus Backspace (8), Ctrl+V (22) and Ctrl+C (3).
+        ' Digits and "." pass, plus Backspace (8), Ctrl+V (22), Ctrl+C (3) and Ctrl+X (24).
         If Not "1234567890.".IndexOf(CStr(e.KeyChar)) > -1 AndAlso e.KeyChar <> Chr(8) AndAlso e.KeyChar <> Chr(22) AndAlso
-            e.KeyChar <> Chr(3) AndAlso e.KeyChar <> "v"c AndAlso e.KeyChar <> "c"c AndAlso e.KeyChar <> "x"c Then
+            e.KeyChar <> Chr(3) AndAlso e.KeyChar <> Chr(24) Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub VektorNumericKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDynWartezeit.KeyPress, txtWartezeit.KeyPress
         If Not "1234567890".IndexOf(CStr(e.KeyChar)) > -1 AndAlso e.KeyChar <> Chr(8) AndAlso e.KeyChar <> Chr(22) AndAlso
-            e.KeyChar <> Chr(3) AndAlso e.KeyChar <> "v"c AndAlso e.KeyChar <> "c"c AndAlso e.KeyChar <> "x"c Then
+            e.KeyChar <> Chr(3) AndAlso e.KeyChar <> Chr(24) Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub VektorDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSockelbetrag.KeyPress, txtBegrWert.KeyPress, txtDynBetrag.KeyPress
         If Not "1234567890,.".IndexOf(CStr(e.KeyChar)) > -1 AndAlso e.KeyChar <> Chr(8) AndAlso e.KeyChar <> Chr(22) AndAlso
-            e.KeyChar <> Chr(3) AndAlso e.KeyChar <> "v"c AndAlso e.KeyChar <> "c"c AndAlso e.KeyChar <> "x"c Then
+            e.KeyChar <> Chr(3) AndAlso e.KeyChar <> Chr(24) Then
             e.Handled = True
         End If
         ' At most one comma is allowed by typing. Periods are not limited, and pasted text is not

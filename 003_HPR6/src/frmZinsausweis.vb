@@ -58,8 +58,8 @@ Friend Class frmZinsausweis
     End Sub
 
     Private Sub ATZDecimalKeys_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtLeistungen.KeyPress, txtZins.KeyPress, txtRueckstellung.KeyPress, txtMassgeblich.KeyPress
-        ' ChrW(22) and ChrW(3) are Ctrl+V and Ctrl+C.
-        If ("1234567890,." & ControlChars.Back & ChrW(22) & ChrW(3)).IndexOf(e.KeyChar) = -1 Then e.Handled = True
+        ' ChrW(22), ChrW(3) and ChrW(24) are Ctrl+V, Ctrl+C and Ctrl+X.
+        If ("1234567890,." & ControlChars.Back & ChrW(22) & ChrW(3) & ChrW(24)).IndexOf(e.KeyChar) = -1 Then e.Handled = True
         ' Only one comma per field; dots are not limited.
         If e.KeyChar = "," Then If DirectCast(sender, TextBox).Text.IndexOf(",") > -1 Then e.Handled = True
     End Sub
