@@ -17,17 +17,7 @@ Public Class frmEvtenorAnalyse
         ' check.
         txtNewPath.Text = hpr5Conn.db
 
-        aktConn = getConnection(txtNewPath.Text)
-
-        'Lade Mandanten und befülle Grid
-        Dim mds As New clsMultiDS("SELECT * FROM Mandant", _
-                                  "Mandant", aktConn, False, Nothing, False)
-        For Each row As DataRow In mds.DataTable("Mandant").Rows
-            ' Every Mandant starts checked with an empty category; columns are Auswahl, Mitglied,
-            ' Name, Kategorie, matching the cell indices read in bg_DoWork.
-            grdMandanten.Rows.Add(True, row("Mitglied"), row("MandantName"), "")
-        Next
-        mds = Nothing
+        ladeMandanten()
 
         cmbjahr.Items.Clear()
         cmbjahr.Items.Add(Now.Year - 1)
@@ -45,15 +35,23 @@ Public Class frmEvtenorAnalyse
     Private Sub cmdNewPathSearch_Click(sender As Object, e As EventArgs) Handles cmdNewPathSearch.Click
 
         txtNewPath.Text = openFileDialog("Neuen Bestand öffnen", "HPR-Bestand | *.mdb;*.accdb")
-        If File.Exists(txtNewPath.Text) Then
-            aktConn = getConnection(txtNewPath.Text)
-            ' The grid lists the Mandanten of the chosen database, as bg_DoWork looks them up there.
-            grdMandanten.Rows.Clear()
-            Dim mds As New clsMultiDS("SELECT * FROM Mandant", "Mandant", aktConn, False, Nothing, False)
-            For Each row As DataRow In mds.DataTable("Mandant").Rows
-                grdMandanten.Rows.Add(True, row("Mitglied"), row("MandantName"), "")
-            Next
-        End If
+        ' The grid lists the Mandanten of the chosen database, as bg_DoWork looks them up there.
+        If File.Exists(txtNewPath.Text) Then ladeMandanten()
+    End Sub
+
+    Private Sub ladeMandanten()
+        aktConn = getConnection(txtNewPath.Text)
+
+        'Lade Mandanten und befülle Grid
+        grdMandanten.Rows.Clear()
+        Dim mds As New clsMultiDS("SELECT * FROM Mandant", _
+                                  "Mandant", aktConn, False, Nothing, False)
+        For Each row As DataRow In mds.DataTable("Mandant").Rows
+            ' Every Mandant starts checked with an empty category; columns are Auswahl, Mitglied,
+            ' Name, Kategorie, matching the cell indices read in bg_DoWork.
+            grdMandanten.Rows.Add(True, row("Mitglied"), row("MandantName"), "")
+        Next
+        mds = Nothing
     End Sub
 
     Private Sub cmdTemplatePathSearch_Click(sender As Object, e As EventArgs) Handles cmdTemplatePathSearch.Click
