@@ -419,11 +419,11 @@ Partial Friend Class FrmBestand
 
             ' The total column is the sum of the five parts shown in columns 3 to 7.
             myRow.Cells.Item(2).Value = numGRDergebnis(rr("LiqAR") + rr("LiqIR") + rr("LiqHR") + rr("LiqJub") + rr("LiqATZ"))
-            myRow.Cells.Item(3).Value = CStr(numGRDergebnis(rr("LiqAR")))
-            myRow.Cells.Item(4).Value = CStr(numGRDergebnis(rr("LiqIR")))
-            myRow.Cells.Item(5).Value = CStr(numGRDergebnis(rr("LiqHR")))
-            myRow.Cells.Item(6).Value = CStr(numGRDergebnis(rr("LiqJub")))
-            myRow.Cells.Item(7).Value = CStr(numGRDergebnis(rr("LiqATZ")))
+            myRow.Cells.Item(3).Value = numGRDergebnis(rr("LiqAR"))
+            myRow.Cells.Item(4).Value = numGRDergebnis(rr("LiqIR"))
+            myRow.Cells.Item(5).Value = numGRDergebnis(rr("LiqHR"))
+            myRow.Cells.Item(6).Value = numGRDergebnis(rr("LiqJub"))
+            myRow.Cells.Item(7).Value = numGRDergebnis(rr("LiqATZ"))
 
             If aktuellesJahr Then
                 myRow.DefaultCellStyle.ForeColor = My.Settings.FarbeHevorhebung

@@ -320,7 +320,7 @@ Partial Friend Class FrmBestand
                     Dim d As MsgBoxResult = MsgBox("Wollen Sie die Datenbank öffnen?", MsgBoxStyle.OkCancel, "Datenbank öffnen")
                     If d = MsgBoxResult.Ok Then
                         recentlist.addRecentList(GlobalVars.DATA_MDB, tgtDb)
-                        If File.Exists(tgtDb) Then changeDb(CStr(tgtDb))    'Neuaufbau
+                        If File.Exists(tgtDb) Then changeDb(tgtDb)    'Neuaufbau
                     End If
                 End If
             Else

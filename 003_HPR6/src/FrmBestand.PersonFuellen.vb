@@ -261,7 +261,7 @@ Partial Friend Class FrmBestand
 
                     txtPersonNummer.Focus()
 
-                    If CStr(cmbVersorgungsart.Text) = "" Then
+                    If cmbVersorgungsart.Text = "" Then
 
                         If cmbVersorgungsart.Items.Contains("Beamtenversorgung") Then
                             cmbVersorgungsart.Text = "Beamtenversorgung"
@@ -296,7 +296,7 @@ Partial Friend Class FrmBestand
 
                 Else
 
-                    If CStr(cmbPersonenGruppe.Text) = "" Then
+                    If cmbPersonenGruppe.Text = "" Then
                         cmbPersonenGruppe.SelectedIndex = 0
                     End If
 
