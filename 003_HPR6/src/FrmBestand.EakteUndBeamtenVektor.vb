@@ -148,7 +148,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub tlEakteNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tlEakteAbbrechen.Click
+    Private Sub tlEakteAbbrechen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tlEakteAbbrechen.Click
 
         Call clearEakte("start")
 

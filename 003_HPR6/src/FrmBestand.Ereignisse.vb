@@ -114,7 +114,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub ToolStripMenuItem18_Click(sender As Object, e As EventArgs) Handles mnuRentenDynamisieren.Click
+    Private Sub mnuRentenDynamisieren_Click(sender As Object, e As EventArgs) Handles mnuRentenDynamisieren.Click
         Dim dynFRM As New frmRentenDynamisierung
         dynFRM.ShowDialog()
         dynFRM.Dispose()
@@ -288,7 +288,7 @@ Partial Friend Class FrmBestand
         End If
     End Sub
 
-    Private Sub lstPersonen_MouseLeave(sender As Object, e As EventArgs) Handles lstPersonen.ItemDrag
+    Private Sub lstPersonen_ItemDrag(sender As Object, e As EventArgs) Handles lstPersonen.ItemDrag
         ' The drag starts when a person is dragged with a mouse button held and carries the currently
         ' selected items, and DoDragDrop returns only when the drag has ended.
         lstPersonen.DoDragDrop(lstPersonen.SelectedItems, DragDropEffects.Copy)

@@ -472,7 +472,7 @@ Partial Friend Class FrmBestand
 
     End Sub
 
-    Private Sub SQLServerBToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mnuSQLServerLogin.Click
+    Private Sub mnuSQLServerLogin_Click(sender As Object, e As EventArgs) Handles mnuSQLServerLogin.Click
         ' Empty values make the login start without any preset server, database or user.
         dataBaseName = ""
         serverName = ""

@@ -497,7 +497,7 @@ Partial Class FrmBestand
         eakteZoomIn()
 
     End Sub
-    Private Sub ToolStripButton1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlEakteFitToWidth.Click
+    Private Sub tlEakteFitToWidth_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlEakteFitToWidth.Click
         eakteFitToWidth()
 
     End Sub
