@@ -8,11 +8,11 @@ Module FormHelper
   Function isDatenCacheChanged(ByVal pnl As TabPage) As Boolean
     If Not berechtigungSpeichern Then Exit Function
     Dim cache As Collection
-    Select Case frmBestandNewLook.tbcRG.SelectedTab.Name
-      Case frmBestandNewLook.tabMandant.Name, frmBestandNewLook.tabPersonenDaten.Name
-        cache = frmBestandNewLook.datenCacheMP
+    Select Case FrmBestandNewLook.tbcRG.SelectedTab.Name
+      Case FrmBestandNewLook.tabMandant.Name, FrmBestandNewLook.tabPersonenDaten.Name
+        cache = FrmBestandNewLook.datenCacheMP
       Case Else
-        cache = frmBestandNewLook.datenCache2
+        cache = FrmBestandNewLook.datenCache2
     End Select
 
     If cache Is Nothing Then Return False
@@ -26,11 +26,11 @@ Module FormHelper
   Function isDatenCacheChanged(ByVal pnl As GroupBox) As Boolean
     If Not berechtigungSpeichern Then Exit Function
     Dim cache As Collection
-    Select Case frmBestandNewLook.tbcRG.SelectedTab.Name
-      Case frmBestandNewLook.tabMandant.Name, frmBestandNewLook.tabPersonenDaten.Name
-        cache = frmBestandNewLook.datenCacheMP
+    Select Case FrmBestandNewLook.tbcRG.SelectedTab.Name
+      Case FrmBestandNewLook.tabMandant.Name, FrmBestandNewLook.tabPersonenDaten.Name
+        cache = FrmBestandNewLook.datenCacheMP
       Case Else
-        cache = frmBestandNewLook.datenCache2
+        cache = FrmBestandNewLook.datenCache2
     End Select
 
     If cache Is Nothing Then Return False
@@ -44,11 +44,11 @@ Module FormHelper
   Function isDatenCacheChanged(ByVal pnl As Panel) As Boolean
     If Not berechtigungSpeichern Then Exit Function
     Dim cache As Collection
-    Select Case frmBestandNewLook.tbcRG.SelectedTab.Name
-      Case frmBestandNewLook.tabMandant.Name, frmBestandNewLook.tabPersonenDaten.Name
-        cache = frmBestandNewLook.datenCacheMP
+    Select Case FrmBestandNewLook.tbcRG.SelectedTab.Name
+      Case FrmBestandNewLook.tabMandant.Name, FrmBestandNewLook.tabPersonenDaten.Name
+        cache = FrmBestandNewLook.datenCacheMP
       Case Else
-        cache = frmBestandNewLook.datenCache2
+        cache = FrmBestandNewLook.datenCache2
     End Select
 
     If cache Is Nothing Then Return False
