@@ -56,7 +56,7 @@ Partial Friend Class frmCrystalRp
             ' ApplyLogOnInfo comes first. The values set below are then written onto the table's
             ' own connection info.
             crxTable.ApplyLogOnInfo(logOnInfo)
-            With CType(crxTable.LogOnInfo.ConnectionInfo, ConnectionInfo)
+            With crxTable.LogOnInfo.ConnectionInfo
 
                 .DatabaseName = hpr5Conn.db
                 .ServerName = hpr5Conn.source
@@ -198,7 +198,7 @@ Partial Friend Class frmCrystalRp
             result = ex.Message
         Finally
             Me.Enabled = True
-            CType(crxReportDocument, ReportDocument).Close()
+            crxReportDocument.Close()
             crxReportDocument = Nothing
         End Try
 
