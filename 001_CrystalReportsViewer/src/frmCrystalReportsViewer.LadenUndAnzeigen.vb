@@ -135,7 +135,7 @@ Partial Public Class frmCrystalReportsViewer
 
     End Sub
 
-    Private Sub frmCrystalRp_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmCrystalReportsViewer_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' This runs before the settings are saved. Its Boolean result does not stop the close.
         If onClose IsNot Nothing Then
             onClose.Invoke()
@@ -143,12 +143,12 @@ Partial Public Class frmCrystalReportsViewer
         closeMe()
     End Sub
 
-    Private Sub frmCrystalRp_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub frmCrystalReportsViewer_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
 
 
     End Sub
 
-    Private Sub frmCrystalRp_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCrystalReportsViewer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Me.Cursor = Cursors.WaitCursor
             Try 'Lizenz auslesen
