@@ -173,9 +173,9 @@ Module vmbZV
                                     If isBarwertVerfahren Then
                                         Select Case rgPUCBewertung
                                             Case PUC.degressiv, PUC.TORLALIN
-                                                zl = handleDegrMNtel(0, buf_tws(i3), CInt(i3))
+                                                zl = handleDegrMNtel(0, buf_tws(i3), i3)
                                             Case PUC.degressivAbZusage, PUC.CSCEintritt, PUC.CSCZusage
-                                                zl = handleDegrMNtel(0, buf_tws(i3), CInt(i3))
+                                                zl = handleDegrMNtel(0, buf_tws(i3), i3)
                                             Case Else
                                                 bv = i3
                                         End Select
@@ -184,13 +184,13 @@ Module vmbZV
                                     ' for former actives.
                                     If TORLALIN.isNVO Then
                                         If buf_sd_dv = "Aktive(r)" Then
-                                            zl = TORLALIN.addiereBausteineAR(zl, CInt(GZ(xm)), CInt(i3), buf_tws(i3).Year)
+                                            zl = TORLALIN.addiereBausteineAR(zl, CInt(GZ(xm)), i3, buf_tws(i3).Year)
                                         End If
                                     End If
                                     If v2 = 0 Then
-                                        buf_tw(3, CInt(i3)) = fnn_zaxaA(bv, CInt(i3), bufkopraemie, zl, zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, min_av_tmp, ckx)
+                                        buf_tw(3, i3) = fnn_zaxaA(bv, i3, bufkopraemie, zl, zins(i3), ers_zs(i3), i_anz_renten, min_av_tmp, ckx)
                                     Else
-                                        buf_tw(3, CInt(i3)) = v2 * fnn_axai(CInt(i3), bufkopraemie, zl, zins, ers_zs, ckx, invalwert, 3) - v2 * fnn_axaiz(CInt(i3), bufkopraemie, zl, zins, ers_zs, ckx, min_av_tmp, i_anz_renten, invalwert, 3) + fnn_zaxaA(bv, CInt(i3), bufkopraemie, zl, zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, min_av_tmp, ckx)
+                                        buf_tw(3, i3) = v2 * fnn_axai(i3, bufkopraemie, zl, zins, ers_zs, ckx, invalwert, 3) - v2 * fnn_axaiz(i3, bufkopraemie, zl, zins, ers_zs, ckx, min_av_tmp, i_anz_renten, invalwert, 3) + fnn_zaxaA(bv, i3, bufkopraemie, zl, zins(i3), ers_zs(i3), i_anz_renten, min_av_tmp, ckx)
 
                                     End If
 
@@ -198,7 +198,7 @@ Module vmbZV
                                     ' linear fluctuation (startTau = -1) it never applies.
                                     If useFluktuation Then
                                         If i3 <= startTau Then
-                                            buf_tw(3, CInt(i3)) = buf_tw(3, CInt(i3)) + CDbl(handleFluktuationAR(zins(CInt(i3)), CInt(i3), CSng(bufkopraemie), CSng(ers_zs(CInt(i3))), ckx, buf_tws(CInt(i3))))
+                                            buf_tw(3, i3) = buf_tw(3, i3) + CDbl(handleFluktuationAR(zins(i3), i3, CSng(bufkopraemie), CSng(ers_zs(i3)), ckx, buf_tws(i3)))
 
                                         End If
                                     End If
@@ -213,7 +213,7 @@ Module vmbZV
                                         'neuer Kürzungsfaktor SV Jahre
                                         Aktkz = CSng(fn_KurzSVR(F_JG_A_GRV(buf_sd_versregel), bufkopraemie, buf_Altersrente_ab, False, buf_anz_renten * buf_arbasiswert * CDbl(buf_vek(0, glob_z)) / 100, cache))
                                         For i3 = X5 To getEndAktiv()
-                                            buf_tw(3, CInt(i3)) = buf_tw(3, CInt(i3)) * Aktkz
+                                            buf_tw(3, i3) = buf_tw(3, i3) * Aktkz
                                         Next i3
 
                                         ' bufkGRVJahre records the SV years that led to the
@@ -244,12 +244,12 @@ Module vmbZV
                                     If isBarwertVerfahren Then
                                         Select Case rgPUCBewertung
                                             Case PUC.degressiv, PUC.TORLALIN, PUC.degressivAbZusage, PUC.CSCEintritt, PUC.CSCZusage
-                                                zl = handleDegrMNtel(1, buf_tws(i3), CInt(i3))
+                                                zl = handleDegrMNtel(1, buf_tws(i3), i3)
                                             Case Else
                                                 bv = i3
                                         End Select
                                     End If
-                                    buf_tw(4, CInt(i3)) = fnn_axrw(bv, CInt(i3), bufkopraemie, zl, ers_zs, ckx)
+                                    buf_tw(4, i3) = fnn_axrw(bv, i3, bufkopraemie, zl, ers_zs, ckx)
                                 Next i3
 
                             End If
@@ -278,23 +278,23 @@ Module vmbZV
                                 For i3 = X5 To getEndAktiv()
                                     If TORLALIN.isNVO Then
                                         If buf_sd_dv = "Aktive(r)" Then
-                                            zl = TORLALIN.addiereBausteineIR(zl, CInt(GZ(xm)), CInt(i3), buf_tws(i3).Year, cache)
+                                            zl = TORLALIN.addiereBausteineIR(zl, CInt(GZ(xm)), i3, buf_tws(i3).Year, cache)
                                         End If
                                     End If
                                     ' Invalidity checks rgDegressiv directly, not the PUC mode as
                                     ' the old-age and survivor loops do.
                                     If rgDegressiv Then
-                                        zl = handleDegrMNtel(2, buf_tws(i3), CInt(i3))
+                                        zl = handleDegrMNtel(2, buf_tws(i3), i3)
                                     End If
                                     If v2 = 0 Then
-                                        buf_tw(5, CInt(i3)) = fnn_axai(CInt(i3), bufkopraemie, zl, zins, ers_zs, ckx, invalwert, 5)
+                                        buf_tw(5, i3) = fnn_axai(i3, bufkopraemie, zl, zins, ers_zs, ckx, invalwert, 5)
                                     Else
-                                        buf_tw(5, CInt(i3)) = v2 * fnn_axaiz(CInt(i3), bufkopraemie, zl, zins, ers_zs, ckx, min_av_tmp, i_anz_renten, invalwert, 5)
+                                        buf_tw(5, i3) = v2 * fnn_axaiz(i3, bufkopraemie, zl, zins, ers_zs, ckx, min_av_tmp, i_anz_renten, invalwert, 5)
                                     End If
 
                                     If useFluktuation Then
                                         If i3 <= startTau Then
-                                            buf_tw(5, CInt(i3)) = buf_tw(5, CInt(i3)) + CDbl(handleFluktuationIRZV(zins, CInt(i3), CSng(bufkopraemie), ers_zs, ckx, buf_tws(CInt(i3))))
+                                            buf_tw(5, i3) = buf_tw(5, i3) + CDbl(handleFluktuationIRZV(zins, i3, CSng(bufkopraemie), ers_zs, ckx, buf_tws(i3)))
                                         End If
                                     End If
                                 Next i3
@@ -313,8 +313,8 @@ Module vmbZV
                                             ' flag. After the loop IRFaktor holds the factor for
                                             ' getEndAktiv(), which is the value used for all
                                             ' pensioner ages.
-                                            IRFaktor = CSng(fn_KurzSVR(F_JG_A_GRV(buf_sd_versregel), bufkopraemie, CInt(i3), True, buf_anz_renten * buf_arbasiswert * CDbl(buf_vek(0, glob_z)) / 100, cache))
-                                            buf_tw(5, CInt(i3)) = buf_tw(5, CInt(i3)) * IRFaktor
+                                            IRFaktor = CSng(fn_KurzSVR(F_JG_A_GRV(buf_sd_versregel), bufkopraemie, i3, True, buf_anz_renten * buf_arbasiswert * CDbl(buf_vek(0, glob_z)) / 100, cache))
+                                            buf_tw(5, i3) = buf_tw(5, i3) * IRFaktor
 
                                         Next i3
                                     End If
@@ -344,9 +344,9 @@ Module vmbZV
 
                                 For i3 = X5 To getEndAktiv()
                                     If rgDegressiv Then
-                                        zl = handleDegrMNtel(3, buf_tws(i3), CInt(i3))
+                                        zl = handleDegrMNtel(3, buf_tws(i3), i3)
                                     End If
-                                    buf_tw(6, CInt(i3)) = fnn_axaiw(CInt(i3), bufkopraemie, zl, zins, ers_zs, ckx, invalwert)
+                                    buf_tw(6, i3) = fnn_axaiw(i3, bufkopraemie, zl, zins, ers_zs, ckx, invalwert)
                                 Next i3
 
                             End If
@@ -384,23 +384,23 @@ Module vmbZV
                                     If isBarwertVerfahren Then
                                         Select Case rgPUCBewertung
                                             Case PUC.degressiv, PUC.TORLALIN, PUC.degressivAbZusage, PUC.CSCEintritt, PUC.CSCZusage
-                                                zl = handleDegrMNtel(4, buf_tws(i3), CInt(i3))
+                                                zl = handleDegrMNtel(4, buf_tws(i3), i3)
                                             Case Else
                                                 bvAr = i3
                                         End Select
                                     End If
                                     If TORLALIN.isNVO Then
                                         If buf_sd_dv = "Aktive(r)" Then
-                                            zl = TORLALIN.addiereBausteineHR(zl, CInt(GZ(xm)), CInt(i3), buf_hrstartwert / 100, buf_tws(i3).Year)
+                                            zl = TORLALIN.addiereBausteineHR(zl, CInt(GZ(xm)), i3, buf_hrstartwert / 100, buf_tws(i3).Year)
                                         End If
 
                                     End If
-                                    buf_tw(7, CInt(i3)) = fnn_axaaw(CInt(i3), bufkopraemie, zl, zins, ers_zs, ckx, invalwert)
+                                    buf_tw(7, i3) = fnn_axaaw(i3, bufkopraemie, zl, zins, ers_zs, ckx, invalwert)
                                     If u = 1 Then
-                                        buf_tw(7, CInt(i3)) = buf_tw(7, CInt(i3)) + u * fnn_axaiw(CInt(i3), bufkopraemie, zl, zins, ers_zs, ckx, invalwert)
+                                        buf_tw(7, i3) = buf_tw(7, i3) + u * fnn_axaiw(i3, bufkopraemie, zl, zins, ers_zs, ckx, invalwert)
                                     End If
                                     If yx = 1 Then
-                                        buf_tw(7, CInt(i3)) = buf_tw(7, CInt(i3)) + yx * fnn_axrw(bvAr, CInt(i3), bufkopraemie, zl, ers_zs, ckx)
+                                        buf_tw(7, i3) = buf_tw(7, i3) + yx * fnn_axrw(bvAr, i3, bufkopraemie, zl, ers_zs, ckx)
                                     End If
                                 Next i3
                                 prepareTORLALINHr(zl)
@@ -431,16 +431,16 @@ Module vmbZV
                                     ' then 1040.40. The CSC modes set row 7 to 0 for these ages.
                                     For i3 = getEndAktiv() To endRentner
                                         If rgPUCBewertung = PUC.CSCEintritt Or rgPUCBewertung = PUC.CSCZusage Then
-                                            buf_tw(7, CInt(i3)) = 0
+                                            buf_tw(7, i3) = 0
                                         Else
                                             If i3 > buf_Altersrente_ab Then
                                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                             End If
 
-                                            buf_tw(7, CInt(i3)) = yx * bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                            buf_tw(7, i3) = yx * bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
                                             ' A negative value is set to 0.
-                                            If 0 > buf_tw(7, CInt(i3)) Then
-                                                buf_tw(7, CInt(i3)) = 0
+                                            If 0 > buf_tw(7, i3) Then
+                                                buf_tw(7, i3) = 0
                                             End If
                                         End If
                                     Next i3
@@ -451,7 +451,7 @@ Module vmbZV
                                 If buf_svjahre >= 5 Then
                                     For i3 = X5 To getEndAktiv()
                                         'neuer Kürzungsfaktor SV Jahre
-                                        buf_tw(7, CInt(i3)) = buf_tw(7, CInt(i3)) * Aktkz
+                                        buf_tw(7, i3) = buf_tw(7, i3) * Aktkz
                                     Next i3
                                 End If
                             End If
@@ -465,7 +465,7 @@ Weiter1:                    If useFluktuation Then
                                     ' is False.
                                     For i3 = X5 To startTau
                                         If buf_hblrentejn Or buf_irhrentejn Or buf_arhrentejn Then
-                                            buf_tw(7, CInt(i3)) = buf_tw(7, CInt(i3)) + CDbl(handleFluktuationHRZV(zins, CInt(i3), CSng(bufkopraemie), ers_zs, ckx, 7, buf_tws(i3)))
+                                            buf_tw(7, i3) = buf_tw(7, i3) + CDbl(handleFluktuationHRZV(zins, i3, CSng(bufkopraemie), ers_zs, ckx, 7, buf_tws(i3)))
                                         End If
                                     Next i3
 
@@ -485,24 +485,24 @@ Weiter1:                    If useFluktuation Then
 
                                 For i3 = X5 To getEndAktiv()
                                     If rgDegressiv Then
-                                        zl = handleDegrMNtel(5, buf_tws(i3), CInt(i3))
+                                        zl = handleDegrMNtel(5, buf_tws(i3), i3)
                                     End If
                                     ' The same benefit vector zl is passed for all three benefit
                                     ' arguments of axas.
-                                    buf_tw(8, CInt(i3)) = axas(i3 + bufkopraemie, zins, ers_zs, zl, zl, zl)
+                                    buf_tw(8, i3) = axas(i3 + bufkopraemie, zins, ers_zs, zl, zl, zl)
                                 Next i3
                                 If Not isBeamtenVersorgung Then GoTo Weiter11
                                 If buf_svjahre >= 5 Then
                                     For i3 = X5 To getEndAktiv()
                                         'neuer Kürzungsfaktor SV Jahre
-                                        buf_tw(8, CInt(i3)) = buf_tw(8, CInt(i3)) * Aktkz
+                                        buf_tw(8, i3) = buf_tw(8, i3) * Aktkz
                                     Next i3
                                 End If
                             End If
 ' Row 2 is summed only up to getEndAktiv() - 1. Column getEndAktiv() and later ages are rebuilt
 ' after the pensioner-age rows are filled.
 Weiter11:                   For i3 = X5 To getEndAktiv() - 1
-                                buf_tw(2, CInt(i3)) = buf_tw(3, CInt(i3)) + buf_tw(4, CInt(i3)) + buf_tw(5, CInt(i3)) + buf_tw(6, CInt(i3)) + buf_tw(7, CInt(i3)) + buf_tw(8, CInt(i3))
+                                buf_tw(2, i3) = buf_tw(3, i3) + buf_tw(4, i3) + buf_tw(5, i3) + buf_tw(6, i3) + buf_tw(7, i3) + buf_tw(8, i3)
                             Next i3
 
                             Select Case getBewertungsverfahren()
@@ -571,12 +571,12 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                             For i3 = X5 To getEndAktiv()
                                 Select Case getBewertungsverfahren()
                                     Case "HGB Anwartschaftsbarwertverfahren", "HGB Anwartschaftsbarwertverfahren (PUC)"
-                                        buf_tw(1, CInt(i3)) = 0
+                                        buf_tw(1, i3) = 0
                                     Case "HGB Teilwertverfahren", "EStG Teilwertverfahren"
                                         ' Teilwert: the present value minus the premium times the
                                         ' annuity from the current age, times eranteil. For
                                         ' example, (5000 - 200 * 15) * 1 = 2000.
-                                        buf_tw(1, CInt(i3)) = (buf_tw(2, CInt(i3)) - (kopraemie * axza(i3 + bufkopraemie, zins))) * eranteil(CInt(i3))
+                                        buf_tw(1, i3) = (buf_tw(2, i3) - (kopraemie * axza(i3 + bufkopraemie, zins))) * eranteil(i3)
                                     Case "HGB modifiziertes Teilwertverfahren nach Engbroks"
                                         If buf_sd_dv = "ehem. Aktive(r)" And (buf_sd_versregel = "Dynamik" Or buf_sd_versregel = "Gehaltsabhängig") Then
                                             kopraemie = 0
@@ -594,7 +594,7 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                             End If
                                             ' This is the ratio of the discount vectors. With a
                                             ' flat rate r it equals vi(r) ^ (i3 - CInt(min_av)).
-                                            BW_x_i2 = CDec(v_arr(CInt(i3)) / v_arr(CInt(min_av)))
+                                            BW_x_i2 = CDec(v_arr(i3) / v_arr(CInt(min_av)))
                                             eranteil_0 = axza(i3, zins)
 
                                             Dim v4 As Decimal = 0
@@ -614,7 +614,7 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                                 kopraemie = (BW_x_i2 * bufTempHJ) / (v4 + BW_x_i2 * eranteil_0)
                                             End If
                                         End If
-                                        buf_tw(1, CInt(i3)) = (buf_tw(2, CInt(i3)) - (kopraemie * axza(i3 + bufkopraemie, zins))) * eranteil(CInt(i3))
+                                        buf_tw(1, i3) = (buf_tw(2, i3) - (kopraemie * axza(i3 + bufkopraemie, zins))) * eranteil(i3)
 
                                 End Select
 
@@ -624,14 +624,14 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                 ' Ages whose table date is before the commitment date get every
                                 ' row from 1 up set to 0; row 0 is left as it is. For other ages,
                                 ' only a negative row 1 is set to 0.
-                                If buf_tws(CInt(i3)) < CDate(buf_sd_zusdat) Then
+                                If buf_tws(i3) < CDate(buf_sd_zusdat) Then
                                     'Zusage war nach dem Eintritt
                                     For i = 1 To UBound(buf_tw, 1)
-                                        buf_tw(CInt(i), CInt(i3)) = 0
+                                        buf_tw(i, i3) = 0
                                     Next i
                                 Else
-                                    If buf_tw(1, CInt(i3)) < 0 Then
-                                        buf_tw(1, CInt(i3)) = 0
+                                    If buf_tw(1, i3) < 0 Then
+                                        buf_tw(1, i3) = 0
                                     End If
                                 End If
                             Next i3
@@ -686,30 +686,30 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                     'nur Rentenanhebung als Aktiver
                                     For i3 = getEndAktiv() To endRentner
                                         If rgPUCBewertung = PUC.CSCEintritt Or rgPUCBewertung = PUC.CSCZusage Then
-                                            buf_tw(3, CInt(i3)) = 0
+                                            buf_tw(3, i3) = 0
                                         Else
 
                                             ' The old-age amount grows only after
                                             ' buf_Altersrente_ab.
-                                            If CInt(i3) > buf_Altersrente_ab Then
+                                            If i3 > buf_Altersrente_ab Then
                                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                             End If
                                             ' Ages below xmg keep their row-3 values.
                                             If i3 >= xmg Then
-                                                buf_tw(3, CInt(i3)) = bufAnfangsReserve * fn_axr12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                                buf_tw(3, i3) = bufAnfangsReserve * fn_axr12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                                             End If
                                         End If
                                     Next
                                 Else
                                     For i3 = getEndAktiv() To endRentner
                                         If rgPUCBewertung = PUC.CSCEintritt Or rgPUCBewertung = PUC.CSCZusage Then
-                                            buf_tw(3, CInt(i3)) = 0
+                                            buf_tw(3, i3) = 0
                                         Else
 
                                             If i3 >= xmg Then
-                                                buf_tw(3, CInt(i3)) = bufAnfangsReserve * fn_axr12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
-                                                If buf_tw(3, CInt(i3)) < 0 Then
-                                                    buf_tw(3, CInt(i3)) = 0
+                                                buf_tw(3, i3) = bufAnfangsReserve * fn_axr12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                                If buf_tw(3, i3) < 0 Then
+                                                    buf_tw(3, i3) = 0
                                                 End If
                                             End If
                                         End If
@@ -751,26 +751,26 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                 If rentenDynFJ And min_av_tmp > 0 And i3 > getEndAktiv() Then
                                     For i3 = getEndAktiv() To endRentner
                                         If rgPUCBewertung = PUC.CSCEintritt Or rgPUCBewertung = PUC.CSCZusage Then
-                                            buf_tw(4, CInt(i3)) = 0
+                                            buf_tw(4, i3) = 0
                                         Else
-                                            If CInt(i3) > buf_Altersrente_ab Then
+                                            If i3 > buf_Altersrente_ab Then
                                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                             End If
                                             ' Row 4 for pensioner ages compounds in the same way
                                             ' after buf_Altersrente_ab, whichever branch runs.
-                                            buf_tw(4, CInt(i3)) = bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                            buf_tw(4, i3) = bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
 
                                         End If
                                     Next
                                 Else
                                     For i3 = getEndAktiv() To endRentner
                                         If rgPUCBewertung = PUC.CSCEintritt Or rgPUCBewertung = PUC.CSCZusage Then
-                                            buf_tw(4, CInt(i3)) = 0
+                                            buf_tw(4, i3) = 0
                                         Else
-                                            If CInt(i3) > buf_Altersrente_ab Then
+                                            If i3 > buf_Altersrente_ab Then
                                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                             End If
-                                            buf_tw(4, CInt(i3)) = bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                            buf_tw(4, i3) = bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
 
                                         End If
                                     Next i3
@@ -810,26 +810,26 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                 If rentenDynFJ And min_av_tmp > 0 And i3 > getEndAktiv() Then
                                     For i3 = getEndAktiv() To endRentner
                                         If rgPUCBewertung = PUC.CSCEintritt Or rgPUCBewertung = PUC.CSCZusage Then
-                                            buf_tw(8, CInt(i3)) = 0
+                                            buf_tw(8, i3) = 0
                                         Else
-                                            If CInt(i3) > buf_Altersrente_ab Then
+                                            If i3 > buf_Altersrente_ab Then
                                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                             End If
                                             ' The death benefit is not multiplied by
                                             ' buf_anz_renten, because it is a single amount.
-                                            buf_tw(8, CInt(i3)) = bufAnfangsReserve * fn_axiS(CInt(i3), doubleArrayToSingleArray(ers_zs))
+                                            buf_tw(8, i3) = bufAnfangsReserve * fn_axiS(i3, doubleArrayToSingleArray(ers_zs))
 
                                         End If
                                     Next
                                 Else
                                     For i3 = getEndAktiv() To endRentner
                                         If rgPUCBewertung = PUC.CSCEintritt Or rgPUCBewertung = PUC.CSCZusage Then
-                                            buf_tw(8, CInt(i3)) = 0
+                                            buf_tw(8, i3) = 0
                                         Else
-                                            If CInt(i3) > buf_Altersrente_ab Then
+                                            If i3 > buf_Altersrente_ab Then
                                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                             End If
-                                            buf_tw(8, CInt(i3)) = bufAnfangsReserve * fn_axiS(CInt(i3), doubleArrayToSingleArray(ers_zs))
+                                            buf_tw(8, i3) = bufAnfangsReserve * fn_axiS(i3, doubleArrayToSingleArray(ers_zs))
 
                                         End If
                                     Next i3
@@ -850,9 +850,9 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                     If i3 + 1 <= endRentner Then
                                         ' At the last age there is no next column, so 0 is passed
                                         ' as the value at i3 + 1.
-                                        buf_tw(CInt(i), CInt(i3)) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(CInt(i), CInt(i3)), BWTAbelle_KZ(CInt(i), CInt(i3) + 1))
+                                        buf_tw(i, i3) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(i, i3), BWTAbelle_KZ(i, i3 + 1))
                                     Else
-                                        buf_tw(CInt(i), CInt(i3)) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(CInt(i), CInt(i3)), 0)
+                                        buf_tw(i, i3) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(i, i3), 0)
                                     End If
                                 Next i
                             Next i3
@@ -862,21 +862,21 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                             ' Row 2 for pensioner ages is rebuilt from zero. Rows 3, 4, 6, 7 and 8
                             ' are weighted by Aktkz, and row 5 by IRFaktor.
                             For i3 = getEndAktiv() To endRentner
-                                buf_tw(2, CInt(i3)) = 0
+                                buf_tw(2, i3) = 0
                             Next i3
                             For i3 = getEndAktiv() To endRentner
-                                buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + (buf_tw(3, i3) * Aktkz)
-                                buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + (buf_tw(4, i3) * Aktkz)
-                                buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + (buf_tw(5, i3) * IRFaktor)
-                                buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + (buf_tw(6, i3) * Aktkz)
-                                buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + (buf_tw(7, i3) * Aktkz)
-                                buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + (buf_tw(8, i3) * Aktkz)
+                                buf_tw(2, i3) = buf_tw(2, i3) + (buf_tw(3, i3) * Aktkz)
+                                buf_tw(2, i3) = buf_tw(2, i3) + (buf_tw(4, i3) * Aktkz)
+                                buf_tw(2, i3) = buf_tw(2, i3) + (buf_tw(5, i3) * IRFaktor)
+                                buf_tw(2, i3) = buf_tw(2, i3) + (buf_tw(6, i3) * Aktkz)
+                                buf_tw(2, i3) = buf_tw(2, i3) + (buf_tw(7, i3) * Aktkz)
+                                buf_tw(2, i3) = buf_tw(2, i3) + (buf_tw(8, i3) * Aktkz)
                                 ' Under a Barwert method row 1 is 0. Otherwise it is row 2 times
                                 ' the eranteil of the final active age, for all later ages.
                                 If isBarwertVerfahren Then
-                                    buf_tw(1, CInt(i3)) = 0
+                                    buf_tw(1, i3) = 0
                                 Else
-                                    buf_tw(1, CInt(i3)) = buf_tw(2, CInt(i3)) * eranteil(getEndAktiv())
+                                    buf_tw(1, i3) = buf_tw(2, i3) * eranteil(getEndAktiv())
 
                                 End If
                             Next i3
@@ -931,13 +931,13 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
 
                                 ' Growth starts only in a table year after the valuation year, and
                                 ' only for ages after getEndAktiv().
-                                If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year And i3 > getEndAktiv() Then
+                                If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year And i3 > getEndAktiv() Then
                                     bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
 
                                 End If
 
-                                If CInt(i3) >= xmg Then
-                                    buf_tw(3, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axr12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                If i3 >= xmg Then
+                                    buf_tw(3, i3) = buf_anz_renten * bufAnfangsReserve * fn_axr12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
 
                                 End If
 
@@ -946,7 +946,7 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                             If buf_Invrente_bis > 0 Then
                                 For i3 = xmg To endRentner
 
-                                    If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                                    If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                         bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                     End If
 
@@ -954,9 +954,9 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                                     ' getEndAktiv() is used. From then on the lifelong annuity
                                     ' applies.
                                     If i3 + bufkopraemie < getEndAktiv() Then
-                                        buf_tw(3, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_zaxiA12(CInt(i3), getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                        buf_tw(3, i3) = buf_anz_renten * bufAnfangsReserve * fn_zaxiA12(i3, getEndAktiv(), zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                                     Else
-                                        buf_tw(3, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axr12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                        buf_tw(3, i3) = buf_anz_renten * bufAnfangsReserve * fn_axr12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                                     End If
 
                                 Next i3
@@ -988,22 +988,22 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                             ' - 1.
                             For i3 = xmg To getEndAktiv() - 1
 
-                                If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                                If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                     bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                 End If
-                                buf_tw(5, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axzi12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                buf_tw(5, i3) = buf_anz_renten * bufAnfangsReserve * fn_axzi12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                             Next i3
                         Else
                             If buf_AltersrenteJn = False Then
                                 For i3 = xmg To endRentner
-                                    If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                                    If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                         bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                     End If
                                     If i3 + bufkopraemie < getEndAktiv() Then
-                                        buf_tw(5, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axi12(CInt(i3), getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                        buf_tw(5, i3) = buf_anz_renten * bufAnfangsReserve * fn_axi12(i3, getEndAktiv(), zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
 
                                     Else
-                                        buf_tw(5, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axr12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                        buf_tw(5, i3) = buf_anz_renten * bufAnfangsReserve * fn_axr12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
 
                                     End If
 
@@ -1025,11 +1025,11 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
 
                         For i3 = xmg To endRentner
                             ' Old-age survivor amounts grow only past getEndAktiv().
-                            If rentenDynFJ And min_av_tmp > 0 And CInt(i3) > getEndAktiv() And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And i3 > getEndAktiv() And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
                             If i3 + bufkopraemie >= getEndAktiv() Then
-                                buf_tw(4, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                buf_tw(4, i3) = buf_anz_renten * bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
                             End If
                         Next i3
 
@@ -1047,19 +1047,19 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                         bufAnfangsReserve = bufAnfangsReserve - (bufkopraemie * (bufAnfangsReserve * min_av_tmp))
                         For i3 = xmg To endRentner
 
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
                             ' Before getEndAktiv() the amount goes into row 6. From then on it is
                             ' written into row 4, replacing what the arh block wrote for the same
                             ' ages, or 0 if the invalidity pension is time-limited.
-                            If CInt(i3) < getEndAktiv() Then
-                                buf_tw(6, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axiw(CInt(i3), ers_zs, ckx)
+                            If i3 < getEndAktiv() Then
+                                buf_tw(6, i3) = buf_anz_renten * bufAnfangsReserve * fn_axiw(i3, ers_zs, ckx)
                             Else
                                 If buf_Invrente_bis = 0 Then
-                                    buf_tw(4, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                    buf_tw(4, i3) = buf_anz_renten * bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
                                 Else
-                                    buf_tw(4, CInt(i3)) = 0
+                                    buf_tw(4, i3) = 0
                                 End If
                             End If
                         Next i3
@@ -1079,20 +1079,20 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                         bufAnfangsReserve = buf_hrbasiswert
                         bufAnfangsReserve = bufAnfangsReserve - (bufkopraemie * (bufAnfangsReserve * min_av_tmp))
                         For i3 = xmg To endRentner
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
                             ' Before the final active age the invalidity survivor annuity is used
                             ' only without an irh row. Afterwards the old-age survivor annuity is
                             ' used only without an arh row.
-                            If CInt(i3) + bufkopraemie < getEndAktiv() Then
+                            If i3 + bufkopraemie < getEndAktiv() Then
 
                                 If buf_irhrentejn = False Then
-                                    buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axiw(CInt(i3), ers_zs, ckx)
+                                    buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * fn_axiw(i3, ers_zs, ckx)
                                 End If
                             Else
                                 If buf_arhrentejn = False Then
-                                    buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                    buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
                                 End If
 
                             End If
@@ -1112,10 +1112,10 @@ Weiter11:                   For i3 = X5 To getEndAktiv() - 1
                         bufAnfangsReserve = buf_sgbasiswert
                         bufAnfangsReserve = bufAnfangsReserve - (bufkopraemie * (bufAnfangsReserve * min_av_tmp))
                         For i3 = xmg To endRentner
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
-                            buf_tw(8, CInt(i3)) = bufAnfangsReserve * fn_axiS(CInt(i3), doubleArrayToSingleArray(ers_zs))
+                            buf_tw(8, i3) = bufAnfangsReserve * fn_axiS(i3, doubleArrayToSingleArray(ers_zs))
 
                         Next i3
                     End If
@@ -1126,9 +1126,9 @@ BarwertTab2:        'Barwerte
                     For i3 = xmg To endRentner
                         For i = 3 To 9
                             If i3 + 1 <= endRentner Then
-                                buf_tw(CInt(i), CInt(i3)) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(CInt(i), CInt(i3)), BWTAbelle_KZ(CInt(i), CInt(i3 + 1)))
+                                buf_tw(i, i3) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(i, i3), BWTAbelle_KZ(i, CInt(i3 + 1)))
                             Else
-                                buf_tw(CInt(i), CInt(i3)) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(CInt(i), CInt(i3)), 0)
+                                buf_tw(i, i3) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(i, i3), 0)
                             End If
                         Next i
                     Next i3
@@ -1138,12 +1138,12 @@ BarwertTab2:        'Barwerte
                     For i3 = xmg To endRentner
 
                         For i = 3 To 8
-                            buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + buf_tw(CInt(i), CInt(i3))
+                            buf_tw(2, i3) = buf_tw(2, i3) + buf_tw(i, i3)
                         Next i
                         If isBarwertVerfahren Then
-                            buf_tw(1, CInt(i3)) = 0
+                            buf_tw(1, i3) = 0
                         Else
-                            buf_tw(1, CInt(i3)) = buf_tw(2, CInt(i3))
+                            buf_tw(1, i3) = buf_tw(2, i3)
                         End If
                     Next i3
                 End If
@@ -1183,14 +1183,14 @@ BarwertTab2:        'Barwerte
                             If buf_Invrente_bis > 0 Then
                                 For i3 = xmg To endRentner
 
-                                    If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                                    If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                         bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                     End If
 
                                     If i3 + bufkopraemie < getEndAktiv() Then
-                                        buf_tw(3, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_zaxiA12(CInt(i3), getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                        buf_tw(3, i3) = buf_anz_renten * bufAnfangsReserve * fn_zaxiA12(i3, getEndAktiv(), zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                                     Else
-                                        buf_tw(3, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axr12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                        buf_tw(3, i3) = buf_anz_renten * bufAnfangsReserve * fn_axr12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                                     End If
 
                                 Next i3
@@ -1221,22 +1221,22 @@ BarwertTab1:        If buf_InvrenteJn Then
                         If buf_Invrente_bis > 0 Then
                             For i3 = xmg To getEndAktiv() - 1
 
-                                If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                                If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                     bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                 End If
-                                buf_tw(5, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axzi12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                buf_tw(5, i3) = buf_anz_renten * bufAnfangsReserve * fn_axzi12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                             Next i3
                         Else
                             If buf_AltersrenteJn = False Then
                                 For i3 = xmg To endRentner
-                                    If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                                    If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                         bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                                     End If
                                     If i3 + bufkopraemie < getEndAktiv() Then
-                                        buf_tw(5, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axi12(CInt(i3), getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                        buf_tw(5, i3) = buf_anz_renten * bufAnfangsReserve * fn_axi12(i3, getEndAktiv(), zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
 
                                     Else
-                                        buf_tw(5, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axr12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                        buf_tw(5, i3) = buf_anz_renten * bufAnfangsReserve * fn_axr12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
 
                                     End If
 
@@ -1257,11 +1257,11 @@ BarwertTab1:        If buf_InvrenteJn Then
                         bufAnfangsReserve = bufAnfangsReserve - (bufkopraemie * (bufAnfangsReserve * min_av_tmp))
 
                         For i3 = xmg To endRentner
-                            If rentenDynFJ And min_av_tmp > 0 And CInt(i3) > getEndAktiv() And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And i3 > getEndAktiv() And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
                             If i3 + bufkopraemie >= getEndAktiv() Then
-                                buf_tw(4, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                buf_tw(4, i3) = buf_anz_renten * bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
                             End If
                         Next i3
 
@@ -1279,16 +1279,16 @@ BarwertTab1:        If buf_InvrenteJn Then
                         bufAnfangsReserve = bufAnfangsReserve - (bufkopraemie * (bufAnfangsReserve * min_av_tmp))
                         For i3 = xmg To endRentner
 
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
-                            If CInt(i3) < getEndAktiv() Then
-                                buf_tw(6, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axiw(CInt(i3), ers_zs, ckx)
+                            If i3 < getEndAktiv() Then
+                                buf_tw(6, i3) = buf_anz_renten * bufAnfangsReserve * fn_axiw(i3, ers_zs, ckx)
                             Else
                                 If buf_Invrente_bis = 0 Then
-                                    buf_tw(4, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                    buf_tw(4, i3) = buf_anz_renten * bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
                                 Else
-                                    buf_tw(4, CInt(i3)) = 0
+                                    buf_tw(4, i3) = 0
                                 End If
                             End If
                         Next i3
@@ -1308,17 +1308,17 @@ BarwertTab1:        If buf_InvrenteJn Then
                         bufAnfangsReserve = buf_hrbasiswert
                         bufAnfangsReserve = bufAnfangsReserve - (bufkopraemie * (bufAnfangsReserve * min_av_tmp))
                         For i3 = xmg To endRentner
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
-                            If CInt(i3) + bufkopraemie < getEndAktiv() Then
+                            If i3 + bufkopraemie < getEndAktiv() Then
 
                                 If buf_irhrentejn = False Then
-                                    buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axiw(CInt(i3), ers_zs, ckx)
+                                    buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * fn_axiw(i3, ers_zs, ckx)
                                 End If
                             Else
                                 If buf_arhrentejn = False Then
-                                    buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axrw(CInt(i3), ers_zs, ckx)
+                                    buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * fn_axrw(i3, ers_zs, ckx)
                                 End If
 
                             End If
@@ -1338,10 +1338,10 @@ BarwertTab1:        If buf_InvrenteJn Then
                         bufAnfangsReserve = buf_sgbasiswert
                         bufAnfangsReserve = bufAnfangsReserve - (bufkopraemie * (bufAnfangsReserve * min_av_tmp))
                         For i3 = xmg To endRentner
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
-                            buf_tw(8, CInt(i3)) = bufAnfangsReserve * fn_axiS(CInt(i3), doubleArrayToSingleArray(ers_zs))
+                            buf_tw(8, i3) = bufAnfangsReserve * fn_axiS(i3, doubleArrayToSingleArray(ers_zs))
 
                         Next i3
                     End If
@@ -1352,9 +1352,9 @@ BarwertTab1a:       'Barwerte
                     For i3 = xmg To endRentner
                         For i = 3 To 9
                             If i3 + 1 <= endRentner Then
-                                buf_tw(CInt(i), CInt(i3)) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(CInt(i), CInt(i3)), BWTAbelle_KZ(CInt(i), CInt(i3 + 1)))
+                                buf_tw(i, i3) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(i, i3), BWTAbelle_KZ(i, CInt(i3 + 1)))
                             Else
-                                buf_tw(CInt(i), CInt(i3)) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(CInt(i), CInt(i3)), 0)
+                                buf_tw(i, i3) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(i, i3), 0)
                             End If
                         Next i
                     Next i3
@@ -1362,13 +1362,13 @@ BarwertTab1a:       'Barwerte
                     For i3 = xmg To endRentner
 
                         For i = 3 To 8
-                            buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + buf_tw(CInt(i), CInt(i3))
+                            buf_tw(2, i3) = buf_tw(2, i3) + buf_tw(i, i3)
 
                         Next i
                         If isBarwertVerfahren Then
-                            buf_tw(1, CInt(i3)) = 0
+                            buf_tw(1, i3) = 0
                         Else
-                            buf_tw(1, CInt(i3)) = buf_tw(2, CInt(i3))
+                            buf_tw(1, i3) = buf_tw(2, i3)
                         End If
                     Next i3
                 End If
@@ -1390,10 +1390,10 @@ BarwertTab1a:       'Barwerte
                             bufAnfangsReserve = bufAnfangsReserve * TORLALIN.bufAnhebungLebenserwartung
                         End If
                         For i3 = xmg To endRentner
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
-                            buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axw12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, min_av_tmp, ckx)
+                            buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * fn_axw12(i3, zins(i3), ers_zs(i3), i_anz_renten, min_av_tmp, ckx)
 
                         Next i3
                     End If
@@ -1404,20 +1404,20 @@ BarwertTab3:        BWTAbelle_KZ = buf_tw
                     For i3 = xmg To endRentner
                         For i = 3 To 9
                             If i3 + 1 <= endRentner Then
-                                buf_tw(CInt(i), CInt(i3)) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(CInt(i), CInt(i3)), BWTAbelle_KZ(CInt(i), CInt(i3 + 1)))
+                                buf_tw(i, i3) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(i, i3), BWTAbelle_KZ(i, CInt(i3 + 1)))
                             Else
-                                buf_tw(CInt(i), CInt(i3)) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(CInt(i), CInt(i3)), 0)
+                                buf_tw(i, i3) = F_BWx(i3 + bufkopraemie, BWTAbelle_KZ(i, i3), 0)
                             End If
                         Next i
                     Next i3
                     For i3 = xmg To endRentner
                         For i = 3 To 8
-                            buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + buf_tw(CInt(i), CInt(i3))
+                            buf_tw(2, i3) = buf_tw(2, i3) + buf_tw(i, i3)
                         Next i
                         If isBarwertVerfahren Then
-                            buf_tw(1, CInt(i3)) = 0
+                            buf_tw(1, i3) = 0
                         Else
-                            buf_tw(1, CInt(i3)) = buf_tw(2, CInt(i3))
+                            buf_tw(1, i3) = buf_tw(2, i3)
                         End If
                     Next i3
                 End If
@@ -1438,12 +1438,12 @@ BarwertTab3:        BWTAbelle_KZ = buf_tw
                         ' endWaisen and at i3.
                         v = F_v(doubleArrayToSingleArray(ers_zs))
                         For i3 = xmg To endWaisen
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
                             ' Ages from endWaisen - bufkopraemie onwards get no row-7 value.
-                            If CInt(i3) + bufkopraemie < endWaisen Then
-                                buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_az(ers_zs, CInt(i3), bufkopraemie, v)
+                            If i3 + bufkopraemie < endWaisen Then
+                                buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * fn_az(ers_zs, i3, bufkopraemie, v)
                             End If
                         Next i3
                     End If
@@ -1451,12 +1451,12 @@ BarwertTab3:        BWTAbelle_KZ = buf_tw
 ' Orphans skip the F_BWx step, so row 2 is summed straight from the unmodified columns.
 BarwertTab4:        For i3 = xmg To endRentner
                         For i = 3 To 8
-                            buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + buf_tw(CInt(i), CInt(i3))
+                            buf_tw(2, i3) = buf_tw(2, i3) + buf_tw(i, i3)
                         Next i
                         If isBarwertVerfahren Then
-                            buf_tw(1, CInt(i3)) = 0
+                            buf_tw(1, i3) = 0
                         Else
-                            buf_tw(1, CInt(i3)) = buf_tw(2, CInt(i3))
+                            buf_tw(1, i3) = buf_tw(2, i3)
                         End If
                     Next i3
                 End If
@@ -1477,19 +1477,19 @@ BarwertTab4:        For i3 = xmg To endRentner
 
                         bufAnfangsReserve = bufAnfangsReserve - (bufkopraemie * (bufAnfangsReserve * min_av_tmp))
                         For i3 = xmg To endRentner
-                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(CInt(i3)).Year > rgBerechnungsStichTag.Year Then
+                            If rentenDynFJ And min_av_tmp > 0 And buf_tws(i3).Year > rgBerechnungsStichTag.Year Then
                                 bufAnfangsReserve = bufAnfangsReserve + (bufAnfangsReserve * min_av_tmp)
                             End If
                             ' Below age 20 the value is the annuity from 20 plus the geometric sum
                             ' (1 - rv^n)/(1 - rv) with n = 20 - i3. For ers_zs(xm) = 0.02 and n =
                             ' 3 the sum is about 2.94.
-                            If CInt(i3) + bufkopraemie < 20 Then
-                                buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * (fn_axi12(20, getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx) + If(rv = 1, CDbl(20 - CInt(i3)), (1 - rv ^ (20 - CInt(i3))) / (1 - rv)))
+                            If i3 + bufkopraemie < 20 Then
+                                buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * (fn_axi12(20, getEndAktiv(), zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx) + If(rv = 1, CDbl(20 - i3), (1 - rv ^ (20 - i3)) / (1 - rv)))
                             Else
-                                If CInt(i3) + bufkopraemie < getEndAktiv() Then
-                                    buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axi12(CInt(i3), getEndAktiv(), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                If i3 + bufkopraemie < getEndAktiv() Then
+                                    buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * fn_axi12(i3, getEndAktiv(), zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                                 Else
-                                    buf_tw(7, CInt(i3)) = buf_anz_renten * bufAnfangsReserve * fn_axr12(CInt(i3), zins(CInt(i3)), ers_zs(CInt(i3)), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
+                                    buf_tw(7, i3) = buf_anz_renten * bufAnfangsReserve * fn_axr12(i3, zins(i3), ers_zs(i3), i_anz_renten, CDbl(buf_arrendynproz) / 100, ckx)
                                 End If
                             End If
 
@@ -1498,12 +1498,12 @@ BarwertTab4:        For i3 = xmg To endRentner
 
                     For i3 = xmg To endRentner
                         For i = 3 To 8
-                            buf_tw(2, CInt(i3)) = buf_tw(2, CInt(i3)) + buf_tw(CInt(i), CInt(i3))
+                            buf_tw(2, i3) = buf_tw(2, i3) + buf_tw(i, i3)
                         Next i
                         If isBarwertVerfahren Then
-                            buf_tw(1, CInt(i3)) = 0
+                            buf_tw(1, i3) = 0
                         Else
-                            buf_tw(1, CInt(i3)) = buf_tw(2, CInt(i3))
+                            buf_tw(1, i3) = buf_tw(2, i3)
                         End If
                     Next i3
                 End If
@@ -1513,19 +1513,19 @@ BarwertTab4:        For i3 = xmg To endRentner
         ' scaled here.
         If buf_sd_dv = "ehem. Aktive(r)" Then
             For i3 = X5 To CInt(getEndAktiv())
-                If IsDate(buf_tws(CInt(i3))) Then
-                    If buf_tws(CInt(i3)) >= CDate(buf_sd_abgdat) Then
+                If IsDate(buf_tws(i3)) Then
+                    If buf_tws(i3) >= CDate(buf_sd_abgdat) Then
                         For i = 2 To 8
-                            buf_tw(CInt(i), CInt(i3)) = buf_tw(CInt(i), CInt(i3)) * eranteil(CInt(i3))
+                            buf_tw(i, i3) = buf_tw(i, i3) * eranteil(i3)
                         Next i
                     End If
                 End If
             Next i3
             For i3 = CInt(getEndAktiv()) + 1 To endRentner
-                If IsDate(buf_tws(CInt(i3))) Then
-                    If buf_tws(CInt(i3)) >= CDate(buf_sd_abgdat) Then
+                If IsDate(buf_tws(i3)) Then
+                    If buf_tws(i3) >= CDate(buf_sd_abgdat) Then
                         For i = 2 To 8
-                            buf_tw(CInt(i), CInt(i3)) = buf_tw(CInt(i), CInt(i3)) * eranteil(CInt(getEndAktiv()))
+                            buf_tw(i, i3) = buf_tw(i, i3) * eranteil(CInt(getEndAktiv()))
                         Next i
                     End If
                 End If
@@ -1536,7 +1536,7 @@ BarwertTab4:        For i3 = xmg To endRentner
             If isBeamtenVersorgung Then
                 For i3 = X5 To getEndAktiv()
                     For i = 2 To 8
-                        buf_tw(CInt(i), CInt(i3)) = buf_tw(CInt(i), CInt(i3)) * eranteil(CInt(i3))
+                        buf_tw(i, i3) = buf_tw(i, i3) * eranteil(i3)
                     Next i
                 Next i3
             End If
@@ -2784,11 +2784,11 @@ errorHandling:
 
 
                     If rgDegressiv Then
-                        lh_b1 = handleDegrMNtel(0, buf_tws(CInt(i3)), i3)
+                        lh_b1 = handleDegrMNtel(0, buf_tws(i3), i3)
                     End If
                 End If
 
-                buf_tw(3, CInt(i3)) = fnn_zaxaA(empf, CInt(i3), DD, lh_b1, rechnungsZinsSatz(i3), ers_zs(CInt(i3)), i_anz_renten, v2, ckx)
+                buf_tw(3, i3) = fnn_zaxaA(empf, i3, DD, lh_b1, rechnungsZinsSatz(i3), ers_zs(i3), i_anz_renten, v2, ckx)
 
             Next i3
         Else
@@ -2825,13 +2825,13 @@ errorHandling:
                             End If
 
                             If rgDegressiv Then
-                                lh_b1 = handleDegrMNtel(0, buf_tws(CInt(i3)), i3)
+                                lh_b1 = handleDegrMNtel(0, buf_tws(i3), i3)
                             End If
 
                         End If
-                        buf_tw(3, CInt(i3)) = (fnn_axai(CInt(i3), DD, lh_b1, rechnungsZinsSatz, ers_zs, ckx, invalwert, 3) -
-                        (fnn_axaiz(CInt(i3), DD, lh_b1, rechnungsZinsSatz, ers_zs, ckx, v2, i_anz_renten, invalwert, 3))) +
-                        (fnn_zaxaA(empf, CInt(i3), DD, lh_b1, rechnungsZinsSatz(i3), ers_zs(CInt(i3)), i_anz_renten, v2, ckx))
+                        buf_tw(3, i3) = (fnn_axai(i3, DD, lh_b1, rechnungsZinsSatz, ers_zs, ckx, invalwert, 3) -
+                        (fnn_axaiz(i3, DD, lh_b1, rechnungsZinsSatz, ers_zs, ckx, v2, i_anz_renten, invalwert, 3))) +
+                        (fnn_zaxaA(empf, i3, DD, lh_b1, rechnungsZinsSatz(i3), ers_zs(i3), i_anz_renten, v2, ckx))
 
                     Next i3
                 Catch ex As Exception
@@ -2863,9 +2863,9 @@ errorHandling:
 
             For i3 = X5 To glob_z    'Ultimo Alters und/oder berufsunfähigkeitsrente
                 If rgDegressiv Then
-                    lh_b1 = handleDegrMNtel(2, buf_tws(CInt(i3)), i3)
+                    lh_b1 = handleDegrMNtel(2, buf_tws(i3), i3)
                 End If
-                buf_tw(5, CInt(i3)) = (F_axaiE(CInt(i3), rechnungsZinsSatz, lh_b1))
+                buf_tw(5, i3) = (F_axaiE(i3, rechnungsZinsSatz, lh_b1))
 
             Next i3
 
@@ -2891,17 +2891,17 @@ errorHandling:
 
             For i3 = X5 To glob_z 'hinterbliebenen rente
                 If rgDegressiv Then
-                    lh_b1 = handleDegrMNtel(4, buf_tws(CInt(i3)), i3)
+                    lh_b1 = handleDegrMNtel(4, buf_tws(i3), i3)
                 End If
-                buf_tw(7, CInt(i3)) = (F_axaaS(CInt(i3), rechnungsZinsSatz, lh_b1))
+                buf_tw(7, i3) = (F_axaaS(i3, rechnungsZinsSatz, lh_b1))
             Next i3
 
         End If
         ' Ages where i3 + DD is past X6 get a row-2 value of 0.
         For i3 = X5 To X6
-            buf_tw(2, CInt(i3)) = (buf_tw(3, CInt(i3)) + buf_tw(5, CInt(i3)) + buf_tw(7, CInt(i3)))
+            buf_tw(2, i3) = (buf_tw(3, i3) + buf_tw(5, i3) + buf_tw(7, i3))
             If i3 + DD > X6 Then
-                buf_tw(2, CInt(i3)) = 0
+                buf_tw(2, i3) = 0
             End If
         Next i3
 
@@ -2943,9 +2943,9 @@ errorHandling:
             For i3 = X5 To glob_z
                 Select Case getBewertungsverfahren()
                     Case "HGB Anwartschaftsbarwertverfahren", "HGB Anwartschaftsbarwertverfahren (PUC)"
-                        buf_tw(1, CInt(i3)) = 0
+                        buf_tw(1, i3) = 0
                     Case "HGB Teilwertverfahren", "EStG Teilwertverfahren"
-                        buf_tw(1, CInt(i3)) = ((buf_tw(2, CInt(i3)) - (BewReserve * axza(i3 + DD, rechnungsZinsSatz))) * eranteil(CInt(i3)))
+                        buf_tw(1, i3) = ((buf_tw(2, i3) - (BewReserve * axza(i3 + DD, rechnungsZinsSatz))) * eranteil(i3))
                     Case "HGB modifiziertes Teilwertverfahren nach Engbroks"
                         If buf_sd_dv = "ehem. Aktive(r)" Then
                             BewReserve = 0
@@ -2971,7 +2971,7 @@ errorHandling:
                                 BewReserve = ((BW_x_i2 * bufTempHJ) / (v4 + (BW_x_i2 * eranteil_0)))
                             End If
                         End If
-                        buf_tw(1, CInt(i3)) = ((buf_tw(2, CInt(i3)) - (BewReserve * axza(i3 + DD, rechnungsZinsSatz))) * eranteil(CInt(i3)))
+                        buf_tw(1, i3) = ((buf_tw(2, i3) - (BewReserve * axza(i3 + DD, rechnungsZinsSatz))) * eranteil(i3))
 
 
                 End Select
@@ -2981,32 +2981,32 @@ errorHandling:
 
             For i3 = X5 To glob_z
                 If i3 + DD <= buf_Altersrente_ab Then
-                    If buf_tws(CInt(i3)) < CDate(buf_sd_zusdat) Then
+                    If buf_tws(i3) < CDate(buf_sd_zusdat) Then
                         For i = 1 To UBound(buf_tw, 1)
-                            buf_tw(CInt(i), CInt(i3)) = 0
+                            buf_tw(i, i3) = 0
                         Next i
                     Else
-                        If buf_tw(1, CInt(i3)) < 0 Then
-                            buf_tw(1, CInt(i3)) = 0
+                        If buf_tw(1, i3) < 0 Then
+                            buf_tw(1, i3) = 0
                         End If
                     End If
                 Else
-                    buf_tw(1, CInt(i3)) = 0
-                    buf_tw(2, CInt(i3)) = 0
-                    buf_tw(3, CInt(i3)) = 0
-                    buf_tw(5, CInt(i3)) = 0
-                    buf_tw(7, CInt(i3)) = 0
+                    buf_tw(1, i3) = 0
+                    buf_tw(2, i3) = 0
+                    buf_tw(3, i3) = 0
+                    buf_tw(5, i3) = 0
+                    buf_tw(7, i3) = 0
                 End If
             Next i3
         Else
             For i3 = X5 To glob_z
                 Select Case getBewertungsverfahren()
                     Case "HGB Anwartschaftsbarwertverfahren", "HGB Anwartschaftsbarwertverfahren (PUC)"
-                        buf_tw(1, CInt(i3)) = 0
+                        buf_tw(1, i3) = 0
                     Case "HGB Teilwertverfahren", "EStG Teilwertverfahren"
                         Dim bufTemp1 As Double
-                        bufTemp1 = buf_tw(2, CInt(i3))
-                        buf_tw(1, CInt(i3)) = ((bufTemp1 - (BewReserve * axza(i3 + DD, rechnungsZinsSatz))) * eranteil(CInt(i3)))
+                        bufTemp1 = buf_tw(2, i3)
+                        buf_tw(1, i3) = ((bufTemp1 - (BewReserve * axza(i3 + DD, rechnungsZinsSatz))) * eranteil(i3))
                     Case "HGB modifiziertes Teilwertverfahren nach Engbroks"
 
                         If buf_sd_dv = "ehem. Aktive(r)" Then
@@ -3035,28 +3035,28 @@ errorHandling:
                                 BewReserve = ((BW_x_i2 * bufTempHJ) / (v4 + (BW_x_i2 * eranteil_0)))
                             End If
                         End If
-                        buf_tw(1, CInt(i3)) = ((buf_tw(2, CInt(i3)) - (BewReserve * axza(i3 + DD, rechnungsZinsSatz))) * eranteil(CInt(i3)))
+                        buf_tw(1, i3) = ((buf_tw(2, i3) - (BewReserve * axza(i3 + DD, rechnungsZinsSatz))) * eranteil(i3))
 
                 End Select
 
             Next i3
             For i3 = X5 To glob_z
                 If i3 + DD <= glob_z Then
-                    If buf_tws(CInt(i3)) < CDate(buf_sd_zusdat) Then
+                    If buf_tws(i3) < CDate(buf_sd_zusdat) Then
                         For i = 1 To UBound(buf_tw, 1)
-                            buf_tw(CInt(i), CInt(i3)) = 0
+                            buf_tw(i, i3) = 0
                         Next i
                     Else
-                        If buf_tw(1, CInt(i3)) < 0 Then
-                            buf_tw(1, CInt(i3)) = 0
+                        If buf_tw(1, i3) < 0 Then
+                            buf_tw(1, i3) = 0
                         End If
                     End If
                 Else
-                    buf_tw(1, CInt(i3)) = 0
-                    buf_tw(2, CInt(i3)) = 0
-                    buf_tw(3, CInt(i3)) = 0
-                    buf_tw(5, CInt(i3)) = 0
-                    buf_tw(7, CInt(i3)) = 0
+                    buf_tw(1, i3) = 0
+                    buf_tw(2, i3) = 0
+                    buf_tw(3, i3) = 0
+                    buf_tw(5, i3) = 0
+                    buf_tw(7, i3) = 0
                 End If
             Next i3
         End If
