@@ -23,14 +23,14 @@ Partial Module BSS
             ' GetObject throws when no Excel instance is running. That is swallowed here so a new
             ' instance is created below.
             Try
-                xlApp = CType(GetObject(, "Excel.Application"), Object)
+                xlApp = GetObject(, "Excel.Application")
             Catch ex As Exception
             End Try
             If xlApp Is Nothing Then
                 ' This is True only when Excel was started here. It makes Finally quit only an
                 ' instance this code created and leaves a user's running Excel open.
                 wbGeoeffnet = True
-                xlApp = CType(CreateObject("Excel.Application"), Object)
+                xlApp = CreateObject("Excel.Application")
             End If
             If xlApp Is Nothing Then
                 Call PrAllg.show_msg("Microsoft Excel ist nicht vorhanden", Nothing, True, MsgBoxStyle.Exclamation)
