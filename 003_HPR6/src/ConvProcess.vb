@@ -1731,8 +1731,7 @@ Public Class ConvProcess
             Catch ex As Exception
                 ' --- Bitten um anderen Tabellen-Namen ein
                 Dim tableName As String = frm.Invoke(Function()
-                                                         Dim name As String = InputBox("Tabelle mit Name 'Tabelle1' nicht gefunden. Bitte geben Sie einen anderen Tabellen-Namen ein.")
-                                                         Return name
+                                                         Return InputBox("Tabelle mit Name 'Tabelle1' nicht gefunden. Bitte geben Sie einen anderen Tabellen-Namen ein.")
                                                      End Function)
                 ds = excelToDT(schema.Pfad.Trim(), tableName)
             End Try

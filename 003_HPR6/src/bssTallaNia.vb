@@ -101,7 +101,6 @@ Module bssTallaNia
     Private Function strToDate(ByVal dateStr As String) As Date
         Dim s() As String = dateStr.Split(".")
         ' Dates must be in dd.mm.yyyy form.
-        Dim d As Date = DateSerial(s(2), s(1), s(0))
-        Return d
+        Return DateSerial(s(2), s(1), s(0))
     End Function
 End Module
