@@ -175,7 +175,7 @@ Module vektorBerechnung
                     If maxAnzahlSteigungen <> 0 Then
                         ' Adds steigerungProz times 100 points, scaled by the part-time factor: a
                         ' rate of 0.03 with factor 0.5 adds 1.5.
-                        aktWert = aktWert + steigerungProz * 100 * CDbl(prozentToAdd)
+                        aktWert = aktWert + steigerungProz * 100 * prozentToAdd
                     End If
                     If maxAnzahlSteigungen > 0 Then
                         maxAnzahlSteigungen = maxAnzahlSteigungen - 1
@@ -190,7 +190,7 @@ Module vektorBerechnung
                 'anteilig
                 If dynamikWarteZeitTZ >= dynamikWarteZeit Then
                     If maxAnzahlSteigungen <> 0 Then
-                        aktWert = aktWert + steigerungProz * 100 * CDbl(prozentToAdd)
+                        aktWert = aktWert + steigerungProz * 100 * prozentToAdd
                     End If
 
                     If maxAnzahlSteigungen > 0 Then
