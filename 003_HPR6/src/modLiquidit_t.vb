@@ -1357,8 +1357,7 @@ Public Module modLiquidität
             buf = CDate(buf_anrbeg).Year
         End If
         If buf = 0 Then Return -1
-        Dim j As Integer = aktJahr - buf
-        Return j
+        Return aktJahr - buf
     End Function
 
     Private Function getJubilaeum(stichtag As Integer) As Double

@@ -142,8 +142,7 @@ Module rechengrundlagen
         drRGa = getDrRGa()
     End Sub
     Friend Function getBewertungsverfahren() As String
-        Dim bewertungsverfahren = privbewertungsverfahren
-        Return bewertungsverfahren
+        Return privbewertungsverfahren
     End Function
     Friend Sub resetBewertungsverfahren()
         privbewertungsverfahren = ""
