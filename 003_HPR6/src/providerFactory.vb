@@ -134,18 +134,18 @@ Public Module providerFactory
             Case providerFactory.AdoNetProvider.OLEDB, providerFactory.AdoNetProvider.JET
                 ' Each listed SqlDbType maps to a fixed OleDbType number.
                 Select Case iType
-                    Case System.Data.SqlDbType.VarChar : Return 200
-                    Case System.Data.SqlDbType.BigInt : Return 20
-                    Case System.Data.SqlDbType.Int : Return 3
-                    Case System.Data.SqlDbType.NVarChar : Return 202
-                    Case System.Data.SqlDbType.Bit : Return 11
-                    Case System.Data.SqlDbType.Char : Return 129
-                    Case System.Data.SqlDbType.DateTime : Return 135
-                    Case System.Data.SqlDbType.Decimal : Return 14
-                    Case System.Data.SqlDbType.SmallDateTime : Return 7
-                    Case System.Data.SqlDbType.SmallInt : Return 2
-                    Case System.Data.SqlDbType.Text : Return 203
-                    Case System.Data.SqlDbType.Variant : Return 12
+                    Case System.Data.SqlDbType.VarChar : Return CInt(OleDb.OleDbType.VarChar)
+                    Case System.Data.SqlDbType.BigInt : Return CInt(OleDb.OleDbType.BigInt)
+                    Case System.Data.SqlDbType.Int : Return CInt(OleDb.OleDbType.[Integer])
+                    Case System.Data.SqlDbType.NVarChar : Return CInt(OleDb.OleDbType.VarWChar)
+                    Case System.Data.SqlDbType.Bit : Return CInt(OleDb.OleDbType.[Boolean])
+                    Case System.Data.SqlDbType.Char : Return CInt(OleDb.OleDbType.[Char])
+                    Case System.Data.SqlDbType.DateTime : Return CInt(OleDb.OleDbType.DBTimeStamp)
+                    Case System.Data.SqlDbType.Decimal : Return CInt(OleDb.OleDbType.[Decimal])
+                    Case System.Data.SqlDbType.SmallDateTime : Return CInt(OleDb.OleDbType.[Date])
+                    Case System.Data.SqlDbType.SmallInt : Return CInt(OleDb.OleDbType.SmallInt)
+                    Case System.Data.SqlDbType.Text : Return CInt(OleDb.OleDbType.LongVarWChar)
+                    Case System.Data.SqlDbType.Variant : Return CInt(OleDb.OleDbType.[Variant])
                     ' Binary, money, GUID, timestamp and the other types listed here are bound as
                     ' VarWChar, as are unlisted types on the next line.
                     Case System.Data.SqlDbType.Binary, System.Data.SqlDbType.Float, System.Data.SqlDbType.Image, System.Data.SqlDbType.Money, System.Data.SqlDbType.NText, System.Data.SqlDbType.Real, System.Data.SqlDbType.UniqueIdentifier, System.Data.SqlDbType.SmallMoney, System.Data.SqlDbType.Timestamp, System.Data.SqlDbType.VarBinary : Return CInt(OleDb.OleDbType.VarWChar)
