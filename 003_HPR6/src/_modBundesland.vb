@@ -42,7 +42,7 @@ Module _modBundesland
             Case PrConst.bundesLand(14) ' geht nicht
             Case PrConst.bundesLand(15) : clsbundesland = New SachsenAnhalt(stichtag)
             Case PrConst.bundesLand(16) : clsbundesland = New SH(stichtag)
-            Case PrConst.bundesLand(17) : clsbundesland = New Th(stichtag)
+            Case PrConst.bundesLand(BundeslandIndex.Thueringen) : clsbundesland = New Th(stichtag)
             ' Unknown state names fall back to Bund.
             Case Else : clsbundesland = New _Bund(stichtag)
         End Select

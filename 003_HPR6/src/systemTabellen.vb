@@ -1595,12 +1595,12 @@ Module systemTabellen
                         If bt.datum > rgBesTab.datum AndAlso buf_tws(zz) > bt.datum Then
                             anz += 1
                             steigerung = CSng(1 + bt.faktor / 100)
-                            buf_tw(1, zz) = buf_tw(1, zz) * steigerung
-                            buf_tw(2, zz) = buf_tw(2, zz) * steigerung
-                            buf_tw(3, zz) = buf_tw(3, zz) * steigerung
-                            buf_tw(5, zz) = buf_tw(5, zz) * steigerung
-                            buf_tw(7, zz) = buf_tw(7, zz) * steigerung
-                            buf_tw(8, zz) = buf_tw(8, zz) * steigerung
+                            buf_tw(tariftypes.AR, zz) = buf_tw(tariftypes.AR, zz) * steigerung
+                            buf_tw(tariftypes.ARH, zz) = buf_tw(tariftypes.ARH, zz) * steigerung
+                            buf_tw(tariftypes.ARHNV, zz) = buf_tw(tariftypes.ARHNV, zz) * steigerung
+                            buf_tw(tariftypes.ARHTOD, zz) = buf_tw(tariftypes.ARHTOD, zz) * steigerung
+                            buf_tw(tariftypes.ARHZV_TOD, zz) = buf_tw(tariftypes.ARHZV_TOD, zz) * steigerung
+                            buf_tw(tariftypes.ARBUV, zz) = buf_tw(tariftypes.ARBUV, zz) * steigerung
                             buf_tw(17, zz) = buf_tw(17, zz) * steigerung
                         End If
                     Next
@@ -1611,12 +1611,12 @@ Module systemTabellen
                     ' amount rows, while row 17 stays 1.0506.
                     If rgGehaltsTrend > 0 And anz > 0 Then
                         steigerung = CSng(1 / ((1 + rgGehaltsTrend / 100) ^ anz))
-                        buf_tw(1, zz) = buf_tw(1, zz) * steigerung
-                        buf_tw(2, zz) = buf_tw(2, zz) * steigerung
-                        buf_tw(3, zz) = buf_tw(3, zz) * steigerung
-                        buf_tw(5, zz) = buf_tw(5, zz) * steigerung
-                        buf_tw(7, zz) = buf_tw(7, zz) * steigerung
-                        buf_tw(8, zz) = buf_tw(8, zz) * steigerung
+                        buf_tw(tariftypes.AR, zz) = buf_tw(tariftypes.AR, zz) * steigerung
+                        buf_tw(tariftypes.ARH, zz) = buf_tw(tariftypes.ARH, zz) * steigerung
+                        buf_tw(tariftypes.ARHNV, zz) = buf_tw(tariftypes.ARHNV, zz) * steigerung
+                        buf_tw(tariftypes.ARHTOD, zz) = buf_tw(tariftypes.ARHTOD, zz) * steigerung
+                        buf_tw(tariftypes.ARHZV_TOD, zz) = buf_tw(tariftypes.ARHZV_TOD, zz) * steigerung
+                        buf_tw(tariftypes.ARBUV, zz) = buf_tw(tariftypes.ARBUV, zz) * steigerung
                     End If
                 End If
             Next
