@@ -1069,19 +1069,19 @@ Module StartModul
         If rowSystem("Wert") < 140 Then
 
             If convertHPR5ToHPR6(hpr5Conn, dtPerson, dtPersErg2, dtPersErg) Then
-                Dim mletzterSchrit As String = "Die Datenbank wurde auf die Version HPR6 aktualisiert. Bitte prüfen Sie die Rechengrundlagen"
+                Dim meldung As String = "Die Datenbank wurde auf die Version HPR6 aktualisiert. Bitte prüfen Sie die Rechengrundlagen"
                 If glob_prognose Then
-                    mletzterSchrit += " und die Prognoseeinträge"
+                    meldung += " und die Prognoseeinträge"
                 End If
 
-                MsgBox(mletzterSchrit, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
+                MsgBox(meldung, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
             Else
-                Dim mySchritt As String = "Die Datenbank konnte nicht auf die Version HPR6 aktualisiert werden. Bitte wenden Sie sich an den Support"
+                Dim meldung As String = "Die Datenbank konnte nicht auf die Version HPR6 aktualisiert werden. Bitte wenden Sie sich an den Support"
 
                 If glob_prognose Then
-                    mySchritt += " und die Prognoseeinträge"
+                    meldung += " und die Prognoseeinträge"
                 End If
-                MsgBox(mySchritt, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
+                MsgBox(meldung, MsgBoxStyle.Critical, "HPR Pensionsrückstellung")
                 If rowSystem("wert") < 138 Then
                     rowSystem("wert") = "138"
                     multiFunc.Update("sysPar")

@@ -109,7 +109,7 @@ Module sqlServer
     Dim checkLogin As New frmLogin
     Dim checkConn As clsConn
     Dim newConn As clsConn
-    Dim lili As clsLogin
+    Dim login As clsLogin
     Dim liConn As clsConn
 
     Try
@@ -138,10 +138,10 @@ Module sqlServer
       Return Nothing
     End Try
     Try
-      lili = New clsLogin(checkConn.userid, checkConn.pw, checkConn.source, "master", checkConn.Provider, checkLogin.getAuthMode, False, False)
-      liConn = lili.GetConn
+      login = New clsLogin(checkConn.userid, checkConn.pw, checkConn.source, "master", checkConn.Provider, checkLogin.getAuthMode, False, False)
+      liConn = login.GetConn
       liConn.Provider = checkConn.Provider
-      liConn.SetConn(lili.GetConnStr)
+      liConn.SetConn(login.GetConnStr)
       ' The existence check runs against master, because the new database can't be connected to
       ' yet.
       mdlDB = New clsMultiDS("SELECT [name] FROM sysdatabases where name='" & sqlText(checkConn.db) & "'", "sysdatabases", liConn, False, Nothing, False)
@@ -631,10 +631,10 @@ retry01:
   End Function
 
   Friend Function getSQLConn(connStr As String) As clsConn
-    Dim lili As New clsLogin(connStr)
+    Dim login As New clsLogin(connStr)
     Try
-      Dim liConn As clsConn = lili.GetConn
-      liConn.SetConn(lili.GetConnStr)
+      Dim liConn As clsConn = login.GetConn
+      liConn.SetConn(login.GetConnStr)
       Return liConn
     Catch exp As Exception
       MsgBox("Fehler in Zeile 61: " & exp.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
