@@ -58,7 +58,7 @@ Module prognose
             dr = dv(ix).Row
             ' Active increases dated on or before the current pay table are superseded by that
             ' table.
-            If CBool(dr("aktive")) AndAlso CDate(bestb.datum) >= dr("Stichtag") Then
+            If CBool(dr("aktive")) AndAlso bestb.datum >= dr("Stichtag") Then
                 ret.Add(ix, "Prognose der Aktiven wird in der Beamtenbesoldung durch aktuellere Besoldungstabelle ersetzt!")
             End If
         Next
