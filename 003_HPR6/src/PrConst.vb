@@ -67,7 +67,7 @@ Public Module PrConst
     Friend isSimulationBWTab As Boolean = False
     Friend isSimulationBWTabErweitern As Boolean = False
     ''' <summary>
-    ''' True: pensions grow in the following year (setting "Simulation" not "1", FrmBestand.5).
+    ''' True: pensions grow in the following year (setting "Simulation" not "1", FrmBestand.Startbildschirm).
     ''' </summary>
     Friend rentenDynFJ As Boolean = True
     Friend fehlerBeihIR As Boolean = False
