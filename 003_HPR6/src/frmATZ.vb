@@ -132,7 +132,6 @@ Friend Class frmATZ
                 Return False
             End If
 
-            'begin TFS 183680 - Anzahl Zahlungen ATZ hartkodiert in Tabelle
             If Not IsNumeric(Me.txtAnzZahlungen.Text) OrElse CDbl(Me.txtAnzZahlungen.Text) < 12 OrElse CDbl(Me.txtAnzZahlungen.Text) > 14 Then
                 MsgBox("Ungültiger Zahlenwert.", MsgBoxStyle.Exclamation, "HPR Pensionsrückstellung")
                 Me.txtAnzZahlungen.Focus()
@@ -141,7 +140,6 @@ Friend Class frmATZ
             Else
                 drPerson.Item("atzAnzZahlungen") = screenToDb(txtAnzZahlungen.Text)
             End If
-            'end TFS 183680
 
             If (Me.txtRentenEintritt.Text.StartsWith("(") = False _
                 AndAlso txtRentenEintritt.Text <> "") Then
@@ -291,7 +289,6 @@ Friend Class frmATZ
             End If
             Me.txtZinsHerkunft.Text = ht.Item("herkunft")
 
-            'begin TFS 183680 - Anzahl Zahlungen ATZ hartkodiert in Tabelle
             If Not IsNumeric(drPerson.Item("atzAnzZahlungen") & "") Then
                 Me.txtAnzZahlungen.Text = "12"
 
@@ -300,7 +297,6 @@ Friend Class frmATZ
             Else
                 Me.txtAnzZahlungen.Text = numToText(drPerson.Item("atzAnzZahlungen"), "JJ2N", 1)
             End If
-            'end TFS 183680
 
             isDirty = False
         Catch ex As Exception
