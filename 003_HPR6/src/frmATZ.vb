@@ -158,7 +158,7 @@ Friend Class frmATZ
 
             ' A non-numeric rate shows a message. The function returns False and leaves the
             ' stored ZinsATZ unchanged.
-            If (Me.txtZinsFuss.Text.StartsWith("(") = False) AndAlso CStr(Me.txtZinsFuss.Text.Trim) <> "" Then
+            If (Me.txtZinsFuss.Text.StartsWith("(") = False) AndAlso Me.txtZinsFuss.Text.Trim <> "" Then
                 If IsNumeric(Me.txtZinsFuss.Text) = False Then
                     MsgBox("Zahl erwartet", MsgBoxStyle.Information, "HPR Pensionsrückstellung")
                     Me.txtZinsFuss.Focus()
