@@ -331,9 +331,9 @@ Friend Class frmVektor
             ' Result row r goes to grid column r + 1 because column 0 holds the labels. The loop
             ' stops one short of the upper bound, so the last result row is not displayed.
             For start = 0 To resulta.GetUpperBound(0) - 1
-                Call setTextMatrix(start + 1, 0, resulta(start, 0))
-                Call setTextMatrix(start + 1, 2, numToText(resulta(start, 1), "JJ4J", 1))
-                Call setTextMatrix(start + 1, 3, numToText(resulta(start, 2), "JJ2J", 1))
+                Call setTextMatrix(start + 1, 0, resulta(start, vektorBerechnung.cjahr))
+                Call setTextMatrix(start + 1, 2, numToText(resulta(start, vektorBerechnung.cprozent), "JJ4J", 1))
+                Call setTextMatrix(start + 1, 3, numToText(resulta(start, vektorBerechnung.cbetrag), "JJ2J", 1))
             Next start
             vekGrid.AutoResizeColumns()
         End If
