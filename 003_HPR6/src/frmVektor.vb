@@ -1013,17 +1013,17 @@ Fehler:
         ' tab-separated fields, the same shape ctxKopieren writes.
         If My.Computer.Clipboard.ContainsText Then
             ctxEinfuegen.Enabled = True
-            Dim cbazcontent As String = My.Computer.Clipboard.GetText
-            If cbazcontent.IndexOf(vbCrLf) = -1 Then
+            Dim clipboardText As String = My.Computer.Clipboard.GetText
+            If clipboardText.IndexOf(vbCrLf) = -1 Then
                 ctxEinfuegen.Enabled = False
             End If
-            If cbazcontent.IndexOf(vbTab) = -1 Then
+            If clipboardText.IndexOf(vbTab) = -1 Then
                 ctxEinfuegen.Enabled = False
             End If
             If ctxEinfuegen.Enabled Then
                 ' Split on CR alone leaves the LF at the start of each following line. The last
                 ' piece after a trailing CRLF has no tab and is ignored later.
-                Dim lines() As String = cbazcontent.Split(vbCr(0))
+                Dim lines() As String = clipboardText.Split(vbCr(0))
                 If lines.Length < 2 Then
                     ctxEinfuegen.Enabled = False
                 Else
@@ -1061,7 +1061,7 @@ Fehler:
 
     Private Sub ctxEinfuegen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctxEinfuegen.Click
         Dim sb As New System.Text.StringBuilder
-        Dim cbazcontent As String
+        Dim clipboardText As String
         Dim lines() As String
         If Not IsDate(txtStartDatum.Text) Then
             MsgBox("Startdatum fehlt", MsgBoxStyle.Information)
@@ -1074,11 +1074,11 @@ Fehler:
         ' The target row is chosen from visibility before the grid is rebuilt below.
         If vekGrid.Rows(1).Visible Then k = 1 Else k = 2
 
-        cbazcontent = My.Computer.Clipboard.GetText
-        If cbazcontent.IndexOf(vbCrLf) = -1 Then Exit Sub
-        If cbazcontent.IndexOf(vbTab) = -1 Then Exit Sub
+        clipboardText = My.Computer.Clipboard.GetText
+        If clipboardText.IndexOf(vbCrLf) = -1 Then Exit Sub
+        If clipboardText.IndexOf(vbTab) = -1 Then Exit Sub
 
-        lines = cbazcontent.Split(vbCr(0))
+        lines = clipboardText.Split(vbCr(0))
         If lines.Length < 2 Then
             Exit Sub
         End If
