@@ -180,7 +180,7 @@ Friend Class frmSystemInfo
         ' vbNewLine is passed where a Char is expected, so only its first character is used to
         ' split. Every entry after the first then starts with the leftover line-feed, which the
         ' Trim on the name removes.
-        Dim bla() As String = lk.Split(vbNewLine)
+        Dim komponenten() As String = lk.Split(vbNewLine)
 
         Dim erg As String
         Dim i As Integer
@@ -192,12 +192,12 @@ Friend Class frmSystemInfo
         grdBesoldung.Columns(1).Width = 80
 
         grdBesoldung.Rows.Clear()
-        For i = 0 To bla.Length - 1
+        For i = 0 To komponenten.Length - 1
             grdBesoldung.Rows.Add()
-            grdBesoldung.Rows(i).Cells(0).Value = bla(i).Split(":")(0).Trim
+            grdBesoldung.Rows(i).Cells(0).Value = komponenten(i).Split(":")(0).Trim
             ' Every line must contain a colon. A line without one, including an empty
             ' lizenzierteKomponenten, makes index 1 throw.
-            erg = bla(i).Split(":")(1)
+            erg = komponenten(i).Split(":")(1)
             grdBesoldung.Rows(i).Cells(1).Value = erg
         Next
     End Sub
