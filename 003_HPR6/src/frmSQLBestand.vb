@@ -196,15 +196,15 @@ Friend Class frmSQLBestand
             MsgBox("Fehler in Zeile 21261: " & ex.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
             Exit Sub
         End Try
-        Dim sqlserver2 As String
+        Dim sqlSyspar As String
         ' A value above -1 copies the current set's rows. Otherwise the rows not yet assigned to
         ' any set are copied.
         If sqlServer.SQLBestand > -1 Then
-            sqlserver2 = "select * from syspar WHERE sqlbestand=" & sqlServer.SQLBestand
+            sqlSyspar = "select * from syspar WHERE sqlbestand=" & sqlServer.SQLBestand
         Else
-            sqlserver2 = "select * from syspar WHERE SQLBestand is NULL"
+            sqlSyspar = "select * from syspar WHERE SQLBestand is NULL"
         End If
-        ds = New clsMultiDS(sqlserver2, "syspar", hpr5Conn, False, Nothing, True)
+        ds = New clsMultiDS(sqlSyspar, "syspar", hpr5Conn, False, Nothing, True)
         dt = ds.DataTable("syspar")
 
         ' Rows are copied from the dtSysPar passed to init, not from the query result. The query
@@ -228,18 +228,18 @@ Friend Class frmSQLBestand
         Next
         ds.Update("syspar")
 
-        Dim srqlServer As String
+        Dim sqlRGVorlagen As String
         If sqlServer.SQLBestand > -1 Then
-            srqlServer = "select * from RGVorlagen WHERE sqlbestand=" & sqlServer.SQLBestand
+            sqlRGVorlagen = "select * from RGVorlagen WHERE sqlbestand=" & sqlServer.SQLBestand
         Else
-            srqlServer = "select * from RGVorlagen WHERE SQLBestand is NULL"
+            sqlRGVorlagen = "select * from RGVorlagen WHERE SQLBestand is NULL"
         End If
-        ds = New clsMultiDS(srqlServer, "RGVorlagen", hpr5Conn, False, Nothing, True)
+        ds = New clsMultiDS(sqlRGVorlagen, "RGVorlagen", hpr5Conn, False, Nothing, True)
         dt = ds.DataTable("RGVorlagen")
 
         ' The same query is loaded twice. dt is only read as the copy source. ds now holds dt2, so
         ' the Update below writes just the rows added to dt2.
-        ds = New clsMultiDS(srqlServer, "RGVorlagen", hpr5Conn, False, Nothing, True)
+        ds = New clsMultiDS(sqlRGVorlagen, "RGVorlagen", hpr5Conn, False, Nothing, True)
         dt2 = ds.DataTable("RGVorlagen")
         For Each dr In dt.Rows
             drEreg = dt2.NewRow
