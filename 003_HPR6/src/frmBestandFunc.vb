@@ -1600,7 +1600,7 @@ Err_Behandlung_temporaerDel:
     ''' </summary>
     Friend Function getRGString(ByVal mdsPersonen As clsMultiDS) As String
         Dim strSb As New Text.StringBuilder
-        Dim ainNull As Double
+        Dim rententrend As Double
         Dim field As String
         Dim sideEffect As Boolean
         Dim zv As String
@@ -1681,22 +1681,22 @@ Err_Behandlung_temporaerDel:
                 strSb.Append("  Zins J:" & runden("0" & persErgDR.Item("ErgZinsJub"), 2) & "%")
             End If
         End If
-        ainNull = 0.0#
+        rententrend = 0.0#
 
         field = personDR("Versorgungsart")
         If IsNumeric("" & persErg2DR("Rententrend")) Then
-            ainNull = runden(persErg2DR("Rententrend"), 2)
+            rententrend = runden(persErg2DR("Rententrend"), 2)
 
             ' A zero trend in persErg2 falls back to ArRenDynProz, except for Kapitalzusage.
             ' Example: trend 0 with ArRenDynProz 1,5 gives "Rententrend:1,5%".
-            If ainNull = 0 And Not (field = "Kapitalzusage") Then
-                If Not persDynDR("ArRenDynProz") Is DBNull.Value Then ainNull = runden(persDynDR("ArRenDynProz"), 2)
+            If rententrend = 0 And Not (field = "Kapitalzusage") Then
+                If Not persDynDR("ArRenDynProz") Is DBNull.Value Then rententrend = runden(persDynDR("ArRenDynProz"), 2)
             End If
         Else
-            If Not field = "Kapitalzusage" Then ainNull = runden(persDynDR("ArRenDynProz"), 2)
+            If Not field = "Kapitalzusage" Then rententrend = runden(persDynDR("ArRenDynProz"), 2)
 
         End If
-        strSb.Append("  Rententrend:" & runden(ainNull, 2) & "%")
+        strSb.Append("  Rententrend:" & runden(rententrend, 2) & "%")
 
         If IsNumeric("" & persErg2DR("gehaltstrend")) Then
             strSb.Append("  Gehaltstrend:" & runden(persErg2DR.Item("gehaltstrend"), 2) & "%")
