@@ -1053,7 +1053,7 @@ Err_Behandlung_originalReplace:
 
     Friend Function backupMDB() As String
 
-        Dim connInvestor As clsConn = Nothing
+        Dim connSicherung As clsConn = Nothing
         Dim fDialog As SaveFileDialog
         Dim result As DialogResult
 
@@ -1097,13 +1097,13 @@ Err_Behandlung_originalReplace:
 
         If komprimieren(fDialog.FileName, DATA_MDB) Then
             Dim connectionDetails As New clsLogin("admin", HPRDB.hppw(), "", fDialog.FileName, HPRDB.getProvider(fDialog.FileName), "", False, False)
-            connInvestor = connectionDetails.GetConn
-            connInvestor.Provider = HPRDB.getProvider(fDialog.FileName)
-            connInvestor.SetConn(connectionDetails.GetConnStr)
+            connSicherung = connectionDetails.GetConn
+            connSicherung.Provider = HPRDB.getProvider(fDialog.FileName)
+            connSicherung.SetConn(connectionDetails.GetConnStr)
             ' The backup is opened with its own connection and cleared of lock entries and user
             ' accounts, so the copy carries no locks and no stored users.
-            Call connInvestor.CallSQL("Delete from Sperren", True, False)
-            Call connInvestor.CallSQL("Delete from Benutzer", True, False)
+            Call connSicherung.CallSQL("Delete from Sperren", True, False)
+            Call connSicherung.CallSQL("Delete from Benutzer", True, False)
         End If
 
         globFrmBestand.ScreenWait(False, "")
