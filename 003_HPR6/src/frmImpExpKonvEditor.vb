@@ -187,12 +187,10 @@ Public Class frmImpExpKonvEditor
             ' A ".xlsx" path does not end in "xls", so it falls through to the Excel 12.0
             ' connection string.
             If (path.Trim.EndsWith("xls")) Then
-                Dim conexion As New OleDbConnection(String.Format("provider=Microsoft.Jet.OLEDB.4.0;Data Source='{0}';Extended Properties=Excel 8.0;IMEX=0;", path))
-                Return conexion
+                Return New OleDbConnection(String.Format("provider=Microsoft.Jet.OLEDB.4.0;Data Source='{0}';Extended Properties=Excel 8.0;IMEX=0;", path))
             End If
 
-            Dim conexion1 As New OleDbConnection(String.Format("provider=Microsoft.Jet.OLEDB.4.0;Data Source='{0}';Extended Properties=Excel 12.0;IMEX=0;", path))
-            Return conexion1
+            Return New OleDbConnection(String.Format("provider=Microsoft.Jet.OLEDB.4.0;Data Source='{0}';Extended Properties=Excel 12.0;IMEX=0;", path))
         Catch ex As Exception
 
         End Try
