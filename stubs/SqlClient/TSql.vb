@@ -96,11 +96,11 @@ Namespace Global.System.Data.SqlClient
         End Function
 
         ''' <summary>Muster eines Namens (bar oder in [ ]) bzw. eines Textes ('..' oder N'..').</summary>
-        Private Function nm(ByVal g As String) As String
+        Private Function namensMuster(ByVal g As String) As String
             Return "(?<" & g & ">\[(?:[^\]]|\]\])*\]|[\w$#@]+)"
         End Function
 
-        Private Function tx(ByVal g As String) As String
+        Private Function textMuster(ByVal g As String) As String
             Return "N?'(?<" & g & ">(?:[^']|'')*)'"
         End Function
 
@@ -136,27 +136,27 @@ Namespace Global.System.Data.SqlClient
         ''' </summary>
         Private Function anServer(ByVal conn As SqlConnection, ByVal sql As String) As DataTable
             Dim leer As New DataTable
-            Dim m As Match = passt(sql, "CREATE\s+DATABASE\s+" & nm("db"))
+            Dim m As Match = passt(sql, "CREATE\s+DATABASE\s+" & namensMuster("db"))
             If m.Success Then SqlInstanz.datenbankAnlegen(conn, wert(m, "db")) : Return leer
-            m = passt(sql, "DROP\s+DATABASE\s+" & nm("db"))
+            m = passt(sql, "DROP\s+DATABASE\s+" & namensMuster("db"))
             If m.Success Then SqlInstanz.datenbankLoeschen(conn, wert(m, "db")) : Return leer
-            m = passt(sql, "BACKUP\s+DATABASE\s+" & nm("db") & "\s+TO\s+DISK\s*=\s*" & tx("f"))
+            m = passt(sql, "BACKUP\s+DATABASE\s+" & namensMuster("db") & "\s+TO\s+DISK\s*=\s*" & textMuster("f"))
             If m.Success Then SqlInstanz.sichern(conn, wert(m, "db"), wert(m, "f")) : Return leer
-            m = passt(sql, "RESTORE\s+FILELISTONLY\s+FROM\s+DISK\s*=\s*" & tx("f"))
+            m = passt(sql, "RESTORE\s+FILELISTONLY\s+FROM\s+DISK\s*=\s*" & textMuster("f"))
             If m.Success Then Return SqlInstanz.dateiliste(wert(m, "f"))
-            m = passt(sql, "RESTORE\s+DATABASE\s+" & nm("db") & "\s+FROM\s+DISK\s*=\s*" & tx("f") & "(?<r>.*)")
+            m = passt(sql, "RESTORE\s+DATABASE\s+" & namensMuster("db") & "\s+FROM\s+DISK\s*=\s*" & textMuster("f") & "(?<r>.*)")
             If m.Success Then SqlInstanz.wiederherstellen(conn, wert(m, "db"), wert(m, "f"), Regex.IsMatch(m.Groups("r").Value, "\bREPLACE\b", Optionen)) : Return leer
-            m = passt(sql, "DBCC\s+SHRINKDATABASE\s*\(\s*(?:" & tx("t") & "|" & nm("db") & ")")
+            m = passt(sql, "DBCC\s+SHRINKDATABASE\s*\(\s*(?:" & textMuster("t") & "|" & namensMuster("db") & ")")
             If m.Success Then SqlInstanz.verkleinern(conn, If(m.Groups("t").Success, wert(m, "t"), wert(m, "db"))) : Return leer
-            m = passt(sql, "USE\s+" & nm("db"))
+            m = passt(sql, "USE\s+" & namensMuster("db"))
             If m.Success Then conn.ChangeDatabase(wert(m, "db")) : Return leer
-            m = passt(sql, "CREATE\s+LOGIN\s+" & nm("l") & "\s+(?:FROM\s+WINDOWS|WITH\s+PASSWORD\s*=\s*" & tx("p") & ")")
+            m = passt(sql, "CREATE\s+LOGIN\s+" & namensMuster("l") & "\s+(?:FROM\s+WINDOWS|WITH\s+PASSWORD\s*=\s*" & textMuster("p") & ")")
             If m.Success Then SqlInstanz.anmeldungAnlegen(conn, wert(m, "l"), If(m.Groups("p").Success, wert(m, "p"), Nothing)) : Return leer
-            m = passt(sql, "ALTER\s+LOGIN\s+" & nm("l") & "\s+WITH\s+PASSWORD\s*=\s*" & tx("p") & "(?:\s*,?\s*OLD_PASSWORD\s*=\s*" & tx("o") & ")?")
+            m = passt(sql, "ALTER\s+LOGIN\s+" & namensMuster("l") & "\s+WITH\s+PASSWORD\s*=\s*" & textMuster("p") & "(?:\s*,?\s*OLD_PASSWORD\s*=\s*" & textMuster("o") & ")?")
             If m.Success Then SqlInstanz.kennwortAendern(conn, wert(m, "l"), wert(m, "p"), If(m.Groups("o").Success, wert(m, "o"), Nothing)) : Return leer
-            m = passt(sql, "CREATE\s+USER\s+" & nm("u") & "\s+(?:FOR|FROM)\s+LOGIN\s+" & nm("l"))
+            m = passt(sql, "CREATE\s+USER\s+" & namensMuster("u") & "\s+(?:FOR|FROM)\s+LOGIN\s+" & namensMuster("l"))
             If m.Success Then SqlInstanz.benutzerAnlegen(conn, wert(m, "u"), wert(m, "l")) : Return leer
-            m = passt(sql, "CREATE\s+PROC(?:EDURE)?\s+(?:" & nm("s") & "\s*\.\s*)?" & nm("p"))
+            m = passt(sql, "CREATE\s+PROC(?:EDURE)?\s+(?:" & namensMuster("s") & "\s*\.\s*)?" & namensMuster("p"))
             If m.Success Then SqlInstanz.prozedurAnlegen(conn, wert(m, "p"), sql) : Return leer
             Return Nothing
         End Function
