@@ -236,7 +236,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
                 Return
             End If
             Dim lines As List(Of String) = druckzeilen(z, 100)
-            Dim next1 As Integer = 0
+            Dim naechsteZeile As Integer = 0
             Using pd As New Drawing.Printing.PrintDocument
                 pd.PrinterSettings = printerSettings
                 If pageSettings IsNot Nothing Then pd.DefaultPageSettings = pageSettings
@@ -245,12 +245,12 @@ Namespace CrystalDecisions.CrystalReports.Engine
                         Sub(sender As Object, e As Drawing.Printing.PrintPageEventArgs)
                             Dim y As Single = e.MarginBounds.Top
                             Dim h As Single = font.GetHeight(e.Graphics)
-                            While next1 < lines.Count AndAlso y + h <= e.MarginBounds.Bottom
-                                e.Graphics.DrawString(lines(next1), font, Drawing.Brushes.Black, e.MarginBounds.Left, y)
+                            While naechsteZeile < lines.Count AndAlso y + h <= e.MarginBounds.Bottom
+                                e.Graphics.DrawString(lines(naechsteZeile), font, Drawing.Brushes.Black, e.MarginBounds.Left, y)
                                 y += h
-                                next1 += 1
+                                naechsteZeile += 1
                             End While
-                            e.HasMorePages = next1 < lines.Count
+                            e.HasMorePages = naechsteZeile < lines.Count
                         End Sub
                     pd.Print()
                 End Using

@@ -82,9 +82,9 @@ Namespace CrystalDecisions.CrystalReports.Engine
                 doc.ReportDefinition.Sections.Add(sec)
             Next
             For Each s In x.Elements("Subreport")
-                Dim sub1 As New ReportDocument With {.Name = attr(s, "Name")}
-                lesen(sub1, s)
-                doc.Subreports.Add(sub1)
+                Dim unterbericht As New ReportDocument With {.Name = attr(s, "Name")}
+                lesen(unterbericht, s)
+                doc.Subreports.Add(unterbericht)
             Next
         End Sub
 
