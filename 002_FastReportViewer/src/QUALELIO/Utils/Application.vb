@@ -29,9 +29,9 @@ Public Module Application
     Private Function GetAssemblyProduct() As String
         Dim oEntryAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly
         If Attribute.IsDefined(oEntryAssembly, GetType(System.Reflection.AssemblyProductAttribute)) Then
-            Dim aaCompany As System.Reflection.AssemblyProductAttribute = CType(Attribute.GetCustomAttribute(oEntryAssembly,
+            Dim aaProduct As System.Reflection.AssemblyProductAttribute = CType(Attribute.GetCustomAttribute(oEntryAssembly,
                               GetType(System.Reflection.AssemblyProductAttribute)), System.Reflection.AssemblyProductAttribute)
-            Return aaCompany.Product
+            Return aaProduct.Product
         Else
             Return String.Empty
         End If
