@@ -48,23 +48,23 @@ Public Module Converter
     End Function
 
     Public Function ToInteger(convertValue As Object, Optional defaultValue As Integer = 0) As Integer
-        Dim hlp As Decimal = defaultValue
+        Dim intValue As Decimal = defaultValue
         If TypeOf (convertValue) Is Date Then
             Return defaultValue
-        ElseIf Not Integer.TryParse(ToString(convertValue, ""), hlp) Then
+        ElseIf Not Integer.TryParse(ToString(convertValue, ""), intValue) Then
             Return defaultValue
         End If
-        Return CInt(hlp)
+        Return CInt(intValue)
     End Function
 
     Public Function ToLong(convertValue As Object, Optional defaultValue As Long = 0L) As Long
-        Dim hlp As Decimal = defaultValue
+        Dim longValue As Decimal = defaultValue
         If TypeOf (convertValue) Is Date Then
             Return defaultValue
-        ElseIf Not Long.TryParse(ToString(convertValue, ""), hlp) Then
+        ElseIf Not Long.TryParse(ToString(convertValue, ""), longValue) Then
             Return defaultValue
         End If
-        Return CLng(hlp)
+        Return CLng(longValue)
     End Function
 
     Public Function ToShort(convertValue As Object, Optional defaultValue As Short = 0S) As Short
