@@ -154,7 +154,7 @@ Public Module General
             hpr5SystemConn = hprdblogin.GetConn
             hpr5SystemConn.Provider = getProvider(systemDBName)
             hpr5SystemConn.SetConn(hprdblogin.GetConnStr)
-            Dim ENTWUMG1 As Object
+            Dim jetProbe As Object
 
             ' an dieser Stelle wird ein Fehler geworfen, wenn man nicht das JET 4.0 verwendet, sondern eine 64 Bit Umgebung
             ' nutzt
@@ -168,7 +168,7 @@ Public Module General
             End Try
             ' The object is created only as a test. If "Microsoft.Jet.Oledb.4.0" cannot be
             ' created, the outer catch marks the process as 64 bit.
-            ENTWUMG1 = CreateObject("Microsoft.Jet.Oledb.4.0", "")
+            jetProbe = CreateObject("Microsoft.Jet.Oledb.4.0", "")
             ' Any exception in the outer block ends here, and so does a failure of the Jet check.
             ' That includes a failing connection set-up or a missing provider key, and in all
             ' these cases is64Bit becomes True.
