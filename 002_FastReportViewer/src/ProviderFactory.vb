@@ -114,22 +114,22 @@ Public Module providerFactory
 	''' <remarks>Neue 6.1.4</remarks>
 	Friend Function GetParameter(prov As AdoNetProvider, iName As String, type As Integer, val As Object) As IDataParameter
 		' Parameter size is 0 for DBNull, otherwise Len(val); a string value "abcde" gives size 5.
-		Dim x As Integer
+		Dim size As Integer
 		If IsDBNull(val) Then
-			x = 0
+			size = 0
 		Else
-			x = Len(val)
+			size = Len(val)
 		End If
 		Dim ret As IDataParameter
 		Select Case prov
             Case AdoNetProvider.OLEDB, AdoNetProvider.JET
                 ' type holds a SqlDbType number. For OleDb it is translated first and then cast to
                 ' OleDbType, because the two enums number their types differently.
-                ret = New OleDbParameter(iName, CType(GetOleDbTypeFromSqlDbType(CType(type, SqlDbType), AdoNetProvider.OLEDB), OleDbType), x)
+                ret = New OleDbParameter(iName, CType(GetOleDbTypeFromSqlDbType(CType(type, SqlDbType), AdoNetProvider.OLEDB), OleDbType), size)
             Case AdoNetProvider.SQLClient
-                ret = New SqlParameter(iName, CType(type, SqlDbType), x)
+                ret = New SqlParameter(iName, CType(type, SqlDbType), size)
             Case Else
-                ret = New SqlClient.SqlParameter(iName, CType(type, SqlDbType), x)
+                ret = New SqlClient.SqlParameter(iName, CType(type, SqlDbType), size)
 		End Select
 		' Value is set after construction, so DBNull is passed through unchanged.
 		ret.Value = val
@@ -165,32 +165,32 @@ Public Module providerFactory
             Case AdoNetProvider.OLEDB, AdoNetProvider.JET
                 Select Case iType
                     Case SqlDbType.BigInt
-                        Return 20
+                        Return OleDbType.BigInt
                     Case SqlDbType.Bit
-                        Return 11
+                        Return OleDbType.Boolean
                     Case SqlDbType.Char
-                        Return 129
+                        Return OleDbType.Char
                     Case SqlDbType.DateTime
-                        Return 135
+                        Return OleDbType.DBTimeStamp
                     Case SqlDbType.Decimal
-                        Return 14
+                        Return OleDbType.Decimal
                     Case SqlDbType.Int
-                        Return 3
+                        Return OleDbType.Integer
                     Case SqlDbType.NVarChar
-                        Return 202
+                        Return OleDbType.VarWChar
                     Case SqlDbType.SmallDateTime
-                        Return 7
+                        Return OleDbType.Date
                     Case SqlDbType.SmallInt
-                        Return 2
+                        Return OleDbType.SmallInt
                     Case SqlDbType.Text
-                        Return 203
+                        Return OleDbType.LongVarWChar
                     Case SqlDbType.VarChar
-                        Return 200
+                        Return OleDbType.VarChar
                     Case SqlDbType.Variant
-                        Return 12
+                        Return OleDbType.Variant
                     ' Unlisted SqlDbType values get the same result as NVarChar.
                     Case Else
-                        Return 202
+                        Return OleDbType.VarWChar
                 End Select
             Case AdoNetProvider.SQLClient
             Case Else
