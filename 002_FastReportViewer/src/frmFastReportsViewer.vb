@@ -813,15 +813,15 @@ Public Class frmFastReportsViewer
         fillOptionWithZA("ZAMassgeblich", "ZAMassgeblich")
 
         'Verwendung des Stichtages für 7-Jahreszinskriterium etc.
-        Dim st2 As New DateTime(2022, 12, 31)
+        Dim stichtag As New DateTime(2022, 12, 31)
         Try
             Dim ds = New clsMultiDS("SELECT Stichtag FROM RechengrundlagenAllgemein", "RechengrundlagenAllgemein", hpr5conn, False, Nothing, False)
-            st2 = ds.DataTable("RechengrundlagenAllgemein").Rows(0).Item(0)
+            stichtag = ds.DataTable("RechengrundlagenAllgemein").Rows(0).Item(0)
             ds = Nothing
         Catch ex As Exception
         End Try
 
-        fillOptions(P_STICHTAG, st2)
+        fillOptions(P_STICHTAG, stichtag)
 
 
         Dim headline As String = report.Headline
@@ -918,12 +918,12 @@ Public Class frmFastReportsViewer
         End If
     End Sub
 
-    Private Sub fillOptionWithZA(key2 As String, key1 As String)
-        Dim str As String = getSysPar(key1, 0)
+    Private Sub fillOptionWithZA(paramKey As String, sysParKey As String)
+        Dim str As String = getSysPar(sysParKey, 0)
         If str.Trim <> "" Then
-            fillOptions(key2, str)
+            fillOptions(paramKey, str)
         Else
-            fillOptions(key2, 0)
+            fillOptions(paramKey, 0)
         End If
 
     End Sub
@@ -1021,8 +1021,7 @@ Public Class frmFastReportsViewer
 
 
         ' For a person list, tables filtered by all three of pid, mid and bid get their pid
-        ' condition replaced by an IN over value, and the pid parameter is dropped. Here bid is
-        ' true when a pid parameter exists and bsid when a bid parameter exists. The rebuilt
+        ' condition replaced by an IN over value, and the pid parameter is dropped. The rebuilt
         ' SelectCommand is entirely lowercase.
         If kategorie = "Person" And type.Equals(frmFastReportsViewer.CustomType.Personen) Then
             Dim dataConnection As DataConnectionBase = Me.openReport.Dictionary.Connections(0)
@@ -1030,10 +1029,10 @@ Public Class frmFastReportsViewer
             If TypeOf dataConnection Is MsAccessDataConnection Then
                 Dim conn = DirectCast(dataConnection, MsAccessDataConnection)
                 For i As Integer = 0 To conn.Tables.Count - 1
-                    Dim bid As Boolean = Not findParameter("pid", conn.Tables(i)) Is Nothing
-                    Dim mid As Boolean = Not findParameter("mid", conn.Tables(i)) Is Nothing
-                    Dim bsid As Boolean = Not findParameter("bid", conn.Tables(i)) Is Nothing
-                    If bid And mid And bsid Then
+                    Dim hasPid As Boolean = Not findParameter("pid", conn.Tables(i)) Is Nothing
+                    Dim hasMid As Boolean = Not findParameter("mid", conn.Tables(i)) Is Nothing
+                    Dim hasBid As Boolean = Not findParameter("bid", conn.Tables(i)) Is Nothing
+                    If hasPid And hasMid And hasBid Then
                         Dim sel As String = conn.Tables(i).SelectCommand.ToLower
                         If sel.Contains("where") Then
                             ' Split removes empty entries, so part1 is the text before the first
@@ -1067,10 +1066,10 @@ Public Class frmFastReportsViewer
             If TypeOf dataConnection Is OleDbDataConnection Then
                 Dim conn = DirectCast(dataConnection, OleDbDataConnection)
                 For i As Integer = 0 To conn.Tables.Count - 1
-                    Dim bid As Boolean = Not findParameter("pid", conn.Tables(i)) Is Nothing
-                    Dim mid As Boolean = Not findParameter("mid", conn.Tables(i)) Is Nothing
-                    Dim bsid As Boolean = Not findParameter("bid", conn.Tables(i)) Is Nothing
-                    If bid And mid And bsid Then
+                    Dim hasPid As Boolean = Not findParameter("pid", conn.Tables(i)) Is Nothing
+                    Dim hasMid As Boolean = Not findParameter("mid", conn.Tables(i)) Is Nothing
+                    Dim hasBid As Boolean = Not findParameter("bid", conn.Tables(i)) Is Nothing
+                    If hasPid And hasMid And hasBid Then
                         Dim sel As String = conn.Tables(i).SelectCommand.ToLower
                         If sel.Contains("where") Then
                             Dim part1 As String = sel.Split(New String() {"where"}, 2, StringSplitOptions.RemoveEmptyEntries)(0)
@@ -1107,11 +1106,11 @@ Public Class frmFastReportsViewer
             If TypeOf dataConnection Is MsAccessDataConnection Then
                 Dim conn = DirectCast(dataConnection, MsAccessDataConnection)
                 For i As Integer = 0 To conn.Tables.Count - 1
-                    Dim mid As Boolean = Not findParameter("mid", conn.Tables(i)) Is Nothing
-                    Dim bsid As Boolean = Not findParameter("bid", conn.Tables(i)) Is Nothing
+                    Dim hasMid As Boolean = Not findParameter("mid", conn.Tables(i)) Is Nothing
+                    Dim hasBid As Boolean = Not findParameter("bid", conn.Tables(i)) Is Nothing
 
 
-                    If mid And bsid Then
+                    If hasMid And hasBid Then
                         Dim sel As String = conn.Tables(i).SelectCommand.ToLower
                         If sel.Contains("where") Then
                             Dim pos As Integer = sel.LastIndexOf("where")
@@ -1146,10 +1145,10 @@ Public Class frmFastReportsViewer
             If TypeOf dataConnection Is OleDbDataConnection Then
                 Dim conn = DirectCast(dataConnection, OleDbDataConnection)
                 For i As Integer = 0 To conn.Tables.Count - 1
-                    Dim mid As Boolean = Not findParameter("mid", conn.Tables(i)) Is Nothing
-                    Dim bsid As Boolean = Not findParameter("bid", conn.Tables(i)) Is Nothing
+                    Dim hasMid As Boolean = Not findParameter("mid", conn.Tables(i)) Is Nothing
+                    Dim hasBid As Boolean = Not findParameter("bid", conn.Tables(i)) Is Nothing
 
-                    If mid And bsid Then
+                    If hasMid And hasBid Then
                         Dim sel As String = conn.Tables(i).SelectCommand.ToLower
                         If sel.Contains("where") Then
                             Dim pos As Integer = sel.LastIndexOf("where")
@@ -1718,8 +1717,7 @@ Public Class frmFastReportsViewer
         Try
             Dim mandanten As String = mandantId & ""
 
-            Dim ds1 As New clsMultiDS("Select * from Mandant where id in (" & mandanten & ") order by Mitglied,MandantName", P_MANDANT, hpr5conn, False, Nothing, False)
-            Return ds1
+            Return New clsMultiDS("Select * from Mandant where id in (" & mandanten & ") order by Mitglied,MandantName", P_MANDANT, hpr5conn, False, Nothing, False)
         Catch ex As Exception
             MsgBox("Fehler in Zeile 1363: " + ex.Message, MsgBoxStyle.Information, "")
             Return Nothing
