@@ -77,7 +77,7 @@ Public Class WizardElement(Of T)
     Private funcValidate As Func(Of T, Boolean)
 
     Public Shared Function Init(id As String, title As String, header As String, description As String, quesion As String, [dropDown] As Boolean, ParamArray values As T()) As WizardElement(Of T)
-        Dim ret As New WizardElement(Of T)() With {
+        Return New WizardElement(Of T)() With {
             .ID = id,
             .Title = title,
             .Header = header,
@@ -88,10 +88,9 @@ Public Class WizardElement(Of T)
             .Possibilities = values.ToList(),
             .NeedsAnswer = New Dictionary(Of String, List(Of T))()
         }
-        Return ret
     End Function
     Public Shared Function InitMulti(id As String, title As String, header As String, description As String, quesion As String, ParamArray values As T()) As WizardElement(Of T)
-        Dim ret As New WizardElement(Of T)() With {
+        Return New WizardElement(Of T)() With {
                 .ID = id,
                 .Title = title,
                 .Header = header,
@@ -102,7 +101,6 @@ Public Class WizardElement(Of T)
                 .Possibilities = values.ToList(),
                  .NeedsAnswer = New Dictionary(Of String, List(Of T))()
             }
-        Return ret
     End Function
     ''' <summary>
     ''' With an argument, walks back from that element instead of this one. It returns the element
