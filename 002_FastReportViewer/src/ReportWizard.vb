@@ -40,17 +40,17 @@ Public Class ReportWizard
         Dim ret = WizardElement(Of String).Init(
             "type", "Wählen Sie einen Typ aus!", "Bitte wählen Sie einen Typ für den Bericht aus!", "Bitte wählen Sie einen Typ für den Bericht!" & vbNewLine & "Liste entspricht einer Übersicht von Personen oder Mandanten" & vbNewLine & "Detail entspricht einem Ergebnis-Bericht" & vbNewLine & "Grafik entspricht einem Bericht mit einer grafischen Darstellung", "Welchen Typ benötigen Sie?", True, "Liste", "Detail", "Grafik", ""
         )
-        Dim element = WizardElement(Of String).Init(
+        Dim dataElement = WizardElement(Of String).Init(
             "data", "Wählen Sie die Daten aus!", "Bitte wählen Sie die Daten aus, welche Sie benötigen!", "Bitte wählen Sie die Daten zwischen Mandanten und Personen!", "Welche Daten benötigen Sie?", True, "Mandanten", "Personen", ""
          )
-        Dim element2 = WizardElement(Of String).InitMulti(
+        Dim moduleElement = WizardElement(Of String).InitMulti(
             "module", "Wählen Sie Module aus!", "Bitte wählen Sie Module aus!", "Bitte wählen Sie mindestens ein Modul! (Versorgung, Jubiläum, Altersteilzeit, Beihilfe)", "Welche Module wollen Sie wählen?", "Versorgung", "Jubiläum", "Altersteilzeit", "Beihilfe"
         )
-        Dim element3 = WizardElement(Of String).InitMulti(
+        Dim extensionElement = WizardElement(Of String).InitMulti(
             "extension", "Wählen Sie Erweiterungen aus!", "Bitte wählen Sie Erweiterungen aus!", "Bitte wählen Sie zusätzliche Erweiterungen aus!", "Welche Erweiterungen benötigen Sie?", "Vergleichszins", "Zinsaufwand", "Unterschiedsbetrag", "Unverfallbar", "Modifikation", "Prognose", "Vektoren", "Liquidität"
         )
         ' ret stays the head of type, data, module, extension.
-        ret.add(element).add(element2).add(element3)
+        ret.add(dataElement).add(moduleElement).add(extensionElement)
         Return ret
     End Function
 End Class
