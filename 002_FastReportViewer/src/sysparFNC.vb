@@ -249,18 +249,18 @@ Module sysparFNC
             Catch ex As Exception
                 'Ausnahme: bei Exception sollte einfach die Änderungen zusammenmischen
                 '   merge übernimmt die details nicht.
-                Dim stmp As String
+                Dim sql As String
                 ' After a failed update, all stored rows of the data set are read again. This uses
                 ' General.hpr5conn and rechengrundlagen.SQLBestand, not the connection given to
                 ' initSysPar, and the in-memory values are merged into those rows.
                 If rechengrundlagen.SQLBestand > -1 Then
-                    stmp = "select * from syspar WHERE SQLBestand=" & rechengrundlagen.SQLBestand
+                    sql = "select * from syspar WHERE SQLBestand=" & rechengrundlagen.SQLBestand
                 ElseIf General.hpr5conn.server = serverTyp.ACCESS Then
-                    stmp = "select * from syspar"
+                    sql = "select * from syspar"
                 Else
-                    stmp = "select * from syspar WHERE SQLBestand is Null"
+                    sql = "select * from syspar WHERE SQLBestand is Null"
                 End If
-                Dim mds As New clsMultiDS(stmp, "syspar", General.hpr5conn, False, Nothing, False)
+                Dim mds As New clsMultiDS(sql, "syspar", General.hpr5conn, False, Nothing, False)
                 Dim dt As DataTable = mds.DataTable("syspar")
                 Dim dv As DataView = mds.DataTable("syspar").DefaultView
                 For Each dr As DataRow In dtSysPar.Rows() 'Liste zu übertragender Werte hat Vorrang, da neuer als gespeicherte Dataset 
