@@ -708,7 +708,7 @@ Module Eakte
     ''' </summary>
     Friend Function saveEakte(ByVal eakteDat As String) As Boolean
         Try
-            Dim rc1 As Boolean
+            Dim dateiAngelegt As Boolean
 
             Dim mitgliedNummer As String
 
@@ -732,14 +732,14 @@ Module Eakte
             ' Any page in a visible viewer sends the save down the scan path.
             If Not (dynamicDotNetTwain Is Nothing) AndAlso (dynamicDotNetTwain.HowManyImagesInBuffer > 0 And dynamicDotNetTwain.Visible) Then
 
-                rc1 = eaNeueDateiScanned(mitgliedNummer, CLng(txtMpMandantId.Text), txtEakteInhalt.Text, CDate(eakteDat))
-                If rc1 Then GoTo goAhead
+                dateiAngelegt = eaNeueDateiScanned(mitgliedNummer, CLng(txtMpMandantId.Text), txtEakteInhalt.Text, CDate(eakteDat))
+                If dateiAngelegt Then GoTo goAhead
                 Return False
             End If
 
             If eaktePlausi(txtEakteDatei, txtEakteInhalt) = False Then Return False
-            rc1 = eaNeueDatei(mitgliedNummer, CLng(txtMpMandantId.Text), txtEakteInhalt.Text, txtEakteDatei.Text, CDate(eakteDat))
-            If Not rc1 Then Return False
+            dateiAngelegt = eaNeueDatei(mitgliedNummer, CLng(txtMpMandantId.Text), txtEakteInhalt.Text, txtEakteDatei.Text, CDate(eakteDat))
+            If Not dateiAngelegt Then Return False
             ' deleteOriginal depends on which toolbar button was clicked last. The queued paths
             ' are deleted only in closeEA, never during the save. Moved files and files under the
             ' archive root are not queued.
