@@ -1,5 +1,5 @@
 ' Stand-in für den Berechnungs-Webdienst des Herstellers (Übertragung: Senden, Empfangen, Berechnungs-Automatisierung,
-' Benutzerverwaltung, Statistik), so wie HPR6 ihn über BaseAPI ruft (UserApi, StatisticsApi, HprApi in OBTAZA/NorrerioApi.vb):
+' Benutzerverwaltung, Statistik), so wie HPR6 ihn über BaseAPI ruft (UserApi, StatisticsApi, HprApi in HprApi.vb):
 ' basisUrl/teil/aktion?name=wert&, Antwort JSON mit Status 200, Fehler mit HTTP-Fehlerstatus und {"error": "..."}.
 ' - user: Benutzer mit Schlüssel (token), Lizenz, E-Mail und Art ("calculation" verwaltet die Benutzer seiner Lizenz, "user"
 '   erfasst); input/output zählen, was für ihn in den Warteschlangen liegt.
