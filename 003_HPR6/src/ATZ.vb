@@ -1226,7 +1226,7 @@ Friend Module ATZ
             Case 0
                 barwertfaktor = vmb.F_atzaxza12(vonalter, zins, bisalter, 12)   '12 gilt für alle
             Case Is > 0
-                diffm = CInt(diff)
+                diffm = diff
                 bw1 = vmb.F_atzaxza12(vonalter, zins, bisalter, 12)
                 bw2 = vmb.F_atzaxza12(vonalter, zins, bisalter + 1, 12)
                 barwertfaktor = bw1 + (diffm / 12 * (bw2 - bw1))

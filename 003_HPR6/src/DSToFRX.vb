@@ -1477,7 +1477,7 @@ Module DSToFRX
                                 Exit While
                             Else
                                 If s.ToLower.EndsWith("true") Then
-                                    rPerson("Header" & counter) = CStr(s).Split(",")(0).Trim
+                                    rPerson("Header" & counter) = s.Split(",")(0).Trim
                                     counter += 1
                                     If counter > 13 Then
                                         Exit While

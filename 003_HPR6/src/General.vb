@@ -49,7 +49,7 @@ Friend Module General
 
         ' Appending "/.." and reading FullName resolves to the parent folder, so the version
         ' folder sits next to the application data folder, not inside it.
-        Dim benutzerdaten As String = CType(New System.IO.FileInfo(allUser & "/..").FullName & IO.Path.DirectorySeparatorChar & version, String)
+        Dim benutzerdaten As String = New System.IO.FileInfo(allUser & "/..").FullName & IO.Path.DirectorySeparatorChar & version
 
         If Not My.Computer.FileSystem.DirectoryExists(benutzerdaten) Then
             My.Computer.FileSystem.CreateDirectory(benutzerdaten)

@@ -26,7 +26,7 @@ Module gutachten
 
             If GlobalVars.option_eakte Then
                 ' The tick count of the time of day keeps names distinct between runs.
-                tempfile = CType(SpecialDirectories.CurrentUserApplicationData & "\" & Now.TimeOfDay.Ticks & "guta.pdf", String)
+                tempfile = SpecialDirectories.CurrentUserApplicationData & "\" & Now.TimeOfDay.Ticks & "guta.pdf"
                 rv.exportToPdf(report.Trim(), frageLaufendenVorgang, mid, artVorgang, tempfile)
                 If Not IO.File.Exists(tempfile) Then
                     MsgBox("Datei " & tempfile & " konnte nicht erstellt werden", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "HPR Pensionsrückstellung")

@@ -1956,12 +1956,12 @@ L0:
         grdFelder.EndEdit()
 
         Dim i As Int32
-        For i = 0 To CInt(grdFelder.Rows.Count) - 1
-            grdFelder.Rows(CInt(i)).Cells(5).Value = Format(CInt(grdFelder.Rows(CInt(i)).Cells(5).Value), "000")
+        For i = 0 To grdFelder.Rows.Count - 1
+            grdFelder.Rows(i).Cells(5).Value = Format(CInt(grdFelder.Rows(i).Cells(5).Value), "000")
         Next
         grdFelder.Sort(grdFelder.Columns("Nr"), System.ComponentModel.ListSortDirection.Ascending)
-        For i = 0 To CInt(grdFelder.Rows.Count) - 1
-            grdFelder.Rows(CInt(i)).Cells(5).Value = CInt(grdFelder.Rows(CInt(i)).Cells(5).Value)
+        For i = 0 To grdFelder.Rows.Count - 1
+            grdFelder.Rows(i).Cells(5).Value = CInt(grdFelder.Rows(i).Cells(5).Value)
         Next
     End Sub
 
