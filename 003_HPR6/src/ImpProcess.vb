@@ -191,15 +191,15 @@ Public Class ImpProcess
     Protected Sub update(ByVal sender As Object, ByVal e As ProgressChangedEventArgs) Handles Me.ProgressChanged
         Try
             If TypeOf e.UserState Is Result Then
-                Dim resutl As Result = e.UserState
-                frm.txtImpExpGelesen.Text = resutl.gelesen
-                frm.txtImpExpFehlerfrei.Text = resutl.fehlerfrei
-                frm.txtImpExpFehlerhaft.Text = resutl.fehlerhaft
+                Dim res As Result = e.UserState
+                frm.txtImpExpGelesen.Text = res.gelesen
+                frm.txtImpExpFehlerfrei.Text = res.fehlerfrei
+                frm.txtImpExpFehlerhaft.Text = res.fehlerhaft
 
-                frm.txtImpExpErstellt.Text = resutl.erstellt
-                frm.txtImpExpAktualisiert.Text = resutl.aktualisiert
-                frm.txtImpExpUngueltig.Text = resutl.ungueltig
-                frm.txtImpExpTime.Text = "" & (timeToConvert + ((DateTimeOffset.UtcNow.ToUnixTimeMilliseconds - resutl.start) / 1000))
+                frm.txtImpExpErstellt.Text = res.erstellt
+                frm.txtImpExpAktualisiert.Text = res.aktualisiert
+                frm.txtImpExpUngueltig.Text = res.ungueltig
+                frm.txtImpExpTime.Text = "" & (timeToConvert + ((DateTimeOffset.UtcNow.ToUnixTimeMilliseconds - res.start) / 1000))
                 If frm.pbImportExport.Maximum > frm.pbImportExport.Value Then
                     ' Each Result report adds 4 to the bar. About 23 reports after the value 10
                     ' from reading fill the bar to 100, and the value is capped at Maximum.
@@ -280,11 +280,11 @@ Public Class ImpProcess
             Dim cn As System.Data.OleDb.OleDbConnection = ImportExport.connect(path)
             'Select all.
             Dim da As New System.Data.OleDb.OleDbDataAdapter("select * FROM [" & table & "$]", cn)
-            Dim ds1 As New DataSet
+            Dim ds As New DataSet
             'Fill the DataSet.
-            da.Fill(ds1)
+            da.Fill(ds)
             cn.Close()
-            Return ds1
+            Return ds
         Catch ex As Exception
             msgs(-1) = ex.Message
             Throw

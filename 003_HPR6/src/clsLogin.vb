@@ -123,8 +123,8 @@ Public Class clsConn
             Dim proVersion As DataTable
             ' SetConn passes itself here, so privCN and its connection string are already set when
             ' this query is built.
-            Dim ds8 As New clsMultiDS("SELECT SERVERPROPERTY('productversion') as productversion, SERVERPROPERTY ('productlevel') as productlevel, SERVERPROPERTY ('edition') as edition", "X", conn, False, Nothing, False)
-            proVersion = ds8.DataTable("X")
+            Dim ds As New clsMultiDS("SELECT SERVERPROPERTY('productversion') as productversion, SERVERPROPERTY ('productlevel') as productlevel, SERVERPROPERTY ('edition') as edition", "X", conn, False, Nothing, False)
+            proVersion = ds.DataTable("X")
             If proVersion.Rows.Count > 0 Then
                 Dim version As String = proVersion.Rows(0)("productversion").ToString
                 ' The major version is the text before the first dot: "10.50.1600.1" gives
