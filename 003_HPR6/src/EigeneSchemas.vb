@@ -42,7 +42,7 @@ Module EigeneSchemas
         For Each f As Column In schema.Columns
             ' Every field name gets a trailing comma, e.g. columns "mnr" and "persnr" give
             ' "mnr,persnr,". With no columns the stored value is "".
-            strField = strField & f.fi & ","
+            strField = strField & f.ColumnName & ","
         Next
 
         ' Daten aus Felder zusammenbasteln
@@ -224,13 +224,13 @@ End Module
 Public Class Column
     Sub New(Optional ByVal table As String = "", Optional ByVal column As String = "", Optional ByVal label As String = "")
         Me.Table = table
-        Me.fi = column
+        Me.ColumnName = column
         Me.Label = label
     End Sub
 
     Private strTable As String
 
-    Public Property fi As String
+    Public Property ColumnName As String
         Get
             Return strColumn
         End Get

@@ -32,7 +32,7 @@ Public Class ImpExpBeamtenrecht
                 If zeile IsNot Nothing Then
 
                     For Each item As Column In Columns
-                        ColumnNames.Add(item.fi)
+                        ColumnNames.Add(item.ColumnName)
                     Next
 
                     ' Row 0 is the header and is skipped. Fields are matched to Columns by

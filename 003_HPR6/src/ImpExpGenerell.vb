@@ -92,9 +92,9 @@ Public Class ImpExpGenerell
                                 For Each col As Column In Columns
                                     ' Blank cells leave existing person fields unchanged.
                                     If col.Table = "Person" And htImportZeile(col.Label).Trim <> "" Then
-                                        Dim item As DataColumn = drPers.Table.Columns(col.fi)
+                                        Dim item As DataColumn = drPers.Table.Columns(col.ColumnName)
                                         Dim value As String = htImportZeile(col.Label)
-                                        drPers(col.fi) = convertToDataType(item, value)
+                                        drPers(col.ColumnName) = convertToDataType(item, value)
                                     End If
                                 Next
 
@@ -113,13 +113,13 @@ Public Class ImpExpGenerell
                                         'finde Record von neuer Dynamik Tabelle
                                         Dim drDyn As DataRow = mds.DataTable(col.Table).Rows(0)
                                         'setze feld der Spalte auf Wert der Spalte von Zeile der Importdatei
-                                        Dim item As DataColumn = drDyn.Table.Columns(col.fi)
+                                        Dim item As DataColumn = drDyn.Table.Columns(col.ColumnName)
                                         Dim value As String = htImportZeile(col.Label)
 
                                         ' Blank values here are written as empty, zero, False or
                                         ' DBNull, which is different from how Person fields are
                                         ' handled.
-                                        drDyn(col.fi) = convertToDataType(item, value)
+                                        drDyn(col.ColumnName) = convertToDataType(item, value)
                                     End If
                                 Next
                                 For Each item In foreignTables
@@ -180,7 +180,7 @@ Public Class ImpExpGenerell
                     Dim strZeile As New List(Of String)
                     For Each col As Column In Columns
                         ' Mitglied comes from the Mandant row whose id equals the person's mid.
-                        If col.fi.ToLower() = "mitglied" Then
+                        If col.ColumnName.ToLower() = "mitglied" Then
                             For Each dr As DataRow In mds.DataTable("Mandant").Rows
                                 If dr("id") = mds.DataTable("Person").Rows(i)("mid") Then
                                     strZeile.Add("""" & dr("mitglied").Replace(Separator, "*sep*") & """")
@@ -200,7 +200,7 @@ Public Class ImpExpGenerell
                                 treffer = mds.DataTable(col.Table).Select("persId=" & drPerson("id").ToString)
                             End If
                             Dim strWert As String = ""
-                            If treffer.Length > 0 Then strWert = treffer(0).Item(col.fi).ToString()
+                            If treffer.Length > 0 Then strWert = treffer(0).Item(col.ColumnName).ToString()
                             strZeile.Add("""" & strWert.Replace("""", "'").Replace(Separator, "*sep*") & """")
                         End If
                     Next
@@ -347,10 +347,10 @@ Public Class ImpExpGenerell
         For Each col As Column In Columns
             If Not tables.ContainsKey(col.Table.Trim) Then
                 Dim list As New List(Of String)
-                list.Add(col.fi)
+                list.Add(col.ColumnName)
                 tables.Add(col.Table.Trim, list)
             Else
-                tables(col.Table.Trim).Add(col.fi)
+                tables(col.Table.Trim).Add(col.ColumnName)
             End If
         Next
 
