@@ -261,7 +261,7 @@ Module API
                     Dim cell As DataGridViewTextBoxCell = r.Cells(2)
                     ' The field cell is compared trimmed and case-sensitively, and it must not be
                     ' Nothing or ToString throws. Only the first matching row is ticked.
-                    If cell.Value.ToString.Trim = c.fi Then
+                    If cell.Value.ToString.Trim = c.ColumnName Then
                         checked.Value = True
                         Exit For
                     End If
@@ -277,7 +277,7 @@ Module API
                     ' Grid column layout used throughout this module: 0 selected, 1 label, 2 field
                     ' name, 3 table, 4 empty, 5 position counted from 1. A built-in schema lists
                     ' exactly its own columns, all selected.
-                    grdImpExpSchemaFelder.Rows.Add(New Object() {True, c.Label, c.fi, c.Table, "", idx})
+                    grdImpExpSchemaFelder.Rows.Add(New Object() {True, c.Label, c.ColumnName, c.Table, "", idx})
                     idx += 1
                 Next
             End If
