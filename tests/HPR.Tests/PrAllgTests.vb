@@ -21,7 +21,7 @@ Public Class PrAllgTests
 
     <Fact>
     Public Sub BetragAusDerMaskeKommtAlsZahlInDieDatenbankUndZurueck()
-        ' FrmBestand.13/frmATZ: numToText fills the field, screenToDb writes it back to a number column.
+        ' FrmBestand/frmATZ: numToText fills the field, screenToDb writes it back to a number column.
         Dim dt As New DataTable("Person")
         dt.Columns.Add("AufstockungsBetrag", GetType(Double))
         Dim dr As DataRow = dt.NewRow
@@ -49,7 +49,7 @@ Public Class PrAllgTests
 
     <Fact>
     Public Sub IsDatumPrueftDieEingabe()
-        ' An empty leaving date is allowed (FrmBestand.23, frmBestandFunc).
+        ' An empty leaving date is allowed (FrmBestand, frmBestandFunc).
         Assert.True(PrAllg.isDatum(""))
         Assert.True(PrAllg.isDatum("15.03.1960"))
         Assert.False(PrAllg.isDatum("31.02.2020"))
@@ -90,7 +90,7 @@ Public Class PrAllgTests
 End Class
 
 ''' <summary>
-''' The calculation reads its mortality tables through vmb.lade_heubecktafeln1998 (vma.2,
+''' The calculation reads its mortality tables through vmb.lade_heubecktafeln1998 (vma,
 ''' BerechnungsAutomatisierung). The test makes a small Access file (a
 ''' SQLite file for the Jet replacement) in the format of the Richttafel tables. It sets the
 ''' connection in GlobalVars, so it runs in the collection "GlobalVars", not beside other tests
