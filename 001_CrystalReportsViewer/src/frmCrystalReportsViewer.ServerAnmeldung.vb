@@ -14,7 +14,7 @@ Partial Public Class frmCrystalReportsViewer
 
         ' The file name match ignores case, so any path ending in HPR602T.RPT takes this branch
         ' and always uses SQL authentication.
-        If reportDocument.FileName.ToUpper.ToUpper.EndsWith("HPR602T.RPT") Then
+        If reportDocument.FileName.ToUpper.EndsWith("HPR602T.RPT") Then
             'SQL Server login for new report
             Dim connInfo As Object
             connInfo = crlb.newObject("CrystalDecisions.Shared.ConnectionInfo", Nothing)

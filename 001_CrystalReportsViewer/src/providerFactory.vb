@@ -168,12 +168,12 @@ Public Module providerFactory
 
         ' The size comes from the value. For a string, Len gives its character count, e.g.
         ' "Müller" gives 6. DBNull gives 0 explicitly, and so does Nothing.
-        Dim x As Integer
+        Dim size As Integer
         ' Feldlaenge ermitteln
         If IsDBNull(val) Then
-            x = 0
+            size = 0
         Else
-            x = Len(val)
+            size = Len(val)
         End If
         ' String-Feld = Feldlaenge zuordnen
 
@@ -184,14 +184,14 @@ Public Module providerFactory
             Case AdoNetProvider.JET, AdoNetProvider.OLEDB
                 ' The SqlDbType code is translated, because OleDbParameter expects an OleDbType.
                 ' Passing OLEDB instead of prov gives the same mapping for JET.
-                dataParameter = New OleDbParameter(iName, CType(GetOleDbTypeFromSqlDbType(CType(type, SqlDbType), AdoNetProvider.OLEDB), OleDbType), x)
+                dataParameter = New OleDbParameter(iName, CType(GetOleDbTypeFromSqlDbType(CType(type, SqlDbType), AdoNetProvider.OLEDB), OleDbType), size)
 
             Case AdoNetProvider.SQLClient
 
-                dataParameter = New SqlParameter(iName, CType(type, SqlDbType), x)
+                dataParameter = New SqlParameter(iName, CType(type, SqlDbType), size)
 
             Case Else
-                dataParameter = New SqlParameter(iName, CType(type, SqlDbType), x)
+                dataParameter = New SqlParameter(iName, CType(type, SqlDbType), size)
 
         End Select
         ' The value is assigned after construction, so the size computed above stays in place.
