@@ -166,8 +166,6 @@ Partial Public Class frmCrystalReportsViewer
             Catch
             End Try
 
-            hprVersion = hprVersion 'Merken der Daten
-
             ' This matches "Person", "DirtyPerson" and "NewPerson" regardless of case. The person
             ' data is also loaded for any other category when a person was handed in, because the
             ' category list offers Person whatever category the viewer opened with.

@@ -202,7 +202,7 @@ Public Class frmWizard
                 element.Answer = fieldText
                 Application.DoEvents()
             Else
-                Dim listBox = DirectCast(DirectCast(pnlField.Controls(0), ListBox), CheckedListBox)
+                Dim listBox = DirectCast(pnlField.Controls(0), CheckedListBox)
                 ' With nothing checked the upper bound is -1, giving an empty array and an empty
                 ' answer.
                 Dim selections(listBox.CheckedItems.Count - 1) As String
