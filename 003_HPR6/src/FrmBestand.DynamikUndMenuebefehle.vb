@@ -625,7 +625,7 @@ Partial Friend Class FrmBestand
         kf.Dispose()
     End Sub
 
-    Private Sub mnuInfo_Click_1(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuInfo.Click
+    Private Sub mnuInfo_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuInfo.Click
         Dim frm As New FrmHprInfo
         frm.Text = "Info über HPR Pensionsrückstellung"
         frm.ShowDialog()

@@ -298,7 +298,7 @@ Partial Friend Class FrmBestand
         MessageBox.Show(txtRechengrundlagen.Text, "Hinweise", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
-    Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles cmdReportsSpeichern.Click
+    Private Sub cmdReportsSpeichern_Click(sender As Object, e As EventArgs) Handles cmdReportsSpeichern.Click
         globFrmBestand.ScreenWait(True, "")
         ReportViewer.saveSettingsFromGridView(grdReports)
         globFrmBestand.ScreenWait(False, "")

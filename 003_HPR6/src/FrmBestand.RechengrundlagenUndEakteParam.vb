@@ -458,7 +458,7 @@ Partial Class FrmBestand
 
     End Sub
 
-    Private Sub tlEakteFirst_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlEakteFirst.Click
+    Private Sub tlEakteFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlEakteFirst.Click
         eakteMoveFirst()
 
     End Sub
