@@ -43,8 +43,8 @@ Partial Public Class frmCrystalReportsViewer
                 Dim perstw As DataTable = ba.DataTable("perstw")
                 Dim dv1 As DataView = ba.DataTable("perserg").DefaultView
                 For Each pe In ba.DataTable("person").Rows
-                    ' An error on one person stops that person's remaining rows. Sums already
-                    ' added stay, and the loop moves on to the next person.
+                    ' An error on one person stops that person's remaining rows with a message. Sums
+                    ' already added stay, and the loop moves on to the next person.
                     Try
                         TWFs = perstw.Select("persid=" & pe("id"))
 
@@ -227,7 +227,7 @@ Partial Public Class frmCrystalReportsViewer
 
                         Next
                     Catch ex As Exception
-
+                        MsgBox("Fehler bei Person " & pe("id").ToString & ": " & ex.Message, MsgBoxStyle.Information, "")
                     End Try
 
                 Next

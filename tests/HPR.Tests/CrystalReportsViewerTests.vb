@@ -158,4 +158,62 @@ Public Class CrystalReportsViewerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Teilwertentwicklung_Beihilfe_meldet_den_Fehler_bei_einer_Person()
+        Dim db = Path.Combine(ordner, "bestand.hpr")
+        File.Copy(Path.Combine(DatenbankTests.hpr6Ausgabe(), "Daten", "bestand.hpr"), db)
+        Using con As New SqliteConnection("Data Source=" & db), cmd = con.CreateCommand
+            con.Open()
+            ' Stichtag 31.12.2024; die dritte Person des Mandanten 1 hat ein Ergebnis, aber kein Geburtsdatum.
+            cmd.CommandText =
+                "INSERT INTO Person (id, MID, PersNr, Name, personengruppe) VALUES (3, 1, '1003', 'Ohne, Datum', 'Aktive(r)');" &
+                "INSERT INTO PersErg (PersId, ErgStichtag, ErgRenteAb, berechnungsvariante) VALUES (1, '2024-12-31 00:00:00', '65', ''), (2, '2024-12-31 00:00:00', '65', ''), (3, '2024-12-31 00:00:00', '65', '');" &
+                "INSERT INTO PersTW (persid, stichtag, bhv, bhh) VALUES (1, '2025-12-31 00:00:00', 1000, 0), (2, '2025-12-31 00:00:00', 2000, 0), (3, '2025-12-31 00:00:00', 4000, 0)"
+            cmd.ExecuteNonQuery()
+        End Using
+        Dim berichte = Path.Combine(CStr(crv.GetType("CrystalReportsViewer.General").GetMethod("getProgramData", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)), "Reports")
+        Directory.CreateDirectory(berichte)
+        Dim vorlage = Path.Combine(berichte, "HPR618.rpt")
+        File.Copy(Path.Combine(DatenbankTests.hpr6Ausgabe(), "Reports", "HPR618.rpt"), vorlage, True)
+        vorlagen.Add(vorlage)
+        Dim pdf = Path.Combine(ordner, "bericht.pdf")
+
+        ' Ein Meldungsfenster hielte den Export an: er läuft in einem eigenen Thread, der die Meldungen liest und schließt.
+        Dim meldungen As New List(Of String)
+        Dim fehler As Exception = Nothing
+        Dim export As New Threading.Thread(
+            Sub()
+                Try
+                    Using zeit As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
+                        AddHandler zeit.Tick,
+                            Sub()
+                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                    meldungen.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                    f.Close()
+                                Next
+                            End Sub
+                        Dim version As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.HPRVersion"), "6.5", "1.0.4", "1.0.9")
+                        Dim frm As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.frmCrystalReportsViewer"),
+                                                                     version, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, "JET", db, "", "admin", "")
+                        frm.exportToPDF(vorlage, "Mandant", 1, "Teilwertentwicklung Beihilfe je Mandant", pdf)
+                    End Using
+                Catch ex As Exception
+                    fehler = ex
+                End Try
+            End Sub)
+        export.IsBackground = True
+        export.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        export.SetApartmentState(Threading.ApartmentState.STA)
+        export.Start()
+        Assert.True(export.Join(TimeSpan.FromMinutes(2)), "Der Export bleibt stehen")
+        Assert.Null(fehler)
+
+        ' Die Person ohne Geburtsdatum fehlt in den Summen; das wird gemeldet, die übrigen zählen.
+        Assert.StartsWith("Fehler bei Person 3: ", Assert.Single(meldungen))
+        Using doc = PdfDocument.Open(pdf)
+            Dim text = String.Join(" ", doc.GetPages().Select(Function(p) String.Join(" ", p.GetWords().Select(Function(w) w.Text))))
+            Assert.Equal("Teilwertentwicklung Beihilfe je Mandant Jahr Mandant Aktive Anzahl Rentner Anzahl Unverfallbar Witwen 2025 Beispiel GmbH 1.000,00 1,00 2.000,00 1,00", text)
+        End Using
+    End Sub
+
 End Class
