@@ -549,7 +549,7 @@ Partial Friend Class FrmBestand
         If GlobalVars.hpr5Conn IsNot Nothing AndAlso GlobalVars.hpr5Conn.server <> HPRDB.serverTyp.ACCESS Then
             With My.Settings
                 back = Color.FromArgb(getDBInfo("FarbeBezeichner", .FarbeBezeichner.ToArgb))
-                fore = Color.FromArgb(getDBInfo("FarbeBezeichner", .FarbeHevorhebung.ToArgb))
+                fore = Color.FromArgb(getDBInfo("FarbeHevorhebung", .FarbeHevorhebung.ToArgb))
             End With
         Else
             With My.Settings

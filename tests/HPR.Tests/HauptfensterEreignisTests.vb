@@ -349,4 +349,43 @@ Public Class HauptfensterEreignisTests
         Assert.Equal("Geburtsdatum ungültig!", meldung)
     End Sub
 
+    ''' <summary>
+    ''' Mit einem SQL-Server-Bestand, in dessen DBInfo die Optionen die Farbe Bezeichner gespeichert haben, malt der
+    ''' Reiter einer geänderten Seite (showTabChanged) in der Farbe Hervorhebung, nicht in der Farbe Bezeichner.
+    ''' </summary>
+    <Fact>
+    Public Sub Geaenderter_Reiter_ist_unter_SQL_Server_hervorgehoben()
+        Dim db As String = "HPRTest_" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim verbindung = Function(name As String) As clsConn
+                             Dim login As New clsLogin("", "", "localhost", name, providerFactory.AdoNetProvider.SQLClient, "W")
+                             Dim c As clsConn = login.GetConn
+                             c.Provider = providerFactory.AdoNetProvider.SQLClient
+                             c.SetConn(login.GetConnStr)
+                             Return c
+                         End Function
+        Dim master As clsConn = verbindung("master")
+        Assert.Null(master.CallSQL("CREATE DATABASE [" & db & "]", True))
+        Dim vorher As clsConn = GlobalVars.hpr5Conn
+        Dim farbe As Drawing.Color
+        Try
+            GlobalVars.hpr5Conn = verbindung(db)
+            GlobalVars.hpr5Conn.CallSQL("CREATE TABLE [dbo].[DBInfo]([id] [bigint] IDENTITY(1,1) NOT NULL PRIMARY KEY,[Code] [varchar](100) NULL,[Wert] [varchar](100) NULL)", True)
+            DBInfo.init(GlobalVars.hpr5Conn)
+            DBInfo.setDBInfo("FarbeBezeichner", CStr(Drawing.Color.White.ToArgb))
+            Using frm As New FrmBestand, bild As New Drawing.Bitmap(20, 20), g As Drawing.Graphics = Drawing.Graphics.FromImage(bild)
+                Dim tbc As TabControl = frm.Controls.Find("tbcErweiterungen", True).Single()
+                ' wie FrmBestand_Load
+                tbc.DrawMode = TabDrawMode.OwnerDrawFixed
+                ValidatorModule.showTabChanged(tbc.TabPages(0), False)
+                rufe(tbc, "OnDrawItem", New DrawItemEventArgs(g, tbc.Font, New Drawing.Rectangle(0, 0, 20, 20), 0, DrawItemState.None))
+                farbe = bild.GetPixel(0, 0)
+            End Using
+        Finally
+            DBInfo.closeDBInfo()
+            GlobalVars.hpr5Conn = vorher
+            master.CallSQL("DROP DATABASE [" & db & "]", True)
+        End Try
+        Assert.Equal(HPR6.My.Settings.FarbeHevorhebung.ToArgb, farbe.ToArgb)
+    End Sub
+
 End Class
