@@ -18,11 +18,11 @@ Public Class RP
     End Sub
 
     ''' <summary>
-    ''' Tables dated up to and including 01.11.2024 use Tab_BSG(5) at 60.6 % plus 31.96. Later
-    ''' tables use Tab_BSG(4) at 65 % plus 31.96, and mindestBetrag is loaded from the table.
+    ''' Tables dated after 01.11.2024 use Tab_BSG(5) at 60.6 % plus 31.96. Earlier tables use
+    ''' Tab_BSG(4) at 65 % plus 31.96, and from 01.01.2017 mindestBetrag is loaded from the table.
     ''' </summary>
     Friend Sub initMindestversorung()
-        If rgBesTab.datum <= "01.11.2024" Then
+        If rgBesTab.datum > "01.11.2024" Then
             mb.besoldungsgruppe = PrConst.Tab_BSG(5) : mb.faktor = 0.606 : mb.betrag = 31.96 : mb.label = "Mindestversorgung gemäß § 24 Abs. 3 LBeamtVG beachtet"
         ElseIf rgBesTab.datum < "01.01.2017" Then
             mb.besoldungsgruppe = PrConst.Tab_BSG(4) : mb.faktor = 0.65 : mb.betrag = 31.96 : mb.label = "Mindestversorgung gemäß § 24 Abs. 3 LBeamtVG beachtet"

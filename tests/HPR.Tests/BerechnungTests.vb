@@ -380,4 +380,29 @@ Public Class BerechnungTests
         Assert.Empty(zuSchmal)
     End Sub
 
+    ''' <summary>
+    ''' Die Mindestversorgung in Rheinland-Pfalz nach dem Datum der Besoldungstabelle: bis 01.11.2024 aus A 4 mit 65 %, ab
+    ''' 2017 mit dem Betrag der Tabelle (bsgABundesland.mindestversorgung), danach aus A 5 mit 60,6 %.
+    ''' </summary>
+    <Fact>
+    Public Sub Mindestversorgung_Rheinland_Pfalz_nach_Datum_der_Besoldungstabelle()
+        Dim regeln As New List(Of String)
+        imHauptfenster(
+            Sub(frm)
+                systemTabellen.hpr5SystemConn.CallSQL("INSERT INTO BsgABundesland (secid, Bundesland, mindestversorgung) VALUES (9001, 'Rheinland-Pfalz', 2500)")
+                Dim tabelle As systemTabellen.BesTab = systemTabellen.rgBesTab
+                Try
+                    For Each datum As Date In {#1/1/2016#, #1/1/2018#, #1/1/2025#}
+                        systemTabellen.rgBesTab = New systemTabellen.BesTab With {.id = 9001, .datum = datum, .bundesLand = "Rheinland-Pfalz"}
+                        Dim land As New RP(datum)
+                        regeln.Add(land.mb.besoldungsgruppe & " " & land.mb.faktor.ToString(Globalization.CultureInfo.InvariantCulture) & " " & land.mb.mindestBetrag)
+                    Next
+                Finally
+                    systemTabellen.rgBesTab = tabelle
+                End Try
+            End Sub)
+
+        Assert.Equal({"A04 0.65 0", "A04 0.65 2500", "A05 0.606 0"}, regeln)
+    End Sub
+
 End Class
