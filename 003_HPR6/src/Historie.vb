@@ -167,8 +167,8 @@ Module Historie
     ''' <summary>
     ''' Writes Table{[col:value,col:value,]}. Each row goes into its own block, a table without rows
     ''' writes one empty block, and
-    ''' null is written as an empty value. The format has no escaping, so a comma or "]}" in a value
-    ''' splits it when read back.
+    ''' null is written as an empty value. The format has no escaping, so "]}" in a value, or a comma
+    ''' followed by text and a colon, splits it when read back.
     ''' </summary>
     Private Sub dtToString(ByVal table As String, ByVal mds As clsMultiDS, ByRef content As StringBuilder)
         If mds.DataTable(table).Rows.Count = 0 Then
@@ -232,14 +232,15 @@ Module Historie
     End Function
 
     ''' <summary>
-    ''' Splits col:value pairs, and the key is the text before the first colon. Blank entries from
-    ''' the trailing comma are skipped. A repeated column keeps its first value, so a multi-row
-    ''' block keeps only its first row.
+    ''' Splits col:value pairs at each comma that starts the next pair or ends the block, so a value
+    ''' such as 1234,5 or "Muster, Max" stays whole. The key is the text before the first colon.
+    ''' Blank entries from the trailing comma are skipped. A repeated column keeps its first value,
+    ''' so a multi-row block keeps only its first row.
     ''' </summary>
     Private Sub stringToMapEntry(ByVal table As String, ByVal content As String, ByRef map As Dictionary(Of String, Dictionary(Of String, String)))
         Dim stell As Dictionary(Of String, String) = New Dictionary(Of String, String)
 
-        Dim entries() As String = content.Split(",")
+        Dim entries() As String = RegularExpressions.Regex.Split(content, ",(?=[^,:]+:|$)")
         Dim singleValue As String
         For Each singleValue In entries
             singleValue = singleValue.Trim()

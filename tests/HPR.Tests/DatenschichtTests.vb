@@ -146,4 +146,30 @@ Public Class DatenschichtTests
         Assert.Empty(meldungen)
         Assert.Equal({"550", "60", "Geändert", ""}, werte)
     End Sub
+
+    ''' <summary>
+    ''' Die Historie einer Person (Speichern archiviert, Zurückrollen spielt den Stand wieder ein): Werte mit Komma, der
+    ''' Name „Muster, Max“ und eine Rente von 1234,5 (de-DE), kommen ganz zurück und stehen so in der Anzeige der Unterschiede.
+    ''' </summary>
+    <Fact>
+    Public Sub Historie_rollt_Werte_mit_Komma_ganz_zurueck()
+        Dim werte As New List(Of String)
+        Dim unterschiede As Dictionary(Of String, String) = Nothing
+        StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.hpr5Conn.CallSQL("UPDATE PersDyn SET ArWert=1234.5 WHERE PersId=1")
+                Historie.archivierePersonendaten(1)
+                GlobalVars.hpr5Conn.CallSQL("UPDATE PersDyn SET ArWert=99 WHERE PersId=1")
+                GlobalVars.hpr5Conn.CallSQL("UPDATE Person SET Name='Neu, Name' WHERE id=1")
+                unterschiede = Historie.unterschiedeAnzeigen(1)(1)
+                Historie.zurueckrollen(1, 1)
+                For Each sql As String In {"SELECT Name FROM Person WHERE id=1", "SELECT ArWert FROM PersDyn WHERE PersId=1"}
+                    werte.Add(CStr(GlobalVars.hpr5Conn.CallSQL(sql, True)))
+                Next
+            End Sub)
+
+        Assert.Equal("Muster, Max", unterschiede("Person.Name"))
+        Assert.Equal("1234,5", unterschiede("PersDyn.ArWert"))
+        Assert.Equal({"Muster, Max", "1234,5"}, werte)
+    End Sub
 End Class
