@@ -534,6 +534,10 @@ Module StartModul
 
 
         rowSystem = multiFunc.DataTable("sysPar").Rows(0)
+        If rowSystem Is Nothing Then
+            dataBaseErrorText = Err.Description
+            Return False
+        End If
 
         multiFunc.Add("SELECT * FROM Person WHERE 1=2", "Person", False, Nothing, True)
         Dim dtPerson As DataTable
@@ -1356,6 +1360,7 @@ L3:
             rowSystem = dtsysPar.NewRow
             rowSystem("code") = "Release"
             rowSystem("wert") = 0
+            dtsysPar.Rows.Add(rowSystem)
         Else
             rowSystem = dtsysPar.Rows(0)
         End If

@@ -76,6 +76,26 @@ Public Class DatenbankTests
         Assert.Equal("158", CStr(ds.DataTable("syspar").Rows(0)("Wert")))
     End Sub
 
+    ''' <summary>
+    ''' checkDatabases auf einer Datei ohne Release-Zeile in syspar (hier hpr5system.mdb, wie sie Wiederherstellen mit der
+    ''' Vorgabe hpr*.mdb wählen ließe) gibt False, ohne dass ein Aktualisierungsschritt läuft oder meldet. Fehlt die Zeile
+    ''' beim Hochsetzen des Release, legt updateSysparRelease sie an.
+    ''' </summary>
+    <Fact>
+    Public Sub CheckDatabasesLehntDateiOhneReleaseZeileAb()
+        Dim gueltig As Boolean = True
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm) gueltig = StartModul.checkDatabases(HPRDB.getAccessConn(datei("hpr5system.mdb")), -1), True)
+
+        Assert.False(gueltig)
+        Assert.Empty(meldungen)
+
+        GlobalVars.hpr5Conn = HPRDB.getAccessConn(datei("bestand.hpr"))
+        GlobalVars.hpr5Conn.CallSQL("DELETE FROM syspar WHERE Code='Release'")
+        GetType(StartModul).GetMethod("updateSysparRelease", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {158, GlobalVars.hpr5Conn})
+        Assert.Equal("158", CStr(GlobalVars.hpr5Conn.CallSQL("SELECT Wert FROM syspar WHERE Code='Release'", True)))
+    End Sub
+
     <Fact>
     Public Sub BeispielpersonLiestSichMitIhrenLeistungen()
         Dim conn As clsConn = HPRDB.getAccessConn(datei("bestand.hpr"))
