@@ -1012,7 +1012,7 @@ Module DSToFRX
                 For Each row1 As DataRow In cds.DataTable("person").Rows
                     rowPerson = row1
 
-                    ' An error in one person is swallowed and skips only that person's remaining
+                    ' An error in one person is shown and skips only that person's remaining
                     ' rows. The loop then goes on with the next person.
                     Try
 
@@ -1210,6 +1210,7 @@ Module DSToFRX
 
 
                     Catch ex3 As Exception
+                        MsgBox("Fehler bei Person " & rowPerson("id").ToString & ": " & ex3.Message, MsgBoxStyle.Information, "HPR Pensionsrückstellung")
                     End Try
 
                 Next

@@ -139,4 +139,23 @@ Public Class FastReportViewerTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Bericht 619 (Teilwertentwicklung Beihilfe) über HPR6s DS619: ein Fehler bei einer Person (hier ohne Geburtsdatum) wird
+    ''' gemeldet, die Summen der übrigen Personen bleiben.
+    ''' </summary>
+    <Fact>
+    Public Sub Teilwertentwicklung_Beihilfe_meldet_den_Fehler_bei_einer_Person()
+        Dim summe As Object = Nothing
+        Dim meldungen As List(Of String) = StartTests.imHauptfenster(
+            Sub(frm)
+                HPR6.GlobalVars.hpr5Conn.CallSQL("INSERT INTO Person (id, MID, PersNr, Name, personengruppe) VALUES (3, 1, '1003', 'Ohne, Datum', 'Aktive(r)')")
+                HPR6.GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersErg (PersId, ErgStichtag, ErgRenteAb, berechnungsvariante) VALUES (1, '2024-12-31 00:00:00', '65', ''), (3, '2024-12-31 00:00:00', '65', '')")
+                HPR6.GlobalVars.hpr5Conn.CallSQL("INSERT INTO PersTW (persid, stichtag, bhv, bhh) VALUES (1, '2025-12-31 00:00:00', 1000, 0), (3, '2025-12-31 00:00:00', 4000, 0)")
+                summe = New HPR6.DSToFRX.DS619().loadData(1, -1, -1, 0, Nothing).Tables(0).Rows(0)("aktive")
+            End Sub, True)
+
+        Assert.StartsWith("Fehler bei Person 3: ", Assert.Single(meldungen))
+        Assert.Equal(1000.0, CDbl(summe))
+    End Sub
+
 End Class
