@@ -1591,12 +1591,12 @@ Friend Class bssBestand
         End Set
     End Property
     ''' <summary>
-    ''' This getter writes its result back to privanrBeginn. Each read repeats the validation
-    ''' message, the firefighter shift and the minimum-age clamp, all starting from the value stored
-    ''' by the previous read.
+    ''' The getter works on a copy and leaves privanrBeginn as set, so every read gives the same
+    ''' result. Each read repeats the validation message and the log entries.
     ''' </summary>
     Friend Property anrBeginn() As String
         Get
+            Dim beginn As String
             If privanrBeginn.Trim <> "" Then
                 If IsDate(dataufbe(privanrBeginn)) = False Then
                     fehlertext = fehlertext & "Anrechnungsbeginn falsch" & vbCrLf
@@ -1605,32 +1605,32 @@ Friend Class bssBestand
             ' When no valid date was imported, the entry date is used. That needs eintrittDat to
             ' have been set first.
             If IsDate(dataufbe(privanrBeginn)) = False Then
-                privanrBeginn = privEintrittDat
+                beginn = privEintrittDat
             Else
-                privanrBeginn = dataufbe(privanrBeginn)
+                beginn = dataufbe(privanrBeginn)
             End If
 
             ' For firefighters (feuBea), the start is moved back by vgFeu_zurech years. Example:
             ' 01.01.2000 with vgFeu_zurech = 5 becomes 01.01.1995.
             If feuBea Then
                 If vgFeu_zurech > 0 Then
-                    privanrBeginn = Format(DateAdd("yyyy", vgFeu_zurech * -1, CDate(privanrBeginn)), "dd.MM.yyyy")
-                    schreibe_fehler(privZeile, "Feuerwehrbeamter: Anrechnungsbeginn geändert auf: " & privanrBeginn)
+                    beginn = Format(DateAdd("yyyy", vgFeu_zurech * -1, CDate(beginn)), "dd.MM.yyyy")
+                    schreibe_fehler(privZeile, "Feuerwehrbeamter: Anrechnungsbeginn geändert auf: " & beginn)
                 End If
             End If
             Dim minAnrB As Date
             ' The start is clamped to birth date plus vgMindestalterAnrechnung years, which needs
-            ' privGebDat to be a valid date. Assigning the Date to the String field stores it in
+            ' privGebDat to be a valid date. Assigning the Date to the String variable stores it in
             ' the current culture's short date format.
             If vgMindestalterAnrechnung > 0 Then
                 minAnrB = DateAdd(DateInterval.Year, vgMindestalterAnrechnung, CDate(privGebDat))
-                If CDate(privanrBeginn) < minAnrB Then
-                    privanrBeginn = minAnrB
-                    schreibe_fehler(privZeile, "Anrechnungsbeginn wg. Mindestalter geändert auf: " & privanrBeginn)
+                If CDate(beginn) < minAnrB Then
+                    beginn = minAnrB
+                    schreibe_fehler(privZeile, "Anrechnungsbeginn wg. Mindestalter geändert auf: " & beginn)
                 End If
             End If
 
-            Return privanrBeginn
+            Return beginn
 
         End Get
         Set(ByVal value As String)

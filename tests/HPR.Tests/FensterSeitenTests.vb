@@ -127,6 +127,24 @@ Public Class FensterSeitenTests
     End Sub
 
     ''' <summary>
+    ''' Ein Feuerwehrbeamter mit Vorverlegung um 5 Jahre: der Anrechnungsbeginn liest sich bei jedem Lesen gleich.
+    ''' </summary>
+    <Fact>
+    Public Sub Anrechnungsbeginn_des_Feuerwehrbeamten_bleibt_beim_zweiten_Lesen()
+        Dim vorher As Integer = BSS.vgFeu_zurech
+        Try
+            BSS.vgFeu_zurech = 5
+            Dim item As New bssBestand
+            item.zulageBeamtenrecht = "F"
+            item.anrBeginn = "01.01.2000"
+            Assert.Equal("01.01.1995", item.anrBeginn)
+            Assert.Equal("01.01.1995", item.anrBeginn)
+        Finally
+            BSS.vgFeu_zurech = vorher
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Ein neuer Mandant, dessen Zeile einen ungültigen Wert hat (Altersrente ab 200), zählt als Fehler und liegt nicht halb
     ''' gefüllt in der Mandantentabelle, die der Import am Ende speichert.
     ''' </summary>
