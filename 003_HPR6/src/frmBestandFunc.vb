@@ -465,11 +465,13 @@ Module frmBestandFunc
                 Next
             End With
 
-            With grdBeamtenVektor.Rows(1)
-                For colCount = 0 To .Cells.Count - 2
-                    .Cells(colCount + 1).Value = ""
-                Next
-            End With
+            If grdBeamtenVektor.Rows.Count > 1 Then
+                With grdBeamtenVektor.Rows(1)
+                    For colCount = 0 To .Cells.Count - 2
+                        .Cells(colCount + 1).Value = ""
+                    Next
+                End With
+            End If
         End If
 
     End Sub

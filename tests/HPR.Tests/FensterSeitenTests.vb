@@ -145,6 +145,20 @@ Public Class FensterSeitenTests
     End Sub
 
     ''' <summary>
+    ''' Eine neue Person nach dem Vektor eines Beamten: das Raster aus buildGrid (eine Zeile) wird geleert.
+    ''' </summary>
+    <Fact>
+    Public Sub Beamtenvektor_wird_fuer_neue_Person_geleert()
+        Using frm As New FrmBestand
+            Dim grd As DataGridView = feld(frm, "grdVektoren")
+            frmBestandFunc.buildGrid("01.01.1970", grd)
+            grd.Rows(0).Cells(5).Value = "3,5"
+            frmBestandFunc.clearBeamtenVektorOnScreen(grd)
+            Assert.Equal("", grd.Rows(0).Cells(5).Value)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Ein neuer Mandant, dessen Zeile einen ungültigen Wert hat (Altersrente ab 200), zählt als Fehler und liegt nicht halb
     ''' gefüllt in der Mandantentabelle, die der Import am Ende speichert.
     ''' </summary>
