@@ -847,20 +847,18 @@ Err_Behandlung:
 
         Dim dr As DataRow
         Dim counter As Integer = 0
+        ' The table rows not deleted yet, taken before any row is added or deleted below.
+        Dim zeilen() As DataRow = dtJub.Select()
 
         For rowIdx = 0 To grdJubi.Rows.Count - 1
             ' Only rows with a numeric year (cell 0) and amount (cell 2) are stored. counter
             ' counts them for the trimming at the end.
             If IsNumeric("" & grdJubi.Rows(rowIdx).Cells(0).Value) AndAlso IsNumeric("" & grdJubi.Rows(rowIdx).Cells(2).Value) Then
                 counter += 1
-                ' Grid rows map onto table rows by index. A deleted table row in that slot is not
-                ' reused; a new row is appended instead.
-                If rowIdx < dtJub.Rows.Count Then
-                    dr = dtJub.Rows(rowIdx)
-                    If dr.RowState = DataRowState.Deleted Then
-                        dr = dtJub.NewRow
-                        dtJub.Rows.Add(dr)
-                    End If
+                ' The n-th stored grid row reuses the n-th of these table rows; beyond them a new
+                ' row is appended.
+                If counter <= zeilen.Length Then
+                    dr = zeilen(counter - 1)
 
                 Else
                     dr = dtJub.NewRow
@@ -898,8 +896,8 @@ Err_Behandlung:
 
         Next
         ' Table rows beyond the number of stored grid rows are deleted.
-        While counter < dtJub.Rows.Count
-            dtJub.Rows(counter).Delete()
+        While counter < zeilen.Length
+            zeilen(counter).Delete()
             counter += 1
         End While
 

@@ -195,6 +195,38 @@ Public Class BestandBearbeitenTests
     End Sub
 
     ''' <summary>
+    ''' Jubiläumsdaten der Person aus dem Raster: eine leere Zeile vor der gültigen, und nach einer Berechnung (die das Raster
+    ''' schon übernimmt) werden Zeilen entfernt; gespeichert wird genau, was das Raster hält.
+    ''' </summary>
+    <Fact>
+    Public Sub Jubilaeumsdaten_werden_gespeichert_wie_das_Raster_sie_hat()
+        Dim conn As clsConn = HPRDB.getAccessConn(bestand)
+        conn.CallSQL("INSERT INTO PersJub (PersId, Jahr, Betrag) VALUES (1, 2025, 500)", True)
+        conn.CallSQL("INSERT INTO PersJub (PersId, Jahr, Betrag) VALUES (1, 2030, 800)", True)
+        Dim ds As New clsMultiDS("SELECT * FROM PersJub WHERE PersId=1", "PersJub", conn, False, Nothing, True)
+        Using grd As New DataGridView With {.ColumnCount = 4}
+            grd.Rows.Add("", "", "", "")
+            grd.Rows.Add("2035", "", "1000", "")
+            frmBestandFunc.persJubToDataRow(ds.DataTable("PersJub"), 1, grd)
+            ds.Update("PersJub")
+            Assert.Equal(1, anzahl(conn, "SELECT count(*) FROM PersJub"))
+            Assert.Equal(2035, anzahl(conn, "SELECT Jahr FROM PersJub"))
+
+            grd.Rows.Clear()
+            grd.Rows.Add("2035", "", "1000", "")
+            grd.Rows.Add("2040", "", "1500", "")
+            grd.Rows.Add("2045", "", "2000", "")
+            frmBestandFunc.persJubToDataRow(ds.DataTable("PersJub"), 1, grd)
+            grd.Rows.RemoveAt(2)
+            grd.Rows.RemoveAt(0)
+            frmBestandFunc.persJubToDataRow(ds.DataTable("PersJub"), 1, grd)
+            ds.Update("PersJub")
+        End Using
+        Assert.Equal(1, anzahl(conn, "SELECT count(*) FROM PersJub"))
+        Assert.Equal(2040, anzahl(conn, "SELECT Jahr FROM PersJub"))
+    End Sub
+
+    ''' <summary>
     ''' Der Vektor Sterbegeld nach Renteneintritt, wie das Fenster ihn rechnet und in die Dynamik der Person
     ''' zurückschreibt, behält die gespeicherte Wartezeit der Dynamik.
     ''' </summary>
