@@ -159,7 +159,7 @@ Partial Friend Class frmCrystalRp
     End Sub
 
     Private Sub btnVorschau_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdVorschau.Click
-        Dim rMid As Integer
+        Dim rMid As String
         Try
             tabCrx.Enabled = False
             Application.DoEvents()
@@ -170,7 +170,7 @@ Partial Friend Class frmCrystalRp
                 If mid <> -1 Then
                     rMid = mid
                 Else
-                    rMid = CInt(My.Settings.LetzteMandanten)
+                    rMid = My.Settings.LetzteMandanten
                 End If
                 listenDruck(kategorie, mdsPersonen, rMid)
                 If option_eakte AndAlso (Not rptViewer.ReportSource Is Nothing) AndAlso (cmbKategorie.Text <> "Bestand") Then

@@ -132,6 +132,46 @@ Public Class GutachtenTests
     End Sub
 
     ''' <summary>
+    ''' Zwei Mandanten gewählt (LetzteMandanten „1;2“), Mandant › Drucken, Druckvorschau: der Bericht steht im Dialog,
+    ''' ohne Fehlermeldung (die Vorschau wandelte die Liste der Mandanten in eine Zahl und brach ab).
+    ''' </summary>
+    <Fact>
+    Public Sub Druckvorschau_mit_mehreren_Mandanten()
+        Dim bericht As Object = Nothing
+        Dim meldungen As New List(Of String)
+        StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.hpr5Conn.CallSQL("INSERT INTO Mandant (id, Mitglied, MandantName) VALUES (2, '2', 'Zweite GmbH')")
+                HPR6.My.Settings.LetzteMandanten = "1;2"
+                Dim geklickt As Boolean = False
+                Dim bediener As New Windows.Forms.Timer With {.Interval = 300, .Enabled = True}
+                AddHandler bediener.Tick,
+                    Sub()
+                        Dim offen = Application.OpenForms.Cast(Of Form).ToList
+                        Dim meldung = offen.FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
+                        Dim rp = offen.OfType(Of frmCrystalRp).FirstOrDefault
+                        If meldung IsNot Nothing Then
+                            meldungen.Add(CStr(meldung.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(meldung)))
+                            meldung.Close()
+                        ElseIf rp IsNot Nothing AndAlso Not geklickt Then
+                            geklickt = True
+                            rp.BeginInvoke(New Action(
+                                Sub()
+                                    DirectCast(rp.Controls.Find("cmdVorschau", True)(0), Button).PerformClick()
+                                    bericht = DirectCast(rp.Controls.Find("rptViewer", True)(0), CrystalDecisions.Windows.Forms.CrystalReportViewer).ReportSource
+                                    rp.Close()
+                                End Sub))
+                        End If
+                    End Sub
+                BerechnungTests.klicke(frm, "toolDrucken")
+                bediener.Dispose()
+            End Sub)
+
+        Assert.Empty(meldungen)
+        Assert.NotNull(bericht)
+    End Sub
+
+    ''' <summary>
     ''' Öffnet den Berichtsdialog mit oeffnen (hinter der Lizenzprüfung: option_eakte), Druckvorschau, Archivieren mit
     ''' der Inhaltsangabe „Stammdaten“, OK; gibt die Einträge der Akte mit dieser Inhaltsangabe zurück.
     ''' </summary>
