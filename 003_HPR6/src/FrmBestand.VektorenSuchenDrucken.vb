@@ -322,7 +322,7 @@ Partial Friend Class FrmBestand
         ' If no person is loaded, nothing is shown.
         If Not IsNumeric(txtPersonId.Text) Then Exit Sub
 
-        buf_gebdat = txtGebDat.Text
+        If IsDate(txtGebDat.Text) Then buf_gebdat = txtGebDat.Text
         ' The leading "0" keeps the text numeric even when the salary is empty. For example, ""
         ' becomes "0" and 2500 becomes "02500".
         TORLALINBausteinHistory.gehalt = "0" & mdsPersonen.Tables("person").Rows(0)("gehalt")

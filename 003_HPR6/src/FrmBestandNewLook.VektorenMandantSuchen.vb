@@ -279,7 +279,7 @@ ende:
         Dim bufText As New StringBuilder
         Dim fba As New frmTORLALINBausteinHistory
         If Not IsNumeric(txtPersonId.Text) Then Exit Sub
-    buf_gebdat = CDate(txtGebDat.Text)
+    If IsDate(txtGebDat.Text) Then buf_gebdat = CDate(txtGebDat.Text)
     ' The "0" prefix turns an empty salary into 0, e.g. "2500" becomes "02500", which is 2500.
     fba.gehalt = CSng("0" & mdsPersonen.DataTable("person").Rows(0)("gehalt"))
     fba.persId = CLng(txtPersonId.Text)
