@@ -140,7 +140,7 @@ Partial Friend Class FrmBestandNewLook
 		Dim colOffline As New Collection
 		Dim myString As String = ""
 		Dim myText As String = ""
-		Dim currentVersion As String = My.Application.Info.Version.ToString
+		Dim currentVersion As String = My.Application.Info.Version.ToString(1)
 
 		System.Windows.Forms.Application.DoEvents()
 		Try
