@@ -25,7 +25,7 @@ Module Konvert
     ''' Copies an older source database into the current, empty one in this order: settings,
     ''' clients, persons with their dynamics, part-time factors, valuation results and vectors, then
     ''' allowance tariffs and file records. It returns "KeineAktion" when nothing was changed,
-    ''' "Abbruch" when the user cancelled, "Fehler" when client or person import failed, and "OK"
+    ''' "Abbruch" when the user cancelled, "Fehler" when the import failed with an error, and "OK"
     ''' otherwise. Data written before a cancel or error stays in the target.
     ''' </summary>
     Friend Function importV4toV5(data1FileName As String) As String
@@ -151,8 +151,8 @@ Module Konvert
                 End If
             End If
             ' This is set again on every run because a failed read at the end of step 3 can lower
-            ' it to 8.
-            alteDbVersion = CInt(drSyspar("Wert"))
+            ' it to 8. A source without a Release row counts as 8.
+            alteDbVersion = If(drSyspar Is Nothing, 8, CInt(drSyspar("Wert")))
             pgKonvert.Value = 0
             pgKonvert.Visible = True
 
@@ -1178,7 +1178,8 @@ Module Konvert
             importEAkte(dr1Conn)
 
         Catch ex As Exception
-
+            log("Fehler beim Importieren: " & ex.Message, "")
+            Return "Fehler"
         Finally
             ' This runs on every exit, including the early "KeineAktion", "Abbruch" and "Fehler"
             ' returns. It also closes the shared target connection.
@@ -1189,7 +1190,6 @@ Module Konvert
 
         End Try
 
-        ' This is also reached after an exception lands in the empty outer handler.
         Return "OK"
 
     End Function

@@ -4,8 +4,8 @@ Imports HPR6
 
 ''' <summary>
 ''' Die mitgelieferten Daten, wie die Aufgaben des Programms sie lesen: Spalten der Personenliste, Felder der
-''' Universalschnittstelle, Sichern und Import der individuellen Richttafeln. Start wie StartTests, Meldungsfenster
-''' werden bestätigt.
+''' Universalschnittstelle, Sichern und Import der individuellen Richttafeln, Import eines Bestands von HPR 4.
+''' Start wie StartTests, Meldungsfenster werden bestätigt.
 ''' </summary>
 Public Class MitgelieferteDatenTests
     Implements IDisposable
@@ -245,6 +245,46 @@ Public Class MitgelieferteDatenTests
                 Next
             End Sub, True)
         Assert.Equal({"121/121", "121/121"}, zeilen)
+    End Sub
+
+    ''' <summary>Eine Access-Datei (SQLite) mit den Tabellen aus sql.</summary>
+    Private Shared Sub legeDateiAn(ByVal datei As String, ByVal sql As String)
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & datei)
+            conn.Open()
+            Using cmd As IDbCommand = conn.CreateCommand
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Import_von_HPR4_Bestand_ohne_Release_uebernimmt_die_Mandanten_und_meldet_eine_fremde_Datei_als_Fehler()
+        Dim data1 As String = Path.Combine(ordner, "data1.mdb")
+        Dim fremd As String = Path.Combine(ordner, "fremd.mdb")
+        ' eine data1.mdb von HPR 4 mit einem Mandanten, Syspar ohne Zeile Release
+        legeDateiAn(data1, "CREATE TABLE Syspar (Code TEXT, Wert TEXT); INSERT INTO Syspar VALUES ('Aktend', '65');
+            CREATE TABLE Mandant (MandantName TEXT, Mitglied TEXT, MandantPLZ TEXT, ""MandantStraße"" TEXT, MandantOrt TEXT, BilMon INT, Orgeinheit TEXT, textnr INT);
+            INSERT INTO Mandant VALUES ('Stadt', '4711', '12345', 'Markt 1', 'Ort', 12, '', 0);
+            CREATE TABLE bestand (Mitglied TEXT, PersNr TEXT, fm TEXT, vn TEXT);
+            CREATE TABLE Bhtarif (name TEXT, lfdnr INT); CREATE TABLE BhtWerte (lfdnr INT, ""alter"" INT, tarif_m REAL, tarif_w REAL);")
+        ' eine Datenbank ohne die Tabellen von HPR 4
+        legeDateiAn(fremd, "CREATE TABLE Kunden (Name TEXT);")
+        Dim ergebnisse As New List(Of String)
+        Dim mandanten As Integer
+        StartTests.imHauptfenster(
+            Sub(frm)
+                ' wie Datei › Import HPR 4 nach dem Dateidialog, in einen leeren Bestand
+                For Each datei As String In {data1, fremd}
+                    GlobalVars.hpr5Conn.CallSQL("Delete from Mandant", True, False)
+                    GlobalVars.glob_break = False
+                    ergebnisse.Add(Konvert.importV4toV5(datei))
+                    GlobalVars.glob_break = True
+                    If datei = data1 Then mandanten = CInt(GlobalVars.hpr5Conn.CallSQL("SELECT count(*) FROM Mandant WHERE Mitglied='4711'", True, False))
+                Next
+            End Sub, True)
+        Assert.Equal({"OK", "Fehler"}, ergebnisse)
+        Assert.Equal(1, mandanten)
     End Sub
 
 End Class
