@@ -61,14 +61,15 @@ Public Class ImpExpBeamtenrecht
                             Ergebnis &= "Zeile " & i & ": " & ex.Message & vbNewLine
                         End Try
                     Next
-                    ' Person, PersDyn, PersVek and PersTZ are written only after every row has
-                    ' been processed. Person goes first, before the tables whose rows refer to its
-                    ' id through persid. An exception here is appended to Ergebnis by the Catch
+                    ' Person, PersDyn, PersVek, PersTZ and PersJub are written only after every row
+                    ' has been processed. Person goes first, before the tables whose rows refer to
+                    ' its id through persid. An exception here is appended to Ergebnis by the Catch
                     ' below.
                     mds.Update("Person")
                     mds.Update("PersDyn")
                     mds.Update("PersVek")
                     mds.Update("PersTZ")
+                    If GlobalVars.glob_Jubilaeum Then mds.Update("PersJub")
 
                 End If
             Catch ex As Exception
@@ -515,6 +516,8 @@ Public Class ImpExpBeamtenrecht
             ' where loadData loads PersJub.
             If Not bssItem.jubiDaten.ToString = "" Then
                 pid = drPerson("id")
+                ' putJubi2Table checks the dates of BSS.bssItem.
+                BSS.bssItem = bssItem
                 Dim jubiFehler As String = ImpExpJubilaeum.putJubi2Table(dtJub, bssItem.jubiDaten, pid)
                 If jubiFehler <> "" Then bssItem.fehlertext &= jubiFehler & vbCrLf
             End If
@@ -1065,7 +1068,7 @@ Public Class ImpExpBeamtenrecht
 
 
         If IsDate(indat) And indat.Length <> 10 Then
-            reStr = Format(CDate(indat), "dd.MM.yyyy")
+            Return Format(CDate(indat), "dd.MM.yyyy")
         End If
 
 

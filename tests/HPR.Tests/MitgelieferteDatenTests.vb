@@ -4,8 +4,8 @@ Imports HPR6
 
 ''' <summary>
 ''' Die mitgelieferten Daten, wie die Aufgaben des Programms sie lesen: Spalten der Personenliste, Felder der
-''' Universalschnittstelle, Sichern und Import der individuellen Richttafeln, Import eines Bestands von HPR 4.
-''' Start wie StartTests, Meldungsfenster werden bestätigt.
+''' Universalschnittstelle, Sichern und Import der individuellen Richttafeln, Import eines Bestands von HPR 4
+''' und des Beamtenrechts. Start wie StartTests, Meldungsfenster werden bestätigt.
 ''' </summary>
 Public Class MitgelieferteDatenTests
     Implements IDisposable
@@ -285,6 +285,45 @@ Public Class MitgelieferteDatenTests
             End Sub, True)
         Assert.Equal({"OK", "Fehler"}, ergebnisse)
         Assert.Equal(1, mandanten)
+    End Sub
+
+    <Fact>
+    Public Sub Beamtenrecht_speichert_Jubilaeumsdaten_und_kurzes_Wahldatum()
+        Dim datei As String = Path.Combine(ordner, "beamte.csv")
+        ' eine Zeile, die Felder nach Spaltennamen des Beamtenrechts
+        Dim werte As New Dictionary(Of String, String) From {{"mnr", "B1"}, {"mname", "Amt"}, {"persnr", "1"}, {"gebdat", "01.01.1980"},
+            {"geschlecht", "männlich"}, {"pname", "Muster"}, {"anspruchsart", "RAG"}, {"eintrittsdatum", "01.01.2005"},
+            {"rgf", "300000"}, {"anzzahlungen", "12"}, {"hblFaktor", "60"}, {"Jubi", "(25|50000)"}, {"Wahldatum", "01.2.2020"}}
+        Dim wahldatum As Object = Nothing
+        Dim jubilaeen As Integer
+        Dim ergebnis As String = ""
+        Try
+            StartTests.imHauptfenster(
+                Sub(frm)
+                    ' die Demolizenz schaltet die Jubiläumsrückstellung beim Start ab
+                    GlobalVars.glob_Jubilaeum = True
+                    ' die Personendaten lesen die Vorgaben der Seite Bestandsschnittstelle, wie beim Import über sie
+                    GetType(FrmBestand).GetMethod("mnuBSS_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+                    For Each vorgabe In New Dictionary(Of String, String) From {{"txtfeu_svanr", "0"}, {"txtfeu_zurech", "0"}, {"cmbSonstarab", "65"}, {"cmbBSSAnzZahlungenPA", "12"}, {"cmbBSSHBLFaktor", "60"}}
+                        FensterSeitenTests.feld(frm, vorgabe.Key).Text = vorgabe.Value
+                    Next
+                    GetType(BSS).GetMethod("fillVorgaben", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)
+                    Dim import As New ImpExpBeamtenrecht(New System.ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True}) With {.Pfad = datei}
+                    File.WriteAllLines(datei, {String.Join(";", import.Columns.Select(Function(c) c.ColumnName)),
+                                               String.Join(";", import.Columns.Select(Function(c) If(werte.ContainsKey(c.ColumnName), werte(c.ColumnName), "")))},
+                                       Text.Encoding.Default)
+                    import.doAction(Nothing, New System.ComponentModel.DoWorkEventArgs(Nothing))
+                    ergebnis = import.Ergebnis
+                    Dim pid As Object = GlobalVars.hpr5Conn.CallSQL("SELECT p.id FROM Person p INNER JOIN Mandant m ON p.MID = m.id WHERE m.Mitglied='B1' AND p.PersNr='1'", True, False)
+                    wahldatum = GlobalVars.hpr5Conn.CallSQL("SELECT Wahldatum FROM Person WHERE id=" & CStr(pid), True, False)
+                    jubilaeen = CInt(GlobalVars.hpr5Conn.CallSQL("SELECT count(*) FROM PersJub WHERE PersId=" & CStr(pid) & " AND Jahr=25 AND Betrag=500", True, False))
+                End Sub, True)
+        Finally
+            GlobalVars.glob_Jubilaeum = False
+        End Try
+        Assert.True(ergebnis.Contains("Zeile 1 erfolgreich importiert!"), ergebnis)
+        Assert.Equal(#2/1/2020#, If(IsDate(wahldatum), CDate(wahldatum), Nothing))
+        Assert.Equal(1, jubilaeen)
     End Sub
 
 End Class
