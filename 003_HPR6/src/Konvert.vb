@@ -1392,7 +1392,8 @@ Module Konvert
             Next
 
         Catch ex As Exception
-
+            PrAllg.show_msg("Fehler beim Importieren der Richttafeln: " & ex.Message, Nothing, False, MsgBoxStyle.Exclamation)
+            Return
         End Try
 
         Try

@@ -326,4 +326,22 @@ Public Class MitgelieferteDatenTests
         Assert.Equal(1, jubilaeen)
     End Sub
 
+    <Fact>
+    Public Sub Import_von_HPR4_Richttafeln_meldet_eine_Tafel_mit_anderen_Spalten_als_Fehler()
+        ' eine data2.mdb von HPR 4, deren Tafel eine Spalte mehr hat als Muster
+        Dim data2 As String = Path.Combine(ordner, "data2.mdb")
+        legeDateiAn(data2, "ATTACH '" & Path.Combine(DatenbankTests.hpr6Ausgabe(), "Daten", "hpr5db2.accdb") & "' AS q;
+            CREATE TABLE Muster AS SELECT * FROM q.Muster; CREATE TABLE TafelC AS SELECT *, 0 AS Zusatz FROM q.Muster;")
+        Dim meldung As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                ' wie System › Richttafeln › Import nach dem Dateidialog
+                GlobalVars.glob_break = False
+                Konvert.importV4Richttafeln(data2)
+                GlobalVars.glob_break = True
+                meldung = frm.StatusStripMeldung.Text
+            End Sub, True)
+        Assert.StartsWith("Fehler beim Importieren der Richttafeln", meldung)
+    End Sub
+
 End Class
