@@ -302,7 +302,9 @@ Public Class MitgelieferteDatenTests
                 Sub(frm)
                     ' die Demolizenz schaltet die Jubiläumsrückstellung beim Start ab
                     GlobalVars.glob_Jubilaeum = True
-                    ' die Personendaten lesen die Vorgaben der Seite Bestandsschnittstelle, wie beim Import über sie
+                    ' die Personendaten lesen die Vorgaben der Seite Bestandsschnittstelle, wie beim Import über sie; wie in einem
+                    ' neuen Programmlauf holt BSS die Steuerelemente aus diesem Hauptfenster
+                    GetType(BSS).GetField("txtimppfad", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
                     GetType(FrmBestand).GetMethod("mnuBSS_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
                     For Each vorgabe In New Dictionary(Of String, String) From {{"txtfeu_svanr", "0"}, {"txtfeu_zurech", "0"}, {"cmbSonstarab", "65"}, {"cmbBSSAnzZahlungenPA", "12"}, {"cmbBSSHBLFaktor", "60"}}
                         FensterSeitenTests.feld(frm, vorgabe.Key).Text = vorgabe.Value
@@ -320,6 +322,7 @@ Public Class MitgelieferteDatenTests
                 End Sub, True)
         Finally
             GlobalVars.glob_Jubilaeum = False
+            GetType(BSS).GetField("txtimppfad", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
         End Try
         Assert.True(ergebnis.Contains("Zeile 1 erfolgreich importiert!"), ergebnis)
         Assert.Equal(#2/1/2020#, If(IsDate(wahldatum), CDate(wahldatum), Nothing))
