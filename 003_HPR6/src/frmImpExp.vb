@@ -498,6 +498,8 @@ Public Class frmImpExp
             Next
             Schema.SQLAbfrage = txtImpExpSQLAbfrage.Text.Trim
 
+            ' Felder, die der Suchbegriff ausblendet, bleiben im Schema
+            Dim ausgeblendet As List(Of ImpExpFeld) = Schema.Felder.FindAll(Function(f) Not grdImpExpFields.Rows.Cast(Of DataGridViewRow).Any(Function(row) f.Nummer = row.Cells(Me.colImportExportNummer.Name).Value And f.Name = row.Cells(Me.colImportExportName.Name).Value))
             Schema.Felder.Clear()
             For Each row As DataGridViewRow In grdImpExpFields.Rows
                 If CType(row.Cells(Me.colImportExportSelected.Name), DataGridViewCheckBoxCell).Value = True Then
@@ -511,6 +513,10 @@ Public Class frmImpExp
                     feld.AliasName = "" & row.Cells(Me.colImportExportAlias.Name).Value
                     Schema.Felder.Add(feld)
                 End If
+            Next
+            For Each feld As ImpExpFeld In ausgeblendet
+                Dim i As Integer = Schema.Felder.FindIndex(Function(f) f.Nummer > feld.Nummer)
+                Schema.Felder.Insert(If(i < 0, Schema.Felder.Count, i), feld)
             Next
         Catch ex As Exception
             writeMsg(ex)
@@ -555,7 +561,9 @@ Public Class frmImpExp
                 Return row.Cells(Me.colImportExportSelected.Name).Value
             End If
         Next
-        Return False
+        ' ein Feld, das der Suchbegriff ausblendet, gilt, wie es im Schema steht
+        Dim Schema As ImpExpSchema = cmbImpExpSchema.SelectedItem
+        Return Schema IsNot Nothing AndAlso Schema.Felder.Exists(Function(f) f.Nummer = feld.Nummer And f.Name = feld.Name)
     End Function
 
     Private Function checkIsValidPath(ByVal box As TextBox, ByVal needed As Boolean) As Boolean

@@ -157,6 +157,31 @@ Public Class MitgelieferteDatenTests
         Assert.Equal(erwartet, File.ReadAllLines(datei))
     End Sub
 
+    <Fact>
+    Public Sub Eigenes_Schema_behaelt_beim_Speichern_die_Felder_die_die_Suche_ausblendet()
+        Dim gespeichert As New List(Of String)
+        StartTests.imHauptfenster(
+            Sub(frm)
+                Dim schema As New ImpExpSchema With {.Name = "Eigen", .Separator = ";", .Pfad = "", .Log = "", .SQLAbfrage = "", .LoeschLogik = ""}
+                For Each feld As ImpExpFeld In ImportExport.loadFields().Where(Function(f) {"Mitglied", "MandantName", "PersNr", "Name"}.Contains(f.Name))
+                    schema.Felder.Add(feld)
+                Next
+                ImportExport.insertOrUpdateSchema(schema)
+                ' Import/Export › Neu: das Schema wählen, nach „Geschlecht“ suchen, das Feld ankreuzen und speichern
+                Using f As New frmImpExp
+                    f.Show()
+                    ' ohne Compiler für die Schemen im Programmdatenordner (vbnc) füllt reset die Liste nicht: die gespeicherten wie dort
+                    If f.cmbImpExpSchema.Items.Count = 0 Then f.cmbImpExpSchema.Items.AddRange(ImportExport.getSchemas().ToArray)
+                    f.cmbImpExpSchema.SelectedItem = f.cmbImpExpSchema.Items.Cast(Of ImpExpSchema).Single(Function(s) s.Name = "Eigen")
+                    f.txtImpExpFieldsSuche.Text = "Geschlecht"
+                    f.grdImpExpFields.Rows.Cast(Of DataGridViewRow).Single(Function(z) CStr(z.Cells(f.colImportExportName.Name).Value) = "Geschlecht").Cells(f.colImportExportSelected.Name).Value = True
+                    f.cmdImpExpSchemaSpeichern.PerformClick()
+                End Using
+                gespeichert = ImportExport.getSchemas().Single(Function(s) s.Name = "Eigen").Felder.Select(Function(f) f.Name).ToList
+            End Sub, True)
+        Assert.Equal({"Mitglied", "MandantName", "PersNr", "Name", "Geschlecht"}, gespeichert)
+    End Sub
+
     ''' <summary>Arbeit und Abschluss eines Hintergrundprozesses nacheinander in diesem Thread.</summary>
     Private Shared Sub arbeite(ByVal proc As System.ComponentModel.BackgroundWorker, ByVal arbeit As String)
         Dim e As New System.ComponentModel.DoWorkEventArgs(Nothing)
