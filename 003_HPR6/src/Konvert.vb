@@ -739,11 +739,11 @@ Module Konvert
                     drV5Person("BeihilfePJN") = drV4bestand("Beih_h_jn")
 
 
-                    ' For Beamtenversorgung with AnzRenImmer set, the number of payments is left
-                    ' unset. Other types turn a null count into 0 through the "0" prefix.
+                    ' For Beamtenversorgung with AnzRenImmer set, or without a count, the number of
+                    ' payments is left unset. Other types turn a null count into 0 through the "0" prefix.
                     If tdb = "Beamtenversorgung" Then
 
-                        If Not anzRenImmer Then drV5Person("AnzZahlungen") = CSng(drV4bestand("zpj"))
+                        If Not anzRenImmer AndAlso Not IsDBNull(drV4bestand("zpj")) Then drV5Person("AnzZahlungen") = CSng(drV4bestand("zpj"))
                     Else
                         drV5Person("AnzZahlungen") = CSng("0" & drV4bestand("zpj"))
                     End If
@@ -1047,7 +1047,8 @@ Module Konvert
                     Try
                         ' vekMax is 1 before the loop and is set back to 1 here, so every person
                         ' and its child rows are written right after being built. A failed write
-                        ' is only logged and the loop goes on with the next person.
+                        ' is logged, its unwritten rows are dropped, and the loop goes on with the
+                        ' next person.
                         If vekMax > 0 Then
                             mdsV5.Update("Person")
                             mdsV5.Update("PersDyn")
@@ -1064,6 +1065,7 @@ Module Konvert
                         dtV4Vektor = Nothing
                     Catch ex As Exception
                         log(" Fehler beim Speichern der Person: " & ex.Message, "")
+                        mdsV5.DataSet.RejectChanges()
                     Finally
                     End Try
                 Next

@@ -312,6 +312,72 @@ Public Class MitgelieferteDatenTests
         Assert.Equal(1, mandanten)
     End Sub
 
+    ''' <summary>
+    ''' Eine data1.mdb von HPR 4 mit dem Mandanten 4711, den Zeilen syspar in Syspar und den Personen (Mitglied, PersNr, fm,
+    ''' VersregelText, zpj) in bestand; die übrigen Spalten von bestand leer, die Ja/Nein-Felder Nein.
+    ''' </summary>
+    Private Shared Sub legeHPR4BestandAn(ByVal datei As String, ByVal syspar As String, ByVal personen As String)
+        Dim janein As String() = {"Rentenzahlung", "AltersrenteJN", "ArAlsAktiver", "ArHrenteJN", "ArHIndiv", "InvrenteJN", "IrIndiv", "IrHrenteJN",
+            "IrHIndiv", "HblrenteJN", "hrIndiv", "SterbegeldJN", "SgIndiv", "Beih_v_jn", "Beih_h_jn", "abg_aus_bv", "BesoldAusLaufbahn", "Unverfallbar"}
+        Dim uebrige As String() = {"vn", "AltersrenteAb", "Anspruchsgrundlage", "ArDynBetrag", "ArDynProz", "ArHProzent", "ArHStartWert", "ArRenDynProz",
+            "ArStartDat", "ArStartWert", "ArhDynBetrag", "ArhDynProz", "ArhStartDat", "BW65", "Beaanw", "BhtKoPraemie", "BhtTW", "BhtWert_h", "BhtWert_v",
+            "BilMonat", "FBegGrundlage", "Fam", "GebDat", "Gehalt", "Gesamt", "Geschl", "HrDynBetrag", "HrDynProz", "HrProzent", "HrStartDat", "HrStartWert",
+            "InvRenteBis", "IrDynBetrag", "IrDynProz", "IrHProzent", "IrHStartWert", "IrProzent", "IrStartDat", "IrStartWert", "IrhDynBetrag", "IrhDynProz",
+            "IrhStartDat", "KFaktor1", "Kind1Gebdat", "Kind1Prozent", "Kind2Gebdat", "Kind2Prozent", "Kind3Gebdat", "Kind3Prozent", "Kind4Gebdat",
+            "Kind4Prozent", "KoPrämie", "RT", "Rechendat", "SgDynBetrag", "SgDynProz", "SgProzent", "SgStartDat", "SgStartWert", "Status", "Stichtag",
+            "Unverfallbargrund", "VersPLZ", "Wait", "Wartezeit", "Zins", "ZinsGrundlage", "Zugang", "altxm", "ausdat", "bsg", "ehegattegebdat", "fehler",
+            "jgehalt", "kuerzfak", "lbs", "rgfdzbegin", "sv", "text", "versOrt", "versStraße", "x0", "zulage"}
+        legeDateiAn(datei, "CREATE TABLE Syspar (Code TEXT, Wert TEXT); INSERT INTO Syspar VALUES ('Aktend', '65')" & syspar & ";
+            CREATE TABLE Mandant (MandantName TEXT, Mitglied TEXT, MandantPLZ TEXT, ""MandantStraße"" TEXT, MandantOrt TEXT, BilMon INT, Orgeinheit TEXT, textnr INT);
+            INSERT INTO Mandant VALUES ('Stadt', '4711', '12345', 'Markt 1', 'Ort', 12, '', 0);
+            CREATE TABLE bestand (Mitglied TEXT, PersNr TEXT, fm TEXT, VersregelText TEXT, zpj REAL, " &
+                String.Join(", ", janein.Select(Function(c) """" & c & """ INT DEFAULT 0").Concat(uebrige.Select(Function(c) """" & c & """"))) & ");
+            INSERT INTO bestand (Mitglied, PersNr, fm, VersregelText, zpj, Rentenzahlung) SELECT *, 1 FROM (VALUES " & personen & ");
+            CREATE TABLE teilwerte (Mitglied TEXT, persnr TEXT, stichtag TEXT); CREATE TABLE kuerz (Mitglied TEXT, persnr TEXT, Jahr INT);
+            CREATE TABLE vektoren (Mitglied TEXT, persnr TEXT, ""Alter"" INT);
+            CREATE TABLE Bhtarif (name TEXT, lfdnr INT); CREATE TABLE BhtWerte (lfdnr INT, ""alter"" INT, tarif_m REAL, tarif_w REAL);")
+    End Sub
+
+    ''' <summary>Datei › Import HPR 4 nach dem Dateidialog, in einen leeren Bestand; danach „PersNr Name AnzZahlungen“ jeder Person.</summary>
+    Private Shared Function importiereHPR4Bestand(ByVal data1 As String, ByRef ergebnis As String) As List(Of String)
+        Dim personen As New List(Of String)
+        Dim e As String = ""
+        StartTests.imHauptfenster(
+            Sub(frm)
+                GlobalVars.hpr5Conn.CallSQL("Delete from Mandant", True, False)
+                GlobalVars.glob_break = False
+                e = Konvert.importV4toV5(data1)
+                GlobalVars.glob_break = True
+                For Each dr As DataRow In New clsMultiDS("SELECT PersNr, Name, AnzZahlungen FROM Person ORDER BY id", "Person", GlobalVars.hpr5Conn, False, Nothing, False).DataTable("Person").Rows
+                    personen.Add(dr("PersNr") & " " & dr("Name") & " " & dr("AnzZahlungen"))
+                Next
+            End Sub, True)
+        ergebnis = e
+        Return personen
+    End Function
+
+    <Fact>
+    Public Sub Import_von_HPR4_Bestand_uebernimmt_Beamten_ohne_Anzahl_Zahlungen()
+        Dim data1 As String = Path.Combine(ordner, "data1.mdb")
+        ' Anzahl Zahlungen nicht immer aus den Rechengrundlagen; der Beamte hat keine eigene
+        legeHPR4BestandAn(data1, ", ('AnzRenImmer', '0')", "('4711', '1', 'Beamter', 'Beamtenversorgung', NULL), ('4711', '2', 'Angestellte', 'Dynamik', 12)")
+        Dim ergebnis As String = ""
+        Dim personen As List(Of String) = importiereHPR4Bestand(data1, ergebnis)
+        Assert.Equal("OK", ergebnis)
+        Assert.Equal({"1 Beamter ", "2 Angestellte 12"}, personen)
+    End Sub
+
+    <Fact>
+    Public Sub Import_von_HPR4_Bestand_uebernimmt_die_Personen_nach_einer_doppelten_Personalnummer()
+        Dim data1 As String = Path.Combine(ordner, "data1.mdb")
+        ' die zweite Person hat die Personalnummer der ersten und lässt sich nicht speichern
+        legeHPR4BestandAn(data1, "", "('4711', '1', 'A', 'Dynamik', 12), ('4711', '1', 'B', 'Dynamik', 12), ('4711', '2', 'C', 'Dynamik', 12)")
+        Dim ergebnis As String = ""
+        Dim personen As List(Of String) = importiereHPR4Bestand(data1, ergebnis)
+        Assert.Equal("OK", ergebnis)
+        Assert.Equal({"1 A 12", "2 C 12"}, personen)
+    End Sub
+
     <Fact>
     Public Sub Beamtenrecht_speichert_Jubilaeumsdaten_und_kurzes_Wahldatum()
         Dim datei As String = Path.Combine(ordner, "beamte.csv")
