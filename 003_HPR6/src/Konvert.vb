@@ -1302,7 +1302,8 @@ Module Konvert
                 Return
             End Try
 
-            ' This second connection is used only to list the tables through the OLE DB schema.
+            ' This second connection is used only to list the tables through the OLE DB schema,
+            ' and is closed once they are read.
             Richtdbconn = New OleDbConnection("provider=Microsoft.Jet.OLEDB.4.0;data source=" & data2FileName &
                                 ";Jet OLEDB:Database Password=" & HPRDB.hppw())
             Richtdbconn.Open()
@@ -1310,6 +1311,7 @@ Module Konvert
             ' The restriction array is catalog, schema, name, type; only "TABLE" entries are
             ' returned, so views and system tables are left out.
             dtRichtafelView = Richtdbconn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
+            Richtdbconn.Close()
             'ImportRichttafeln
             log("---------Start Import von Individuellen Richttafeln von " & data2FileName, logFileName)
             pgKonvert.Maximum = dtRichtafelView.Rows.Count
