@@ -202,9 +202,8 @@ Module bssBRIVOFEN
 
     ''' <summary>
     ''' Creates one Person row and its PersDyn row for one accounting view. Errors are logged per
-    ''' line and "F" is returned; "N" means the rows were added. Dates come in as Date parameters,
-    ''' so an empty or invalid date column already fails in the caller's conversion and aborts
-    ''' putDataBRIVOFEN.
+    ''' line and "F" is returned; "N" means the rows were added. The grant date comes in as text,
+    ''' so an empty or invalid date column falls back to the entry date DEI_VERT.
     ''' </summary>
     Private Function addPerson(ByVal dvMandant As DataView,
                 ByRef mds As clsMultiDS,
@@ -217,7 +216,7 @@ Module bssBRIVOFEN
                 ByVal IRWert As String,
                 ByVal HRWert As String,
                 ByVal renteAb As String,
-                ByVal zusDat As Date,
+                ByVal zusDat As String,
                 ByVal personenGruppe As String,
                 Optional ByVal zins As Single = -1) As String
 

@@ -183,6 +183,31 @@ Public Class FensterSeitenTests
 
     Private Const alle As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
+    ''' <summary>
+    ''' EliQa-Zeile mit Kapital (M5_LW) ohne Zusagedatum: die vier Sichten werden angelegt, mit dem Eintrittsdatum als
+    ''' Zusagedatum.
+    ''' </summary>
+    <Fact>
+    Public Sub EliQa_ohne_Zusagedatum_nimmt_das_Eintrittsdatum()
+        mitBestand(
+            Sub(frm, ordner)
+                Assert.True(bssBRIVOFEN.checkBRIVOFENMandanten())
+                bssBRIVOFEN.getDataBRIVOFEN({"ID_INTERN", "ID_INTERN_FIRMA_ZU", "Kontakt", "GEB_KONT", "GEB_PART", "GES_KON", "ST_VORSORGE", "DEI_VERT", "DAU_VERT",
+                                             "HB_ZIN_BILMOG", "IFRS_ZIN", "LW_SUM_MA_M", "LW_SUM_AG_M", "LW_AKT_ERD_AG_M", "AR_ZUG", "AR_ERD", "M5_LW", "M5_BW_ER",
+                                             "HV_M5", "FA_ZU_3_KAPITAL", "PA_ZUG_3_KAPITAL", "ZU_DAT_3_KAP"}, 0)
+                bssBRIVOFEN.getDataBRIVOFEN({"4711", "1", "Muster, Max", "1960-05-01", "", "männlich", "Aktive(r)", "1990-04-01", "",
+                                             "5", "", "", "", "", "", "", "5000", "",
+                                             "100", "65", "65", ""}, 1)
+                Dim mds As New clsMultiDS("Select * from Person", "Person", GlobalVars.hpr5Conn)
+                mds.Add("Select * from PersDyn", "PersDyn", False, Nothing, True)
+                mds.Add("Select * from Mandant", "Mandant", False, Nothing, True)
+                Assert.Equal("", bssBRIVOFEN.putDataBRIVOFEN(mds, 1))
+                Dim personen As DataRow() = mds.DataTable("Person").Select("ZusatzInfo1 = '4711'")
+                Assert.Equal(4, personen.Length)
+                Assert.All(personen, Sub(p) Assert.Equal(#4/1/1990#, CDate(p("DatumZusage"))))
+            End Sub)
+    End Sub
+
     ''' <summary>Ein Klick auf die Person in der Personenliste.</summary>
     Private Shared Sub waehlePerson(ByVal frm As FrmBestand, ByVal nr As String)
         frm.lstPersonen.SelectedItems.Clear()
