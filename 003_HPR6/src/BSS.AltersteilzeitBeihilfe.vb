@@ -23,8 +23,8 @@ Partial Module BSS
         atzJn = False
         atzVorhanden = False
         If UBound(varr) >= 40 Then
-            ' Any failed conversion (CDate, CDbl, CSng) jumps to fehler15. That label returns
-            ' without writing an error, so a bad date or amount here is dropped silently.
+            ' Any failed conversion (CDate, CDbl, CSng) jumps to fehler15, which writes the error
+            ' and leaves the row without partial-retirement data.
             On Error GoTo fehler15
             Dim f As String
             Select Case umsetzungslogik
@@ -180,6 +180,7 @@ beenden:
         Return False
 
 fehler15:
+        If Err.Number <> 0 Then schreibe_fehler(zeile, "Fehler in ATZ Daten: " & Err.Description)
         Return False
     End Function
 

@@ -183,6 +183,36 @@ Public Class FensterSeitenTests
 
     Private Const alle As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
+    ''' <summary>Setzt ein Feld des Moduls BSS, wie der Import es für die gelesene Zeile hält; gibt den alten Wert zurück.</summary>
+    Private Shared Function bssFeld(ByVal name As String, ByVal wert As Object) As Object
+        Dim f As Reflection.FieldInfo = GetType(BSS).GetField(name, alle)
+        bssFeld = f.GetValue(Nothing)
+        f.SetValue(Nothing, wert)
+    End Function
+
+    ''' <summary>
+    ''' Altersteilzeit mit einem Beginn der Freistellungsphase, den es nicht gibt (31.02.2021): die Zeile bleibt ohne ATZ-Daten,
+    ''' und das Protokoll sagt es.
+    ''' </summary>
+    <Fact>
+    Public Sub Ungueltiges_ATZ_Datum_steht_im_Protokoll()
+        Dim zeile As String() = Enumerable.Repeat("", 51).ToArray
+        zeile(34) = "01.01.2020" : zeile(35) = "01.01.2020" : zeile(36) = "31.02.2021" : zeile(37) = "150000"
+        Dim logik As String = BSS.umsetzungslogik
+        Dim varr As Object = bssFeld("varr", zeile)
+        Dim protokoll As Object = bssFeld("fehlertab", New Text.StringBuilder)
+        Try
+            BSS.umsetzungslogik = "Welser"
+            BSS.get_atzdaten(0)
+            Assert.False(BSS.atzVorhanden)
+            Assert.Contains("Fehler in ATZ Daten", bssFeld("fehlertab", protokoll).ToString)
+        Finally
+            BSS.umsetzungslogik = logik
+            bssFeld("varr", varr)
+            bssFeld("fehlertab", protokoll)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' EliQa-Zeile mit Kapital (M5_LW) ohne Zusagedatum: die vier Sichten werden angelegt, mit dem Eintrittsdatum als
     ''' Zusagedatum.
