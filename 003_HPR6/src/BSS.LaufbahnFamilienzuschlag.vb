@@ -66,7 +66,7 @@ Partial Module BSS
                 besoldungsgruppe = "A0" & Mid(Besoldungsgruppe_AG.Replace("0", ""), 2, 1)
                 ok = True
 
-            Case "A6", "A7", "A8", "A9", "A9 M.D.", "A9S3", "A83", "A73", "A9Z3", "A63", "V063", "V073", "V083", "V093", "V6", "V7", "V8", "V9", "V06", "V07", "V08", "V09"
+            Case "A6", "A7", "A8", "A9", "A9 M.D.", "A9S3", "A83", "A73", "A9Z3", "A63", "V063", "V083", "V093", "V6", "V7", "V8", "V9", "V06", "V07", "V08", "V09"
                 ' Only an exact upper-case "A9" clears verbeamid, because this test uses the
                 ' trimmed original value and not the upper-cased one. A bare A9 fits more than one
                 ' track, so the track is taken from varr(19) further down.
@@ -88,7 +88,7 @@ Partial Module BSS
                 besoldungsgruppe = "A09"
                 ok = True
 
-            Case "A10", "A11", "A12", "A13", "A13 G.D.", "A102", "A112", "A122", "A13S2", "A13Z2", "V10", "V11", "V12", "V13", "V102", "V112", "V122", "V132"
+            Case "A10", "A11", "A12", "A13", "A13 G.D.", "A102", "A112", "A122", "A13S2", "A13Z2", "V10", "V11", "V12", "V13", "V112", "V122", "V132"
                 ' As with "A9", a bare "A13" is ambiguous, so verbeamid is cleared and the track
                 ' is later taken from varr(19).
                 If Besoldungsgruppe_AG = "A13" Then
@@ -106,7 +106,7 @@ Partial Module BSS
                     End If
                 End If
 
-            Case "A13 H.D.", "A14", "A15", "A16", "A141", "A151", "A131", "A161", "V131"
+            Case "A13 H.D.", "A14", "A15", "A16", "A141", "A151", "A131", "A161"
                 laufbahn = 4
                 ' For example "A13 H.D." gives "A13" and "A141" gives "A14".
                 besoldungsgruppe = "A" & Mid(Besoldungsgruppe_AG, 2, 2)

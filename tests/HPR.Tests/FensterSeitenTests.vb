@@ -190,6 +190,31 @@ Public Class FensterSeitenTests
         f.SetValue(Nothing, wert)
     End Function
 
+    ''' <summary>Ruft eine Funktion des Moduls BSS für die Zeile zeile.</summary>
+    Private Shared Function bssRufe(ByVal name As String, ByVal zeile As Integer) As Object
+        Return GetType(BSS).GetMethod(name, alle).Invoke(Nothing, {zeile})
+    End Function
+
+    ''' <summary>
+    ''' Beamtenschnittstelle, Besoldungsgruppe V073 mit Gehalt (Spalte 23 in Cent): das Gehalt kommt aus dem Angestelltentarif,
+    ''' die Person wird nicht als Beamter A 07 eingestuft.
+    ''' </summary>
+    <Fact>
+    Public Sub Besoldungsgruppe_V073_nimmt_das_Gehalt_aus_dem_Angestelltentarif()
+        Dim zeile As String() = Enumerable.Repeat("", 51).ToArray
+        zeile(20) = "V073" : zeile(23) = "250000"
+        Dim logik As String = BSS.umsetzungslogik
+        Dim varr As Object = bssFeld("varr", zeile)
+        Try
+            BSS.umsetzungslogik = "Welser"
+            Assert.True(CBool(bssRufe("get_laufbahndaten", 0)))
+            Assert.Equal("0 X", bssFeld("laufbahn", 0) & " " & CStr(bssFeld("besoldungsgruppe", "")))
+        Finally
+            BSS.umsetzungslogik = logik
+            bssFeld("varr", varr)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Altersteilzeit mit einem Beginn der Freistellungsphase, den es nicht gibt (31.02.2021): die Zeile bleibt ohne ATZ-Daten,
     ''' und das Protokoll sagt es.
