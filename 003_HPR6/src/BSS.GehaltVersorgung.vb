@@ -168,7 +168,7 @@ err_svjfehler:
     Private Function get_anrbeg(zeile As Integer) As Boolean
         Select Case umsetzungslogik
             Case bssTALVONIA
-                If feubea Then anrbeg = Format(DateAdd("yyyy", vgFeu_zurech * -1, CDate(dtExcel(0).Rows(zeile).Item(HPR6.bssTALVONIA.dFeldName(0, 15)))), "dd.MM.yyyy") Else anrbeg = dtExcel(0).Rows(zeile).Item(HPR6.bssTALVONIA.dFeldName(0, 15))
+                If feubea AndAlso IsDate(dtExcel(0).Rows(zeile).Item(HPR6.bssTALVONIA.dFeldName(0, 15))) Then anrbeg = Format(DateAdd("yyyy", vgFeu_zurech * -1, CDate(dtExcel(0).Rows(zeile).Item(HPR6.bssTALVONIA.dFeldName(0, 15)))), "dd.MM.yyyy") Else anrbeg = dtExcel(0).Rows(zeile).Item(HPR6.bssTALVONIA.dFeldName(0, 15))
                 Return True
             Case bssVelnoto
                 anrbeg = eindatum

@@ -239,6 +239,32 @@ Public Class FensterSeitenTests
     End Sub
 
     ''' <summary>
+    ''' TalvoNia, Feuerwehrbeamter, dessen Datum kein Datum ist (31.02.2021): der Anrechnungsbeginn bricht den Import nicht ab,
+    ''' die Zeile bleibt beim Fehler des Zugangsdatums.
+    ''' </summary>
+    <Fact>
+    Public Sub TalvoNia_Feuerwehrbeamter_mit_ungueltigem_Datum_bricht_nicht_ab()
+        GetType(bssTALVONIA).GetMethod("fill_dbdefinitions", alle).Invoke(Nothing, Nothing)
+        Dim basis As New DataTable
+        basis.Columns.Add(bssTALVONIA.dFeldName(0, 15))
+        basis.Rows.Add("31.02.2021")
+        Dim logik As String = BSS.umsetzungslogik
+        Dim zurech As Integer = BSS.vgFeu_zurech
+        Dim tabellen As Object = bssFeld("dtExcel", New DataTable() {basis})
+        Dim feuerwehr As Object = bssFeld("feubea", True)
+        Try
+            BSS.umsetzungslogik = "TalvoNia"
+            BSS.vgFeu_zurech = 5
+            Assert.True(CBool(bssRufe("get_anrbeg", 0)))
+        Finally
+            BSS.umsetzungslogik = logik
+            BSS.vgFeu_zurech = zurech
+            bssFeld("dtExcel", tabellen)
+            bssFeld("feubea", feuerwehr)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' EliQa-Zeile mit Kapital (M5_LW) ohne Zusagedatum: die vier Sichten werden angelegt, mit dem Eintrittsdatum als
     ''' Zusagedatum.
     ''' </summary>
