@@ -82,8 +82,7 @@ Module rechengrundlagen
     End Function
 
     ''' <summary>
-    ''' Clears the row cache before reloading. Load errors are swallowed, so dtRG and dtRGa keep
-    ''' their previous contents, or stay Nothing.
+    ''' Clears the row cache before reloading. Load errors go on to the caller, which reports them.
     ''' </summary>
     Friend Sub rgInit(Optional conn As clsConn = Nothing)
         Dim sqlstr As String
@@ -109,6 +108,7 @@ Module rechengrundlagen
             If drRGa IsNot Nothing Then drRGa = getDrRGa()
 
         Catch exc As System.Exception
+            Throw
         End Try
 
     End Sub

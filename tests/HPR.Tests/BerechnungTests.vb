@@ -346,6 +346,21 @@ Public Class BerechnungTests
     End Sub
 
     ''' <summary>
+    ''' Ein Bestand, dem die allgemeinen Rechengrundlagen fehlen, wird neu aufgebaut (buildStartScreen): der Fehler beim Laden
+    ''' der Rechengrundlagen wird gemeldet, statt mit den zuvor geladenen Werten still weiterzuarbeiten.
+    ''' </summary>
+    <Fact>
+    Public Sub Rechengrundlagen_die_nicht_laden_werden_gemeldet()
+        Dim meldungen As List(Of String) = imHauptfenster(
+            Sub(frm)
+                aendere("DROP TABLE RechengrundlagenAllgemein")
+                frm.buildStartScreen()
+            End Sub)
+
+        Assert.Contains(meldungen, Function(m) m.StartsWith("Fehler während des Öffnens der Rechengrundlagen"))
+    End Sub
+
+    ''' <summary>
     ''' Person › Altersrente „…“ (frmVektor), „Steigerung (Prozent)“ 2 %, Berechnen: jede sichtbare Spalte des Vektors ist
     ''' so breit wie ihr Jahr (Monos DataGridView passt die im Code gefüllten Spalten nicht selbst an).
     ''' </summary>
