@@ -3488,7 +3488,7 @@ L0:
             If hpr5conn.server = HPRDB.serverTyp.ACCESS Then
                 strSQL = "ALTER TABLE PersLiq ADD [LiqJub] DOUBLE DEFAULT 0"
             Else
-                strSQL = "ALTER TABLE PersLiq ADD [LiqJub] DOUBLE DEFAULT 0"
+                strSQL = "ALTER TABLE PersLiq ADD [LiqJub] FLOAT DEFAULT 0"
             End If
 
             hpr5conn.CallSQL(strSQL, False, False)
@@ -3500,7 +3500,7 @@ L0:
             If hpr5conn.server = HPRDB.serverTyp.ACCESS Then
                 strSQL = "ALTER TABLE PersLiq ADD [LiqATZ] DOUBLE DEFAULT 0"
             Else
-                strSQL = "ALTER TABLE PersLiq ADD [LiqATZ] DOUBLE DEFAULT 0"
+                strSQL = "ALTER TABLE PersLiq ADD [LiqATZ] FLOAT DEFAULT 0"
             End If
 
             hpr5conn.CallSQL(strSQL, False, False)
@@ -3512,7 +3512,7 @@ L0:
             If hpr5conn.server = HPRDB.serverTyp.ACCESS Then
                 strSQL = "ALTER TABLE PersErgLiq ADD [LiqJub] DOUBLE DEFAULT 0"
             Else
-                strSQL = "ALTER TABLE PersErgLiq ADD [LiqJub] DOUBLE DEFAULT 0"
+                strSQL = "ALTER TABLE PersErgLiq ADD [LiqJub] FLOAT DEFAULT 0"
             End If
 
             hpr5conn.CallSQL(strSQL, False, False)
@@ -3525,7 +3525,7 @@ L0:
             If hpr5conn.server = HPRDB.serverTyp.ACCESS Then
                 strSQL = "ALTER TABLE PersErgLiq ADD [LiqATZ] DOUBLE DEFAULT 0"
             Else
-                strSQL = "ALTER TABLE PersErgLiq ADD [LiqATZ] DOUBLE DEFAULT 0"
+                strSQL = "ALTER TABLE PersErgLiq ADD [LiqATZ] FLOAT DEFAULT 0"
             End If
 
             hpr5conn.CallSQL(strSQL, False, False)
