@@ -20,6 +20,8 @@ Partial Module BSS
         Dim verbeamid As Boolean = True
 
         Dim Besoldungsgruppe_AG As String
+        ' gehalt holds only a salary that get_gehalt reads for this row, never the previous row's.
+        gehalt = 0
 
         ' Each export format keeps the pay grade in a different place: a named column for TalvoNia,
         ' field 12 for Aachen, and field 20 otherwise.

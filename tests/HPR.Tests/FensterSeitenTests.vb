@@ -209,6 +209,10 @@ Public Class FensterSeitenTests
             BSS.umsetzungslogik = "Welser"
             Assert.True(CBool(bssRufe("get_laufbahndaten", 0)))
             Assert.Equal("0 X", bssFeld("laufbahn", 0) & " " & CStr(bssFeld("besoldungsgruppe", "")))
+            ' die nächste Zeile, FEST G.D, liest kein Gehalt und übernimmt nicht das der vorigen
+            zeile(20) = "FEST G.D"
+            Assert.True(CBool(bssRufe("get_laufbahndaten", 0)))
+            Assert.Equal(0!, CSng(bssFeld("gehalt", 0!)))
         Finally
             BSS.umsetzungslogik = logik
             bssFeld("varr", varr)
