@@ -208,9 +208,10 @@ Partial Public Class frmCrystalReportsViewer
 
             End If
         Catch ex As Exception
-            ' Errors are only written to the console. Objects already replaced stay replaced, so a
-            ' failure partway leaves the report partly anonymised.
+            ' Objects already replaced stay replaced, so a failure partway leaves the report partly
+            ' anonymised. The error goes on to fill_report, which reports it and returns no report.
             Console.WriteLine(ex.Message)
+            Throw
         End Try
     End Sub
 

@@ -216,4 +216,72 @@ Public Class CrystalReportsViewerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Anonymisierte_Vorschau_zeigt_nach_Fehler_keine_Personendaten()
+        Dim db = Path.Combine(ordner, "bestand.hpr")
+        File.Copy(Path.Combine(DatenbankTests.hpr6Ausgabe(), "Daten", "bestand.hpr"), db)
+        Dim berichte = Path.Combine(CStr(crv.GetType("CrystalReportsViewer.General").GetMethod("getProgramData", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)), "Reports")
+        Directory.CreateDirectory(berichte)
+        ' Nummer und Name stehen über die Formel {@Person} in einem Textobjekt; deren Ersetzung bricht hier ab (die Absatzelemente ändern sich während der Aufzählung).
+        Dim vorlage = rpt(Path.Combine(berichte, "HPR9" & Now.Ticks Mod 100000 & ".rpt"), "Personen anonym", "Mandant",
+            "<Connection ServerName=""bestand.hpr"" />" &
+            "<Table Name=""Mandant""><Field Name=""id"" /><Field Name=""MandantName"" /></Table>" &
+            "<Table Name=""Person""><Field Name=""PersNr"" /><Field Name=""Name"" /><Field Name=""mid"" /></Table>" &
+            "<Link Source=""{Mandant.id}"" Destination=""{Person.mid}"" />" &
+            "<Formula Name=""Person"">{Person.PersNr} {Person.Name}</Formula>" &
+            "<Section Name=""Details"" Table=""Person""><Text Name=""Person1"">{@Person}</Text></Section>")
+        Dim einstellungen As Object = crv.GetType("CrystalReportsViewer.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Dim anonym As Boolean = einstellungen.Anonymisierung
+
+        ' Drucken > Mandant mit gesetzter Anonymisierung, dann Vorschau; ein eigener Thread liest und schließt die Meldungen.
+        Dim meldungen As New List(Of String)
+        Dim vorschau As String = Nothing
+        Dim fehler As Exception = Nothing
+        Dim ablauf As New Threading.Thread(
+            Sub()
+                Try
+                    Using zeit As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
+                        AddHandler zeit.Tick,
+                            Sub()
+                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                    meldungen.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                    f.Close()
+                                Next
+                            End Sub
+                        einstellungen.Anonymisierung = True
+                        Dim version As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.HPRVersion"), "6.5", "1.0.4", "1.0.9")
+                        Dim frm As Windows.Forms.Form = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.frmCrystalReportsViewer"),
+                                                                                 version, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, "JET", db, "", "admin", "")
+                        Try
+                            CObj(frm).setKategorie("Mandant")
+                            CObj(frm).setMandant("1")
+                            Dim bericht As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.ReportElement"), vorlage, "")
+                            bericht.Name = "Personen anonym"
+                            CObj(frm).setReport(bericht)
+                            CObj(frm).setAnonymisierung(True, True)
+                            frm.Show()
+                            CType(frm.Controls.Find("cmdVorschau", True).Single, Windows.Forms.Button).PerformClick()
+                            vorschau = frm.Controls.Find("crv", True).Single.Controls(0).Text
+                        Finally
+                            frm.Dispose()
+                        End Try
+                    End Using
+                Catch ex As Exception
+                    fehler = ex
+                Finally
+                    einstellungen.Anonymisierung = anonym
+                End Try
+            End Sub)
+        ablauf.IsBackground = True
+        ablauf.SetApartmentState(Threading.ApartmentState.STA)
+        ablauf.Start()
+        Assert.True(ablauf.Join(TimeSpan.FromMinutes(2)), "Die Vorschau bleibt stehen")
+        Assert.Null(fehler)
+
+        ' Der Bericht erscheint nicht teilweise anonymisiert; der Fehler wird gemeldet.
+        Assert.DoesNotContain("Muster", vorschau)
+        Assert.Equal("", vorschau)
+        Assert.StartsWith("Fehler beim Öffnen des Reports: ", Assert.Single(meldungen))
+    End Sub
+
 End Class
