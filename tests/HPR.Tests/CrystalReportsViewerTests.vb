@@ -37,6 +37,39 @@ Public Class CrystalReportsViewerTests
         Return pfad
     End Function
 
+    ''' <summary>
+    ''' Ein Meldungsfenster hielte die Bibliothek an: arbeit läuft in einem eigenen Thread, dessen Zeitgeber jede Meldung liest
+    ''' und schließt. Die Texte der Meldungen sind das Ergebnis.
+    ''' </summary>
+    Private Shared Function mitMeldungen(arbeit As Action, zeitgrenze As String) As List(Of String)
+        Dim meldungen As New List(Of String)
+        Dim fehler As Exception = Nothing
+        Dim ablauf As New Threading.Thread(
+            Sub()
+                Try
+                    Using zeit As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
+                        AddHandler zeit.Tick,
+                            Sub()
+                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                    meldungen.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                    f.Close()
+                                Next
+                            End Sub
+                        arbeit()
+                    End Using
+                Catch ex As Exception
+                    fehler = ex
+                End Try
+            End Sub)
+        ablauf.IsBackground = True
+        ablauf.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        ablauf.SetApartmentState(Threading.ApartmentState.STA)
+        ablauf.Start()
+        Assert.True(ablauf.Join(TimeSpan.FromMinutes(2)), zeitgrenze)
+        Assert.Null(fehler)
+        Return meldungen
+    End Function
+
     <Fact>
     Public Sub Katalog_aus_der_Zusammenfassung_der_Vorlagen()
         rpt(Path.Combine(ordner, "HPR912.rpt"), "Bestandsliste", "Bestand")
@@ -178,35 +211,13 @@ Public Class CrystalReportsViewerTests
         vorlagen.Add(vorlage)
         Dim pdf = Path.Combine(ordner, "bericht.pdf")
 
-        ' Ein Meldungsfenster hielte den Export an: er läuft in einem eigenen Thread, der die Meldungen liest und schließt.
-        Dim meldungen As New List(Of String)
-        Dim fehler As Exception = Nothing
-        Dim export As New Threading.Thread(
+        Dim meldungen As List(Of String) = mitMeldungen(
             Sub()
-                Try
-                    Using zeit As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
-                        AddHandler zeit.Tick,
-                            Sub()
-                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
-                                    meldungen.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
-                                    f.Close()
-                                Next
-                            End Sub
-                        Dim version As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.HPRVersion"), "6.5", "1.0.4", "1.0.9")
-                        Dim frm As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.frmCrystalReportsViewer"),
-                                                                     version, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, "JET", db, "", "admin", "")
-                        frm.exportToPDF(vorlage, "Mandant", 1, "Teilwertentwicklung Beihilfe je Mandant", pdf)
-                    End Using
-                Catch ex As Exception
-                    fehler = ex
-                End Try
-            End Sub)
-        export.IsBackground = True
-        export.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        export.SetApartmentState(Threading.ApartmentState.STA)
-        export.Start()
-        Assert.True(export.Join(TimeSpan.FromMinutes(2)), "Der Export bleibt stehen")
-        Assert.Null(fehler)
+                Dim version As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.HPRVersion"), "6.5", "1.0.4", "1.0.9")
+                Dim frm As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.frmCrystalReportsViewer"),
+                                                             version, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, "JET", db, "", "admin", "")
+                frm.exportToPDF(vorlage, "Mandant", 1, "Teilwertentwicklung Beihilfe je Mandant", pdf)
+            End Sub, "Der Export bleibt stehen")
 
         ' Die Person ohne Geburtsdatum fehlt in den Summen; das wird gemeldet, die übrigen zählen.
         Assert.StartsWith("Fehler bei Person 3: ", Assert.Single(meldungen))
@@ -233,50 +244,32 @@ Public Class CrystalReportsViewerTests
         Dim einstellungen As Object = crv.GetType("CrystalReportsViewer.My.MySettings").GetProperty("Default").GetValue(Nothing)
         Dim anonym As Boolean = einstellungen.Anonymisierung
 
-        ' Drucken > Mandant mit gesetzter Anonymisierung, dann Vorschau; ein eigener Thread liest und schließt die Meldungen.
-        Dim meldungen As New List(Of String)
+        ' Drucken > Mandant mit gesetzter Anonymisierung, dann Vorschau.
         Dim vorschau As String = Nothing
-        Dim fehler As Exception = Nothing
-        Dim ablauf As New Threading.Thread(
+        Dim meldungen As List(Of String) = mitMeldungen(
             Sub()
                 Try
-                    Using zeit As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
-                        AddHandler zeit.Tick,
-                            Sub()
-                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
-                                    meldungen.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
-                                    f.Close()
-                                Next
-                            End Sub
-                        einstellungen.Anonymisierung = True
-                        Dim version As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.HPRVersion"), "6.5", "1.0.4", "1.0.9")
-                        Dim frm As Windows.Forms.Form = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.frmCrystalReportsViewer"),
-                                                                                 version, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, "JET", db, "", "admin", "")
-                        Try
-                            CObj(frm).setKategorie("Mandant")
-                            CObj(frm).setMandant("1")
-                            Dim bericht As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.ReportElement"), vorlage, "")
-                            bericht.Name = "Personen anonym"
-                            CObj(frm).setReport(bericht)
-                            CObj(frm).setAnonymisierung(True, True)
-                            frm.Show()
-                            CType(frm.Controls.Find("cmdVorschau", True).Single, Windows.Forms.Button).PerformClick()
-                            vorschau = frm.Controls.Find("crv", True).Single.Controls(0).Text
-                        Finally
-                            frm.Dispose()
-                        End Try
-                    End Using
-                Catch ex As Exception
-                    fehler = ex
+                    einstellungen.Anonymisierung = True
+                    Dim version As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.HPRVersion"), "6.5", "1.0.4", "1.0.9")
+                    Dim frm As Windows.Forms.Form = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.frmCrystalReportsViewer"),
+                                                                             version, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, "JET", db, "", "admin", "")
+                    Try
+                        CObj(frm).setKategorie("Mandant")
+                        CObj(frm).setMandant("1")
+                        Dim bericht As Object = Activator.CreateInstance(crv.GetType("CrystalReportsViewer.ReportElement"), vorlage, "")
+                        bericht.Name = "Personen anonym"
+                        CObj(frm).setReport(bericht)
+                        CObj(frm).setAnonymisierung(True, True)
+                        frm.Show()
+                        CType(frm.Controls.Find("cmdVorschau", True).Single, Windows.Forms.Button).PerformClick()
+                        vorschau = frm.Controls.Find("crv", True).Single.Controls(0).Text
+                    Finally
+                        frm.Dispose()
+                    End Try
                 Finally
                     einstellungen.Anonymisierung = anonym
                 End Try
-            End Sub)
-        ablauf.IsBackground = True
-        ablauf.SetApartmentState(Threading.ApartmentState.STA)
-        ablauf.Start()
-        Assert.True(ablauf.Join(TimeSpan.FromMinutes(2)), "Die Vorschau bleibt stehen")
-        Assert.Null(fehler)
+            End Sub, "Die Vorschau bleibt stehen")
 
         ' Der Bericht erscheint nicht teilweise anonymisiert; der Fehler wird gemeldet.
         Assert.DoesNotContain("Muster", vorschau)
